@@ -1,0 +1,255 @@
+' Stand-in for the host's .NET API (Autodesk.AutoCAD.DatabaseServices): ids, handles, objects, the database.
+Imports Autodesk.AutoCAD.Runtime
+Imports Autodesk.AutoCAD.Geometry
+
+Namespace Autodesk.AutoCAD.DatabaseServices
+
+    Public Enum OpenMode
+        ForRead = 0
+        ForWrite = 1
+        ForNotify = 2
+    End Enum
+
+    Public Structure Handle
+        Public ReadOnly Property Value As Long
+        Public Sub New(ByVal Value As Long)
+            _Value = Value
+        End Sub
+        Public Overrides Function ToString() As String
+            Return _Value.ToString("X")
+        End Function
+        Public Overrides Function Equals(ByVal Obj As Object) As Boolean
+            Return TypeOf Obj Is Handle AndAlso DirectCast(Obj, Handle).Value = _Value
+        End Function
+        Public Overrides Function GetHashCode() As Integer
+            Return _Value.GetHashCode()
+        End Function
+        Public Shared Operator =(ByVal A As Handle, ByVal B As Handle) As Boolean
+            Return A.Value = B.Value
+        End Operator
+        Public Shared Operator <>(ByVal A As Handle, ByVal B As Handle) As Boolean
+            Return A.Value <> B.Value
+        End Operator
+    End Structure
+
+    ''' <summary>Refers to one object of one database.</summary>
+    Public Structure ObjectId
+        Implements IComparable(Of ObjectId)
+
+        Friend ReadOnly Target As DBObject
+
+        Friend Sub New(ByVal Obj As DBObject)
+            Target = Obj
+        End Sub
+
+        Public Shared ReadOnly Property Null As ObjectId
+            Get
+                Return New ObjectId(Nothing)
+            End Get
+        End Property
+        Public ReadOnly Property IsNull As Boolean
+            Get
+                Return Target Is Nothing
+            End Get
+        End Property
+        Public ReadOnly Property IsValid As Boolean
+            Get
+                Return Target IsNot Nothing
+            End Get
+        End Property
+        Public ReadOnly Property IsErased As Boolean
+            Get
+                Return Target IsNot Nothing AndAlso Target.IsErased
+            End Get
+        End Property
+        Public ReadOnly Property IsEffectivelyErased As Boolean
+            Get
+                Return IsErased
+            End Get
+        End Property
+        Public ReadOnly Property Handle As Handle
+            Get
+                Return If(Target Is Nothing, New Handle(0), Target.Handle)
+            End Get
+        End Property
+        Public ReadOnly Property Database As Database
+            Get
+                Return If(Target Is Nothing, Nothing, Target.Database)
+            End Get
+        End Property
+        Public ReadOnly Property ObjectClass As RXClass
+            Get
+                Return If(Target Is Nothing, Nothing, RXClass.GetClass(Target.GetType()))
+            End Get
+        End Property
+        Public ReadOnly Property OldIdPtr As IntPtr
+            Get
+                Return New IntPtr(Handle.Value)
+            End Get
+        End Property
+        Public Function GetObject(ByVal Mode As OpenMode) As DBObject
+            Return GetObject(Mode, False)
+        End Function
+        Public Function GetObject(ByVal Mode As OpenMode, ByVal OpenErased As Boolean) As DBObject
+            If Target Is Nothing Then Throw New Runtime.Exception(ErrorStatus.NullObjectId)
+            Dim Tr As Transaction = Target.Database?.TransactionManager.TopTransaction
+            If Tr IsNot Nothing Then Return Tr.GetObject(Me, Mode, OpenErased)
+            If Target.IsErased AndAlso Not OpenErased Then Throw New Runtime.Exception(ErrorStatus.WasErased)
+            Return Target
+        End Function
+        Public Function CompareTo(ByVal Other As ObjectId) As Integer Implements IComparable(Of ObjectId).CompareTo
+            Return Handle.Value.CompareTo(Other.Handle.Value)
+        End Function
+        Public Overrides Function Equals(ByVal Obj As Object) As Boolean
+            Return TypeOf Obj Is ObjectId AndAlso DirectCast(Obj, ObjectId).Target Is Target
+        End Function
+        Public Overrides Function GetHashCode() As Integer
+            Return If(Target Is Nothing, 0, System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(Target))
+        End Function
+        Public Shared Operator =(ByVal A As ObjectId, ByVal B As ObjectId) As Boolean
+            Return A.Target Is B.Target
+        End Operator
+        Public Shared Operator <>(ByVal A As ObjectId, ByVal B As ObjectId) As Boolean
+            Return A.Target IsNot B.Target
+        End Operator
+        Public Overrides Function ToString() As String
+            Return "(" & Handle.Value.ToString() & ")"
+        End Function
+    End Structure
+
+    Public Class ObjectIdCollection
+        Inherits List(Of ObjectId)
+        Public Sub New()
+        End Sub
+        Public Sub New(ByVal Ids As ObjectId())
+            MyBase.New(Ids)
+        End Sub
+    End Class
+
+    ''' <summary>Base of every database object.</summary>
+    Public Class DBObject
+        Implements IDisposable
+
+        Friend Db As Database
+        Friend HandleValue As Long
+        Friend Owner As DBObject
+        Friend ErasedFlag As Boolean
+        Friend ExtDict As DBObject
+        Friend XDataList As New StateList(Of TypedValue)
+        Friend OpenedForWrite As Boolean
+
+        Public ReadOnly Property ObjectId As ObjectId
+            Get
+                Return If(Db Is Nothing, ObjectId.Null, New ObjectId(Me))
+            End Get
+        End Property
+        Public ReadOnly Property Id As ObjectId
+            Get
+                Return ObjectId
+            End Get
+        End Property
+        Public ReadOnly Property Handle As Handle
+            Get
+                Return New Handle(HandleValue)
+            End Get
+        End Property
+        Public ReadOnly Property Database As Database
+            Get
+                Return Db
+            End Get
+        End Property
+        Public Property OwnerId As ObjectId
+            Get
+                Return If(Owner Is Nothing, ObjectId.Null, Owner.ObjectId)
+            End Get
+            Set(ByVal Value As ObjectId)
+                Owner = Value.Target
+            End Set
+        End Property
+        Public ReadOnly Property IsErased As Boolean
+            Get
+                Return ErasedFlag
+            End Get
+        End Property
+        Public ReadOnly Property IsNewObject As Boolean
+            Get
+                Return Db Is Nothing
+            End Get
+        End Property
+        Public ReadOnly Property IsWriteEnabled As Boolean
+            Get
+                Return OpenedForWrite OrElse Db Is Nothing
+            End Get
+        End Property
+        Public ReadOnly Property IsReadEnabled As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+        Public ReadOnly Property ExtensionDictionary As ObjectId
+            Get
+                Return If(ExtDict Is Nothing, ObjectId.Null, ExtDict.ObjectId)
+            End Get
+        End Property
+        Public Sub [Erase]()
+            [Erase](True)
+        End Sub
+        Public Overridable Sub [Erase](ByVal DoErase As Boolean)
+            ErasedFlag = DoErase
+        End Sub
+        Public Sub UpgradeOpen()
+            OpenedForWrite = True
+        End Sub
+        Public Sub DowngradeOpen()
+            OpenedForWrite = False
+        End Sub
+        Public Sub CreateExtensionDictionary()
+            If ExtDict Is Nothing OrElse ExtDict.IsErased Then
+                ExtDict = New DBDictionary()
+                If Db IsNot Nothing Then Db.AddObject(ExtDict, Me)
+            End If
+        End Sub
+        Public Property XData As ResultBuffer
+            Get
+                Return If(XDataList.Count = 0, Nothing, New ResultBuffer(XDataList.ToArray()))
+            End Get
+            Set(ByVal Value As ResultBuffer)
+                ' As in the host: each application's group in Value replaces that application's group.
+                If Value Is Nothing Then Return
+                Dim Groups As List(Of List(Of TypedValue)) = SplitXData(Value.AsArray())
+                Dim Kept As List(Of List(Of TypedValue)) = SplitXData(XDataList.ToArray())
+                For Each G In Groups
+                    Kept.RemoveAll(Function(K) String.Equals(CStr(K(0).Value), CStr(G(0).Value), StringComparison.OrdinalIgnoreCase))
+                    If G.Count > 1 Then Kept.Add(G)
+                Next
+                XDataList.Clear()
+                For Each G In Kept
+                    XDataList.AddRange(G)
+                Next
+            End Set
+        End Property
+        Public Function GetXDataForApplication(ByVal AppName As String) As ResultBuffer
+            For Each G In SplitXData(XDataList.ToArray())
+                If String.Equals(CStr(G(0).Value), AppName, StringComparison.OrdinalIgnoreCase) Then Return New ResultBuffer(G.ToArray())
+            Next
+            Return Nothing
+        End Function
+        Private Shared Function SplitXData(ByVal Vals As TypedValue()) As List(Of List(Of TypedValue))
+            Dim Groups As New List(Of List(Of TypedValue))
+            For Each V As TypedValue In Vals
+                If V.TypeCode = DxfCode.ExtendedDataRegAppName Then
+                    Groups.Add(New List(Of TypedValue) From {V})
+                ElseIf Groups.Count > 0 Then
+                    Groups(Groups.Count - 1).Add(V)
+                End If
+            Next
+            Return Groups
+        End Function
+        ''' <summary>Stand-in's own: an owner forgets a child that is taken out.</summary>
+        Friend Overridable Sub ForgetChild(ByVal Child As DBObject)
+        End Sub
+        Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+End Namespace

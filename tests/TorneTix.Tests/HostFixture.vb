@@ -1,0 +1,26 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.StandIn
+
+''' <summary>
+''' Starts the host stand-in once for the test run: one new drawing and the plug-in loaded as the host loads it.
+''' Each test then makes a fresh drawing and hands the input reader the lines a user would type.
+''' </summary>
+Public NotInheritable Class TestHost
+    Private Shared Started As Boolean
+    Public Shared ReadOnly Output As New IO.StringWriter()
+
+    Public Shared Function NewDrawing(ParamArray Lines As String()) As Document
+        SyncLock Output
+            If Not Started Then
+                HostIO.Output = Output
+                Host.Host.Program.StartHost(Nothing)
+                Host.Host.Program.LoadPlugin(GetType(TorneTix.AppLicense).Assembly.Location)
+                Started = True
+            End If
+        End SyncLock
+        Output.GetStringBuilder().Clear()
+        HostIO.Feed(Lines)
+        Return Application.DocumentManager.AddDocument(New Database(True, False), "Test.dwg")
+    End Function
+End Class
