@@ -198,7 +198,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             ErasedFlag = DoErase
         End Sub
         Public Sub UpgradeOpen()
-            OpenedForWrite = True
+            If Not OpenedForWrite Then
+                Dim Tr As Transaction = Db?.TransactionManager.TopTransaction
+                If Tr IsNot Nothing Then Tr.Remember(Me)
+                OpenedForWrite = True
+                If Db IsNot Nothing Then Db.OnOpenedForModify(Me)
+            End If
         End Sub
         Public Sub DowngradeOpen()
             OpenedForWrite = False
@@ -245,6 +250,29 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
             Return Groups
         End Function
+        ''' <summary>A copy outside any database: lists copied, owned child objects cloned too.</summary>
+        Public Overridable Function Clone() As Object
+            Dim Cpy As DBObject = CType(MemberwiseClone(), DBObject)
+            Cpy.Db = Nothing : Cpy.HandleValue = 0 : Cpy.Owner = Nothing : Cpy.ErasedFlag = False
+            Cpy.ExtDict = Nothing : Cpy.OpenedForWrite = True
+            For Each F As Reflection.FieldInfo In ObjectState.Fields(Cpy.GetType())
+                Dim V As Object = F.GetValue(Cpy)
+                If TypeOf V Is ICloneableList Then
+                    Dim L As IList = CType(DirectCast(V, ICloneableList).CopyList(), IList)
+                    For I As Integer = 0 To L.Count - 1
+                        Dim Child As DBObject = TryCast(L(I), DBObject)
+                        If Child IsNot Nothing AndAlso Child.Owner Is Me Then
+                            Dim ChildCpy As DBObject = CType(Child.Clone(), DBObject)
+                            ChildCpy.Owner = Cpy
+                            L(I) = ChildCpy
+                        End If
+                    Next
+                    F.SetValue(Cpy, L)
+                End If
+            Next
+            Return Cpy
+        End Function
+
         ''' <summary>Stand-in's own: an owner forgets a child that is taken out.</summary>
         Friend Overridable Sub ForgetChild(ByVal Child As DBObject)
         End Sub

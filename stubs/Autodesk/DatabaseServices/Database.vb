@@ -86,9 +86,24 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Objects.Values.Where(Function(O) Not O.IsErased).ToList()
         End Function
 
+        Public Event ObjectOpenedForModify As ObjectEventHandler
+        Friend Sub OnOpenedForModify(ByVal Obj As DBObject)
+            RaiseEvent ObjectOpenedForModify(Me, New ObjectEventArgs(Obj))
+        End Sub
+
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
 
+    End Class
+
+    Public Delegate Sub ObjectEventHandler(ByVal sender As Object, ByVal e As ObjectEventArgs)
+
+    Public Class ObjectEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property DBObject As DBObject
+        Public Sub New(ByVal Obj As DBObject)
+            DBObject = Obj
+        End Sub
     End Class
 
     Public NotInheritable Class SymbolUtilityServices
@@ -172,8 +187,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If Obj Is Nothing Then Throw New Runtime.Exception(ErrorStatus.NullObjectId)
             If Obj.IsErased AndAlso Not OpenErased Then Throw New Runtime.Exception(ErrorStatus.WasErased)
             If Mode = OpenMode.ForWrite Then
-                Obj.OpenedForWrite = True
                 Remember(Obj)
+                Obj.OpenedForWrite = True
+                If Obj.Db IsNot Nothing Then Obj.Db.OnOpenedForModify(Obj)
             End If
             Return Obj
         End Function
