@@ -48,11 +48,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return 0.000001 * Math.Max(1, Sz)
         End Function
 
-        Public Overridable ReadOnly Property Closed As Boolean
+        Public ReadOnly Property Closed As Boolean
             Get
-                Return False
+                Return ClosedCurve()
             End Get
         End Property
+        ''' <summary>Stand-in's own: whether the curve closes on itself.</summary>
+        Friend Overridable Function ClosedCurve() As Boolean
+            Return False
+        End Function
         Public ReadOnly Property IsPeriodic As Boolean
             Get
                 Return Closed
@@ -467,11 +471,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Radius = Value / (2 * Math.PI)
             End Set
         End Property
-        Public Overrides ReadOnly Property Closed As Boolean
-            Get
-                Return True
-            End Get
-        End Property
+        Friend Overrides Function ClosedCurve() As Boolean
+            Return True
+        End Function
         Friend Overrides Function Segs() As List(Of Seg)
             Dim U As Vector3d = Ocs.Direction(0, Normal)
             Return New List(Of Seg) From {Seg.Arc(Center, Radius, U, Normal.GetNormal().CrossProduct(U), 2 * Math.PI)}
