@@ -36,11 +36,23 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Structure ObjectId
         Implements IComparable(Of ObjectId)
 
-        Friend ReadOnly Target As DBObject
+        ' The id holds the object's slot, so that after SwapIdWith the id refers to the other object.
+        Private ReadOnly Slot As IdSlot
 
         Friend Sub New(ByVal Obj As DBObject)
-            Target = Obj
+            If Obj IsNot Nothing Then Slot = Obj.GetSlot()
         End Sub
+
+        Friend ReadOnly Property Target As DBObject
+            Get
+                Return If(Slot Is Nothing, Nothing, Slot.Obj)
+            End Get
+        End Property
+        Public ReadOnly Property IsResident As Boolean
+            Get
+                Return Target IsNot Nothing
+            End Get
+        End Property
 
         Public Shared ReadOnly Property Null As ObjectId
             Get
@@ -101,21 +113,26 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Handle.Value.CompareTo(Other.Handle.Value)
         End Function
         Public Overrides Function Equals(ByVal Obj As Object) As Boolean
-            Return TypeOf Obj Is ObjectId AndAlso DirectCast(Obj, ObjectId).Target Is Target
+            Return TypeOf Obj Is ObjectId AndAlso DirectCast(Obj, ObjectId).Slot Is Slot
         End Function
         Public Overrides Function GetHashCode() As Integer
-            Return If(Target Is Nothing, 0, System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(Target))
+            Return If(Slot Is Nothing, 0, System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(Slot))
         End Function
         Public Shared Operator =(ByVal A As ObjectId, ByVal B As ObjectId) As Boolean
-            Return A.Target Is B.Target
+            Return A.Slot Is B.Slot
         End Operator
         Public Shared Operator <>(ByVal A As ObjectId, ByVal B As ObjectId) As Boolean
-            Return A.Target IsNot B.Target
+            Return A.Slot IsNot B.Slot
         End Operator
         Public Overrides Function ToString() As String
             Return "(" & Handle.Value.ToString() & ")"
         End Function
     End Structure
+
+    ''' <summary>Stand-in's own: the place an ObjectId refers to; SwapIdWith exchanges two objects' places.</summary>
+    Friend NotInheritable Class IdSlot
+        Friend Obj As DBObject
+    End Class
 
     Public Class ObjectIdCollection
         Inherits List(Of ObjectId)
@@ -137,6 +154,69 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend ExtDict As DBObject
         Friend XDataList As New StateList(Of TypedValue)
         Friend OpenedForWrite As Boolean
+        Friend Slot As IdSlot
+
+        Friend Function GetSlot() As IdSlot
+            If Slot Is Nothing Then Slot = New IdSlot With {.Obj = Me}
+            Return Slot
+        End Function
+
+        ''' <summary>
+        ''' This object takes the other's id, handle and place in its owner, and the other takes this one's;
+        ''' ids held elsewhere follow (an id refers to a slot). With SwapXData / SwapExtDict those stay with the ids.
+        ''' </summary>
+        Public Sub SwapIdWith(ByVal OtherId As ObjectId, ByVal SwapXData As Boolean, ByVal SwapExtDict As Boolean)
+            Dim B As DBObject = OtherId.Target
+            If B Is Nothing Then Throw New Runtime.Exception(ErrorStatus.NullObjectId)
+            If B Is Me Then Return
+            If B.Db IsNot Db OrElse Db Is Nothing Then Throw New Runtime.Exception(ErrorStatus.NotInDatabase)
+            Dim Sa As IdSlot = GetSlot(), Sb As IdSlot = B.GetSlot()
+            Sa.Obj = B : Sb.Obj = Me : Slot = Sb : B.Slot = Sa
+            Dim H As Long = HandleValue : HandleValue = B.HandleValue : B.HandleValue = H
+            Db.Objects(HandleValue) = Me : Db.Objects(B.HandleValue) = B
+            Dim Oa As DBObject = Owner, Ob As DBObject = B.Owner
+            If Oa IsNot Nothing AndAlso Oa Is Ob Then
+                Oa.ReplaceChild(Me, B, True)
+            Else
+                If Oa IsNot Nothing Then Oa.ReplaceChild(Me, B)
+                If Ob IsNot Nothing Then Ob.ReplaceChild(B, Me)
+            End If
+            Owner = Ob : B.Owner = Oa
+            If SwapXData Then
+                Dim X As New List(Of TypedValue)(XDataList)
+                XDataList.Clear() : XDataList.AddRange(B.XDataList)
+                B.XDataList.Clear() : B.XDataList.AddRange(X)
+            End If
+            If SwapExtDict Then
+                Dim E As DBObject = ExtDict : ExtDict = B.ExtDict : B.ExtDict = E
+                If ExtDict IsNot Nothing Then ExtDict.Owner = Me
+                If B.ExtDict IsNot Nothing Then B.ExtDict.Owner = B
+            End If
+        End Sub
+
+        ''' <summary>Stand-in's own: an owner puts New where Old stood in its lists (Both: exchanges the two).</summary>
+        Friend Sub ReplaceChild(ByVal Old As DBObject, ByVal [New] As DBObject, Optional ByVal Both As Boolean = False)
+            For Each F As Reflection.FieldInfo In ObjectState.Fields(Me.GetType())
+                Dim L As IList = TryCast(F.GetValue(Me), IList)
+                If L Is Nothing OrElse Not TypeOf L Is ICloneableList Then Continue For
+                Dim Ia As Integer = L.IndexOf(Old), Ib As Integer = L.IndexOf([New])
+                If Ia < 0 Then Continue For
+                If Not GetType(DBObject).IsAssignableFrom(L.GetType().GetGenericArguments()(0)) OrElse Not L.GetType().GetGenericArguments()(0).IsInstanceOfType([New]) Then Continue For
+                L(Ia) = [New]
+                If Both AndAlso Ib >= 0 Then L(Ib) = Old
+            Next
+        End Sub
+
+        ''' <summary>The stand-in has no COM layer: an object is its own automation object.</summary>
+        Public ReadOnly Property AcadObject As Object
+            Get
+                Return Me
+            End Get
+        End Property
+        Public Shared Function FromAcadObject(ByVal AcadObj As Object) As ObjectId
+            Dim Obj As DBObject = TryCast(AcadObj, DBObject)
+            Return If(Obj Is Nothing, ObjectId.Null, Obj.ObjectId)
+        End Function
 
         Public ReadOnly Property ObjectId As ObjectId
             Get
@@ -254,7 +334,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Overridable Function Clone() As Object
             Dim Cpy As DBObject = CType(MemberwiseClone(), DBObject)
             Cpy.Db = Nothing : Cpy.HandleValue = 0 : Cpy.Owner = Nothing : Cpy.ErasedFlag = False
-            Cpy.ExtDict = Nothing : Cpy.OpenedForWrite = True
+            Cpy.ExtDict = Nothing : Cpy.OpenedForWrite = True : Cpy.Slot = Nothing
             For Each F As Reflection.FieldInfo In ObjectState.Fields(Cpy.GetType())
                 Dim V As Object = F.GetValue(Cpy)
                 If TypeOf V Is ICloneableList Then

@@ -31,6 +31,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             _LinetypeTableId = AddObject(New LinetypeTable(), Nothing)
             _RegAppTableId = AddObject(New RegAppTable(), Nothing)
             _NamedObjectsDictionaryId = AddObject(New DBDictionary(), Nothing)
+            _ViewTableId = AddObject(New ViewTable(), Nothing)
+            _ViewportTableId = AddObject(New ViewportTable(), Nothing)
+            _DimStyleTableId = AddObject(New DimStyleTable(), Nothing)
             If BuildDefaultDrawing Then
                 Dim Bt As BlockTable = CType(BlockTableId.Target, BlockTable)
                 Bt.AddRecord(New BlockTableRecord() With {.Name = BlockTableRecord.ModelSpace})
@@ -42,6 +45,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Lt.AddRecord(New LinetypeTableRecord() With {.Name = "ByLayer"})
                 Lt.AddRecord(New LinetypeTableRecord() With {.Name = "Continuous"})
                 CType(RegAppTableId.Target, RegAppTable).AddRecord(New RegAppTableRecord() With {.Name = "ACAD"})
+                BuildDefaults()
             End If
         End Sub
 
@@ -91,7 +95,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             RaiseEvent ObjectOpenedForModify(Me, New ObjectEventArgs(Obj))
         End Sub
 
+        Friend Disposed As Boolean
         Public Sub Dispose() Implements IDisposable.Dispose
+            Disposed = True
         End Sub
 
     End Class
@@ -107,6 +113,41 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     Public NotInheritable Class SymbolUtilityServices
+        Public Const LinetypeContinuousName As String = "Continuous"
+        Public Const LinetypeByLayerName As String = "ByLayer"
+        Public Const LinetypeByBlockName As String = "ByBlock"
+        Public Const LayerZeroName As String = "0"
+        Public Shared Function GetLinetypeContinuousId(ByVal Db As Database) As ObjectId
+            Return CType(Db.LinetypeTableId.Target, LinetypeTable).Record(LinetypeContinuousName)
+        End Function
+        Public Shared Function GetLinetypeByLayerId(ByVal Db As Database) As ObjectId
+            Return CType(Db.LinetypeTableId.Target, LinetypeTable).Record(LinetypeByLayerName)
+        End Function
+        Public Shared Function BlockModelSpaceName() As String
+            Return BlockTableRecord.ModelSpace
+        End Function
+        Public Shared Function IsBlockModelSpaceName(ByVal Name As String) As Boolean
+            Return String.Equals(Name, BlockTableRecord.ModelSpace, StringComparison.OrdinalIgnoreCase)
+        End Function
+        Public Shared Function IsBlockPaperSpaceName(ByVal Name As String) As Boolean
+            Return Name IsNot Nothing AndAlso Name.StartsWith(BlockTableRecord.PaperSpace, StringComparison.OrdinalIgnoreCase)
+        End Function
+        Private Const BadChars As String = "<>/\"":;?*|,=`"
+        ''' <summary>Throws InvalidInput where the name is empty, too long or holds a character symbol names may not hold.</summary>
+        Public Shared Sub ValidateSymbolName(ByVal Name As String, ByVal AllowVerticalBar As Boolean)
+            If String.IsNullOrEmpty(Name) OrElse Name.Length > 255 OrElse Name.Trim() <> Name Then Throw New Runtime.Exception(ErrorStatus.InvalidInput, "invalid symbol name: " & Name)
+            For Each C As Char In Name
+                If C = "|"c AndAlso AllowVerticalBar Then Continue For
+                If BadChars.IndexOf(C) >= 0 OrElse Char.IsControl(C) Then Throw New Runtime.Exception(ErrorStatus.InvalidInput, "invalid symbol name: " & Name)
+            Next
+        End Sub
+        Public Shared Function RepairSymbolName(ByVal Name As String, ByVal AllowVerticalBar As Boolean) As String
+            Dim Sb As New Text.StringBuilder()
+            For Each C As Char In If(Name, "").Trim()
+                Sb.Append(If((C = "|"c AndAlso Not AllowVerticalBar) OrElse (C <> "|"c AndAlso BadChars.IndexOf(C) >= 0) OrElse Char.IsControl(C), "_"c, C))
+            Next
+            Return Sb.ToString()
+        End Function
         Public Shared Function GetBlockModelSpaceId(ByVal Db As Database) As ObjectId
             Return CType(Db.BlockTableId.Target, BlockTable).Record(BlockTableRecord.ModelSpace)
         End Function
@@ -137,6 +178,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return If(Stack.Count = 0, Nothing, Stack(Stack.Count - 1))
             End Get
         End Property
+        ''' <summary>The stand-in draws nothing: graphics flushing has nothing to flush.</summary>
+        Public Sub EnableGraphicsFlush(ByVal DoEnable As Boolean)
+        End Sub
+        Public Sub QueueForGraphicsFlush()
+        End Sub
+        Public Sub FlushGraphics()
+        End Sub
         Public ReadOnly Property NumberOfActiveTransactions As Integer
             Get
                 Return Stack.Count
@@ -265,7 +313,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Shared Function Fields(ByVal T As Type) As List(Of Reflection.FieldInfo)
             Dim Lst As New List(Of Reflection.FieldInfo)
             While T IsNot Nothing AndAlso T IsNot GetType(Object)
-                Lst.AddRange(T.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly).Where(Function(F) Not F.IsInitOnly AndAlso F.Name <> "Db" AndAlso F.Name <> "HandleValue"))
+                Lst.AddRange(T.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly).Where(Function(F) Not F.IsInitOnly AndAlso F.Name <> "Db" AndAlso F.Name <> "HandleValue" AndAlso F.Name <> "Slot"))
                 T = T.BaseType
             End While
             Return Lst

@@ -50,7 +50,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Friend NotInheritable Class DrawingFile
         Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
         Private Shared ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
-        Private Shared ReadOnly Skip As String() = {"Db", "HandleValue", "Owner", "ErasedFlag", "OpenedForWrite"}
+        Private Shared ReadOnly Skip As String() = {"Db", "HandleValue", "Owner", "ErasedFlag", "OpenedForWrite", "Slot"}
 
         ''' <summary>The fields written for a type: its own and its bases', minus the bookkeeping ones and those marked NoFile.</summary>
         Private Shared Function Fields(ByVal T As Type) As List(Of FieldInfo)

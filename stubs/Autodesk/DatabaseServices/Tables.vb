@@ -87,7 +87,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     ''' <summary>An owner of named records, kept in insertion order.</summary>
-    Public MustInherit Class SymbolTable
+    Partial Public MustInherit Class SymbolTable
         Inherits DBObject
         Implements IEnumerable(Of ObjectId)
         Friend Records As New StateList(Of SymbolTableRecord)
@@ -132,12 +132,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Name As String = ""
     End Class
 
-    Public Class BlockTable
+    Partial Public Class BlockTable
         Inherits SymbolTable
     End Class
 
     ''' <summary>A block definition: the entities it owns, in the order they were appended.</summary>
-    Public Class BlockTableRecord
+    Partial Public Class BlockTableRecord
         Inherits SymbolTableRecord
         Implements IEnumerable(Of ObjectId)
         Public Const ModelSpace As String = "*Model_Space"
@@ -173,11 +173,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
     End Class
 
-    Public Class LayerTable
+    Partial Public Class LayerTable
         Inherits SymbolTable
     End Class
 
-    Public Class LayerTableRecord
+    Partial Public Class LayerTableRecord
         Inherits SymbolTableRecord
         Public Property IsFrozen As Boolean
         Public Property IsOff As Boolean
@@ -186,21 +186,21 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Description As String = ""
     End Class
 
-    Public Class TextStyleTable
+    Partial Public Class TextStyleTable
         Inherits SymbolTable
     End Class
 
-    Public Class TextStyleTableRecord
+    Partial Public Class TextStyleTableRecord
         Inherits SymbolTableRecord
         Public Property FileName As String = "txt"
         Public Property TextSize As Double
     End Class
 
-    Public Class LinetypeTable
+    Partial Public Class LinetypeTable
         Inherits SymbolTable
     End Class
 
-    Public Class LinetypeTableRecord
+    Partial Public Class LinetypeTableRecord
         Inherits SymbolTableRecord
         Public Property AsciiDescription As String = ""
         Public Property Comments As String = ""
@@ -224,7 +224,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Structure
 
     ''' <summary>Named objects; keys are case-insensitive.</summary>
-    Public Class DBDictionary
+    Partial Public Class DBDictionary
         Inherits DBObject
         Implements IEnumerable(Of DBDictionaryEntry)
         Friend Keys As New StateList(Of String)
