@@ -13,7 +13,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Enum
 
     ''' <summary>A curve: its pieces (lines and circular arcs) and a parameter over them.</summary>
-    Public MustInherit Class Curve
+    Partial Public MustInherit Class Curve
         Inherits Entity
 
         ''' <summary>Stand-in's own: the pieces of the curve in order.</summary>

@@ -3,7 +3,7 @@ Imports Autodesk.AutoCAD.Geometry
 
 Namespace Autodesk.AutoCAD.DatabaseServices
 
-    Public MustInherit Class Entity
+    Partial Public MustInherit Class Entity
         Inherits DBObject
 
         Public Property Layer As String = ""

@@ -13,7 +13,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Structure
 
     <DxfName("LWPOLYLINE")>
-    Public Class Polyline
+    Partial Public Class Polyline
         Inherits Curve
         Friend Verts As New StateList(Of PlVertex)
         Friend IsClosed As Boolean

@@ -46,6 +46,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ExtendedDataScale = 1042
         ExtendedDataInteger16 = 1070
         ExtendedDataInteger32 = 1071
+        LayoutName = 410
+        ''' <summary>A string argument of a command list handed to the command line (the host's RTSTR).</summary>
+        LispFunction = 5005
     End Enum
 
     Public Structure TypedValue
