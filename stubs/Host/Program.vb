@@ -11,6 +11,7 @@ Namespace Host
 
         ''' <summary>Makes the application and one document: the drawing given, or a new one.</summary>
         Public Sub StartHost(ByVal Drawing As String)
+            FormDriver.Install()
             If String.IsNullOrEmpty(Drawing) Then
                 Application.DocumentManager.AddDocument(New Database(True, False), "Drawing1.dwg")
             Else

@@ -39,27 +39,117 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             HostIO.Write("[Alert] " & Message & vbLf)
         End Sub
 
-        Public Shared Function ShowModalDialog(ByVal Form As Windows.Forms.Form) As Windows.Forms.DialogResult
-            Return Form.ShowDialog()
+        ''' <summary>A real modal WinForms dialog; FormDriver runs what a test or script queued for it, else closes it (Cancel).</summary>
+        Public Shared Function ShowModalDialog(ByVal Form As System.Windows.Forms.Form) As System.Windows.Forms.DialogResult
+            Return FormDriver.ShowModal(Form, Nothing)
         End Function
 
-        Public Shared Function ShowModalDialog(ByVal Owner As Windows.Forms.IWin32Window, ByVal Form As Windows.Forms.Form) As Windows.Forms.DialogResult
-            Return Form.ShowDialog(Owner)
+        Public Shared Function ShowModalDialog(ByVal Owner As System.Windows.Forms.IWin32Window, ByVal Form As System.Windows.Forms.Form) As System.Windows.Forms.DialogResult
+            Return FormDriver.ShowModal(Form, Owner)
         End Function
 
-        Public Shared Function ShowModalDialog(ByVal Owner As Windows.Forms.IWin32Window, ByVal Form As Windows.Forms.Form, ByVal PersistSizeAndPosition As Boolean) As Windows.Forms.DialogResult
-            Return Form.ShowDialog(Owner)
+        Public Shared Function ShowModalDialog(ByVal Owner As System.Windows.Forms.IWin32Window, ByVal Form As System.Windows.Forms.Form, ByVal PersistSizeAndPosition As Boolean) As System.Windows.Forms.DialogResult
+            Return FormDriver.ShowModal(Form, Owner)
         End Function
 
-        Public Shared Sub ShowModelessDialog(ByVal Form As Windows.Forms.Form)
-            Form.Show()
+        Public Shared Sub ShowModelessDialog(ByVal Form As System.Windows.Forms.Form)
+            FormDriver.ShowModeless(Form, Nothing)
         End Sub
+
+        Public Shared Sub ShowModelessDialog(ByVal Owner As System.Windows.Forms.IWin32Window, ByVal Form As System.Windows.Forms.Form)
+            FormDriver.ShowModeless(Form, Owner)
+        End Sub
+
+        Public Shared Sub ShowModelessDialog(ByVal Owner As System.Windows.Forms.IWin32Window, ByVal Form As System.Windows.Forms.Form, ByVal PersistSizeAndPosition As Boolean)
+            FormDriver.ShowModeless(Form, Owner)
+        End Sub
+
+        Private Shared Main As Global.Autodesk.AutoCAD.Windows.Window
+        ''' <summary>The host's main window: a real, hidden WinForms form made on first use.</summary>
+        Public Shared ReadOnly Property MainWindow As Global.Autodesk.AutoCAD.Windows.Window
+            Get
+                If Main Is Nothing Then Main = New Global.Autodesk.AutoCAD.Windows.Window()
+                Return Main
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property StatusBar As New Global.Autodesk.AutoCAD.Windows.StatusBar
+
+        Public Shared Sub UpdateScreen()
+        End Sub
+
+        ''' <summary>Stand-in's own: the partial menus loaded (the stand-in has no menus to show).</summary>
+        Public Shared ReadOnly Property LoadedMenus As New List(Of String)
+
+        Public Shared Sub LoadPartialMenu(ByVal FileName As String)
+            LoadedMenus.Add(FileName)
+        End Sub
+
+        Public Shared Sub InvokeHelp(ByVal HelpFile As String, ByVal Topic As String)
+            HostIO.Write("[Help] " & HelpFile & If(String.IsNullOrEmpty(Topic), "", " " & Topic) & vbLf)
+        End Sub
+
+        ''' <summary>Raised when the host's OPTIONS dialog opens: handlers add their tabs.</summary>
+        Public Shared Event DisplayingOptionDialog As TabbedDialogEventHandler
+
+        ''' <summary>Stand-in's own: the OPTIONS dialog: raises DisplayingOptionDialog, shows the tabs added, and runs their OK actions on OK.</summary>
+        Public Shared Function ShowOptionsDialog() As System.Windows.Forms.DialogResult
+            Dim E As New TabbedDialogEventArgs()
+            RaiseEvent DisplayingOptionDialog(Nothing, E)
+            Using Dlg As New System.Windows.Forms.Form With {.Text = "Options", .Width = 640, .Height = 480}
+                Dim Tabs As New System.Windows.Forms.TabControl With {.Dock = System.Windows.Forms.DockStyle.Fill}
+                For Each T In E.Tabs
+                    Dim Page As New System.Windows.Forms.TabPage(T.Key)
+                    T.Value.Control.Dock = System.Windows.Forms.DockStyle.Fill
+                    Page.Controls.Add(T.Value.Control)
+                    Tabs.TabPages.Add(Page)
+                Next
+                Dim Bar As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Bottom, .Height = 34, .FlowDirection = System.Windows.Forms.FlowDirection.RightToLeft}
+                Dim Cancel As New System.Windows.Forms.Button With {.Text = "Cancel", .Name = "Cancel", .DialogResult = System.Windows.Forms.DialogResult.Cancel}
+                Dim Ok As New System.Windows.Forms.Button With {.Text = "OK", .Name = "OK", .DialogResult = System.Windows.Forms.DialogResult.OK}
+                Bar.Controls.Add(Cancel) : Bar.Controls.Add(Ok)
+                Dlg.Controls.Add(Tabs) : Dlg.Controls.Add(Bar)
+                Dlg.AcceptButton = Ok : Dlg.CancelButton = Cancel
+                Dim Res As System.Windows.Forms.DialogResult = ShowModalDialog(Dlg)
+                For Each T In E.Tabs
+                    T.Value.Control.Parent.Controls.Remove(T.Value.Control)
+                    If Res = System.Windows.Forms.DialogResult.OK AndAlso T.Value.OnOK IsNot Nothing Then T.Value.OnOK.Invoke()
+                Next
+                Return Res
+            End Using
+        End Function
 
         Public Shared ReadOnly Property Version As Version
             Get
                 Return New Version(24, 3)
             End Get
         End Property
+    End Class
+
+    Public Delegate Sub TabbedDialogAction()
+    Public Delegate Sub TabbedDialogEventHandler(ByVal Sender As Object, ByVal E As TabbedDialogEventArgs)
+
+    ''' <summary>A tab the plug-in adds to the host's OPTIONS dialog: its control and what OK does.</summary>
+    Public Class TabbedDialogExtension
+        Public ReadOnly Property Control As System.Windows.Forms.Control
+        Public ReadOnly Property OnOK As TabbedDialogAction
+        Public ReadOnly Property OnCancel As TabbedDialogAction
+        Public ReadOnly Property OnHelp As TabbedDialogAction
+        Public ReadOnly Property OnApply As TabbedDialogAction
+        Public Sub New(ByVal Control As System.Windows.Forms.Control, ByVal OnOK As TabbedDialogAction)
+            Me.Control = Control : Me.OnOK = OnOK
+        End Sub
+        Public Sub New(ByVal Control As System.Windows.Forms.Control, ByVal OnOK As TabbedDialogAction, ByVal OnCancel As TabbedDialogAction, ByVal OnHelp As TabbedDialogAction, ByVal OnApply As TabbedDialogAction)
+            Me.Control = Control : Me.OnOK = OnOK : Me.OnCancel = OnCancel : Me.OnHelp = OnHelp : Me.OnApply = OnApply
+        End Sub
+    End Class
+
+    Public Class TabbedDialogEventArgs
+        Inherits EventArgs
+        Friend ReadOnly Tabs As New List(Of KeyValuePair(Of String, TabbedDialogExtension))
+        Public Sub AddTab(ByVal Name As String, ByVal TabbedDialogExtension As TabbedDialogExtension)
+            Tabs.Add(New KeyValuePair(Of String, TabbedDialogExtension)(Name, TabbedDialogExtension))
+        End Sub
     End Class
 
     Public Delegate Sub SystemVariableChangedEventHandler(ByVal Sender As Object, ByVal E As SystemVariableChangedEventArgs)
@@ -91,6 +181,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public Event DocumentCreated As DocumentCollectionEventHandler
         Public Event DocumentActivated As DocumentCollectionEventHandler
         Public Event DocumentToBeDestroyed As DocumentCollectionEventHandler
+        Public Event DocumentBecameCurrent As DocumentCollectionEventHandler
 
         Public Property MdiActiveDocument As Document
             Get
@@ -99,7 +190,10 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Set(ByVal Value As Document)
                 Active = Value
                 Applications.ActiveDatabase = If(Value Is Nothing, Nothing, Value.Database)
-                If Value IsNot Nothing Then RaiseEvent DocumentActivated(Me, New DocumentCollectionEventArgs(Value))
+                If Value IsNot Nothing Then
+                    RaiseEvent DocumentActivated(Me, New DocumentCollectionEventArgs(Value))
+                    RaiseEvent DocumentBecameCurrent(Me, New DocumentCollectionEventArgs(Value))
+                End If
             End Set
         End Property
 
@@ -168,6 +262,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public Event CommandEnded As CommandEventHandler
         Public Event CommandCancelled As CommandEventHandler
         Public Event CommandFailed As CommandEventHandler
+        Public Event ImpliedSelectionChanged As EventHandler
 
         Friend Sub New(ByVal Db As Database, ByVal Name As String)
             Database = Db
@@ -190,6 +285,21 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             CommandRunner.Queue(Me, Command)
         End Sub
 
+        ''' <summary>Saves the drawing under the name and closes it.</summary>
+        Public Sub CloseAndSave(ByVal FileName As String)
+            Database.SaveAs(FileName, DwgVersion.Current)
+            Name = FileName
+            Application.DocumentManager.CloseDocument(Me)
+        End Sub
+
+        Public Sub CloseAndDiscard()
+            Application.DocumentManager.CloseDocument(Me)
+        End Sub
+
+        Friend Sub RaiseImpliedSelectionChanged()
+            RaiseEvent ImpliedSelectionChanged(Me, EventArgs.Empty)
+        End Sub
+
         ''' <summary>Stand-in's own: raised by the host around each command.</summary>
         Public Sub RaiseCommandWillStart(ByVal Name As String)
             RaiseEvent CommandWillStart(Me, New CommandEventArgs(Name))
@@ -203,6 +313,42 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public Sub RaiseCommandFailed(ByVal Name As String)
             RaiseEvent CommandFailed(Me, New CommandEventArgs(Name))
         End Sub
+    End Class
+
+End Namespace
+
+Namespace Autodesk.AutoCAD.ApplicationServices.Core
+
+    ''' <summary>The host's core application class: the same documents and system variables as ApplicationServices.Application.</summary>
+    Public NotInheritable Class Application
+        Public Shared ReadOnly Property DocumentManager As DocumentCollection
+            Get
+                Return ApplicationServices.Application.DocumentManager
+            End Get
+        End Property
+        Public Shared Function GetSystemVariable(ByVal Name As String) As Object
+            Return ApplicationServices.Application.GetSystemVariable(Name)
+        End Function
+        Public Shared Sub SetSystemVariable(ByVal Name As String, ByVal Value As Object)
+            ApplicationServices.Application.SetSystemVariable(Name, Value)
+        End Sub
+        Public Shared ReadOnly Property Version As Version
+            Get
+                Return ApplicationServices.Application.Version
+            End Get
+        End Property
+        Public Shared Sub UpdateScreen()
+        End Sub
+        Public Shared Custom Event SystemVariableChanged As SystemVariableChangedEventHandler
+            AddHandler(ByVal Value As SystemVariableChangedEventHandler)
+                AddHandler ApplicationServices.Application.SystemVariableChanged, Value
+            End AddHandler
+            RemoveHandler(ByVal Value As SystemVariableChangedEventHandler)
+                RemoveHandler ApplicationServices.Application.SystemVariableChanged, Value
+            End RemoveHandler
+            RaiseEvent(ByVal Sender As Object, ByVal E As SystemVariableChangedEventArgs)
+            End RaiseEvent
+        End Event
     End Class
 
 End Namespace

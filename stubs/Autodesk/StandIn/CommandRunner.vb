@@ -55,21 +55,69 @@ Namespace Autodesk.StandIn
             Applications.Clear()
         End Sub
 
+        ''' <summary>
+        ''' Queues a string sent with SendStringToExecute: each space or line end is an Enter, ^C or Esc a cancel. It runs when the
+        ''' current command has ended (RunPending), its words answering the prompts of the commands it starts.
+        ''' </summary>
         Friend Shared Sub Queue(ByVal Doc As Document, ByVal Text As String)
-            For Each Part As String In Text.Split({vbCr, vbLf, " "c}, StringSplitOptions.RemoveEmptyEntries)
-                Pending.Enqueue(Part)
+            Dim Cur As New Text.StringBuilder()
+            Dim Prev As Char = ChrW(0)
+            For Each C As Char In Text
+                Select Case C
+                    Case " "c, ControlChars.Cr
+                        Pending.Enqueue(Cur.ToString()) : Cur.Clear()
+                    Case ControlChars.Lf
+                        If Prev <> ControlChars.Cr Then Pending.Enqueue(Cur.ToString())
+                        Cur.Clear()
+                    Case ChrW(3), ChrW(27)
+                        If Cur.Length > 0 Then Pending.Enqueue(Cur.ToString()) : Cur.Clear()
+                        Pending.Enqueue("*Cancel*")
+                    Case Else
+                        Cur.Append(C)
+                End Select
+                Prev = C
             Next
+            If Cur.Length > 0 Then Pending.Enqueue(Cur.ToString())
         End Sub
+
+        ''' <summary>Runs what SendStringToExecute queued, as if typed at the Command: prompt (tests call it after a job).</summary>
+        Public Shared Sub RunPending()
+            If Running IsNot Nothing Then Return
+            While Pending.Count > 0
+                HostIO.Queued.Enqueue(Pending.Dequeue())
+            End While
+            While HostIO.Queued.Count > 0
+                Dim Line As String = HostIO.Ask("Command: ")
+                If Not Execute(Line) Then Exit While
+            End While
+        End Sub
+
+        ''' <summary>A prompt answered with 'NAME runs a registered command inside the current one. False where NAME is none.</summary>
+        Friend Shared Function RunTransparent(ByVal Name As String) As Boolean
+            Name = Name.Trim().TrimStart("_"c, "."c)
+            If Not Commands.ContainsKey(Name) Then Return False
+            If (Commands(Name).Flags And CommandFlags.Transparent) = 0 Then
+                HostIO.Write("** That command may not be invoked transparently **" & vbLf)
+            Else
+                HostIO.Write(">>" & vbLf)
+                RunCommand(Name)
+                HostIO.Write("Resuming " & If(Running, "").ToUpperInvariant() & " command." & vbLf)
+            End If
+            Return True
+        End Function
 
         ''' <summary>Runs one line typed at the Command: prompt. False for QUIT.</summary>
         Public Shared Function Execute(ByVal Line As String) As Boolean
             Line = Line.Trim()
-            If Line = "" Then Return True
+            If Line = "" OrElse String.Equals(Line, "*Cancel*", StringComparison.OrdinalIgnoreCase) Then Return True
+            If Not Line.StartsWith("(") Then Line = Line.TrimStart("_"c, "."c)
             Dim Doc As Document = Application.DocumentManager.MdiActiveDocument
             If Line.StartsWith("(") Then
                 RunLisp(Line)
-            ElseIf Line.StartsWith("'") AndAlso Commands.ContainsKey(Line.Substring(1)) Then
-                RunCommand(Line.Substring(1))
+            ElseIf Line.StartsWith("'") AndAlso Commands.ContainsKey(Line.Substring(1).TrimStart("_"c, "."c)) Then
+                RunCommand(Line.Substring(1).TrimStart("_"c, "."c))
+            ElseIf String.Equals(Line, "OPTIONS", StringComparison.OrdinalIgnoreCase) AndAlso Not Commands.ContainsKey(Line) Then
+                Application.ShowOptionsDialog()
             ElseIf String.Equals(Line, "QUIT", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(Line, "EXIT", StringComparison.OrdinalIgnoreCase) Then
                 Return False
             ElseIf Line.StartsWith("OPEN ", StringComparison.OrdinalIgnoreCase) Then
@@ -90,9 +138,7 @@ Namespace Autodesk.StandIn
             Else
                 HostIO.Write("Unknown command """ & Line.ToUpperInvariant() & """.  Press F1 for help." & vbLf)
             End If
-            While Pending.Count > 0
-                If Not Execute(Pending.Dequeue()) Then Return False
-            End While
+            If Running Is Nothing AndAlso Pending.Count > 0 Then RunPending()
             Return True
         End Function
 
@@ -102,15 +148,22 @@ Namespace Autodesk.StandIn
             Dim Doc As Document = Application.DocumentManager.MdiActiveDocument
             Dim Outer As String = Running
             Running = Entry.Name
+            Dim OuterCancel As Boolean = Autodesk.AutoCAD.EditorInput.Editor.CancelSeen
+            Autodesk.AutoCAD.EditorInput.Editor.CancelSeen = False
             Doc.RaiseCommandWillStart(Entry.Name.ToUpperInvariant())
             Try
                 Invoke(Entry, Nothing)
-                Doc.RaiseCommandEnded(Entry.Name.ToUpperInvariant())
+                If Autodesk.AutoCAD.EditorInput.Editor.CancelSeen Then
+                    Doc.RaiseCommandCancelled(Entry.Name.ToUpperInvariant())
+                Else
+                    Doc.RaiseCommandEnded(Entry.Name.ToUpperInvariant())
+                End If
             Catch Ex As TargetInvocationException
                 HostIO.Write("Error in " & Entry.Name & ": " & Ex.InnerException.ToString() & vbLf)
                 Doc.RaiseCommandFailed(Entry.Name.ToUpperInvariant())
             Finally
                 Running = Outer
+                Autodesk.AutoCAD.EditorInput.Editor.CancelSeen = OuterCancel
             End Try
         End Sub
 
@@ -134,8 +187,30 @@ Namespace Autodesk.StandIn
                 End If
             Next
             Dim Result As Object = Invoke(LispFunctions(Parts(0)), New Autodesk.AutoCAD.DatabaseServices.ResultBuffer(Vals.ToArray()))
-            HostIO.Write(If(Result Is Nothing, "nil", Result.ToString()) & vbLf)
+            HostIO.Write(LispText(Result) & vbLf)
         End Sub
+
+        ''' <summary>A LISP function's result as the host prints it: nil, T, numbers, "strings", (lists).</summary>
+        Private Shared Function LispText(ByVal Result As Object) As String
+            If Result Is Nothing Then Return "nil"
+            If TypeOf Result Is Boolean Then Return If(CBool(Result), "T", "nil")
+            If TypeOf Result Is String Then Return """" & CStr(Result) & """"
+            If TypeOf Result Is Double Then Return CDbl(Result).ToString("0.0#####", Globalization.CultureInfo.InvariantCulture)
+            Dim Rb As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = TryCast(Result, Autodesk.AutoCAD.DatabaseServices.ResultBuffer)
+            If Rb Is Nothing Then Return Convert.ToString(Result, Globalization.CultureInfo.InvariantCulture)
+            Dim Parts As New List(Of String)
+            For Each V As Autodesk.AutoCAD.DatabaseServices.TypedValue In Rb
+                Select Case CInt(V.TypeCode)
+                    Case LispDataType.ListBegin : Parts.Add("(")
+                    Case LispDataType.ListEnd : Parts.Add(")")
+                    Case LispDataType.DottedPair : Parts.Add(".")
+                    Case LispDataType.Nil : Parts.Add("nil")
+                    Case LispDataType.T_atom : Parts.Add("T")
+                    Case Else : Parts.Add(LispText(V.Value))
+                End Select
+            Next
+            Return "(" & String.Join(" ", Parts).Replace("( ", "(").Replace(" )", ")") & ")"
+        End Function
 
         Private Shared Function LispTokens(ByVal Text As String) As List(Of String)
             Dim Lst As New List(Of String)
