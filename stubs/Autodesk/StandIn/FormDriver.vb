@@ -58,25 +58,31 @@ Namespace Autodesk.StandIn
         Private Shared Function Run(ByVal Form As Form, ByVal Owner As IWin32Window, ByVal Handler As Action(Of Form)) As DialogResult
             Install()
             Dim Failure As System.Exception = Nothing
-            Dim OnShown As EventHandler = Sub(S As Object, E As EventArgs)
-                                              Try
-                                                  If Handler Is Nothing Then
-                                                      HostIO.Write("[Dialog] " & Form.Text & ": nothing scripted, closed" & vbLf)
-                                                  Else
-                                                      Handler(Form)
-                                                  End If
-                                              Catch Ex As System.Exception
-                                                  Failure = Ex
-                                              Finally
-                                                  If Form.Visible AndAlso Form.DialogResult = DialogResult.None Then Form.DialogResult = DialogResult.Cancel
-                                              End Try
-                                          End Sub
-            AddHandler Form.Shown, OnShown
+            ' Shown is raised once in a form's life; a timer on this thread runs the handler each time the form is up in its modal loop.
+            Dim Starter As New Timer With {.Interval = 20}
+            AddHandler Starter.Tick, Sub(S As Object, E As EventArgs)
+                                         If Not Form.Visible OrElse Not Form.IsHandleCreated Then Return
+                                         Starter.Stop()
+                                         Try
+                                             If Handler Is Nothing Then
+                                                 HostIO.Write("[Dialog] " & Form.Text & ": nothing scripted, closed" & vbLf)
+                                             Else
+                                                 Handler(Form)
+                                             End If
+                                         Catch Ex As System.Exception
+                                             Failure = Ex
+                                         Finally
+                                             If Form.Visible AndAlso Form.DialogResult = DialogResult.None Then Form.DialogResult = DialogResult.Cancel
+                                         End Try
+                                     End Sub
             Dim Res As DialogResult
+            Form.DialogResult = DialogResult.None
+            Starter.Start()
             Try
                 Res = If(Owner Is Nothing, Form.ShowDialog(), Form.ShowDialog(Owner))
             Finally
-                RemoveHandler Form.Shown, OnShown
+                Starter.Stop()
+                Starter.Dispose()
             End Try
             If Failure IsNot Nothing Then Throw New InvalidOperationException("The dialog's script failed: " & Failure.Message, Failure)
             HostIO.Write("[Dialog] " & Form.Text & " -> " & Res.ToString() & vbLf)
