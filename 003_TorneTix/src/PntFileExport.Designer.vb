@@ -1,0 +1,204 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class PntFileExport
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.GrpFrm = New System.Windows.Forms.GroupBox()
+        Me.GrpLbl = New System.Windows.Forms.Label()
+        Me.GrpLst = New System.Windows.Forms.ComboBox()
+        Me.PntGrd = New System.Windows.Forms.DataGridView()
+        Me.OutFrm = New System.Windows.Forms.GroupBox()
+        Me.OutLbl = New System.Windows.Forms.Label()
+        Me.OutFil = New System.Windows.Forms.TextBox()
+        Me.OutSel = New System.Windows.Forms.Button()
+        Me.FmtLbl = New System.Windows.Forms.Label()
+        Me.ExpFmt = New System.Windows.Forms.ComboBox()
+        Me.StaLbl = New System.Windows.Forms.Label()
+        Me.ShoHlp = New System.Windows.Forms.Button()
+        Me.Accept = New System.Windows.Forms.Button()
+        Me.Cancel = New System.Windows.Forms.Button()
+        Me.GrpFrm.SuspendLayout()
+        CType(Me.PntGrd, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.OutFrm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'GrpFrm
+        '
+        Me.GrpFrm.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.GrpFrm.Controls.Add(Me.GrpLbl)
+        Me.GrpFrm.Controls.Add(Me.GrpLst)
+        Me.GrpFrm.Location = New System.Drawing.Point(6, 6)
+        Me.GrpFrm.Name = "GrpFrm"
+        Me.GrpFrm.Size = New System.Drawing.Size(628, 50)
+        Me.GrpFrm.Text = "Drawing Points"
+        '
+        'GrpLbl
+        '
+        Me.GrpLbl.Location = New System.Drawing.Point(6, 22)
+        Me.GrpLbl.Name = "GrpLbl"
+        Me.GrpLbl.AutoSize = True
+        Me.GrpLbl.Text = "Point Group:"
+        '
+        'GrpLst
+        '
+        Me.GrpLst.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.GrpLst.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.GrpLst.Location = New System.Drawing.Point(76, 19)
+        Me.GrpLst.Name = "GrpLst"
+        Me.GrpLst.Size = New System.Drawing.Size(546, 21)
+        '
+        'PntGrd
+        '
+        Me.PntGrd.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.PntGrd.AllowUserToAddRows = False
+        Me.PntGrd.AllowUserToDeleteRows = False
+        Me.PntGrd.RowHeadersVisible = False
+        Me.PntGrd.ReadOnly = True
+        Me.PntGrd.Location = New System.Drawing.Point(6, 62)
+        Me.PntGrd.Name = "PntGrd"
+        Me.PntGrd.Size = New System.Drawing.Size(628, 222)
+        '
+        'OutFrm
+        '
+        Me.OutFrm.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.OutFrm.Controls.Add(Me.OutLbl)
+        Me.OutFrm.Controls.Add(Me.OutFil)
+        Me.OutFrm.Controls.Add(Me.OutSel)
+        Me.OutFrm.Controls.Add(Me.FmtLbl)
+        Me.OutFrm.Controls.Add(Me.ExpFmt)
+        Me.OutFrm.Location = New System.Drawing.Point(6, 290)
+        Me.OutFrm.Name = "OutFrm"
+        Me.OutFrm.Size = New System.Drawing.Size(628, 76)
+        Me.OutFrm.Text = "Output File"
+        '
+        'OutLbl
+        '
+        Me.OutLbl.Location = New System.Drawing.Point(6, 22)
+        Me.OutLbl.Name = "OutLbl"
+        Me.OutLbl.AutoSize = True
+        Me.OutLbl.Text = "File Name:"
+        '
+        'OutFil
+        '
+        Me.OutFil.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.OutFil.Location = New System.Drawing.Point(76, 19)
+        Me.OutFil.Name = "OutFil"
+        Me.OutFil.Size = New System.Drawing.Size(470, 20)
+        '
+        'OutSel
+        '
+        Me.OutSel.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.OutSel.Location = New System.Drawing.Point(552, 17)
+        Me.OutSel.Name = "OutSel"
+        Me.OutSel.Size = New System.Drawing.Size(70, 23)
+        Me.OutSel.Text = "Select ..."
+        '
+        'FmtLbl
+        '
+        Me.FmtLbl.Location = New System.Drawing.Point(6, 49)
+        Me.FmtLbl.Name = "FmtLbl"
+        Me.FmtLbl.AutoSize = True
+        Me.FmtLbl.Text = "Format:"
+        '
+        'ExpFmt
+        '
+        Me.ExpFmt.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ExpFmt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ExpFmt.Location = New System.Drawing.Point(76, 46)
+        Me.ExpFmt.Name = "ExpFmt"
+        Me.ExpFmt.Size = New System.Drawing.Size(470, 21)
+        '
+        'StaLbl
+        '
+        Me.StaLbl.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.StaLbl.Location = New System.Drawing.Point(6, 384)
+        Me.StaLbl.Name = "StaLbl"
+        Me.StaLbl.Size = New System.Drawing.Size(628, 18)
+        '
+        'ShoHlp
+        '
+        Me.ShoHlp.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.ShoHlp.Location = New System.Drawing.Point(6, 408)
+        Me.ShoHlp.Name = "ShoHlp"
+        Me.ShoHlp.Size = New System.Drawing.Size(90, 25)
+        Me.ShoHlp.Text = "Help"
+        '
+        'Accept
+        '
+        Me.Accept.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Accept.Location = New System.Drawing.Point(448, 408)
+        Me.Accept.Name = "Accept"
+        Me.Accept.Size = New System.Drawing.Size(90, 25)
+        Me.Accept.Text = "Export"
+        '
+        'Cancel
+        '
+        Me.Cancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Cancel.Location = New System.Drawing.Point(544, 408)
+        Me.Cancel.Name = "Cancel"
+        Me.Cancel.Size = New System.Drawing.Size(90, 25)
+        Me.Cancel.Text = "Cancel"
+        '
+        'PntFileExport
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.Cancel
+        Me.ClientSize = New System.Drawing.Size(640, 440)
+        Me.Controls.Add(Me.GrpFrm)
+        Me.Controls.Add(Me.PntGrd)
+        Me.Controls.Add(Me.OutFrm)
+        Me.Controls.Add(Me.StaLbl)
+        Me.Controls.Add(Me.ShoHlp)
+        Me.Controls.Add(Me.Accept)
+        Me.Controls.Add(Me.Cancel)
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(480, 300)
+        Me.Name = "PntFileExport"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Point File Export"
+        Me.GrpFrm.ResumeLayout(False)
+        Me.GrpFrm.PerformLayout()
+        CType(Me.PntGrd, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.OutFrm.ResumeLayout(False)
+        Me.OutFrm.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents GrpFrm As System.Windows.Forms.GroupBox
+    Friend WithEvents GrpLbl As System.Windows.Forms.Label
+    Friend WithEvents GrpLst As System.Windows.Forms.ComboBox
+    Friend WithEvents PntGrd As System.Windows.Forms.DataGridView
+    Friend WithEvents OutFrm As System.Windows.Forms.GroupBox
+    Friend WithEvents OutLbl As System.Windows.Forms.Label
+    Friend WithEvents OutFil As System.Windows.Forms.TextBox
+    Friend WithEvents OutSel As System.Windows.Forms.Button
+    Friend WithEvents FmtLbl As System.Windows.Forms.Label
+    Friend WithEvents ExpFmt As System.Windows.Forms.ComboBox
+    Friend WithEvents StaLbl As System.Windows.Forms.Label
+    Friend WithEvents ShoHlp As System.Windows.Forms.Button
+    Friend WithEvents Accept As System.Windows.Forms.Button
+    Friend WithEvents Cancel As System.Windows.Forms.Button
+End Class
