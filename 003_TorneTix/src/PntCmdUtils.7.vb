@@ -237,7 +237,7 @@ Partial Public Module PntCmdUtils
         Using Action As Transaction = ActDbs().TransactionManager.StartTransaction
             EchoString(ActEdt(), "DS> Collecting Points ... ", False)
             ' Points are collected once, so every lookup in the loop uses this list.
-            Dim SurLst As List(Of SurveyPoint) = GetAll(False)
+            Dim SurLst As List(Of SurveyPoint) = GetAll()
             EchoString(ActEdt(), "DS> Collecting Points ... Done.", True)
 
             If SurLst.Count > 0 Then

@@ -26,7 +26,7 @@ Public Class PntEditClusters
     Private Sub Accept_Click(sender As Object, e As EventArgs) Handles Accept.Click
         If WrkGrd.Rows.Count > 0 Then
             Using tr As Transaction = ActDbs.TransactionManager.StartTransaction
-                Dim OldPtoLst As System.Collections.Generic.List(Of SurveyPoint)
+                Dim OldPtoLst As System.Collections.Generic.List(Of ObjectId)
                 Dim NewPtoLst As System.Collections.Generic.List(Of SurveyPoint)
                 For j As Integer = 0 To WrkGrd.RowCount - 1
                     ' In New Number mode each row adds one point. The source points of the cluster

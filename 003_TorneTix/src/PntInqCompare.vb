@@ -471,7 +471,7 @@ Public Class PntInqCompare
                         Dim EstDir As String = IIf(LocDif > 0, "E", "W")
                         Dim NthDir As String = IIf(SthDif > 0, "N", "S")
 
-                        Dim BlkRec As BlockTableRecord = BlkRecByName(ActDbs(), ObjKey, OpenMode.ForWrite)
+                        Dim BlkRec As BlockTableRecord = BlockRecByName(ActDbs(), ObjKey, OpenMode.ForWrite)
 
                         ' A zero difference leaves that attribute empty, so the W or S default
                         ' letter never shows alone.
