@@ -458,7 +458,29 @@ Module ParCmdUtils
         SupExtEditor.DrawClear(SupExtEditor.ActEdt())
     End Sub
 
+    ''' <summary>
+    ''' Deletes all selected parcels in one command run and reports how many were deleted.
+    ''' </summary>
     Public Sub DeleteMulti()
+        SupExtEditor.SetCommandHelp(SupExtEditor.ActEdt(), "")
+        Dim acDb As Database = Application.DocumentManager.MdiActiveDocument.Database
+        Using tr As Transaction = acDb.TransactionManager.StartTransaction()
+            SupExtEditor.ActEdt().WriteMessage(vbLf & "DS> Select Parcels ...")
+            Dim tvl As New List(Of TypedValue)
+            tvl.Add(New TypedValue(DxfCode.Start, "AECC_PARCEL"))
+            Dim flt As New SelectionFilter(tvl.ToArray())
+            Dim psr As PromptSelectionResult = SupExtEditor.ActEdt().GetSelection(flt)
+            If psr.Status = PromptStatus.OK Then
+                Dim delCnt As Integer = 0
+                For Each parOid As ObjectId In psr.Value.GetObjectIds()
+                    Dim parObj As CivDbs.Parcel = DirectCast(tr.GetObject(parOid, OpenMode.ForWrite), CivDbs.Parcel)
+                    parObj.Erase()
+                    delCnt += 1
+                Next
+                SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> Total of (" & delCnt & ") Parcels Deleted", True)
+            End If
+            tr.Commit()
+        End Using
     End Sub
 
     ''' <summary>
