@@ -271,36 +271,45 @@ Partial Public Class ParLegWriter
         HtmlToRtb(RtfBox, HtmDoc)
     End Sub
 
+    ''' <summary>
+    ''' Puts html (b, i, u, br and p tags) into a rich text box as rich text in the box's font.
+    ''' </summary>
     Private Sub HtmlToRtb(ByVal RtbObj As System.Windows.Forms.RichTextBox, ByVal HtmDoc As String)
-        RtbObj.Clear()
-        Dim BasFnt As Font = RtbObj.Font
-        Dim UseSty As FontStyle = FontStyle.Regular
-        Dim TxtBld As New StringBuilder
+        Dim RtfBld As New StringBuilder
+        RtfBld.Append("{\rtf1\ansi\deff0{\fonttbl{\f0 " & RtbObj.Font.Name & ";}}\f0\fs" & CInt(RtbObj.Font.SizeInPoints * 2) & " ")
         For Each HtmPrt As String In Regex.Split(HtmDoc.Replace(vbCrLf, vbLf), "(<[^>]*>)")
             If HtmPrt.Length = 0 Then Continue For
             If HtmPrt.StartsWith("<") Then
                 Select Case HtmPrt.ToLower.Replace(" ", "").Replace("/>", ">")
-                    Case "<b>", "<strong>" : UseSty = UseSty Or FontStyle.Bold
-                    Case "</b>", "</strong>" : UseSty = UseSty And Not FontStyle.Bold
-                    Case "<i>", "<em>" : UseSty = UseSty Or FontStyle.Italic
-                    Case "</i>", "</em>" : UseSty = UseSty And Not FontStyle.Italic
-                    Case "<u>" : UseSty = UseSty Or FontStyle.Underline
-                    Case "</u>" : UseSty = UseSty And Not FontStyle.Underline
-                    Case "<br>" : RtbAppend(RtbObj, vbLf, New Font(BasFnt, UseSty))
-                    Case "</p>" : RtbAppend(RtbObj, vbLf & vbLf, New Font(BasFnt, UseSty))
+                    Case "<b>", "<strong>" : RtfBld.Append("\b ")
+                    Case "</b>", "</strong>" : RtfBld.Append("\b0 ")
+                    Case "<i>", "<em>" : RtfBld.Append("\i ")
+                    Case "</i>", "</em>" : RtfBld.Append("\i0 ")
+                    Case "<u>" : RtfBld.Append("\ul ")
+                    Case "</u>" : RtfBld.Append("\ulnone ")
+                    Case "<br>" : RtfBld.Append("\par ")
+                    Case "</p>" : RtfBld.Append("\par\par ")
                 End Select
             Else
                 Dim TxtPrt As String = HtmPrt.Replace("&nbsp;", " ").Replace("&lt;", "<").Replace("&gt;", ">").Replace("&amp;", "&")
-                RtbAppend(RtbObj, TxtPrt, New Font(BasFnt, UseSty))
+                For Each TxtChr As Char In TxtPrt
+                    Select Case TxtChr
+                        Case "\"c, "{"c, "}"c : RtfBld.Append("\" & TxtChr)
+                        Case vbLf(0) : RtfBld.Append("\par ")
+                        Case vbCr(0)
+                        Case Else
+                            If AscW(TxtChr) < 128 Then
+                                RtfBld.Append(TxtChr)
+                            Else
+                                RtfBld.Append("\u" & AscW(TxtChr).ToString & "?")
+                            End If
+                    End Select
+                Next
             End If
         Next
+        RtfBld.Append("}")
+        RtbObj.Rtf = RtfBld.ToString
         RtbObj.Select(0, 0)
-    End Sub
-
-    Private Sub RtbAppend(ByVal RtbObj As System.Windows.Forms.RichTextBox, ByVal TxtStr As String, ByVal UseFnt As Font)
-        RtbObj.Select(RtbObj.TextLength, 0)
-        RtbObj.SelectionFont = UseFnt
-        RtbObj.SelectedText = TxtStr
     End Sub
 
     ''' <summary>
