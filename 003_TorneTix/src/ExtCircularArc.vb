@@ -1,4 +1,5 @@
 Imports Autodesk.AutoCAD
+Imports Runtime = System.Runtime
 Imports Autodesk.AutoCAD.Colors
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
