@@ -80,7 +80,7 @@ Public Module CircularArcBy
         Dim IntInt As Integer = SupExtMath.PntIntDirDir(ChdMid, IntSlp, TanPnt, TanSlp, IntPnt)
         ' A result of zero or less is taken as no intersection, and Nothing is returned.
         If Not (IntInt <= 0) Then
-            Dim IntAng As Double = SupExtMath.Angle3P(IntPnt, ChdBeg, ChdEnd)
+            Dim IntAng As Double = SupExtMath.Angle3P(IntPnt, ChdBeg, ChdEnd, True)
             ' Folds angles above 180 back so the central angle stays within 0 to 180.
             IntAng = IIf(IntAng > 180, IntAng - 180, IntAng)
             Dim PntRad As Double = GenDouble.ToRadians(IntAng)

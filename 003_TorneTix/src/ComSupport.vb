@@ -31,7 +31,7 @@ Module ComSupport
         Dim BxPts As List(Of Point3d) = Points2D(BoxExt)
 
         '---Transform Points if Needed ---
-        If (IsValid(DwgSys) And IsValid(BoxSys)) Then
+        If (GenStrings.IsValid(DwgSys) And GenStrings.IsValid(BoxSys)) Then
             If (Not DwgSys.ToUpper.Equals(BoxSys.ToUpper)) Then
                 ' The extents and the corner points are both reprojected. The extents drive the
                 ' text position and the Z range, and the points drive the vertices. The system
@@ -47,7 +47,7 @@ Module ComSupport
         For K As Integer = 0 To 3 Step 1
             ' Each vertex is inserted at index 0, so the polyline gets the four corners in reverse
             ' order of BxPts.
-            BxPln.AddVertexAt(0, To2D(BxPts(K)), 0.0#, 0.0#, 0.0#)
+            BxPln.AddVertexAt(0, SupExtPoint3d.To2D(BxPts(K)), 0.0#, 0.0#, 0.0#)
         Next
         BxPln.Elevation = BoxExt.MaxPoint.Z
         ' Elevation sits at the top Z and the negative thickness extrudes down to the bottom Z, so
@@ -82,7 +82,7 @@ Module ComSupport
             ' The group has to be in the group dictionary before members are appended to it.
             GrpDic.SetAt(DateTimeKey(Nothing), Grp)
             CurTrn.AddNewlyCreatedDBObject(Grp, True)
-            Grp.Append(ToCollection(BndObjIds))
+            Grp.Append(SupExtObjectId.ToCollection(BndObjIds))
             Grp.SetAnonymous()
         End Using
 
@@ -190,7 +190,7 @@ Module ComSupport
                                     ' A ring whose first and last points meet is passed through
                                     ' Closed and then flagged as closed. Open lines keep every
                                     ' point.
-                                    If (IsClosed(Pts3D)) Then
+                                    If (SupExtPoint3d.IsClosed(Pts3D)) Then
                                         Pts3D = Closed(Pts3D, False, 0.00000001)
                                         IsClsd = True
                                     End If
@@ -222,7 +222,7 @@ Module ComSupport
                     End Select
 
                     '--- Transform ---
-                    If (IsValid(DwgSys) AndAlso IsValid(PrjSys)) Then
+                    If (GenStrings.IsValid(DwgSys) AndAlso GenStrings.IsValid(PrjSys)) Then
                         If (Not PrjSys.ToUpper = DwgSys.ToUpper) Then
                             ' All objects of a layer are drawn at their source coordinates first
                             ' and then reprojected as one batch. PicIds must therefore hold every

@@ -158,7 +158,7 @@ Public Module ExtProperties
                                                         ' Objects with at least one write are gathered here
                                                         ' through CheckAdd and become the selection at the
                                                         ' end.
-                                                        CheckAdd(OidLst, HandOid)
+                                                        SupExtObjectId.CheckAdd(OidLst, HandOid)
                                                         ChgCount += 1
                                                     End If
                                                 Case "Point2d"
@@ -177,7 +177,7 @@ Public Module ExtProperties
                                                     ' does not count as a change.
                                                     If Not SupExtPoint2d.Rounded(NewVal, 5).Equals(SupExtPoint2d.Rounded(OldVal, 5)) Then
                                                         CallByName(TypEnt, PropName, CallType.Set, NewVal)
-                                                        CheckAdd(OidLst, HandOid)
+                                                        SupExtObjectId.CheckAdd(OidLst, HandOid)
                                                         ChgCount += 1
                                                     End If
                                                 Case "Point3d"
@@ -187,7 +187,7 @@ Public Module ExtProperties
                                                     Dim NewVal As Point3d = New Point3d(ValLst(0), ValLst(1), ValLst(2))
                                                     If Not SupExtPoint3d.Rounded(NewVal, 5).Equals(SupExtPoint3d.Rounded(OldVal, 5)) Then
                                                         CallByName(TypEnt, PropName, CallType.Set, NewVal)
-                                                        CheckAdd(OidLst, HandOid)
+                                                        SupExtObjectId.CheckAdd(OidLst, HandOid)
                                                         ChgCount += 1
                                                     End If
                                                 Case "String"
@@ -197,7 +197,7 @@ Public Module ExtProperties
                                                     ' changes letter case is not written.
                                                     If Not NewVal.ToUpper.Equals(OldVal.ToUpper) Then
                                                         CallByName(TypEnt, PropName, CallType.Set, NewVal)
-                                                        CheckAdd(OidLst, HandOid)
+                                                        SupExtObjectId.CheckAdd(OidLst, HandOid)
                                                         ChgCount += 1
                                                     End If
                                             End Select
@@ -474,7 +474,7 @@ Public Module ExtProperties
                     PropDict.Add("FullDescription|S|RO", Cogo.FullDescription)
                     ' Convergence, grid and geographic values are added only when the CGEOCS
                     ' system variable passes IsValid.
-                    If IsValid(Application.GetSystemVariable("CGEOCS").ToString) Then
+                    If GenStrings.IsValid(Application.GetSystemVariable("CGEOCS").ToString) Then
                         PropDict.Add("Convergence.A|D|RO", GenConvert.Rad2Deg(Cogo.Convergence))
                         PropDict.Add("GridNorthing|D|RW", Cogo.GridNorthing)
                         PropDict.Add("GridEasting|D|RW", Cogo.GridEasting)

@@ -158,7 +158,7 @@ Public Module SupExtCurve
                                 ' An angle of 180 at MidPnt means the three points are collinear,
                                 ' so a straight segment adds only its end vertex and no arc
                                 ' points.
-                                If Not GenDouble.FuzzEqual(SupExtMath.Angle3P(ExtPoint:=MidPnt, StrPnt:=BegPnt, EndPnt:=EndPnt, IsAbsPnt:=True), 180.0, 0.0001) Then
+                                If Not GenDouble.FuzzEqual(SupExtMath.Angle3P(MidPnt, BegPnt, EndPnt, True), 180.0, 0.0001) Then
                                     Using GeArc As CircularArc3d = New CircularArc3d(BegPnt, MidPnt, EndPnt)
                                         If Not GenDouble.FuzzEqual(ExtCircularArc.BulgeFactor(GeArc), 1.0, 0.00000001) Then
                                             DeCurved.AddRange(ExtCircularArc.Points(GeArc, AppSupport.AppMidOrd).ToArray)

@@ -1591,7 +1591,7 @@ Public Module SupExtDataGrid
     End Function
 
     Public Function GridToHtml(ByVal WrkGrd As DataGridView, Optional ByVal FntNam As String = "",
-        Optional ByVal FntSiz As Integer = 0, Optional ByVal GrdLin = Nothing) As String
+        Optional ByVal FntSiz As Integer = 0, Optional ByVal GrdLin As Object = Nothing) As String
 
         If FntNam = "" Then : FntNam = WrkGrd.DefaultCellStyle.Font.Name
         End If

@@ -973,9 +973,9 @@ Public Module SupExtPoint3d
                         If Not PntInPoly(TmpCen, OrgExt, ChkLst, True) Then
                             WrkLst = Closed(WrkLst, True)
                             '         xMin             Y           Z
-                            Dim TmpBeg As New AGp.Point3d(TmpCen.X - (Width(OrgExt) * 0.5), TmpCen.Y, TmpCen.Z)
+                            Dim TmpBeg As New AGp.Point3d(TmpCen.X - (SupExtExtents3d.Width(OrgExt) * 0.5), TmpCen.Y, TmpCen.Z)
                             '           xMax             Y           Z
-                            Dim TmpEnd As New AGp.Point3d(TmpCen.X + (Width(OrgExt) * 0.5), TmpCen.Y, TmpCen.Z)
+                            Dim TmpEnd As New AGp.Point3d(TmpCen.X + (SupExtExtents3d.Width(OrgExt) * 0.5), TmpCen.Y, TmpCen.Z)
                             ' WrkLst was closed just above because Intersects walks only
                             ' consecutive pairs; without the closing edge a crossing would be
                             ' missed.

@@ -26,8 +26,8 @@ Public Class Segment
     ''' zero-length segment matching both ways returns 1.
     ''' </summary>
     Public Function Compare2d(CmpSeg As Segment) As Integer
-        If To2D(Me.BegPnt).Equals(To2D(CmpSeg.BegPnt)) AndAlso To2D(Me.EndPnt).Equals(To2D(CmpSeg.EndPnt)) Then Return 1
-        If To2D(Me.BegPnt).Equals(To2D(CmpSeg.EndPnt)) AndAlso To2D(Me.EndPnt).Equals(To2D(CmpSeg.BegPnt)) Then Return -1
+        If SupExtPoint3d.To2D(Me.BegPnt).Equals(SupExtPoint3d.To2D(CmpSeg.BegPnt)) AndAlso SupExtPoint3d.To2D(Me.EndPnt).Equals(SupExtPoint3d.To2D(CmpSeg.EndPnt)) Then Return 1
+        If SupExtPoint3d.To2D(Me.BegPnt).Equals(SupExtPoint3d.To2D(CmpSeg.EndPnt)) AndAlso SupExtPoint3d.To2D(Me.EndPnt).Equals(SupExtPoint3d.To2D(CmpSeg.BegPnt)) Then Return -1
         Return 0
     End Function
 
@@ -70,31 +70,31 @@ Public Class Segment
     Public Function IntersectPoint(CmpSeg As Segment) As Point2d
         Dim RetPnt As New Point2d()
         If Me.BulFac = 0 AndAlso CmpSeg.BulFac = 0 Then
-            Using LinSeg1 As New LineSegment2d(To2D(Me._BegPnt), To2D(Me._EndPnt))
-                Using LinSeg2 As New LineSegment2d(To2D(CmpSeg.BegPnt), To2D(CmpSeg.EndPnt))
+            Using LinSeg1 As New LineSegment2d(SupExtPoint3d.To2D(Me._BegPnt), SupExtPoint3d.To2D(Me._EndPnt))
+                Using LinSeg2 As New LineSegment2d(SupExtPoint3d.To2D(CmpSeg.BegPnt), SupExtPoint3d.To2D(CmpSeg.EndPnt))
                     Dim IntPnts() As Point2d = LinSeg1.IntersectWith(LinSeg2)
                     If IntPnts IsNot Nothing Then RetPnt = IntPnts(0)
                 End Using
             End Using
         ElseIf Me.BulFac = 0 AndAlso Not CmpSeg.BulFac = 0 Then
-            Using LinSeg As New LineSegment3d(Flattened(Me._BegPnt, 0), Flattened(Me._EndPnt, 0))
-                Using ArcCrc As CircularArc3d = CircularArcBy.ChordBulge(Flattened(CmpSeg.BegPnt, 0), Flattened(CmpSeg.EndPnt, 0), CmpSeg.BulFac, ExtCircularArc.ArcDirFromBulge(CmpSeg.BulFac))
+            Using LinSeg As New LineSegment3d(SupExtPoint3d.Flattened(Me._BegPnt, 0), SupExtPoint3d.Flattened(Me._EndPnt, 0))
+                Using ArcCrc As CircularArc3d = CircularArcBy.ChordBulge(SupExtPoint3d.Flattened(CmpSeg.BegPnt, 0), SupExtPoint3d.Flattened(CmpSeg.EndPnt, 0), CmpSeg.BulFac, ExtCircularArc.ArcDirFromBulge(CmpSeg.BulFac))
                     Dim IntPnts() As Point3d = ArcCrc.IntersectWith(LinSeg)
-                    If IntPnts IsNot Nothing Then RetPnt = To2D(IntPnts(0))
+                    If IntPnts IsNot Nothing Then RetPnt = SupExtPoint3d.To2D(IntPnts(0))
                 End Using
             End Using
         ElseIf Not Me.BulFac = 0 AndAlso CmpSeg.BulFac = 0 Then
-            Using ArcCrc As CircularArc3d = CircularArcBy.ChordBulge(Flattened(Me._BegPnt, 0), Flattened(Me._EndPnt, 0), Me._BulFac, ExtCircularArc.ArcDirFromBulge(Me._BulFac))
-                Using LinSeg As New LineSegment3d(Flattened(CmpSeg.BegPnt, 0), Flattened(CmpSeg.EndPnt, 0))
+            Using ArcCrc As CircularArc3d = CircularArcBy.ChordBulge(SupExtPoint3d.Flattened(Me._BegPnt, 0), SupExtPoint3d.Flattened(Me._EndPnt, 0), Me._BulFac, ExtCircularArc.ArcDirFromBulge(Me._BulFac))
+                Using LinSeg As New LineSegment3d(SupExtPoint3d.Flattened(CmpSeg.BegPnt, 0), SupExtPoint3d.Flattened(CmpSeg.EndPnt, 0))
                     Dim IntPnts() As Point3d = ArcCrc.IntersectWith(LinSeg)
-                    If IntPnts IsNot Nothing Then RetPnt = To2D(IntPnts(0))
+                    If IntPnts IsNot Nothing Then RetPnt = SupExtPoint3d.To2D(IntPnts(0))
                 End Using
             End Using
         ElseIf Not Me.BulFac = 0 AndAlso Not CmpSeg.BulFac = 0 Then
             Using ArcCrc1 As CircularArc3d = CircularArcBy.ChordBulge(Me._BegPnt, Me._EndPnt, Me._BulFac, ExtCircularArc.ArcDirFromBulge(Me._BulFac))
                 Using ArcCrc2 As CircularArc3d = CircularArcBy.ChordBulge(CmpSeg.BegPnt, CmpSeg.EndPnt, CmpSeg.BulFac, ExtCircularArc.ArcDirFromBulge(CmpSeg.BulFac))
                     Dim IntPnts() As Point3d = ArcCrc1.IntersectWith(ArcCrc2)
-                    If IntPnts IsNot Nothing Then RetPnt = To2D(IntPnts(0))
+                    If IntPnts IsNot Nothing Then RetPnt = SupExtPoint3d.To2D(IntPnts(0))
                 End Using
             End Using
         End If
@@ -146,7 +146,7 @@ Public Class Segment
             Else
                 ' The arc is rebuilt through its midpoint, so its length depends on MidPnt and
                 ' the bulge.
-                Using ArcSeg As New CircularArc2d(To2D(Me._BegPnt), To2D(Me.MidPnt), To2D(Me._EndPnt))
+                Using ArcSeg As New CircularArc2d(SupExtPoint3d.To2D(Me._BegPnt), SupExtPoint3d.To2D(Me.MidPnt), SupExtPoint3d.To2D(Me._EndPnt))
                     Return ArcSeg.GetLength(0, 1)
                 End Using
             End If
@@ -253,8 +253,8 @@ Public Class Segment
     ''' Only the endpoints are rounded; the bulge is left as is.
     ''' </summary>
     Public Sub RoundTo(Optional DecPlc As Integer = 2)
-        Me._BegPnt = Rounded(Me._BegPnt, DecPlc)
-        Me._EndPnt = Rounded(Me._EndPnt, DecPlc)
+        Me._BegPnt = SupExtPoint3d.Rounded(Me._BegPnt, DecPlc)
+        Me._EndPnt = SupExtPoint3d.Rounded(Me._EndPnt, DecPlc)
     End Sub
 
     Public ReadOnly Property Slope As Double
@@ -348,17 +348,17 @@ Public Class Quadrangle
     ''' </summary>
     Public Function Intersects(ChkQua As Quadrangle) As Boolean
         Dim PlnPly1 As New Polyline(4)
-        PlnPly1.AddVertexAt(0, To2D(Me.PointA), 0, 0, 0)
-        PlnPly1.AddVertexAt(1, To2D(Me.PointB), 0, 0, 0)
-        PlnPly1.AddVertexAt(2, To2D(Me.PointC), 0, 0, 0)
-        PlnPly1.AddVertexAt(3, To2D(Me.PointD), 0, 0, 0)
+        PlnPly1.AddVertexAt(0, SupExtPoint3d.To2D(Me.PointA), 0, 0, 0)
+        PlnPly1.AddVertexAt(1, SupExtPoint3d.To2D(Me.PointB), 0, 0, 0)
+        PlnPly1.AddVertexAt(2, SupExtPoint3d.To2D(Me.PointC), 0, 0, 0)
+        PlnPly1.AddVertexAt(3, SupExtPoint3d.To2D(Me.PointD), 0, 0, 0)
         PlnPly1.Closed = True
 
         Dim PlnPly2 As New Polyline(4)
-        PlnPly2.AddVertexAt(0, To2D(ChkQua.PointA), 0, 0, 0)
-        PlnPly2.AddVertexAt(1, To2D(ChkQua.PointB), 0, 0, 0)
-        PlnPly2.AddVertexAt(2, To2D(ChkQua.PointC), 0, 0, 0)
-        PlnPly2.AddVertexAt(3, To2D(ChkQua.PointD), 0, 0, 0)
+        PlnPly2.AddVertexAt(0, SupExtPoint3d.To2D(ChkQua.PointA), 0, 0, 0)
+        PlnPly2.AddVertexAt(1, SupExtPoint3d.To2D(ChkQua.PointB), 0, 0, 0)
+        PlnPly2.AddVertexAt(2, SupExtPoint3d.To2D(ChkQua.PointC), 0, 0, 0)
+        PlnPly2.AddVertexAt(3, SupExtPoint3d.To2D(ChkQua.PointD), 0, 0, 0)
         PlnPly2.Closed = True
 
         Dim IntPnts As New Point3dCollection

@@ -101,7 +101,7 @@ Public Class Triangle
     ''' <summary>
     ''' The default of -1 leaves the coordinates unrounded; any value from 0 upward rounds each one.
     ''' </summary>
-    Public ReadOnly Property Centroid(Optional ByVal RndDec As Integer = -1) As Point3d
+    Public Default ReadOnly Property Centroid(Optional ByVal RndDec As Integer = -1) As Point3d
         Get
             Dim XC As Double = (Me.PointA.X + Me.PointB.X + Me.PointC.X) / 3
             Dim YC As Double = (Me.PointA.Y + Me.PointB.Y + Me.PointC.Y) / 3
@@ -252,11 +252,11 @@ Public Class Triangle
         If IncEdg Then
             Dim TR As Integer = 5
             Dim TL As Double = 0.01
-            If PntIsOnLine(Rounded(Me.PointA, TR), Rounded(Me.PointB, TR), Rounded(ChkPnt, TR), TL) Then
+            If PntIsOnLine(SupExtPoint3d.Rounded(Me.PointA, TR), SupExtPoint3d.Rounded(Me.PointB, TR), SupExtPoint3d.Rounded(ChkPnt, TR), TL) Then
                 Encloses = True
-            ElseIf PntIsOnLine(Rounded(Me.PointB, TR), Rounded(Me.PointC, TR), Rounded(ChkPnt, TR), TL) Then
+            ElseIf PntIsOnLine(SupExtPoint3d.Rounded(Me.PointB, TR), SupExtPoint3d.Rounded(Me.PointC, TR), SupExtPoint3d.Rounded(ChkPnt, TR), TL) Then
                 Encloses = True
-            ElseIf PntIsOnLine(Rounded(Me.PointC, TR), Rounded(Me.PointA, TR), Rounded(ChkPnt, TR), TL) Then
+            ElseIf PntIsOnLine(SupExtPoint3d.Rounded(Me.PointC, TR), SupExtPoint3d.Rounded(Me.PointA, TR), SupExtPoint3d.Rounded(ChkPnt, TR), TL) Then
                 Encloses = True
             End If
         End If

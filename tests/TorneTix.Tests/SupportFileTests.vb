@@ -1,0 +1,73 @@
+Imports System.Data
+Imports System.Xml
+Imports Autodesk.AutoCAD.Geometry
+Imports TorneTix
+Imports DotNetSupp
+
+Public Class SupportFileTests
+
+    ' ComSqlLite is a Friend module of the plug-in.
+    Private Shared ReadOnly SqlModule As Type = GetType(AppLicense).Assembly.GetType("TorneTix.ComSqlLite", True)
+
+    ' ComSqlLite: a data set written to a .sqlite file reads back with the same tables, column types and values.
+    <Fact>
+    Public Sub SqliteDataSetRoundTrip()
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-sup-" & Guid.NewGuid.ToString("N") & ".sqlite")
+        Dim Src As New DataSet
+        Dim Tab As DataTable = Src.Tables.Add("Pts")
+        Tab.Columns.Add("Name", GetType(String))
+        Tab.Columns.Add("Num", GetType(Integer))
+        Tab.Columns.Add("Elev", GetType(Double))
+        Tab.Rows.Add("O'Neil", 7, 12.5)
+        Tab.Rows.Add("B200", 8, -3.25)
+        Try
+            SqlModule.GetMethod("PutSqlDataSet").Invoke(Nothing, {Fil, Src})
+            Assert.True(IO.File.Exists(Fil))
+            Dim Got As DataSet = DirectCast(SqlModule.GetMethod("GetSqlDataSet").Invoke(Nothing, {Fil}), DataSet)
+            Assert.Equal(IO.Path.GetFileNameWithoutExtension(Fil), Got.DataSetName)
+            Dim Pts As DataTable = Got.Tables("Pts")
+            Assert.NotNull(Pts)
+            Assert.Equal(GetType(String), Pts.Columns("Name").DataType)
+            Assert.Equal(GetType(Integer), Pts.Columns("Num").DataType)
+            Assert.Equal(GetType(Double), Pts.Columns("Elev").DataType)
+            Assert.Equal(2, Pts.Rows.Count)
+            Assert.Equal("O'Neil", Pts.Rows(0)("Name"))
+            Assert.Equal(8, Pts.Rows(1)("Num"))
+            Assert.Equal(-3.25, CDbl(Pts.Rows(1)("Elev")), 9)
+        Finally
+            IO.File.Delete(Fil)
+        End Try
+    End Sub
+
+    ' SupExtXmlFile: coordinates come in pairs or triples by srsDimension (any case, default 2); attributes match without case.
+    <Fact>
+    Public Sub XmlCoordinatesAndAttributes()
+        Dim Doc As New XmlDocument
+        Doc.LoadXml("<r><a>1 2 3 4 5</a><b SRSDIMENSION=""3"">1,2,3 4,5,6</b><c srsDimension=""4"">1 2 3 4</c></r>")
+        Dim Two As List(Of Point3d) = SupExtXmlFile.Coordinates(Doc.DocumentElement("a"))
+        Assert.Equal(2, Two.Count)
+        Assert.Equal(New Point3d(3, 4, 0), Two(1))
+        Dim Three As List(Of Point3d) = SupExtXmlFile.Coordinates(Doc.DocumentElement("b"))
+        Assert.Equal(New Point3d(4, 5, 6), Three(1))
+        Assert.Empty(SupExtXmlFile.Coordinates(Doc.DocumentElement("c")))
+        Dim Att As XmlAttributeCollection = Doc.DocumentElement("b").Attributes
+        Assert.True(SupExtXmlFile.Contains(Att, "srsdimension"))
+        Assert.Equal("3", SupExtXmlFile.TryFetch(Att, "SrsDimension", "2"))
+        Assert.Equal("x", SupExtXmlFile.TryFetch(Att, "none", "x"))
+    End Sub
+
+    ' MapSupport: the map file dialogs offer the formats MapFile handles; the export list names the shapefile the
+    ' export dialog takes out.
+    <Fact>
+    Public Sub MapFiltersListHandledFormats()
+        Dim Imp As List(Of String) = MapSupport.MapImportFilters()
+        Assert.Contains("Keyhole Markup Language Zipped (*.kmz)", Imp)
+        Assert.Contains("GeoJSON File (*.geojson)", Imp)
+        Assert.DoesNotContain(Imp, Function(f) f.EndsWith("(*.lin)"))
+        Dim Exp As List(Of String) = MapSupport.MapExportFilters()
+        Assert.True(Exp.Remove("ESRI Shape File (*.shp)"))
+        Assert.DoesNotContain(Exp, Function(f) f.EndsWith("(*.kml)"))
+        Assert.Contains("GPS Exchange Format (*.gpx)", Exp)
+    End Sub
+
+End Class

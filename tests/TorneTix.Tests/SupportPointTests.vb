@@ -1,0 +1,25 @@
+Imports Autodesk.AutoCAD.Geometry
+Imports TorneTix
+
+Public Class SupportPointTests
+
+    ' SupExtPoint2d: duplicates go and the rest come sorted by X then Y (asked to keep the order, the list stays as it was), CheckAdd adds only new points, rounding and 3D lift.
+    <Fact>
+    Public Sub Point2dListHelpers()
+        Dim Pts As New List(Of Point2d) From {New Point2d(5, 1), New Point2d(1, 1), New Point2d(5, 1), New Point2d(0, 2)}
+        Dim Kept As New List(Of Point2d)(Pts)
+        SupExtPoint2d.PurgeDups(Kept, True)
+        Assert.Equal(Pts.ToArray, Kept.ToArray)
+        Dim Sorted As New List(Of Point2d)(Pts)
+        SupExtPoint2d.PurgeDups(Sorted)
+        Assert.Equal({New Point2d(0, 2), New Point2d(1, 1), New Point2d(5, 1)}, Sorted.ToArray)
+        SupExtPoint2d.CheckAdd(Sorted, New Point2d(1, 1))
+        SupExtPoint2d.CheckAdd(Sorted, New Point2d(9, 9))
+        Assert.Equal(4, Sorted.Count)
+        Assert.Equal(New Point2d(1.24, 2.0), SupExtPoint2d.Rounded(New Point2d(1.2351, 1.996)))
+        Assert.Equal(New Point3d(1, 2, 7), SupExtPoint2d.To3D(New Point2d(1, 2), 7))
+        Dim Col As Point3dCollection = SupExtPntCollection.ToCollection(New List(Of Point3d) From {New Point3d(1, 2, 3), New Point3d(4, 5, 6)})
+        Assert.Equal(New Point2d(4, 5), SupExtPntCollection.To2D(Col)(1))
+    End Sub
+
+End Class
