@@ -7,126 +7,6 @@ Imports Autodesk.Civil.DatabaseServices
 
 Partial Public Module PntCmdUtils
 #Region "  Utility Subs "
-    Public Sub Snap()
-        SetCommandHelp(ActEdt(), "")
-
-        Const BasNam As String = "PntEdtSnp"
-
-        Using Action As Transaction = ActDbs().TransactionManager.StartTransaction
-            EchoString(ActEdt(), "DS> Select Points to Process ...", True)
-
-            Dim Points As List(Of SurveyPoint) = SelectPoints("")
-
-            If Points.Count > 0 Then
-                EchoString(ActEdt(), "DS> Total of (" & Points.Count.ToString & ") Points Selected.", True)
-
-                Dim PtrKey As New PromptKeywordOptions(vbCrLf & "DS> Method ")
-                PtrKey.Keywords.Add("Line")
-                PtrKey.Keywords.Add("Osnap")
-                PtrKey.Keywords.Add("Samples")
-                PtrKey.Keywords.Default = DotNetSupp.GenRegistry.RegGetValue("C3DTools", BasNam, "SnpMth", "Line")
-                Dim PtrRes As PromptResult = ActEdt().GetKeywords(PtrKey)
-                If PtrRes.Status = PromptStatus.OK Then
-                    Dim ProPnts As New List(Of SurveyPoint)
-                    Dim BaseLin As Curve
-                    Dim BrkLoc As Point3d
-                    Dim LinOid As ObjectId
-                    Dim LinEnt As Entity
-                    Dim PtrEnt As PromptEntityResult
-                    Dim PtrLin As PromptEntityOptions
-
-                    ' The method is stored before any further prompt, so it becomes the next
-                    ' default even if a later prompt is cancelled.
-                    DotNetSupp.GenRegistry.RegPutValue("C3DTools", BasNam, "SnpMth", PtrRes.StringResult)
-
-                    Select Case PtrRes.StringResult
-                        Case "Line"
-                            PtrLin = New PromptEntityOptions(vbLf & "DS> Select Linear Object: ")
-                            PtrLin.SetRejectMessage(vbLf & "DS> Selection Error !")
-                            PtrEnt = ActEdt().GetEntity(PtrLin)
-                            If PtrEnt.Status = PromptStatus.OK Then
-                                LinOid = PtrEnt.ObjectId
-                                LinEnt = LinOid.GetObject(OpenMode.ForRead)
-                                BaseLin = TryCast(LinEnt, Curve)
-
-                                If BaseLin Is Nothing Then
-                                    EchoString(ActEdt(), "DS> Linear Object > Curve Error !!!", True)
-                                Else
-                                    For Each Pnt As SurveyPoint In Points
-                                        ' With extend set to True the curve is treated as
-                                        ' extended, so a point beyond an end snaps onto the
-                                        ' prolonged line rather than to the endpoint.
-                                        BrkLoc = BaseLin.GetClosestPointTo(Pnt.Location, True)
-                                        ' Only X and Y come from the snap; the point keeps its own
-                                        ' elevation.
-                                        Pnt.Location = New Point3d(BrkLoc.X, BrkLoc.Y, Pnt.Elevation)
-                                        ProPnts.Add(Pnt)
-                                    Next
-                                End If
-                            End If
-                        Case "Osnap"
-                            For Each Pnt As SurveyPoint In Points
-                                Dim OsnLoc As Point3d = GetOsnap(ActEdt(), Pnt.Location, "", True)
-                                ' Points with no object snap found are left out and not passed to
-                                ' Relocate.
-                                If OsnLoc.IsValid Then
-                                    Pnt.Location = New Point3d(OsnLoc.X, OsnLoc.Y, Pnt.Elevation)
-                                    ProPnts.Add(Pnt)
-                                End If
-                            Next
-                        Case "Samples"
-                            Dim Alignmnet As AlignInfo = SelectAlignment()
-
-                            If Alignmnet.HorOid.IsValid Then
-                                Dim SerNam As String = ComSections.ChooseSeriesName(Alignmnet.HorOid)
-                                If DotNetSupp.GenStrings.IsValid(SerNam) Then
-                                    Dim PtrDis As New PromptDistanceOptions(vbCrLf & "DS> Distance Tolerance:")
-                                    PtrDis.DefaultValue = DotNetSupp.GenRegistry.RegGetValue("C3DTools", BasNam, "DisTol", 1.0)
-                                    Dim DisRes As PromptDoubleResult = ActEdt().GetDistance(PtrDis)
-                                    If DisRes.Status = PromptStatus.OK Then
-                                        DotNetSupp.GenRegistry.RegPutValue("C3DTools", BasNam, "DisTol", DisRes.Value)
-
-                                        Dim SamOids As Dictionary(Of Double, ObjectId) = ComSections.GetSampleIds(Alignmnet.HorOid, SerNam, False)
-                                        If SamOids.Count > 0 Then
-                                            For Each Sampl As KeyValuePair(Of Double, ObjectId) In SamOids
-                                                Dim Points3d As List(Of Point3d) = ComSections.GetSamplePoints(Sampl.Value, False)
-                                                ' Each sample line is treated as one straight
-                                                ' segment from its first to its last vertex;
-                                                ' intermediate vertices are ignored.
-                                                Using LinSeg2d As New LineSegment2d(Points3d.First.To2D, Points3d.Last.To2D)
-                                                    For Each Pnt As SurveyPoint In Points
-                                                        Using Closest As PointOnCurve2d = LinSeg2d.GetClosestPointTo(Pnt.Location.To2D)
-                                                            ' Horizontal distance is used because the closest
-                                                            ' point has Z of 0. Location is updated in place, so
-                                                            ' later samples measure from the already snapped
-                                                            ' position.
-                                                            If Distance(Pnt.Location, Closest.Point.To3D, False) <= DisRes.Value Then
-                                                                Pnt.Location = New Point3d(Closest.Point.X, Closest.Point.Y, Pnt.Elevation)
-                                                                ProPnts.Add(Pnt)
-                                                            End If
-                                                        End Using
-                                                    Next
-                                                End Using
-                                            Next
-                                        Else
-                                            EchoString(ActEdt(), "DS> No Sample Objects Found !!!", True)
-                                        End If
-                                    End If
-                                End If
-                            End If
-                    End Select
-
-                    ' ProPnts holds only points whose location was changed above.
-                    If Not Relocate(ProPnts) Then
-                        EchoString(ActEdt(), "DS> One or more points were not moved !!!", True)
-                    End If
-                End If
-            End If
-
-            Action.Commit()
-
-        End Using
-    End Sub
     Public Sub StaOffset(ByVal NumDim As Short)
         Dim Alignment As AlignInfo = SelectAlignment()
 
@@ -357,7 +237,7 @@ Partial Public Module PntCmdUtils
         Using Action As Transaction = ActDbs().TransactionManager.StartTransaction
             EchoString(ActEdt(), "DS> Collecting Points ... ", False)
             ' Points are collected once, so every lookup in the loop uses this list.
-            Dim SurLst As List(Of SurveyPoint) = GetAll(False)
+            Dim SurLst As List(Of SurveyPoint) = GetAll()
             EchoString(ActEdt(), "DS> Collecting Points ... Done.", True)
 
             If SurLst.Count > 0 Then
