@@ -43,6 +43,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If Obj IsNot Nothing Then Slot = Obj.GetSlot()
         End Sub
 
+        ''' <summary>The id OldIdPtr gave (the handle, in the working database).</summary>
+        Public Sub New(ByVal OldId As IntPtr)
+            Dim Db As Database = HostApplicationServices.WorkingDatabase
+            Dim Obj As DBObject = Nothing
+            If Db IsNot Nothing AndAlso Db.Objects.TryGetValue(OldId.ToInt64(), Obj) Then Slot = Obj.GetSlot()
+        End Sub
+
         Friend ReadOnly Property Target As DBObject
             Get
                 Return If(Slot Is Nothing, Nothing, Slot.Obj)
@@ -56,7 +63,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Shared ReadOnly Property Null As ObjectId
             Get
-                Return New ObjectId(Nothing)
+                Return New ObjectId(CType(Nothing, DBObject))
             End Get
         End Property
         Public ReadOnly Property IsNull As Boolean
@@ -136,6 +143,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Class ObjectIdCollection
         Inherits List(Of ObjectId)
+        Implements IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
         Public Sub New()
         End Sub
         Public Sub New(ByVal Ids As ObjectId())

@@ -118,10 +118,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Const LinetypeByBlockName As String = "ByBlock"
         Public Const LayerZeroName As String = "0"
         Public Shared Function GetLinetypeContinuousId(ByVal Db As Database) As ObjectId
-            Return CType(Db.LinetypeTableId.Target, LinetypeTable).Record(LinetypeContinuousName)
+            Return CType(Db.LinetypeTableId.Target, LinetypeTable).Item(LinetypeContinuousName)
         End Function
         Public Shared Function GetLinetypeByLayerId(ByVal Db As Database) As ObjectId
-            Return CType(Db.LinetypeTableId.Target, LinetypeTable).Record(LinetypeByLayerName)
+            Return CType(Db.LinetypeTableId.Target, LinetypeTable).Item(LinetypeByLayerName)
         End Function
         Public Shared Function BlockModelSpaceName() As String
             Return BlockTableRecord.ModelSpace
@@ -149,13 +149,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Sb.ToString()
         End Function
         Public Shared Function GetBlockModelSpaceId(ByVal Db As Database) As ObjectId
-            Return CType(Db.BlockTableId.Target, BlockTable).Record(BlockTableRecord.ModelSpace)
+            Return CType(Db.BlockTableId.Target, BlockTable).Item(BlockTableRecord.ModelSpace)
         End Function
         Public Shared Function GetBlockPaperSpaceId(ByVal Db As Database) As ObjectId
-            Return CType(Db.BlockTableId.Target, BlockTable).Record(BlockTableRecord.PaperSpace)
+            Return CType(Db.BlockTableId.Target, BlockTable).Item(BlockTableRecord.PaperSpace)
         End Function
         Public Shared Function GetLayerZeroId(ByVal Db As Database) As ObjectId
-            Return CType(Db.LayerTableId.Target, LayerTable).Record("0")
+            Return CType(Db.LayerTableId.Target, LayerTable).Item("0")
         End Function
     End Class
 

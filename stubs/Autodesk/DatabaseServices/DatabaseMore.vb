@@ -137,8 +137,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         ''' <summary>Stand-in's own: the records and dictionaries a new drawing starts with.</summary>
         Private Sub BuildDefaults()
-            _Textstyle = CType(TextStyleTableId.Target, TextStyleTable).Record("Standard")
-            _Celtype = CType(LinetypeTableId.Target, LinetypeTable).Record("ByLayer")
+            _Textstyle = CType(TextStyleTableId.Target, TextStyleTable).Item("Standard")
+            _Celtype = CType(LinetypeTableId.Target, LinetypeTable).Item("ByLayer")
             CType(ViewportTableId.Target, ViewportTable).AddRecord(New ViewportTableRecord() With {.Name = "*Active"})
             CType(DimStyleTableId.Target, DimStyleTable).AddRecord(New DimStyleTableRecord() With {.Name = "Standard"})
             NodDictionary("ACAD_GROUP")

@@ -70,6 +70,25 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Res.SetPropertiesFrom(Me)
             Return Res
         End Function
+        ''' <summary>Where the two curves' projections onto the plane cross, given as points of this curve.</summary>
+        Public Sub IntersectWith(ByVal Other As Entity, ByVal Mode As Intersect, ByVal ProjectionPlane As Plane, ByVal Points As Point3dCollection, ByVal ThisGraphicSystemMarker As IntPtr, ByVal OtherGraphicSystemMarker As IntPtr)
+            Dim B As Curve = TryCast(Other, Curve)
+            If B Is Nothing Then Throw New Runtime.Exception(ErrorStatus.NotApplicable, "IntersectWith " & Other.GetType().Name)
+            Dim N As Vector3d = ProjectionPlane.Normal
+            Dim ToXY As Matrix3d = Matrix3d.WorldToPlane(New Plane(ProjectionPlane.PointOnPlane, N))
+            Dim Pa As Curve = GetProjectedCurve(ProjectionPlane, N), Pb As Curve = B.GetProjectedCurve(ProjectionPlane, N)
+            Pa.TransformBy(ToXY) : Pb.TransformBy(ToXY)
+            Dim Found As New Point3dCollection()
+            IntersectCurves(Pa, Pb, Mode, Found)
+            Dim Back As Matrix3d = ToXY.Inverse()
+            For Each P As Point3d In Found
+                Dim Q As Point3d = GetClosestPointTo(P.TransformBy(Back), N, Mode = Intersect.ExtendThis OrElse Mode = Intersect.ExtendBoth)
+                Points.Add(Q)
+            Next
+        End Sub
+        Public Sub IntersectWith(ByVal Other As Entity, ByVal Mode As Intersect, ByVal ProjectionPlane As Plane, ByVal Points As Point3dCollection, ByVal ThisGraphicSystemMarker As Long, ByVal OtherGraphicSystemMarker As Long)
+            IntersectWith(Other, Mode, ProjectionPlane, Points, IntPtr.Zero, IntPtr.Zero)
+        End Sub
         Public Function GetOrthoProjectedCurve(ByVal Pln As Plane) As Curve
             Return GetProjectedCurve(Pln, Pln.Normal)
         End Function
@@ -101,6 +120,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End If
             Return Pl
         End Function
+    End Class
+
+End Namespace
+
+Namespace Autodesk.AutoCAD.DatabaseServices
+
+    ''' <summary>An overrule of object snaps; the stand-in snaps nothing, so it only holds its registration.</summary>
+    Public Class OsnapOverrule
+        Inherits Runtime.Overrule
     End Class
 
 End Namespace

@@ -85,7 +85,19 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Vals.GetEnumerator()
         End Function
+        ''' <summary>A handle to this buffer for code that passes it on as a pointer; FromUnmanagedObject gives it back.</summary>
+        Public ReadOnly Property UnmanagedObject As IntPtr
+            Get
+                If Not Pinned.IsAllocated Then Pinned = System.Runtime.InteropServices.GCHandle.Alloc(Me)
+                Return System.Runtime.InteropServices.GCHandle.ToIntPtr(Pinned)
+            End Get
+        End Property
+        Private Pinned As System.Runtime.InteropServices.GCHandle
+        Friend Shared Function FromUnmanagedObject(ByVal Ptr As IntPtr) As ResultBuffer
+            Return CType(System.Runtime.InteropServices.GCHandle.FromIntPtr(Ptr).Target, ResultBuffer)
+        End Function
         Public Sub Dispose() Implements IDisposable.Dispose
+            If Pinned.IsAllocated Then Pinned.Free()
         End Sub
     End Class
 
@@ -103,7 +115,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Function Find(ByVal Name As String) As SymbolTableRecord
             Return Records.FirstOrDefault(Function(R) Not R.IsErased AndAlso String.Equals(R.Name, Name, StringComparison.OrdinalIgnoreCase))
         End Function
-        Default Public ReadOnly Property Record(ByVal Name As String) As ObjectId
+        Default Public ReadOnly Property Item(ByVal Name As String) As ObjectId
             Get
                 Dim R As SymbolTableRecord = Find(Name)
                 If R Is Nothing Then Throw New Runtime.Exception(ErrorStatus.KeyNotFound, Name)

@@ -134,24 +134,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property IsVertical As Boolean
         Public Property IsShapeFile As Boolean
         Public Property Annotative As AnnotativeStates = AnnotativeStates.NotApplicable
-        Public Property Font As FontDescriptor
+        Public Property Font As GraphicsInterface.FontDescriptor
         Public ReadOnly Property IsDependent As Boolean
             Get
                 Return Name.Contains("|")
             End Get
         End Property
     End Class
-
-    Public Structure FontDescriptor
-        Public ReadOnly Property TypeFace As String
-        Public ReadOnly Property Bold As Boolean
-        Public ReadOnly Property Italic As Boolean
-        Public ReadOnly Property CharacterSet As Integer
-        Public ReadOnly Property PitchAndFamily As Integer
-        Public Sub New(ByVal TypeFace As String, ByVal Bold As Boolean, ByVal Italic As Boolean, ByVal CharacterSet As Integer, ByVal PitchAndFamily As Integer)
-            _TypeFace = TypeFace : _Bold = Bold : _Italic = Italic : _CharacterSet = CharacterSet : _PitchAndFamily = PitchAndFamily
-        End Sub
-    End Structure
 
     ''' <summary>A linetype's pattern: per dash its length and any shape or text drawn on it.</summary>
     Partial Public Class LinetypeTableRecord
