@@ -13,7 +13,13 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             {"MEASUREMENT", 0S}, {"DWGNAME", "Drawing1.dwg"}, {"DWGPREFIX", ""}, {"FILEDIA", 1S}, {"PICKFIRST", 1S}, {"TILEMODE", 1S},
             {"CVPORT", 2S}, {"VIEWCTR", New Geometry.Point3d(0, 0, 0)}, {"VIEWSIZE", 10.0}, {"EXTMIN", New Geometry.Point3d(0, 0, 0)},
             {"EXTMAX", New Geometry.Point3d(0, 0, 0)}, {"CECOLOR", "BYLAYER"}, {"CELTYPE", "BYLAYER"}, {"PSLTSCALE", 1S}, {"LTSCALE", 1.0},
-            {"CANNOSCALEVALUE", 1.0}, {"USERR1", 0.0}, {"USERS1", ""}, {"PLINEWID", 0.0}, {"ELEVATION", 0.0}, {"LWDISPLAY", 0S}}
+            {"CANNOSCALEVALUE", 1.0}, {"USERR1", 0.0}, {"USERS1", ""}, {"PLINEWID", 0.0}, {"ELEVATION", 0.0}, {"LWDISPLAY", 0S},
+            {"APERTURE", 10S}, {"AUTOSNAP", 63S}, {"CGEOCS", ""}, {"CMLSCALE", 1.0}, {"COLORTHEME", 0S}, {"DELOBJ", 3S}, {"DRAWORDERCTL", 3S},
+            {"FILLETRAD", 0.0}, {"GEOMARKPOSITIONSIZE", 1.0}, {"INSBASE", New Geometry.Point3d(0, 0, 0)}, {"LOGINNAME", Environment.UserName},
+            {"MLEADERSCALE", 1.0}, {"MODEMACRO", ""}, {"MSLTSCALE", 1S}, {"MYDOCUMENTSPREFIX", Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)},
+            {"NOMUTT", 0S}, {"ORTHOMODE", 0S}, {"OSNAPZ", 0S}, {"PICKSTYLE", 1S}, {"ROAMABLEROOTPREFIX", IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Autodesk", "StandIn") & IO.Path.DirectorySeparatorChar},
+            {"SCREENSIZE", New Geometry.Point2d(1280, 800)}, {"SNAPANG", 0.0}, {"SNAPMODE", 0S}, {"SNAPUNIT", New Geometry.Point2d(0.5, 0.5)}, {"SORTENTS", 127S},
+            {"USERS4", ""}, {"WIPEOUTFRAME", 1S}, {"_PKSER", ""}}
 
         Public Shared ReadOnly Property DocumentManager As DocumentCollection
             Get
@@ -26,6 +32,18 @@ Namespace Autodesk.AutoCAD.ApplicationServices
 
         Public Shared Function GetSystemVariable(ByVal Name As String) As Object
             Dim Val As Object = Nothing
+            Dim Doc As Document = If(Mgr Is Nothing, Nothing, Mgr.MdiActiveDocument)
+            ' Read-only variables the host derives from the active drawing and the command line.
+            Select Case Name.ToUpperInvariant()
+                Case "CMDNAMES"
+                    Return If(CommandRunner.Running, "").ToUpperInvariant()
+                Case "DWGTITLED"
+                    Return If(Doc IsNot Nothing AndAlso IO.Path.IsPathRooted(Doc.Name), 1S, 0S)
+                Case "DWGNAME"
+                    If Doc IsNot Nothing Then Return IO.Path.GetFileName(Doc.Name)
+                Case "DWGPREFIX"
+                    If Doc IsNot Nothing AndAlso IO.Path.IsPathRooted(Doc.Name) Then Return IO.Path.GetDirectoryName(Doc.Name) & IO.Path.DirectorySeparatorChar
+            End Select
             If SysVars.TryGetValue(Name, Val) Then Return Val
             Throw New ArgumentException("Unknown system variable " & Name)
         End Function
@@ -74,6 +92,22 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         End Property
 
         Public Shared ReadOnly Property StatusBar As New Global.Autodesk.AutoCAD.Windows.StatusBar
+
+        Private Shared ComApp As Global.Autodesk.AutoCAD.Interop.AcadApplication
+        ''' <summary>The host's ActiveX application object, which the code calls late-bound (as Object).</summary>
+        Public Shared ReadOnly Property AcadApplication As Object
+            Get
+                If ComApp Is Nothing Then ComApp = New Global.Autodesk.AutoCAD.Interop.AcadApplication()
+                Return ComApp
+            End Get
+        End Property
+
+        ''' <summary>The host's ActiveX preferences (the OPTIONS settings), also called late-bound.</summary>
+        Public Shared ReadOnly Property Preferences As Object
+            Get
+                Return CType(AcadApplication, Global.Autodesk.AutoCAD.Interop.AcadApplication).Preferences
+            End Get
+        End Property
 
         Public Shared Sub UpdateScreen()
         End Sub
@@ -273,6 +307,15 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public ReadOnly Property TransactionManager As TransactionManager
             Get
                 Return Database.TransactionManager
+            End Get
+        End Property
+
+        Private GraMgr As Global.Autodesk.AutoCAD.GraphicsSystem.Manager
+        ''' <summary>The document's graphics system manager (views and devices; the stand-in renders nothing).</summary>
+        Public ReadOnly Property GraphicsManager As Global.Autodesk.AutoCAD.GraphicsSystem.Manager
+            Get
+                If GraMgr Is Nothing Then GraMgr = New Global.Autodesk.AutoCAD.GraphicsSystem.Manager(Me)
+                Return GraMgr
             End Get
         End Property
 

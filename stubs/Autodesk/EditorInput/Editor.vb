@@ -552,9 +552,38 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Function
 
         ''' <summary>Entities whose extents the fence line crosses.</summary>
+        ''' <summary>The objects the fence crosses: curves where a fence leg meets them (with those points), other objects by their extents.</summary>
         Public Function SelectFence(ByVal Fence As Point3dCollection, ByVal Filter As SelectionFilter) As PromptSelectionResult
             Dim Pts As Point3d() = ToArray(Fence)
-            Return ByExtents(Filter, SelectionMethod.Fence, Function(B) Pts.Any(Function(P) Inside(P, B(0), B(1))) OrElse CrossesBox(Pts, False, B))
+            Dim Sel As New List(Of SelectedObject)
+            For Each Ent As Entity In Candidates(Filter)
+                Dim Hits As Point3d() = If(TypeOf Ent Is Curve, FenceCrossings(CType(Ent, Curve), Pts), Nothing)
+                If Hits IsNot Nothing Then
+                    If Hits.Length > 0 Then Sel.Add(New FenceSelectedObject(Ent.ObjectId, Hits))
+                    Continue For
+                End If
+                Dim Box As Point3d() = ExtentsOf(Ent)
+                If Box Is Nothing OrElse Pts.Any(Function(P) Inside(P, Box(0), Box(1))) OrElse CrossesBox(Pts, False, Box) Then Sel.Add(New FenceSelectedObject(Ent.ObjectId, New Point3d() {}))
+            Next
+            Return Result(Sel)
+        End Function
+
+        ''' <summary>Where the fence's legs cross the curve (Nothing where the curve's maths does not cover it).</summary>
+        Private Shared Function FenceCrossings(ByVal Crv As Curve, ByVal Pts As Point3d()) As Point3d()
+            Dim Hits As New List(Of Point3d)
+            For I As Integer = 0 To Pts.Length - 2
+                Dim Leg As New Line(Pts(I), Pts(I + 1))
+                Dim Col As New Point3dCollection()
+                Try
+                    Crv.IntersectWith(Leg, Intersect.OnBothOperands, Col, IntPtr.Zero, IntPtr.Zero)
+                Catch Ex As Runtime.Exception
+                    Return Nothing
+                End Try
+                For Each P As Point3d In Col
+                    If Not Hits.Any(Function(H) H.IsEqualTo(P)) Then Hits.Add(P)
+                Next
+            Next
+            Return Hits.ToArray()
         End Function
         Public Function SelectFence(ByVal Fence As Point3dCollection) As PromptSelectionResult
             Return SelectFence(Fence, Nothing)

@@ -30,10 +30,27 @@ Namespace Autodesk.AutoCAD.EditorInput
             MyBase.New(Id, SelectionMethod.Fence)
             Me.Crossings = Crossings
         End Sub
-        Public Function GetIntersectionPoints() As Point3d()
-            Return CType(Crossings.Clone(), Point3d())
+        ''' <summary>Where the fence crosses the object, in the fence's order.</summary>
+        Public Function GetIntersectionPoints() As PickPointDescriptor()
+            Return Crossings.Select(Function(P) New PickPointDescriptor(PickPointKind.InfiniteLine, P, New Vector3d(0, 0, 1))).ToArray()
         End Function
     End Class
+
+    Public Enum PickPointKind
+        InfiniteLine = 0
+        Ray = 1
+        LineSegment = 2
+    End Enum
+
+    ''' <summary>A point where a pick (here: a fence leg) meets an object, with the direction of the pick ray.</summary>
+    Public Structure PickPointDescriptor
+        Public ReadOnly Property Kind As PickPointKind
+        Public ReadOnly Property PointOnLine As Point3d
+        Public ReadOnly Property Direction As Vector3d
+        Public Sub New(ByVal Kind As PickPointKind, ByVal PointOnLine As Point3d, ByVal Direction As Vector3d)
+            _Kind = Kind : _PointOnLine = PointOnLine : _Direction = Direction
+        End Sub
+    End Structure
 
     ''' <summary>The objects a selection gave, in the order they were selected.</summary>
     Public Class SelectionSet
