@@ -14,7 +14,7 @@ Namespace Autodesk.AutoCAD.EditorInput
     ''' an entity: its handle in hex, optionally followed by the picked point; a selection: handles separated by spaces, or ALL;
     ''' 'NAME runs that command transparently and prompts again. Invalid input gives a message and the prompt again.
     ''' </summary>
-    Public Class Editor
+    Partial Public Class Editor
         Public ReadOnly Property Document As Document
         Private ImpliedIds As ObjectId() = {}
         Private ForcedPick As Boolean

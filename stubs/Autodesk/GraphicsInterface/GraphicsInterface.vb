@@ -54,19 +54,18 @@ Namespace Autodesk.AutoCAD.GraphicsInterface
                 Return Current
             End Get
         End Property
-        ''' <summary>ViewportNumbers is the host's IntegerCollection; taken as Object until the Geometry stand-in has that type.</summary>
-        Public Function AddTransient(ByVal Drawable As Object, ByVal Mode As TransientDrawingMode, ByVal SubDrawingMode As Integer, ByVal ViewportNumbers As Object) As Boolean
+        Public Function AddTransient(ByVal Drawable As Object, ByVal Mode As TransientDrawingMode, ByVal SubDrawingMode As Integer, ByVal ViewportNumbers As IntegerCollection) As Boolean
             If Transients.Contains(Drawable) Then Return False
             Transients.Add(Drawable)
             Return True
         End Function
-        Public Function EraseTransient(ByVal Drawable As Object, ByVal ViewportNumbers As Object) As Boolean
+        Public Function EraseTransient(ByVal Drawable As Object, ByVal ViewportNumbers As IntegerCollection) As Boolean
             Return Transients.Remove(Drawable)
         End Function
-        Public Sub EraseTransients(ByVal Mode As TransientDrawingMode, ByVal SubDrawingMode As Integer, ByVal ViewportNumbers As Object)
+        Public Sub EraseTransients(ByVal Mode As TransientDrawingMode, ByVal SubDrawingMode As Integer, ByVal ViewportNumbers As IntegerCollection)
             Transients.Clear()
         End Sub
-        Public Sub UpdateTransient(ByVal Drawable As Object, ByVal ViewportNumbers As Object)
+        Public Sub UpdateTransient(ByVal Drawable As Object, ByVal ViewportNumbers As IntegerCollection)
         End Sub
     End Class
 

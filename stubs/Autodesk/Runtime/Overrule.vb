@@ -44,3 +44,24 @@ Namespace Autodesk.AutoCAD.Runtime
     End Class
 
 End Namespace
+
+Namespace Autodesk.AutoCAD.DatabaseServices
+
+    ''' <summary>Overrules of database objects' behaviour by kind; registered with Overrule.AddOverrule. The stand-in keeps them only.</summary>
+    Public Class ObjectOverrule
+        Inherits Runtime.Overrule
+    End Class
+
+    Public Class TransformOverrule
+        Inherits Runtime.Overrule
+    End Class
+
+    Public Class GripOverrule
+        Inherits Runtime.Overrule
+    End Class
+
+    Public Class OsnapOverrule
+        Inherits Runtime.Overrule
+    End Class
+
+End Namespace
