@@ -54,7 +54,7 @@ Namespace Autodesk.AutoCAD.EditorInput
 
         ''' <summary>Stand-in's own: raises PointMonitor for a cursor position (the stand-in moves no cursor by itself).</summary>
         Public Sub MoveCursor(ByVal RawPoint As Point3d)
-            RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(New InputPointContext(RawPoint)))
+            RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(New InputPointContext(RawPoint, PickedAt(RawPoint))))
         End Sub
 
         ' ---- reading the command line ----

@@ -1,4 +1,5 @@
 ' Stand-in for the host's .NET API (Autodesk.AutoCAD.EditorInput): the Editor's boundary tracing, its default member and user interaction.
+Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 
@@ -17,6 +18,50 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Return Me
             End Get
         End Property
+
+        ' The current view: centre and height are the system variables VIEWCTR and VIEWSIZE; the rest is kept here.
+        Private ViewDir As Vector3d = Vector3d.ZAxis
+        Private ViewTarget As Point3d = Point3d.Origin
+        Private ViewTwist As Double
+
+        ''' <summary>The current view as a new (not database-resident) view record.</summary>
+        Public Function GetCurrentView() As ViewTableRecord
+            Dim Ctr As Point3d = CType(Application.GetSystemVariable("VIEWCTR"), Point3d)
+            Dim Hgt As Double = CDbl(Application.GetSystemVariable("VIEWSIZE"))
+            Dim Scr As Point2d = CType(Application.GetSystemVariable("SCREENSIZE"), Point2d)
+            Return New ViewTableRecord With {.CenterPoint = New Point2d(Ctr.X, Ctr.Y), .Height = Hgt, .Width = Hgt * Scr.X / Scr.Y,
+                .Target = ViewTarget, .ViewDirection = ViewDir, .ViewTwist = ViewTwist}
+        End Function
+
+        ''' <summary>Makes the view current (VIEWCTR, VIEWSIZE and the view's direction, target and twist); nothing is drawn.</summary>
+        Public Sub SetCurrentView(ByVal View As ViewTableRecord)
+            ViewDir = View.ViewDirection : ViewTarget = View.Target : ViewTwist = View.ViewTwist
+            Application.SetSystemVariable("VIEWCTR", New Point3d(View.CenterPoint.X, View.CenterPoint.Y, 0))
+            Application.SetSystemVariable("VIEWSIZE", View.Height)
+        End Sub
+
+        ''' <summary>The entities within the pick aperture (APERTURE pixels at the current VIEWSIZE) of a point: curves by their distance, others by their extents.</summary>
+        Friend Function PickedAt(ByVal P As Point3d) As FullSubentityPath()
+            Dim Tol As Double = CDbl(Application.GetSystemVariable("VIEWSIZE")) / CType(Application.GetSystemVariable("SCREENSIZE"), Point2d).Y * CDbl(Application.GetSystemVariable("APERTURE"))
+            Dim Lst As New List(Of FullSubentityPath)
+            For Each Ent As Entity In Candidates(Nothing)
+                Dim Hit As Boolean
+                Dim Crv As Curve = TryCast(Ent, Curve)
+                Try
+                    If Crv IsNot Nothing Then
+                        Dim Q As Point3d = Crv.GetClosestPointTo(P, False)
+                        Hit = New Point2d(Q.X, Q.Y).GetDistanceTo(New Point2d(P.X, P.Y)) <= Tol
+                    Else
+                        Dim Box As Point3d() = ExtentsOf(Ent)
+                        Hit = Box IsNot Nothing AndAlso P.X >= Box(0).X - Tol AndAlso P.X <= Box(1).X + Tol AndAlso P.Y >= Box(0).Y - Tol AndAlso P.Y <= Box(1).Y + Tol
+                    End If
+                Catch Ex As System.Exception
+                    Hit = False
+                End Try
+                If Hit Then Lst.Add(New FullSubentityPath(New ObjectId() {Ent.ObjectId}, New SubentityId(SubentityType.Null, IntPtr.Zero)))
+            Next
+            Return Lst.ToArray()
+        End Function
 
         ''' <summary>
         ''' The boundary around the seed point: of the closed curves in the current space that hold the point, the one of least

@@ -1,4 +1,5 @@
 ' Stand-in for the host's .NET API (Autodesk.AutoCAD.EditorInput): jigs and the point monitor.
+Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.GraphicsInterface
 
@@ -109,9 +110,17 @@ Namespace Autodesk.AutoCAD.EditorInput
     Public Class InputPointContext
         Public ReadOnly Property RawPoint As Point3d
         Public ReadOnly Property ComputedPoint As Point3d
+        Private ReadOnly Picked As FullSubentityPath()
         Friend Sub New(ByVal Raw As Point3d)
-            RawPoint = Raw : ComputedPoint = Raw
+            Me.New(Raw, New FullSubentityPath() {})
         End Sub
+        Friend Sub New(ByVal Raw As Point3d, ByVal Picked As FullSubentityPath())
+            RawPoint = Raw : ComputedPoint = Raw : Me.Picked = Picked
+        End Sub
+        ''' <summary>The entities under the cursor (within the pick aperture), as the host lists them.</summary>
+        Public Function GetPickedEntities() As FullSubentityPath()
+            Return CType(Picked.Clone(), FullSubentityPath())
+        End Function
     End Class
 
     Public Class PointMonitorEventArgs
