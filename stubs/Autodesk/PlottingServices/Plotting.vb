@@ -31,9 +31,8 @@ Namespace Autodesk.AutoCAD.PlottingServices
     ''' <summary>What to plot: a layout and the settings that override its own.</summary>
     Public Class PlotInfo
         Public Property Layout As ObjectId
-        ''' <summary>The host's PlotSettings (a DBObject); typed as DBObject until the DatabaseServices stand-in has PlotSettings.</summary>
-        Public Property OverrideSettings As DBObject
-        Public ReadOnly Property ValidatedSettings As DBObject
+        Public Property OverrideSettings As PlotSettings
+        Public ReadOnly Property ValidatedSettings As PlotSettings
         Public ReadOnly Property IsValidated As Boolean
         Friend Sub MarkValidated()
             _ValidatedSettings = OverrideSettings
@@ -150,11 +149,7 @@ Namespace Autodesk.AutoCAD.PlottingServices
                 Return
             End If
             Dim Wid As Integer = 1, Hgt As Integer = 1
-            Dim Media As String = ""
-            If Info IsNot Nothing AndAlso Info.OverrideSettings IsNot Nothing Then
-                Dim Pi As Reflection.PropertyInfo = Info.OverrideSettings.GetType().GetProperty("CanonicalMediaName")
-                If Pi IsNot Nothing Then Media = Convert.ToString(Pi.GetValue(Info.OverrideSettings))
-            End If
+            Dim Media As String = If(Info Is Nothing OrElse Info.OverrideSettings Is Nothing, "", Info.OverrideSettings.CanonicalMediaName)
             Dim M As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(If(Media, ""), "\(\s*([\d.]+)\s*x\s*([\d.]+)\s*Pixels\s*\)", Text.RegularExpressions.RegexOptions.IgnoreCase)
             If M.Success Then
                 Wid = Math.Max(1, CInt(Double.Parse(M.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)))
