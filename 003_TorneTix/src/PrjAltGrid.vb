@@ -14,7 +14,7 @@ Public Class PrjAltGrid
 
     Private Sub Accept_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Accept.Click
 
-        Dim GrdStp As Double = ToDouble(GrdInt.Text)
+        Dim GrdStp As Double = GenStrings.ToDouble(GrdInt.Text)
         If GrdStp <= 0 Then Exit Sub
         Me.Hide()
         Dim CorOne As PromptPointResult = ActEdt.GetPoint(vbLf & "First corner: ")
@@ -40,7 +40,7 @@ Public Class PrjAltGrid
         Using DocLck = ActDoc.LockDocument
             Using AcTrans As Transaction = ActDbs.TransactionManager.StartTransaction
                 Dim ModRec As BlockTableRecord = SupExtDatabase.ModelSpace(ActDbs, OpenMode.ForWrite)
-                If IsValid(GrdSet.LayNam) Then SupExtDatabase.LayerAdd(ActDbs, GrdSet.LayNam)
+                If GenStrings.IsValid(GrdSet.LayNam) Then SupExtDatabase.LayerAdd(ActDbs, GrdSet.LayNam)
                 ' vertical lines (constant X of the alternate system), then horizontal ones
                 For Each IsVer In {True, False}
                     Dim GrdVal As Double = IIf(IsVer, MinX, MinY)
@@ -94,7 +94,7 @@ Public Class PrjAltGrid
     End Function
     Private Sub AddGrid(AcTrans As Transaction, ModRec As BlockTableRecord, AcEnt As Entity)
         AcEnt.SetDatabaseDefaults()
-        If IsValid(GrdSet.LayNam) Then AcEnt.Layer = GrdSet.LayNam
+        If GenStrings.IsValid(GrdSet.LayNam) Then AcEnt.Layer = GrdSet.LayNam
         AcEnt.ColorIndex = GrdSet.DrwCol
         ModRec.AppendEntity(AcEnt) : AcTrans.AddNewlyCreatedDBObject(AcEnt, True)
     End Sub
@@ -102,7 +102,7 @@ Public Class PrjAltGrid
         Dim AcTxt As New DBText
         AcTxt.SetDatabaseDefaults()
         AcTxt.Position = InsPnt : AcTxt.TextString = TxtStr : AcTxt.Height = GrdSet.TxtSiz : AcTxt.Rotation = RotAng
-        If IsValid(GrdSet.LayNam) Then AcTxt.Layer = GrdSet.LayNam
+        If GenStrings.IsValid(GrdSet.LayNam) Then AcTxt.Layer = GrdSet.LayNam
         ModRec.AppendEntity(AcTxt) : AcTrans.AddNewlyCreatedDBObject(AcTxt, True)
     End Sub
 

@@ -31,7 +31,7 @@ Public Class PrjAltList
 
     Private Sub LstExp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LstExp.Click
 
-        If IsInvalid(ExpFil.Text) Then Exit Sub
+        If GenStrings.IsInvalid(ExpFil.Text) Then Exit Sub
         Using OutWrt As New IO.StreamWriter(ExpFil.Text)
             OutWrt.WriteLine(String.Join(",", CrdGrd.Columns.Cast(Of DataGridViewColumn).Select(Function(C) C.HeaderText)))
             For Each GrdRow As DataGridViewRow In CrdGrd.Rows

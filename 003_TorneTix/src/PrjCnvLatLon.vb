@@ -43,7 +43,7 @@ Public Class PrjCnvLatLon
 
     Private Sub ToDwg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToDwg.Click
 
-        Dim DwgPnt As Point3d = Project.FromLatLon(New Point3d(ToDouble(LonVal.Text), ToDouble(LatVal.Text), 0.0), AppAltDec)
+        Dim DwgPnt As Point3d = Project.FromLatLon(New Point3d(GenStrings.ToDouble(LonVal.Text), GenStrings.ToDouble(LatVal.Text), 0.0), AppAltDec)
         CrdX.Text = DwgPnt.X.ToString
         CrdY.Text = DwgPnt.Y.ToString
 
@@ -51,7 +51,7 @@ Public Class PrjCnvLatLon
 
     Private Sub ToGeo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToGeo.Click
 
-        Dim GeoPnt As Point3d = Project.ToLatLon(New Point3d(ToDouble(CrdX.Text), ToDouble(CrdY.Text), 0.0))
+        Dim GeoPnt As Point3d = Project.ToLatLon(New Point3d(GenStrings.ToDouble(CrdX.Text), GenStrings.ToDouble(CrdY.Text), 0.0))
         LatVal.Text = Math.Round(GeoPnt.Y, 8).ToString
         LonVal.Text = Math.Round(GeoPnt.X, 8).ToString
 

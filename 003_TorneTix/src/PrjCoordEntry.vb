@@ -11,10 +11,10 @@ Public Class PrjCoordEntry
 
     Private Sub Accept_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Accept.Click
 
-        Dim SrcPnt As New Point3d(ToDouble(CrdX.Text), ToDouble(CrdY.Text), ToDouble(CrdZ.Text))
+        Dim SrcPnt As New Point3d(GenStrings.ToDouble(CrdX.Text), GenStrings.ToDouble(CrdY.Text), GenStrings.ToDouble(CrdZ.Text))
         Dim DwgSys As String = Project.DwgCodeGet
         ' Without a drawing system the coordinate is taken as it is
-        Dim NewPnt As Point3d = IIf(IsValid(DwgSys) And IsValid(SysNam.Text), Project.TransformPoint(SysNam.Text, DwgSys, SrcPnt), SrcPnt)
+        Dim NewPnt As Point3d = IIf(GenStrings.IsValid(DwgSys) And GenStrings.IsValid(SysNam.Text), Project.TransformPoint(SysNam.Text, DwgSys, SrcPnt), SrcPnt)
         DwgPnt.Text = NewPnt.ToString
         Using DocLck = ActDoc.LockDocument
             Using AcTrans As Transaction = ActDbs.TransactionManager.StartTransaction
@@ -53,7 +53,7 @@ Public Class PrjCoordEntry
     Private Sub SrcSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SrcSel.Click
 
         Dim CrdSys As String = Project.SelectSystem(SysNam.Text)
-        If IsValid(CrdSys) Then SysNam.Text = CrdSys
+        If GenStrings.IsValid(CrdSys) Then SysNam.Text = CrdSys
 
     End Sub
 

@@ -37,7 +37,7 @@ Public Class PrjDwgHarvest
                         End Using
                     End Using
                     ' Points move only when both drawings have a system
-                    If IsValid(SrcSys) And IsValid(DwgSys) Then PntLst = Project.TransformPoints(SrcSys, DwgSys, PntLst)
+                    If GenStrings.IsValid(SrcSys) And GenStrings.IsValid(DwgSys) Then PntLst = Project.TransformPoints(SrcSys, DwgSys, PntLst)
                     For Each NewPnt In PntLst
                         Using AcPnt As New DBPoint(NewPnt)
                             AcPnt.SetDatabaseDefaults()

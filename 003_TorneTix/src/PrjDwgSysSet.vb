@@ -41,7 +41,7 @@ Public Class PrjDwgSysSet
     Private Sub SrcSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SrcSel.Click
 
         Dim CrdSys As String = Project.SelectSystem(SysNam.Text)
-        If IsValid(CrdSys) Then
+        If GenStrings.IsValid(CrdSys) Then
             SysNam.Text = CrdSys
             SysNam_Validated(Nothing, Nothing)
         End If

@@ -16,8 +16,8 @@ Public Class PrjExcelParse
         If XCol.SelectedIndex < 0 Or YCol.SelectedIndex < 0 Then Exit Sub
         Dim SrcPts As New List(Of Point3d), SrcNam As New List(Of String)
         For Each DatRow As DataRow In WrkDat.Rows
-            Dim ZVal As Double = IIf(ZCol.SelectedIndex > 0, ToDouble(DatRow(ZCol.SelectedIndex - 1).ToString), 0.0)
-            SrcPts.Add(New Point3d(ToDouble(DatRow(XCol.SelectedIndex).ToString), ToDouble(DatRow(YCol.SelectedIndex).ToString), ZVal))
+            Dim ZVal As Double = IIf(ZCol.SelectedIndex > 0, GenStrings.ToDouble(DatRow(ZCol.SelectedIndex - 1).ToString), 0.0)
+            SrcPts.Add(New Point3d(GenStrings.ToDouble(DatRow(XCol.SelectedIndex).ToString), GenStrings.ToDouble(DatRow(YCol.SelectedIndex).ToString), ZVal))
             SrcNam.Add(IIf(NamCol.SelectedIndex > 0, DatRow(NamCol.SelectedIndex - 1).ToString, ""))
         Next
         Dim DwgPts As List(Of Point3d) = Project.TransformPoints(SysNam.Text, Project.DwgCodeGet, SrcPts)
@@ -29,7 +29,7 @@ Public Class PrjExcelParse
                         AcPnt.SetDatabaseDefaults()
                         ModRec.AppendEntity(AcPnt) : AcTrans.AddNewlyCreatedDBObject(AcPnt, True)
                     End Using
-                    If IsValid(SrcNam(PntIdx)) Then
+                    If GenStrings.IsValid(SrcNam(PntIdx)) Then
                         Using AcTxt As New DBText
                             AcTxt.SetDatabaseDefaults()
                             AcTxt.Position = DwgPts(PntIdx) : AcTxt.TextString = SrcNam(PntIdx)
@@ -88,7 +88,7 @@ Public Class PrjExcelParse
     Private Sub SrcSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SrcSel.Click
 
         Dim CrdSys As String = Project.SelectSystem(SysNam.Text)
-        If IsValid(CrdSys) Then SysNam.Text = CrdSys
+        If GenStrings.IsValid(CrdSys) Then SysNam.Text = CrdSys
 
     End Sub
 

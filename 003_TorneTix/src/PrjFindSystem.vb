@@ -29,7 +29,7 @@ Public Class PrjFindSystem
     Private Sub FndSys_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FndSys.Click
 
         SysLst.Items.Clear() : SysDes.Text = ""
-        Dim ChkPnt As New Point3d(ToDouble(CrdX.Text), ToDouble(CrdY.Text), 0.0)
+        Dim ChkPnt As New Point3d(GenStrings.ToDouble(CrdX.Text), GenStrings.ToDouble(CrdY.Text), 0.0)
         Dim DwgUni As UnitsValue = CType(CInt(Autodesk.AutoCAD.ApplicationServices.Application.GetSystemVariable("INSUNITS")), UnitsValue)
         For Each SysNam In Project.FindSystems(ChkPnt, DwgUni)
             SysLst.Items.Add(SysNam)

@@ -15,7 +15,7 @@ Public Class PrjGnisQuery
 
         If ResLst.SelectedIndex < 0 Then Exit Sub
         Dim ResRec = ResDat(ResLst.SelectedIndex)
-        Dim DwgPnt As Point3d = Project.FromLatLon(New Point3d(ToDouble(ResRec("lon")), ToDouble(ResRec("lat")), 0.0))
+        Dim DwgPnt As Point3d = Project.FromLatLon(New Point3d(GenStrings.ToDouble(ResRec("lon")), GenStrings.ToDouble(ResRec("lat")), 0.0))
         Using DocLck = ActDoc.LockDocument
             Using AcTrans As Transaction = ActDbs.TransactionManager.StartTransaction
                 GeoMarker.Add(New GeoMarker.MarkerData With {.InsPnt = DwgPnt, .TxtStr = ResRec("name"), .NotStr = ResRec("class")})

@@ -19,12 +19,12 @@ Public Class PrjGpsTrack
         Dim FldLst() As String = NmeStr.Split("*"c)(0).Split(","c)
         If FldLst.Length < 10 OrElse FldLst(6) = "" OrElse FldLst(6) = "0" OrElse FldLst(2) = "" OrElse FldLst(4) = "" Then Exit Function
         ' ddmm.mmmm and dddmm.mmmm
-        Dim LatRaw As Double = ToDouble(FldLst(2)), LonRaw As Double = ToDouble(FldLst(4))
+        Dim LatRaw As Double = GenStrings.ToDouble(FldLst(2)), LonRaw As Double = GenStrings.ToDouble(FldLst(4))
         Dim LatVal As Double = Math.Floor(LatRaw / 100) + (LatRaw - Math.Floor(LatRaw / 100) * 100) / 60.0
         Dim LonVal As Double = Math.Floor(LonRaw / 100) + (LonRaw - Math.Floor(LonRaw / 100) * 100) / 60.0
         If FldLst(3) = "S" Then LatVal = -LatVal
         If FldLst(5) = "W" Then LonVal = -LonVal
-        GeoPnt = New Point3d(LonVal, LatVal, ToDouble(FldLst(9)))
+        GeoPnt = New Point3d(LonVal, LatVal, GenStrings.ToDouble(FldLst(9)))
         ParseGga = True
     End Function
 
@@ -50,7 +50,7 @@ Public Class PrjGpsTrack
         Try
             GpsPrt = New GpsDevice.GpsPort(PrtNam.Text)
             GpsPrt.Open()
-            GenRegistry.RegPutValue(AppKey, "PrjGpsTrk", "PrtNam", PrtNam.Text)
+            GenRegistry.RegPutValue(AppSupport.AppKey, "PrjGpsTrk", "PrtNam", PrtNam.Text)
             GpsTim.Start()
         Catch ex As Exception
             GpsPrt = Nothing
@@ -69,7 +69,7 @@ Public Class PrjGpsTrack
     End Sub
 
     Private Sub PrjGpsTrack_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        PrtNam.Text = GenRegistry.RegGetValue(AppKey, "PrjGpsTrk", "PrtNam", "")
+        PrtNam.Text = GenRegistry.RegGetValue(AppSupport.AppKey, "PrjGpsTrk", "PrtNam", "")
     End Sub
 
 End Class

@@ -11,7 +11,7 @@ Public Class PrjLandXmlFile
 
     Private Sub Accept_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Accept.Click
 
-        If Not IO.File.Exists(InpFil.Text) Or IsInvalid(OutFil.Text) Then Exit Sub
+        If Not IO.File.Exists(InpFil.Text) Or GenStrings.IsInvalid(OutFil.Text) Then Exit Sub
         Dim PntCnt As Integer = TransformFile(InpFil.Text, OutFil.Text, SrcNam.Text, TarNam.Text)
         EchoString(ActEdt, "DS> Points Transformed: " & PntCnt.ToString, True)
         Me.Close()
@@ -26,7 +26,7 @@ Public Class PrjLandXmlFile
             Dim ValLst As New List(Of String)(PntNod.InnerText.Trim.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))
             If ValLst.Count < 2 Then Continue For
             ' LandXML gives northing before easting
-            Dim SrcPnt As New Point3d(ToDouble(ValLst(1)), ToDouble(ValLst(0)), IIf(ValLst.Count > 2, ToDouble(ValLst(ValLst.Count - 1)), 0.0))
+            Dim SrcPnt As New Point3d(GenStrings.ToDouble(ValLst(1)), GenStrings.ToDouble(ValLst(0)), IIf(ValLst.Count > 2, GenStrings.ToDouble(ValLst(ValLst.Count - 1)), 0.0))
             Dim TarPnt As Point3d = Project.TransformPoint(SrcSys, TarSys, SrcPnt)
             Dim OutStr As String = TarPnt.Y.ToString("R", Globalization.CultureInfo.InvariantCulture) & " " & TarPnt.X.ToString("R", Globalization.CultureInfo.InvariantCulture)
             If ValLst.Count > 2 Then OutStr &= " " & TarPnt.Z.ToString("R", Globalization.CultureInfo.InvariantCulture)
@@ -65,14 +65,14 @@ Public Class PrjLandXmlFile
     Private Sub SrcSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SrcSel.Click
 
         Dim CrdSys As String = Project.SelectSystem(SrcNam.Text)
-        If IsValid(CrdSys) Then SrcNam.Text = CrdSys
+        If GenStrings.IsValid(CrdSys) Then SrcNam.Text = CrdSys
 
     End Sub
 
     Private Sub TarSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TarSel.Click
 
         Dim CrdSys As String = Project.SelectSystem(TarNam.Text)
-        If IsValid(CrdSys) Then TarNam.Text = CrdSys
+        If GenStrings.IsValid(CrdSys) Then TarNam.Text = CrdSys
 
     End Sub
 

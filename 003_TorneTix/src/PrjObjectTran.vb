@@ -56,14 +56,14 @@ Public Class PrjObjectTran
     Private Sub SrcSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SrcSel.Click
 
         Dim CrdSys As String = Project.SelectSystem(SrcNam.Text)
-        If IsValid(CrdSys) Then SrcNam.Text = CrdSys
+        If GenStrings.IsValid(CrdSys) Then SrcNam.Text = CrdSys
 
     End Sub
 
     Private Sub TarSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TarSel.Click
 
         Dim CrdSys As String = Project.SelectSystem(TarNam.Text)
-        If IsValid(CrdSys) Then TarNam.Text = CrdSys
+        If GenStrings.IsValid(CrdSys) Then TarNam.Text = CrdSys
 
     End Sub
 
