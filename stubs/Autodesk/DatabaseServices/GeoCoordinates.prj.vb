@@ -1,37 +1,9 @@
-' Stand-in for the host's .NET API (Autodesk.AutoCAD.DatabaseServices): coordinate systems, their catalogue and transforms (ProjNET does the maths), the drawing's geo location data.
+' Stand-in for the host's .NET API (Autodesk.AutoCAD.DatabaseServices): coordinate systems, their catalogue and transforms (ProjNET does the maths), CGEOCS from the drawing's geo location data.
 Imports Autodesk.AutoCAD.Geometry
 Imports ProjNet.CoordinateSystems
 Imports ProjNet.CoordinateSystems.Transformations
 
 Namespace Autodesk.AutoCAD.DatabaseServices
-
-    Public Enum UnitsValue
-        Undefined = 0
-        Inches = 1
-        Feet = 2
-        Miles = 3
-        Millimeters = 4
-        Centimeters = 5
-        Meters = 6
-        Kilometers = 7
-        Microinches = 8
-        Mils = 9
-        Yards = 10
-        Angstroms = 11
-        Nanometers = 12
-        Microns = 13
-        Decimeters = 14
-        Dekameters = 15
-        Hectometers = 16
-        Gigameters = 17
-        Astronomical = 18
-        LightYears = 19
-        Parsecs = 20
-        USSurveyFeet = 21
-        USSurveyInch = 22
-        USSurveyYard = 23
-        USSurveyMile = 24
-    End Enum
 
     Public Enum GeoCSType
         Unknown = 0
@@ -220,51 +192,78 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
     End Class
 
-    ''' <summary>The drawing's geographic location: the system assigned to it (CGEOCS reads it).</summary>
-    Public Class GeoLocationData
-        Inherits DBObject
-        Private CsName As String = ""
-        Public Property BlockTableRecordId As ObjectId
-
-        Public Property CoordinateSystem As String
-            Get
-                Return CsName
-            End Get
-            Set(ByVal Value As String)
-                If IsValidName(Value) = False Then Throw New Runtime.Exception(Runtime.ErrorStatus.InvalidInput)
-                CsName = GeoCoordinateSystem.Create(Value).ID
-                GeoCatalogue.SyncCgeocs()
-            End Set
-        End Property
-
-        Private Shared Function IsValidName(ByVal Value As String) As Boolean
-            Return Not String.IsNullOrWhiteSpace(Value)
-        End Function
-
-        ''' <summary>Puts this object in the database of its block table record.</summary>
-        Public Sub PostToDb()
-            If BlockTableRecordId.IsNull Then Throw New Runtime.Exception(Runtime.ErrorStatus.NullObjectId)
-            BlockTableRecordId.Database.AddObject(Me, Nothing)
-            GeoCatalogue.SyncCgeocs()
-        End Sub
-
-        Public Sub EraseFromDb()
-            [Erase](True)
-            GeoCatalogue.SyncCgeocs()
-        End Sub
+    Partial Public Class Database
+        ''' <summary>Stand-in's own: CGEOCS is there for every drawing and reads the active drawing's geo location data.</summary>
+        Private ReadOnly GeoVarInit As Boolean = GeoCatalogue.HookCgeocs()
     End Class
 
-    Partial Public Class Database
-        ''' <summary>Stand-in's own: CGEOCS is there for every drawing and follows the active one.</summary>
-        Private ReadOnly GeoVarInit As Boolean = GeoCatalogue.HookCgeocs()
-
-        Public ReadOnly Property GeoDataObject As ObjectId
-            Get
-                Dim Geo As DBObject = AllObjects().FirstOrDefault(Function(O) TypeOf O Is GeoLocationData)
-                If Geo Is Nothing Then Throw New Runtime.Exception(Runtime.ErrorStatus.KeyNotFound, "No geo location data")
-                Return Geo.ObjectId
-            End Get
-        End Property
+    ''' <summary>Stand-in's own: the value of CGEOCS, read when asked from the active drawing's GeoLocationData (empty when it has none).</summary>
+    Friend NotInheritable Class DrawingGeoCs
+        Implements IConvertible
+        Public Overrides Function ToString() As String
+            Dim Doc As ApplicationServices.Document = ApplicationServices.Application.DocumentManager.MdiActiveDocument
+            If Doc Is Nothing Then Return ""
+            Try
+                Dim Geo As GeoLocationData = TryCast(Doc.Database.GeoDataObject.Target, GeoLocationData)
+                If Geo IsNot Nothing AndAlso Not Geo.IsErased Then Return If(Geo.CoordinateSystem, "")
+            Catch ex As Runtime.Exception
+            End Try
+            Return ""
+        End Function
+        Public Function GetTypeCode() As TypeCode Implements IConvertible.GetTypeCode
+            Return TypeCode.String
+        End Function
+        Public Overloads Function ToString(ByVal Provider As IFormatProvider) As String Implements IConvertible.ToString
+            Return ToString()
+        End Function
+        Public Function ToType(ByVal ConversionType As Type, ByVal Provider As IFormatProvider) As Object Implements IConvertible.ToType
+            Return Convert.ChangeType(ToString(), ConversionType, Provider)
+        End Function
+        Private Function NoCast() As System.Exception
+            Return New InvalidCastException("CGEOCS is a string")
+        End Function
+        Public Function ToBoolean(ByVal Provider As IFormatProvider) As Boolean Implements IConvertible.ToBoolean
+            Throw NoCast()
+        End Function
+        Public Function ToChar(ByVal Provider As IFormatProvider) As Char Implements IConvertible.ToChar
+            Throw NoCast()
+        End Function
+        Public Function ToSByte(ByVal Provider As IFormatProvider) As SByte Implements IConvertible.ToSByte
+            Throw NoCast()
+        End Function
+        Public Function ToByte(ByVal Provider As IFormatProvider) As Byte Implements IConvertible.ToByte
+            Throw NoCast()
+        End Function
+        Public Function ToInt16(ByVal Provider As IFormatProvider) As Short Implements IConvertible.ToInt16
+            Throw NoCast()
+        End Function
+        Public Function ToUInt16(ByVal Provider As IFormatProvider) As UShort Implements IConvertible.ToUInt16
+            Throw NoCast()
+        End Function
+        Public Function ToInt32(ByVal Provider As IFormatProvider) As Integer Implements IConvertible.ToInt32
+            Throw NoCast()
+        End Function
+        Public Function ToUInt32(ByVal Provider As IFormatProvider) As UInteger Implements IConvertible.ToUInt32
+            Throw NoCast()
+        End Function
+        Public Function ToInt64(ByVal Provider As IFormatProvider) As Long Implements IConvertible.ToInt64
+            Throw NoCast()
+        End Function
+        Public Function ToUInt64(ByVal Provider As IFormatProvider) As ULong Implements IConvertible.ToUInt64
+            Throw NoCast()
+        End Function
+        Public Function ToSingle(ByVal Provider As IFormatProvider) As Single Implements IConvertible.ToSingle
+            Throw NoCast()
+        End Function
+        Public Function ToDouble(ByVal Provider As IFormatProvider) As Double Implements IConvertible.ToDouble
+            Throw NoCast()
+        End Function
+        Public Function ToDecimal(ByVal Provider As IFormatProvider) As Decimal Implements IConvertible.ToDecimal
+            Throw NoCast()
+        End Function
+        Public Function ToDateTime(ByVal Provider As IFormatProvider) As Date Implements IConvertible.ToDateTime
+            Throw NoCast()
+        End Function
     End Class
 
     ''' <summary>Stand-in's own: the catalogue of systems the program and its tests use (IDs, EPSG codes, categories, units, WKT).</summary>
@@ -337,25 +336,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return UnitsValue.Undefined
         End Function
 
-        ''' <summary>Seeds CGEOCS and makes it follow the active drawing's geo location data.</summary>
+        ''' <summary>Puts the live CGEOCS value in the system variables.</summary>
         Friend Function HookCgeocs() As Boolean
-            If Not ApplicationServices.Application.SysVars.ContainsKey("CGEOCS") Then ApplicationServices.Application.SysVars("CGEOCS") = ""
             If Not Hooked Then
                 Hooked = True
-                AddHandler ApplicationServices.Application.DocumentManager.DocumentActivated, Sub(S, E) SyncCgeocs()
+                ApplicationServices.Application.SysVars("CGEOCS") = New DrawingGeoCs()
             End If
             Return True
         End Function
-
-        Friend Sub SyncCgeocs()
-            Dim Doc As ApplicationServices.Document = ApplicationServices.Application.DocumentManager.MdiActiveDocument
-            Dim Sys As String = ""
-            If Doc IsNot Nothing Then
-                Dim Geo As GeoLocationData = Doc.Database.AllObjects().OfType(Of GeoLocationData)().FirstOrDefault()
-                If Geo IsNot Nothing Then Sys = Geo.CoordinateSystem
-            End If
-            ApplicationServices.Application.SysVars("CGEOCS") = Sys
-        End Sub
     End Module
 
 End Namespace
