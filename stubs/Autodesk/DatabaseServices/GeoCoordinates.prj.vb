@@ -192,9 +192,45 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
     End Class
 
+    ''' <summary>The drawing's geographic location: a coordinate system's code, kept in the named-objects dictionary (CGEOCS reads it).</summary>
+    Public Class GeoLocationData
+        Inherits DBObject
+        Friend Const DictionaryKey As String = "ACAD_GEOGRAPHICDATA"
+        Public Property BlockTableRecordId As ObjectId
+        Public Property CoordinateSystem As String = ""
+        Public Property DesignPoint As Point3d
+        Public Property ReferencePoint As Point3d
+        Public Property HorizontalUnits As UnitsValue = UnitsValue.Meters
+        Public Property NorthDirection As Double
+        Public Sub New()
+        End Sub
+        Public Function PostToDb() As ObjectId
+            Dim Db As Database = If(BlockTableRecordId.Database, HostApplicationServices.WorkingDatabase)
+            Dim Nod As DBDictionary = CType(Db.NamedObjectsDictionaryId.Target, DBDictionary)
+            If Nod.Contains(DictionaryKey) Then Throw New Runtime.Exception(Runtime.ErrorStatus.DuplicateKey, DictionaryKey)
+            Dim Id As ObjectId = Nod.SetAt(DictionaryKey, Me)
+            Db.TransactionManager.AddNewlyCreatedDBObject(Me, True)
+            Return Id
+        End Function
+        Public Sub EraseFromDb()
+            Dim Nod As DBDictionary = TryCast(Owner, DBDictionary)
+            If Nod IsNot Nothing Then Nod.Remove(DictionaryKey)
+            [Erase]()
+        End Sub
+    End Class
+
     Partial Public Class Database
         ''' <summary>Stand-in's own: CGEOCS is there for every drawing and reads the active drawing's geo location data.</summary>
         Private ReadOnly GeoVarInit As Boolean = GeoCatalogue.HookCgeocs()
+
+        ''' <summary>The drawing's geographic location object (throws where the drawing has none, as the host does).</summary>
+        Public ReadOnly Property GeoDataObject As ObjectId
+            Get
+                Dim Nod As DBDictionary = CType(NamedObjectsDictionaryId.Target, DBDictionary)
+                If Not Nod.Contains(GeoLocationData.DictionaryKey) Then Throw New Runtime.Exception(Runtime.ErrorStatus.NotInDatabase, "no geographic location")
+                Return Nod.GetAt(GeoLocationData.DictionaryKey)
+            End Get
+        End Property
     End Class
 
     ''' <summary>Stand-in's own: the value of CGEOCS, read when asked from the active drawing's GeoLocationData (empty when it has none).</summary>
