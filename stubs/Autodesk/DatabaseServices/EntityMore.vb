@@ -123,12 +123,3 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
 End Namespace
-
-Namespace Autodesk.AutoCAD.DatabaseServices
-
-    ''' <summary>An overrule of object snaps; the stand-in snaps nothing, so it only holds its registration.</summary>
-    Public Class OsnapOverrule
-        Inherits Runtime.Overrule
-    End Class
-
-End Namespace
