@@ -101,7 +101,7 @@ Public Class Triangle
     ''' <summary>
     ''' The default of -1 leaves the coordinates unrounded; any value from 0 upward rounds each one.
     ''' </summary>
-    Public Default ReadOnly Property Centroid(Optional ByVal RndDec As Integer = -1) As Point3d
+    Public ReadOnly Property Centroid(Optional ByVal RndDec As Integer = -1) As Point3d
         Get
             Dim XC As Double = (Me.PointA.X + Me.PointB.X + Me.PointC.X) / 3
             Dim YC As Double = (Me.PointA.Y + Me.PointB.Y + Me.PointC.Y) / 3

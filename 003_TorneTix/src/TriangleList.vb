@@ -330,8 +330,8 @@ Public Module TriangleList
             Dim TriSlpVal As Double = Tri.Slope
             TriSlp.Add(TriSlpVal)
             TriSid.Add(Tri.SideAB) : TriSid.Add(Tri.SideBC) : TriSid.Add(Tri.SideCA)
-            If TriSlpVal < TriSlpMin Then TriSlpMin = TriSlpVal : PntSlpMin = Tri(-1)
-            If TriSlpVal > TriSlpMax Then TriSlpMax = TriSlpVal : PntSlpMax = Tri(-1)
+            If TriSlpVal < TriSlpMin Then TriSlpMin = TriSlpVal : PntSlpMin = Tri.Centroid(-1)
+            If TriSlpVal > TriSlpMax Then TriSlpMax = TriSlpVal : PntSlpMax = Tri.Centroid(-1)
         Next
 
         ' Points are deduplicated before counting, so vertices shared between triangles are

@@ -218,7 +218,7 @@ Public Module Triangulation
             Dim P3 As Point3d = Ppl(v2(p))
             Dim Tri1 As Triangle = New Triangle(P1, P2, P3, 0)
 
-            If IsPoly Then Isin = SupExtPoint3d.Encloses(PntLst, Tri1(-1))
+            If IsPoly Then Isin = SupExtPoint3d.Encloses(PntLst, Tri1.Centroid(-1))
 
             If Isin Then TriLst.Add(Tri1)
 
