@@ -143,7 +143,7 @@ Public Class ImgPltRasters
                 AcTrn.Commit()
             End Using
             ' The report includes the Results column filled in for each plotted sheet.
-            If OutRep.Checked Then SendToBrowser(PrcGrd)
+            If OutRep.Checked Then SupExtDataGrid.SendToBrowser(PrcGrd)
             Me.Close()
         Else
             MsgBox("Nothing to Process", vbOKOnly + vbExclamation, Me.Text)
@@ -264,13 +264,13 @@ Public Class ImgPltRasters
         Next
     End Sub
     Private Sub TbrCpy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrCpy.Click
-        SendToClipboard(PrcGrd)
+        SupExtDataGrid.SendToClipboard(PrcGrd)
     End Sub
     Private Sub TbrExl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrExl.Click
-        SendToExcel(PrcGrd, True)
+        SupExtDataGrid.SendToExcel(PrcGrd, True)
     End Sub
     Private Sub TbrPrt_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrBro.Click
-        SendToBrowser(PrcGrd)
+        SupExtDataGrid.SendToBrowser(PrcGrd)
     End Sub
     Private Sub TbrSav_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrSav.Click
         SendToFile(PrcGrd)
@@ -279,7 +279,7 @@ Public Class ImgPltRasters
         SendToTable(PrcGrd)
     End Sub
     Private Sub TbrWrd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrWrd.Click
-        SendToWord(PrcGrd, True)
+        SupExtDataGrid.SendToWord(PrcGrd, True)
     End Sub
 
 #End Region

@@ -33,7 +33,7 @@ Public Class ProjectX : Implements IDisposable
 
     Public Function ToLatLon(ByVal WldPts As List(Of Point3d)) As List(Of Point3d)
         Dim TrnLst As New List(Of Point3d)
-        Dim PntCol As Point3dCollection = ToCollection(WldPts)
+        Dim PntCol As Point3dCollection = SupExtPntCollection.ToCollection(WldPts)
         Dim TrnCol As Point3dCollection = TrnObj.TransformPoints(PntCol)
         TrnLst = ToList3D(TrnCol)
         Return TrnLst
@@ -44,7 +44,7 @@ Public Class ProjectX : Implements IDisposable
     ''' input in the same order.
     ''' </summary>
     Public Sub TransformList(ByRef PntLst As List(Of Point3d))
-        Dim PntCol As Point3dCollection = TrnObj.TransformPoints(ToCollection(PntLst))
+        Dim PntCol As Point3dCollection = TrnObj.TransformPoints(SupExtPntCollection.ToCollection(PntLst))
         For PsCou As Integer = 0 To PntLst.Count - 1 Step 1
             PntLst(PsCou) = PntCol(PsCou)
         Next
@@ -76,7 +76,7 @@ Public Class ProjectX : Implements IDisposable
             ' The last argument forces entities on locked layers open, so they are transformed
             ' too.
             Using AcEnt As Entity = ObjOid.GetObject(OpenMode.ForWrite, False, True)
-                Dim PntLst As List(Of Point3d) = GetPoints(AcEnt.ObjectId)
+                Dim PntLst As List(Of Point3d) = SupExtTransform.GetPoints(AcEnt.ObjectId)
                 If PntLst.Count > 0 Then
                     TransformList(PntLst)
                     If SetPoints(AcEnt.ObjectId, PntLst, AvgScl) Then ObjLst.Add(ObjOid)

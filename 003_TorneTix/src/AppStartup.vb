@@ -196,7 +196,7 @@ Public Class AppStartup : Implements IExtensionApplication
                 CmdTrn.Commit()
             End Using
 
-            If IsValid(HovInf) Then : e.AppendToolTipText(HovInf)
+            If GenStrings.IsValid(HovInf) Then : e.AppendToolTipText(HovInf)
             End If
         End If ' If AppSupport.AppHovTri = True Then
     End Sub

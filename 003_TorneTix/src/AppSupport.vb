@@ -123,7 +123,7 @@ Public Module AppSupport
                     For Each Str As String In .LstBox.SelectedItems
                         ' The separator is added only once the result already holds text, so the
                         ' result never starts with "¦".
-                        SelectItem &= IIf(IsValid(SelectItem), "¦", "") & Str
+                        SelectItem &= IIf(GenStrings.IsValid(SelectItem), "¦", "") & Str
                     Next
                 End If
             End If
@@ -167,7 +167,7 @@ Public Module AppSupport
                     SelectItem = .LstBox.Text
                 Else
                     For Each Str As String In .LstBox.SelectedItems
-                        SelectItem &= IIf(IsValid(SelectItem), "¦", "") & Str
+                        SelectItem &= IIf(GenStrings.IsValid(SelectItem), "¦", "") & Str
                     Next
                 End If
             End If

@@ -63,7 +63,7 @@ Module ComSupport
         Dim TxtBox As MText = New MText()
         TxtBox.SetDatabaseDefaults()
         TxtBox.Attachment = AttachmentPoint.MiddleCenter
-        TxtBox.Location = Center(BoxExt)
+        TxtBox.Location = SupExtExtents3d.Center(BoxExt)
         ' Line breaks become MText paragraph breaks.
         TxtBox.Contents = ConStr.Replace(vbNewLine, "\P")
         CurMsp.AppendEntity(TxtBox)
@@ -168,7 +168,7 @@ Module ComSupport
                                             End If
                                         End If
                                     Next
-                                    SetExtended(PntObj, ExtDic, "DSMW_XDATA")
+                                    SupExtEntity.SetExtended(PntObj, ExtDic, "DSMW_XDATA")
                                 End If
                                 LayExt.AddPoint(PntLoc)
                                 PicIds.Add(PntObj.ObjectId)
@@ -209,7 +209,7 @@ Module ComSupport
                                                 End If
                                             End If
                                         Next
-                                        SetExtended(PolObj, ExtDic, "DSMW_XDATA")
+                                        SupExtEntity.SetExtended(PolObj, ExtDic, "DSMW_XDATA")
                                     End If
                                     ' These extents are taken in the layer's own coordinate
                                     ' system. They only match the drawing after TransformExtents

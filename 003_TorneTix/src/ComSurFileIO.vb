@@ -277,7 +277,7 @@ Public Module ComSurFileIO
         Dim BegTim As DateTime = Now
 
         '*** Check for no description
-        If Not IsValid(TinHed.DesStr) Then TinHed.DesStr = ""
+        If Not GenStrings.IsValid(TinHed.DesStr) Then TinHed.DesStr = ""
 
         '*** Print out the stats information
         EchoString(ActEdt(), "DS> Writing Triangulation File ... ", False)

@@ -380,7 +380,7 @@ Public Module EntDataCmds
                 If EDT.ContainsKey(STR) Then
                     Dim TMP As String = EDT.Item(STR)
                     Dim ELV As Double = GenStrings.ToDouble(TMP)
-                    SetElevation(ENT, ELV)
+                    Points.SetElevation(ENT, ELV)
                     Tot = Tot + 1
                 End If
             Next

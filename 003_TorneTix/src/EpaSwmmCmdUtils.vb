@@ -81,7 +81,7 @@ Module EpaSwmmCmdUtils
                         Dim AeFtL As Autodesk.Civil.DatabaseServices.FeatureLine = ObjId.GetObject(OpenMode.ForRead)
                         ' Feature line and catchment names are used exactly as stored. Only names
                         ' taken from polyline tables are uppercased.
-                        If IsValid(AeFtL.Name) Then DatKey = AeFtL.Name
+                        If GenStrings.IsValid(AeFtL.Name) Then DatKey = AeFtL.Name
                         If Not ItmLst.Contains(DatKey) Then
                             ItmLst.Add(DatKey)
                             ItmAreDic.Add(DatKey, AeFtL.Area)
@@ -90,7 +90,7 @@ Module EpaSwmmCmdUtils
                         '
                     Case "AeccDbCatchmentArea"
                         Dim AeCatArea As Autodesk.Civil.DatabaseServices.Catchment = ObjId.GetObject(OpenMode.ForRead)
-                        If IsValid(AeCatArea.Name) Then DatKey = AeCatArea.Name
+                        If GenStrings.IsValid(AeCatArea.Name) Then DatKey = AeCatArea.Name
                         If Not ItmLst.Contains(DatKey) Then
                             ItmLst.Add(DatKey)
                             ' Catchments give their area through Area2d, while polylines and
@@ -500,7 +500,7 @@ Module EpaSwmmCmdUtils
         Dim PntLst As New List(Of String)(OrgStr.Split(","))
         Dim RetStr As String = ""
         For Each Par As String In PntLst
-            RetStr &= IIf(IsValid(RetStr), vbCrLf, "")
+            RetStr &= IIf(GenStrings.IsValid(RetStr), vbCrLf, "")
             RetStr &= ToDouble(Par).ToString(DciStr)
         Next
         Return RetStr

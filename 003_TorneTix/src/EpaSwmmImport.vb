@@ -112,7 +112,7 @@ Public Class EpaSwmmImport
 
                     ' The label goes at a centroid requested to lie inside the outline, even for
                     ' concave polygons.
-                    Dim LabPnt As Point3d = Centroid(PlyVtx, SupExtPoint3d.CentroidMethod.AlwaysInside)
+                    Dim LabPnt As Point3d = SupExtPoint3d.Centroid(PlyVtx, SupExtPoint3d.CentroidMethod.AlwaysInside)
                     ' The alignment list is in AttachmentPoint order, TopLeft = 1 to BottomRight =
                     ' 9, hence the +1.
                     Dim LabEnt As MText = AddMtext(ModSpc, LabPnt, 0, AliLst.SelectedIndex + 1, LabTxt).GetObject(OpenMode.ForWrite)
@@ -325,7 +325,7 @@ Public Class EpaSwmmImport
                                     ' position.
                                     Do
                                         LinStr = Reader.ReadLine.Trim.Replace(vbTab, Space(1))
-                                        If IsValid(LinStr) AndAlso Not LinStr.StartsWith(";") Then
+                                        If GenStrings.IsValid(LinStr) AndAlso Not LinStr.StartsWith(";") Then
                                             DilLst = New List(Of String)(StripDouble(LinStr).Split(" "c))
                                             LinLst = Trimmed(DilLst)
                                             Dim LinRow As DataRow = LinTab.Rows.Add()
@@ -478,7 +478,7 @@ Public Class EpaSwmmImport
         ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles TbrBro.Click
 
-        SendToBrowser(Me.CatGrd)
+        SupExtDataGrid.SendToBrowser(Me.CatGrd)
 
     End Sub
 
@@ -486,7 +486,7 @@ Public Class EpaSwmmImport
         ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles TbrCpy.Click
 
-        SendToClipboard(Me.CatGrd)
+        SupExtDataGrid.SendToClipboard(Me.CatGrd)
 
     End Sub
 
@@ -494,7 +494,7 @@ Public Class EpaSwmmImport
         ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles TbrExl.Click
 
-        SendToExcel(Me.CatGrd, False)
+        SupExtDataGrid.SendToExcel(Me.CatGrd, False)
 
     End Sub
 
@@ -518,7 +518,7 @@ Public Class EpaSwmmImport
         ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles TbrWrd.Click
 
-        SendToWord(Me.CatGrd, False)
+        SupExtDataGrid.SendToWord(Me.CatGrd, False)
 
     End Sub
 

@@ -129,11 +129,11 @@ Public Class EpaSwmmSurface
         'Posts
         For i As Integer = StrCnt To StrLst.Count - 1
             Dim TmpStr As String = StrLst(i)
-            If (IsValid(TmpStr.Trim)) Then
+            If (GenStrings.IsValid(TmpStr.Trim)) Then
                 If Not (TmpStr.Trim.StartsWith("*****")) Then
                     If (Not TmpStr.Trim.StartsWith("-----")) Then
                         ' Rows with nothing in the first ten characters are not node rows.
-                        If (IsValid(TmpStr.Substring(0, 10).Trim)) Then
+                        If (GenStrings.IsValid(TmpStr.Substring(0, 10).Trim)) Then
                             Dim SplLin As String = TmpStr.Trim
                             Dim SplFnd As Integer = SplLin.IndexOf(" ")
                             Dim nodNam As String = SplLin.Substring(0, SplFnd)
@@ -288,7 +288,7 @@ Public Class EpaSwmmSurface
                     ' Tabs become spaces so the split on single spaces works. The first blank line
                     ' ends the section.
                     lneStr = srGmsDat.ReadLine.Trim.Replace(Chr(9), " ").Trim
-                    If (IsValid(lneStr)) Then
+                    If (GenStrings.IsValid(lneStr)) Then
 
                         Dim SplAry As New List(Of String)(StripDouble(lneStr).Split(CType(" ", Char)))
                         Dim rowNum As Integer = PntGrd.Rows.Add()
@@ -353,7 +353,7 @@ Public Class EpaSwmmSurface
             ' Starting at 1 and stopping one short of the end keeps the neighbours i - 1 and i + 1
             ' in range.
             For i As Integer = 1 To StrLst.Count - 2
-                If (IsValid(StrLst(i))) Then
+                If (GenStrings.IsValid(StrLst(i))) Then
                     If (StrLst(i - 1).Trim.Contains("*****")) Then
                         If (StrLst(i + 1).Trim.Contains("*****")) Then
                             If (ValLst.Contains(StrLst(i).Trim)) Then

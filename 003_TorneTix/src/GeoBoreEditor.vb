@@ -269,7 +269,7 @@ Public Class GeoBoreEditor
     End Sub
 
     Private Sub ClpCpy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClpCpy.Click
-        Copy(BorGrd)
+        SupExtDataGrid.Copy(BorGrd)
     End Sub
 
     Private Sub ClpCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClpCut.Click

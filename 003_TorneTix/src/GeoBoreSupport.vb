@@ -368,7 +368,7 @@ Module GeoBoreSupport
                 ' after the first pass has decided which columns exist.
                 Seek(LodStr, RecAdr)
                 Dim ColStr As String = "Code¦Description¦Thick¦Depth¦Elevation¦Strata¦Comment"
-                If IsValid(QteLay) Then ColStr &= "¦QualType"
+                If GenStrings.IsValid(QteLay) Then ColStr &= "¦QualType"
                 If HdrMoi > 0.0 Then ColStr &= "¦Moisture"
                 If HdrAsh > 0.0 Then ColStr &= "¦Ash"
                 If HdrSul > 0.0 Then ColStr &= "¦Sulfur"

@@ -1556,16 +1556,16 @@ Public Class GridSurface
 
         '-----------------------
 
-        Dim BotNor As Double = CType(Center(BoxExt).Y - _NumRow * TarSiz * 0.5, Double)
+        Dim BotNor As Double = CType(SupExtExtents3d.Center(BoxExt).Y - _NumRow * TarSiz * 0.5, Double)
         'bottom northing
 
-        Dim TopNor As Double = CType(Center(BoxExt).Y + _NumRow * TarSiz * 0.5, Double)
+        Dim TopNor As Double = CType(SupExtExtents3d.Center(BoxExt).Y + _NumRow * TarSiz * 0.5, Double)
         'top northing
 
-        Dim LftEas As Double = CType(Center(BoxExt).X - _NumCol * TarSiz * 0.5, Double)
+        Dim LftEas As Double = CType(SupExtExtents3d.Center(BoxExt).X - _NumCol * TarSiz * 0.5, Double)
         'left easting
 
-        Dim RgtEas As Double = CType(Center(BoxExt).X + _NumCol * TarSiz * 0.5, Double)
+        Dim RgtEas As Double = CType(SupExtExtents3d.Center(BoxExt).X + _NumCol * TarSiz * 0.5, Double)
         'right easting
 
         Dim MinPnt As New Point3d(LftEas, BotNor, BoxExt.MinPoint.Z)
@@ -1815,7 +1815,7 @@ Public Class GridSurface
             'add regapp to drawing
             Dim EmbNam As String = "GRD[" & SurNam & "]EMB"
             'embedded grid dictionary key name
-            Dim XDcObj As ObjectId = XRecordSet(ActDbs, "C3DTools", EmbNam, _
+            Dim XDcObj As ObjectId = SupExtDatabase.XRecordSet(ActDbs, "C3DTools", EmbNam, _
                                                   New ResultBuffer(NodLst.ToArray))
             'add or get xrecord data
 
@@ -1854,7 +1854,7 @@ Public Class GridSurface
         'add filepath
         Dim LnkNam As String = "GRD[" & GrdNam & "]LNK"
         'linked key name
-        XRecordSet(ActDbs, "C3DTools", LnkNam, HdrBuf)
+        SupExtDatabase.XRecordSet(ActDbs, "C3DTools", LnkNam, HdrBuf)
         'add or get xrecord data
         HdrBuf.Dispose()
         '-----------------------

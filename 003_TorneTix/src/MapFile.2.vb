@@ -164,7 +164,7 @@ Partial Public Class MapFile
                             Dbp.SetDatabaseDefaults()
                             Dbp.LayerId = _CurLay
                             Dbp.ColorIndex = 256
-                            SetExtended(Dbp, ExtDic, "DSMW_XDATA")
+                            SupExtEntity.SetExtended(Dbp, ExtDic, "DSMW_XDATA")
 
                             _EntLst.Add(Dbp)
 
@@ -368,7 +368,7 @@ Partial Public Class MapFile
                         If PntLst.Count > 0 Then
 
                             ' A 3D polyline keeps each vertex's own Z.
-                            Dim Pln As New Polyline3d(Poly3dType.SimplePoly, ToCollection(PntLst), False)
+                            Dim Pln As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(PntLst), False)
 
                             Pln.SetDatabaseDefaults()
 
@@ -382,7 +382,7 @@ Partial Public Class MapFile
 
                                 ExtDic.Add("DESCRIPTION", Dsc)
 
-                                SetExtended(Pln, ExtDic, "DSMW_XDATA")
+                                SupExtEntity.SetExtended(Pln, ExtDic, "DSMW_XDATA")
 
                             End If
 
@@ -636,7 +636,7 @@ Partial Public Class MapFile
 
                                             ElseIf VerLst.Count > 1 Then
 
-                                                If IsFlat(VerLst, -1) Then
+                                                If SupExtPoint3d.IsFlat(VerLst, -1) Then
 
                                                     Dim Pln As New Polyline(VerLst.Count)
 
@@ -663,13 +663,13 @@ Partial Public Class MapFile
                                                     ' written.
                                                     ExtDic.Add("NAME", HdrLst(1))
 
-                                                    SetExtended(Pln, ExtDic, "DSMW_XDATA")
+                                                    SupExtEntity.SetExtended(Pln, ExtDic, "DSMW_XDATA")
 
                                                     _EntLst.Add(Pln)
 
                                                 Else
 
-                                                    Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(VerLst), False)
+                                                    Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(VerLst), False)
 
                                                     Pln3d.SetDatabaseDefaults()
                                                     Pln3d.LayerId = _CurLay
@@ -679,7 +679,7 @@ Partial Public Class MapFile
 
                                                     ExtDic.Add("NAME", HdrLst(1))
 
-                                                    SetExtended(Pln3d, ExtDic, "DSMW_XDATA")
+                                                    SupExtEntity.SetExtended(Pln3d, ExtDic, "DSMW_XDATA")
 
                                                     _EntLst.Add(Pln3d)
 
@@ -889,7 +889,7 @@ Partial Public Class MapFile
                             Dbp.LayerId = _CurLay
                             Dbp.ColorIndex = 256
 
-                            If ExtDic.Count > 0 Then SetExtended(Dbp, ExtDic, "DSMW_XDATA")
+                            If ExtDic.Count > 0 Then SupExtEntity.SetExtended(Dbp, ExtDic, "DSMW_XDATA")
 
                             _EntLst.Add(Dbp)
 
@@ -924,12 +924,12 @@ Partial Public Class MapFile
                             Loop
 
                             Dim VerLst As List(Of Point3d) = Project.FromLatLon(LatLonLst, -1)
-                            Dim Ent As Entity = ToPolyline(VerLst)
+                            Dim Ent As Entity = SupExtPoint3d.ToPolyline(VerLst)
 
                             Ent.LayerId = _CurLay
                             Ent.ColorIndex = 256
 
-                            If ExtDic.Count > 0 Then SetExtended(Ent, ExtDic, "DSMW_XDATA")
+                            If ExtDic.Count > 0 Then SupExtEntity.SetExtended(Ent, ExtDic, "DSMW_XDATA")
 
                             _EntLst.Add(Ent)
 
@@ -1008,7 +1008,7 @@ Partial Public Class MapFile
 
                                         For Cnt = 0 To VerLst.Count - 1
 
-                                            Pln.AddVertexAt(Cnt, To2D(VerLst(Cnt)), 0, 0, 0)
+                                            Pln.AddVertexAt(Cnt, SupExtPoint3d.To2D(VerLst(Cnt)), 0, 0, 0)
 
                                         Next
 
@@ -1026,7 +1026,7 @@ Partial Public Class MapFile
                                             ' the geometry property.
                                             BuildXmlList(xPlg.ParentNode.ParentNode)
 
-                                            SetExtended(Pln, _XmlDic, "DSMW_XDATA")
+                                            SupExtEntity.SetExtended(Pln, _XmlDic, "DSMW_XDATA")
 
                                         End If
 
@@ -1060,7 +1060,7 @@ Partial Public Class MapFile
 
                             For Cnt = 0 To VerLst.Count - 1
 
-                                Pln.AddVertexAt(Cnt, To2D(VerLst(Cnt)), 0, 0, 0)
+                                Pln.AddVertexAt(Cnt, SupExtPoint3d.To2D(VerLst(Cnt)), 0, 0, 0)
 
                             Next
 
@@ -1074,7 +1074,7 @@ Partial Public Class MapFile
 
                                 BuildXmlList(xLin.ParentNode.ParentNode)
 
-                                SetExtended(Pln, _XmlDic, "DSMW_XDATA")
+                                SupExtEntity.SetExtended(Pln, _XmlDic, "DSMW_XDATA")
 
                             End If
 
@@ -1103,7 +1103,7 @@ Partial Public Class MapFile
 
                         BuildXmlList(xPnt.ParentNode.ParentNode)
 
-                        SetExtended(Dbp, _XmlDic, "DSMW_XDATA")
+                        SupExtEntity.SetExtended(Dbp, _XmlDic, "DSMW_XDATA")
 
                     End If
 
@@ -1388,7 +1388,7 @@ Partial Public Class MapFile
 
                             Else
 
-                                If IsFlat(VerLst, -1) Then
+                                If SupExtPoint3d.IsFlat(VerLst, -1) Then
 
                                     Dim Pln As New Polyline(VerLst.Count)
 
@@ -1396,7 +1396,7 @@ Partial Public Class MapFile
 
                                     For Cnt = 0 To VerLst.Count - 1
 
-                                        Pln.AddVertexAt(Cnt, To2D(VerLst(Cnt)), 0, 0, 0)
+                                        Pln.AddVertexAt(Cnt, SupExtPoint3d.To2D(VerLst(Cnt)), 0, 0, 0)
 
                                     Next
 
@@ -1408,7 +1408,7 @@ Partial Public Class MapFile
 
                                 Else
 
-                                    Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(VerLst), False)
+                                    Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(VerLst), False)
 
                                     Pln3d.SetDatabaseDefaults()
                                     Pln3d.LayerId = _CurLay
@@ -1445,14 +1445,14 @@ Partial Public Class MapFile
                                 ' Colour 1 is set explicitly, so the building marker stands apart
                                 ' from the ByLayer geometry, and it carries the building's
                                 ' attributes as xdata.
-                                Dim P3dCen As Point3d = Centroid(BldPnt(KvpBld.Key), SupExtPoint3d.CentroidMethod.AlwaysInside)
+                                Dim P3dCen As Point3d = SupExtPoint3d.Centroid(BldPnt(KvpBld.Key), SupExtPoint3d.CentroidMethod.AlwaysInside)
                                 Dim Dbp As New DBPoint(P3dCen)
 
                                 Dbp.SetDatabaseDefaults()
                                 Dbp.LayerId = _CurLay
                                 Dbp.ColorIndex = 1
 
-                                SetExtended(Dbp, KvpBld.Value, "DSMW_XDATA")
+                                SupExtEntity.SetExtended(Dbp, KvpBld.Value, "DSMW_XDATA")
 
                                 _EntLst.Add(Dbp)
 
@@ -1548,7 +1548,7 @@ Partial Public Class MapFile
 
                             Next
 
-                            SetExtended(Pln, ExtDic, "DSMW_XDATA")
+                            SupExtEntity.SetExtended(Pln, ExtDic, "DSMW_XDATA")
 
                         End If
 
@@ -1597,7 +1597,7 @@ Partial Public Class MapFile
 
                             ' Flat tracks become 2D polylines with no xdata. Only 3D tracks carry
                             ' the track's child elements.
-                            If IsFlat(VerLst, -1) Then
+                            If SupExtPoint3d.IsFlat(VerLst, -1) Then
 
                                 Dim Pln As New Polyline(VerLst.Count)
 
@@ -1621,7 +1621,7 @@ Partial Public Class MapFile
 
                             Else
 
-                                Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(VerLst), False)
+                                Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(VerLst), False)
 
                                 Pln3d.SetDatabaseDefaults()
                                 Pln3d.LayerId = _CurLay
@@ -1639,7 +1639,7 @@ Partial Public Class MapFile
 
                                     Next
 
-                                    SetExtended(Pln3d, ExtDic, "DSMW_XDATA")
+                                    SupExtEntity.SetExtended(Pln3d, ExtDic, "DSMW_XDATA")
 
                                 End If
 
@@ -1702,7 +1702,7 @@ Partial Public Class MapFile
 
                         Next
 
-                        SetExtended(Dbp, ExtDic, "DSMW_XDATA")
+                        SupExtEntity.SetExtended(Dbp, ExtDic, "DSMW_XDATA")
 
                     End If
 
@@ -1866,7 +1866,7 @@ Partial Public Class MapFile
                                     ExtDic.Add("LONMAX", LonMax)
                                     ExtDic.Add("TRANSFORM", "NO")
 
-                                    SetExtended(ImgRas, ExtDic, "DSMW_XDATA")
+                                    SupExtEntity.SetExtended(ImgRas, ExtDic, "DSMW_XDATA")
 
                                 End If
 
@@ -1983,7 +1983,7 @@ Partial Public Class MapFile
 
                                     Next
 
-                                    SetExtended(Ent, ExtDic, "DSMW_XDATA")
+                                    SupExtEntity.SetExtended(Ent, ExtDic, "DSMW_XDATA")
 
                                 End If
 
@@ -2009,7 +2009,7 @@ Partial Public Class MapFile
 
                                                 End If
 
-                                                If _ExtDat Then SetExtended(Ent, ExtDic, "DSMW_XDATA")
+                                                If _ExtDat Then SupExtEntity.SetExtended(Ent, ExtDic, "DSMW_XDATA")
 
                                             End If
 
@@ -2017,7 +2017,7 @@ Partial Public Class MapFile
 
                                             Dim Dbp As DBPoint = KmlPoint(xGeo, _CurLay)
 
-                                            If _ExtDat Then SetExtended(Dbp, ExtDic, "DSMW_XDATA")
+                                            If _ExtDat Then SupExtEntity.SetExtended(Dbp, ExtDic, "DSMW_XDATA")
 
                                             _EntLst.Add(Dbp)
 
@@ -2029,7 +2029,7 @@ Partial Public Class MapFile
 
                                 Ent = KmlPoint(xChd, _CurLay)
 
-                                If _ExtDat Then SetExtended(Ent, ExtDic, "DSMW_XDATA")
+                                If _ExtDat Then SupExtEntity.SetExtended(Ent, ExtDic, "DSMW_XDATA")
 
                             Case "POLYGON", "LINESTRING"
 
@@ -2043,7 +2043,7 @@ Partial Public Class MapFile
 
                                     End If
 
-                                    If _ExtDat Then SetExtended(Ent, ExtDic, "DSMW_XDATA")
+                                    If _ExtDat Then SupExtEntity.SetExtended(Ent, ExtDic, "DSMW_XDATA")
 
                                 End If
 
@@ -2186,7 +2186,7 @@ Partial Public Class MapFile
 
                     For Each KvpLin As KeyValuePair(Of String, List(Of Point3d)) In LinDic
 
-                        If IsFlat(KvpLin.Value, -1) Then
+                        If SupExtPoint3d.IsFlat(KvpLin.Value, -1) Then
 
                             Dim Pln As New Polyline(KvpLin.Value.Count)
 
@@ -2209,7 +2209,7 @@ Partial Public Class MapFile
 
                         Else
 
-                            Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(KvpLin.Value), False)
+                            Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(KvpLin.Value), False)
 
                             Pln3d.SetDatabaseDefaults()
                             Pln3d.LayerId = _CurLay
@@ -2386,7 +2386,7 @@ Partial Public Class MapFile
                             ' many delimited fields as ColLst has columns.
                             Dim Ent As Entity = _EntLst(EntIdx)
 
-                            SetExtended(Ent, ExtDic, "DSMW_XDATA")
+                            SupExtEntity.SetExtended(Ent, ExtDic, "DSMW_XDATA")
 
                             EntObj.Add(Ent)
 
@@ -2479,7 +2479,7 @@ Partial Public Class MapFile
                         Pln.LayerId = _CurLay
                         Pln.ColorIndex = 256
 
-                        SetExtended(Pln, ExtDic, "DSMW_XDATA")
+                        SupExtEntity.SetExtended(Pln, ExtDic, "DSMW_XDATA")
 
                         _EntLst.Add(Pln)
 
@@ -2529,7 +2529,7 @@ Partial Public Class MapFile
 
                                 If VerLst.Count > 1 Then
 
-                                    If IsFlat(VerLst, -1) Then
+                                    If SupExtPoint3d.IsFlat(VerLst, -1) Then
 
                                         Dim Pln As New Polyline(VerLst.Count)
 
@@ -2553,7 +2553,7 @@ Partial Public Class MapFile
 
                                     Else
 
-                                        Dim Pln As New Polyline3d(Poly3dType.SimplePoly, ToCollection(VerLst), False)
+                                        Dim Pln As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(VerLst), False)
 
                                         Pln.SetDatabaseDefaults()
 
@@ -2619,7 +2619,7 @@ Partial Public Class MapFile
                             Dbp.LayerId = _CurLay
                             Dbp.ColorIndex = 256
 
-                            If _ExtDat Then SetExtended(Dbp, ShpFil.ReadData(Cnt), "DSMW_XDATA")
+                            If _ExtDat Then SupExtEntity.SetExtended(Dbp, ShpFil.ReadData(Cnt), "DSMW_XDATA")
 
                             _EntLst.Add(Dbp)
 
@@ -2661,7 +2661,7 @@ Partial Public Class MapFile
                                         If ShpFil.FileCode = 13 Or _
                                                 ShpFil.FileCode = 15 Then
 
-                                            Dim Pln As New Polyline3d(Poly3dType.SimplePoly, ToCollection(VerLst), Closed)
+                                            Dim Pln As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(VerLst), Closed)
 
                                             Pln.SetDatabaseDefaults()
 
@@ -2670,7 +2670,7 @@ Partial Public Class MapFile
 
                                             ' Every part of a multi-part record gets the same
                                             ' record's attributes.
-                                            If _ExtDat Then SetExtended(Pln, ShpFil.ReadData(Cnt), "DSMW_XDATA")
+                                            If _ExtDat Then SupExtEntity.SetExtended(Pln, ShpFil.ReadData(Cnt), "DSMW_XDATA")
 
                                             _EntLst.Add(Pln)
 
@@ -2682,7 +2682,7 @@ Partial Public Class MapFile
 
                                             For VerCnt = 0 To VerLst.Count - 1
 
-                                                Pln.AddVertexAt(VerCnt, To2D(VerLst.Item(VerCnt)), 0, 0, 0)
+                                                Pln.AddVertexAt(VerCnt, SupExtPoint3d.To2D(VerLst.Item(VerCnt)), 0, 0, 0)
 
                                             Next
 
@@ -2691,7 +2691,7 @@ Partial Public Class MapFile
                                             Pln.ColorIndex = 256
                                             Pln.Closed = Closed
 
-                                            If _ExtDat Then SetExtended(Pln, ShpFil.ReadData(Cnt), "DSMW_XDATA")
+                                            If _ExtDat Then SupExtEntity.SetExtended(Pln, ShpFil.ReadData(Cnt), "DSMW_XDATA")
 
                                             _EntLst.Add(Pln)
 
@@ -2748,7 +2748,7 @@ Partial Public Class MapFile
 
                             If VerLst.Count > 1 Then
 
-                                If IsFlat(VerLst, -1) Then
+                                If SupExtPoint3d.IsFlat(VerLst, -1) Then
 
                                     Dim Pln As New Polyline(VerLst.Count)
 
@@ -2771,7 +2771,7 @@ Partial Public Class MapFile
 
                                 Else
 
-                                    Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(VerLst), False)
+                                    Dim Pln3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(VerLst), False)
 
                                     Pln3d.SetDatabaseDefaults()
                                     Pln3d.LayerId = _CurLay
@@ -3272,7 +3272,7 @@ Partial Public Class MapFile
 
                                 Next
 
-                                Dim BrkPln3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(BrkLst), False)
+                                Dim BrkPln3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(BrkLst), False)
 
                                 BrkPln3d.SetDatabaseDefaults()
 
@@ -3306,7 +3306,7 @@ Partial Public Class MapFile
 
                                 Next
 
-                                Dim BrdPln3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(BrdLst), False)
+                                Dim BrdPln3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(BrdLst), False)
 
                                 BrdPln3d.SetDatabaseDefaults()
 

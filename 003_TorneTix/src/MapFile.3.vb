@@ -80,7 +80,7 @@ Partial Public Class MapFile
                             ' Dictionary.Add throws if the xdata already holds a "text" key.
                             ' Entities with neither text nor xdata get their handle in hex, e.g.
                             ' 255 as "FF", so every feature has at least one property.
-                            Dim HshPpt As Dictionary(Of String, String) = GetExtended(Ent, "DSMW_XDATA")
+                            Dim HshPpt As Dictionary(Of String, String) = SupExtEntity.GetExtended(Ent, "DSMW_XDATA")
                             If HasText(Ent) Then
                                 HshPpt.Add("text", GetText(Ent, False))
                             ElseIf HshPpt.Count = 0 Then
@@ -214,7 +214,7 @@ Partial Public Class MapFile
                                 Dim LstLatLon As List(Of Point3d) = SupObj.ToLatLon(LstPnt3d)
                                 ' One timestamp per entity, shared by all of its track points.
                                 Dim TimStp As String = Now.ToString("yyyy-MM-ddTHH:mm:ssZ")
-                                Dim HshExt As Dictionary(Of String, String) = GetExtended(Ent, "DSMW_XDATA")
+                                Dim HshExt As Dictionary(Of String, String) = SupExtEntity.GetExtended(Ent, "DSMW_XDATA")
 
                                 ' A single point becomes a waypoint with only lat and lon.
                                 ' Elevation, time and xdata are written only for tracks.
@@ -410,7 +410,7 @@ Partial Public Class MapFile
                         For Each Ent As Entity In _EntLst
                             Dim LstPnt3d As List(Of Point3d) = Points(Ent, 0)
                             Dim LstLatLon As List(Of Point3d) = SupObj.ToLatLon(LstPnt3d)
-                            Dim HshExt As Dictionary(Of String, String) = GetExtended(Ent, "DSMW_XDATA")
+                            Dim HshExt As Dictionary(Of String, String) = SupExtEntity.GetExtended(Ent, "DSMW_XDATA")
                             TimStp = Now.ToString("yyyy-MM-ddTHH:mm:ssZ")
                             ' The first entity's extents replace the default box instead of being
                             ' added to it, so the default value does not widen the bounds.

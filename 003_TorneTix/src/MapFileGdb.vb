@@ -169,7 +169,7 @@ Public Class MapFileGdb
                       NewRow("Y") = CurPnt.Y
                       NewRow("Z") = CurPnt.Z
                     Case "PL", "PG"
-                      Dim IsClose As Boolean = IsClosed(CurEnt)
+                      Dim IsClose As Boolean = SupExtEntity.IsClosed(CurEnt)
                       Dim CurPts As List(Of Point3d) = Points(CurEnt, -1)
                       ' A polygon stores one vertex fewer than Points returns for it.
                       If ExpTyp = "PG" Then CurPts.RemoveAt(CurPts.Count - 1)
@@ -191,7 +191,7 @@ Public Class MapFileGdb
                   ' Columns were created from ExtendedFields over the same objects and the same
                   ' application name. Each key is therefore expected to exist as a column, since
                   ' the DataRow indexer throws on an unknown column name.
-                  Dim ObjAtr As Dictionary(Of String, String) = GetExtended(CurEnt, "DSMW_XDATA")
+                  Dim ObjAtr As Dictionary(Of String, String) = SupExtEntity.GetExtended(CurEnt, "DSMW_XDATA")
                   For Each KeyVal As KeyValuePair(Of String, String) In ObjAtr
                     CurRow1(KeyVal.Key) = KeyVal.Value
                   Next KeyVal
@@ -279,7 +279,7 @@ Public Class MapFileGdb
             Dim CurEnt As Entity = CurOid.GetObject(OpenMode.ForRead)
             '
             Dim LayNam As String = CurEnt.Layer.ToUpper
-            Dim IsClose As Boolean = IsClosed(CurEnt)
+            Dim IsClose As Boolean = SupExtEntity.IsClosed(CurEnt)
             Select Case GenStrings.SplitLast(CurEnt.GetType.ToString, "")
               Case "BlockReference"
                 Dim CurBlk As BlockReference = CurEnt
@@ -517,7 +517,7 @@ Public Class MapFileGdb
     Dim ObjAtr As New Dictionary(Of String, List(Of String))(StringComparer.OrdinalIgnoreCase)
     For Each CurOid As ObjectId In OidLst
       Dim CurEnt As Entity = CurOid.GetObject(OpenMode.ForRead)
-      Dim ExtDic As Dictionary(Of String, String) = GetExtended(CurEnt, "DSMW_XDATA")
+      Dim ExtDic As Dictionary(Of String, String) = SupExtEntity.GetExtended(CurEnt, "DSMW_XDATA")
       For Each KeyVal As KeyValuePair(Of String, String) In ExtDic
         If ObjAtr.ContainsKey(KeyVal.Key) Then
           Dim NewLst As List(Of String) = ObjAtr.Item(KeyVal.Key.ToUpper)

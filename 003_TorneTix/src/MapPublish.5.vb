@@ -27,7 +27,7 @@ Partial Public Class MapPublish
       TabCon.Enabled = False
       ' Lets the form repaint with the tabs disabled before the long export starts.
       GenSystem.DoEvents()
-      Dim elvOff As Single = Convert.ToDouble(GeoFpv.Value) / 100  'convert to meters
+      Dim elvOff As Single = System.Convert.ToDouble(GeoFpv.Value) / 100  'convert to meters
       ' Every coordinate written below goes through prjX from the drawing system to "LL84". KML
       ' reads X as longitude and Y as latitude, so ToLatLon must return them in that order.
       Using prjX As New ProjectX(DwgCod, "LL84")

@@ -238,7 +238,7 @@ Partial Public Class MapShapeMan
                         TreeViewExt.HideCheckBox(AcGdaNod)
                         Dim AcGdaNam As String = GroupToTable(ExpKee)
 
-                        If IsValid(AcGdaNam) Then
+                        If GenStrings.IsValid(AcGdaNam) Then
                             AcTblNam.Remove(AcGdaNam)
                             Dim AcGdaTbl As DataTable = EntityData.GetDataTable(AcGdaNam, ExpVal, False)
                             For Each AcGdaCol As DataColumn In AcGdaTbl.Columns
@@ -295,7 +295,7 @@ Partial Public Class MapShapeMan
                         ' A table whose description contains "NOT FOR EXPORT", in any case, is
                         ' skipped. Keys are stored upper-case.
                         If AcTokEnt.Value.ToUpper.Contains("NOT FOR EXPORT") Then
-                            CheckAdd(AcTokLst, AcTokEnt.Key.ToUpper)
+                            DoublePair.CheckAdd(AcTokLst, AcTokEnt.Key.ToUpper)
                         End If
                     Next
 

@@ -204,7 +204,7 @@ Public Class ParManager
         ' returns an empty string.
         Dim NewPar As String = DateTimeKey(Nothing)
         NewPar = InputBox("Enter a name for the new parcel.", "Create Parcel", NewPar)
-        If IsValid(NewPar) Then
+        If GenStrings.IsValid(NewPar) Then
             Using Tm As acd.Transaction = ActDbs.TransactionManager.StartTransaction
                 ' Contains is an exact, case-sensitive match.
                 If Not Parcels.List.Contains(NewPar) Then
@@ -298,7 +298,7 @@ Public Class ParManager
             If ParGrd.Rows(R).Selected Then
                 Dim OldNme As String = ParGrd(0, R).Value
                 Dim NewNme As String = InputBox("Enter a new name for this parcel.", "Rename Parcel", OldNme)
-                If IsValid(NewNme) Then
+                If GenStrings.IsValid(NewNme) Then
                     Using Tm As acd.Transaction = ActDbs.TransactionManager.StartTransaction
                         If Not Parcels.List.Contains(NewNme) Then
                             If Not Parcels.Rename(OldNme, NewNme) Then
@@ -382,7 +382,7 @@ Public Class ParManager
                             End If
                         End If
                     End If
-                    If IsValid(PntNme) Then
+                    If GenStrings.IsValid(PntNme) Then
                         PntNme = PlnPre.Text & PntNme
                         ' The result is ignored, so an existing parcel with this name also
                         ' receives the polyline.

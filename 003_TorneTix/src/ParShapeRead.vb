@@ -21,14 +21,14 @@ Public Class ParShapeRead
     ' Accept Button - Read Shape File
     Private Sub Accept_Click(ByVal sender As System.Object,
                                 ByVal e As System.EventArgs) Handles Accept.Click
-        If IsValid(ShpFil.Text) Then
-            If IsValid(NamLst.Text) Then
+        If GenStrings.IsValid(ShpFil.Text) Then
+            If GenStrings.IsValid(NamLst.Text) Then
                 Dim ShpExt As New Extents3d
                 Dim ExtFlg As Boolean = False
                 ' The window applies only when all four boxes are filled. Otherwise every shape is
                 ' taken. East is X and north is Y.
-                If IsValid(NorMin.Text) AndAlso IsValid(EasMin.Text) Then
-                    If IsValid(NorMax.Text) AndAlso IsValid(EasMax.Text) Then
+                If GenStrings.IsValid(NorMin.Text) AndAlso GenStrings.IsValid(EasMin.Text) Then
+                    If GenStrings.IsValid(NorMax.Text) AndAlso GenStrings.IsValid(EasMax.Text) Then
                         Dim MinPnt As New Point3d(EasMin.Text, NorMin.Text, 0)
                         Dim MaxPnt As New Point3d(EasMax.Text, NorMax.Text, 0)
                         ShpExt = New Extents3d(MinPnt, MaxPnt)

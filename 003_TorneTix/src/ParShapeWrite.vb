@@ -193,7 +193,7 @@ Public Class ParShapeWrite
                 ExtOpt.Item(KVP.Key.ToUpper) = StrLst
               Else
                 ' The first value of a key is split on commas. Later values are added whole.
-                ExtOpt.Add(KVP.Key, ToList(KVP.Value, ","))
+                ExtOpt.Add(KVP.Key, StringPair.ToList(KVP.Value, ","))
               End If
             Next
           End If
@@ -280,17 +280,17 @@ Public Class ParShapeWrite
 
   '==================================================================================================
   Private Sub TbrCpy_Click(sender As Object, e As EventArgs) Handles TbrCpy.Click
-    SendToClipboard(FldGrd)
+    SupExtDataGrid.SendToClipboard(FldGrd)
   End Sub
 
   '==================================================================================================
   Private Sub TbrExl_Click(sender As Object, e As EventArgs) Handles TbrExl.Click
-    SendToExcel(FldGrd, True)
+    SupExtDataGrid.SendToExcel(FldGrd, True)
   End Sub
 
   '==================================================================================================
   Private Sub TbrPrt_Click(sender As Object, e As EventArgs) Handles TbrBro.Click
-    SendToBrowser(FldGrd)
+    SupExtDataGrid.SendToBrowser(FldGrd)
   End Sub
 
   '==================================================================================================
@@ -305,7 +305,7 @@ Public Class ParShapeWrite
 
   '==================================================================================================
   Private Sub TbrWrd_Click(sender As Object, e As EventArgs) Handles TbrWrd.Click
-    SendToWord(FldGrd, True)
+    SupExtDataGrid.SendToWord(FldGrd, True)
   End Sub
 
 #End Region

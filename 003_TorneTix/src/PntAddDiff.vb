@@ -166,7 +166,7 @@ Public Class PntAddDiff
         If Not IsInit Then
             ' "(none)" and invalid names hide the station and offset columns. AliInf keeps its
             ' previous value in that case.
-            If IsValid(AliLst.Text) _
+            If GenStrings.IsValid(AliLst.Text) _
       And AliLst.Text <> "(none)" Then
 
                 Using T = ActDbs.TransactionManager.StartTransaction
@@ -372,7 +372,7 @@ Public Class PntAddDiff
             If Points.GroupMakeTemp() Then
 
                 ' CheckAdd is used so the temporary group name is listed before it is selected.
-                CheckAdd(GrpLst, "TempPointGroup")
+                DoublePair.CheckAdd(GrpLst, "TempPointGroup")
                 GrpLst.Text = "TempPointGroup"
 
             End If
@@ -492,15 +492,15 @@ Public Class PntAddDiff
     End Sub
 
     Private Sub TbrBro_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrBro.Click
-        SendToBrowser(WrkGrd)
+        SupExtDataGrid.SendToBrowser(WrkGrd)
     End Sub
 
     Private Sub TbrCpy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrCpy.Click
-        SendToClipboard(WrkGrd)
+        SupExtDataGrid.SendToClipboard(WrkGrd)
     End Sub
 
     Private Sub TbrExl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrExl.Click
-        SendToExcel(WrkGrd, False)
+        SupExtDataGrid.SendToExcel(WrkGrd, False)
     End Sub
 
     Private Sub TbrExp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrExp.Click
@@ -567,7 +567,7 @@ Public Class PntAddDiff
     End Sub
 
     Private Sub TbrWrd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrWrd.Click
-        SendToWord(WrkGrd, False)
+        SupExtDataGrid.SendToWord(WrkGrd, False)
     End Sub
 
     ''' <summary>

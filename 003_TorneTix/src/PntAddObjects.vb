@@ -22,7 +22,7 @@ Public Class PntAddObjects
         Dim DesExcLst As New List(Of String)
 
         ' Exclusions are compared as text after spaces are stripped, one per comma.
-        If IsValid(DesExc.Text) Then
+        If GenStrings.IsValid(DesExc.Text) Then
             DesExc.Text = StripSpaces(DesExc.Text)
             DesExcLst = New List(Of String)(DesExc.Text.Split(CChar(",")))
         End If
@@ -102,7 +102,7 @@ Public Class PntAddObjects
                 SetStatus(ActEdt, "Purging Duplicates")
                 DoEvents()
                 ' Runs before the check against existing points.
-                PurgeDups(PntLoc, True)
+                SupExtPoint3d.PurgeDups(PntLoc, True)
                 SetStatus(ActEdt, "")
 
                 Dim PntFin As New List(Of Point3d)
@@ -152,7 +152,7 @@ Public Class PntAddObjects
 
                     ' Numeric text is a fixed elevation, other text is a surface name, and empty
                     ' text leaves the elevation unset.
-                    If IsValid(PntElv.Text) Then
+                    If GenStrings.IsValid(PntElv.Text) Then
                         If IsNumeric(PntElv.Text) Then
                             stPnt.Elevation = CDbl(PntElv.Text)
                         Else
@@ -216,7 +216,7 @@ Public Class PntAddObjects
         EchoString(ActEdt, "DS> Processing Specifications ... " & Now.Subtract(Bgn).TotalSeconds.ToString("0.0000 Seconds"), True)
         DoEvents()
 
-        If IsValid(ErrMsg) Then
+        If GenStrings.IsValid(ErrMsg) Then
             MsgBox(ErrMsg, MsgBoxStyle.Exclamation, Me.Text)
         Else
             Me.Close()

@@ -24,7 +24,7 @@ Public Class PntAddRadial
         Dim LclVal As Double
         '
         If HubPnt.ValPik Then
-            If IsValid(HorDis.Text) Then
+            If GenStrings.IsValid(HorDis.Text) Then
                 Using locTrn As Transaction = ActDbs().TransactionManager.StartTransaction()
 
                     Dim locDis As Double = ToDouble(HorDis.Text)

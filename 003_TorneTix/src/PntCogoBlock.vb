@@ -73,7 +73,7 @@ Public Class PntCogoBlock
       '' Get Coordinate File List
       PntLst = GetGroup(GrpLst.Text)
       '' Get Coordinate Field List
-      Dim FldVld As List(Of String) = FieldList(PntLst, False)
+      Dim FldVld As List(Of String) = PointList.FieldList(PntLst, False)
       '' Populate Field List In DataGridView
       FldGrd.Rows.Clear()
       '' Clear Scale Column
@@ -150,7 +150,7 @@ Public Class PntCogoBlock
               End If
             Next
             '' If Item Was Selected, Remove It From The Available Values
-            If IsValid(ValSelect) Then
+            If GenStrings.IsValid(ValSelect) Then
               ' Removing the chosen tag keeps later rows from auto-selecting it.
               AvlCol.Remove(ValSelect)
             End If
@@ -300,7 +300,7 @@ Public Class PntCogoBlock
     Using myTransaction = ActDbs.TransactionManager.StartTransaction()
       If GroupMakeTemp() Then
         ' CheckAdd keeps a repeated temporary group from being listed twice.
-        CheckAdd(GrpLst, "TempPointGroup")
+        DoublePair.CheckAdd(GrpLst, "TempPointGroup")
         ' Selecting the group raises SelectedIndexChanged, which reloads the field grid from the
         ' new group.
         GrpLst.Text = "TempPointGroup"
@@ -317,12 +317,12 @@ Public Class PntCogoBlock
 
   '' Send Datagrid To Word
   Private Sub TbrWrd_Click(sender As Object, e As EventArgs) Handles TbrWrd.Click
-    SendToWord(FldGrd, True)
+    SupExtDataGrid.SendToWord(FldGrd, True)
   End Sub
 
   '' Send Datagrid To Excel
   Private Sub TbrExl_Click(sender As Object, e As EventArgs) Handles TbrExl.Click
-    SendToExcel(FldGrd, True)
+    SupExtDataGrid.SendToExcel(FldGrd, True)
   End Sub
 
   '' Save Datagrid To File
@@ -332,12 +332,12 @@ Public Class PntCogoBlock
 
   '' Send Datagrid To Browser
   Private Sub TbrPrt_Click(sender As Object, e As EventArgs) Handles TbrBro.Click
-    SendToBrowser(FldGrd)
+    SupExtDataGrid.SendToBrowser(FldGrd)
   End Sub
 
   '' Copy Datagrid To Clipboard
   Private Sub TbrCpy_Click(sender As Object, e As EventArgs) Handles TbrCpy.Click
-    SendToClipboard(FldGrd)
+    SupExtDataGrid.SendToClipboard(FldGrd)
   End Sub
 
   '' Write Debugging

@@ -234,7 +234,7 @@ Public Class PntEditClusters
             If Points.GroupMakeTemp Then
                 ' Setting Text on the drop-down list selects the item, which rebuilds the grid
                 ' through SelectedIndexChanged.
-                CheckAdd(GrpLst, "TempPointGroup")
+                DoublePair.CheckAdd(GrpLst, "TempPointGroup")
                 GrpLst.Text = "TempPointGroup"
             End If
             tr.Commit()
@@ -283,13 +283,13 @@ Public Class PntEditClusters
         ActEdt.ShowHelp(ObjKey)
     End Sub
     Private Sub TbrCpy_Click(sender As Object, e As EventArgs) Handles TbrCpy.Click
-        SendToClipboard(WrkGrd)
+        SupExtDataGrid.SendToClipboard(WrkGrd)
     End Sub
     Private Sub TbrExl_Click(sender As Object, e As EventArgs) Handles TbrExl.Click
-        SendToExcel(WrkGrd, False)
+        SupExtDataGrid.SendToExcel(WrkGrd, False)
     End Sub
     Private Sub TbrPrt_Click(sender As Object, e As EventArgs) Handles TbrPrt.Click
-        SendToBrowser(WrkGrd)
+        SupExtDataGrid.SendToBrowser(WrkGrd)
     End Sub
     Private Sub TbrSav_Click(sender As Object, e As EventArgs) Handles TbrSav.Click
         SendToFile(WrkGrd)
@@ -298,6 +298,6 @@ Public Class PntEditClusters
         SendToTable(WrkGrd)
     End Sub
     Private Sub TbrWrd_Click(sender As Object, e As EventArgs) Handles TbrWrd.Click
-        SendToWord(WrkGrd, False)
+        SupExtDataGrid.SendToWord(WrkGrd, False)
     End Sub
 End Class

@@ -191,7 +191,7 @@ Public Class PntEditSpread
         Select Case ActLst.Text
 
             Case "Add to Point"
-                If IsValid(ValOne.Text) Then
+                If GenStrings.IsValid(ValOne.Text) Then
                     If IsNumeric(ValOne.Text) Then
                         ' Rows are processed in grid order and checked against current numbers.
                         ' With 10 and 11 both selected and an offset of 1, 10 is refused because
@@ -226,7 +226,7 @@ Public Class PntEditSpread
                 End If
 
             Case "Add to Northing", "Add to Easting", "Add to Elevation"
-                If IsValid(ValOne.Text) Then
+                If GenStrings.IsValid(ValOne.Text) Then
                     If IsNumeric(ValOne.Text) Then
                         Dim AddCol As Integer = 0
                         ' The last word of the action picks the column.
@@ -254,7 +254,7 @@ Public Class PntEditSpread
                 TbrDel.PerformClick()
 
             Case "Desc Prefix/Suffix"
-                If IsValid(ValOne.Text) Then
+                If GenStrings.IsValid(ValOne.Text) Then
                     For N = 0 To WrkGrd.RowCount - 1
                         If WrkGrd.Rows(N).Selected Then
                             Dim CrtVal As String = WrkGrd.Item(DesCol, N).Value
@@ -265,7 +265,7 @@ Public Class PntEditSpread
                 End If
 
             Case "Desc Replace"
-                If IsValid(ValOne.Text) Then
+                If GenStrings.IsValid(ValOne.Text) Then
                     For N = 0 To WrkGrd.RowCount - 1
                         If WrkGrd.Rows(N).Selected Then
                             If WrkGrd.Item(DesCol, N).Value.ToString.ToUpper.Contains(ValOne.Text.ToUpper) Then
@@ -276,7 +276,7 @@ Public Class PntEditSpread
                 End If
 
             Case "Desc Remove"
-                If IsValid(ValOne.Text) AndAlso IsValid(ValTwo.Text) Then
+                If GenStrings.IsValid(ValOne.Text) AndAlso GenStrings.IsValid(ValTwo.Text) Then
                     For N = 0 To WrkGrd.RowCount - 1
                         If WrkGrd.Rows(N).Selected Then
                             ' Begin is 1-based and only the Count characters from Begin are kept.
@@ -290,7 +290,7 @@ Public Class PntEditSpread
                 End If
 
             Case "Desc Set String"
-                If IsValid(ValOne.Text) Then
+                If GenStrings.IsValid(ValOne.Text) Then
                     For N = 0 To WrkGrd.RowCount - 1
                         If WrkGrd.Rows(N).Selected Then
                             WrkGrd.Item(DesCol, N).Value = ValOne.Text
@@ -335,7 +335,7 @@ Public Class PntEditSpread
                 Next
 
             Case "Scale Northing", "Scale Easting", "Scale Elevation"
-                If IsValid(ValOne.Text) Then
+                If GenStrings.IsValid(ValOne.Text) Then
                     If IsNumeric(ValOne.Text) Then
                         Dim ScaCol As Integer = 0
                         Select Case SplitLast(ActLst.Text, "")
@@ -358,7 +358,7 @@ Public Class PntEditSpread
                 End If
 
             Case "Select Number Range", "Clear Number Range"
-                If IsValid(ValOne.Text) AndAlso IsValid(ValTwo.Text) Then
+                If GenStrings.IsValid(ValOne.Text) AndAlso GenStrings.IsValid(ValTwo.Text) Then
                     If IsNumeric(ValOne.Text) AndAlso IsNumeric(ValTwo.Text) Then
                         Dim BegNum As Integer = ToInteger(ValOne.Text)
                         Dim EndNum As Integer = ToInteger(ValTwo.Text)
@@ -480,7 +480,7 @@ Public Class PntEditSpread
                     Exit For
                 End If
             Next
-            If IsValid(VldMsg) Then
+            If GenStrings.IsValid(VldMsg) Then
                 MsgBox(VldMsg, MsgBoxStyle.Exclamation, Me.Text)
                 e.Cancel = True
             End If
@@ -522,7 +522,7 @@ Public Class PntEditSpread
     End Sub
 
     Private Sub TbrCpy_Click(sender As Object, e As EventArgs) Handles TbrCpy.Click
-        Call SendToClipboard(WrkGrd)
+        Call SupExtDataGrid.SendToClipboard(WrkGrd)
     End Sub
 
     Private Sub TbrDel_Click(sender As Object, e As EventArgs) Handles TbrDel.Click
@@ -552,11 +552,11 @@ Public Class PntEditSpread
     End Sub
 
     Private Sub TbrExl_Click(sender As Object, e As EventArgs) Handles TbrExl.Click
-        Call SendToExcel(WrkGrd, True)
+        Call SupExtDataGrid.SendToExcel(WrkGrd, True)
     End Sub
 
     Private Sub TbrPrt_Click(sender As Object, e As EventArgs) Handles TbrBro.Click
-        Call SendToBrowser(WrkGrd)
+        Call SupExtDataGrid.SendToBrowser(WrkGrd)
     End Sub
 
     Private Sub TbrSav_Click(sender As Object, e As EventArgs) Handles TbrSav.Click
@@ -598,7 +598,7 @@ Public Class PntEditSpread
     End Sub
 
     Private Sub TbrWrd_Click(sender As Object, e As EventArgs) Handles TbrWrd.Click
-        Call SendToWord(WrkGrd, True)
+        Call SupExtDataGrid.SendToWord(WrkGrd, True)
     End Sub
 
 End Class

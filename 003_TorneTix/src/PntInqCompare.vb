@@ -99,9 +99,9 @@ Public Class PntInqCompare
                         ' The description filter only applies when the base point has a
                         ' description. The compared point's raw description is then tested with
                         ' the Like wildcard pattern.
-                        If IsValid(FndLik.Text) Then
+                        If GenStrings.IsValid(FndLik.Text) Then
 
-                            If IsValid(BasPnt.RawDescription) Then
+                            If GenStrings.IsValid(BasPnt.RawDescription) Then
 
                                 SamDesFnd = CmpPnt.RawDescription Like FndLik.Text
 
@@ -116,7 +116,7 @@ Public Class PntInqCompare
                             ' When both or neither descriptions contain the primary text, the two
                             ' visits of one pair give opposite orders, so that pair can be listed
                             ' under each point.
-                            If IsValid(TopDes.Text) Then
+                            If GenStrings.IsValid(TopDes.Text) Then
 
                                 If CmpPnt.RawDescription.Contains(TopDes.Text) Then
 
@@ -304,7 +304,7 @@ Public Class PntInqCompare
 
             If Points.GroupMakeTemp() Then
 
-                CheckAdd(GrpLst, "TempPointGroup")
+                DoublePair.CheckAdd(GrpLst, "TempPointGroup")
                 ' Setting the text changes the selection, which raises SelectedIndexChanged and
                 ' regenerates the report.
                 GrpLst.Text = "TempPointGroup"
@@ -398,13 +398,13 @@ Public Class PntInqCompare
 
     Private Sub TbrCpy_Click(sender As Object, e As EventArgs) Handles TbrCpy.Click
 
-        SendToClipboard(WrkGrd)
+        SupExtDataGrid.SendToClipboard(WrkGrd)
 
     End Sub
 
     Private Sub TbrExl_Click(sender As Object, e As EventArgs) Handles TbrExl.Click
 
-        SendToExcel(WrkGrd, False)
+        SupExtDataGrid.SendToExcel(WrkGrd, False)
 
     End Sub
 
@@ -521,7 +521,7 @@ Public Class PntInqCompare
 
     Private Sub TbrPrt_Click(sender As Object, e As EventArgs) Handles TbrPrt.Click
 
-        SendToBrowser(WrkGrd)
+        SupExtDataGrid.SendToBrowser(WrkGrd)
 
     End Sub
 
@@ -539,7 +539,7 @@ Public Class PntInqCompare
 
     Private Sub TbrWrd_Click(sender As Object, e As EventArgs) Handles TbrWrd.Click
 
-        SendToWord(WrkGrd, False)
+        SupExtDataGrid.SendToWord(WrkGrd, False)
 
     End Sub
 

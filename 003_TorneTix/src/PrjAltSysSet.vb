@@ -101,7 +101,7 @@ Public Class PrjAltSysSet
 
         ' If selection made, update the display
 
-        If IsValid(CrdSys) Then
+        If GenStrings.IsValid(CrdSys) Then
             ' Only a result that passes IsValid replaces the current name.
             SysNam.Text = CrdSys
             SysNam_Validated(Nothing, Nothing)

@@ -48,16 +48,16 @@ Public Module Project
         DisplayDescription = ""
         Dim EpsCod As String = SysDet.EpsCod.ToString
         Dim AutCod As String = SysDet.AutCod
-        If IsValid(AutCod) And IsValid(EpsCod) Then
+        If GenStrings.IsValid(AutCod) And GenStrings.IsValid(EpsCod) Then
             ' Example: [ABC/1234] Description Meter / DatumId.
             DisplayDescription += "[" + AutCod + "/" + EpsCod + "] "
-        ElseIf IsValid(AutCod) Then
+        ElseIf GenStrings.IsValid(AutCod) Then
             DisplayDescription += "[" + AutCod + "] "
         End If
         DisplayDescription += SysDet.DesStr
         'add the unit name and the reference system (if any)
         DisplayDescription += " " + SupExtUnits.UnitName(SysDet.UniVal)
-        If IsValid(SysDet.SysRef) Then
+        If GenStrings.IsValid(SysDet.SysRef) Then
             DisplayDescription += " " + "/" + " " + SysDet.SysRef
         End If
         ' The unit name can repeat the last word of the description, as in ... Meter Meter; these
@@ -77,7 +77,7 @@ Public Module Project
         'if not then try an XRecord search
         If IsInvalid(DwgCodeGet) Then
             DwgCodeGet = EvaluateDwgXrecord()
-            If IsValid(DwgCodeGet) Then
+            If GenStrings.IsValid(DwgCodeGet) Then
                 'use this value to update this drawing
                 DwgCodeSet(DwgCodeGet)
             End If
@@ -136,7 +136,7 @@ Public Module Project
                     Exit For
                 End If
             Next
-            If IsValid(FindAliasFromEpsg) Then Exit For
+            If GenStrings.IsValid(FindAliasFromEpsg) Then Exit For
         Next
     End Function
     Public Function FindCategory(SysNam As String) As String
@@ -154,7 +154,7 @@ Public Module Project
                     Exit For
                 End If
             Next
-            If IsValid(FindCategory) Then Exit For
+            If GenStrings.IsValid(FindCategory) Then Exit For
         Next
         'if we got here and not found then return an empty string
     End Function
@@ -163,7 +163,7 @@ Public Module Project
     ''' </summary>
     Public Function FindEpsgFromAlias(SysNam As String) As Integer
         FindEpsgFromAlias = 0
-        If IsValid(SysNam) Then
+        If GenStrings.IsValid(SysNam) Then
             'get the coordinate system
             Dim GeoSys As GeoCoordinateSystem = GeoCoordinateSystem.Create(SysNam)
             'return the value
@@ -295,7 +295,7 @@ Public Module Project
                                 End If
                             Case ".PRJ"
                                 Dim PrjStr As String = File.ReadAllText(ChkPrj).ToUpper
-                                If IsValid(PrjStr) Then FindProjection = EvaluatePrjString(PrjStr)
+                                If GenStrings.IsValid(PrjStr) Then FindProjection = EvaluatePrjString(PrjStr)
                             Case ".XML"
                                 ' When the input is itself an .xml file, its .xml sidecar is the
                                 ' same file, so XML metadata is skipped to avoid reading the input
@@ -303,7 +303,7 @@ Public Module Project
                                 If IO.Path.GetExtension(FilNam.ToUpper) <> ".XML" Then FindProjection = EvaluateXmlFile(ChkPrj)
                         End Select
                     End If
-                    If IsValid(FindProjection) Then Exit For
+                    If GenStrings.IsValid(FindProjection) Then Exit For
                 Next
         End Select
     End Function
@@ -346,7 +346,7 @@ Public Module Project
         'get the current CGEOCS value
         Dim PrjSys As String = CStr(Application.GetSystemVariable("CGEOCS"))
         'if the system is valid and not equal to our native then we need to transform data
-        If IsValid(PrjSys) Then
+        If GenStrings.IsValid(PrjSys) Then
             ' The point is transformed only when CGEOCS is set and differs from GeoSys; otherwise
             ' the input comes back unchanged.
             If PrjSys <> GeoSys Then FromLatLon = GeoCoordinateTransformer.TransformPoint(GeoSys, PrjSys, GeoPnt)
@@ -385,7 +385,7 @@ Public Module Project
         'default (none) state
         IsProjected = False
         ' False for an empty name, a geographic system, or any other type.
-        If IsValid(SysNam) Then
+        If GenStrings.IsValid(SysNam) Then
             'get the coordinate system
             Dim GeoSys As GeoCoordinateSystem = GeoCoordinateSystem.Create(SysNam)
             'set return value
@@ -429,7 +429,7 @@ Public Module Project
     End Function
     Public Function SystemAssigned() As Boolean
         'test for a current assignment (doesn't matter if it is resolved or not)
-        SystemAssigned = IsValid(DwgCodeGet)
+        SystemAssigned = GenStrings.IsValid(DwgCodeGet)
     End Function
     ''' <summary>
     ''' An empty name means the drawing's current system. UniVal starts as INSUNITS and is replaced
@@ -444,7 +444,7 @@ Public Module Project
         SystemDetails.UniVal = CInt(Application.GetSystemVariable("INSUNITS"))
         'use the current value when no value passed
         If SysNam = "" Then SysNam = DwgCodeGet()
-        If IsValid(SysNam) Then
+        If GenStrings.IsValid(SysNam) Then
             Try
                 'get the rest of the data
                 Dim CsrSys As GeoCoordinateSystem = GeoCoordinateSystem.Create(SysNam)
@@ -526,9 +526,9 @@ Public Module Project
         '
         ' and both the current and new need to be valid
         '
-        If Not IsValid(SrcNam) Then Exit Sub
+        If Not GenStrings.IsValid(SrcNam) Then Exit Sub
         ' An invalid file or system name makes this return silently with nothing changed.
-        If Not IsValid(TarNam) Then Exit Sub
+        If Not GenStrings.IsValid(TarNam) Then Exit Sub
         '
         ' we will build a new temporary file then copy it over. We use the transformer
         ' for obvious reasons
@@ -608,7 +608,7 @@ Public Module Project
     '
     Public Function WktInfo(SysNam As String) As String
         WktInfo = ""
-        If IsValid(SysNam) Then
+        If GenStrings.IsValid(SysNam) Then
             'get the coordinate system
             Dim GeoSys As GeoCoordinateSystem = GeoCoordinateSystem.Create(SysNam)
             WktInfo = GeoSys.WktRepresentation
@@ -616,7 +616,7 @@ Public Module Project
     End Function
     Public Function XmlInfo(SysNam As String) As String
         XmlInfo = "" 'default return
-        If IsValid(SysNam) Then
+        If GenStrings.IsValid(SysNam) Then
             'get the coordinate system
             Dim GeoSys As GeoCoordinateSystem = GeoCoordinateSystem.Create(SysNam)
             XmlInfo = GeoSys.XmlRepresentation
@@ -811,7 +811,7 @@ Public Module Project
         '
         'first let's look for MapWorks - check for the new one first
         '
-        Using MapWrk As ResultBuffer = XRecordGet(ActDbs, "MapWorks", "ProjCode")
+        Using MapWrk As ResultBuffer = SupExtDatabase.XRecordGet(ActDbs, "MapWorks", "ProjCode")
             If MapWrk IsNot Nothing Then
                 If MapWrk.AsArray(0).Value.ToString = "2.0A" Then
                     'key value if an integer
@@ -863,7 +863,7 @@ Public Module Project
             Else
                 'this is a key-value pair format of their own
                 Dim nodOne As XmlElement = CType(docXml.SelectSingleNode("Metadata/MapProjectionDefinition"), XmlElement)
-                If IsValid(nodOne.InnerText) Then EvaluateXmlFile = EvaluatePrjString(nodOne.InnerText)
+                If GenStrings.IsValid(nodOne.InnerText) Then EvaluateXmlFile = EvaluatePrjString(nodOne.InnerText)
             End If
         Else
             '
@@ -887,7 +887,7 @@ Public Module Project
                     '
                     ' Get the system and return
                     '
-                    If IsValid(CodTag) Then
+                    If GenStrings.IsValid(CodTag) Then
                         EvaluateXmlFile = FindAliasFromEpsg(CInt(CodTag))
                     End If
                 End If

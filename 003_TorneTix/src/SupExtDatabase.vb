@@ -295,7 +295,7 @@ Public Module SupExtDatabase
     Public Function DimArrowObjectId(ArrNam As String, NewNam As String) As ObjectId
         DimArrowObjectId = ObjectId.Null
         Dim OldVar As String = Application.GetSystemVariable(ArrNam)
-        OldVar = IIf(IsValid(OldVar), OldVar, ".")
+        OldVar = IIf(GenStrings.IsValid(OldVar), OldVar, ".")
         ' Setting the variable to NewNam and then restoring it makes AutoCAD create the arrowhead
         ' block if it is missing, so the block table lookup below can find it. The variable ends
         ' with its prior value, or "." when that value fails IsValid.
@@ -630,7 +630,7 @@ Public Module SupExtDatabase
         Using LtTbl As LinetypeTable = DatBas.LinetypeTableId.GetObject(OpenMode.ForRead)
             ' Continuous is taken first, so any name that cannot be loaded falls back to it.
             LtypeAdd = LtTbl("Continuous")
-            If IsValid(LtpNam) Then
+            If GenStrings.IsValid(LtpNam) Then
                 ' The name is passed through StripSpecial before any lookup, so the table is
                 ' searched with the changed name, not LtpNam as given.
                 LtpNam = StripSpecial(LtpNam, "")
@@ -897,7 +897,7 @@ Public Module SupExtDatabase
         Dim DodTbl As DrawOrderTable = ActTrn.GetObject(ActBtr.DrawOrderTableId, OpenMode.ForWrite)
         ' The ids must belong to model space, whose draw order table is the one changed; moving
         ' them to the top makes them draw over everything else.
-        DodTbl.MoveToTop(ToCollection(OidLst))
+        DodTbl.MoveToTop(SupExtObjectId.ToCollection(OidLst))
     End Sub
 #End Region
 
@@ -924,7 +924,7 @@ Public Module SupExtDatabase
         Dim DbsTrn As Transaction = DatBas.TransactionManager.TopTransaction
         ' An existing registered application returns its id. Null comes back only when AppNam
         ' fails IsValid.
-        If IsValid(AppNam) Then
+        If GenStrings.IsValid(AppNam) Then
             Using RegApr As RegAppTable = DbsTrn.GetObject(DatBas.RegAppTableId, OpenMode.ForWrite)
                 If Not RegApr.Has(AppNam) Then
                     Using RegAdd As New RegAppTableRecord
@@ -949,7 +949,7 @@ Public Module SupExtDatabase
     ''' <remarks></remarks>
     Public Sub RegAppDel(ByRef DatBas As Database, AppNam As String)
         Dim DbsTrn As Transaction = DatBas.TransactionManager.TopTransaction
-        If IsValid(AppNam) Then
+        If GenStrings.IsValid(AppNam) Then
             Dim RegApr As RegAppTable = DbsTrn.GetObject(DatBas.RegAppTableId, OpenMode.ForWrite)
             If RegApr.Has(AppNam) Then
 
@@ -1113,7 +1113,7 @@ Public Module SupExtDatabase
                                RecNam As String, ResBuf As ResultBuffer) As ObjectId
         XRecordSet = ObjectId.Null
         ' Both names must pass IsValid, otherwise Null is returned and nothing is created.
-        If IsValid(DicNam) AndAlso IsValid(RecNam) Then
+        If GenStrings.IsValid(DicNam) AndAlso GenStrings.IsValid(RecNam) Then
 
             Dim ActTrn As Transaction = DatBas.TransactionManager.TopTransaction
             Dim NamedObj As DBDictionary = DatBas.NamedObjectsDictionaryId.GetObject(OpenMode.ForWrite)

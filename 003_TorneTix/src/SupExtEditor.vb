@@ -423,7 +423,7 @@ Public Module SupExtEditor
         Dim PrjPln As New Polyline()
         PrjPln.ColorIndex = 7
         For i As Integer = 0 To ArwPnts.Count - 1
-            PrjPln.AddVertexAt(i, To2D(ArwPnts(i)), 0.0, 0.0, 0.0)
+            PrjPln.AddVertexAt(i, SupExtPoint3d.To2D(ArwPnts(i)), 0.0, 0.0, 0.0)
         Next i
         PrjPln.Closed = True
         DrawAdd(ActEdt, CType(PrjPln, Entity))
@@ -556,11 +556,11 @@ Public Module SupExtEditor
         DrawAdd(ActEdt, CType(CrvArc, Entity))
 
         Dim SltPln As New Polyline(3)
-        SltPln.AddVertexAt(0, To2D(CrvArc.StartPoint), 0.0, 0.0, 0.0)
-        SltPln.AddVertexAt(1, To2D(DirPnts(2)), 0.0, 0.0, 0.0)
-        SltPln.AddVertexAt(2, To2D(DirPnts(0)), 0.0, 0.0, 0.0)
-        SltPln.AddVertexAt(3, To2D(DirPnts(1)), 0.0, 0.0, 0.0)
-        SltPln.AddVertexAt(4, To2D(CrvArc.EndPoint), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(0, SupExtPoint3d.To2D(CrvArc.StartPoint), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(1, SupExtPoint3d.To2D(DirPnts(2)), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(2, SupExtPoint3d.To2D(DirPnts(0)), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(3, SupExtPoint3d.To2D(DirPnts(1)), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(4, SupExtPoint3d.To2D(CrvArc.EndPoint), 0.0, 0.0, 0.0)
 
         SltPln.ColorIndex = 7
         DrawAdd(ActEdt, CType(SltPln, Entity))
@@ -575,11 +575,11 @@ Public Module SupExtEditor
 
         Dim NewPly As New Polyline(4)
 
-        NewPly.AddVertexAt(0, To2D(CorOne), 0.0, 0.0, 0.0)
+        NewPly.AddVertexAt(0, SupExtPoint3d.To2D(CorOne), 0.0, 0.0, 0.0)
         ' Each vertex is inserted at index 0, so the final order is the reverse of the calls. A
         ' closed rectangle looks the same either way.
         NewPly.AddVertexAt(0, New Geometry.Point2d(CorOne.X, CorTwo.Y), 0.0, 0.0, 0.0)
-        NewPly.AddVertexAt(0, To2D(CorTwo), 0.0, 0.0, 0.0)
+        NewPly.AddVertexAt(0, SupExtPoint3d.To2D(CorTwo), 0.0, 0.0, 0.0)
         NewPly.AddVertexAt(0, New Geometry.Point2d(CorTwo.X, CorOne.Y), 0.0, 0.0, 0.0)
 
         NewPly.ColorIndex = DrwCol
@@ -617,7 +617,7 @@ Public Module SupExtEditor
         Dim BkgPln As New Polyline()
         BkgPln.ColorIndex = 7
         For LpgInx As Integer = 0 To SlpPnts.Count - 1
-            BkgPln.AddVertexAt(LpgInx, To2D(SlpPnts(LpgInx)), 0.0, 0.0, 0.0)
+            BkgPln.AddVertexAt(LpgInx, SupExtPoint3d.To2D(SlpPnts(LpgInx)), 0.0, 0.0, 0.0)
         Next LpgInx
         BkgPln.Closed = True
         DrawAdd(ActEdt, CType(BkgPln, Entity))
@@ -662,7 +662,7 @@ Public Module SupExtEditor
         Dim BkgPln As New Polyline()
         BkgPln.ColorIndex = 7
         For LpgInx As Integer = 0 To BkgPnts.Count - 1
-            BkgPln.AddVertexAt(LpgInx, To2D(BkgPnts(LpgInx)), 0.0, 0.0, 0.0)
+            BkgPln.AddVertexAt(LpgInx, SupExtPoint3d.To2D(BkgPnts(LpgInx)), 0.0, 0.0, 0.0)
         Next LpgInx
         BkgPln.Closed = True
         DrawAdd(ActEdt, CType(BkgPln, Entity))
@@ -1328,7 +1328,7 @@ Public Module SupExtEditor
         Dim FenPnt As New List(Of Geometry.Point3d)
         FenPnt.AddRange(New Geometry.Point3d() {BegPnt, EndPnt})
 
-        Dim SelRes As PromptSelectionResult = ActEdt.SelectFence(ToCollection(FenPnt), TmpFlt)
+        Dim SelRes As PromptSelectionResult = ActEdt.SelectFence(SupExtPntCollection.ToCollection(FenPnt), TmpFlt)
 
         If SelRes.Status = PromptStatus.OK Then
 
@@ -1667,7 +1667,7 @@ Public Module SupExtEditor
 
     Public Sub SetSnapUnit(ByVal CurEdt As Editor, ByVal UsePnt As Geometry.Point3d)
 
-        Application.SetSystemVariable("SNAPUNIT", To2D(UsePnt))
+        Application.SetSystemVariable("SNAPUNIT", SupExtPoint3d.To2D(UsePnt))
 
     End Sub
 

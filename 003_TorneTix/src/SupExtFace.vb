@@ -57,7 +57,7 @@ Public Module SupExtFace
         Next
     End Sub
     Public Function IsClockwise(ByVal FacObj As Face) As Boolean
-        Return Clockwise(UniquePoints(FacObj))
+        Return SupExtPoint3d.Clockwise(UniquePoints(FacObj))
     End Function
     Public Function IsTriangle(ByVal FacObj As Face) As Boolean
         ' Three distinct corners is the test for a triangle throughout this module.
@@ -184,7 +184,7 @@ Public Module SupExtFace
     End Function
     Public Function UniquePoints(ByVal FacObj As Face) As List(Of Point3d)
         Dim Out As New List(Of Point3d)
-        For I As Integer = 0 To 3 : CheckAdd(Out, FacObj.GetVertexAt(I)) : Next
+        For I As Integer = 0 To 3 : SupExtPoint3d.CheckAdd(Out, FacObj.GetVertexAt(I)) : Next
         Return Out
     End Function
 End Module

@@ -56,7 +56,7 @@ Public Module SupExtObjectId
     ''' <remarks></remarks>
     <Runtime.CompilerServices.Extension()> _
     Public Function ToInteger(ByVal PrcOid As ObjectId) As Integer
-        Return Convert.ToInt32(PrcOid)
+        Return System.Convert.ToInt32(PrcOid)
     End Function
 
     ''' <summary>

@@ -1162,7 +1162,7 @@ Public Module SupExtPoint3d
 
             Dim TmpLst As New SortedDictionary(Of Double, AGp.Point3d)
             Using UsePly As Adb.Polyline = DirectCast(ToPolyline(ChkLst), Adb.Polyline)
-                For Each WrkPnt As AGp.Point3d In GetPoints(UsePly.ObjectId)
+                For Each WrkPnt As AGp.Point3d In SupExtTransform.GetPoints(UsePly.ObjectId)
                     Dim UsePar As Double = UsePly.GetDistAtPoint(WrkPnt)
                     If Not TmpLst.ContainsKey(UsePar) Then TmpLst.Add(UsePar, WrkPnt)
                 Next

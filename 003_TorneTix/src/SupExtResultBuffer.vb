@@ -10,7 +10,7 @@ Public Module SupExtResultBuffer
     Public Function GetObjectId(ByVal ResBuf As ResultBuffer, ByVal RecInd As Integer) As ObjectId
 
         'Handle to Long Conversion
-        Dim HanLng As Long = Convert.ToInt64(ResBuf.AsArray(RecInd).Value.ToString, 16)
+        Dim HanLng As Long = System.Convert.ToInt64(ResBuf.AsArray(RecInd).Value.ToString, 16)
 
         Return ActDbs().GetObjectId(False, New Handle(HanLng), 0)
 

@@ -51,7 +51,7 @@ Public Module SupExtSolid2d
         For PntInd As Integer = 0 To 3
             UniPts.Add(SolObj.GetPointAt(PntInd))
         Next
-        PurgeDups(UniPts, False)
+        SupExtPoint3d.PurgeDups(UniPts, False)
         Return UniPts
 
     End Function

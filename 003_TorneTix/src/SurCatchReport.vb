@@ -180,7 +180,7 @@ Public Class SurCatchReport
                         For Each ObjLabId As ObjectId In IdsLab
                             Dim Label As FlowSegmentLabel = ObjLabId.GetObject(OpenMode.ForRead)
                             Dim labstr As String = AeccLabelText(Label)
-                            ObjLabStr &= IIf(IsValid(ObjLabStr), vbCrLf, "") & labstr.Replace("  ", vbCrLf)
+                            ObjLabStr &= IIf(GenStrings.IsValid(ObjLabStr), vbCrLf, "") & labstr.Replace("  ", vbCrLf)
                         Next
                         ' Exploding gives objects outside the database. This inner transaction is
                         ' always aborted, so nothing from the explode is kept in the drawing.
@@ -233,15 +233,15 @@ Public Class SurCatchReport
                                         ' Area is divided by 43560 square feet per acre, e.g.
                                         ' 87120 becomes 2 acres. Abs keeps the result non-negative
                                         ' whatever sign Area returns.
-                                        ObjDatRow(FldHdr) = DivideBy(Math.Abs(Area(ObjBndSrf)), 43560).ToString(FmtStr)
+                                        ObjDatRow(FldHdr) = DivideBy(Math.Abs(SupExtPoint3d.Area(ObjBndSrf)), 43560).ToString(FmtStr)
                                     Case "CatAreSqm:"
                                         ' 27878400 is 5280 squared, the square feet in one square
                                         ' mile, e.g. 55756800 becomes 2.
-                                        ObjDatRow(FldHdr) = DivideBy(Math.Abs(Area(ObjBndSrf)), 27878400).ToString(FmtStr)
+                                        ObjDatRow(FldHdr) = DivideBy(Math.Abs(SupExtPoint3d.Area(ObjBndSrf)), 27878400).ToString(FmtStr)
                                     Case "CatAreVal:"
                                         ' Values are formatted to the chosen decimals before they
                                         ' are stored, so subtotals add the rounded figures.
-                                        ObjDatRow(FldHdr) = Math.Abs(Area(ObjBndSrf)).ToString(FmtStr)
+                                        ObjDatRow(FldHdr) = Math.Abs(SupExtPoint3d.Area(ObjBndSrf)).ToString(FmtStr)
                                     Case "CatBndCnt:"
                                         ' This count goes into an Integer column, which the
                                         ' subtotal row skips.
@@ -277,9 +277,9 @@ Public Class SurCatchReport
                                     Case "CatFloFlt:"
                                         ' False gives the plan length and True the 3D length,
                                         ' matching the default FlowLen2D and FlowLen3D headers.
-                                        ObjDatRow(FldHdr) = Length(ObjFloSeg, False).ToString(FmtStr)
+                                        ObjDatRow(FldHdr) = SupExtPoint3d.Length(ObjFloSeg, False).ToString(FmtStr)
                                     Case "CatFloSlp:"
-                                        ObjDatRow(FldHdr) = Length(ObjFloSeg, True).ToString(FmtStr)
+                                        ObjDatRow(FldHdr) = SupExtPoint3d.Length(ObjFloSeg, True).ToString(FmtStr)
                                     Case "CatGrpNam:"
                                         If ObjMasDic.ContainsKey("CatGrpNam") Then
                                             ObjDatRow(FldHdr) = ObjMasDic("CatGrpNam")
@@ -291,9 +291,9 @@ Public Class SurCatchReport
                                             ObjDatRow(FldHdr) = ObjMasDic("CatHydPnt")
                                         End If
                                     Case "CatPerFlt:"
-                                        ObjDatRow(FldHdr) = Length(ObjBndSrf, False).ToString(FmtStr)
+                                        ObjDatRow(FldHdr) = SupExtPoint3d.Length(ObjBndSrf, False).ToString(FmtStr)
                                     Case "CatPerSlp:"
-                                        ObjDatRow(FldHdr) = Length(ObjBndSrf, True).ToString(FmtStr)
+                                        ObjDatRow(FldHdr) = SupExtPoint3d.Length(ObjBndSrf, True).ToString(FmtStr)
                                     Case "CatRunCoe:"
                                         If ObjMasDic.ContainsKey("CatRunCoe") Then
                                             ObjDatRow(FldHdr) = ObjMasDic("CatRunCoe")
@@ -620,19 +620,19 @@ Public Class SurCatchReport
 
     Private Sub TbrBro_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrBro.Click
 
-        SendToBrowser(WebWin)
+        SupExtWebBrowser.SendToBrowser(WebWin)
 
     End Sub
 
     Private Sub TbrCpy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrCpy.Click
 
-        SendToClipboard(WebWin)
+        SupExtWebBrowser.SendToClipboard(WebWin)
 
     End Sub
 
     Private Sub TbrExl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrExl.Click
 
-        SendToExcel(WebWin)
+        SupExtWebBrowser.SendToExcel(WebWin)
 
     End Sub
 
@@ -653,7 +653,7 @@ Public Class SurCatchReport
 
     Private Sub TbrMtx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrMtx.Click
 
-        SendToMtext(WebWin)
+        SupExtWebBrowser.SendToMtext(WebWin)
 
     End Sub
 
@@ -678,7 +678,7 @@ Public Class SurCatchReport
 
     Private Sub TbrWrd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TbrWrd.Click
 
-        SendToWord(WebWin)
+        SupExtWebBrowser.SendToWord(WebWin)
 
     End Sub
 
@@ -742,7 +742,7 @@ Public Class SurCatchReport
         Dim SepLin As New List(Of String)(OrgStr.Split(CChar(",")))
         Dim NewLin As String = ""
         For Each NumStr As String In SepLin
-            NewLin &= IIf(IsValid(NewLin), vbCrLf, "") & ToDouble(NumStr).ToString(FmtStr)
+            NewLin &= IIf(GenStrings.IsValid(NewLin), vbCrLf, "") & ToDouble(NumStr).ToString(FmtStr)
         Next
         Return NewLin
     End Function

@@ -98,13 +98,13 @@ Partial Public Module SurCmdUtils
                                 PrcFace = ObjID.GetObject(OpenMode.ForRead)
 
                                 Dim FaceP3Ds As List(Of Point3d)
-                                FaceP3Ds = UniquePoints(PrcFace)
+                                FaceP3Ds = SupExtFace.UniquePoints(PrcFace)
 
                                 Dim PrcPoly As Polyline
                                 PrcPoly = New Polyline(FaceP3Ds.Count)
 
                                 For I As Integer = 0 To FaceP3Ds.Count - 1
-                                    PrcPoly.AddVertexAt(I, To2D(FaceP3Ds(I)), 0.0, 0.0, 0.0)
+                                    PrcPoly.AddVertexAt(I, SupExtPoint3d.To2D(FaceP3Ds(I)), 0.0, 0.0, 0.0)
                                 Next
                                 PrcPoly.Closed = True
 
@@ -461,7 +461,7 @@ Partial Public Module SurCmdUtils
 
                                         'Get As Polygone
                                         Dim FaceP3Ds As List(Of Point3d) =
-                                            UniquePoints(PrcFace)
+                                            SupExtFace.UniquePoints(PrcFace)
 
                                         ' Only the first face that encloses the picked point is
                                         ' sampled. Overlapping faces later in the selection are
@@ -528,7 +528,7 @@ Partial Public Module SurCmdUtils
                                                 ObjID.GetObject(OpenMode.ForWrite)
 
                                             Dim FaceP3Ds As List(Of Point3d) =
-                                                UniquePoints(PrcFace)
+                                                SupExtFace.UniquePoints(PrcFace)
 
                                             '******-. look for other face and attempt to merge
 
@@ -548,7 +548,7 @@ Partial Public Module SurCmdUtils
 
                                                                 'GetPoints
                                                                 Dim TriFace2P3Ds As List(Of Point3d) =
-                                                                    UniquePoints(TriFace2)
+                                                                    SupExtFace.UniquePoints(TriFace2)
 
                                                                 If TriFace2P3Ds.Count = 3 Then
 

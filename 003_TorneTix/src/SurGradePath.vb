@@ -272,9 +272,9 @@ Public Class SurGradePath
                                         ' after the new vertex is added, so the segment that
                                         ' crosses the limit is kept; with MaxVal 10 and HorDis 3
                                         ' the trace stops at 12.
-                                        If Convert.ToDouble(MaxVal.Value) > 0 Then
+                                        If System.Convert.ToDouble(MaxVal.Value) > 0 Then
                                             Dim CurLen As Double = SupExtPoint3d.Length(PtsLst, False)
-                                            If CurLen > Convert.ToDouble(MaxVal.Value) Then
+                                            If CurLen > System.Convert.ToDouble(MaxVal.Value) Then
                                                 BrkOut = True
                                             End If
                                         End If

@@ -24,7 +24,7 @@ Public Class SurGridRecon
 #Region " Form Events"
 
     Private Sub Accept_Click(sender As Object, e As EventArgs) Handles Accept.Click
-        If IsValid(CelWid.Text) AndAlso IsValid(CelHgt.Text) Then
+        If GenStrings.IsValid(CelWid.Text) AndAlso GenStrings.IsValid(CelHgt.Text) Then
             If WrkPts.Count > 0 Then
                 'Populate Grid Header
                 GrdHed.HdrStr = "" 'GridMapHeader
@@ -182,7 +182,7 @@ Public Class SurGridRecon
                 Next
                 ' Points are filtered before extents are taken, so removed points do not widen the
                 ' grid.
-                PurgeDups(Pnts, False)
+                SupExtPoint3d.PurgeDups(Pnts, False)
                 If IgnZer.Checked Then PurgeZero(Pnts)
                 'Assign Points
                 WrkPts.Clear()

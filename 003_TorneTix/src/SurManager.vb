@@ -274,23 +274,23 @@ Public Class SurManager
 
 #Region "Report Bar"
     Private Sub TbrCpy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrCpy.Click
-        SendToClipboard(RepGrd)
+        SupExtDataGrid.SendToClipboard(RepGrd)
     End Sub
     Private Sub TbrSav_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrSav.Click
         SendToFile(RepGrd)
     End Sub
     Private Sub TbrPrt_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrPrt.Click
-        SendToBrowser(RepGrd)
+        SupExtDataGrid.SendToBrowser(RepGrd)
     End Sub
     Private Sub TbrTbl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrTbl.Click
         RepGrd.Tag = "Surface Data Report"
         SendToTable(RepGrd)
     End Sub
     Private Sub TbrExl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrExl.Click
-        SendToExcel(RepGrd, False)
+        SupExtDataGrid.SendToExcel(RepGrd, False)
     End Sub
     Private Sub TbrWrd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrWrd.Click
-        SendToWord(RepGrd, False)
+        SupExtDataGrid.SendToWord(RepGrd, False)
     End Sub
     Private Sub TbrZom_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrZom.Click
         Dim KeyVal As String

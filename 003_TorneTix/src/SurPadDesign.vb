@@ -17,7 +17,7 @@ Public Class SurPadDesign
 
     Private Sub Accept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Accept.Click
         'what surface?
-        If IsValid(SurNam.Text) = False Then
+        If GenStrings.IsValid(SurNam.Text) = False Then
             MsgBox("No Surface Selected", vbOKOnly + vbExclamation, Text)
             Exit Sub
         End If
@@ -75,8 +75,8 @@ Public Class SurPadDesign
             Dim SrcEnt As Entity = ResEnt.ObjectId.GetObject(OpenMode.ForRead)
             ' Only a closed outline is built; otherwise GetBnd stays False and the dialog closes
             ' without drawing or reporting.
-            If IsClosed(SrcEnt) = True Then
-                BndPts3d = Points(GetData(SrcEnt))
+            If SupExtPoint3d.IsClosed(SrcEnt) = True Then
+                BndPts3d = Points(GenFigures.GetData(SrcEnt))
                 'new layer
                 FcsLay = LayerAdd(ActDbs, SurNam.Text + "-FACES", -1)
                 ' Finish faces go on the outline's own layer, and ground faces go on the new
@@ -149,11 +149,11 @@ Public Class SurPadDesign
             End If
 
             'results?
-            If CalVol.Checked = True And IsClosed(PadPnt3d) = True Then
+            If CalVol.Checked = True And SupExtPoint3d.IsClosed(PadPnt3d) = True Then
                 Dim MsgOut As String = vbCrLf
 
                 'show bounds
-                Dim ExtPad As Extents3d = Extents(PadPnt3d)
+                Dim ExtPad As Extents3d = SupExtPoint3d.Extents(PadPnt3d)
                 MsgOut += StrDup(30, "=") + vbCrLf
                 MsgOut += "MinElv: " + ExtPad.MinPoint.Z.ToString("0.0") + vbCrLf
                 MsgOut += "MaxElv: " + ExtPad.MaxPoint.Z.ToString("0.0")
@@ -163,7 +163,7 @@ Public Class SurPadDesign
                 For Each KeyVal As KeyValuePair(Of String, String) In ResDic
                     ' MsgOut already holds the elevation lines, so each volume entry always starts
                     ' on a new line.
-                    MsgOut &= IIf(IsValid(MsgOut), vbCrLf, "")
+                    MsgOut &= IIf(GenStrings.IsValid(MsgOut), vbCrLf, "")
                     MsgOut += KeyVal.Key + ": " + KeyVal.Value
                 Next
 
@@ -310,7 +310,7 @@ Public Class SurPadDesign
 
             'draw pad
             If PadLst IsNot Nothing Then
-                Dim NewPad As Polyline3d = ToPolyline(BldObj.GetPadBase)
+                Dim NewPad As Polyline3d = SupExtPoint3d.ToPolyline(BldObj.GetPadBase)
                 NewPad.SetPropertiesFrom(SorPad)
                 ModSpc.AppendEntity(NewPad)
                 Trans.AddNewlyCreatedDBObject(NewPad, True)
@@ -322,7 +322,7 @@ Public Class SurPadDesign
                 Dim NewPts As New List(Of Point3d)(New Point3d() {SegVec.BegPnt, SegVec.EndPnt})
                 ' Disposing after AppendEntity only closes the entity; the polyline stays in the
                 ' drawing.
-                Using Poly3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(NewPts), False)
+                Using Poly3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(NewPts), False)
                     Poly3d.SetPropertiesFrom(SorPad)
                     ModSpc.AppendEntity(Poly3d)
                     Trans.AddNewlyCreatedDBObject(Poly3d, True)
@@ -331,7 +331,7 @@ Public Class SurPadDesign
             Next
 
             '===== boundary
-            Using Bound3d As New Polyline3d(Poly3dType.SimplePoly, ToCollection(BndLst), IsClosed(BndLst))
+            Using Bound3d As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(BndLst), SupExtPoint3d.IsClosed(BndLst))
                 Bound3d.SetPropertiesFrom(SorPad)
                 ModSpc.AppendEntity(Bound3d)
                 Trans.AddNewlyCreatedDBObject(Bound3d, True)
@@ -345,7 +345,7 @@ Public Class SurPadDesign
                 GrpDic.SetAt(GrpKey, NewGrp)
                 ActTrn.AddNewlyCreatedDBObject(NewGrp, True)
                 'group
-                NewGrp.Append(ToCollection(NewIds))
+                NewGrp.Append(SupExtObjectId.ToCollection(NewIds))
             End If
 
             'remove sour
@@ -371,7 +371,7 @@ Public Class SurPadDesign
                     Dim GrpDic As DBDictionary = ActDbs.GroupDictionaryId.GetObject(OpenMode.ForWrite)
                     Dim NewGrp As Group = Trans.GetObject(GrpDic.Item(GrpKey), OpenMode.ForWrite)
                     'group
-                    NewGrp.Append(ToCollection(FeaLst))
+                    NewGrp.Append(SupExtObjectId.ToCollection(FeaLst))
                     Trans.Commit()
                 End Using
             End If
@@ -412,7 +412,7 @@ Public Class SurPadDesign
                 GrpDic.SetAt(GrpKey, NewGrp)
                 ActTrn.AddNewlyCreatedDBObject(NewGrp, True)
                 'group
-                NewGrp.Append(ToCollection(NewIds))
+                NewGrp.Append(SupExtObjectId.ToCollection(NewIds))
             End If
 
             Trans.Commit()

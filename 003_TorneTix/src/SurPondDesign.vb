@@ -231,7 +231,7 @@ Public Class SurPondDesign
                                             ' it becomes the pond outline. It is closed again
                                             ' after weeding.
                                             Dim NewPly As Polyline = ActTrn.GetObject(PriOid, OpenMode.ForWrite)
-                                            Weed(NewPly, CDbl(WedAng.Value), CDbl(WedAng.Value) / 5.0, CDbl(MaxDis.Value))
+                                            SupExtPolyline.Weed(NewPly, CDbl(WedAng.Value), CDbl(WedAng.Value) / 5.0, CDbl(MaxDis.Value))
                                             NewPly.Closed = True
                                         End If
                                         ' When surfaces are retained, the final -PRI, -SEC and
@@ -347,7 +347,7 @@ Public Class SurPondDesign
                     If CurBnd.Area > 0.0 Then
 
                         FeaNam.Text = CurBnd.Name
-                        FeaSit.Text = SiteName(CurBnd)
+                        FeaSit.Text = CivFeature.SiteName(CurBnd)
                         FeaAre.Text = CurBnd.Area.ToString("0.00")
                         FeaMin.Text = CurBnd.GeometricExtents.MinPoint.Z.ToString("0.00")
                         FeaMax.Text = CurBnd.GeometricExtents.MaxPoint.Z.ToString("0.00")

@@ -25,7 +25,7 @@ Public Class SurShapeRead
 
         Cursor = Cursors.WaitCursor
         Try
-            If IsValid(SurNam.Text) Then
+            If GenStrings.IsValid(SurNam.Text) Then
                 Using Shape As New ShapeFile
                     Shape.EchoCmds = False
 
@@ -94,7 +94,7 @@ Public Class SurShapeRead
                     SupExtPoint3d.PurgeDups(ShpPts, False)
                     ' Points are transformed only when both coordinate codes are known and differ,
                     ' ignoring case. FilCod is set only when the drawing had a code at file pick.
-                    If IsValid(FilCod) AndAlso IsValid(DwgCod) Then
+                    If GenStrings.IsValid(FilCod) AndAlso GenStrings.IsValid(DwgCod) Then
                         If Not FilCod.ToUpper.Equals(DwgCod.ToUpper) Then
                             ShpPts = Project.TransformPoints(FilCod, DwgCod, ShpPts)
                         End If
@@ -164,7 +164,7 @@ Public Class SurShapeRead
         Dim MaxPnt As New Point3d(CDbl(MaxEas.Text), CDbl(MaxNor.Text), 0.0)
         Dim ShpExt As New Extents3d(MinPnt, MaxPnt)
 
-        If IsValid(FilCod) AndAlso IsValid(DwgCod) Then
+        If GenStrings.IsValid(FilCod) AndAlso GenStrings.IsValid(DwgCod) Then
             If Not FilCod.ToUpper.Equals(DwgCod.ToUpper) Then
                 ' Only the zoom window is transformed. The rectangle below is drawn from the
                 ' values as read.
@@ -212,7 +212,7 @@ Public Class SurShapeRead
         If Not Debugger.IsAttached Then Text = "C3DTools " & Text
         Using CurTrn As Transaction = ActDbs.TransactionManager.StartTransaction
             DwgCod = Project.DwgCodeGet()
-            If IsValid(DwgCod) Then
+            If GenStrings.IsValid(DwgCod) Then
                 Dim SysDat As Project.PrjDatRec
 
                 SysDat = Project.SystemDetails(DwgCod)
@@ -260,7 +260,7 @@ Public Class SurShapeRead
                         End If
                     End If
                 End Using
-                If IsValid(DwgCod) Then
+                If GenStrings.IsValid(DwgCod) Then
                     FilCod = Project.FindProjection(ShpFil.Text)
                 End If
 

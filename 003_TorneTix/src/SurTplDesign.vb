@@ -25,8 +25,8 @@ Public Class SurTplDesign
     Private ObjKey As String = "SurTplDes"
     '
     Private Sub Accept_Click(sender As Object, e As EventArgs) Handles Accept.Click
-        If IsValid(SurNam.Text) Then
-            If IsValid(BlkLst.Text) Then
+        If GenStrings.IsValid(SurNam.Text) Then
+            If GenStrings.IsValid(BlkLst.Text) Then
                 ' The dialog is hidden so the user can pick the path in the drawing.
                 FormHide(ActEdt, Me, False)
                 Dim EdnOpt As New PromptEntityOptions(vbLf & "DS> Path Object:")
@@ -58,7 +58,7 @@ Public Class SurTplDesign
                                 Dim SubMtx As MText = SubEnt
                                 ' Adding the same label text twice throws, so labels must be
                                 ' unique within the block.
-                                BlkNtt.Add(SubMtx.Text, To2D(SubMtx.Location))
+                                BlkNtt.Add(SubMtx.Text, SupExtPoint3d.To2D(SubMtx.Location))
                             ElseIf TypeOf SubEnt Is Polyline Then
                                 Dim SubPol As Polyline = SubEnt
                                 For Each CurPnt As Point3d In SubPol.Points
@@ -66,7 +66,7 @@ Public Class SurTplDesign
                                 Next
                             ElseIf TypeOf SubEnt Is Ray Then
                                 Dim SubRay As Ray = SubEnt
-                                BlkLin.Add(New KeyValuePair(Of Point2d, Point2d)(To2D(SubRay.BasePoint), To2D(SubRay.SecondPoint)))
+                                BlkLin.Add(New KeyValuePair(Of Point2d, Point2d)(SupExtPoint3d.To2D(SubRay.BasePoint), SupExtPoint3d.To2D(SubRay.SecondPoint)))
                             End If
                         Next
                         ' At least two template vertices are needed; with fewer no lines are drawn
@@ -178,10 +178,10 @@ Public Class SurTplDesign
                                         End If
                                     End If
                                 Next
-                                PurgeDups(TemPts, False)
+                                SupExtPoint3d.PurgeDups(TemPts, False)
                                 ' A polyline needs at least two points.
                                 If TemPts.Count > 1 Then
-                                    Using CurPly As New Polyline3d(Poly3dType.SimplePoly, ToCollection(TemPts), False)
+                                    Using CurPly As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(TemPts), False)
                                         CurPly.SetDatabaseDefaults()
                                         ' New lines take layer, color and similar properties from
                                         ' the path object.
@@ -198,7 +198,7 @@ Public Class SurTplDesign
                             ProgressStop(ActEdt)
                             For Each NttCol As KeyValuePair(Of String, List(Of Point3d)) In BlkCol
                                 If NttCol.Value.Count > 1 Then
-                                    Using CurPly As New Polyline3d(Poly3dType.SimplePoly, ToCollection(NttCol.Value), False)
+                                    Using CurPly As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(NttCol.Value), False)
                                         CurPly.SetDatabaseDefaults()
                                         CurPly.SetPropertiesFrom(CurEnt)
                                         BlkSps.AppendEntity(CurPly)
@@ -210,13 +210,13 @@ Public Class SurTplDesign
                         End If
                         '
                         If GrpRes.Checked Then
-                            Dim AllIds As ObjectIdCollection = ToCollection(ObjRes)
+                            Dim AllIds As ObjectIdCollection = SupExtObjectId.ToCollection(ObjRes)
                             AllIds.Add(EdnRes.ObjectId)
                             Dim GrpDic As DBDictionary = ActDbs.GroupDictionaryId.GetObject(OpenMode.ForWrite)
                             Dim ObjGrp As New Group("Added: " & Format(Now, ""), True)
                             GrpDic.SetAt(GrpKey, ObjGrp)
                             ActTrn.AddNewlyCreatedDBObject(ObjGrp, True)
-                            ObjGrp.Append(ToCollection(ObjRes))
+                            ObjGrp.Append(SupExtObjectId.ToCollection(ObjRes))
                         End If
                         '
                         AcTrans.Commit()
@@ -237,7 +237,7 @@ Public Class SurTplDesign
                             Using AcTrans As Transaction = ActDbs.TransactionManager.StartTransaction
                                 Dim GrpDic As DBDictionary = ActDbs.GroupDictionaryId.GetObject(OpenMode.ForWrite)
                                 Dim ObjGrp As Group = AcTrans.GetObject(GrpDic(GrpKey), OpenMode.ForWrite)
-                                ObjGrp.Append(ToCollection(ExtRes))
+                                ObjGrp.Append(SupExtObjectId.ToCollection(ExtRes))
                                 AcTrans.Commit()
                             End Using
                         End If

@@ -47,7 +47,7 @@ Public Class SurVolumeIncr
     ''' </summary>
     Private Sub BasUse_Click(sender As Object, e As EventArgs) Handles BasUse.Click
         If IsInit = False Then
-            If IsValid(BasElv.Text) = True Then
+            If GenStrings.IsValid(BasElv.Text) = True Then
                 Dim BasVal As Double = 0.0
                 If BasUse.Checked = False Then
                     BasVal += ToDouble(BasElv.Text)

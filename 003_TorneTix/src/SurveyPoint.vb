@@ -233,7 +233,7 @@ Public Module PointList
             If SrvPnt.Extended IsNot Nothing Then
                 For Each KvpVal As KeyValuePair(Of String, String) In SrvPnt.Extended
                     Dim FldNam As String = KvpVal.Key
-                    Call CheckAdd(RetLst, FldNam)
+                    Call DoublePair.CheckAdd(RetLst, FldNam)
                 Next
             End If
         Next
@@ -419,7 +419,7 @@ Public Module PointList
                         If ExtNam.ToUpper = FldNam.ToUpper Then
                             Dim ExtVal As String = KvpVal.Value
                             ' Empty values do not affect the type.
-                            If IsValid(ExtVal) Then
+                            If GenStrings.IsValid(ExtVal) Then
                                 If IsNumeric(ExtVal) Then
                                     ' A decimal point in any numeric value marks the field as
                                     ' Double.

@@ -16,7 +16,7 @@ Public Class CivOptions
             .ShowNewFolderButton = False
             ' Open at the current entry only when IsValid accepts it; otherwise the browser starts
             ' at its default root.
-            If IsValid(SymFol.Text) Then
+            If GenStrings.IsValid(SymFol.Text) Then
                 .SelectedPath = SymFol.Text
             End If
             DInfo = .ShowDialog
@@ -36,7 +36,7 @@ Public Class CivOptions
         With DFolder
             .Description = "Select Folder"
             .ShowNewFolderButton = False
-            If IsValid(WebFol.Text) Then
+            If GenStrings.IsValid(WebFol.Text) Then
                 .SelectedPath = WebFol.Text
             End If
             DInfo = .ShowDialog

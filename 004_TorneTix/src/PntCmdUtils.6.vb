@@ -183,7 +183,7 @@ Partial Public Module PntCmdUtils
 
             ' Add returns the points it created, so a shorter result means some points failed; an
             ' empty list adds nothing and prints nothing.
-            If Add(SurvPoints, True, "").Count < SurvPoints.Count Then EchoString(ActEdt, "DS> Error Creating One or More Points !!!", True)
+            If Points.Add(SurvPoints, True, "").Count < SurvPoints.Count Then EchoString(ActEdt, "DS> Error Creating One or More Points !!!", True)
 
 TheEnd:
             ActTrans.Commit()
@@ -263,7 +263,7 @@ TheEnd:
 
             Loop Until ExitFlag
 
-            If Add(SurvPoints, True, "").Count < SurvPoints.Count Then EchoString(ActEdt, "DS> Error Creating One or More Points !!!", True)
+            If Points.Add(SurvPoints, True, "").Count < SurvPoints.Count Then EchoString(ActEdt, "DS> Error Creating One or More Points !!!", True)
 
 TheEnd:
             ActTrans.Commit()
@@ -307,7 +307,7 @@ TheEnd:
                 ' over a 25.0 run, the point lies 2.5 above the begin point.
                 SetElevAbsolute(NewSurvPoint.Location, BegPoint.PntLoc.Z + (Distance2D * (Result.Value / 100)))
                 Dim NewSurvPoints As New List(Of SurveyPoint)({NewSurvPoint})
-                If Add(NewSurvPoints, True, "").Count < NewSurvPoints.Count Then EchoString(ActEdt, "DS> Error Creating One or More Points !!!", True)
+                If Points.Add(NewSurvPoints, True, "").Count < NewSurvPoints.Count Then EchoString(ActEdt, "DS> Error Creating One or More Points !!!", True)
             End If
 TheEnd:
             ActTrans.Commit()

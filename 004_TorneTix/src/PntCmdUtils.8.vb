@@ -617,7 +617,7 @@ Partial Public Module PntCmdUtils
                                              True)
                                 ' When no object snap is found, the point is left where it is and
                                 ' is not passed to Relocate.
-                                If IsValid(Res1) Then
+                                If SupExtPoint3d.IsValid(Res1) Then
                                     Pnt.Location = New Autodesk.AutoCAD.Geometry.Point3d(
                                         Res1.X,
                                         Res1.Y,

@@ -115,9 +115,9 @@ Partial Public Module PntCmdUtils
                 ' reordering Methods changes the integer passed to Centroid.
                 Dim meth As Integer = Methods.IndexOf(Input.StringResult)
                 Dim Locs As List(Of Point3d) = SupExtEntity.Points(ObjENT, -1.0)
-                CenPnts.Add(Centroid(Locs, meth))
+                CenPnts.Add(SupExtPoint3d.Centroid(Locs, meth))
             Next ObjTmp
-            PurgeDups(CenPnts, False)
+            SupExtPoint3d.PurgeDups(CenPnts, False)
             Dim SurPnts As New List(Of SurveyPoint)
             For Each LcnCntr As Point3d In CenPnts
                 SurPnts.Add(New SurveyPoint(LcnCntr))
