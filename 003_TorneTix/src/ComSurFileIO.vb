@@ -161,7 +161,7 @@ Public Module ComSurFileIO
             GrdHed.NumCol = GrdFil.ColumnCount
             GrdHed.NumRow = GrdFil.RowCount
             ' The project code is text in the file and an integer in the header.
-            GrdHed.PrjCod = ToInteger(GrdFil.ProjectCode)
+            GrdHed.PrjCod = GenStrings.ToInteger(GrdFil.ProjectCode)
             GrdHed.Rotate = GrdFil.Rotation
 
             '*** Assign the Array Data
@@ -206,7 +206,7 @@ Public Module ComSurFileIO
 
             '*** Assign the Header Data
             TinHed.CreNam = TinFil.Creator
-            TinHed.PrjCod = ToInteger(TinFil.ProjectCode)
+            TinHed.PrjCod = GenStrings.ToInteger(TinFil.ProjectCode)
             TinHed.DesStr = TinFil.Description
             TinHed.EasMin = TinFil.Extents.MinPoint.X
             TinHed.EasMax = TinFil.Extents.MaxPoint.X

@@ -307,7 +307,7 @@ Partial Public Class EntDataDraw
 
                                                         NewHat.LayerId = LayerAdd(ActDbs, LspLay, -1)
 
-                                                        If GenStrings.IsValid(LspClr) = True Then NewHat.ColorIndex = ToInteger(LspClr)
+                                                        If GenStrings.IsValid(LspClr) = True Then NewHat.ColorIndex = GenStrings.ToInteger(LspClr)
 
                                                         NewGeo.Add(NewHat.ObjectId)
 
@@ -880,7 +880,7 @@ Partial Public Class EntDataDraw
 
                         ' The count line sizes the grid up front. The file must then hold at least
                         ' that many record lines.
-                        Dim RecCnt As Integer = ToInteger(iFle.ReadLine)
+                        Dim RecCnt As Integer = GenStrings.ToInteger(iFle.ReadLine)
 
                         If RecCnt > 0 Then
 

@@ -120,8 +120,8 @@ Public Class EpaSwmmSurface
     Private Sub CalElv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalElv.Click
 
         'Initialize
-        Dim StrBeg As Integer = ToInteger(BegTxt.Text)
-        Dim StrLen As Integer = ToInteger(LenTxt.Text)
+        Dim StrBeg As Integer = GenStrings.ToInteger(BegTxt.Text)
+        Dim StrLen As Integer = GenStrings.ToInteger(LenTxt.Text)
         ' LinDic points at the upper asterisk line. Adding 3 skips that line, the title and the
         ' lower asterisk line, so scanning starts on the first line below the banner.
         Dim StrCnt As Integer = LinDic(SecLst.Text) + 3

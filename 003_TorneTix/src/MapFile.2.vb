@@ -565,7 +565,7 @@ Partial Public Class MapFile
                                     If IsValid(StrAry(Cnt)) Then
 
                                         OrdStr = CStr(OrdStr & IIf(OrdStr.Length > 0, ",", ""))
-                                        OrdStr &= Trim(CStr(ToInteger(StrAry(Cnt))))
+                                        OrdStr &= Trim(CStr(GenStrings.ToInteger(StrAry(Cnt))))
 
                                     End If
 
@@ -2576,7 +2576,7 @@ Partial Public Class MapFile
                                     ' field. It is stored only after the previous polyline has
                                     ' been flushed, so each polyline takes the colour of its own
                                     ' header. The first one defaults to 7.
-                                    CncNum = ToInteger(StrAry(1))
+                                    CncNum = GenStrings.ToInteger(StrAry(1))
                                     VerLst.Clear()
 
                                 End If
@@ -3234,12 +3234,12 @@ Partial Public Class MapFile
 
                                 Dim BrkStrAry() As String = xFac.InnerText.Trim.Split(" "c)
 
-                                NewFac.SetVertexAt(0, PntKey(ToInteger(BrkStrAry(0))))
-                                NewFac.SetVertexAt(1, PntKey(ToInteger(BrkStrAry(1))))
-                                NewFac.SetVertexAt(2, PntKey(ToInteger(BrkStrAry(2))))
+                                NewFac.SetVertexAt(0, PntKey(GenStrings.ToInteger(BrkStrAry(0))))
+                                NewFac.SetVertexAt(1, PntKey(GenStrings.ToInteger(BrkStrAry(1))))
+                                NewFac.SetVertexAt(2, PntKey(GenStrings.ToInteger(BrkStrAry(2))))
                                 ' A face record lists three point ids, such as "12 15 9". The
                                 ' fourth corner repeats the first, giving a triangular face.
-                                NewFac.SetVertexAt(3, PntKey(ToInteger(BrkStrAry(0))))
+                                NewFac.SetVertexAt(3, PntKey(GenStrings.ToInteger(BrkStrAry(0))))
 
                                 _EntLst.Add(NewFac)
 

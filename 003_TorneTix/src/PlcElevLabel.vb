@@ -22,7 +22,7 @@ Public Class PlcElevLabel
             ' Linetype names are the elevations formatted with this pattern. With 2 decimals the
             ' pattern is "0.00", so 123.456 becomes "123.46". Two polylines at the same rounded
             ' elevation share one name.
-            Dim NumFmt As String = IIf(NumDec.Text = "0", "0", "0." & StrDup(ToInteger(NumDec.Text), "0"))
+            Dim NumFmt As String = IIf(NumDec.Text = "0", "0", "0." & StrDup(GenStrings.ToInteger(NumDec.Text), "0"))
             Using Trans As Transaction = ActDbs.TransactionManager.StartTransaction
                 For Each Oid As ObjectId In OidLst
                     ' The selected polylines are switched to Continuous first, so none of them

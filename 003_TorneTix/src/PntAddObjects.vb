@@ -36,7 +36,7 @@ Public Class PntAddObjects
 
             ' Nothing is created when the first number is already used; the message is shown after
             ' the transaction and the form stays open.
-            If Not NumLst.Contains(ToInteger(BegNum.Text)) Then
+            If Not NumLst.Contains(GenStrings.ToInteger(BegNum.Text)) Then
 
                 Dim PntLoc As New List(Of Point3d)
                 Dim PntExs As New List(Of Point3d)
@@ -137,7 +137,7 @@ Public Class PntAddObjects
 
                 Dim stPnts As New List(Of SurveyPoint)
 
-                Dim Incrmt As Integer = ToInteger(BegNum.Text)
+                Dim Incrmt As Integer = GenStrings.ToInteger(BegNum.Text)
                 Dim PntBas As String = PntDes.Text
                 ' A trailing "+" means the last word of the description steps after each point,
                 ' and the "+" itself is not stored. Example: "MH 5+" gives "MH 5", "MH 6", "MH 7".
@@ -166,7 +166,7 @@ Public Class PntAddObjects
                     stPnts.Add(stPnt)
 
                     ' Example: first point 100 and interval 2 give 100, 102, 104.
-                    Incrmt += ToInteger(IntNum.Text)
+                    Incrmt += GenStrings.ToInteger(IntNum.Text)
 
                     If ClnTriv Then
                         Dim DesArr As New List(Of String)(PntBas.Split(CChar(" ")))
@@ -177,7 +177,7 @@ Public Class PntAddObjects
                                 ' Steps at least once, then again while the result is in the
                                 ' exclude list. Example: with "6" excluded, "MH 5" is followed by
                                 ' "MH 7".
-                                Do : Lst = GenInteger.Add(ToInteger(Lst), 1).ToString
+                                Do : Lst = GenInteger.Add(GenStrings.ToInteger(Lst), 1).ToString
                                 Loop While DesExcLst.Contains(Lst)
                                 DesArr.Item(DesArr.Count - 1) = Lst
                             Else

@@ -200,7 +200,7 @@ Public Class PntEditSpread
                             If WrkGrd.Rows(J).Selected Then
                                 ' CInt needs every point value to be numeric.
                                 Dim PntVal As Integer = CInt(WrkGrd.Item(PntCol, J).Value)
-                                Dim AddVal As Integer = PntVal + ToInteger(ValOne.Text)
+                                Dim AddVal As Integer = PntVal + GenStrings.ToInteger(ValOne.Text)
                                 Dim PntUse As Boolean = False
                                 For I = 0 To WrkGrd.RowCount - 1
                                     If I <> J Then
@@ -282,8 +282,8 @@ Public Class PntEditSpread
                             ' Begin is 1-based and only the Count characters from Begin are kept.
                             ' "ABCDEFG" with Begin 3 and Count 2 becomes "CD". Descriptions
                             ' shorter than Begin + Count are left unchanged.
-                            If WrkGrd.Item(DesCol, N).Value.ToString.Length >= (ToInteger(ValOne.Text) + ToInteger(ValTwo.Text)) Then
-                                WrkGrd.Item(DesCol, N).Value = WrkGrd.Item(DesCol, N).Value.ToString.Substring(ToInteger(ValOne.Text) - 1, ToInteger(ValTwo.Text))
+                            If WrkGrd.Item(DesCol, N).Value.ToString.Length >= (GenStrings.ToInteger(ValOne.Text) + GenStrings.ToInteger(ValTwo.Text)) Then
+                                WrkGrd.Item(DesCol, N).Value = WrkGrd.Item(DesCol, N).Value.ToString.Substring(GenStrings.ToInteger(ValOne.Text) - 1, GenStrings.ToInteger(ValTwo.Text))
                             End If
                         End If
                     Next
@@ -360,8 +360,8 @@ Public Class PntEditSpread
             Case "Select Number Range", "Clear Number Range"
                 If GenStrings.IsValid(ValOne.Text) AndAlso GenStrings.IsValid(ValTwo.Text) Then
                     If IsNumeric(ValOne.Text) AndAlso IsNumeric(ValTwo.Text) Then
-                        Dim BegNum As Integer = ToInteger(ValOne.Text)
-                        Dim EndNum As Integer = ToInteger(ValTwo.Text)
+                        Dim BegNum As Integer = GenStrings.ToInteger(ValOne.Text)
+                        Dim EndNum As Integer = GenStrings.ToInteger(ValTwo.Text)
                         For N = 0 To WrkGrd.RowCount - 1
                             If WrkGrd.Rows(N).Selected Then
                                 Dim PntNum As Integer = CInt(WrkGrd.Item(PntCol, N).Value)

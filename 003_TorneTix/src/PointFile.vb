@@ -1353,9 +1353,9 @@ Public Class PointFile
     ''' </summary>
     Private Function IsSequential(ByVal PntLst As List(Of SurveyPoint)) As Boolean
         Dim IsSeq As Boolean = True
-        Dim NxtFlt As Integer = ToInteger(PntLst(0).Point)
+        Dim NxtFlt As Integer = GenStrings.ToInteger(PntLst(0).Point)
         For Each Spt As SurveyPoint In PntLst
-            Dim CurFlt As Integer = ToInteger(Spt.Point)
+            Dim CurFlt As Integer = GenStrings.ToInteger(Spt.Point)
             If CurFlt = NxtFlt Then
                 NxtFlt += 1
             Else

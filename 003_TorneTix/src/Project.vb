@@ -687,7 +687,7 @@ Public Module Project
                     Dim FndStr As String = PrjStr.Substring(StrIdx, RetLen)
                     Dim FndLst As New List(Of String)(FndStr.Replace(Chr(34), "").Split(","))
                     'if we have ("EPSG", nnn) then add
-                    If ((FndLst.Item(0)) = "EPSG") And (FndLst.Count = 2) Then GenInteger.CheckAdd(EpsLst, ToInteger(FndLst.Item(1)))
+                    If ((FndLst.Item(0)) = "EPSG") And (FndLst.Count = 2) Then GenInteger.CheckAdd(EpsLst, GenStrings.ToInteger(FndLst.Item(1)))
                     'move past what we just checked to see if there are more codes
                     StrIdx = EndIdx + 1
                 Else
@@ -770,7 +770,7 @@ Public Module Project
                             'internal token to match - i.e. UPS_SN_divided between North and South Hemispheres
                             If EpsLst.Count > 0 AndAlso KeyItm.StartsWith("EPSG-") Then
                                 'if we have an EPSG code it is fairly likely what it is but no guarantee
-                                Dim EpsVal As Integer = ToInteger(KeyItm.Substring(5))
+                                Dim EpsVal As Integer = GenStrings.ToInteger(KeyItm.Substring(5))
                                 If EpsLst.Contains(EpsVal) Then ChkCnt += 3
                             ElseIf StrLst.Contains(KeyItm) Then
                                 'state codes may be 1 or 2 characters and similar selections could be made
@@ -844,7 +844,7 @@ Public Module Project
             Dim nodSpr As XmlElement = CType(docXml.SelectSingleNode("metadata/refSysInfo/RefSystem/refSysID/identCode"), XmlElement)
             If nodSpr IsNot Nothing Then
                 Dim CodNum As String = nodSpr.GetAttribute("code")
-                EvaluateXmlFile = FindAliasFromEpsg(ToInteger(CodNum))
+                EvaluateXmlFile = FindAliasFromEpsg(GenStrings.ToInteger(CodNum))
             End If
         ElseIf docXml.DocumentElement.InnerXml.ToUpper.Contains("USGS.GOV") Or docXml.InnerXml.ToUpper.Contains("FGDC.GOV") Then
             'look for the standard tag
@@ -857,7 +857,7 @@ Public Module Project
                     If GeoStr.Trimmed.Contains("1983") Then
                         ' Example: utmzone 16 with a horizdn containing 1983 gives UTM83-16. Any
                         ' other datum gives nothing.
-                        EvaluateXmlFile = "UTM83" + "-" + CStr(ToInteger(ZonStr.Trim))
+                        EvaluateXmlFile = "UTM83" + "-" + CStr(GenStrings.ToInteger(ZonStr.Trim))
                     End If
                 End If
             Else

@@ -115,7 +115,7 @@ Public Class SurPadDesign
                 Dim SurJig As New SurPadDesJig
                 SurJig.CalVol = True
                 SurJig.SurNam = SurNam.Text
-                SurJig.DrwCol = ToInteger(DrgCol.Text)
+                SurJig.DrwCol = GenStrings.ToInteger(DrgCol.Text)
                 Dim PrpRes As PromptResult = SurJig.DragMe(ResEnt.PickedPoint, BldObj)
                 If PrpRes.Status = PromptStatus.OK Then
                     ' DragMe works on BldObj itself, so the pad base is read again once the drag

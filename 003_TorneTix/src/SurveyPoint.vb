@@ -342,7 +342,7 @@ Public Module PointList
         '*** Evaluate this for all the elements in the point list
         For Each SrvPnt As SurveyPoint In PntLst
             If IsNumeric(SrvPnt.Point) Then
-                RetVal = Math.Min(RetVal, ToInteger(SrvPnt.Point))
+                RetVal = Math.Min(RetVal, GenStrings.ToInteger(SrvPnt.Point))
             End If
         Next
         If RetVal < Int32.MaxValue Then Return RetVal Else Return 0
@@ -355,7 +355,7 @@ Public Module PointList
         '*** Evaluate this for all the elements in the point list
         For Each SrvPnt As SurveyPoint In PntLst
             If IsNumeric(SrvPnt.Point) Then
-                RetVal = Math.Max(RetVal, ToInteger(SrvPnt.Point))
+                RetVal = Math.Max(RetVal, GenStrings.ToInteger(SrvPnt.Point))
 
             End If
         Next
@@ -381,7 +381,7 @@ Public Module PointList
     ''' </summary>
     Public Function SvyPntComp(ByVal PntOne As SurveyPoint, ByVal PntTwo As SurveyPoint) As Integer
         If IsNumeric(PntOne.Point) AndAlso IsNumeric(PntTwo.Point) Then
-            If ToInteger(PntOne.Point) < ToInteger(PntTwo.Point) Then
+            If GenStrings.ToInteger(PntOne.Point) < GenStrings.ToInteger(PntTwo.Point) Then
                 Return -1
             Else
                 Return 1

@@ -43,9 +43,9 @@ Partial Public Module PntCmdUtils
                                 ' A point that rejects its new number is reported and the loop
                                 ' carries on, so one failure never stops the other points.
                                 Try
-                                    cpt.PointNumber = ToInteger(cpt.PointName)
+                                    cpt.PointNumber = GenStrings.ToInteger(cpt.PointName)
                                 Catch ex As Exception
-                                    EchoString(ActEdt, "DS> Error Setting Number to " & ToInteger(cpt.PointName).ToString, True)
+                                    EchoString(ActEdt, "DS> Error Setting Number to " & GenStrings.ToInteger(cpt.PointName).ToString, True)
                                 End Try
                             End If
                         Next
