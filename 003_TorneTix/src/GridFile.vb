@@ -1030,7 +1030,7 @@ Public Class GridFile
 
             Case ".GRD" ' ERDAS MESH GRID
 
-                FileOpen(1, FilNam, OpenMode.Input)
+                FileOpen(1, FilNam, Microsoft.VisualBasic.OpenMode.Input)
                 Dim FilTag As String = LineInput(1).Trim
                 FileClose(1)
 
@@ -1043,7 +1043,7 @@ Public Class GridFile
 
                         Dim CprVal As String
 
-                        FileOpen(1, FilNam, OpenMode.Input)
+                        FileOpen(1, FilNam, Microsoft.VisualBasic.OpenMode.Input)
                         Dim LinBuf As String = ""
                         Do While Not FileSystem.EOF(1)
                             CprVal = LineInput(1).Trim
@@ -1355,7 +1355,7 @@ Public Class GridFile
 
                     Dim FilCnt As Int32 = FreeFile()
                     Dim HedVal As New GridSupport.GridHeader
-                    FileOpen(FilCnt, FilNam, OpenMode.Binary)
+                    FileOpen(FilCnt, FilNam, Microsoft.VisualBasic.OpenMode.Binary)
 
                     FileGet(FilCnt, HedVal)
 

@@ -295,7 +295,7 @@ Partial Public Class MapShapeMan
                         ' A table whose description contains "NOT FOR EXPORT", in any case, is
                         ' skipped. Keys are stored upper-case.
                         If AcTokEnt.Value.ToUpper.Contains("NOT FOR EXPORT") Then
-                            DoublePair.CheckAdd(AcTokLst, AcTokEnt.Key.ToUpper)
+                            GenStrings.CheckAdd(AcTokLst, AcTokEnt.Key.ToUpper)
                         End If
                     Next
 

@@ -647,7 +647,7 @@ Public Class MeshFile
                         Dim SolCnt As Integer = _TriLst.Count
 
                         Dim FilNum As Integer = FreeFile()
-                        FileOpen(FilNum, FilNam, OpenMode.Binary)
+                        FileOpen(FilNum, FilNam, Microsoft.VisualBasic.OpenMode.Binary)
                         FilePut(FilNum, SolNam)
                         ' The triangle count follows the header as a 4-byte integer.
                         FilePut(FilNum, SolCnt)

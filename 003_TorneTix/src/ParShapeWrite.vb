@@ -193,7 +193,7 @@ Public Class ParShapeWrite
                 ExtOpt.Item(KVP.Key.ToUpper) = StrLst
               Else
                 ' The first value of a key is split on commas. Later values are added whole.
-                ExtOpt.Add(KVP.Key, StringPair.ToList(KVP.Value, ","))
+                ExtOpt.Add(KVP.Key, GenStrings.ToList(KVP.Value, ","))
               End If
             Next
           End If

@@ -28,7 +28,7 @@ Public Class PlcElevLabel
                     ' The selected polylines are switched to Continuous first, so none of them
                     ' still uses a linetype that is about to be erased.
                     Dim Obj As Polyline = Oid.GetObject(OpenMode.ForWrite)
-                    DoublePair.CheckAdd(NamLst, Obj.Elevation.ToString(NumFmt))
+                    GenStrings.CheckAdd(NamLst, Obj.Elevation.ToString(NumFmt))
                     Obj.Linetype = "Continuous"
                     ' Plinegen makes the pattern run across vertices, so short segments still show
                     ' labels.

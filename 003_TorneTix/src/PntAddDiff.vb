@@ -372,7 +372,7 @@ Public Class PntAddDiff
             If Points.GroupMakeTemp() Then
 
                 ' CheckAdd is used so the temporary group name is listed before it is selected.
-                DoublePair.CheckAdd(GrpLst, "TempPointGroup")
+                GenStrings.CheckAdd(GrpLst, "TempPointGroup")
                 GrpLst.Text = "TempPointGroup"
 
             End If

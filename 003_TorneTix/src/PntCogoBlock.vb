@@ -300,7 +300,7 @@ Public Class PntCogoBlock
     Using myTransaction = ActDbs.TransactionManager.StartTransaction()
       If GroupMakeTemp() Then
         ' CheckAdd keeps a repeated temporary group from being listed twice.
-        DoublePair.CheckAdd(GrpLst, "TempPointGroup")
+        GenStrings.CheckAdd(GrpLst, "TempPointGroup")
         ' Selecting the group raises SelectedIndexChanged, which reloads the field grid from the
         ' new group.
         GrpLst.Text = "TempPointGroup"

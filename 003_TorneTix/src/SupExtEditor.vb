@@ -259,6 +259,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function DarkTheme(ByVal CurEdt As Editor) As Boolean
 
         Dim IsDrk As Boolean = False
@@ -290,6 +291,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Decimals(ByVal CurEdt As Editor) As Integer
 
         Decimals = CInt(Application.GetSystemVariable("LUPREC"))
@@ -405,6 +407,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawArrow(ByVal CurEdt As Editor, ByVal MrkPnt As Geometry.Point3d, ByVal ForAzi As Double, ByVal NumPix As Integer)
 
         Dim ArwPnts As New List(Of Geometry.Point3d)
@@ -439,6 +442,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawClear(ByVal CurEdt As Editor)
 
         If MrkCol.Count > 0 Then
@@ -462,6 +466,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawDot(ByVal CurEdt As Editor, ByVal MrkPnt As Geometry.Point3d, ByVal NumPix As Integer)
 
         Dim unt As Double = PixelUnits(NumPix)
@@ -483,6 +488,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawLine(ByVal CurEdt As Editor, ByVal BegPnt As Geometry.Point3d, ByVal EndPnt As Geometry.Point3d, Optional ByVal DrwCol As Integer = 7)
 
         Dim NewLin As New Line(BegPnt, EndPnt)
@@ -644,6 +650,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawTriangle(ByVal CurEdt As Editor, ByVal MrkPnt As Geometry.Point3d, ByVal NumPix As Integer)
 
         Dim unt As Double = PixelUnits(NumPix)
@@ -1246,6 +1253,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function DwgPath(ByVal CurEdt As Editor) As String
 
         DwgPath = CStr(Application.GetSystemVariable("DWGPREFIX"))
@@ -1258,6 +1266,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function DwgFull(ByVal CurEdt As Editor) As String
 
         DwgFull = CStr(Application.GetSystemVariable("DWGPREFIX") & Application.GetSystemVariable("DWGNAME"))
@@ -1274,6 +1283,7 @@ Public Module SupExtEditor
 
 #Region " EditorProperties "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub EchoString(ByVal CurEdt As Editor, ByVal Prompt As String, Optional ByVal EndRet As Boolean = True)
 
         If Application.DocumentManager.Count > 0 Then
@@ -1296,6 +1306,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Extents(ByVal CurEdt As Editor, ByVal OidLst As List(Of ObjectId)) As Extents3d
 
         Dim RetExt As New Extents3d
@@ -1311,6 +1322,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Extents(ByVal CurEdt As Editor) As Extents3d
 
         Extents = SupExtPoint3d.Extents(CurrWindow(ActEdt))
@@ -1468,6 +1480,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub FormHide(ByVal CurEdt As Editor, ByVal FrmObj As System.Windows.Forms.Form, Optional ByVal UseInt As Boolean = False)
 
         FrmObj.Visible = False
@@ -1477,6 +1490,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub FormShow(ByVal CurEdt As Editor, ByVal FrmObj As System.Windows.Forms.Form, Optional ByVal UseInt As Boolean = False)
 
         FrmObj.Visible = True
@@ -1575,6 +1589,7 @@ Public Module SupExtEditor
 
 #Region " Osnaps "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetOsnap(ByVal CurEdt As Editor, ByVal BegPnt As Geometry.Point3d, ByVal SnpStr As String, Optional ByVal ShoErr As Boolean = True) As Geometry.Point3d
 
         Dim SnpPnt As Geometry.Point3d = Nothing
@@ -1783,6 +1798,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub SetCommandHelp(ByVal CurEdt As Editor, Optional ByVal TopStr As String = "")
 
         If TopStr = "" Then TopStr = CType(Application.GetSystemVariable("CMDNAMES"), String)
@@ -1794,6 +1810,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ShowHelp(ByVal CurEdt As Editor, ByVal Topic As String)
 
         ' A topic given as an .htm file name is reduced to its base name before InvokeHelp.
@@ -2150,6 +2167,7 @@ Public Module SupExtEditor
 
 #Region " Progress "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ProgressInit(ByVal CurEdt As Editor, ByVal Prompt As String, ByVal CtrQty As Long)
 
         ' A single module-level meter is shared, so only one progress run can be active.
@@ -2160,12 +2178,14 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ProgressBump(ByVal CurEdt As Editor)
 
         AcdPrg.MeterProgress()
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ProgressStop(ByVal CurEdt As Editor)
 
         AcdPrg.Stop()
@@ -2375,6 +2395,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ShowTextScreen(ByVal CurEdt As Editor)
 
         Internal.Utils.ShowHideTextWindow(True)
@@ -2385,6 +2406,7 @@ Public Module SupExtEditor
 
 #Region " Selections "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub SetSelection(ByVal CurEdt As Editor, ByVal OidLst As List(Of ObjectId))
 
         ' Setting the implied selection and then calling SelectImplied makes the ids the active
@@ -2401,6 +2423,7 @@ Public Module SupExtEditor
 
 #Region " Status Bar "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub SetStatus(ByVal CurEdt As Editor, Optional ByVal StrVal As String = "")
 
         Application.SetSystemVariable("MODEMACRO", StrVal)
@@ -2523,6 +2546,7 @@ Public Module SupExtEditor
 
 #Region " Translate Points "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function TransPaperToModel(ByVal CurEdt As Editor, ByVal PapPnt As Geometry.Point3d) As Geometry.Point3d
 
         Dim WrkPnt As Geometry.Point3d
@@ -2577,6 +2601,7 @@ Public Module SupExtEditor
 
 #Region " Units "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function InsUnits(ByVal CurEdt As Editor) As Integer
 
         InsUnits = CInt(Application.GetSystemVariable("INSUNITS"))

@@ -233,7 +233,7 @@ Public Module PointList
             If SrvPnt.Extended IsNot Nothing Then
                 For Each KvpVal As KeyValuePair(Of String, String) In SrvPnt.Extended
                     Dim FldNam As String = KvpVal.Key
-                    Call DoublePair.CheckAdd(RetLst, FldNam)
+                    Call GenStrings.CheckAdd(RetLst, FldNam)
                 Next
             End If
         Next

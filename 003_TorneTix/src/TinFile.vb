@@ -379,7 +379,7 @@ Public Class TinFile
                         InBin.Close()
                         Dim OldHed As New TinSupport.OldHeader
                         Dim InpFil As Integer = FreeFile()
-                        FileOpen(InpFil, FilNam, OpenMode.Binary)
+                        FileOpen(InpFil, FilNam, Microsoft.VisualBasic.OpenMode.Binary)
                         FileGet(InpFil, OldHed)
                         SetVarsFromHeader(OldHed)
                         If Not HdrOnl Then
@@ -495,7 +495,7 @@ Public Class TinFile
                     Dim PntLst As New List(Of SvyPoint)
                     'Open binary reader
                     Dim InpPnt As Integer = FreeFile()
-                    FileOpen(InpPnt, PntFil, OpenMode.Binary)
+                    FileOpen(InpPnt, PntFil, Microsoft.VisualBasic.OpenMode.Binary)
                     Dim FilStr As String = InputString(InpPnt, 30)
                     'Create temporary variables
                     Dim PntVal As Integer, EasVal As Double, NorVal As Double
@@ -527,7 +527,7 @@ Public Class TinFile
                     Dim SkipVal As Integer = 0
                     Dim SkipDbl As Double
                     Dim TmpFil As Integer = FreeFile()
-                    FileOpen(TmpFil, FilNam, OpenMode.Binary)
+                    FileOpen(TmpFil, FilNam, Microsoft.VisualBasic.OpenMode.Binary)
                     ' VB file positions are 1-based, so 1 is the first byte. A Double and an
                     ' Integer are skipped before the six extent values.
                     Seek(TmpFil, 1)
@@ -624,7 +624,7 @@ Public Class TinFile
                 End If
             Case ".TN3"
                 Dim FltVal As Integer = FreeFile()
-                FileOpen(FltVal, FilNam, OpenMode.Binary, OpenAccess.Read)
+                FileOpen(FltVal, FilNam, Microsoft.VisualBasic.OpenMode.Binary, OpenAccess.Read)
                 Dim HdrStr As String = InputString(FltVal, 256)
                 FileClose(FltVal)
                 If HdrStr.ToUpper.StartsWith("TIN TRIANGLES") Then
