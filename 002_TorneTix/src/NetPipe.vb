@@ -48,7 +48,7 @@ Friend Structure NetPipe
     ''' the name.
     ''' </summary>
     Public Sub New(ByVal NewNam As String)
-        Me = New NetPipe
+        
         PipNam = NewNam
         BegStr = ""
         EndStr = ""

@@ -47,7 +47,7 @@ Friend Structure NetStructure
     ''' Resetting Me first leaves the other strings Nothing, numbers 0 and StrOid Null.
     ''' </summary>
     Public Sub New(ByVal NewNam As String)
-        Me = New NetStructure
+        
         StrNam = NewNam
         StrDes = ""
     End Sub

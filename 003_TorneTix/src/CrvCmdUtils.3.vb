@@ -48,7 +48,7 @@ Partial Public Module CrvCmdUtils
                Dim ArcEnt As Arc = CType(ent, Arc)
 
                begPnt = ArcEnt.StartPoint : Dim cntPnt = ArcEnt.Center : endPnt = ArcEnt.EndPoint
-               midPnt = ArcEnt.MidPoint
+               midPnt = SupExtArc.MidPoint(ArcEnt)
 
             Case "Line"
                Dim LinEnt As Line = CType(ent, Line)

@@ -66,7 +66,7 @@ Partial Public Module CrvCmdUtils
                Dim cenLst As New List(Of Point3d) From {Cen1C, onP1E, onP2E}
                ' Puts the segments in clockwise order about the vertex. End, far and pick points
                ' are swapped as pairs so they stay matched.
-               Dim Clckws As Boolean = Clockwise(cenLst)
+               Dim Clckws As Boolean = SupExtPoint3d.Clockwise(cenLst)
                If Not Clckws Then
                   SwapWith(onP1E, onP2E) : SwapWith(onP1A, onP2A) : SwapWith(onP1N, onP2N)
                End If

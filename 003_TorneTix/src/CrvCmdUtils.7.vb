@@ -50,7 +50,7 @@ Partial Public Module CrvCmdUtils
                      Dim CrvLst As New List(Of Point3d) From {begPnt, endPnt, radPnt}
                      ' Arcs sweep counterclockwise from StartAngle. The turning of begin, end and
                      ' center decides which of the two ends becomes the start.
-                     If Not Clockwise(CrvLst) Then
+                     If Not SupExtPoint3d.Clockwise(CrvLst) Then
                         ArcEnt.StartAngle = AngleMath(radPnt, begPnt)
                         ArcEnt.EndAngle = AngleMath(radPnt, endPnt)
                      Else

@@ -43,7 +43,7 @@ Public Module GenCmdUtils
           Dim Prj As String = ""
           If DNS.GenSystem.ExtContains(CldImportFilters, IO.Path.GetExtension(Fn)) Then
             Using Cld = New CloudFile
-              If Cld.Import(Fn, True) = True Then
+              Cld.Import(Fn, True) : If True Then
                 Ext = Cld.Extents
                 Cnt = Cld.HeaderCount
                 Prj = Cld.ProjectCode

@@ -154,7 +154,7 @@ Public Class GenLtpMan
                     ErrMsg = "No Linetypes Checked"
                 End If
             Else
-                If IsValid(TxtStr.Text.Trim) Then
+                If GenStrings.IsValid(TxtStr.Text.Trim) Then
                     If Not Ltt.Has(TxtStr.Text.Trim) Then
                         Dim NewLtt As LinetypeTableRecord
                         NewLtt = New LinetypeTableRecord()
@@ -194,7 +194,7 @@ Public Class GenLtpMan
             Lock.Commit()
         End Using
         '   Show errors if found
-        If IsValid(ErrMsg) Then
+        If GenStrings.IsValid(ErrMsg) Then
             ' On an error the dialog stays open so the user can change the choice and press OK
             ' again.
             MsgBox(ErrMsg, MsgBoxStyle.Exclamation, Text)
@@ -558,7 +558,7 @@ Public Class GenLtpMan
 
     Private Sub TxtStr_TextChanged(sender As Object, e As EventArgs) Handles TxtStr.TextChanged
         ' When the trimmed text is blank the preview is left as it was.
-        If IsValid(TxtStr.Text.Trim) Then
+        If GenStrings.IsValid(TxtStr.Text.Trim) Then
             ' The text preview is always 14 pt regular, using the selected style name as the font
             ' family.
             PreLbl.Font = New Font(CStr(TxtSty.Text), CInt(14), FontStyle.Regular)
