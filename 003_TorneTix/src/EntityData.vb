@@ -830,7 +830,7 @@ Public Module EntityData
                         Dim OutEnt As Entity = OutOid.GetObject(OpenMode.ForWrite)
                         Dim OutDic = GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent 
                         If OutDic.ContainsKey(OldNam) Then          '| Check if Key is present
-                            Rename(OutDic, OldNam, NewNam)
+                            SupExtDictionary.Rename(OutDic, OldNam, NewNam)
                             SetExtended(OutEnt, OutDic, XdaNam)     '| Set Param values to Ent
                         End If
                     Next

@@ -92,7 +92,7 @@ Public Class NetConvGeom
                 Dim vPnt As Point2d = oldObj.GetPoint2dAt(Ind)
 
                 'Check Add
-                CheckAdd(ptLst, vPnt.To3d)
+                SupExtPoint3d.CheckAdd(ptLst, vPnt.To3d)
 
               Next
 
@@ -157,10 +157,10 @@ Public Class NetConvGeom
         For Each seg As Segment In segLst
 
           'Check that both ends are actually in structure list
-          seg.BegPnt = ptLst(IndexOf(ptLst, seg.BegPnt.To2d))
+          seg.BegPnt = ptLst(SupExtPoint3d.IndexOf(ptLst, seg.BegPnt.To2d))
           ' The ends are swapped for the matching XY vertex from ptLst, so pipe heights come from
           ' the surface and not the polyline's own elevation.
-          seg.EndPnt = ptLst(IndexOf(ptLst, seg.EndPnt.To2d))
+          seg.EndPnt = ptLst(SupExtPoint3d.IndexOf(ptLst, seg.EndPnt.To2d))
 
           'Get Data Dictionary
           Dim datDsc As Dictionary(Of String, String) = DatDic(oldInd(seg.BegInd))
@@ -172,7 +172,7 @@ Public Class NetConvGeom
           If datDsc.ContainsKey(DepLst.Text) Then
             ' A field value replaces the default only when it is valid; otherwise the text box
             ' default stands.
-            If IsValid(datDsc.Item(DepLst.Text)) Then
+            If GenStrings.IsValid(datDsc.Item(DepLst.Text)) Then
               depVal = DotNetSupp.ToDouble(datDsc.Item(DepLst.Text))
             End If
           End If
@@ -182,7 +182,7 @@ Public Class NetConvGeom
 
           'Check Lookup
           If datDsc.ContainsKey(SizLst.Text) Then
-            If IsValid(datDsc.Item(SizLst.Text)) Then
+            If GenStrings.IsValid(datDsc.Item(SizLst.Text)) Then
               sizVal = DotNetSupp.ToDouble(datDsc.Item(SizLst.Text))
             End If
           End If
@@ -383,12 +383,12 @@ Public Class NetConvGeom
         'Populate Sizes
         SizLst.Items.AddRange(fldLst.ToArray)
 
-        If IsValid(depFld) Then
+        If GenStrings.IsValid(depFld) Then
           DepLst.Text = depFld
         End If
 
         'Pipe Size
-        If IsValid(sizFld) Then
+        If GenStrings.IsValid(sizFld) Then
           SizLst.Text = sizFld
         End If
 
