@@ -103,7 +103,7 @@ Module ComPipes
         'Move Parts to top in drawing order
         If StrDic2.Count > 0 AndAlso PipDic2.Count > 0 Then
             Dim BlkRec As BlockTableRecord = ActSpc()
-            MoveToTop(BlkRec, ToList(StrDic2))
+            MoveToTop(BlkRec, SupExtDictionary.ToList(StrDic2))
         End If
 
         Return NetOid
@@ -266,7 +266,7 @@ Module ComPipes
 
                     End If
 
-                    If TypeOf Ent Is Pipe Then CheckAdd(PipIds, Ent.ObjectId)
+                    If TypeOf Ent Is Pipe Then SupExtObjectId.CheckAdd(PipIds, Ent.ObjectId)
 
                 Next
 
@@ -477,7 +477,7 @@ Module ComPipes
 
                     End If
 
-                    If TypeOf Ent Is [Structure] Then CheckAdd(StrIds, Ent.ObjectId)
+                    If TypeOf Ent Is [Structure] Then SupExtObjectId.CheckAdd(StrIds, Ent.ObjectId)
 
                 Next
 
@@ -516,9 +516,9 @@ Module ComPipes
                     End If
 
                     If TypeOf Ent Is Pipe Then
-                        CheckAdd(PrtIds, Ent.ObjectId)
+                        SupExtObjectId.CheckAdd(PrtIds, Ent.ObjectId)
                     ElseIf TypeOf Ent Is [Structure] Then
-                        CheckAdd(PrtIds, Ent.ObjectId)
+                        SupExtObjectId.CheckAdd(PrtIds, Ent.ObjectId)
                     End If
 
                 Next

@@ -137,7 +137,7 @@ Public Class DrwMapGrid
 
     Private Sub SelWin_Click(ByVal sender As Object,
                              ByVal e As System.EventArgs) Handles SelWin.Click
-        ActEdt.FormHide(Me, False)
+        FormHide(ActEdt, Me, False)
         Dim PntRes As PromptPointResult = ActEdt.GetPoint(New PromptPointOptions(vbCrLf & "DS> First Corner: "))
         If PntRes.Status = PromptStatus.OK Then
             Dim CorRes As PromptPointResult = ActEdt.GetCorner(vbCrLf & "DS> Other Corner: ", PntRes.Value)
@@ -148,7 +148,7 @@ Public Class DrwMapGrid
                 If HasWin Then SelLab.Text = String.Format("{0:0.###},{1:0.###} - {2:0.###},{3:0.###}", WinMin.X, WinMin.Y, WinMax.X, WinMax.Y)
             End If
         End If
-        ActEdt.FormShow(Me, False)
+        FormShow(ActEdt, Me, False)
     End Sub
 
     Private Sub ShoHlp_Click(ByVal sender As Object,

@@ -95,12 +95,12 @@ Public Class DrwSlopeLines
     ''' Picks one curve with the dialog hidden; Null when the pick is cancelled.
     ''' </summary>
     Private Function PickCurve(ByVal PrmStr As String) As ObjectId
-        ActEdt.FormHide(Me, False)
+        FormHide(ActEdt, Me, False)
         Dim EntOpt As New PromptEntityOptions(vbCrLf & PrmStr)
         EntOpt.SetRejectMessage(vbCrLf & "DS> Must be a Curve!")
         EntOpt.AddAllowedClass(GetType(Curve), False)
         Dim EntRes As PromptEntityResult = ActEdt.GetEntity(EntOpt)
-        ActEdt.FormShow(Me, False)
+        FormShow(ActEdt, Me, False)
         If EntRes.Status = PromptStatus.OK Then Return EntRes.ObjectId
         Return ObjectId.Null
     End Function

@@ -6,6 +6,7 @@ Imports Autodesk.AutoCAD.Runtime
 
 Imports Autodesk.Civil.DatabaseServices
 Imports DotNetSupp
+Imports Entity = Autodesk.AutoCAD.DatabaseServices.Entity
 
 ''' <summary>
 ''' Utilities for Pipes.

@@ -287,7 +287,7 @@ Public Class PipSetReference
         Handles NetLst.SelectedIndexChanged
 
         If Not IsInit Then
-            If IsValid(NetLst.Text) Then
+            If GenStrings.IsValid(NetLst.Text) Then
 
                 Using TR As Transaction = ActDbs.TransactionManager.StartTransaction
                     OidLst.Clear()
@@ -471,8 +471,8 @@ Public Class PipSetReference
                         SurNam = STR.RefSurfaceName
                     End If
 
-                    CheckAdd(AliNamLst, AliNam)
-                    CheckAdd(SurNamLst, SurNam)
+                    GenStrings.CheckAdd(AliNamLst, AliNam)
+                    GenStrings.CheckAdd(SurNamLst, SurNam)
                 Next
 
             End Using

@@ -100,7 +100,7 @@ Public Class PlcIndexLayer
 
     Private Sub SelPol_Click(ByVal sender As Object,
                              ByVal e As System.EventArgs) Handles SelPol.Click
-        ActEdt.FormHide(Me, False)
+        FormHide(ActEdt, Me, False)
         Dim FilLst As New List(Of TypedValue)
         FilLst.Add(New TypedValue(DxfCode.Start, "LWPOLYLINE"))
         EchoString(ActEdt, "DS> Select Objects ...", True)
@@ -109,7 +109,7 @@ Public Class PlcIndexLayer
             OidLst = New List(Of ObjectId)(PlcRes.Value.GetObjectIds())
             SelLab.Text = "(" & OidLst.Count & ") Objects Selected"
         End If
-        ActEdt.FormShow(Me, False)
+        FormShow(ActEdt, Me, False)
     End Sub
 
     Private Sub ShoHlp_Click(ByVal sender As Object,

@@ -80,7 +80,7 @@ Public Class PlcIntermediate
     Private Sub SelPol_Click(ByVal sender As Object,
                              ByVal e As System.EventArgs) Handles SelPol.Click
         ' The dialog is hidden while the user picks objects in the drawing.
-        ActEdt.FormHide(Me, False)
+        FormHide(ActEdt, Me, False)
         Dim FilLst As New List(Of TypedValue)
         FilLst.Add(New TypedValue(DxfCode.Start, "LWPOLYLINE"))
         EchoString(ActEdt, "DS> Select Objects ...", True)
@@ -89,7 +89,7 @@ Public Class PlcIntermediate
             OidLst = New List(Of ObjectId)(PlcRes.Value.GetObjectIds())
             SelLab.Text = "(" & OidLst.Count & ") Objects Selected"
         End If
-        ActEdt.FormShow(Me, False)
+        FormShow(ActEdt, Me, False)
     End Sub
 
     Private Sub ShoHlp_Click(ByVal sender As Object,
