@@ -601,7 +601,7 @@ Public Class AppCommand
                       .LinPos = CType(XdcDat(3).Value, Int16),
                       .SpcFac = CSng(XdcDat(4).Value),
                       .TxtHgt = CSng(XdcDat(5).Value),
-                      .TxtSty = ObjMix2Oid(XdcDat(6).Value.ToString),
+                      .TxtSty = SupExtObjectId.ObjMix2Oid(XdcDat(6).Value.ToString),
                       .TxtRev = CType(XdcDat(7).Value, Int16),
                       .VerOfs = CType(XdcDat(8).Value, Single)}
 

@@ -42,7 +42,7 @@ Public Class DisOrdByLayer
                         ' the comma-joined string kept in memory.
                         TmpBuf.Add(New TypedValue(1003, TmpVal))
                     Next
-                    XRecordSet(ActDbs, DicNam, TmpKey, TmpBuf)
+                    SupExtDatabase.XRecordSet(ActDbs, DicNam, TmpKey, TmpBuf)
                 End Using
             Next
             ActEdt.EchoString("DS> Storing XRecord Dictionary ... Done.", True)
@@ -174,7 +174,7 @@ Public Class DisOrdByLayer
                 If TmpLst.Count > 0 Then
                     For Each TmpKey As String In TmpLst
                         OrdLst.Items.Add(TmpKey)
-                        Dim TmpBuf As ResultBuffer = XRecordGet(ActDbs, OldTwo, TmpKey)
+                        Dim TmpBuf As ResultBuffer = SupExtDatabase.XRecordGet(ActDbs, OldTwo, TmpKey)
                         If Not TmpBuf Is Nothing Then
                             Dim TmpArr() As TypedValue = TmpBuf.AsArray
                             ' A record is converted only when its first value is "2.0". The values
@@ -410,7 +410,7 @@ Public Class DisOrdByLayer
             Dim ObjLst As List(Of String) = XRecordKeys(ActDbs, DicNam)
             If ObjLst.Count > 0 Then
                 For Each TmpKey As String In ObjLst
-                    Dim TmpBuf As ResultBuffer = XRecordGet(ActDbs, DicNam, TmpKey)
+                    Dim TmpBuf As ResultBuffer = SupExtDatabase.XRecordGet(ActDbs, DicNam, TmpKey)
                     If Not TmpBuf Is Nothing Then
                         OrdLst.Items.Add(TmpKey)
                         Dim TmpStr As String = ""

@@ -141,7 +141,7 @@ Public Class NetConvGeom
         ptLst.Sort(AddressOf Point3dByXY)
 
         'Elevate Points
-        ElevatePoints(ptLst, SurLst.Text)
+        Surfaces.ElevatePoints(ptLst, SurLst.Text)
 
         'Declare New Structures and Pipes
         Dim strNew As New Dictionary(Of String, NetStructure)

@@ -506,7 +506,7 @@ Public Class PlcVolumes
             ' The time key keeps this base surface name apart from those of earlier runs.
             Dim SurNam = "PND[" + DotNetSupp.GenDateTime.DateTimeKey(Nothing) + "]"
             '
-            Dim BasSur = TinSurface.Create(SurNam, SurSty)
+            Dim BasSur = Autodesk.Civil.DatabaseServices.TinSurface.Create(SurNam, SurSty)
             Dim BasTin As Autodesk.Civil.DatabaseServices.TinSurface = BasSur.GetObject(OpenMode.ForWrite)
             Dim ObjOids As New ObjectIdCollection
             For Each PlyEnt In PlyLst
@@ -544,7 +544,7 @@ Public Class PlcVolumes
                 '
                 Dim CtrNam As String = CtrElv.ToString()
                 '
-                Dim CtrSur = TinSurface.Create(CtrNam, SurSty)
+                Dim CtrSur = Autodesk.Civil.DatabaseServices.TinSurface.Create(CtrNam, SurSty)
                 Dim CtrTin As Autodesk.Civil.DatabaseServices.TinSurface = CtrSur.GetObject(OpenMode.ForWrite)
                 ' The comparison surface holds only the current contours, clipped the same way, so
                 ' the volume surface measures between the built-up base and this stage.
