@@ -648,7 +648,7 @@ Public Class AppCommand
                     ' are not used here.
                     If Not TxtBol Then
                         EmptyContents(BtrRec, Nothing)
-                        Dim NewOid As ObjectId = BtrRec.AddMtext(New Point3d, 0, AttachmentPoint.TopLeft, DrwObj.DrwStr)
+                        Dim NewOid As ObjectId = SupExtBlockRec.AddMtext(BtrRec, New Point3d, 0, AttachmentPoint.TopLeft, DrwObj.DrwStr)
                         Dim NewMtx = CType(NewOid.GetObject(OpenMode.ForWrite), MText)
                         NewMtx.TextHeight = DrwObj.TxtHgt
                         NewMtx.TextStyleId = DrwObj.TxtSty

@@ -202,7 +202,7 @@ Public Module PipCmdUtils
 									If prdRes.Status = PromptStatus.OK Then
 										' The grade is entered in percent. For example, 1.5
 										' becomes a slope of 0.015.
-										Dim dblSlp As Double = prdRes.Value.DivideBy(100)
+										Dim dblSlp As Double = GenDouble.DivideBy(prdRes.Value, 100)
 										If Math.Round(dlbPer, 1) < 50 Then
 											pipPrv.SetSlopeHoldStart(dblSlp)
 											bolDon = True
@@ -363,7 +363,7 @@ Public Module PipCmdUtils
 									RegPutValue("C3DTools", "PipSegPrp", "NewSlp", prdRes.Value)
 									RegPutValue("C3DTools", "PipSegPrp", "SlpFix", prrPos.StringResult)
 
-									Dim dblSlp As Double = prdRes.Value.DivideBy(100)
+									Dim dblSlp As Double = GenDouble.DivideBy(prdRes.Value, 100)
 									For Each oidPip In colPipObjIds
 										Dim pipCur As Pipe = oidPip.GetObject(OpenMode.ForWrite)
 										If prrPos.StringResult.StartsWith("B") Then
