@@ -120,9 +120,9 @@ Public Class DrwTxtAlong
                 TxtFrm.TxtSty.SelectedIndex = 0
             End If
             TxtFrm.TxtStr.Text = RegGetValue("C3DTools", ObjKey, "TxtStr", "")
-            TxtFrm.TxtHgt.Value = CDec(RegGetValue("C3DTools", ObjKey, "TxtHgt", 2.0))
-            TxtFrm.SpcFac.Value = CDec(RegGetValue("C3DTools", ObjKey, "SpcFac", 0.05))
-            TxtFrm.VerOfs.Value = CDec(RegGetValue("C3DTools", ObjKey, "VerOfs", 0.5))
+            TxtFrm.TxtHgt.Value = CDec(RegGetValue("C3DTools", ObjKey, "TxtHgt", CDbl(TxtFrm.TxtHgt.Value)))
+            TxtFrm.SpcFac.Value = CDec(RegGetValue("C3DTools", ObjKey, "SpcFac", CDbl(TxtFrm.SpcFac.Value)))
+            TxtFrm.VerOfs.Value = CDec(RegGetValue("C3DTools", ObjKey, "VerOfs", CDbl(TxtFrm.VerOfs.Value)))
             TxtFrm.LinPos.SelectedIndex = CInt(RegGetValue("C3DTools", ObjKey, "LinPos", 0))
             TxtFrm.TxtRev.Checked = CBool(RegGetValue("C3DTools", ObjKey, "TxtRev", False))
 
