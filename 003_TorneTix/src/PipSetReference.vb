@@ -471,8 +471,8 @@ Public Class PipSetReference
                         SurNam = STR.RefSurfaceName
                     End If
 
-                    DoublePair.CheckAdd(AliNamLst, AliNam)
-                    DoublePair.CheckAdd(SurNamLst, SurNam)
+                    GenStrings.CheckAdd(AliNamLst, AliNam)
+                    GenStrings.CheckAdd(SurNamLst, SurNam)
                 Next
 
             End Using

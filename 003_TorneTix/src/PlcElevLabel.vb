@@ -22,13 +22,13 @@ Public Class PlcElevLabel
             ' Linetype names are the elevations formatted with this pattern. With 2 decimals the
             ' pattern is "0.00", so 123.456 becomes "123.46". Two polylines at the same rounded
             ' elevation share one name.
-            Dim NumFmt As String = IIf(NumDec.Text = "0", "0", "0." & StrDup(ToInteger(NumDec.Text), "0"))
+            Dim NumFmt As String = IIf(NumDec.Text = "0", "0", "0." & StrDup(GenStrings.ToInteger(NumDec.Text), "0"))
             Using Trans As Transaction = ActDbs.TransactionManager.StartTransaction
                 For Each Oid As ObjectId In OidLst
                     ' The selected polylines are switched to Continuous first, so none of them
                     ' still uses a linetype that is about to be erased.
                     Dim Obj As Polyline = Oid.GetObject(OpenMode.ForWrite)
-                    DoublePair.CheckAdd(NamLst, Obj.Elevation.ToString(NumFmt))
+                    GenStrings.CheckAdd(NamLst, Obj.Elevation.ToString(NumFmt))
                     Obj.Linetype = "Continuous"
                     ' Plinegen makes the pattern run across vertices, so short segments still show
                     ' labels.
