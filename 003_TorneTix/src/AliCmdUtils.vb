@@ -213,7 +213,7 @@ Friend Module AliCmdUtils
                         Dim CrvObj As Entity = CType(EntOid.GetObject(OpenMode.ForWrite), Entity)
 
                         ' The alignment goes on the source curve's layer.
-                        Dim AliOid As ObjectId = Alignment.Create(CivDoc, AliNam, "", CrvObj.Layer, AliSty, LblSty)
+                        Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(CivDoc, AliNam, "", CrvObj.Layer, AliSty, LblSty)
                         Dim NewAli As Alignment = CType(AliOid.GetObject(OpenMode.ForWrite), Alignment)
 
                         Dim CrvCrv As Curve = CType(EntOid.GetObject(OpenMode.ForRead), Curve)
@@ -341,7 +341,7 @@ Friend Module AliCmdUtils
 
                             LabMvd += 1
                         Catch Err As System.Exception
-                            SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Unable to recreate label at (" & SupExtPoint2d.ToStringXY(StaOfs.Location, "0.00") & ")", True)
+                            SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Unable to recreate label at (" & SupExtPoint2d.ToStringXY(SupExtPoint3d.To2D(StaOfs.Location), "0.00") & ")", True)
                         End Try
                     ElseIf TypeOf (LabEnt) Is AlignmentTangentLabel Then
                         Dim TanLab As AlignmentTangentLabel = CType(LabEnt, AlignmentTangentLabel)

@@ -20,7 +20,7 @@ Public Class AliProperties
     Private ObjKey As String = "AliSetPrp"
 
     Private Sub Accept_Click(sender As Object, e As EventArgs) Handles Accept.Click
-        If IsValid(AliNam.Text) = True Then
+        If GenStrings.IsValid(AliNam.Text) = True Then
             Dim TmpOid As ObjectId = AliInf.HorOid
 
             Using PreTrs = ActDbs.TransactionManager.StartTransaction
@@ -30,12 +30,12 @@ Public Class AliProperties
                 ' *** Check Name ***
                 Dim TmpMsg As String = ""
 
-                Dim TmpAliNam As List(Of String) = GetList()
+                Dim TmpAliNam As List(Of String) = Alignments.GetList()
 
-                If AliInf.ValAli = False And TorneTix.DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then
+                If AliInf.ValAli = False And DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then
                     TmpMsg = "Name Already Exists"
                 ElseIf AliInf.ValAli = True Then
-                    If AliInf.AliNam.ToUpper <> AliNam.Text.ToUpper And TorneTix.DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then TmpMsg = "Name Already Exists"
+                    If AliInf.AliNam.ToUpper <> AliNam.Text.ToUpper And DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then TmpMsg = "Name Already Exists"
                 End If
 
                 If TmpMsg = "" Then

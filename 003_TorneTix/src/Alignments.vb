@@ -301,8 +301,8 @@ Module Alignments
 						RetFil.WriteLine(StrDup(8, " ") & "</Line>")
 					Else
 						' The arc is built from 2D points, so Z is dropped.
-						Using ArcVal As CircularArc3d = CircularArcBy.ChordBulge(To3D(To2D(CurPts)), To3D(To2D(NxtPts)), CurBlg, ArcDirFromBulge(CurBlg))
-							RetFil.WriteLine(StrDup(8, " ") & "<Curve rot='" & IIf(Clockwise(ArcVal), "cw", "ccw") & "' radius='" & ArcVal.Radius.ToString & "' crvType='arc'>")
+						Using ArcVal As CircularArc3d = CircularArcBy.ChordBulge(To3D(SupExtPoint3d.To2D(CurPts)), To3D(SupExtPoint3d.To2D(NxtPts)), CurBlg, ArcDirFromBulge(CurBlg))
+							RetFil.WriteLine(StrDup(8, " ") & "<Curve rot='" & IIf(ExtCircularArc.Clockwise(ArcVal), "cw", "ccw") & "' radius='" & ArcVal.Radius.ToString & "' crvType='arc'>")
 							RetFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPts.Y.ToString("F8") & " " & CurPts.X.ToString("F8") & "</Start>")
 							RetFil.WriteLine(StrDup(10, " ") & "<Center>" & ArcVal.Center.Y.ToString("F8") & " " & ArcVal.Center.X.ToString("F8") & "</Center>")
 							RetFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPts.Y.ToString("F8") & " " & NxtPts.X.ToString("F8") & "</End>")

@@ -135,7 +135,7 @@ Module ProCmdUtils
                         Dim oSsr2 As PromptSelectionResult = ActEdt.SelectAll(oSsf2)
                         If oSsr2.Status = PromptStatus.OK Then
                           Dim oPrfVew As ProfileView = oSsr2.Value.GetObjectIds()(0).GetObject(OpenMode.ForRead)
-                          If Encloses(oPrfVew.GeometricExtents, oPln.GeometricExtents, False) Then
+                          If SupExtExtents3d.Encloses(oPrfVew.GeometricExtents, oPln.GeometricExtents, False) Then
                             For i As Integer = 0 To oPln.NumberOfVertices - 1
                               Dim oPt2d As Point2d = oPln.GetPoint2dAt(i)
                               Dim dStn As Double = Double.MinValue
@@ -197,7 +197,7 @@ Module ProCmdUtils
                               ' The four lines trace the view's station and elevation range as a
                               ' closed rectangle.
                               If sAddExt = "Yes" Then
-                                If IsValid(oExtMin) Then
+                                If SupExtExtents3d.IsValid(oExtMin) Then
                                   Dim oLin As New Line(New Point3d(oExtMin.MinPoint.X, oExtMin.MinPoint.Y, 0.0), New Point3d(oExtMin.MinPoint.X, oExtMin.MaxPoint.Y, 0.0))
                                   oBlkTbr.AppendEntity(oLin)
                                   oNewTrs.AddNewlyCreatedDBObject(oLin, True)
@@ -220,7 +220,7 @@ Module ProCmdUtils
                             ElseIf sFilTyp = "dWg" Then
                               ' Zooming to the extents first makes the saved drawing open showing
                               ' all of the exported geometry.
-                              ZoomExtents(oNewDbs)
+                              SupExtDatabase.ZoomExtents(oNewDbs)
                               oNewDbs.SaveAs(oDlg.FileName, DwgVersEnum(sDwgVer))
                             End If
                         End Select
@@ -290,7 +290,7 @@ Module ProCmdUtils
           oPoly.SetDatabaseDefaults()
           For i As Integer = 0 To oVtxLst.Count - 1
             ' Vertex3d bulges are never set above, so every segment is straight.
-            oPoly.AddVertexAt(i, To2D(oVtxLst(i).Point), oVtxLst(i).Bulge, 0.0, 0.0)
+            oPoly.AddVertexAt(i, SupExtPoint3d.To2D(oVtxLst(i).Point), oVtxLst(i).Bulge, 0.0, 0.0)
           Next
           oBlkTbr.AppendEntity(oPoly)
           oTrs.AddNewlyCreatedDBObject(oPoly, True)

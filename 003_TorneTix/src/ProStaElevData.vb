@@ -43,16 +43,16 @@ Public Class ProStaElevData
                         Dim Docm As CivilDocument = CivilApplication.ActiveDocument
                         Dim AliOid As ObjectId = LayerAdd(ActDbs, AliLay.Text, -1)
 
-                        Dim AliIoD As ObjectId = Alignment.Create(Docm, AliNam.Text, "", AliLay.Text, AliSty.Text, AliSet.Text)
+                        Dim AliIoD As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(Docm, AliNam.Text, "", AliLay.Text, AliSty.Text, AliSet.Text)
                         Dim AliCiv As Alignment = AliIoD.GetObject(ForWrite)
 
                         Dim SelCrv As Curve = SelOid.GetObject(ForRead)
-                        Dim AliVrt As List(Of Vertex3d) = GetData(SelCrv)
+                        Dim AliVrt As List(Of Vertex3d) = GenFigures.GetData(SelCrv)
                         Dim AliMds As List(Of Point3d) = MidPoints(SelCrv)
 
                         ' A closed figure repeats its first vertex at the end, so the loop below
                         ' also builds the closing segment.
-                        If IsClosed(SelCrv) Then
+                        If SupExtEntity.IsClosed(SelCrv) Then
                             AliVrt.Add(AliVrt.Item(0))
                         End If
 
@@ -353,11 +353,11 @@ Public Class ProStaElevData
     End Sub
 
     Private Sub TbrCpy_Click(sender As Object, e As EventArgs) Handles TbrCpy.Click
-        SendToClipboard(ProGrd)
+        SupExtDataGrid.SendToClipboard(ProGrd)
     End Sub
 
     Private Sub TbrExl_Click(sender As Object, e As EventArgs) Handles TbrExl.Click
-        SendToExcel(ProGrd, False)
+        SupExtDataGrid.SendToExcel(ProGrd, False)
     End Sub
 
     Private Sub TbrExp_Click(sender As Object, e As EventArgs) Handles TbrExp.Click
@@ -398,7 +398,7 @@ Public Class ProStaElevData
     End Sub
 
     Private Sub TbrPrt_Click(sender As Object, e As EventArgs) Handles TbrPrt.Click
-        SendToBrowser(ProGrd)
+        SupExtDataGrid.SendToBrowser(ProGrd)
     End Sub
 
     Private Sub TbrSav_Click(sender As Object, e As EventArgs) Handles TbrSav.Click
@@ -425,7 +425,7 @@ Public Class ProStaElevData
     End Sub
 
     Private Sub TbrWrd_Click(sender As Object, e As EventArgs) Handles TbrWrd.Click
-        SendToWord(ProGrd, False)
+        SupExtDataGrid.SendToWord(ProGrd, False)
     End Sub
 
 #End Region

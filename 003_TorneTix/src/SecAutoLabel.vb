@@ -39,7 +39,7 @@ Public Class SecAutoLabel
         Using tr As Transaction = ActDbs.TransactionManager.StartTransaction
             AliInf = Alignments.GetInfo(AliLst.Text)
             If AliInf.HorOid.IsValid Then
-                CenBeg.Text = Format(AliInf.BegSta, AliStaFmt)
+                CenBeg.Text = Format(AliInf.BegSta, MapDefault.AliStaFmt)
 
                 If HasAppId(ActDbs, SecTag) Then
                     Dim tvCol As New List(Of TypedValue)
@@ -90,7 +90,7 @@ Public Class SecAutoLabel
                                     Dim MinLvl As Double = Double.MinValue
                                     Dim MaxLvl As Double = Double.MinValue
 
-                                    For Each Pt3D As Point3d In Crv.Points
+                                    For Each Pt3D As Point3d In SupExtCurve.Points(Crv)
                                         Dim Sta, Off As Double
                                         ' StationOffset takes Y before X.
                                         If Alignments.StationOffset(AliInf.HorOid, Pt3D.Y, Pt3D.X, Sta, Off) Then

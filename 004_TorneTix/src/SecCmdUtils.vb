@@ -1022,8 +1022,8 @@ Module SecCmdUtils
                                 End If
                                 Dim oid As ObjectId = CivilApplication.ActiveDocument.Styles.SurfaceStyles("Border Only")
 
-                                Dim tin1 As ObjectId = TinSurface.Create(objLyr, oid)
-                                Dim ts1 As TinSurface = tin1.GetObject(OpenMode.ForWrite)
+                                Dim tin1 As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(objLyr, oid)
+                                Dim ts1 As Autodesk.Civil.DatabaseServices.TinSurface = tin1.GetObject(OpenMode.ForWrite)
                                 ' The boundary ring clips the TIN to the sections, with a
                                 ' mid-ordinate distance of 1.0 and non-destructive breaklines.
                                 ts1.Description = "Created with AlreMex HEC-RAS Import"
