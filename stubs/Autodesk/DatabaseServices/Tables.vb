@@ -46,6 +46,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ExtendedDataScale = 1042
         ExtendedDataInteger16 = 1070
         ExtendedDataInteger32 = 1071
+        LayoutName = 410
+        ''' <summary>A string argument of a command list handed to the command line (the host's RTSTR).</summary>
+        LispFunction = 5005
     End Enum
 
     Public Structure TypedValue
@@ -82,12 +85,24 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Vals.GetEnumerator()
         End Function
+        ''' <summary>A handle to this buffer for code that passes it on as a pointer; FromUnmanagedObject gives it back.</summary>
+        Public ReadOnly Property UnmanagedObject As IntPtr
+            Get
+                If Not Pinned.IsAllocated Then Pinned = System.Runtime.InteropServices.GCHandle.Alloc(Me)
+                Return System.Runtime.InteropServices.GCHandle.ToIntPtr(Pinned)
+            End Get
+        End Property
+        Private Pinned As System.Runtime.InteropServices.GCHandle
+        Friend Shared Function FromUnmanagedObject(ByVal Ptr As IntPtr) As ResultBuffer
+            Return CType(System.Runtime.InteropServices.GCHandle.FromIntPtr(Ptr).Target, ResultBuffer)
+        End Function
         Public Sub Dispose() Implements IDisposable.Dispose
+            If Pinned.IsAllocated Then Pinned.Free()
         End Sub
     End Class
 
     ''' <summary>An owner of named records, kept in insertion order.</summary>
-    Public MustInherit Class SymbolTable
+    Partial Public MustInherit Class SymbolTable
         Inherits DBObject
         Implements IEnumerable(Of ObjectId)
         Friend Records As New StateList(Of SymbolTableRecord)
@@ -100,7 +115,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Function Find(ByVal Name As String) As SymbolTableRecord
             Return Records.FirstOrDefault(Function(R) Not R.IsErased AndAlso String.Equals(R.Name, Name, StringComparison.OrdinalIgnoreCase))
         End Function
-        Default Public ReadOnly Property Record(ByVal Name As String) As ObjectId
+        Default Public ReadOnly Property Item(ByVal Name As String) As ObjectId
             Get
                 Dim R As SymbolTableRecord = Find(Name)
                 If R Is Nothing Then Throw New Runtime.Exception(ErrorStatus.KeyNotFound, Name)
@@ -132,12 +147,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Name As String = ""
     End Class
 
-    Public Class BlockTable
+    Partial Public Class BlockTable
         Inherits SymbolTable
     End Class
 
     ''' <summary>A block definition: the entities it owns, in the order they were appended.</summary>
-    Public Class BlockTableRecord
+    Partial Public Class BlockTableRecord
         Inherits SymbolTableRecord
         Implements IEnumerable(Of ObjectId)
         Public Const ModelSpace As String = "*Model_Space"
@@ -173,11 +188,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
     End Class
 
-    Public Class LayerTable
+    Partial Public Class LayerTable
         Inherits SymbolTable
     End Class
 
-    Public Class LayerTableRecord
+    Partial Public Class LayerTableRecord
         Inherits SymbolTableRecord
         Public Property IsFrozen As Boolean
         Public Property IsOff As Boolean
@@ -186,21 +201,21 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Description As String = ""
     End Class
 
-    Public Class TextStyleTable
+    Partial Public Class TextStyleTable
         Inherits SymbolTable
     End Class
 
-    Public Class TextStyleTableRecord
+    Partial Public Class TextStyleTableRecord
         Inherits SymbolTableRecord
         Public Property FileName As String = "txt"
         Public Property TextSize As Double
     End Class
 
-    Public Class LinetypeTable
+    Partial Public Class LinetypeTable
         Inherits SymbolTable
     End Class
 
-    Public Class LinetypeTableRecord
+    Partial Public Class LinetypeTableRecord
         Inherits SymbolTableRecord
         Public Property AsciiDescription As String = ""
         Public Property Comments As String = ""
@@ -224,7 +239,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Structure
 
     ''' <summary>Named objects; keys are case-insensitive.</summary>
-    Public Class DBDictionary
+    Partial Public Class DBDictionary
         Inherits DBObject
         Implements IEnumerable(Of DBDictionaryEntry)
         Friend Keys As New StateList(Of String)
