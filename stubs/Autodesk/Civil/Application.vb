@@ -79,7 +79,7 @@ Namespace Autodesk.Civil.ApplicationServices
         End Property
 
         Public Function GetSurfaceIds() As ObjectIdCollection
-            Return CivilEntity.IdsOf(Of Surface)(Db)
+            Return CivilEntity.IdsOf(Of DatabaseServices.Surface)(Db)
         End Function
         Public Function GetAlignmentIds() As ObjectIdCollection
             Return CivilEntity.IdsOf(Of Alignment)(Db)
