@@ -46,6 +46,7 @@ Namespace Autodesk.Aec.PropertyData.DatabaseServices
 
     ''' <summary>One property of a property set definition.</summary>
     Public Class PropertyDefinition
+        Implements IDisposable
         Public Property Name As String = ""
         Public Property Description As String = ""
         Public Property DataType As Autodesk.Aec.PropertyData.DataType = Autodesk.Aec.PropertyData.DataType.Text
@@ -58,6 +59,8 @@ Namespace Autodesk.Aec.PropertyData.DatabaseServices
         Public Sub SetToStandard(ByVal Db As Database)
         End Sub
         Public Sub SubSetDatabaseDefaults(ByVal Db As Database)
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 

@@ -206,7 +206,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>An alignment: its fixed lines and arcs in order, stationed from StartingStation.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_ALIGNMENT")>
     Public Class Alignment
-        Inherits Entity
+        Inherits CivilEntity
         Friend Pieces As New StateList(Of AlignmentPiece)
         Public Property SiteId As ObjectId
         Public Property ReferencePointStation As Double
@@ -484,7 +484,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A profile: its PVIs (station, elevation) with straight grades between them.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_PROFILE")>
     Public Class Profile
-        Inherits Entity
+        Inherits CivilEntity
         Friend PviList As New StateList(Of Point2d)
         Public Property AlignmentId As ObjectId
         Friend Sub New()
@@ -565,7 +565,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A profile view: a graph of the alignment's stations (x) and elevations (y) placed at its location.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_PROFILE_VIEW")>
     Public Class ProfileView
-        Inherits Entity
+        Inherits CivilEntity
         Public Property AlignmentId As ObjectId
         Public Property Location As Point3d
         Public Property ElevationMin As Double
@@ -609,7 +609,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A pipe network part drawn in a profile view.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_GRAPH_PROFILE_NETWORK_PART")>
     Public Class ProfileViewPart
-        Inherits Entity
+        Inherits CivilEntity
         Public Property ModelPartId As ObjectId
         Public Property ProfileViewId As ObjectId
         Friend Corners As New StateList(Of Point3d)
@@ -666,14 +666,14 @@ Namespace Autodesk.Civil.DatabaseServices
             Return A.Database.AddObject(G, A)
         End Function
         Public Function GetSampleLineIds() As ObjectIdCollection
-            Return Entity.IdsOf(Of SampleLine)(Db, Function(S) S.GroupId = ObjectId)
+            Return CivilEntity.IdsOf(Of SampleLine)(Db, Function(S) S.GroupId = ObjectId)
         End Function
     End Class
 
     ''' <summary>A sample line across an alignment: its vertices, its station where it crosses the alignment.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_SAMPLE_LINE")>
     Public Class SampleLine
-        Inherits Entity
+        Inherits CivilEntity
         Friend Pts As New StateList(Of Point3d)
         Public Property GroupId As ObjectId
         Public Property Number As Integer
@@ -771,7 +771,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A section of a surface along a sample line: points of (offset, elevation).</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_SECTION")>
     Public Class Section
-        Inherits Entity
+        Inherits CivilEntity
         Public Property SampleLineId As ObjectId
         Public Property SourceId As ObjectId
         Friend Pts As New StateList(Of Point3d)
@@ -787,7 +787,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A section view: offsets (x) and elevations (y) placed at its location (its lower left corner).</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_SECTION_VIEW")>
     Public Class SectionView
-        Inherits Entity
+        Inherits CivilEntity
         Public Property SampleLineId As ObjectId
         Public Property Location As Point3d
         Public Property ElevationMin As Double

@@ -1,7 +1,6 @@
 ' Stand-in for the host's .NET API (Autodesk.Civil.ApplicationServices): the Civil application and the Civil view of a drawing.
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.Civil.DatabaseServices
-Imports CivilEntity = Autodesk.Civil.DatabaseServices.Entity
 
 Namespace Autodesk.Civil.ApplicationServices
 

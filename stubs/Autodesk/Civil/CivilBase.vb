@@ -6,7 +6,7 @@ Imports AcDb = Autodesk.AutoCAD.DatabaseServices
 Namespace Autodesk.Civil.DatabaseServices
 
     ''' <summary>Base of the Civil entities: a curve of the host (as in the host), with a name, a description and a style.</summary>
-    Public MustInherit Class Entity
+    Public MustInherit Class CivilEntity
         Inherits AcDb.Curve
 
         Public Property Name As String = ""
@@ -68,7 +68,7 @@ Namespace Autodesk.Civil.DatabaseServices
 
     ''' <summary>A Civil entity that lives in a site (feature lines, parcels).</summary>
     Public MustInherit Class Feature
-        Inherits Entity
+        Inherits CivilEntity
         Public Property SiteId As ObjectId
     End Class
 

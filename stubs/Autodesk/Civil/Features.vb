@@ -167,9 +167,9 @@ Namespace Autodesk.Civil.DatabaseServices
             End If
             Bulges.RemoveAt(K)
         End Sub
-        Public Sub SetPointElevation(ByVal Point As Point3d, ByVal Elevation As Double)
-            Dim K As Integer = IndexAt(Point)
-            Pts(K) = New Point3d(Pts(K).X, Pts(K).Y, Elevation)
+        ''' <summary>Sets the elevation of the point at Index (all points counted).</summary>
+        Public Sub SetPointElevation(ByVal Index As Integer, ByVal Elevation As Double)
+            Pts(Index) = New Point3d(Pts(Index).X, Pts(Index).Y, Elevation)
         End Sub
 
         Public Overrides ReadOnly Property BaseCurve As AcDb.Curve
@@ -217,13 +217,13 @@ Namespace Autodesk.Civil.DatabaseServices
             End Get
         End Property
         Public Function GetParcelIds() As ObjectIdCollection
-            Return Entity.IdsOf(Of Parcel)(Db, Function(P) P.SiteId = ObjectId)
+            Return CivilEntity.IdsOf(Of Parcel)(Db, Function(P) P.SiteId = ObjectId)
         End Function
         Public Function GetFeatureLineIds() As ObjectIdCollection
-            Return Entity.IdsOf(Of FeatureLine)(Db, Function(F) F.SiteId = ObjectId)
+            Return CivilEntity.IdsOf(Of FeatureLine)(Db, Function(F) F.SiteId = ObjectId)
         End Function
         Public Function GetAlignmentIds() As ObjectIdCollection
-            Return Entity.IdsOf(Of Alignment)(Db, Function(A) A.SiteId = ObjectId)
+            Return CivilEntity.IdsOf(Of Alignment)(Db, Function(A) A.SiteId = ObjectId)
         End Function
     End Class
 
@@ -267,7 +267,7 @@ Namespace Autodesk.Civil.DatabaseServices
             End Get
         End Property
         ''' <summary>The centroid of the boundary polygon (arcs by their chords).</summary>
-        Public ReadOnly Property Centroid As Point2d
+        Public ReadOnly Property Centroid As Point3d
             Get
                 Dim A As Double = 0, Cx As Double = 0, Cy As Double = 0
                 For I As Integer = 0 To Pts.Count - 1
@@ -275,15 +275,14 @@ Namespace Autodesk.Civil.DatabaseServices
                     Dim Cr As Double = P.X * Q.Y - Q.X * P.Y
                     A += Cr : Cx += (P.X + Q.X) * Cr : Cy += (P.Y + Q.Y) * Cr
                 Next
-                If Math.Abs(A) < 1.0E-300 Then Return Pts(0)
-                Return New Point2d(Cx / (3 * A), Cy / (3 * A))
+                If Math.Abs(A) < 1.0E-300 Then Return New Point3d(Pts(0).X, Pts(0).Y, 0)
+                Return New Point3d(Cx / (3 * A), Cy / (3 * A), 0)
             End Get
         End Property
         Public ReadOnly Property AreaSelectionLabelLocation As Point3d
             Get
                 If LabelAt.HasValue Then Return LabelAt.Value
-                Dim C As Point2d = Centroid
-                Return New Point3d(C.X, C.Y, 0)
+                Return Centroid
             End Get
         End Property
         Public ReadOnly Property AreaLocation As Point3d
@@ -305,7 +304,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     Public Class ParcelSegment
-        Inherits Entity
+        Inherits CivilEntity
         Friend A As Point2d, B As Point2d, Bulge As Double
         Friend Sub New()
         End Sub
@@ -326,7 +325,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A parcel segment table (a drawing table of segments).</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_PARCEL_SEGMENT_TABLE")>
     Public Class ParcelSegmentTable
-        Inherits Entity
+        Inherits CivilEntity
         Friend Sub New()
         End Sub
     End Class
@@ -334,7 +333,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A catchment area: its boundary, discharge point and hydrology values.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_CATCHMENT")>
     Public Class Catchment
-        Inherits Entity
+        Inherits CivilEntity
         Friend Boundary As New StateList(Of Point3d)
         Public Property DischargePoint As Point3d
         Public Property ImperviousArea As Double
@@ -393,7 +392,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A view frame of a plan production set: its outline.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_VIEW_FRAME")>
     Public Class ViewFrame
-        Inherits Entity
+        Inherits CivilEntity
         Friend Outline As New StateList(Of Point3d)
         Friend Sub New()
         End Sub
@@ -408,22 +407,22 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     Public Class Assembly
-        Inherits Entity
+        Inherits CivilEntity
         Friend Sub New()
         End Sub
     End Class
     Public Class Subassembly
-        Inherits Entity
+        Inherits CivilEntity
         Friend Sub New()
         End Sub
     End Class
     Public Class Corridor
-        Inherits Entity
+        Inherits CivilEntity
         Friend Sub New()
         End Sub
     End Class
     Public Class Intersection
-        Inherits Entity
+        Inherits CivilEntity
         Friend Sub New()
         End Sub
     End Class

@@ -22,7 +22,7 @@ Namespace Autodesk.Civil.DatabaseServices
 
     ''' <summary>A label: what it labels, where its anchor is, where its text sits, its style and text overrides.</summary>
     Public MustInherit Class Label
-        Inherits Entity
+        Inherits CivilEntity
         Public Property FeatureId As ObjectId
         Friend Anchor As Point3d
         Friend TextAt As Point3d?
@@ -101,6 +101,9 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim S As Surface = CType(SurfaceId.Target, Surface)
             Dim L As New SurfaceElevationLabel() With {.FeatureId = SurfaceId, .Anchor = New Point3d(Location.X, Location.Y, S.FindElevationAtXY(Location.X, Location.Y))}
             Return Place(L, S.Database, ObjectId.Null, Labels(S.Database).SurfaceLabelStyles.SpotElevationLabelStyles)
+        End Function
+        Public Shared Function Create(ByVal SurfaceId As ObjectId, ByVal Location As Point3d) As ObjectId
+            Return Create(SurfaceId, New Point2d(Location.X, Location.Y))
         End Function
         Public Shared Function Create(ByVal SurfaceId As ObjectId, ByVal Location As Point2d, ByVal StyleId As ObjectId, ByVal MarkerStyleId As ObjectId) As ObjectId
             Dim Id As ObjectId = Create(SurfaceId, Location)
@@ -217,9 +220,9 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim L As New StationOffsetLabel() With {.FeatureId = AlignmentId, .Anchor = New Point3d(Location.X, Location.Y, 0), .AnchorMarkerStyleId = MarkerStyleId}
             Return Place(L, AlignmentId.Database, StyleId, Labels(AlignmentId.Database).AlignmentLabelStyles.StationOffsetLabelStyles)
         End Function
-        Public ReadOnly Property Location As Point3d
+        Public ReadOnly Property Location As Point2d
             Get
-                Return Anchor
+                Return New Point2d(Anchor.X, Anchor.Y)
             End Get
         End Property
         ''' <summary>The station and offset of the anchor on the alignment.</summary>

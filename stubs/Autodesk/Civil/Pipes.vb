@@ -50,7 +50,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A pipe network: the owner of its pipes and structures.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_NETWORK")>
     Public Class Network
-        Inherits Entity
+        Inherits CivilEntity
         Friend Sub New()
         End Sub
         Public Shared Function Create(ByVal Doc As CivilDocument, ByRef Name As String) As ObjectId
@@ -90,7 +90,7 @@ Namespace Autodesk.Civil.DatabaseServices
 
     ''' <summary>Stand-in's own: what pipes and structures share (network, part, references).</summary>
     Public MustInherit Class Part
-        Inherits Entity
+        Inherits CivilEntity
         Public Property NetworkId As ObjectId
         Public Property PartFamilyId As ObjectId
         Public Property PartSizeId As ObjectId

@@ -8,7 +8,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A COGO point: number, name, coordinates, raw description and user-defined property values.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_COGO_POINT")>
     Public Class CogoPoint
-        Inherits Entity
+        Inherits CivilEntity
 
         Friend Number As UInteger
         Public Property PointName As String = ""
@@ -216,7 +216,7 @@ Namespace Autodesk.Civil.DatabaseServices
                     If K.ApplyFixedScaleFactor Then P.ScaleXY = K.FixedScaleFactor
                 End If
             End If
-            Return Entity.AddToModel(Db, P)
+            Return CivilEntity.AddToModel(Db, P)
         End Function
         Public Sub Remove(ByVal Id As ObjectId)
             CType(Id.Target, CogoPoint).Erase()
@@ -496,6 +496,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Enum
 
     Public MustInherit Class AttributeTypeInfo
+        Implements IDisposable
         Public Property Name As String
         Public Property Description As String = ""
         Public Property UseDefaultValue As Boolean
@@ -503,6 +504,8 @@ Namespace Autodesk.Civil.DatabaseServices
         Friend MustOverride ReadOnly Property DefaultObject As Object
         Protected Sub New(ByVal Name As String)
             Me.Name = Name
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
     Public Class AttributeTypeInfoString

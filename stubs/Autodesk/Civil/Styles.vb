@@ -66,8 +66,8 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
     End Class
 
     Public Class ContourStyle
-        Public Property MinorInterval As Double = 1
-        Public Property MajorInterval As Double = 5
+        Public Property MinorContourInterval As Double = 1
+        Public Property MajorContourInterval As Double = 5
     End Class
 
     Public Class DisplayStyle
@@ -101,8 +101,16 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Public Property Name As String = ""
         Public Property Contents As String = ""
     End Class
+    Public Class LabelStyleLabelProperties
+        Public ReadOnly Property DisplayMode As New Autodesk.Civil.Settings.[Property](Of LabelDisplayModeType)(LabelDisplayModeType.Tag)
+        Public ReadOnly Property Visibility As New Autodesk.Civil.Settings.[Property](Of Boolean)(True)
+    End Class
+    Public Class LabelStyleProperties
+        Public ReadOnly Property Label As New LabelStyleLabelProperties()
+    End Class
     Public Class LabelStyle
         Inherits StyleBase
+        Public ReadOnly Property Properties As New LabelStyleProperties()
         Friend Components As New StateList(Of LabelStyleTextComponent)
         ''' <summary>Stand-in's own: the style's text components (a new style has one, "Label Text").</summary>
         Friend Function TextComponents() As List(Of LabelStyleTextComponent)

@@ -70,10 +70,15 @@ Namespace Autodesk.Civil.DatabaseServices
 
     Public Class SurfaceOperationCollection
         Implements IEnumerable(Of SurfaceOperation)
-        Private ReadOnly Items As List(Of SurfaceOperation)
-        Friend Sub New(ByVal Items As IEnumerable(Of SurfaceOperation))
-            Me.Items = Items.ToList()
+        Private ReadOnly Surf As Surface
+        Friend Sub New(ByVal Surf As Surface)
+            Me.Surf = Surf
         End Sub
+        Private ReadOnly Property Items As List(Of SurfaceOperation)
+            Get
+                Return Surf.OperationList
+            End Get
+        End Property
         Public ReadOnly Property Count As Integer
             Get
                 Return Items.Count
@@ -84,6 +89,12 @@ Namespace Autodesk.Civil.DatabaseServices
                 Return Items(Index)
             End Get
         End Property
+        ''' <summary>Takes the operation out of the definition (with the data it brought) and rebuilds.</summary>
+        Public Sub RemoveAt(ByVal Index As Integer)
+            Dim Op As SurfaceOperation = Items(Index)
+            Dim Def As New SurfaceDefinitionPoints(Surf)
+            Def.RemoveOp(Op)
+        End Sub
         Public Function GetEnumerator() As IEnumerator(Of SurfaceOperation) Implements IEnumerable(Of SurfaceOperation).GetEnumerator
             Return Items.GetEnumerator()
         End Function
@@ -113,7 +124,9 @@ Namespace Autodesk.Civil.DatabaseServices
             End Get
         End Property
         Public Sub RemoveAt(ByVal Index As Integer)
-            Dim Op As SurfaceOperation = Ops()(Index)
+            RemoveOp(Ops()(Index))
+        End Sub
+        Friend Sub RemoveOp(ByVal Op As SurfaceOperation)
             Surf.OperationList.Remove(Op)
             If Op.Boundary IsNot Nothing Then Surf.Boundaries.Remove(Op.Boundary)
             If Op.Breakline IsNot Nothing Then Surf.Breaklines.Remove(Op.Breakline)
@@ -158,7 +171,7 @@ Namespace Autodesk.Civil.DatabaseServices
         Friend Overrides Function Mine(ByVal Op As SurfaceOperation) As Boolean
             Return TypeOf Op Is SurfaceOperationAddBoundary
         End Function
-        Public Shadows ReadOnly Property Item(ByVal Index As Integer) As SurfaceOperationAddBoundary
+        Default Public Shadows ReadOnly Property Item(ByVal Index As Integer) As SurfaceOperationAddBoundary
             Get
                 Return CType(MyBase.Item(Index), SurfaceOperationAddBoundary)
             End Get
@@ -187,7 +200,7 @@ Namespace Autodesk.Civil.DatabaseServices
         Friend Overrides Function Mine(ByVal Op As SurfaceOperation) As Boolean
             Return TypeOf Op Is SurfaceOperationAddBreakline
         End Function
-        Public Shadows ReadOnly Property Item(ByVal Index As Integer) As SurfaceOperationAddBreakline
+        Default Public Shadows ReadOnly Property Item(ByVal Index As Integer) As SurfaceOperationAddBreakline
             Get
                 Return CType(MyBase.Item(Index), SurfaceOperationAddBreakline)
             End Get

@@ -8,7 +8,7 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>A surface: its points, the triangles over them, and its definition (boundaries, breaklines, operations) as data.</summary>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_SURFACE")>
     Public MustInherit Class Surface
-        Inherits Entity
+        Inherits CivilEntity
 
         Friend Pts As New StateList(Of Point3d)
         Friend Tris As New StateList(Of Integer())
@@ -182,7 +182,7 @@ Namespace Autodesk.Civil.DatabaseServices
         End Property
         Public ReadOnly Property Operations As SurfaceOperationCollection
             Get
-                Return New SurfaceOperationCollection(OperationList)
+                Return New SurfaceOperationCollection(Me)
             End Get
         End Property
 
@@ -299,7 +299,7 @@ Namespace Autodesk.Civil.DatabaseServices
         Private Function ContourIntervals() As Double()
             Dim St As Styles.SurfaceStyle = TryCast(StyleId.Target, Styles.SurfaceStyle)
             If St Is Nothing Then Return New Double() {1, 5}
-            Return New Double() {St.ContourStyle.MinorInterval, St.ContourStyle.MajorInterval}
+            Return New Double() {St.ContourStyle.MinorContourInterval, St.ContourStyle.MajorContourInterval}
         End Function
 
         ''' <summary>Stand-in's own: the contour at Z as chains of points.</summary>
@@ -434,9 +434,9 @@ Namespace Autodesk.Civil.DatabaseServices
                 Return New TinSurfaceVertexCollection(Me, Enumerable.Range(0, Pts.Count))
             End Get
         End Property
-        Public Function GetVerticesInsideBorder(ByVal Border As Point3dCollection) As TinSurfaceVertexCollection
+        Public Function GetVerticesInsideBorder(ByVal Border As Point3dCollection) As TinSurfaceVertex()
             Dim Poly As Point3d() = Border.Cast(Of Point3d)().ToArray()
-            Return New TinSurfaceVertexCollection(Me, Enumerable.Range(0, Pts.Count).Where(Function(I) Delaunay.Inside(Poly, Pts(I).X, Pts(I).Y)))
+            Return Enumerable.Range(0, Pts.Count).Where(Function(I) Delaunay.Inside(Poly, Pts(I).X, Pts(I).Y)).Select(Function(I) New TinSurfaceVertex(Me, I)).ToArray()
         End Function
 
         Public Function AddVertex(ByVal Location As Point3d) As TinSurfaceVertex

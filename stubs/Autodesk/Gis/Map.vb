@@ -82,6 +82,7 @@ End Namespace
 Namespace Autodesk.Gis.Map.ObjectData
 
     Public Class FieldDefinition
+        Implements IDisposable
         Public Property Name As String = ""
         Public Property Description As String = ""
         Public Property Type As Constants.DataType
@@ -90,6 +91,8 @@ Namespace Autodesk.Gis.Map.ObjectData
         Public Shared Function Create(ByVal Name As String, ByVal Description As String, ByVal Type As Constants.DataType) As FieldDefinition
             Return New FieldDefinition() With {.Name = Name, .Description = Description, .Type = Type}
         End Function
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class FieldDefinitions
@@ -170,7 +173,7 @@ Namespace Autodesk.Gis.Map.ObjectData
 
     ''' <summary>The records of one object in one table; RemoveRecord takes out the one the enumeration stands on.</summary>
     Public Class Records
-        Implements IEnumerable(Of Record)
+        Implements IEnumerable(Of Record), IDisposable
         Private ReadOnly Owner As Table
         Private ReadOnly Items As List(Of Record)
         Private Current As Integer = -1
@@ -182,6 +185,8 @@ Namespace Autodesk.Gis.Map.ObjectData
                 Return Items.Count
             End Get
         End Property
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
         Public Sub RemoveRecord()
             Dim I As Integer = Math.Max(0, Current)
             If I >= Items.Count Then Throw New InvalidOperationException("no record to remove")
@@ -225,6 +230,7 @@ Namespace Autodesk.Gis.Map.ObjectData
 
     ''' <summary>An object data table: its fields and the records attached to objects.</summary>
     Public Class Table
+        Implements IDisposable
         Public Property Name As String = ""
         Public Property Description As String = ""
         Friend Fields As FieldDefinitions
@@ -236,6 +242,8 @@ Namespace Autodesk.Gis.Map.ObjectData
                 Return Fields
             End Get
         End Property
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
         Public Sub InitRecord(ByVal Rec As Record)
             Rec.Values.Clear()
             For Each F As FieldDefinition In Fields
