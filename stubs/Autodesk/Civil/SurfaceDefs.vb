@@ -401,6 +401,18 @@ Namespace Autodesk.Civil.DatabaseServices
             Return If(K >= 0, CellZ(K), CType(Nothing, Double?))
         End Function
 
+        Public Shared Function Create(ByVal Db As Database, ByVal Name As String, ByVal SpacingX As Double, ByVal SpacingY As Double, ByVal Orientation As Double) As ObjectId
+            Return AddToModel(Db, New GridSurface() With {.Name = Name, .Sx = SpacingX, .Sy = SpacingY, .Ori = Orientation})
+        End Function
+
+        Public Sub DeletePoints(ByVal Locations As IEnumerable(Of GridLocation))
+            For Each L As GridLocation In Locations
+                Dim K As Integer = Keys.FindIndex(Function(C) C(0) = L.RowIndex AndAlso C(1) = L.ColumnIndex)
+                If K >= 0 Then Keys.RemoveAt(K) : CellZ.RemoveAt(K)
+            Next
+            Build()
+        End Sub
+
         Public Sub AddPoint(ByVal Location As GridLocation, ByVal Elevation As Double)
             SetZ(Location.RowIndex, Location.ColumnIndex, Elevation)
             Build()

@@ -439,6 +439,13 @@ Namespace Autodesk.Civil.DatabaseServices
             Return Enumerable.Range(0, Pts.Count).Where(Function(I) Delaunay.Inside(Poly, Pts(I).X, Pts(I).Y)).Select(Function(I) New TinSurfaceVertex(Me, I)).ToArray()
         End Function
 
+        Public Function FindTriangleAtXY(ByVal X As Double, ByVal Y As Double) As TinSurfaceTriangle
+            Dim W As Double() = Nothing
+            Dim K As Integer = Locate(X, Y, W)
+            If K < 0 Then Throw New PointNotOnEntityException("the point is outside the surface")
+            Return New TinSurfaceTriangle(Me, Tris(K))
+        End Function
+
         Public Function AddVertex(ByVal Location As Point3d) As TinSurfaceVertex
             AddPointData(Location)
             Build()
