@@ -544,7 +544,7 @@ Module DrwCmdUtils
 
                                     End Using
                                 End Using
-                                Dim aTinSrf As New TinSurface
+                                Dim aTinSrf As New SurfaceModel.TinSurface
                                 aTinSrf.SetPoints(aPntExt)
                                 aTinSrf.Build(False)
                                 ' This one-element array holds the single contour elevation, 0.

@@ -7,6 +7,7 @@ Imports Autodesk.AutoCAD.Runtime
 Imports System.Math
 Imports DotNetSupp
 Imports TinSupport
+Namespace SurfaceModel
 ''' <summary>
 ''' This is a regular elevation grid. Node (r, c) lies at _ExtBox.MinPoint plus (c × _CelWid, r ×
 ''' _CelHgt), and its elevation is _ElvDat(r, c), with row 0 on the south edge. Nodes holding
@@ -2392,3 +2393,4 @@ Public Class GridSurface
     End Function
 
 End Class
+End Namespace

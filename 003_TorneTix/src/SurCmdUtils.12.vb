@@ -387,7 +387,7 @@ Partial Public Module SurCmdUtils
                                         '
                                         Surfaces.Activate(surExt.SurNam)
                                         Dim ssrTris As List(Of Triangle) = Surfaces.GetTriangles(surExt.SurNam)
-                                        Dim gsaOut As New GridSurface(DotNetSupp.GenDateTime.DateTimeKey(Nothing), newExts, intervalResults.Value)
+                                        Dim gsaOut As New SurfaceModel.GridSurface(DotNetSupp.GenDateTime.DateTimeKey(Nothing), newExts, intervalResults.Value)
                                         ' Every surface triangle is passed to the grid. The grid
                                         ' itself is limited to the picked extents.
                                         For Each ssrTri As Triangle In ssrTris

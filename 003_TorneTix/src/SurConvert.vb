@@ -35,7 +35,7 @@ Public Class SurConvert
                                 StaLbl.Text = "Reading the specified grid file into memory."
                                 ' Lets the status label repaint before the blocking load starts.
                                 GenSystem.DoEvents()
-                                Dim SurGrd As New GridSurface
+                                Dim SurGrd As New SurfaceModel.GridSurface
                                 SurGrd.LoadFile(SrcFil.Text)
                                 Select Case TarFmt
                                     Case "GRD"
@@ -45,7 +45,7 @@ Public Class SurConvert
                                     Case "TIN"
                                         StaLbl.Text = "Converting the grid to a triangulation."
                                         GenSystem.DoEvents()
-                                        Dim MyTin As New TinSurface
+                                        Dim MyTin As New SurfaceModel.TinSurface
                                         MyTin.ConvertGrid(SurGrd)
                                         StaLbl.Text = "Writing the data to the export file."
                                         GenSystem.DoEvents()
@@ -63,7 +63,7 @@ Public Class SurConvert
                             Case "TIN"
                                 StaLbl.Text = "Reading the specified triangulation file into memory."
                                 GenSystem.DoEvents()
-                                Dim MyTin As New TinSurface
+                                Dim MyTin As New SurfaceModel.TinSurface
                                 MyTin.LoadFile(SrcFil.Text)
                                 Select Case TarFmt
                                     Case "GRD"
@@ -71,7 +71,7 @@ Public Class SurConvert
                                         GenSystem.DoEvents()
                                         ' The new grid covers the triangulation extents at SurSiz
                                         ' spacing.
-                                        Dim SurGrd As New GridSurface(GenDateTime.DateTimeKey(Nothing), MyTin.Extents, SurSiz)
+                                        Dim SurGrd As New SurfaceModel.GridSurface(GenDateTime.DateTimeKey(Nothing), MyTin.Extents, SurSiz)
                                         SurGrd.ApplyTriangulation(MyTin)
                                         StaLbl.Text = "Writing the data to the export file."
                                         GenSystem.DoEvents()
@@ -121,24 +121,24 @@ Public Class SurConvert
                             Dim SrcFmt As String = SurImpType(InpFmt)
                             Select Case SrcFmt
                                 Case "GRD"
-                                    Dim SurGrd As New GridSurface
+                                    Dim SurGrd As New SurfaceModel.GridSurface
                                     SurGrd.LoadFile(SrcPth)
                                     Select Case TarTyp
                                         Case "GRD"
                                             SurGrd.SaveFile(TarPth, GrdOpt)
                                         Case "TIN"
-                                            Dim MyTin As New TinSurface
+                                            Dim MyTin As New SurfaceModel.TinSurface
                                             MyTin.ConvertGrid(SurGrd)
                                             MyTin.SaveFile(TarPth, TinOpt)
                                             MyTin = Nothing
                                     End Select
                                     SurGrd = Nothing
                                 Case "TIN"
-                                    Dim MyTin As New TinSurface
+                                    Dim MyTin As New SurfaceModel.TinSurface
                                     MyTin.LoadFile(SrcPth)
                                     Select Case TarTyp
                                         Case "GRD"
-                                            Dim SurGrd As New GridSurface(GenDateTime.DateTimeKey(Nothing), MyTin.Extents, SurSiz)
+                                            Dim SurGrd As New SurfaceModel.GridSurface(GenDateTime.DateTimeKey(Nothing), MyTin.Extents, SurSiz)
                                             SurGrd.ApplyTriangulation(MyTin)
                                             SurGrd.SaveFile(TarPth, GrdOpt)
                                         Case "TIN"

@@ -103,7 +103,7 @@ Public Module SurLidarUtils
 
                             Dim triList1 As New List(Of Triangle)
 
-                            Dim tinIt As New TinSurface
+                            Dim tinIt As New SurfaceModel.TinSurface
                             tinIt.SetPoints(ptsList)
                             tinIt.Build(True)
                             ' The minimum length from the first prompt is passed straight to

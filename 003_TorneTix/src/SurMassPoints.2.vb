@@ -361,7 +361,7 @@ Partial Public Class SurMassPoints
                             BR.Close()
                         End Using
 
-                        Dim NewSur As New TinSurface
+                        Dim NewSur As New SurfaceModel.TinSurface
                         NewSur.SetPoints(NewPts)
                         NewSur.Build(True)
 
@@ -378,7 +378,7 @@ Partial Public Class SurMassPoints
                         ElseIf OutFmt = "GRD" Then
                             ' The grid covers the triangulated surface's extents at the cell
                             ' size from GrdSiz.
-                            Dim NewGrd As New GridSurface(GenDateTime.DateTimeKey(Nothing), New Extents3d(NewSur.Extents.MinPoint, NewSur.Extents.MaxPoint), CDbl(GrdSiz.Value))
+                            Dim NewGrd As New SurfaceModel.GridSurface(GenDateTime.DateTimeKey(Nothing), New Extents3d(NewSur.Extents.MinPoint, NewSur.Extents.MaxPoint), CDbl(GrdSiz.Value))
                             NewGrd.PrjCod = Project.DwgCodeGet()
                             NewGrd.ApplyTriangulation(NewSur)
                             NewGrd.SaveFile(ExtFil.Text, FilOpt)
@@ -413,7 +413,7 @@ Partial Public Class SurMassPoints
                         BR.Close()
                     End Using
 
-                    Dim NewSur As New TinSurface
+                    Dim NewSur As New SurfaceModel.TinSurface
                     NewSur.SetPoints(NewPts)
                     NewSur.Build(True)
 
@@ -424,7 +424,7 @@ Partial Public Class SurMassPoints
                         NewSur.ApplyBoundaries(BndSet)
                     End If
 
-                    Dim NewGrd As New GridSurface(GenDateTime.DateTimeKey(Nothing), New Extents3d(NewSur.Extents.MinPoint, NewSur.Extents.MaxPoint), CDbl(GrdSiz.Value))
+                    Dim NewGrd As New SurfaceModel.GridSurface(GenDateTime.DateTimeKey(Nothing), New Extents3d(NewSur.Extents.MinPoint, NewSur.Extents.MaxPoint), CDbl(GrdSiz.Value))
                     NewGrd.ApplyTriangulation(NewSur)
                     ' The grid is written to a temporary ASCII grid file for
                     ' Surfaces.ImportGrid to read, and removed after the import commits.

@@ -43,12 +43,12 @@ Public Class SurVolumes
                     BasId = Autodesk.Civil.DatabaseServices.TinSurface.Create(GenDateTime.DateTimeKey(Nothing), bSty)
                     GenSystem.DoEvents()
                     If ImportType(Me.BasFil.Text) = "TIN" Then
-                        Dim TmpSur As New TinSurface
+                        Dim TmpSur As New SurfaceModel.TinSurface
                         TmpSur.LoadFile(Me.BasFil.Text)
                         BasPts.AddRange(TmpSur.Points)
                     ElseIf ImportType(Me.BasFil.Text) = "GRD" Then
-                        Dim TmpTin As New TinSurface
-                        Dim TmpGrd As New GridSurface
+                        Dim TmpTin As New SurfaceModel.TinSurface
+                        Dim TmpGrd As New SurfaceModel.GridSurface
                         TmpGrd.LoadFile(Me.BasFil.Text)
                         ' A grid file is converted to a temporary TIN so that its points can be
                         ' taken in the same way as a TIN file.
@@ -107,12 +107,12 @@ Public Class SurVolumes
                     CmpId = Autodesk.Civil.DatabaseServices.TinSurface.Create(GenDateTime.DateTimeKey(Nothing), bSty)
                     GenSystem.DoEvents()
                     If ImportType(Me.CmpFil.Text) = "TIN" Then
-                        Dim TmpSur As New TinSurface
+                        Dim TmpSur As New SurfaceModel.TinSurface
                         TmpSur.LoadFile(Me.CmpFil.Text)
                         CmpPts.AddRange(TmpSur.Points)
                     ElseIf ImportType(Me.CmpFil.Text) = "GRD" Then
-                        Dim TmpTin As New TinSurface
-                        Dim TmpGrd As New GridSurface
+                        Dim TmpTin As New SurfaceModel.TinSurface
+                        Dim TmpGrd As New SurfaceModel.GridSurface
                         TmpGrd.LoadFile(Me.CmpFil.Text)
                         TmpTin.ConvertGrid(TmpGrd)
                         CmpPts.AddRange(TmpTin.Points)

@@ -3,6 +3,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 
+Namespace SurfaceModel
 Public Class TinSurface
 
     Private _CurNam As String = "" ' Name of the Surface being Worked On
@@ -1881,3 +1882,4 @@ Public Class TinSurface
 
     End Sub
 End Class
+End Namespace
