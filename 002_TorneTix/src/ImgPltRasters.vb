@@ -99,8 +99,8 @@ Public Class ImgPltRasters
                                 PrcGrd.Item("ResCol", RwIdx).Value = "Plot File Complete"
 
                                 'write the world file data
-                                Dim PntMin As AcGe.Point3d = ActEdt.TransPaperToModel(SupExtPoint2d.To3D(PltExt2d.MinPoint))
-                                Dim PntMax As AcGe.Point3d = ActEdt.TransPaperToModel(SupExtPoint2d.To3D(PltExt2d.MaxPoint))
+                                Dim PntMin As AcGe.Point3d = SupExtEditor.TransPaperToModel(ActEdt, SupExtPoint2d.To3D(PltExt2d.MinPoint))
+                                Dim PntMax As AcGe.Point3d = SupExtEditor.TransPaperToModel(ActEdt, SupExtPoint2d.To3D(PltExt2d.MaxPoint))
                                 Dim MdlWid As Double = PntMax.X - PntMin.X
                                 Dim MdlHgt As Double = PntMax.Y - PntMin.Y
                                 ' Ground units per pixel, for example 1700 model units over 3400
@@ -143,7 +143,7 @@ Public Class ImgPltRasters
                 AcTrn.Commit()
             End Using
             ' The report includes the Results column filled in for each plotted sheet.
-            If OutRep.Checked Then SendToBrowser(PrcGrd)
+            If OutRep.Checked Then SupExtDataGrid.SendToBrowser(PrcGrd)
             Me.Close()
         Else
             MsgBox("Nothing to Process", vbOKOnly + vbExclamation, Me.Text)
@@ -171,7 +171,7 @@ Public Class ImgPltRasters
         OutRep.Checked = CBool(RegGetValue("C3DTools", ObjKey, "OutRep", True))
         PPiLst.Text = RegGetValue("C3DTools", ObjKey, "PpiLst", "200")
 
-        OutFol.Text = ActEdt.DwgPath
+        OutFol.Text = DwgPath(ActEdt)
         PrcGrd.SuspendLayout()
         Using AcTrn As AcDb.Transaction = ActDbs.TransactionManager.StartTransaction()
             Dim LyoDic As Dictionary(Of String, AcDb.ObjectId) = LayoutDictionary(ActDbs)
@@ -264,13 +264,13 @@ Public Class ImgPltRasters
         Next
     End Sub
     Private Sub TbrCpy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrCpy.Click
-        SendToClipboard(PrcGrd)
+        SupExtDataGrid.SendToClipboard(PrcGrd)
     End Sub
     Private Sub TbrExl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrExl.Click
-        SendToExcel(PrcGrd, True)
+        SupExtDataGrid.SendToExcel(PrcGrd, True)
     End Sub
     Private Sub TbrPrt_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrBro.Click
-        SendToBrowser(PrcGrd)
+        SupExtDataGrid.SendToBrowser(PrcGrd)
     End Sub
     Private Sub TbrSav_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrSav.Click
         SendToFile(PrcGrd)
@@ -279,7 +279,7 @@ Public Class ImgPltRasters
         SendToTable(PrcGrd)
     End Sub
     Private Sub TbrWrd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TbrWrd.Click
-        SendToWord(PrcGrd, True)
+        SupExtDataGrid.SendToWord(PrcGrd, True)
     End Sub
 
 #End Region

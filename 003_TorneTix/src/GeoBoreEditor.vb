@@ -213,9 +213,9 @@ Public Class GeoBoreEditor
                     MoveTo(CurHob, InsPnt)
                 Else 'Must Create A New Collar Block
                     Dim BlkNam As String = MapDefault.GeoBorBlk
-                    Dim BlkRec As BlockTableRecord = ActDbs.BlockRecByName(BlkNam, OpenMode.ForRead)
-                    CurHob = BorBtr.AddInsert(BlkRec, InsPnt, MapDefault.GeoBorScl, 0, Nothing)
-                    CurHob.LayerId = ActDbs.LayerAdd("BorLay", -1)
+                    Dim BlkRec As BlockTableRecord = SupExtDatabase.BlockRecByName(ActDbs, BlkNam, OpenMode.ForRead)
+                    CurHob = SupExtBlockRec.AddInsert(BorBtr, BlkRec, InsPnt, MapDefault.GeoBorScl, 0, Nothing)
+                    CurHob.LayerId = SupExtDatabase.LayerAdd(ActDbs, "BorLay", -1)
                     PrcOid = CurHob.ObjectId
                 End If
 
@@ -249,7 +249,7 @@ Public Class GeoBoreEditor
                 Next
                 CurHob.SetAttributes(AtrLst)
 
-                CurHob.XdataSet(ModTyp.ToArray, ModVal.ToArray)
+                SupExtEntity.XdataSet(CurHob, ModTyp.ToArray, ModVal.ToArray)
 
                 'Set Equipment Data Into Extension Dictionary
                 Dim BorGrd As New DataTable
@@ -269,7 +269,7 @@ Public Class GeoBoreEditor
     End Sub
 
     Private Sub ClpCpy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClpCpy.Click
-        Copy(BorGrd)
+        SupExtDataGrid.Copy(BorGrd)
     End Sub
 
     Private Sub ClpCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClpCut.Click

@@ -35,7 +35,7 @@ Public Class GeoBoreImport
         Using Tx As Transaction = ActDbs.TransactionManager.StartTransaction
 
             Dim BorBtr As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
-            Dim BlkRec As BlockTableRecord = ActDbs.BlockRecByName(MapDefault.GeoBorBlk, OpenMode.ForRead)
+            Dim BlkRec As BlockTableRecord = SupExtDatabase.BlockRecByName(ActDbs, MapDefault.GeoBorBlk, OpenMode.ForRead)
             ' Holes already in the drawing, by name (without case).
             Dim CorDic As Dictionary(Of String, ObjectId) = GeoBoreSupport.CoresInDrawing()
             Dim CorKey As New Dictionary(Of String, ObjectId)(StringComparer.OrdinalIgnoreCase)
@@ -67,8 +67,8 @@ Public Class GeoBoreImport
                             SkpCnt += 1
                         End If
                     Else
-                        CurHob = BorBtr.AddInsert(BlkRec, InsPnt, MapDefault.GeoBorScl, 0, Nothing)
-                        CurHob.LayerId = ActDbs.LayerAdd(ImpLay.Text, -1)
+                        CurHob = SupExtBlockRec.AddInsert(BorBtr, BlkRec, InsPnt, MapDefault.GeoBorScl, 0, Nothing)
+                        CurHob.LayerId = SupExtDatabase.LayerAdd(ActDbs, ImpLay.Text, -1)
                         CorKey(BorNam) = CurHob.ObjectId
                         ImpCnt += 1
                     End If
@@ -90,8 +90,8 @@ Public Class GeoBoreImport
                                 AtrLst(HdrKvp.Key.ToUpper) = HdrKvp.Value
                             End If
                         Next
-                        CurHob.SetAttributes(AtrLst)
-                        CurHob.XdataSet(ModTyp.ToArray, ModVal.ToArray)
+                        SupExtBlockRef.SetAttributes(CurHob, AtrLst)
+                        SupExtEntity.XdataSet(CurHob, ModTyp.ToArray, ModVal.ToArray)
                         HolDat.TableName = "BoreHole"
                         GeoBoreSupport.SetBoreData(CurHob.ObjectId, HolDat)
                     End If

@@ -208,8 +208,8 @@ Module GeoBoreSupport
         CoreBlockCheck = False
         Using AcTrn As Transaction = ActDbs.TransactionManager.StartTransaction
             'check if block is defined
-            If Not BlockList(ActDbs, False, False).Contains(GeoBorBlk) Then
-                Dim BlkOid As ObjectId = BlockAdd(ActDbs, GeoBorBlk)
+            If Not BlockList(ActDbs, False, False).Contains(MapDefault.GeoBorBlk) Then
+                Dim BlkOid As ObjectId = BlockAdd(ActDbs, MapDefault.GeoBorBlk)
                 Dim BlkObj As BlockTableRecord = CType(BlkOid.GetObject(OpenMode.ForWrite), BlockTableRecord)
                 Dim VecLis As New List(Of String)
                 VecLis.Add("PO,0,0.0,0.0")
@@ -368,7 +368,7 @@ Module GeoBoreSupport
                 ' after the first pass has decided which columns exist.
                 Seek(LodStr, RecAdr)
                 Dim ColStr As String = "Code¦Description¦Thick¦Depth¦Elevation¦Strata¦Comment"
-                If IsValid(QteLay) Then ColStr &= "¦QualType"
+                If GenStrings.IsValid(QteLay) Then ColStr &= "¦QualType"
                 If HdrMoi > 0.0 Then ColStr &= "¦Moisture"
                 If HdrAsh > 0.0 Then ColStr &= "¦Ash"
                 If HdrSul > 0.0 Then ColStr &= "¦Sulfur"

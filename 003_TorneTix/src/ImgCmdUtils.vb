@@ -228,7 +228,7 @@ Public Module ImgCmdUtils
 
                         Dim ImgDef As RasterImageDef = ImageLoad(ActDbs, ImgFil)
                         Dim ImgIns As RasterImage = AddImage(BlkRef, ImgDef, Nothing, 1.0#)
-                        Dim ImgAng As Double = ImgDef.Size.Angle.ToDegrees
+                        Dim ImgAng As Double = GenDouble.ToDegrees(ImgDef.Size.Angle)
 
                         ' EXIF orientations 6, 3 and 8 are rotated upright. Mirrored orientations
                         ' are left as stored.
@@ -314,7 +314,7 @@ Public Module ImgCmdUtils
                         ' search path.
                         If File.Exists(ImgFpt) = False Then
                             Dim AbsFpt As String = FindInPath(ActEdt, Path.GetFileName(ImgFpt), True)
-                            If IsValid(AbsFpt) Then ImgFpt = AbsFpt
+                            If GenStrings.IsValid(AbsFpt) Then ImgFpt = AbsFpt
                         End If
                         If File.Exists(ImgFpt) Then
                             Dim InsPnt As Point3d = BlgRef.Position
@@ -476,7 +476,7 @@ Public Module ImgCmdUtils
                                     ObjTrx.Commit()
                                 End Using
 
-                                ZoomExtents(ObjDwg)
+                                SupExtDatabase.ZoomExtents(ObjDwg)
                                 ObjDwg.SaveAs(DwgFil, DwgVersion.Current)
                             End Using
 
@@ -630,7 +630,7 @@ Public Module ImgCmdUtils
                                 Dim PlyObj As Polyline = AddLwPolyline(BlkRec, RefPts, Nothing)
                                 PlyObj.Closed = True : PlyObj.ColorIndex = 1
                                 Dim ImgNam As String = System.IO.Path.GetFileNameWithoutExtension(ImgFil)
-                                AddMtext(BlkRec, Centroid(RefPts, SupExtPoint3d.CentroidMethod.Standard), 0.0#, AttachmentPoint.MiddleCenter, ImgNam)
+                                AddMtext(BlkRec, SupExtPoint3d.Centroid(RefPts, SupExtPoint3d.CentroidMethod.Standard), 0.0#, AttachmentPoint.MiddleCenter, ImgNam)
                                 ImgCnt += 1
                             Else
                                 EchoString(ActEdt, "DS> [" + Path.GetFileNameWithoutExtension(ImgFil) + "] Unable to determine world extents !!!", True)

@@ -53,7 +53,7 @@ Public Class ImgSymbols
             End If
 
             Dim SpcRec As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
-            Dim BlkRec As BlockTableRecord = ActDbs.BlockRecByName(SymBlk.Text, OpenMode.ForRead)
+            Dim BlkRec As BlockTableRecord = SupExtDatabase.BlockRecByName(ActDbs, SymBlk.Text, OpenMode.ForRead)
             Dim LayOid As ObjectId = SupExtDatabase.LayerAdd(ActDbs, SymLay.Text, -1)
 
             For Each ImgFil As String In ImgLst.Items
@@ -66,9 +66,9 @@ Public Class ImgSymbols
                     Dim RotAng As Double = 0.0
                     If SymRot.Checked Then
                         Dim HdgDeg As Double = ImageDirection(ImgFil)
-                        If Not Double.IsNaN(HdgDeg) Then RotAng = GenAngles.Azimuth2Math(HdgDeg)
+                        If Not Double.IsNaN(HdgDeg) Then RotAng = GenMath.Azimuth2Math(HdgDeg)
                     End If
-                    Dim SymRef As BlockReference = SpcRec.AddInsert(BlkRec, InsPnt, SymScl, RotAng, Nothing)
+                    Dim SymRef As BlockReference = SupExtBlockRec.AddInsert(SpcRec, BlkRec, InsPnt, SymScl, RotAng, Nothing)
                     SymRef.LayerId = LayOid
                     Dim HypLnk As New HyperLink
                     HypLnk.Name = ImgFil

@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MapPublish
     Inherits System.Windows.Forms.Form
 

@@ -119,11 +119,11 @@ Partial Public Class MapPublish
     End Sub
 
     Private Sub KmlBro_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles KmlBro.Click
-        SendToBrowser(KmlGrd)
+        SupExtDataGrid.SendToBrowser(KmlGrd)
     End Sub
 
     Private Sub KmlExl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles KmlExl.Click
-        SendToExcel(KmlGrd, False)
+        SupExtDataGrid.SendToExcel(KmlGrd, False)
     End Sub
 
     Private Sub KmlImg_Click(sender As Object, e As EventArgs) Handles KmlImg.Click
@@ -219,7 +219,7 @@ Partial Public Class MapPublish
     End Sub
 
     Private Sub KmlWrd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles KmlWrd.Click
-        SendToWord(KmlGrd, False)
+        SupExtDataGrid.SendToWord(KmlGrd, False)
     End Sub
 
     Private Sub LayAllNonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles LayAll.Click, LayNon.Click

@@ -227,7 +227,7 @@ Partial Public Class MapPublish
             ResStr.AppendLine(StrDup(4, vbTab) + "<name>" + EntNam + "</name>")
             ResStr.AppendLine(StrDup(4, vbTab) + "<MultiGeometry>")
             For Each FacObj As Autodesk.AutoCAD.DatabaseServices.Face In FacLst
-                Dim PntLst As List(Of Point3d) = FacObj.Points()
+                Dim PntLst As List(Of Point3d) = SupExtFace.Points(FacObj)
                 ' KML lists coordinates as longitude, latitude, altitude, so X is written first.
                 Dim LatLst As List(Of Point3d) = PrjObj.ToLatLon(PntLst)
                 ResStr.AppendLine(StrDup(5, vbTab) + "<Polygon>")

@@ -163,7 +163,7 @@ Partial Public Class MapShapeMan
                                                 ' Being nested, it still rolls back if the outer
                                                 ' transaction is not committed.
                                                 Using ActLck1 As Transaction = ActDbs.TransactionManager.StartTransaction()
-                                                    Using NewPly As New Polyline3d(Poly3dType.SimplePoly, ToCollection(PntLst), CloFlg)
+                                                    Using NewPly As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(PntLst), CloFlg)
                                                         Call NewPly.SetDatabaseDefaults()
                                                         Call BloTab.AppendEntity(NewPly)
                                                         Call ActLck1.AddNewlyCreatedDBObject(NewPly, True)
@@ -200,7 +200,7 @@ Partial Public Class MapShapeMan
                                                 Dim PolEnt As New Polyline
                                                 Call PolEnt.SetDatabaseDefaults()
                                                 For X = 0 To PntLst.Count - 1
-                                                    Call PolEnt.AddVertexAt(X, To2D(PntLst(X)), 0, 0, 0)
+                                                    Call PolEnt.AddVertexAt(X, SupExtPoint3d.To2D(PntLst(X)), 0, 0, 0)
                                                 Next
                                                 PolEnt.Closed = True
                                                 Call BloTab.AppendEntity(PolEnt)
@@ -222,7 +222,7 @@ Partial Public Class MapShapeMan
                                                 Dim PolEnt As New Polyline
                                                 Call PolEnt.SetDatabaseDefaults()
                                                 For Each CurPnt As Point3d In PntLst
-                                                    Call PolEnt.AddVertexAt(InxPnt, To2D(CurPnt), 0, 0, 0)
+                                                    Call PolEnt.AddVertexAt(InxPnt, SupExtPoint3d.To2D(CurPnt), 0, 0, 0)
                                                     InxPnt += 1
                                                 Next
                                                 ' Elevation and width come from mapped fields only.
@@ -235,7 +235,7 @@ Partial Public Class MapShapeMan
                                                 Call ActLck.AddNewlyCreatedDBObject(PolEnt, True)
                                                 Call CurEntLst.Add(PolEnt.ObjectId)
                                             Case "Polyline3d"
-                                                Dim PolEnt As New Polyline3d(Poly3dType.SimplePoly, ToCollection(PntLst), CloFlg)
+                                                Dim PolEnt As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(PntLst), CloFlg)
                                                 Call PolEnt.SetDatabaseDefaults()
                                                 Call BloTab.AppendEntity(PolEnt)
                                                 Call ActLck.AddNewlyCreatedDBObject(PolEnt, True)
@@ -244,7 +244,7 @@ Partial Public Class MapShapeMan
                                                 ' The same tangent (0.5, 0.5, 0) is used at both
                                                 ' ends, with degree 4 and fit tolerance 0.
                                                 Dim CurVec As Vector3d = New Point3d(0.5, 0.5, 0.0).GetAsVector()
-                                                Dim SplEnt As New Spline(ToCollection(PntLst), CurVec, CurVec, 4, 0.0)
+                                                Dim SplEnt As New Spline(SupExtPntCollection.ToCollection(PntLst), CurVec, CurVec, 4, 0.0)
                                                 Call SplEnt.SetDatabaseDefaults()
                                                 Call BloTab.AppendEntity(SplEnt)
                                                 Call ActLck.AddNewlyCreatedDBObject(SplEnt, True)
@@ -324,7 +324,7 @@ Partial Public Class MapShapeMan
             If ImpGrp.Checked Then
                 For Each CurKvp As KeyValuePair(Of String, List(Of ObjectId)) In GrpDic
                     Dim GrpDsc As String = "AlreMex Shapefile Manager Group"
-                    Dim EntGrp As Group = GroupAdd(CurKvp.Key, GrpDsc)
+                    Dim EntGrp As Group = SupExtGroup.GroupAdd(CurKvp.Key, GrpDsc)
                     Call AddObjectIds(EntGrp, CurKvp.Value)
                 Next
                 Call SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Handle Information Stored in Drawing.", True)

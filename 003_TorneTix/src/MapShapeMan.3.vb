@@ -235,7 +235,7 @@ Bypass: If GenStrings.IsInvalid(RtnStr) Then
                         ' Update Here if items present
                         If XtrLst.Count > 0 Then
                             For Each EntId As ObjectId In IdsLst
-                                Dim DatPrp As Dictionary(Of String, Object) = EntityData.PropEntityData(EntId) ' Extract Properties
+                                Dim DatPrp As Dictionary(Of String, String) = EntityData.PropEntityData(EntId) ' Extract Properties
                                 Dim RowStr As String = EntId.Handle.Value.ToString("X")
                                 Dim FndRow() As DataRow = DatTab.Select("Handle = '" & RowStr & "'")
 

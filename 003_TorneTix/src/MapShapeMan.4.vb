@@ -28,7 +28,7 @@ Partial Public Class MapShapeMan
                     'get group dictionary within current drawing
                     Dim AcGrpId As ObjectId = ActDbs.GroupDictionaryId
                     Dim AcGrpDic As DBDictionary = AcGrpId.GetObject(OpenMode.ForRead)
-                    For Each AcDicEnt As DictionaryEntry In AcGrpDic
+                    For Each AcDicEnt As DBDictionaryEntry In AcGrpDic
                         Dim AcGrpObj As Group = AcDicEnt.Value.GetObject(OpenMode.ForRead)
                         If ExpNum.Checked Then
                             ' With ExpNum checked, only names holding both "(" and ")" anywhere
@@ -238,7 +238,7 @@ Partial Public Class MapShapeMan
                         TreeViewExt.HideCheckBox(AcGdaNod)
                         Dim AcGdaNam As String = GroupToTable(ExpKee)
 
-                        If IsValid(AcGdaNam) Then
+                        If GenStrings.IsValid(AcGdaNam) Then
                             AcTblNam.Remove(AcGdaNam)
                             Dim AcGdaTbl As DataTable = EntityData.GetDataTable(AcGdaNam, ExpVal, False)
                             For Each AcGdaCol As DataColumn In AcGdaTbl.Columns
@@ -295,7 +295,7 @@ Partial Public Class MapShapeMan
                         ' A table whose description contains "NOT FOR EXPORT", in any case, is
                         ' skipped. Keys are stored upper-case.
                         If AcTokEnt.Value.ToUpper.Contains("NOT FOR EXPORT") Then
-                            CheckAdd(AcTokLst, AcTokEnt.Key.ToUpper)
+                            GenStrings.CheckAdd(AcTokLst, AcTokEnt.Key.ToUpper)
                         End If
                     Next
 

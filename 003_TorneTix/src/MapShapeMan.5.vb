@@ -32,14 +32,14 @@ Partial Public Class MapShapeMan
     ''' the same property wins.
     ''' </summary>
     Private Function ImportPropToDict(StrPrp As String) As Dictionary(Of String, String)
-        ImportPropToDict = New Dictionary(Of String, String)
-        If GenStrings.IsInvalid(StrPrp) Then Exit Function
-        For Each PrpLin As String In StrPrp.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            Dim PosEql As Integer = PrpLin.IndexOf("="c)
-            If PosEql > 0 Then
-                ImportPropToDict(PrpLin.Substring(0, PosEql).Trim) = PrpLin.Substring(PosEql + 1).Trim
-            End If
-        Next
+        Dim PrpDic As New Dictionary(Of String, String)
+        If GenStrings.IsValid(StrPrp) Then
+            For Each PrpLin As String In StrPrp.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim PosEql As Integer = PrpLin.IndexOf("="c)
+                If PosEql > 0 Then PrpDic(PrpLin.Substring(0, PosEql).Trim) = PrpLin.Substring(PosEql + 1).Trim
+            Next
+        End If
+        Return PrpDic
     End Function
 
     ''' <summary>
