@@ -343,7 +343,7 @@ Partial Public Class MapFile
 
                 ' Trailing blank entries are dropped so that END follows the last data line
                 ' directly.
-                Do Until IsValid(DlgAry(DlgAry.Count - 1).Trim)
+                Do Until GenStrings.IsValid(DlgAry(DlgAry.Count - 1).Trim)
 
                     DlgAry.RemoveAt(DlgAry.Count - 1)
 
@@ -376,7 +376,7 @@ Partial Public Class MapFile
                             Pln.ColorIndex = 256
 
                             ' A description is attached as xdata only when one has been captured.
-                            If IsValid(Dsc) Then
+                            If GenStrings.IsValid(Dsc) Then
 
                                 Dim ExtDic As New Dictionary(Of String, String)
 
@@ -562,7 +562,7 @@ Partial Public Class MapFile
 
                                 For Cnt = 3 To UBound(StrAry)
 
-                                    If IsValid(StrAry(Cnt)) Then
+                                    If GenStrings.IsValid(StrAry(Cnt)) Then
 
                                         OrdStr = CStr(OrdStr & IIf(OrdStr.Length > 0, ",", ""))
                                         OrdStr &= Trim(CStr(GenStrings.ToInteger(StrAry(Cnt))))
@@ -762,7 +762,7 @@ Partial Public Class MapFile
                 ' nothing is read unless a drawing code is set.
                 Dim DwgCod As String = Project.DwgCodeGet
 
-                If IsValid(DwgCod) Then
+                If GenStrings.IsValid(DwgCod) Then
 
                     EchoString(ActEdt, "DS> Evaluating File Content ... ", False)
 
@@ -1792,7 +1792,7 @@ Partial Public Class MapFile
 
                     Next
 
-                    If IsValid(ImgFil) Then
+                    If GenStrings.IsValid(ImgFil) Then
 
                         If Path.GetExtension(FilNam).ToUpper = ".KMZ" Then
 
@@ -1823,7 +1823,7 @@ Partial Public Class MapFile
                             Dim ImgDir As String = Path.GetDirectoryName(ImgFil)
 
                             ' An href with no folder part is resolved next to the KML file.
-                            If Not IsValid(ImgDir) Then ImgFil = Path.GetDirectoryName(FilNam) & "\" & ImgFil
+                            If Not GenStrings.IsValid(ImgDir) Then ImgFil = Path.GetDirectoryName(FilNam) & "\" & ImgFil
 
                         End If
 
@@ -2121,7 +2121,7 @@ Partial Public Class MapFile
 
                                 SrvLst.Add(SrvPnt)
 
-                                If IsValid(CodKey) Then
+                                If GenStrings.IsValid(CodKey) Then
 
                                     ' The file gives northing before easting, so the point is
                                     ' built as (easting, northing, elevation).

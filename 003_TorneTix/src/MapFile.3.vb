@@ -27,7 +27,7 @@ Partial Public Class MapFile
                 ActEdt.ProgressInit("Processing: ", _EntLst.Count)
                 Using Sw As New IO.StreamWriter(FilNam, False, Text.Encoding.Default)
                     For Each Ent As Entity In _EntLst
-                        Dim PntLst As List(Of Point3d) = Points(Ent, 0)
+                        Dim PntLst As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                         ' The header gives the entity's vertex count, so it must equal the number
                         ' of coordinate lines that follow. Z is not written.
                         Sw.WriteLine(PntLst.Count.ToString & ",1") 'XY Points
@@ -45,7 +45,7 @@ Partial Public Class MapFile
                     ActEdt.ProgressInit("Processing: ", _EntLst.Count)
                     Sw.WriteLine("# Autodesk User Defined Breakline File")
                     For Each Ent As Entity In _EntLst
-                        Dim PntLst As List(Of Point3d) = Points(Ent, 0)
+                        Dim PntLst As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                         For I As Integer = 0 To PntLst.Count - 1
                             Dim Pnt As Point3d = PntLst(I)
                             ' Only the first vertex of each entity is tagged "S". The others get a
@@ -72,7 +72,7 @@ Partial Public Class MapFile
                     Using SupObj As New ProjectX(DwgCod, "LL84")
                         ActEdt.ProgressInit("Processing: ", _EntLst.Count)
                         For Each Ent As Entity In _EntLst
-                            Dim LstPnt3d As List(Of Point3d) = Points(Ent, -1)
+                            Dim LstPnt3d As List(Of Point3d) = SupExtEntity.Points(Ent, -1)
                             ' Point lists are turned counter-clockwise before projection, the
                             ' winding GeoJSON expects for polygon exterior rings.
                             If SupExtPoint3d.Clockwise(LstPnt3d) Then LstPnt3d.Reverse()
@@ -169,7 +169,7 @@ Partial Public Class MapFile
 
                 ActEdt.ProgressInit("Exporting: ", _EntLst.Count)
                 For Each Ent As Entity In _EntLst
-                    Dim LstPntCol As List(Of Point3d) = Points(Ent, 0)
+                    Dim LstPntCol As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                     Str.AppendLine(StrDup(1, vbTab) & "<gml:featureMember>")
                     If LstPntCol.Count = 1 Then
                         Str.AppendLine(StrDup(2, vbTab) & "<gml:Point gml:id='" & CStr(Ent.ObjectId.Handle.Value) & "' srsName='http://www.opengis.net/def/crs/EPSG/0/" & DwgCod & "'>")
@@ -210,7 +210,7 @@ Partial Public Class MapFile
                             Sw.WriteLine("<gpx version='" & "1.1" & "' creator='" & "AlreMex C3DTools http://www.alremex.example " & My.Application.Info.Version.ToString & "'>")
                             ActEdt.ProgressInit("Processing: ", _EntLst.Count)
                             For Each Ent As Entity In _EntLst
-                                Dim LstPnt3d As List(Of Point3d) = Points(Ent, 0)
+                                Dim LstPnt3d As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                                 Dim LstLatLon As List(Of Point3d) = SupObj.ToLatLon(LstPnt3d)
                                 ' One timestamp per entity, shared by all of its track points.
                                 Dim TimStp As String = Now.ToString("yyyy-MM-ddTHH:mm:ssZ")
@@ -260,7 +260,7 @@ Partial Public Class MapFile
                 Using Sw As New IO.StreamWriter(FilNam, False, Text.Encoding.Default)
                     ActEdt.ProgressInit("Processing: ", _EntLst.Count)
                     For Each Ent As Entity In _EntLst
-                        Dim PntLst As List(Of Point3d) = Points(Ent, 0)
+                        Dim PntLst As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                         ' Each record starts with the handle in decimal and ends with END.
                         ' Coordinates are rounded to two decimals, e.g. 1234.567 becomes 1234.57.
                         Sw.WriteLine(Ent.ObjectId.Handle.Value.ToString)
@@ -295,7 +295,7 @@ Partial Public Class MapFile
                     Sw.WriteLine("DATA")
                     ActEdt.ProgressInit("Processing: ", _EntLst.Count)
                     For Each Ent As Entity In _EntLst
-                        Dim LstPnt3d As List(Of Point3d) = Points(Ent, 0)
+                        Dim LstPnt3d As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                         ' One vertex is a POINT and two are a LINE. Longer lists are a REGION when
                         ' the first and last vertices agree within 1e-8, otherwise a PLINE.
                         If LstPnt3d.Count = 1 Then
@@ -343,7 +343,7 @@ Partial Public Class MapFile
                     Sw.WriteLine("003,ORDR,4=1,1,2,3,")
                     ActEdt.ProgressInit("Exporting: ", _EntLst.Count)
                     For Each Ent As Entity In _EntLst
-                        Dim LstPnt3d As List(Of Point3d) = Points(Ent, 0)
+                        Dim LstPnt3d As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                         If LstPnt3d.Count > 0 Then
                             Dim StrY As String = ""
                             Dim StrX As String = ""
@@ -408,7 +408,7 @@ Partial Public Class MapFile
                         Str.AppendLine("NODELIST")
                         ActEdt.ProgressInit("Processing: ", _EntLst.Count)
                         For Each Ent As Entity In _EntLst
-                            Dim LstPnt3d As List(Of Point3d) = Points(Ent, 0)
+                            Dim LstPnt3d As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                             Dim LstLatLon As List(Of Point3d) = SupObj.ToLatLon(LstPnt3d)
                             Dim HshExt As Dictionary(Of String, String) = SupExtEntity.GetExtended(Ent, "DSMW_XDATA")
                             TimStp = Now.ToString("yyyy-MM-ddTHH:mm:ssZ")
@@ -476,7 +476,7 @@ Partial Public Class MapFile
                 Using Sw As New IO.StreamWriter(FilNam, False, Text.Encoding.Default)
                     ActEdt.ProgressInit("Processing: ", _EntLst.Count)
                     For Each Ent As Entity In _EntLst
-                        Dim PntCol As List(Of Point3d) = Points(Ent, 0)
+                        Dim PntCol As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                         ' ColorIndex passes through as is, so 256 (ByLayer) and 0 (ByBlock) are
                         ' written as those numbers.
                         Sw.WriteLine("POLYLINE," & Ent.ColorIndex)
@@ -498,11 +498,11 @@ Partial Public Class MapFile
                 Dim HshEntPnt As New Dictionary(Of ObjectId, List(Of Point3d))
 
                 For Each Ent As Entity In _EntLst
-                    Dim LstPntCol As List(Of Point3d) = Points(Ent, -1)
+                    Dim LstPntCol As List(Of Point3d) = SupExtEntity.Points(Ent, -1)
                     If LstPntCol.Count = 1 Then
                         StrTyp = "N"
                     ElseIf LstPntCol.Count > 1 Then
-                        If Ent.IsClosed Then StrTyp = "P" Else StrTyp = "L"
+                        If SupExtEntity.IsClosed(Ent) Then StrTyp = "P" Else StrTyp = "L"
                     End If
                     If LstPntCol.Count > 0 Then
                         ' Each entity may appear only once in _EntLst, because Dictionary.Add
@@ -608,7 +608,7 @@ Partial Public Class MapFile
                 Using Sw As New IO.StreamWriter(FilNam, False, Text.Encoding.Default)
                     ActEdt.ProgressInit("Exporting: ", _EntLst.Count)
                     For Each Ent As Entity In _EntLst
-                        Dim LstPnt3d As List(Of Point3d) = Points(Ent, 0)
+                        Dim LstPnt3d As List(Of Point3d) = SupExtEntity.Points(Ent, 0)
                         If LstPnt3d.Count = 1 Then
                             ' Z is written as a third ordinate, and vertices are separated by a
                             ' comma with no space.

@@ -170,7 +170,7 @@ Public Class MapFileGdb
                       NewRow("Z") = CurPnt.Z
                     Case "PL", "PG"
                       Dim IsClose As Boolean = SupExtEntity.IsClosed(CurEnt)
-                      Dim CurPts As List(Of Point3d) = Points(CurEnt, -1)
+                      Dim CurPts As List(Of Point3d) = SupExtEntity.Points(CurEnt, -1)
                       ' A polygon stores one vertex fewer than Points returns for it.
                       If ExpTyp = "PG" Then CurPts.RemoveAt(CurPts.Count - 1)
                       Dim CrdBeg1 As Integer = AllPts.Rows.Count + 1

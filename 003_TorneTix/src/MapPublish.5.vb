@@ -37,7 +37,7 @@ Partial Public Class MapPublish
         ' it, including the exploded pieces appended below, are rolled back.
         Using atr As Transaction = dbs.TransactionManager.StartTransaction
           ' Model space is opened for write because exploded pieces are appended to it.
-          Dim btr As BlockTableRecord = ActDbs.ModelSpace(OpenMode.ForWrite)
+          Dim btr As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
           Dim sb As StringBuilder = New StringBuilder(100000)
 
           ActEdt.EchoString("DS> Evaluating Geometry ... ", False)
