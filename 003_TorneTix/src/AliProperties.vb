@@ -32,10 +32,10 @@ Public Class AliProperties
 
                 Dim TmpAliNam As List(Of String) = Alignments.GetList()
 
-                If AliInf.ValAli = False And TorneTix.DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then
+                If AliInf.ValAli = False And DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then
                     TmpMsg = "Name Already Exists"
                 ElseIf AliInf.ValAli = True Then
-                    If AliInf.AliNam.ToUpper <> AliNam.Text.ToUpper And TorneTix.DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then TmpMsg = "Name Already Exists"
+                    If AliInf.AliNam.ToUpper <> AliNam.Text.ToUpper And DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then TmpMsg = "Name Already Exists"
                 End If
 
                 If TmpMsg = "" Then

@@ -43,7 +43,7 @@ Public Class ProStaElevData
                         Dim Docm As CivilDocument = CivilApplication.ActiveDocument
                         Dim AliOid As ObjectId = LayerAdd(ActDbs, AliLay.Text, -1)
 
-                        Dim AliIoD As ObjectId = Alignment.Create(Docm, AliNam.Text, "", AliLay.Text, AliSty.Text, AliSet.Text)
+                        Dim AliIoD As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(Docm, AliNam.Text, "", AliLay.Text, AliSty.Text, AliSet.Text)
                         Dim AliCiv As Alignment = AliIoD.GetObject(ForWrite)
 
                         Dim SelCrv As Curve = SelOid.GetObject(ForRead)
