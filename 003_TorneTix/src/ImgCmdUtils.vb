@@ -228,7 +228,7 @@ Public Module ImgCmdUtils
 
                         Dim ImgDef As RasterImageDef = ImageLoad(ActDbs, ImgFil)
                         Dim ImgIns As RasterImage = AddImage(BlkRef, ImgDef, Nothing, 1.0#)
-                        Dim ImgAng As Double = ImgDef.Size.Angle.ToDegrees
+                        Dim ImgAng As Double = GenDouble.ToDegrees(ImgDef.Size.Angle)
 
                         ' EXIF orientations 6, 3 and 8 are rotated upright. Mirrored orientations
                         ' are left as stored.

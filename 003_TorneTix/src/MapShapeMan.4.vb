@@ -28,7 +28,7 @@ Partial Public Class MapShapeMan
                     'get group dictionary within current drawing
                     Dim AcGrpId As ObjectId = ActDbs.GroupDictionaryId
                     Dim AcGrpDic As DBDictionary = AcGrpId.GetObject(OpenMode.ForRead)
-                    For Each AcDicEnt As DictionaryEntry In AcGrpDic
+                    For Each AcDicEnt As DBDictionaryEntry In AcGrpDic
                         Dim AcGrpObj As Group = AcDicEnt.Value.GetObject(OpenMode.ForRead)
                         If ExpNum.Checked Then
                             ' With ExpNum checked, only names holding both "(" and ")" anywhere
