@@ -79,6 +79,7 @@ Namespace DotNetSupp
     ''' </summary>
     Public Module GenConvert
 
+        <System.Runtime.CompilerServices.Extension()>
         Public Function Rad2Deg(ByVal Rad As Double) As Double
             Return Rad * 180.0 / Math.PI
         End Function
@@ -205,6 +206,7 @@ Namespace DotNetSupp
     Public Module GenFormat
 
         ''' <summary>A .NET number format with Dec decimals, with thousands separators when Grouped ("#,##0.00" / "0.00").</summary>
+        <System.Runtime.CompilerServices.Extension()>
         Public Function FormatStr(ByVal Dec As Integer, ByVal Grouped As Boolean) As String
             Dim DecPrt As String = If(Dec > 0, "." & New String("0"c, Math.Min(Dec, 15)), "")
             Return If(Grouped, "#,##0", "0") & DecPrt

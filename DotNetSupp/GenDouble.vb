@@ -137,6 +137,7 @@ Namespace DotNetSupp
         End Function
 
         ''' <summary>The mean; with a second list, the mean of Lst weighted by Wgt.</summary>
+        <Extension>
         Public Function Average(ByVal Lst As List(Of Double), Optional ByVal Wgt As List(Of Double) = Nothing) As Double
             If Safe(Lst).Count = 0 Then Return 0.0
             If Wgt Is Nothing OrElse Wgt.Count <> Lst.Count Then Return Lst.Average

@@ -51,6 +51,7 @@ Public Module SegmentList
         ' unsplit segments.
         SegLst = New List(Of Segment)(IntSegLst.ToArray)
     End Sub
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub CheckAdd(ByRef SegLst As List(Of Segment), _
                         AddSeg As Segment)
         Dim HasIt As Boolean = False
@@ -204,6 +205,7 @@ Public Module SegmentList
         Next
         Return Res
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function JoinVectors(SegLst As List(Of Segment)) As List(Of List(Of Point3d))
         Dim i As Integer = 0
         Dim Res As New List(Of List(Of Point3d))

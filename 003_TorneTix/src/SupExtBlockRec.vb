@@ -117,6 +117,7 @@ Public Module SupExtBlockRec
 		Return Fac
 	End Function
 
+	<System.Runtime.CompilerServices.Extension()>
 	Public Function AddHatch(ByVal SpcRec As BlockTableRecord, ByVal SngOid As ObjectId, ByVal UsePat As String, ByVal UseScl As Double, Optional ByVal AssHat As Boolean = True) As ObjectId
 		Dim HatOid As ObjectId = ObjectId.Null
 		' An erased boundary gives ObjectId.Null and adds nothing. The boundary must be a single
@@ -147,6 +148,7 @@ Public Module SupExtBlockRec
 		Return HatOid
 	End Function
 
+	<System.Runtime.CompilerServices.Extension()>
 	Public Function AddHatch(ByVal SpcRec As BlockTableRecord, ByVal PntLst As List(Of Point3d), ByVal UsePat As String, ByVal UseScl As Double, ByVal UseAng As Double, ByVal UseDbl As Boolean, Optional ByVal RetPln As Boolean = False) As Hatch
 		Dim Tr As Transaction = ActDbs.TransactionManager.TopTransaction
 		' AppendLoop takes object IDs, so the outline is built as a real closed polyline in
@@ -355,10 +357,12 @@ Public Module SupExtBlockRec
 		Return PolOid
 	End Function
 
+	<System.Runtime.CompilerServices.Extension()>
 	Public Function AddLine(ByVal SpcRec As BlockTableRecord, ByVal X1 As Double, ByVal Y1 As Double, ByVal X2 As Double, ByVal Y2 As Double) As ObjectId
 		Return AddLine(SpcRec, New Point3d(X1, Y1, 0), New Point3d(X2, Y2, 0))
 	End Function
 
+	<System.Runtime.CompilerServices.Extension()>
 	Public Function AddLine(ByVal SpcRec As BlockTableRecord, ByVal BegPnt As Point3d, ByVal EndPnt As Point3d) As ObjectId
 		Dim PolOid As ObjectId = ObjectId.Null
 		Dim Tr As Transaction = ActDbs.TransactionManager.TopTransaction
@@ -464,6 +468,7 @@ Public Module SupExtBlockRec
 		Return Mln
 	End Function
 
+	<System.Runtime.CompilerServices.Extension()>
 	Public Function AddPoint(ByVal SpcRec As BlockTableRecord, ByVal InsPnt As Point3d) As ObjectId
 		Dim NorVec As New Vector3d(0, 0, 1)
 		Dim Dbp As New DBPoint(InsPnt)
@@ -910,6 +915,7 @@ Public Module SupExtBlockRec
 		Next
 	End Sub
 
+	<System.Runtime.CompilerServices.Extension()>
 	Public Sub EmptyContents(ByRef BlkRec As BlockTableRecord, Optional ByVal MatTyp As List(Of String) = Nothing)
 		For Each ObjOid As ObjectId In BlkRec
 			Dim Del As Boolean = True
@@ -1018,6 +1024,7 @@ Public Module SupExtBlockRec
 		Return TagLst
 	End Function
 
+	<System.Runtime.CompilerServices.Extension()>
 	Public Function ImageCapture(ByVal BlkRec As BlockTableRecord, ByVal UseWid As Integer, _
 			ByVal UseHgt As Integer, Optional ByVal ZomFac As Double = 0.95) As System.Drawing.Bitmap
 		Dim SnpIcon As New System.Drawing.Bitmap(1, 1)

@@ -88,7 +88,7 @@ Public Module SupExtCurve
                     ' A segment counts as curved when its mid-parameter point is off the chord
                     ' midpoint by more than 1e-8. Each curved segment adds a BC and an EC
                     ' distance, so adjacent curves repeat a distance.
-                    Dim CrvLin As Boolean = SupExtMath.PntEqual(Pnt05, HalPnt, IsTolerant:=False, Tolerance:=0.00000001)
+                    Dim CrvLin As Boolean = SupExtMath.PntEqual(Pnt05, HalPnt, True, 0.00000001)
 
 
                     If Not CrvLin Then
@@ -295,6 +295,7 @@ Public Module SupExtCurve
         CrvFlt.Dispose()
 
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function DirectionAtPoint(CrvObj As Curve, ChkPnt As Point3d, Optional SegFac As Double = 0.01) As Double
         DirectionAtPoint = Double.NaN
 
@@ -310,21 +311,21 @@ Public Module SupExtCurve
             Dim VarPar As Double = ClsPar + SegFac
             Dim VarPnt As Point3d = CrvObj.GetPointAtParameter(VarPar)
 
-            DirectionAtPoint = SupExtMath.Azimuth(PntBeg:=ChkPnt, PntEnd:=VarPnt)
+            DirectionAtPoint = SupExtMath.Azimuth(ChkPnt, VarPnt)
 
         ElseIf GenDouble.FuzzEqual(ClsPar, CrvObj.EndParam, SegFac) Then
 
             Dim VarPar As Double = ClsPar - SegFac
             Dim VarPnt As Point3d = CrvObj.GetPointAtParameter(VarPar)
 
-            DirectionAtPoint = SupExtMath.Azimuth(PntBeg:=VarPnt, PntEnd:=ChkPnt)
+            DirectionAtPoint = SupExtMath.Azimuth(VarPnt, ChkPnt)
 
         Else
 
             Dim VarPar = ClsPar + SegFac
             Dim VarPnt As Point3d = CrvObj.GetPointAtParameter(VarPar)
 
-            DirectionAtPoint = SupExtMath.Azimuth(PntBeg:=ChkPnt, PntEnd:=VarPnt)
+            DirectionAtPoint = SupExtMath.Azimuth(ChkPnt, VarPnt)
 
         End If
 
@@ -354,6 +355,7 @@ Public Module SupExtCurve
         Return ClsZol
 
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Flattened(CrvObj As Curve) As Curve
 
         Flattened = Nothing
@@ -424,6 +426,7 @@ Public Module SupExtCurve
         Next
 
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Length2D(CrvObj As Curve) As Double
 
         Length2D = 0
@@ -666,6 +669,7 @@ Public Module SupExtCurve
         End If
 
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function PointAtDist(CrvObj As Curve, DisVal As Double, Optional Use3D As Boolean = True) As Point3d
 
         PointAtDist = New Point3d(Double.NaN, Double.NaN, Double.NaN)
@@ -735,7 +739,7 @@ Public Module SupExtCurve
 
             ' The distance is measured along the flattened curve, so it is a plan station.
             DisRes = CrvFlt.GetDistanceAtParameter(ClsPar)
-            OfsRes = SupExtMath.Distance(ClsPnt, OfsPnt, IsTolerant:=False)
+            OfsRes = SupExtMath.Distance(ClsPnt, OfsPnt)
 
             Dim ClsSid As Integer
 
@@ -770,6 +774,7 @@ Public Module SupExtCurve
         End Using
 
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Points(CrvObj As Curve) As List(Of Point3d)
 
         Points = New List(Of Point3d)
@@ -884,12 +889,12 @@ Public Module SupExtCurve
             Dim HalPnt As Point3d = SupExtPoint3d.HalfWayTo(BegPnt, EndPnt)
             Dim MidPnt As Point3d = CrvObj.GetPointAtParameter(SegVal)
 
-            Dim CrvLin As Boolean = SupExtMath.PntEqual(HalPnt, MidPnt, IsTolerant:=False, Tolerance:=0.00000001)
+            Dim CrvLin As Boolean = SupExtMath.PntEqual(HalPnt, MidPnt, True, 0.00000001)
 
             If Not CrvLin Then
 
-                Dim DirDis As Double = SupExtMath.Distance(BegPnt, EndPnt, IsTolerant:=False)
-                Dim DirOfs As Double = SupExtMath.Distance(HalPnt, MidPnt, IsTolerant:=False)
+                Dim DirDis As Double = SupExtMath.Distance(BegPnt, EndPnt)
+                Dim DirOfs As Double = SupExtMath.Distance(HalPnt, MidPnt)
 
                 ' The bulge is the sagitta over half the chord. A semicircle of radius 1 has chord
                 ' 2 and sagitta 1, which gives a bulge of 1. A straight segment keeps 0.

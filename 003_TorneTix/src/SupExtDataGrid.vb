@@ -497,6 +497,7 @@ Public Module SupExtDataGrid
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub MoveRowsDown(ByRef WrkGrd As DataGridView)
 
         If Not WrkGrd.CurrentCell Is Nothing Then
@@ -552,6 +553,7 @@ Public Module SupExtDataGrid
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub MoveRowsToBottom(ByRef WrkGrd As DataGridView)
 
         If Not WrkGrd.CurrentCell Is Nothing Then
@@ -570,6 +572,7 @@ Public Module SupExtDataGrid
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub MoveRowsToTop(ByRef WrkGrd As DataGridView)
 
         If Not WrkGrd.CurrentCell Is Nothing Then
@@ -586,6 +589,7 @@ Public Module SupExtDataGrid
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub MoveRowsUp(ByRef WrkGrd As DataGridView)
 
         If Not WrkGrd.CurrentCell Is Nothing Then
@@ -723,6 +727,7 @@ Public Module SupExtDataGrid
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub PromptOutput(ByVal PrcGrd As System.Windows.Forms.DataGridView)
 
         Dim PrcPKO As New PromptKeywordOptions(vbCrLf & "DS> Output")

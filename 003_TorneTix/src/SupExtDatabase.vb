@@ -303,7 +303,7 @@ Public Module SupExtDatabase
         Application.SetSystemVariable(ArrNam, OldVar)
         ' The block table indexer requires a block named NewNam in the active database, whatever
         ' database the caller is working on.
-        DimArrowObjectId = ActDbs.BlockTableId.GetObject(OpenMode.ForRead).Item(NewNam)
+        DimArrowObjectId = CType(ActDbs.BlockTableId.GetObject(OpenMode.ForRead), BlockTable).Item(NewNam)
     End Function
 
 #End Region
@@ -380,6 +380,7 @@ Public Module SupExtDatabase
     ''' <returns>The ObjectId of the layer.</returns>
     ''' <remarks></remarks>
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function LayerAdd(ByRef DatBas As Database, LayNam As String, Optional LayCol As Integer = -1) As ObjectId
         'Check for blank and null layers or nothing layer zero
         LayerAdd = DatBas.LayerZero

@@ -35,6 +35,7 @@ Public Module SupExtFace
             Return (FacObj.GetVertexAt(0).Z + FacObj.GetVertexAt(1).Z + FacObj.GetVertexAt(2).Z + FacObj.GetVertexAt(3).Z) / 4
         End If
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Centroid(ByVal FacObj As Face) As Point3d
         If IsTriangle(FacObj) = True Then
             Dim Pnts As List(Of Point3d) = UniquePoints(FacObj)
@@ -49,6 +50,7 @@ Public Module SupExtFace
         Dim Pnt2 As Point3d = Pnt1.Add(Normal(FacObj))
         Return Azimuth(Pnt1, Pnt2)
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub Flatten(ByRef FacObj As Face, ByVal SetElv As Double)
         For I As Integer = 0 To 3
             Dim Pnt0 As Point3d = FacObj.GetVertexAt(I)
@@ -56,9 +58,11 @@ Public Module SupExtFace
             FacObj.SetVertexAt(I, PntFlat)
         Next
     End Sub
+    <System.Runtime.CompilerServices.Extension()>
     Public Function IsClockwise(ByVal FacObj As Face) As Boolean
         Return SupExtPoint3d.Clockwise(UniquePoints(FacObj))
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function IsTriangle(ByVal FacObj As Face) As Boolean
         ' Three distinct corners is the test for a triangle throughout this module.
         Return UniquePoints(FacObj).Count = 3
@@ -73,6 +77,7 @@ Public Module SupExtFace
         Next
         Return Out
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Normal(ByVal FacObj As Face) As Vector3d
         ' Four distinct corners leave the zero vector.
         Normal = New Vector3d() : If IsTriangle(FacObj) = False Then Exit Function
@@ -109,6 +114,7 @@ Public Module SupExtFace
         Return Out
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub Reverse(ByVal FacObj As Face)
         Dim Lst As New List(Of Point3d)
         For I As Integer = 0 To 3 : Lst.Add(FacObj.GetVertexAt(I)) : Next
@@ -132,6 +138,7 @@ Public Module SupExtFace
     ''' Builds a NumDiv by NumDiv grid of new faces between edges 1-2 and 0-3. The faces are not in
     ''' any database, and the caller owns and must dispose them. NumDiv must be at least 1.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SubDivide(ByVal FacObj As Face, Optional ByVal NumDiv As Integer = 100) As List(Of Face)
         Dim Fac As New List(Of Face)
         Dim RowP1 As New List(Of Point3d), RowP2 As New List(Of Point3d)

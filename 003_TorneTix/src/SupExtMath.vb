@@ -88,6 +88,7 @@ Public Module SupExtMath
 
         Return RetAng
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Azimuth(ByVal Point1 As Point3d, ByVal Point2 As Point3d) As Double
         Dim RetAzi As Double = 0.0
         Dim DX As Double = Point2.X - Point1.X
@@ -129,6 +130,7 @@ Public Module SupExtMath
 
         Return RetAzi
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Distance(ByVal Point1 As Point3d, ByVal Point2 As Point3d, Optional ByVal Use3D As Boolean = False) As Double
         Dim DltNrt As Double = Point2.X - Point1.X
         Dim DltEst As Double = Point2.Y - Point1.Y
@@ -141,6 +143,7 @@ Public Module SupExtMath
             Return Math.Sqrt(DltEst * DltEst + DltNrt * DltNrt + DltElv * DltElv)
         End If
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Distance(ByVal Point1 As Point3d, ByVal Point2 As Point3d, ByVal BulFac As Double) As Double
         ' With this function, the arc of a polyline can be computed
 
@@ -215,6 +218,7 @@ Public Module SupExtMath
         MinPnt = New Point3d(MinEst, MinNrt, MinElv)
         MaxPnt = New Point3d(MaxEst, MaxNrt, MaxElv)
     End Sub
+    <System.Runtime.CompilerServices.Extension()>
     Public Function PntInPoly(ByVal ChkPnt As Point3d, ByVal BndExt As Extents3d, ByVal PntLst As List(Of Point3d), Optional ByVal CntEdg As Boolean = False) As Boolean
         Dim RetBol As Boolean = False
         If SupExtExtents3d.Encloses(BndExt, ChkPnt, True) Then

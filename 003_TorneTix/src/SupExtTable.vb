@@ -124,6 +124,7 @@ Public Module SupExtTable
     '|          data below                                                     |
     '|                                                                         |
     '+-------------------------------------------------------------------------+
+    <System.Runtime.CompilerServices.Extension()>
     Public Function FirstRow(ByVal TblObj As Autodesk.AutoCAD.DatabaseServices.Table) As Int32
 
         ' Without a valid table style this returns 0.
@@ -383,6 +384,7 @@ Public Module SupExtTable
     '|        specify defualt table data cell formatting but not sure how      |
     '|                                                                         |
     '+-------------------------------------------------------------------------+
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub SetDataRowCount(ByVal TblObj As Autodesk.AutoCAD.DatabaseServices.Table,
                                ByVal NewCnt As Int32,
                                Optional ByVal RowHgt As Double = 1.0)

@@ -80,6 +80,7 @@ Public Module Vertex3dList
     ''' <summary>
     ''' Returns a list of elevations.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Elevations(VtxLst As List(Of Vertex3d)) As List(Of Double)
         Elevations = New List(Of Double)
         For Each CurVtx As Vertex3d In VtxLst
@@ -189,6 +190,7 @@ Public Module Vertex3dList
     ''' <summary>
     ''' Returns the list of points.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Points(VtxLst As List(Of Vertex3d)) As List(Of Point3d)
         Points = New List(Of Point3d)
         For Each CurVtx As Vertex3d In VtxLst

@@ -165,6 +165,7 @@ Public Module SupExtEntity
     ''' Returns the planar area, chosen by DXF class name. Open polylines, catchments and unlisted
     ''' classes give 0. Regions and splines return their Area whether or not they are closed.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Area2D(ChkEnt As Entity) As Double
 
         Area2D = 0.0
@@ -1435,6 +1436,7 @@ Public Module SupExtEntity
     ''' support it for a de-curved outline. Types not listed return an empty list. Several closed
     ''' shapes repeat their first point at the end.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Points(ChkEnt As Entity, Optional TarSeg As Double = 0) As List(Of Point3d)
 
         Points = New List(Of Point3d)

@@ -19,6 +19,10 @@ Namespace Autodesk.AutoCAD.Colors
         Private ReadOnly Index As Short
         Private ReadOnly R As Byte, G As Byte, B As Byte
 
+        ''' <summary>A new colour is ByLayer.</summary>
+        Public Sub New()
+            Me.New(ColorMethod.ByLayer, 256, 0, 0, 0)
+        End Sub
         Private Sub New(ByVal Method As ColorMethod, ByVal Index As Short, ByVal R As Byte, ByVal G As Byte, ByVal B As Byte)
             _ColorMethod = Method : Me.Index = Index : Me.R = R : Me.G = G : Me.B = B
         End Sub

@@ -870,11 +870,17 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Orientation.Yaxis.Length
             End Get
         End Property
-        Public ReadOnly Property Rotation As Double
+        Public Property Rotation As Double
             Get
                 Dim A As Double = Math.Atan2(Orientation.Xaxis.Y, Orientation.Xaxis.X)
                 Return If(A < 0, A + 2 * Math.PI, A)
             End Get
+            Set(ByVal Value As Double)
+                ' Turns the width and height vectors about the image's normal, keeping their lengths.
+                Dim Nrm As Vector3d = Orientation.Xaxis.CrossProduct(Orientation.Yaxis).GetNormal()
+                Dim Rot As Matrix3d = Matrix3d.Rotation(Value - Rotation, Nrm, Point3d.Origin)
+                Orientation = New CoordinateSystem3d(Orientation.Origin, Orientation.Xaxis.TransformBy(Rot), Orientation.Yaxis.TransformBy(Rot))
+            End Set
         End Property
         ''' <summary>The image's size in pixels.</summary>
         Public ReadOnly Property ImageWidth As Double

@@ -63,10 +63,19 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Structure
 
     Public Structure Extents2d
-        Private Min As Point2d, Max As Point2d
+        Private Min As Point2d, Max As Point2d, Has As Boolean
         Public Sub New(ByVal MinPoint As Point2d, ByVal MaxPoint As Point2d)
             Min = New Point2d(Math.Min(MinPoint.X, MaxPoint.X), Math.Min(MinPoint.Y, MaxPoint.Y))
             Max = New Point2d(Math.Max(MinPoint.X, MaxPoint.X), Math.Max(MinPoint.Y, MaxPoint.Y))
+            Has = True
+        End Sub
+        Public Sub AddPoint(ByVal P As Point2d)
+            If Not Has Then
+                Min = P : Max = P : Has = True
+            Else
+                Min = New Point2d(Math.Min(Min.X, P.X), Math.Min(Min.Y, P.Y))
+                Max = New Point2d(Math.Max(Max.X, P.X), Math.Max(Max.Y, P.Y))
+            End If
         End Sub
         Public Sub New(ByVal MinX As Double, ByVal MinY As Double, ByVal MaxX As Double, ByVal MaxY As Double)
             Me.New(New Point2d(MinX, MinY), New Point2d(MaxX, MaxY))

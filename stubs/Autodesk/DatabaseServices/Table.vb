@@ -89,6 +89,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public BackgroundColor As Colors.Color
         Public ContentColor As Colors.Color
         Public BlockId As ObjectId
+        Public IsAutoScale As Boolean = True
+        Public Scale As Double = 1.0
         Public MergedInto As Integer = -1
         Public AttributeValues As String = ""
     End Class
@@ -163,9 +165,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return New ColumnsCollection(Me)
             End Get
         End Property
-        Public ReadOnly Property Cells As Cell
+        Public ReadOnly Property Cells As CellRange
             Get
-                Return New Cell(Me, -1, -1, -1, -1)
+                Return New CellRange(Me, -1, -1, -1, -1)
             End Get
         End Property
 
@@ -320,8 +322,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
     End Class
 
-    ''' <summary>A cell or a range of cells of a table (-1 for the whole table).</summary>
-    Public Class Cell
+    ''' <summary>A rectangle of cells of a table (-1 for the whole table).</summary>
+    Public Class CellRange
         Friend ReadOnly Tbl As Table
         Friend ReadOnly R0 As Integer, C0 As Integer, R1 As Integer, C1 As Integer
         Friend Sub New(ByVal Tbl As Table, ByVal R0 As Integer, ByVal C0 As Integer, ByVal R1 As Integer, ByVal C1 As Integer)
@@ -330,7 +332,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Default Public ReadOnly Property Item(ByVal Row As Integer, ByVal Col As Integer) As Cell
             Get
                 Tbl.Data(Row, Col)
-                Return New Cell(Tbl, Row, Col, Row, Col)
+                Return New Cell(Tbl, Row, Col)
             End Get
         End Property
         Friend Iterator Function All() As IEnumerable(Of CellData)
@@ -369,14 +371,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Next
             End Set
         End Property
-        Public Property TextHeight As Double
+        Public Property TextHeight As Double?
             Get
                 Dim H As Double = First().TextHeight
                 Return If(H > 0, H, Tbl.Style().TextHeight(RowType.DataRow))
             End Get
-            Set(ByVal V As Double)
+            Set(ByVal V As Double?)
                 For Each D As CellData In All()
-                    D.TextHeight = V
+                    D.TextHeight = V.GetValueOrDefault()
                 Next
             End Set
         End Property
@@ -446,8 +448,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     ''' <summary>The contents of a cell: one content (its text or block).</summary>
     Public Class CellContentsCollection
-        Private ReadOnly Owner As Cell
-        Friend Sub New(ByVal Owner As Cell)
+        Private ReadOnly Owner As CellRange
+        Friend Sub New(ByVal Owner As CellRange)
             Me.Owner = Owner
         End Sub
         Public ReadOnly Property Count As Integer
@@ -467,8 +469,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     Public Class CellContent
-        Private ReadOnly Owner As Cell
-        Friend Sub New(ByVal Owner As Cell)
+        Private ReadOnly Owner As CellRange
+        Friend Sub New(ByVal Owner As CellRange)
             Me.Owner = Owner
         End Sub
         Public Property TextString As String
@@ -481,7 +483,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Property TextHeight As Double
             Get
-                Return Owner.TextHeight
+                Return Owner.TextHeight.Value
             End Get
             Set(ByVal Value As Double)
                 Owner.TextHeight = Value
@@ -503,6 +505,27 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Owner.ContentColor = Value
             End Set
         End Property
+        ''' <summary>Whether a block content fits the cell (True) or keeps Scale.</summary>
+        Public Property IsAutoScale As Boolean
+            Get
+                Return Owner.First().IsAutoScale
+            End Get
+            Set(ByVal Value As Boolean)
+                For Each D As CellData In Owner.All()
+                    D.IsAutoScale = Value
+                Next
+            End Set
+        End Property
+        Public Property Scale As Double
+            Get
+                Return Owner.First().Scale
+            End Get
+            Set(ByVal Value As Double)
+                For Each D As CellData In Owner.All()
+                    D.Scale = Value
+                Next
+            End Set
+        End Property
         Public ReadOnly Property ContentTypes As ContentType
             Get
                 Return If(Owner.BlockTableRecordId.IsNull, ContentType.MTextContent, ContentType.BlockContent)
@@ -510,9 +533,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
     End Class
 
-    ''' <summary>A rectangle of cells.</summary>
-    Public Class CellRange
-        Inherits Cell
+    Partial Public Class CellRange
         Public ReadOnly Property TopRow As Integer
             Get
                 Return R0
@@ -533,16 +554,21 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return C1
             End Get
         End Property
-        Private Sub New(ByVal Tbl As Table, ByVal R0 As Integer, ByVal C0 As Integer, ByVal R1 As Integer, ByVal C1 As Integer)
-            MyBase.New(Tbl, R0, C0, R1, C1)
-        End Sub
         Public Shared Function Create(ByVal Tbl As Table, ByVal TopRow As Integer, ByVal LeftColumn As Integer, ByVal BottomRow As Integer, ByVal RightColumn As Integer) As CellRange
             Return New CellRange(Tbl, TopRow, LeftColumn, BottomRow, RightColumn)
         End Function
     End Class
 
+    ''' <summary>One cell of a table.</summary>
+    Public Class Cell
+        Inherits CellRange
+        Friend Sub New(ByVal Tbl As Table, ByVal R As Integer, ByVal C As Integer)
+            MyBase.New(Tbl, R, C, R, C)
+        End Sub
+    End Class
+
     Public Class Row
-        Inherits Cell
+        Inherits CellRange
         Friend Sub New(ByVal Tbl As Table, ByVal R As Integer)
             MyBase.New(Tbl, R, 0, R, Tbl.NumColumns - 1)
         End Sub
@@ -557,7 +583,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     Public Class Column
-        Inherits Cell
+        Inherits CellRange
         Friend Sub New(ByVal Tbl As Table, ByVal C As Integer)
             MyBase.New(Tbl, 0, C, Tbl.NumRows - 1, C)
         End Sub

@@ -79,11 +79,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Function AsArray() As TypedValue()
             Return Vals.ToArray()
         End Function
-        Public Function GetEnumerator() As IEnumerator(Of TypedValue) Implements IEnumerable(Of TypedValue).GetEnumerator
-            Return Vals.GetEnumerator()
+        Public Function GetEnumerator() As ResultBufferEnumerator
+            Return New ResultBufferEnumerator(Vals)
+        End Function
+        Private Function GetEnumeratorT() As IEnumerator(Of TypedValue) Implements IEnumerable(Of TypedValue).GetEnumerator
+            Return GetEnumerator()
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Vals.GetEnumerator()
+            Return GetEnumerator()
         End Function
         ''' <summary>A handle to this buffer for code that passes it on as a pointer; FromUnmanagedObject gives it back.</summary>
         Public ReadOnly Property UnmanagedObject As IntPtr
@@ -98,6 +101,35 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
         Public Sub Dispose() Implements IDisposable.Dispose
             If Pinned.IsAllocated Then Pinned.Free()
+        End Sub
+    End Class
+
+    ''' <summary>Steps through the values of a ResultBuffer, in order.</summary>
+    Public NotInheritable Class ResultBufferEnumerator
+        Implements IEnumerator(Of TypedValue)
+        Private ReadOnly Vals As List(Of TypedValue)
+        Private Pos As Integer = -1
+        Friend Sub New(ByVal Vals As List(Of TypedValue))
+            Me.Vals = Vals
+        End Sub
+        Public ReadOnly Property Current As TypedValue Implements IEnumerator(Of TypedValue).Current
+            Get
+                Return Vals(Pos)
+            End Get
+        End Property
+        Private ReadOnly Property Current1 As Object Implements IEnumerator.Current
+            Get
+                Return Vals(Pos)
+            End Get
+        End Property
+        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
+            If Pos < Vals.Count Then Pos += 1
+            Return Pos < Vals.Count
+        End Function
+        Public Sub Reset() Implements IEnumerator.Reset
+            Pos = -1
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 
@@ -236,6 +268,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New(ByVal Key As String, ByVal Value As ObjectId)
             _Key = Key : _Value = Value
         End Sub
+        ''' <summary>The host's dictionary enumerator also serves loops that take each entry as a DictionaryEntry.</summary>
+        Public Shared Widening Operator CType(ByVal Entry As DBDictionaryEntry) As System.Collections.DictionaryEntry
+            Return New System.Collections.DictionaryEntry(Entry.Key, Entry.Value)
+        End Operator
     End Structure
 
     ''' <summary>Named objects; keys are case-insensitive.</summary>

@@ -502,7 +502,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             For I As Integer = 0 To Ls.Length - 1
                 Dim Base As Point3d = Top - Uy * (EffHeight + I * Step3)
                 Dim W As Double = Ls(I).Length * EffHeight * TextMeasure.CharWidth
-                Lst.Add(New MTextFragment With {.Text = Ls(I), .Location = Base, .CapsHeight = EffHeight, .Direction = Ux, .Extents = New Point2d() {New Point2d(Base.X, Base.Y), New Point2d(Base.X + W * Ux.X, Base.Y + W * Ux.Y)}})
+                Lst.Add(New MTextFragment With {.Text = Ls(I), .Location = Base, .CapsHeight = EffHeight, .Direction = Ux, .Extents = New Point2d(W, EffHeight)})
             Next
             Return Lst
         End Function
@@ -536,7 +536,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Location As Point3d
         Public Property Direction As Vector3d
         Public Property CapsHeight As Double
-        Public Property Extents As Point2d()
+        ''' <summary>The fragment's width and height.</summary>
+        Public Property Extents As Point2d
     End Class
 
     Public Enum FieldCodeFlags
