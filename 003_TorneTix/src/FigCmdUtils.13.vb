@@ -483,6 +483,40 @@ Partial Module FigCmdUtils
 
         SetCommandHelp(ActEdt, "")
 
+        ' Each picked point selects the figure vertex nearest to it in plan; a new location
+        ' (Enter keeps it) and a new elevation (Enter keeps it) are asked for. Enter ends.
+        Dim FigRes As PromptEntityResult = VertexFigure()
+        If FigRes Is Nothing Then Exit Sub
+        Do
+            Dim PntRes As PromptPointResult = ActEdt.GetPoint(New PromptPointOptions(vbCrLf & "DS> Vertex to Edit:"))
+            If PntRes.Status <> PromptStatus.OK Then Exit Do
+            Using ComTrans As Transaction = ActDbs.TransactionManager.StartTransaction
+                Dim FigEnt As Entity = FigRes.ObjectId.GetObject(OpenMode.ForWrite)
+                Dim FigVtx As List(Of Vertex3d) = GenFigures.GetData(FigEnt)
+                Dim VtxInd As Integer = VertexNearest(FigVtx, PntRes.Value)
+                Dim VtxPnt As Point3d = FigVtx.Item(VtxInd).Point
+                DrawTriangle(ActEdt, VtxPnt, 10)
+                Dim LocOpt As New PromptPointOptions(vbCrLf & "DS> New Location <Keep>:")
+                LocOpt.AllowNone = True
+                LocOpt.UseBasePoint = True
+                LocOpt.BasePoint = VtxPnt
+                Dim LocRes As PromptPointResult = ActEdt.GetPoint(LocOpt)
+                If LocRes.Status = PromptStatus.OK Then
+                    VtxPnt = New Point3d(LocRes.Value.X, LocRes.Value.Y, VtxPnt.Z)
+                ElseIf LocRes.Status <> PromptStatus.None Then
+                    Exit Do
+                End If
+                Dim ElvOpt As New PromptDoubleOptions(vbCrLf & "DS> New Elevation:")
+                ElvOpt.DefaultValue = VtxPnt.Z
+                Dim ElvRes As PromptDoubleResult = ActEdt.GetDouble(ElvOpt)
+                If ElvRes.Status <> PromptStatus.OK Then Exit Do
+                FigVtx.Item(VtxInd).Point = New Point3d(VtxPnt.X, VtxPnt.Y, ElvRes.Value)
+                GenFigures.SetData(FigEnt, FigVtx)
+                ComTrans.Commit()
+            End Using
+            DrawClear(ActEdt)
+        Loop
+        DrawClear(ActEdt)
 
     End Sub
 

@@ -285,6 +285,27 @@ Partial Module FigCmdUtils
 
     Public Sub Delete()
         SupExtEditor.SetCommandHelp(SupExtEditor.ActEdt, "")
+        ' Each picked point removes the figure vertex nearest to it in plan; Enter ends.
+        Dim FigRes As PromptEntityResult = VertexFigure()
+        If FigRes Is Nothing Then Exit Sub
+        Dim DelCnt As Integer = 0
+        Do
+            Dim PntRes As PromptPointResult = SupExtEditor.ActEdt.GetPoint(New PromptPointOptions(vbCrLf & "DS> Vertex to Delete:"))
+            If PntRes.Status <> PromptStatus.OK Then Exit Do
+            Using ComTrans As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+                Dim FigEnt As Entity = FigRes.ObjectId.GetObject(OpenMode.ForWrite)
+                Dim FigVtx As List(Of Vertex3d) = GenFigures.GetData(FigEnt)
+                If FigVtx.Count > 2 Then
+                    FigVtx.RemoveAt(VertexNearest(FigVtx, PntRes.Value))
+                    GenFigures.SetData(FigEnt, FigVtx)
+                    DelCnt += 1
+                Else
+                    SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> A Figure Keeps At Least Two Vertices !!!", True)
+                End If
+                ComTrans.Commit()
+            End Using
+        Loop
+        SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Vertices Deleted: " & CStr(DelCnt), True)
     End Sub
 
     ''' <summary>
