@@ -23,7 +23,7 @@ Public Module EntDataCmds
         If PSR.Status <> PromptStatus.OK Then Exit Sub
         Using TR As Transaction = ActDbs.TransactionManager.StartTransaction
             Dim MS As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
-            Dim ENT As Entity = PSR.ObjectId.GetObject(OpenMode.ForWrite)
+            Dim ENT As Autodesk.AutoCAD.DatabaseServices.Entity = PSR.ObjectId.GetObject(OpenMode.ForWrite)
             Dim CRV As Curve = TryCast(ENT, Curve)
             If CRV Is Nothing Then
                 EchoString(ActEdt, "DS> Selected object is not linear !!!", True)
@@ -372,7 +372,7 @@ Public Module EntDataCmds
             If PIR.Status <> PromptStatus.OK Then Exit Sub
             Dim STR As String = WORK(PIR.Value - 1)
             For Each OID As ObjectId In PSS.Value.GetObjectIds
-                Dim ENT As Entity = OID.GetObject(OpenMode.ForWrite)
+                Dim ENT As Autodesk.AutoCAD.DatabaseServices.Entity = OID.GetObject(OpenMode.ForWrite)
                 Dim EDT As Dictionary(Of String, String) = EntityData.GetDataDict(OID, TBLS.Item(0))
 
                 ' Objects lacking the chosen field, or not carrying the first table, are skipped
@@ -380,7 +380,7 @@ Public Module EntDataCmds
                 If EDT.ContainsKey(STR) Then
                     Dim TMP As String = EDT.Item(STR)
                     Dim ELV As Double = GenStrings.ToDouble(TMP)
-                    SetElevation(ENT, ELV)
+                    SupExtEntity.SetElevation(ENT, ELV)
                     Tot = Tot + 1
                 End If
             Next
@@ -402,7 +402,7 @@ Public Module EntDataCmds
         Using TR As Transaction = ActDbs.TransactionManager.StartTransaction
             Dim MS As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
             For Each OID As ObjectId In PSS.Value.GetObjectIds
-                Dim ENT As Entity = OID.GetObject(OpenMode.ForWrite)
+                Dim ENT As Autodesk.AutoCAD.DatabaseServices.Entity = OID.GetObject(OpenMode.ForWrite)
                 ' The table list is read before the explode and the erase, while the source still
                 ' carries its data.
                 Dim TBLS As List(Of String) = EntityData.TableList(OID)
@@ -521,7 +521,7 @@ Public Module EntDataCmds
                             End Select
                         End If
                     Next
-                    Dim ENT As Entity = ID.GetObject(OpenMode.ForWrite)
+                    Dim ENT As Autodesk.AutoCAD.DatabaseServices.Entity = ID.GetObject(OpenMode.ForWrite)
                     If QualFlag Then
                         ENT.Highlight()
                     Else

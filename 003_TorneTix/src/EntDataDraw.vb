@@ -114,7 +114,7 @@ Partial Public Class EntDataDraw
 
             Dim PrcMrk As DateTime = Now
 
-            Dim TabLst As List(Of String) = TableList(ObjectId.Null)
+            Dim TabLst As List(Of String) = TableList(Autodesk.AutoCAD.DatabaseServices.ObjectId.Null)
 
             EchoString(ActEdt, "DS> Evaluating Rules ... ", False) : GenSystem.DoEvents()
 
@@ -281,10 +281,10 @@ Partial Public Class EntDataDraw
                                 Dim LspClr As String = PrcGrd.Item(7, Xct).Value
                                 Dim LspLtp As String = PrcGrd.Item(8, Xct).Value
 
-                                Dim LspPnt As List(Of Point3d) = Points(LspEnt, 0)
+                                Dim LspPnt As List(Of Point3d) = SupExtEntity.Points(LspEnt, 0)
 
                                 ' Rows with a blank Option draw nothing.
-                                If IsValid(LspVal) = True Then
+                                If GenStrings.IsValid(LspVal) = True Then
 
                                     Select Case LspTyp.ToUpper
 
@@ -292,7 +292,7 @@ Partial Public Class EntDataDraw
 
                                             ' A hatch is drawn only when the point list has
                                             ' positive area.
-                                            If Area(LspPnt) > 0 Then
+                                            If SupExtPoint3d.Area(LspPnt) > 0 Then
 
                                                 ' Only one hatch is drawn per polyline per run, even
                                                 ' when several rows match. The polyline id also goes
@@ -307,7 +307,7 @@ Partial Public Class EntDataDraw
 
                                                         NewHat.LayerId = LayerAdd(ActDbs, LspLay, -1)
 
-                                                        If IsValid(LspClr) = True Then NewHat.ColorIndex = ToInteger(LspClr)
+                                                        If GenStrings.IsValid(LspClr) = True Then NewHat.ColorIndex = GenStrings.ToInteger(LspClr)
 
                                                         NewGeo.Add(NewHat.ObjectId)
 
@@ -326,13 +326,13 @@ Partial Public Class EntDataDraw
                                             ' The block name in Option must already be defined in
                                             ' the drawing's block table. Blocks are placed at the
                                             ' standard centroid.
-                                            Using bRef As New BlockReference(Centroid(LspPnt, SupExtPoint3d.CentroidMethod.Standard), bTbl(LspVal))
+                                            Using bRef As New BlockReference(SupExtPoint3d.Centroid(LspPnt, SupExtPoint3d.CentroidMethod.Standard), bTbl(LspVal))
 
                                                 bRef.SetDatabaseDefaults()
 
                                                 Dim LspSiz As Double = 1
 
-                                                If IsValid(LspScl) = True Then
+                                                If GenStrings.IsValid(LspScl) = True Then
 
                                                     ' "[FIELD]" takes the size from the object's own
                                                     ' data. For "[SCALE]" (length 7), Mid(…, 2, 5) gives
@@ -412,12 +412,12 @@ Partial Public Class EntDataDraw
 
                                             ' Text uses the AlwaysInside centroid, while blocks
                                             ' use Standard.
-                                            mTxt.Location = Centroid(LspPnt, SupExtPoint3d.CentroidMethod.AlwaysInside)
+                                            mTxt.Location = SupExtPoint3d.Centroid(LspPnt, SupExtPoint3d.CentroidMethod.AlwaysInside)
 
                                             ' The height stays 1 when Size is blank.
                                             mTxt.TextHeight = 1
 
-                                            If IsValid(LspScl) = True Then
+                                            If GenStrings.IsValid(LspScl) = True Then
 
                                                 If LspScl.Length > 2 And LspScl.StartsWith("[") = True And LspScl.EndsWith("]") Then
 
@@ -431,7 +431,7 @@ Partial Public Class EntDataDraw
 
                                             End If
 
-                                            If IsValid(LspRot) = True Then
+                                            If GenStrings.IsValid(LspRot) = True Then
 
                                                 If LspRot = "{ANGLE}" Then
 
@@ -459,7 +459,7 @@ Partial Public Class EntDataDraw
 
                                             mTxt.Contents = LspTxt
 
-                                            If IsValid(LspLay) = True Then
+                                            If GenStrings.IsValid(LspLay) = True Then
 
                                                 If LspLay.Length > 2 And LspLay.StartsWith("[") = True And LspLay.EndsWith("]") Then
 
@@ -553,7 +553,7 @@ Partial Public Class EntDataDraw
                 ' SORTENTS is set before floating and is not restored afterward.
                 Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("SORTENTS", 127)
 
-                PurgeDups(Marked)
+                SupExtObjectId.PurgeDups(Marked)
 
                 ModelFloat(ActDbs, Marked)
 
@@ -642,7 +642,7 @@ Partial Public Class EntDataDraw
         IsInit = False
 
         ' The last control file used is reloaded automatically if one was saved.
-        If IsValid(CurFil) Then LoadControl()
+        If GenStrings.IsValid(CurFil) Then LoadControl()
 
         ' OK stays disabled until a selection is made, so Accept_Click never runs with an empty
         ' OidLst from a fresh load.
@@ -880,7 +880,7 @@ Partial Public Class EntDataDraw
 
                         ' The count line sizes the grid up front. The file must then hold at least
                         ' that many record lines.
-                        Dim RecCnt As Integer = ToInteger(iFle.ReadLine)
+                        Dim RecCnt As Integer = GenStrings.ToInteger(iFle.ReadLine)
 
                         If RecCnt > 0 Then
 

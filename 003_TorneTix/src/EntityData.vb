@@ -346,7 +346,7 @@ Public Module EntityData
                         ' GetDataTable writes, so the Select below can match it.
                         Dim Handle = EnsOid.Handle.Value.ToString("X")  '| From Handle
                         Dim Ent As Entity = EnsOid.GetObject(OpenMode.ForWrite)
-                        Dim Dic = GetExtended(Ent, XdaNam)
+                        Dim Dic = SupExtEntity.GetExtended(Ent, XdaNam)
                         ' A handle that matches zero rows or several rows leaves that entity's
                         ' values untouched. Its extended data is still rewritten below.
                         Dim Rows = DatTbl.Select("Handle = '" & Handle & "'")
@@ -370,7 +370,7 @@ Public Module EntityData
                                 End If
                             Next
                         End If
-                        SetExtended(Ent, Dic, XdaNam)
+                        SupExtEntity.SetExtended(Ent, Dic, XdaNam)
                     Next
 
                     SetDataTable = True 'Finished with setting Extended Data Table.
@@ -597,10 +597,10 @@ Public Module EntityData
                 If OidLst IsNot Nothing Then
                     For Each OutOid In OidLst
                         Dim OutEnt As Entity = OutOid.GetObject(OpenMode.ForWrite)
-                        Dim OutDic = GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent 
+                        Dim OutDic = SupExtEntity.GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent 
                         If Not OutDic.ContainsKey(ColNam) Then      '| Check if Key is present
                             OutDic.Add(ColNam, "")                  '| Add new Param to Dic
-                            SetExtended(OutEnt, OutDic, XdaNam)     '| Set Param values to Ent
+                            SupExtEntity.SetExtended(OutEnt, OutDic, XdaNam)     '| Set Param values to Ent
                         End If
                     Next
                 End If
@@ -687,10 +687,10 @@ Public Module EntityData
                 If OidLst IsNot Nothing Then
                     For Each OutOid In OidLst
                         Dim OutEnt As Entity = OutOid.GetObject(OpenMode.ForWrite)
-                        Dim OutDic = GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent 
+                        Dim OutDic = SupExtEntity.GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent 
                         If OutDic.ContainsKey(ColNam) Then          '| Check if Key is present
                             OutDic.Remove(ColNam)                   '| Remove made Param from Dic
-                            SetExtended(OutEnt, OutDic, XdaNam)     '| Set Param values to Ent
+                            SupExtEntity.SetExtended(OutEnt, OutDic, XdaNam)     '| Set Param values to Ent
                         End If
                     Next
                 End If
@@ -828,10 +828,10 @@ Public Module EntityData
                 If OidLst IsNot Nothing Then
                     For Each OutOid In OidLst
                         Dim OutEnt As Entity = OutOid.GetObject(OpenMode.ForWrite)
-                        Dim OutDic = GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent 
+                        Dim OutDic = SupExtEntity.GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent 
                         If OutDic.ContainsKey(OldNam) Then          '| Check if Key is present
-                            Rename(OutDic, OldNam, NewNam)
-                            SetExtended(OutEnt, OutDic, XdaNam)     '| Set Param values to Ent
+                            SupExtDictionary.Rename(OutDic, OldNam, NewNam)
+                            SupExtEntity.SetExtended(OutEnt, OutDic, XdaNam)     '| Set Param values to Ent
                         End If
                     Next
                 End If
@@ -879,7 +879,7 @@ Public Module EntityData
 
             Case "XD"       '| Extended Data Type
 
-                OutDic = GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent.
+                OutDic = SupExtEntity.GetExtended(OutEnt, XdaNam)    '| Get Dictionary from Ent.
 
             Case "OD"       '| Object Data Type
 
@@ -1173,7 +1173,7 @@ Public Module EntityData
 
         Select Case KeyTyp
             Case "XD"   '| Set Extended Data Area
-                Dim OutDic As Dictionary(Of String, String) = GetExtended(OutEnt, XdaNam)
+                Dim OutDic As Dictionary(Of String, String) = SupExtEntity.GetExtended(OutEnt, XdaNam)
                 For Each KeyVal As KeyValuePair(Of String, String) In DatDic
                     If Not OutDic.ContainsKey(KeyVal.Key) Then
                         OutDic.Add(KeyVal.Key, KeyVal.Value)
@@ -1182,7 +1182,7 @@ Public Module EntityData
                         OutDic.Item(KeyVal.Key) = DatDic.Item(KeyVal.Key)
                     End If
                 Next
-                SetExtended(OutEnt, OutDic, XdaNam)
+                SupExtEntity.SetExtended(OutEnt, OutDic, XdaNam)
             Case "OD"   '| Set Object Data Area (Record)
                 Dim App = HostMapApplicationServices.Application
                 Using OutTbl = App.ActiveProject.ODTables.Item(TblNam)

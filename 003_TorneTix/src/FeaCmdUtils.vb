@@ -119,7 +119,7 @@ Module FeaCmdUtils
 
                     ' An empty style name leaves bFtLinStyle as Null. A name not in the drawing is
                     ' added as a new style with default settings.
-                    If IsValid(strStyleName) Then
+                    If GenStrings.IsValid(strStyleName) Then
 
                       ' Styles are looked up by name, so an export from another drawing reuses an
                       ' existing style of the same name.
@@ -233,7 +233,7 @@ Module FeaCmdUtils
                             For Each oID As ObjectId In pSelResVwTables.Value.GetObjectIds
 
                               Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForRead)
-                              Dim ptVerts As List(Of Vertex3d) = GetData(objFtLin)
+                              Dim ptVerts As List(Of Vertex3d) = GenFigures.GetData(objFtLin)
                               Dim ptMds As List(Of Point3d) = MidPoints(objFtLin)
 
                               For i1 = 0 To ptVerts.Count - 2
@@ -335,7 +335,7 @@ Module FeaCmdUtils
                               ' Intersections are found in plan. Both curves are projected onto
                               ' the XY plane at zero, and OnBothOperands keeps only points on both
                               ' curves, not on their extensions.
-                              Using crFL2d As Curve = Flattened(fl)
+                              Using crFL2d As Curve = SupExtCurve.Flattened(fl)
 
                                 Dim crPln As New Plane(New Point3d(0.0, 0.0, 0.0), Vector3d.ZAxis)
 
@@ -364,7 +364,7 @@ Module FeaCmdUtils
 
                               If Isects.Count > 0 Then
 
-                                Dim vtxLst As List(Of Vertex3d) = GetData(fl)
+                                Dim vtxLst As List(Of Vertex3d) = GenFigures.GetData(fl)
                                 Dim mpLst As List(Of Point3d) = MidPoints(fl)
 
                                 For Each pnt In Isects
@@ -429,9 +429,9 @@ Module FeaCmdUtils
                             For Each oID As ObjectId In pSelResVwTables.Value.GetObjectIds
 
                               Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForRead)
-                              Dim ptVerts As List(Of Vertex3d) = GetData(objFtLin)
+                              Dim ptVerts As List(Of Vertex3d) = GenFigures.GetData(objFtLin)
                               Dim ptMds As List(Of Point3d) = MidPoints(objFtLin)
-                              Dim ptLst As List(Of Point3d) = Points(objFtLin, pDistRes.Value)
+                              Dim ptLst As List(Of Point3d) = SupExtEntity.Points(objFtLin, pDistRes.Value)
 
                               For Each pnt In ptLst
 
@@ -590,12 +590,12 @@ Module FeaCmdUtils
 
                                 Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForRead)
 
-                                Using crbase As Curve = Flattened(objFtLin.BaseCurve)
+                                Using crbase As Curve = SupExtCurve.Flattened(objFtLin.BaseCurve)
 
                                   ' Stations run from one interval up to the plan length. The
                                   ' start is never included, and the end only when it falls on a
                                   ' multiple. Example: length 25, interval 10 gives 10 and 20.
-                                  For dblDist As Double = pDistRes.Value To Length2D(crbase) Step pDistRes.Value
+                                  For dblDist As Double = pDistRes.Value To SupExtCurve.Length2D(crbase) Step pDistRes.Value
 
                                     Dim pntBase As Point3d = crbase.GetPointAtDist(dblDist)
                                     Dim pntLoIn As Point3d = objFtLin.GetClosestPointTo(pntBase, False)
@@ -696,7 +696,7 @@ Module FeaCmdUtils
                             ' The label shows surface minus line, placed three text heights north
                             ' and one and a half east of the point. Example: surface 101.250 over
                             ' point 100.000 prints 1.250 in colour 3.
-                            DrawText(ActEdt, East(North(pntID, dblTxtS * 3), dblTxtS * 1.5), Subtract(dblEL, pntID.Z).ToString("0.000"), dblTxtS, 45, clrId)
+                            DrawText(ActEdt, East(North(pntID, dblTxtS * 3), dblTxtS * 1.5), GenDouble.Subtract(dblEL, pntID.Z).ToString("0.000"), dblTxtS, 45, clrId)
 
                           End If
 
@@ -797,8 +797,8 @@ Module FeaCmdUtils
                       Dim PL_Pnts As List(Of Point3d) = ToList3D(objFtLin.GetPoints(Autodesk.Civil.FeatureLinePointType.PIPoint))
                       Dim EA_Pnts As List(Of Point3d) = ToList3D(objFtLin.GetPoints(Autodesk.Civil.FeatureLinePointType.ElevationPoint))
 
-                      PurgeDups(PL_Pnts, True)
-                      PurgeDups(EA_Pnts, True)
+                      SupExtPoint3d.PurgeDups(PL_Pnts, True)
+                      SupExtPoint3d.PurgeDups(EA_Pnts, True)
 
                       sw.WriteLine(objFtLin.Name)
                       sw.WriteLine(CivFeature.SiteName(objFtLin))

@@ -159,7 +159,7 @@ Public Class FigAcquireProps
                                                     ' non-destructive breakline.
                                                     SurObj.BoundariesDefinition.AddBoundaries(TmpPly.ObjectId.ToCollection, 0.1, SurfaceBoundaryType.Outer, True)
                                                     If Not SurObj.IsVolumeSurface Then
-                                                        Dim TinSur As TinSurface = SurObj
+                                                        Dim TinSur As Autodesk.Civil.DatabaseServices.TinSurface = SurObj
                                                         Dim SurPrp As TerrainSurfaceProperties = TinSur.GetTerrainProperties
                                                         OutDic.Add(ObjKey & "SurFltAre", SurPrp.SurfaceArea2D.ToString)
                                                         OutDic.Add(ObjKey & "SurSlpAre", SurPrp.SurfaceArea3D.ToString)
@@ -342,7 +342,7 @@ Public Class FigAcquireProps
             ImpFil.InitialDirectory = SupExtEditor.DwgPath(ActEdt)
             ' This defaults to the same file name that the form loads at startup.
             ImpFil.FileName = IO.Path.ChangeExtension(SupExtEditor.DwgFull(ActEdt), ".fpp")
-            If ImpFil.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If ImpFil.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Call GridLoad(ImpFil.FileName)
             End If
         End Using
@@ -358,7 +358,7 @@ Public Class FigAcquireProps
             ExpFil.Title = "Specify Data File"
             ExpFil.InitialDirectory = SupExtEditor.DwgPath(ActEdt)
             ExpFil.FileName = IO.Path.ChangeExtension(SupExtEditor.DwgFull(ActEdt), ".fpp")
-            If ExpFil.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If ExpFil.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Call GridSave(ExpFil.FileName)
             End If
         End Using

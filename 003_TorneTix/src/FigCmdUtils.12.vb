@@ -73,7 +73,7 @@ Partial Friend Module FigCmdUtils
                                     ' because a handle stays the same when the drawing is saved
                                     ' and reopened, while an ObjectId lasts only for the session.
                                     rbf.Add(New TypedValue(DxfCode.Handle, ObjId.Handle))
-                                    XRecordSet(Fla, AppIdNam, rbf)
+                                    SupExtEntity.XRecordSet(Fla, AppIdNam, rbf)
                                 End Using
                             End If
                         End If
@@ -99,7 +99,7 @@ Partial Friend Module FigCmdUtils
                             Dim Fte As FeatureLine = Id.GetObject(OpenMode.ForWrite)
                             ' The copy is moved to the target site, and the original feature line
                             ' stays on its own site.
-                            Dim NewId As ObjectId = Copy(Fte, Nothing)
+                            Dim NewId As ObjectId = SupExtEntity.Copy(Fte, Nothing)
                             FeatureLine.MoveToSite(NewId, SiteId)
                         Next
                     End If
@@ -139,10 +139,10 @@ Partial Friend Module FigCmdUtils
                                 Dim Ent As Entity = Id.GetObject(OpenMode.ForWrite)
                                 If TypeOf Ent Is FeatureLine Then
                                     Dim Fla As FeatureLine = Ent
-                                    Dim ResBuf As ResultBuffer = XRecordGet(Fla, AppIdNam)
+                                    Dim ResBuf As ResultBuffer = SupExtEntity.XRecordGet(Fla, AppIdNam)
                                     ' The first value of the backup record is taken as the site
                                     ' saved by Backup.
-                                    Dim ObjId As ObjectId = GetObjectId(ResBuf, 0)
+                                    Dim ObjId As ObjectId = SupExtResultBuffer.GetObjectId(ResBuf, 0)
                                     FeatureLine.MoveToSite(Id, ObjId)
                                     ' Only an exact "Yes" removes the backup, so the default "No"
                                     ' keeps it for a later restore.

@@ -9,6 +9,12 @@ Imports TorneTix.SupExtDatabase
 
 Partial Module FigCmdUtils
 
+    ''' <summary>
+    ''' Status of a command that completed normally (ObjectARX RTNORM), as SupExtEditor.RunCommand
+    ''' returns it; Fillet compares with it.
+    ''' </summary>
+    Private Const RTNORM As Integer = 5100
+
 #Region "Mirror, Mark, Weed"
 
     ''' <summary>

@@ -293,7 +293,7 @@ Partial Module FigCmdUtils
             Dim PntRes As PromptPointResult = SupExtEditor.ActEdt.GetPoint(New PromptPointOptions(vbCrLf & "DS> Vertex to Delete:"))
             If PntRes.Status <> PromptStatus.OK Then Exit Do
             Using ComTrans As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
-                Dim FigEnt As Entity = FigRes.ObjectId.GetObject(OpenMode.ForWrite)
+                Dim FigEnt As Autodesk.AutoCAD.DatabaseServices.Entity = FigRes.ObjectId.GetObject(OpenMode.ForWrite)
                 Dim FigVtx As List(Of Vertex3d) = GenFigures.GetData(FigEnt)
                 If FigVtx.Count > 2 Then
                     FigVtx.RemoveAt(VertexNearest(FigVtx, PntRes.Value))
@@ -414,7 +414,7 @@ Partial Module FigCmdUtils
                     Dim MdlSpc_Rec As BlockTableRecord = SupExtDatabase.ModelSpace(SupExtDatabase.ActDbs, OpenMode.ForWrite)
                     For Each CurFeaId As ObjectId In CurSet.Value.GetObjectIds
                         Dim FigOff As Curve = DirectCast(CurFeaId.GetObject(OpenMode.ForRead), Curve)
-                        Dim FigEnt As Entity = DirectCast(CurFeaId.GetObject(OpenMode.ForWrite), Entity)
+                        Dim FigEnt As Autodesk.AutoCAD.DatabaseServices.Entity = DirectCast(CurFeaId.GetObject(OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity)
                         ' Keys are distances along the curve, so vertices come out in order
                         ' along the figure. A point at an existing distance is skipped.
                         ' Original vertices are added first and win ties.

@@ -110,9 +110,9 @@ Partial Module FigCmdUtils
                             Call ActEdt.EchoString(vbCrLf & "DS> Difference Results:", True)
                             ' Each summary is printed only when its list has entries, so a primary
                             ' figure with no vertices prints just the heading.
-                            If devLis.Count > 0 Then Call ActEdt.EchoString(String.Format("DS> Deviation {0} Minimum, {1} Maximum, {2} Average, {3} Median", Minimum(devLis).ToString("0.000"), Maximum(devLis).ToString("0.000"), Average(devLis).ToString("0.000"), Median(devLis).ToString("0.000")), True)
-                            If elvLis.Count > 0 Then Call ActEdt.EchoString(String.Format("DS> Elevation {0} Minimum, {1} Maximum, {2} Average, {3} Median", Minimum(elvLis).ToString("0.000"), Maximum(elvLis).ToString("0.000"), Average(elvLis).ToString("0.000"), Median(elvLis).ToString("0.000")), True)
-                            If difLis.Count > 0 Then Call ActEdt.EchoString(String.Format("DS> VertDiffs {0} Minimum, {1} Maximum, {2} Average, {3} Median", Minimum(difLis).ToString("0.000"), Maximum(difLis).ToString("0.000"), Average(difLis).ToString("0.000"), Median(difLis).ToString("0.000")), True)
+                            If devLis.Count > 0 Then Call ActEdt.EchoString(String.Format("DS> Deviation {0} Minimum, {1} Maximum, {2} Average, {3} Median", Minimum(devLis).ToString("0.000"), Maximum(devLis).ToString("0.000"), GenDouble.Average(devLis).ToString("0.000"), Median(devLis).ToString("0.000")), True)
+                            If elvLis.Count > 0 Then Call ActEdt.EchoString(String.Format("DS> Elevation {0} Minimum, {1} Maximum, {2} Average, {3} Median", Minimum(elvLis).ToString("0.000"), Maximum(elvLis).ToString("0.000"), GenDouble.Average(elvLis).ToString("0.000"), Median(elvLis).ToString("0.000")), True)
+                            If difLis.Count > 0 Then Call ActEdt.EchoString(String.Format("DS> VertDiffs {0} Minimum, {1} Maximum, {2} Average, {3} Median", Minimum(difLis).ToString("0.000"), Maximum(difLis).ToString("0.000"), GenDouble.Average(difLis).ToString("0.000"), Median(difLis).ToString("0.000")), True)
 
                         End If
 
@@ -150,7 +150,7 @@ Partial Module FigCmdUtils
                                         ' shown to two decimals. Figure elevation and difference
                                         ' are shown to three.
                                         Call EvaGrd.Rows.Add(srcDis.ToString("0.00"), SrcPt.Y.ToString("0.00"), SrcPt.X.ToString("0.00"), SrcPt.Z.ToString("0.000"),
-                                                            surEle.ToString("0.00"), Subtract(SrcPt.Z, surEle).ToString("0.000"))
+                                                            surEle.ToString("0.00"), GenDouble.Subtract(SrcPt.Z, surEle).ToString("0.000"))
 
                                     Next
 
@@ -361,7 +361,7 @@ Partial Module FigCmdUtils
                                                 For Each actPoi As Point3d In Surfaces.GetPoints(SurInf.SurNam, memEnt.GeometricExtents)
                                                     If verPts.Encloses(actPoi) Then devLis.Add(actPoi.Z)
                                                 Next
-                                                memEle = Average(devLis)
+                                                memEle = GenDouble.Average(devLis)
 
                                             Case "Centroid"
 
@@ -381,7 +381,7 @@ Partial Module FigCmdUtils
                                                 ' This is the mean of the surface elevations under
                                                 ' each vertex. For example, 10.0, 12.0 and 14.0 give
                                                 ' 12.0.
-                                                memEle = Average(devLis)
+                                                memEle = GenDouble.Average(devLis)
 
                                         End Select
 

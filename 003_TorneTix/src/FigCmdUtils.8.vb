@@ -160,7 +160,7 @@ Partial Friend Module FigCmdUtils
 								For Each idx As ObjectId In pr.Value.GetObjectIds
 										Dim ent As Entity = trx.GetObject(idx, OpenMode.ForRead)
 
-										Dim pts As List(Of Vertex3d) = GetData(ent)
+										Dim pts As List(Of Vertex3d) = GenFigures.GetData(ent)
 										Dim nm As String = GetNameDesc(ent).Item1
 
 										Dim crv As Curve = ent

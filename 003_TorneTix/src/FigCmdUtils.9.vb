@@ -152,7 +152,7 @@ Partial Friend Module FigCmdUtils
                         AppOvrObj.DrwVtxSta = .VtxSta.Checked
                         AppOvrObj.DrwVtxElv = .VtxElv.Checked
                         AppOvrObj.DrwVtxLhl = .VtxLhl.Checked
-                        AppOvrObj.PrmMinLen = Convert.ToDouble(.MinLen.Value)
+                        AppOvrObj.PrmMinLen = System.Convert.ToDouble(.MinLen.Value)
                         AppOvrObj.PrcRefObj = .RefObj.Checked
                         AppOvrObj.PrcArcObj = .LabArc.Checked
                         AppOvrObj.PrcFacObj = .LabFac.Checked

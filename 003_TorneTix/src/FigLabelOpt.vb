@@ -24,7 +24,7 @@ Public Class FigLabelOpt
     End Sub
 
     Private Sub ShoHlp_Click(sender As Object, e As EventArgs) Handles ShoHlp.Click
-        SupExtEditor.ActEdt.ShowHelp(ObjKey)
+        SupExtEditor.ShowHelp(SupExtEditor.ActEdt, ObjKey)
     End Sub
 
     ''' <summary>

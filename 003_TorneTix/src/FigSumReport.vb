@@ -204,7 +204,7 @@ Public Class FigSumReport
     End Sub
 
     Private Sub ShoHlp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShoHlp.Click
-        SupExtEditor.ActEdt.ShowHelp(ObjKey)
+        SupExtEditor.ShowHelp(SupExtEditor.ActEdt, ObjKey)
     End Sub
 
 #End Region
