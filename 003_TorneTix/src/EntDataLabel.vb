@@ -260,7 +260,7 @@ Public Class EntDataLabel
 
     End Sub
 
-    Private Sub ShoHlp_Click(sender As Object, e As EventArgs)
+    Private Sub ShoHlp_Click(sender As Object, e As EventArgs) Handles ShoHlp.Click
 
         SupExtEditor.ShowHelp(SupExtEditor.ActEdt, ObjKey)
 

@@ -57,8 +57,9 @@ Partial Class FigLabelOpt
         Me.IntVal = New System.Windows.Forms.TextBox()
         Me.RngMin = New System.Windows.Forms.Button()
         Me.RngMax = New System.Windows.Forms.Button()
-        Me.RngBld = New System.Windows.Forms.Button()
-        Me.GenSmp = New System.Windows.Forms.Button()
+        Me.ColBar = New System.Windows.Forms.ToolStrip()
+        Me.RngBld = New System.Windows.Forms.ToolStripButton()
+        Me.GenSmp = New System.Windows.Forms.ToolStripButton()
         Me.ShoHlp = New System.Windows.Forms.Button()
         Me.Accept = New System.Windows.Forms.Button()
         Me.Cancel = New System.Windows.Forms.Button()
@@ -336,21 +337,27 @@ Partial Class FigLabelOpt
         Me.RngMax.Text = ""
         Me.RngMax.UseVisualStyleBackColor = True
         '
+        'ColBar
+        '
+        Me.ColBar.Name = "ColBar"
+        Me.ColBar.Location = New System.Drawing.Point(350, 130)
+        Me.ColBar.Size = New System.Drawing.Size(150, 25)
+        Me.ColBar.Dock = System.Windows.Forms.DockStyle.None
+        Me.ColBar.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        '
         'RngBld
         '
         Me.RngBld.Name = "RngBld"
-        Me.RngBld.Location = New System.Drawing.Point(350, 130)
-        Me.RngBld.Size = New System.Drawing.Size(135, 23)
-        Me.RngBld.Text = "Build Range"
-        Me.RngBld.UseVisualStyleBackColor = True
+        Me.RngBld.Text = "Build"
+        Me.RngBld.ToolTipText = "Build the range rows"
+        Me.RngBld.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         '
         'GenSmp
         '
         Me.GenSmp.Name = "GenSmp"
-        Me.GenSmp.Location = New System.Drawing.Point(350, 160)
-        Me.GenSmp.Size = New System.Drawing.Size(135, 23)
-        Me.GenSmp.Text = "Sample Colours"
-        Me.GenSmp.UseVisualStyleBackColor = True
+        Me.GenSmp.Text = "Sample"
+        Me.GenSmp.ToolTipText = "Show the row colours"
+        Me.GenSmp.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         '
         'ShoHlp
         '
@@ -382,11 +389,12 @@ Partial Class FigLabelOpt
         Me.WrkGrd.Columns.Add(Me.ColRed)
         Me.WrkGrd.Columns.Add(Me.ColGre)
         Me.WrkGrd.Columns.Add(Me.ColBlu)
+        Me.ColBar.Items.Add(Me.RngBld)
+        Me.ColBar.Items.Add(Me.GenSmp)
         Me.Controls.Add(Me.Cancel)
         Me.Controls.Add(Me.Accept)
         Me.Controls.Add(Me.ShoHlp)
-        Me.ColFrm.Controls.Add(Me.GenSmp)
-        Me.ColFrm.Controls.Add(Me.RngBld)
+        Me.ColFrm.Controls.Add(Me.ColBar)
         Me.ColFrm.Controls.Add(Me.RngMax)
         Me.ColFrm.Controls.Add(Me.RngMin)
         Me.ColFrm.Controls.Add(Me.IntVal)
@@ -474,8 +482,9 @@ Partial Class FigLabelOpt
     Friend WithEvents IntVal As System.Windows.Forms.TextBox
     Friend WithEvents RngMin As System.Windows.Forms.Button
     Friend WithEvents RngMax As System.Windows.Forms.Button
-    Friend WithEvents RngBld As System.Windows.Forms.Button
-    Friend WithEvents GenSmp As System.Windows.Forms.Button
+    Friend WithEvents ColBar As System.Windows.Forms.ToolStrip
+    Friend WithEvents RngBld As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GenSmp As System.Windows.Forms.ToolStripButton
     Friend WithEvents ShoHlp As System.Windows.Forms.Button
     Friend WithEvents Accept As System.Windows.Forms.Button
     Friend WithEvents Cancel As System.Windows.Forms.Button
