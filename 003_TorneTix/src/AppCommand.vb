@@ -601,7 +601,7 @@ Public Class AppCommand
                       .LinPos = CType(XdcDat(3).Value, Int16),
                       .SpcFac = CSng(XdcDat(4).Value),
                       .TxtHgt = CSng(XdcDat(5).Value),
-                      .TxtSty = ObjMix2Oid(XdcDat(6).Value.ToString),
+                      .TxtSty = SupExtObjectId.ObjMix2Oid(XdcDat(6).Value.ToString),
                       .TxtRev = CType(XdcDat(7).Value, Int16),
                       .VerOfs = CType(XdcDat(8).Value, Single)}
 
@@ -648,7 +648,7 @@ Public Class AppCommand
                     ' are not used here.
                     If Not TxtBol Then
                         EmptyContents(BtrRec, Nothing)
-                        Dim NewOid As ObjectId = BtrRec.AddMtext(New Point3d, 0, AttachmentPoint.TopLeft, DrwObj.DrwStr)
+                        Dim NewOid As ObjectId = SupExtBlockRec.AddMtext(BtrRec, New Point3d, 0, AttachmentPoint.TopLeft, DrwObj.DrwStr)
                         Dim NewMtx = CType(NewOid.GetObject(OpenMode.ForWrite), MText)
                         NewMtx.TextHeight = DrwObj.TxtHgt
                         NewMtx.TextStyleId = DrwObj.TxtSty

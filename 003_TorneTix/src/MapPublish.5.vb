@@ -27,7 +27,7 @@ Partial Public Class MapPublish
       TabCon.Enabled = False
       ' Lets the form repaint with the tabs disabled before the long export starts.
       GenSystem.DoEvents()
-      Dim elvOff As Single = Convert.ToDouble(GeoFpv.Value) / 100  'convert to meters
+      Dim elvOff As Single = System.Convert.ToDouble(GeoFpv.Value) / 100  'convert to meters
       ' Every coordinate written below goes through prjX from the drawing system to "LL84". KML
       ' reads X as longitude and Y as latitude, so ToLatLon must return them in that order.
       Using prjX As New ProjectX(DwgCod, "LL84")
@@ -37,7 +37,7 @@ Partial Public Class MapPublish
         ' it, including the exploded pieces appended below, are rolled back.
         Using atr As Transaction = dbs.TransactionManager.StartTransaction
           ' Model space is opened for write because exploded pieces are appended to it.
-          Dim btr As BlockTableRecord = ActDbs.ModelSpace(OpenMode.ForWrite)
+          Dim btr As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
           Dim sb As StringBuilder = New StringBuilder(100000)
 
           ActEdt.EchoString("DS> Evaluating Geometry ... ", False)

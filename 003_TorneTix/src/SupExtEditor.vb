@@ -259,6 +259,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function DarkTheme(ByVal CurEdt As Editor) As Boolean
 
         Dim IsDrk As Boolean = False
@@ -290,6 +291,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Decimals(ByVal CurEdt As Editor) As Integer
 
         Decimals = CInt(Application.GetSystemVariable("LUPREC"))
@@ -405,6 +407,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawArrow(ByVal CurEdt As Editor, ByVal MrkPnt As Geometry.Point3d, ByVal ForAzi As Double, ByVal NumPix As Integer)
 
         Dim ArwPnts As New List(Of Geometry.Point3d)
@@ -423,7 +426,7 @@ Public Module SupExtEditor
         Dim PrjPln As New Polyline()
         PrjPln.ColorIndex = 7
         For i As Integer = 0 To ArwPnts.Count - 1
-            PrjPln.AddVertexAt(i, To2D(ArwPnts(i)), 0.0, 0.0, 0.0)
+            PrjPln.AddVertexAt(i, SupExtPoint3d.To2D(ArwPnts(i)), 0.0, 0.0, 0.0)
         Next i
         PrjPln.Closed = True
         DrawAdd(ActEdt, CType(PrjPln, Entity))
@@ -439,6 +442,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawClear(ByVal CurEdt As Editor)
 
         If MrkCol.Count > 0 Then
@@ -462,6 +466,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawDot(ByVal CurEdt As Editor, ByVal MrkPnt As Geometry.Point3d, ByVal NumPix As Integer)
 
         Dim unt As Double = PixelUnits(NumPix)
@@ -483,6 +488,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawLine(ByVal CurEdt As Editor, ByVal BegPnt As Geometry.Point3d, ByVal EndPnt As Geometry.Point3d, Optional ByVal DrwCol As Integer = 7)
 
         Dim NewLin As New Line(BegPnt, EndPnt)
@@ -556,11 +562,11 @@ Public Module SupExtEditor
         DrawAdd(ActEdt, CType(CrvArc, Entity))
 
         Dim SltPln As New Polyline(3)
-        SltPln.AddVertexAt(0, To2D(CrvArc.StartPoint), 0.0, 0.0, 0.0)
-        SltPln.AddVertexAt(1, To2D(DirPnts(2)), 0.0, 0.0, 0.0)
-        SltPln.AddVertexAt(2, To2D(DirPnts(0)), 0.0, 0.0, 0.0)
-        SltPln.AddVertexAt(3, To2D(DirPnts(1)), 0.0, 0.0, 0.0)
-        SltPln.AddVertexAt(4, To2D(CrvArc.EndPoint), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(0, SupExtPoint3d.To2D(CrvArc.StartPoint), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(1, SupExtPoint3d.To2D(DirPnts(2)), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(2, SupExtPoint3d.To2D(DirPnts(0)), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(3, SupExtPoint3d.To2D(DirPnts(1)), 0.0, 0.0, 0.0)
+        SltPln.AddVertexAt(4, SupExtPoint3d.To2D(CrvArc.EndPoint), 0.0, 0.0, 0.0)
 
         SltPln.ColorIndex = 7
         DrawAdd(ActEdt, CType(SltPln, Entity))
@@ -575,11 +581,11 @@ Public Module SupExtEditor
 
         Dim NewPly As New Polyline(4)
 
-        NewPly.AddVertexAt(0, To2D(CorOne), 0.0, 0.0, 0.0)
+        NewPly.AddVertexAt(0, SupExtPoint3d.To2D(CorOne), 0.0, 0.0, 0.0)
         ' Each vertex is inserted at index 0, so the final order is the reverse of the calls. A
         ' closed rectangle looks the same either way.
         NewPly.AddVertexAt(0, New Geometry.Point2d(CorOne.X, CorTwo.Y), 0.0, 0.0, 0.0)
-        NewPly.AddVertexAt(0, To2D(CorTwo), 0.0, 0.0, 0.0)
+        NewPly.AddVertexAt(0, SupExtPoint3d.To2D(CorTwo), 0.0, 0.0, 0.0)
         NewPly.AddVertexAt(0, New Geometry.Point2d(CorTwo.X, CorOne.Y), 0.0, 0.0, 0.0)
 
         NewPly.ColorIndex = DrwCol
@@ -617,7 +623,7 @@ Public Module SupExtEditor
         Dim BkgPln As New Polyline()
         BkgPln.ColorIndex = 7
         For LpgInx As Integer = 0 To SlpPnts.Count - 1
-            BkgPln.AddVertexAt(LpgInx, To2D(SlpPnts(LpgInx)), 0.0, 0.0, 0.0)
+            BkgPln.AddVertexAt(LpgInx, SupExtPoint3d.To2D(SlpPnts(LpgInx)), 0.0, 0.0, 0.0)
         Next LpgInx
         BkgPln.Closed = True
         DrawAdd(ActEdt, CType(BkgPln, Entity))
@@ -644,6 +650,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub DrawTriangle(ByVal CurEdt As Editor, ByVal MrkPnt As Geometry.Point3d, ByVal NumPix As Integer)
 
         Dim unt As Double = PixelUnits(NumPix)
@@ -662,7 +669,7 @@ Public Module SupExtEditor
         Dim BkgPln As New Polyline()
         BkgPln.ColorIndex = 7
         For LpgInx As Integer = 0 To BkgPnts.Count - 1
-            BkgPln.AddVertexAt(LpgInx, To2D(BkgPnts(LpgInx)), 0.0, 0.0, 0.0)
+            BkgPln.AddVertexAt(LpgInx, SupExtPoint3d.To2D(BkgPnts(LpgInx)), 0.0, 0.0, 0.0)
         Next LpgInx
         BkgPln.Closed = True
         DrawAdd(ActEdt, CType(BkgPln, Entity))
@@ -1246,6 +1253,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function DwgPath(ByVal CurEdt As Editor) As String
 
         DwgPath = CStr(Application.GetSystemVariable("DWGPREFIX"))
@@ -1258,6 +1266,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function DwgFull(ByVal CurEdt As Editor) As String
 
         DwgFull = CStr(Application.GetSystemVariable("DWGPREFIX") & Application.GetSystemVariable("DWGNAME"))
@@ -1274,6 +1283,7 @@ Public Module SupExtEditor
 
 #Region " EditorProperties "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub EchoString(ByVal CurEdt As Editor, ByVal Prompt As String, Optional ByVal EndRet As Boolean = True)
 
         If Application.DocumentManager.Count > 0 Then
@@ -1296,6 +1306,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Extents(ByVal CurEdt As Editor, ByVal OidLst As List(Of ObjectId)) As Extents3d
 
         Dim RetExt As New Extents3d
@@ -1311,6 +1322,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Extents(ByVal CurEdt As Editor) As Extents3d
 
         Extents = SupExtPoint3d.Extents(CurrWindow(ActEdt))
@@ -1328,7 +1340,7 @@ Public Module SupExtEditor
         Dim FenPnt As New List(Of Geometry.Point3d)
         FenPnt.AddRange(New Geometry.Point3d() {BegPnt, EndPnt})
 
-        Dim SelRes As PromptSelectionResult = ActEdt.SelectFence(ToCollection(FenPnt), TmpFlt)
+        Dim SelRes As PromptSelectionResult = ActEdt.SelectFence(SupExtPntCollection.ToCollection(FenPnt), TmpFlt)
 
         If SelRes.Status = PromptStatus.OK Then
 
@@ -1468,6 +1480,7 @@ Public Module SupExtEditor
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub FormHide(ByVal CurEdt As Editor, ByVal FrmObj As System.Windows.Forms.Form, Optional ByVal UseInt As Boolean = False)
 
         FrmObj.Visible = False
@@ -1477,6 +1490,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub FormShow(ByVal CurEdt As Editor, ByVal FrmObj As System.Windows.Forms.Form, Optional ByVal UseInt As Boolean = False)
 
         FrmObj.Visible = True
@@ -1575,6 +1589,7 @@ Public Module SupExtEditor
 
 #Region " Osnaps "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetOsnap(ByVal CurEdt As Editor, ByVal BegPnt As Geometry.Point3d, ByVal SnpStr As String, Optional ByVal ShoErr As Boolean = True) As Geometry.Point3d
 
         Dim SnpPnt As Geometry.Point3d = Nothing
@@ -1667,7 +1682,7 @@ Public Module SupExtEditor
 
     Public Sub SetSnapUnit(ByVal CurEdt As Editor, ByVal UsePnt As Geometry.Point3d)
 
-        Application.SetSystemVariable("SNAPUNIT", To2D(UsePnt))
+        Application.SetSystemVariable("SNAPUNIT", SupExtPoint3d.To2D(UsePnt))
 
     End Sub
 
@@ -1783,6 +1798,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub SetCommandHelp(ByVal CurEdt As Editor, Optional ByVal TopStr As String = "")
 
         If TopStr = "" Then TopStr = CType(Application.GetSystemVariable("CMDNAMES"), String)
@@ -1794,6 +1810,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ShowHelp(ByVal CurEdt As Editor, ByVal Topic As String)
 
         ' A topic given as an .htm file name is reduced to its base name before InvokeHelp.
@@ -2150,6 +2167,7 @@ Public Module SupExtEditor
 
 #Region " Progress "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ProgressInit(ByVal CurEdt As Editor, ByVal Prompt As String, ByVal CtrQty As Long)
 
         ' A single module-level meter is shared, so only one progress run can be active.
@@ -2160,12 +2178,14 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ProgressBump(ByVal CurEdt As Editor)
 
         AcdPrg.MeterProgress()
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ProgressStop(ByVal CurEdt As Editor)
 
         AcdPrg.Stop()
@@ -2375,6 +2395,7 @@ Public Module SupExtEditor
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ShowTextScreen(ByVal CurEdt As Editor)
 
         Internal.Utils.ShowHideTextWindow(True)
@@ -2385,6 +2406,7 @@ Public Module SupExtEditor
 
 #Region " Selections "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub SetSelection(ByVal CurEdt As Editor, ByVal OidLst As List(Of ObjectId))
 
         ' Setting the implied selection and then calling SelectImplied makes the ids the active
@@ -2401,6 +2423,7 @@ Public Module SupExtEditor
 
 #Region " Status Bar "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub SetStatus(ByVal CurEdt As Editor, Optional ByVal StrVal As String = "")
 
         Application.SetSystemVariable("MODEMACRO", StrVal)
@@ -2523,6 +2546,7 @@ Public Module SupExtEditor
 
 #Region " Translate Points "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function TransPaperToModel(ByVal CurEdt As Editor, ByVal PapPnt As Geometry.Point3d) As Geometry.Point3d
 
         Dim WrkPnt As Geometry.Point3d
@@ -2577,6 +2601,7 @@ Public Module SupExtEditor
 
 #Region " Units "
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function InsUnits(ByVal CurEdt As Editor) As Integer
 
         InsUnits = CInt(Application.GetSystemVariable("INSUNITS"))
