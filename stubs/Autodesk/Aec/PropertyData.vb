@@ -112,7 +112,7 @@ Namespace Autodesk.Aec.PropertyData.DatabaseServices
     Public Class PropertySetDefinition
         Inherits Autodesk.Aec.DatabaseServices.DictionaryRecord
         Friend Defs As New StateList(Of PropertyDefinition)
-        Friend Filter As New List(Of String)
+        Friend Filter As New StateList(Of String)
         Friend AppliesToAll As Boolean
         Public Sub New()
         End Sub
@@ -126,7 +126,7 @@ Namespace Autodesk.Aec.PropertyData.DatabaseServices
         Public Sub SubSetDatabaseDefaults(ByVal Db As Database)
         End Sub
         Public Sub SetAppliesToFilter(ByVal Filter As Specialized.StringCollection, ByVal AppliesToAll As Boolean)
-            Me.Filter = Filter.Cast(Of String)().ToList()
+            Me.Filter = New StateList(Of String)(Filter.Cast(Of String)())
             Me.AppliesToAll = AppliesToAll
         End Sub
         Public ReadOnly Property AppliesToFilter As Specialized.StringCollection

@@ -24,9 +24,10 @@ Namespace Autodesk.Civil.DatabaseServices
             For I As Integer = 0 To N - 1
                 X(I) = Pts(I).X - Ox : Y(I) = Pts(I).Y - Oy
             Next
-            X(N) = -20 * Sz : Y(N) = -20 * Sz
-            X(N + 1) = 20 * Sz : Y(N + 1) = -20 * Sz
-            X(N + 2) = 0 : Y(N + 2) = 20 * Sz
+            ' A far super triangle, so the hull's triangles all form before it is taken away.
+            X(N) = -100000 * Sz : Y(N) = -100000 * Sz
+            X(N + 1) = 100000 * Sz : Y(N + 1) = -100000 * Sz
+            X(N + 2) = 0 : Y(N + 2) = 100000 * Sz
             Dim Tris As New List(Of Tri) From {Make(N, N + 1, N + 2, X, Y)}
             Dim Seen As New HashSet(Of String)
             Dim Eps As Double = Sz * 0.000000001

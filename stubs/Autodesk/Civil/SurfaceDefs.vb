@@ -9,8 +9,8 @@ Namespace Autodesk.Civil.DatabaseServices
     Public Class SurfaceOperation
         Public Property Enabled As Boolean = True
         Friend Boundary As SurfaceBoundaryData
-        Friend Breakline As Point3d()
-        Friend Added As New List(Of Point3d)
+        Friend Breakline As Double()
+        Friend Added As New StateList(Of Point3d)
     End Class
     Public Class SurfaceOperationAddBoundary
         Inherits SurfaceOperation
@@ -210,10 +210,10 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim Pts As New List(Of Point3d)
             For Each Id As ObjectId In Ids
                 Dim L As List(Of Point3d) = CurvePoints(Id, MidOrdinateDistance)
-                Surf.Breaklines.Add(L.ToArray())
+                Surf.Breaklines.Add(Flat.FromPoints(L))
                 Pts.AddRange(L)
             Next
-            Return Apply(New SurfaceOperationAddBreakline() With {.MidOrdinateDistance = MidOrdinateDistance, .MaximumDistance = MaximumDistance, .WeedingDistance = WeedingDistance, .WeedingAngle = WeedingAngle, .Breakline = Pts.ToArray()}, Pts)
+            Return Apply(New SurfaceOperationAddBreakline() With {.MidOrdinateDistance = MidOrdinateDistance, .MaximumDistance = MaximumDistance, .WeedingDistance = WeedingDistance, .WeedingAngle = WeedingAngle, .Breakline = Flat.FromPoints(Pts)}, Pts)
         End Function
         ''' <summary>Proximity breaklines: the curves' vertices take the elevations of the nearest surface points.</summary>
         Public Function AddProximityBreaklines(ByVal Ids As ObjectIdCollection, ByVal MidOrdinateDistance As Double) As SurfaceOperationAddBreakline
@@ -225,8 +225,8 @@ Namespace Autodesk.Civil.DatabaseServices
                     Pts.Add(New Point3d(P.X, P.Y, Near.Z))
                 Next
             Next
-            Surf.Breaklines.Add(Pts.ToArray())
-            Return Apply(New SurfaceOperationAddBreakline() With {.MidOrdinateDistance = MidOrdinateDistance, .Breakline = Pts.ToArray()}, Pts)
+            Surf.Breaklines.Add(Flat.FromPoints(Pts))
+            Return Apply(New SurfaceOperationAddBreakline() With {.MidOrdinateDistance = MidOrdinateDistance, .Breakline = Flat.FromPoints(Pts)}, Pts)
         End Function
     End Class
 
@@ -344,7 +344,8 @@ Namespace Autodesk.Civil.DatabaseServices
         Inherits Surface
         Friend Sx As Double = 1, Sy As Double = 1, Ori As Double
         Friend Origin As Point2d
-        Friend Keys As New StateList(Of Integer())
+        Friend Rows As New StateList(Of Integer)
+        Friend Cols As New StateList(Of Integer)
         Friend CellZ As New StateList(Of Double)
 
         Friend Sub New()
@@ -378,6 +379,19 @@ Namespace Autodesk.Civil.DatabaseServices
             End Get
         End Property
 
+        Friend Function IndexAt(ByVal Row As Integer, ByVal Col As Integer) As Integer
+            For K As Integer = 0 To Rows.Count - 1
+                If Rows(K) = Row AndAlso Cols(K) = Col Then Return K
+            Next
+            Return -1
+        End Function
+        ''' <summary>Stand-in's own: the (row, column) of each elevation.</summary>
+        Friend ReadOnly Property Keys As List(Of Integer())
+            Get
+                Return Enumerable.Range(0, Rows.Count).Select(Function(K) New Integer() {Rows(K), Cols(K)}).ToList()
+            End Get
+        End Property
+
         Friend Sub Load(ByVal G As AsciiGrid)
             Sx = G.Cell : Sy = G.Cell : Ori = 0 : Origin = New Point2d(G.X0, G.Y0)
             For R As Integer = 0 To G.Rows - 1
@@ -393,11 +407,11 @@ Namespace Autodesk.Civil.DatabaseServices
             Return New Point3d(Origin.X + Dx * Math.Cos(Ori) - Dy * Math.Sin(Ori), Origin.Y + Dx * Math.Sin(Ori) + Dy * Math.Cos(Ori), Z)
         End Function
         Private Sub SetZ(ByVal Row As Integer, ByVal Col As Integer, ByVal Z As Double)
-            Dim K As Integer = Keys.FindIndex(Function(C) C(0) = Row AndAlso C(1) = Col)
-            If K >= 0 Then CellZ(K) = Z Else Keys.Add(New Integer() {Row, Col}) : CellZ.Add(Z)
+            Dim K As Integer = IndexAt(Row, Col)
+            If K >= 0 Then CellZ(K) = Z Else Rows.Add(Row) : Cols.Add(Col) : CellZ.Add(Z)
         End Sub
         Friend Function ZAt(ByVal Row As Integer, ByVal Col As Integer) As Double?
-            Dim K As Integer = Keys.FindIndex(Function(C) C(0) = Row AndAlso C(1) = Col)
+            Dim K As Integer = IndexAt(Row, Col)
             Return If(K >= 0, CellZ(K), CType(Nothing, Double?))
         End Function
 
@@ -407,8 +421,8 @@ Namespace Autodesk.Civil.DatabaseServices
 
         Public Sub DeletePoints(ByVal Locations As IEnumerable(Of GridLocation))
             For Each L As GridLocation In Locations
-                Dim K As Integer = Keys.FindIndex(Function(C) C(0) = L.RowIndex AndAlso C(1) = L.ColumnIndex)
-                If K >= 0 Then Keys.RemoveAt(K) : CellZ.RemoveAt(K)
+                Dim K As Integer = IndexAt(L.RowIndex, L.ColumnIndex)
+                If K >= 0 Then Rows.RemoveAt(K) : Cols.RemoveAt(K) : CellZ.RemoveAt(K)
             Next
             Build()
         End Sub

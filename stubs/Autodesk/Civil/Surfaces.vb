@@ -11,10 +11,18 @@ Namespace Autodesk.Civil.DatabaseServices
         Inherits CivilEntity
 
         Friend Pts As New StateList(Of Point3d)
-        Friend Tris As New StateList(Of Integer())
+        Friend TriList As New StateList(Of Integer())
+        ''' <summary>Stand-in's own: whether the triangles are made (a drawing read from file makes them on first use).</summary>
+        <NoFile> Friend Property Built As Boolean
+        Friend ReadOnly Property Tris As StateList(Of Integer())
+            Get
+                If Not Built Then Build()
+                Return TriList
+            End Get
+        End Property
         Friend Boundaries As New StateList(Of SurfaceBoundaryData)
-        Friend Breaklines As New StateList(Of Point3d())
-        Friend DeletedEdges As New StateList(Of Point3d())
+        Friend Breaklines As New StateList(Of Double())
+        Friend DeletedEdges As New StateList(Of Double())
         Friend OperationList As New StateList(Of SurfaceOperation)
         Friend Revision As Integer
         Friend Snapshot As Boolean
@@ -57,14 +65,15 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim Outers = Boundaries.Where(Function(B) B.Kind = SurfaceBoundaryType.Outer OrElse B.Kind = SurfaceBoundaryType.DataClip).ToList()
             Dim Hides = Boundaries.Where(Function(B) B.Kind = SurfaceBoundaryType.Hide).ToList()
             Dim Shows = Boundaries.Where(Function(B) B.Kind = SurfaceBoundaryType.Show).ToList()
-            Tris.Clear()
+            TriList.Clear()
+            Built = True
             For Each T As Integer() In Lst
                 Dim Cx As Double = (Pts(T(0)).X + Pts(T(1)).X + Pts(T(2)).X) / 3
                 Dim Cy As Double = (Pts(T(0)).Y + Pts(T(1)).Y + Pts(T(2)).Y) / 3
                 If Outers.Count > 0 AndAlso Not Outers.Any(Function(B) Delaunay.Inside(B.Points, Cx, Cy)) Then Continue For
                 If Hides.Any(Function(B) Delaunay.Inside(B.Points, Cx, Cy)) AndAlso Not Shows.Any(Function(B) Delaunay.Inside(B.Points, Cx, Cy)) Then Continue For
-                If DeletedEdges.Any(Function(E) HasEdge(T, E)) Then Continue For
-                Tris.Add(T)
+                If DeletedEdges.Any(Function(E) HasEdge(T, Flat.ToPoints(E))) Then Continue For
+                TriList.Add(T)
             Next
         End Sub
 
@@ -389,8 +398,27 @@ Namespace Autodesk.Civil.DatabaseServices
     Friend Class SurfaceBoundaryData
         Friend Name As String = ""
         Friend Kind As SurfaceBoundaryType
-        Friend Points As Point3d() = New Point3d() {}
+        Friend Coords As Double() = New Double() {}
         Friend NonDestructive As Boolean
+        Friend Property Points As Point3d()
+            Get
+                Return Flat.ToPoints(Coords)
+            End Get
+            Set(ByVal Value As Point3d())
+                Coords = Flat.FromPoints(Value)
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>Stand-in's own: points kept as flat x,y,z coordinates (the form the drawing file keeps).</summary>
+    Friend NotInheritable Class Flat
+        Friend Shared Function FromPoints(ByVal Pts As IEnumerable(Of Point3d)) As Double()
+            Return Pts.SelectMany(Function(P) New Double() {P.X, P.Y, P.Z}).ToArray()
+        End Function
+        Friend Shared Function ToPoints(ByVal C As Double()) As Point3d()
+            If C Is Nothing Then Return New Point3d() {}
+            Return Enumerable.Range(0, C.Length \ 3).Select(Function(I) New Point3d(C(3 * I), C(3 * I + 1), C(3 * I + 2))).ToArray()
+        End Function
     End Class
 
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_TIN_SURFACE")>
@@ -495,7 +523,7 @@ Namespace Autodesk.Civil.DatabaseServices
         End Sub
         Public Sub DeleteLines(ByVal Edges As IEnumerable)
             For Each E As TinSurfaceEdge In Edges
-                DeletedEdges.Add(New Point3d() {E.Vertex1.Location, E.Vertex2.Location})
+                DeletedEdges.Add(Flat.FromPoints(New Point3d() {E.Vertex1.Location, E.Vertex2.Location}))
             Next
             Build()
         End Sub

@@ -24,6 +24,8 @@ Namespace Autodesk.Gis.Map.Utilities
     Public Class MapValue
         Public ReadOnly Property Type As Constants.DataType
         Friend Value As Object
+        Private Sub New()
+        End Sub
         Friend Sub New(ByVal Type As Constants.DataType)
             Me.Type = Type
             Select Case Type
@@ -97,7 +99,7 @@ Namespace Autodesk.Gis.Map.ObjectData
 
     Public Class FieldDefinitions
         Implements IEnumerable(Of FieldDefinition)
-        Friend Items As New List(Of FieldDefinition)
+        Friend Items As New StateList(Of FieldDefinition)
         Friend Sub New()
         End Sub
         Public ReadOnly Property Count As Integer
@@ -140,7 +142,7 @@ Namespace Autodesk.Gis.Map.ObjectData
     ''' <summary>One record: a value per field of its table.</summary>
     Public Class Record
         Implements IEnumerable(Of Utilities.MapValue)
-        Friend Values As New List(Of Utilities.MapValue)
+        Friend Values As New StateList(Of Utilities.MapValue)
         Friend Target As ObjectId
         Friend Owner As Table
         Private Sub New()
@@ -234,7 +236,7 @@ Namespace Autodesk.Gis.Map.ObjectData
         Public Property Name As String = ""
         Public Property Description As String = ""
         Friend Fields As FieldDefinitions
-        Friend Data As New List(Of Record)
+        Friend Data As New StateList(Of Record)
         Friend Sub New()
         End Sub
         Public ReadOnly Property FieldDefinitions As FieldDefinitions
@@ -325,7 +327,7 @@ Namespace Autodesk.Gis.Map.ObjectData
     Friend Class OdStore
         Inherits AcDb.DBObject
         Friend Const Key As String = "MAP_STANDIN_OBJECT_DATA"
-        Friend TableList As New List(Of Table)
+        Friend TableList As New StateList(Of Table)
         Friend Shared Function ForDb(ByVal Db As Database) As OdStore
             Dim Nod As DBDictionary = CType(Db.NamedObjectsDictionaryId.Target, DBDictionary)
             If Nod.Contains(Key) Then Return CType(Nod.GetAt(Key).Target, OdStore)
