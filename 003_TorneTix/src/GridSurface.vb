@@ -7,6 +7,7 @@ Imports Autodesk.AutoCAD.Runtime
 Imports System.Math
 Imports DotNetSupp
 Imports TinSupport
+Namespace SurfaceModel
 ''' <summary>
 ''' This is a regular elevation grid. Node (r, c) lies at _ExtBox.MinPoint plus (c × _CelWid, r ×
 ''' _CelHgt), and its elevation is _ElvDat(r, c), with row 0 on the south edge. Nodes holding
@@ -1556,16 +1557,16 @@ Public Class GridSurface
 
         '-----------------------
 
-        Dim BotNor As Double = CType(Center(BoxExt).Y - _NumRow * TarSiz * 0.5, Double)
+        Dim BotNor As Double = CType(SupExtExtents3d.Center(BoxExt).Y - _NumRow * TarSiz * 0.5, Double)
         'bottom northing
 
-        Dim TopNor As Double = CType(Center(BoxExt).Y + _NumRow * TarSiz * 0.5, Double)
+        Dim TopNor As Double = CType(SupExtExtents3d.Center(BoxExt).Y + _NumRow * TarSiz * 0.5, Double)
         'top northing
 
-        Dim LftEas As Double = CType(Center(BoxExt).X - _NumCol * TarSiz * 0.5, Double)
+        Dim LftEas As Double = CType(SupExtExtents3d.Center(BoxExt).X - _NumCol * TarSiz * 0.5, Double)
         'left easting
 
-        Dim RgtEas As Double = CType(Center(BoxExt).X + _NumCol * TarSiz * 0.5, Double)
+        Dim RgtEas As Double = CType(SupExtExtents3d.Center(BoxExt).X + _NumCol * TarSiz * 0.5, Double)
         'right easting
 
         Dim MinPnt As New Point3d(LftEas, BotNor, BoxExt.MinPoint.Z)
@@ -1815,7 +1816,7 @@ Public Class GridSurface
             'add regapp to drawing
             Dim EmbNam As String = "GRD[" & SurNam & "]EMB"
             'embedded grid dictionary key name
-            Dim XDcObj As ObjectId = XRecordSet(ActDbs, "C3DTools", EmbNam, _
+            Dim XDcObj As ObjectId = SupExtDatabase.XRecordSet(ActDbs, "C3DTools", EmbNam, _
                                                   New ResultBuffer(NodLst.ToArray))
             'add or get xrecord data
 
@@ -1854,7 +1855,7 @@ Public Class GridSurface
         'add filepath
         Dim LnkNam As String = "GRD[" & GrdNam & "]LNK"
         'linked key name
-        XRecordSet(ActDbs, "C3DTools", LnkNam, HdrBuf)
+        SupExtDatabase.XRecordSet(ActDbs, "C3DTools", LnkNam, HdrBuf)
         'add or get xrecord data
         HdrBuf.Dispose()
         '-----------------------
@@ -2392,3 +2393,4 @@ Public Class GridSurface
     End Function
 
 End Class
+End Namespace

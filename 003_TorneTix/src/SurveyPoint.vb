@@ -233,7 +233,7 @@ Public Module PointList
             If SrvPnt.Extended IsNot Nothing Then
                 For Each KvpVal As KeyValuePair(Of String, String) In SrvPnt.Extended
                     Dim FldNam As String = KvpVal.Key
-                    Call CheckAdd(RetLst, FldNam)
+                    Call GenStrings.CheckAdd(RetLst, FldNam)
                 Next
             End If
         Next
@@ -342,7 +342,7 @@ Public Module PointList
         '*** Evaluate this for all the elements in the point list
         For Each SrvPnt As SurveyPoint In PntLst
             If IsNumeric(SrvPnt.Point) Then
-                RetVal = Math.Min(RetVal, ToInteger(SrvPnt.Point))
+                RetVal = Math.Min(RetVal, GenStrings.ToInteger(SrvPnt.Point))
             End If
         Next
         If RetVal < Int32.MaxValue Then Return RetVal Else Return 0
@@ -355,7 +355,7 @@ Public Module PointList
         '*** Evaluate this for all the elements in the point list
         For Each SrvPnt As SurveyPoint In PntLst
             If IsNumeric(SrvPnt.Point) Then
-                RetVal = Math.Max(RetVal, ToInteger(SrvPnt.Point))
+                RetVal = Math.Max(RetVal, GenStrings.ToInteger(SrvPnt.Point))
 
             End If
         Next
@@ -381,7 +381,7 @@ Public Module PointList
     ''' </summary>
     Public Function SvyPntComp(ByVal PntOne As SurveyPoint, ByVal PntTwo As SurveyPoint) As Integer
         If IsNumeric(PntOne.Point) AndAlso IsNumeric(PntTwo.Point) Then
-            If ToInteger(PntOne.Point) < ToInteger(PntTwo.Point) Then
+            If GenStrings.ToInteger(PntOne.Point) < GenStrings.ToInteger(PntTwo.Point) Then
                 Return -1
             Else
                 Return 1
@@ -419,7 +419,7 @@ Public Module PointList
                         If ExtNam.ToUpper = FldNam.ToUpper Then
                             Dim ExtVal As String = KvpVal.Value
                             ' Empty values do not affect the type.
-                            If IsValid(ExtVal) Then
+                            If GenStrings.IsValid(ExtVal) Then
                                 If IsNumeric(ExtVal) Then
                                     ' A decimal point in any numeric value marks the field as
                                     ' Double.
