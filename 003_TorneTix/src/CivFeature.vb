@@ -235,8 +235,8 @@ Module CivFeature
         Dim Trans As Transaction = FeaLin.Database.TransactionManager.TopTransaction
         For Each Oid As ObjectId In CivDoc.GetSurfaceIds
             Dim Srf As Autodesk.Civil.DatabaseServices.Surface = Trans.GetObject(Oid, OpenMode.ForRead)
-            If (TypeOf Srf Is Autodesk.Civil.DatabaseServices.TinSurface) Then
-                Dim Tin As Autodesk.Civil.DatabaseServices.TinSurface = Srf
+            If (TypeOf Srf Is TinSurface) Then
+                Dim Tin As TinSurface = Srf
                 Dim BrkLinCol As Object = Srf.AcadObject.Breaklines
                 For Ctr As Integer = 0 To BrkLinCol.Count - 1 Step 1
                     Dim BrkLin As Object = BrkLinCol(Ctr)

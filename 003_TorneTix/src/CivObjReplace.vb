@@ -179,8 +179,8 @@ Public Class CivObjReplace
                         End If
                         ' BreaklinesDefinition is reached only through a TinSurface, so other
                         ' surface types skip this block.
-                        If TypeOf SurCurObj Is Autodesk.Civil.DatabaseServices.TinSurface Then
-                            Dim TinCurObj As Autodesk.Civil.DatabaseServices.TinSurface = SurCurObj
+                        If TypeOf SurCurObj Is TinSurface Then
+                            Dim TinCurObj As TinSurface = SurCurObj
                             If TinCurObj.BreaklinesDefinition.Count > 0 Then
                                 For ItemIdx = 0 To TinCurObj.BreaklinesDefinition.Count - 1
                                     Dim CurBrkLin As SurfaceOperationAddBreakline = TinCurObj.BreaklinesDefinition.Item(ItemIdx)

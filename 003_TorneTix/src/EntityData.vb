@@ -278,7 +278,7 @@ Public Module EntityData
                                                     NewRow.Item(PrpDef.Name) = ToDouble(PrpVal)
 
                                                 Case DataType.Integer
-                                                    NewRow.Item(PrpDef.Name) = ToInteger(PrpVal)
+                                                    NewRow.Item(PrpDef.Name) = GenStrings.ToInteger(PrpVal)
 
                                                 Case DataType.List
                                                     NewRow.Item(PrpDef.Name) = PrpVal
@@ -415,7 +415,7 @@ Public Module EntityData
                                 ' Entities that already hold a record in this table are left as
                                 ' they are; only entities without one get a record.
                                 If ObjTbl.Count = 0 Then    '| Check if ID is present in table; if not add record
-                                    Dim Rec = Record.Create()                       '| Create a record suitable for adding.
+                                    Dim Rec = ObjectData.Record.Create()                       '| Create a record suitable for adding.
                                     ' InitRecord shapes the record to the table schema, so
                                     ' Rec.Count equals the field count used below.
                                     OdTbl.InitRecord(Rec)                           '| Initialize record with no-data
@@ -431,7 +431,7 @@ Public Module EntityData
                                                     Case Constants.DataType.Character
                                                         Value.Assign(ColVal)
                                                     Case Constants.DataType.Integer32
-                                                        Value.Assign(ToInteger(ColVal))
+                                                        Value.Assign(GenStrings.ToInteger(ColVal))
                                                     Case Constants.DataType.Point3d
                                                         Dim OutPnt As New Point3d
                                                         SetByString(OutPnt, ColVal)
@@ -528,7 +528,7 @@ Public Module EntityData
                                                     Case DataType.TrueFalse
                                                         CelVal.SetData(ToBoolean(ColVal))
                                                     Case DataType.Integer
-                                                        CelVal.SetData(ToInteger(ColVal))
+                                                        CelVal.SetData(GenStrings.ToInteger(ColVal))
                                                     Case DataType.Real
                                                         CelVal.SetData(ToDouble(ColVal))
                                                     Case DataType.Text
@@ -1099,7 +1099,7 @@ Public Module EntityData
                 Using OutTbl = App.ActiveProject.ODTables.Item(TblNam)
                     Using OutRecPack = OutTbl.GetObjectTableRecords(0, EntOid, Constants.OpenMode.OpenForWrite, True)
                         If OutRecPack.Count = 0 Then
-                            Using Rec = Record.Create()             '| Create a record suitable for adding.
+                            Using Rec = ObjectData.Record.Create()             '| Create a record suitable for adding.
                                 OutTbl.InitRecord(Rec)              '| Initialize record with no-data
                             End Using
                         End If
@@ -1195,7 +1195,7 @@ Public Module EntityData
                             Next
                         End If
 
-                        Dim NewRec As Record = Record.Create()
+                        Dim NewRec As Record = ObjectData.Record.Create()
                         ' Fields whose names are missing from the dictionary keep the InitRecord
                         ' defaults.
                         OutTbl.InitRecord(NewRec)
@@ -1214,7 +1214,7 @@ Public Module EntityData
                                                 Case Constants.DataType.Character
                                                     NewVal.Assign(ColVal)
                                                 Case Constants.DataType.Integer32
-                                                    NewVal.Assign(ToInteger(ColVal))
+                                                    NewVal.Assign(GenStrings.ToInteger(ColVal))
                                                 Case Constants.DataType.Point3d
                                                     Dim OutPnt As New Point3d
                                                     SetByString(OutPnt, ColVal)
@@ -1263,7 +1263,7 @@ Public Module EntityData
                                         Case DataType.TrueFalse
                                             FldSet.SetData(ToBoolean(FldVal))
                                         Case DataType.Integer
-                                            FldSet.SetData(ToInteger(FldVal))
+                                            FldSet.SetData(GenStrings.ToInteger(FldVal))
                                         Case DataType.Real
                                             FldSet.SetData(ToDouble(FldVal))
                                         Case DataType.Text

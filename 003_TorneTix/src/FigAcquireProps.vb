@@ -159,7 +159,7 @@ Public Class FigAcquireProps
                                                     ' non-destructive breakline.
                                                     SurObj.BoundariesDefinition.AddBoundaries(TmpPly.ObjectId.ToCollection, 0.1, SurfaceBoundaryType.Outer, True)
                                                     If Not SurObj.IsVolumeSurface Then
-                                                        Dim TinSur As Autodesk.Civil.DatabaseServices.TinSurface = SurObj
+                                                        Dim TinSur As TinSurface = SurObj
                                                         Dim SurPrp As TerrainSurfaceProperties = TinSur.GetTerrainProperties
                                                         OutDic.Add(ObjKey & "SurFltAre", SurPrp.SurfaceArea2D.ToString)
                                                         OutDic.Add(ObjKey & "SurSlpAre", SurPrp.SurfaceArea3D.ToString)

@@ -468,6 +468,7 @@ Public Function SetData(ByVal PrcEnt As Autodesk.AutoCAD.DatabaseServices.Entity
     Return RtnBoo
 End Function
 '******************************************************************************************************************************************************************************************
+<System.Runtime.CompilerServices.Extension()>
 Public Function SetElevList(ByVal PrcEnt As Autodesk.AutoCAD.DatabaseServices.Entity, ByVal ElvLst As List(Of Double)) As Boolean
 
     Dim RtnBoo As Boolean = False

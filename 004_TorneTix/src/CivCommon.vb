@@ -597,11 +597,11 @@ Public Module CivCommon
         ExtractContoursAt = New ObjectIdCollection
 
         ' Only TIN and grid surfaces are handled. Other surface types get an empty collection.
-        If TypeOf SurObj Is Autodesk.Civil.DatabaseServices.TinSurface Then
-            Dim TinSurObj As Autodesk.Civil.DatabaseServices.TinSurface = SurObj
+        If TypeOf SurObj Is TinSurface Then
+            Dim TinSurObj As TinSurface = SurObj
             ExtractContoursAt = TinSurObj.ExtractContoursAt(UseElv)
-        ElseIf TypeOf SurObj Is Autodesk.Civil.DatabaseServices.GridSurface Then
-            Dim GrdSurObj As Autodesk.Civil.DatabaseServices.GridSurface = SurObj
+        ElseIf TypeOf SurObj Is GridSurface Then
+            Dim GrdSurObj As GridSurface = SurObj
             ExtractContoursAt = GrdSurObj.ExtractContoursAt(UseElv)
         End If
 
@@ -612,11 +612,11 @@ Public Module CivCommon
 
         ' Grid spacing is 1.0 by 1.0 with orientation 0.0, and the surface name comes from
         ' DateTimeKey.
-        Dim NewSurOid As ObjectId = Autodesk.Civil.DatabaseServices.GridSurface.Create(ActDbs(), DotNetSupp.GenDateTime.DateTimeKey, 1.0, 1.0, 0.0)
+        Dim NewSurOid As ObjectId = GridSurface.Create(ActDbs(), DotNetSupp.GenDateTime.DateTimeKey, 1.0, 1.0, 0.0)
 
         ' Opening for write requires an open transaction. Files are added in list order, and an
         ' empty list leaves a surface with no DEM data.
-        Dim NewSur As Autodesk.Civil.DatabaseServices.GridSurface = NewSurOid.GetObject(OpenMode.ForWrite)
+        Dim NewSur As GridSurface = NewSurOid.GetObject(OpenMode.ForWrite)
         For Each DemFil In FilLst
             NewSur.DEMFilesDefinition.AddDEMFile(DemFil)
         Next
@@ -625,7 +625,7 @@ Public Module CivCommon
 
     End Function
 
-    Public Function ElevationAt(ByVal TinObj As Autodesk.Civil.DatabaseServices.TinSurface, ByVal ChkPnt As Point3d) As Double
+    Public Function ElevationAt(ByVal TinObj As TinSurface, ByVal ChkPnt As Point3d) As Double
         ' -32767.0 is returned when the point lies off the surface or the call rejects its
         ' arguments, so callers must test for it.
         ElevationAt = -32767.0
@@ -636,7 +636,7 @@ Public Module CivCommon
         End Try
     End Function
 
-    Public Function GetTrianglesBasic(ByVal TinObj As Autodesk.Civil.DatabaseServices.TinSurface) As List(Of Triangle)
+    Public Function GetTrianglesBasic(ByVal TinObj As TinSurface) As List(Of Triangle)
 
         GetTrianglesBasic = New List(Of Triangle)
 
@@ -651,7 +651,7 @@ Public Module CivCommon
 
     End Function
 
-    Public Function GetTrianglesIndexed(ByVal TinObj As Autodesk.Civil.DatabaseServices.TinSurface) As List(Of Triangle)
+    Public Function GetTrianglesIndexed(ByVal TinObj As TinSurface) As List(Of Triangle)
 
         ' The idea is to create a list of points known as a vertex list. Then we will check the location of each point in the 
         ' triangle against all points in the vertex list, storing the index instaed of the point in our triangle list.
@@ -712,7 +712,7 @@ Public Module CivCommon
 
     End Function
 
-    Public Function Intersection(ByVal TinObj As Autodesk.Civil.DatabaseServices.TinSurface, ByVal PriPnt As Point3d, ByVal SecPnt As Point3d) As Point3d
+    Public Function Intersection(ByVal TinObj As TinSurface, ByVal PriPnt As Point3d, ByVal SecPnt As Point3d) As Point3d
 
         Dim CurVec As Vector3d
         ' Point3d.Origin is returned when no intersection is found or the direction is rejected.
