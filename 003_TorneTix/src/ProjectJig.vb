@@ -61,9 +61,9 @@ Public Class ProjectJig
     ''' </summary>
     Private Function Project() As Boolean
         Dim FltPnt As Point3d = PrjCrvFlt.GetClosestPointTo(New Point3d(PrjCurPnt.X, PrjCurPnt.Y, 0.0#), False)
-        ' The flattened copy shares the plan geometry, so its distance gives the 3D point on the
-        ' base curve.
-        PrjRefPnt = PrjCrvObj.GetPointAtDist(PrjCrvFlt.GetDistAtPoint(FltPnt))
+        ' The flattened copy shares the plan geometry; the base curve point seen straight down
+        ' from it is the 3D reference point.
+        PrjRefPnt = PrjCrvObj.GetClosestPointTo(FltPnt, Vector3d.ZAxis, False)
         Dim HorVec As New Vector3d(PrjCurPnt.X - PrjRefPnt.X, PrjCurPnt.Y - PrjRefPnt.Y, 0.0#)
         If HorVec.Length = 0.0# Then
             PrjUsePnt = PrjRefPnt
