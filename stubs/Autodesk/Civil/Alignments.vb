@@ -785,7 +785,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A section view: offsets (x) and elevations (y) placed at its location (its lower left corner).</summary>
-    <Autodesk.AutoCAD.Runtime.DxfName("AECC_SECTION_VIEW")>
+    <Autodesk.AutoCAD.Runtime.DxfName("AECC_GRAPH_SECTION_VIEW")>
     Public Class SectionView
         Inherits CivilEntity
         Public Property SampleLineId As ObjectId

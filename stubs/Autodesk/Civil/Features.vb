@@ -390,7 +390,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A view frame of a plan production set: its outline.</summary>
-    <Autodesk.AutoCAD.Runtime.DxfName("AECC_VIEW_FRAME")>
+    <Autodesk.AutoCAD.Runtime.DxfName("AECC_VIEWFRAME")>
     Public Class ViewFrame
         Inherits CivilEntity
         Friend Outline As New StateList(Of Point3d)

@@ -82,6 +82,28 @@ Namespace Autodesk.Civil.DatabaseServices
             If I < 0 Then OverrideIds.Add(ComponentId) : OverrideTexts.Add(Text) Else OverrideTexts(I) = Text
         End Sub
 
+        ''' <summary>Stand-in's own: the text the label shows where no override is set.</summary>
+        Friend Overridable Function DefaultText() As String
+            Return ""
+        End Function
+
+        ''' <summary>An MText a text component (its override, else its contents, else the label's own text) at the label's location.</summary>
+        Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
+            Dim Ids As ObjectIdCollection = GetTextComponentIds()
+            Dim Texts As New List(Of String)
+            For Each Id As ObjectId In Ids
+                Dim C As Styles.LabelStyleTextComponent = CType(Id.GetObject(OpenMode.ForRead), Styles.LabelStyleTextComponent)
+                Dim I As Integer = OverrideIds.IndexOf(Id)
+                Texts.Add(If(I >= 0, OverrideTexts(I), If(C.Contents <> "", C.Contents, DefaultText())))
+            Next
+            If Ids.Count = 0 Then Texts.Add(DefaultText())
+            For Each T As String In Texts
+                Dim M As New MText() With {.Contents = T, .Location = LabelLocation, .Rotation = RotationAngle}
+                M.SetPropertiesFrom(Me)
+                EntitySet.Add(M)
+            Next
+        End Sub
+
         ''' <summary>Stand-in's own: a new label of the given style (the collection's first style where none).</summary>
         Friend Shared Function Place(ByVal L As Label, ByVal Db As Database, ByVal StyleId As ObjectId, ByVal Fallback As Styles.StyleCollectionBase) As ObjectId
             L.StyleId = If(StyleId.IsNull AndAlso Fallback IsNot Nothing, Fallback(0), StyleId)
@@ -111,6 +133,9 @@ Namespace Autodesk.Civil.DatabaseServices
             If Not StyleId.IsNull Then L.StyleId = StyleId
             L.AnchorMarkerStyleId = MarkerStyleId
             Return Id
+        End Function
+        Friend Overrides Function DefaultText() As String
+            Return Anchor.Z.ToString("F2", Globalization.CultureInfo.InvariantCulture)
         End Function
         ''' <summary>The anchor with the surface's elevation there.</summary>
         Public ReadOnly Property Location As Point3d
@@ -148,6 +173,9 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim L As SurfaceSlopeLabel = CType(Id.Target, SurfaceSlopeLabel)
             L.Second = New Point3d(Location2.X, Location2.Y, CType(SurfaceId.Target, Surface).FindElevationAtXY(Location2.X, Location2.Y))
             Return Id
+        End Function
+        Friend Overrides Function DefaultText() As String
+            Return (Slope * 100).ToString("F2", Globalization.CultureInfo.InvariantCulture) & "%"
         End Function
         Public ReadOnly Property SlopeLabelType As SurfaceSlopeLabelType
             Get
@@ -225,6 +253,9 @@ Namespace Autodesk.Civil.DatabaseServices
                 Return New Point2d(Anchor.X, Anchor.Y)
             End Get
         End Property
+        Friend Overrides Function DefaultText() As String
+            Return Alignment.FormatStation(Db, Station) & " " & Offset.ToString("F2", Globalization.CultureInfo.InvariantCulture)
+        End Function
         ''' <summary>The station and offset of the anchor on the alignment.</summary>
         Public ReadOnly Property Station As Double
             Get

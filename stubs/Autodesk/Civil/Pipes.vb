@@ -398,7 +398,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A pipe of a pressure network.</summary>
-    <Autodesk.AutoCAD.Runtime.DxfName("AECC_PRESSURE_PIPE")>
+    <Autodesk.AutoCAD.Runtime.DxfName("AECC_PRESSUREPIPE")>
     Public Class PressurePipe
         Inherits Part
         Friend P0 As Point3d, P1 As Point3d

@@ -385,11 +385,12 @@ Namespace Autodesk.Civil.DatabaseServices
             Return Ids
         End Function
 
+        ''' <summary>A 3D face a triangle.</summary>
         Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
             For Each T As Integer() In Tris
-                Dim Pl As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(New Point3d() {Pts(T(0)), Pts(T(1)), Pts(T(2))}), True)
-                Pl.SetPropertiesFrom(Me)
-                EntitySet.Add(Pl)
+                Dim F As New Face(Pts(T(0)), Pts(T(1)), Pts(T(2)), Pts(T(2)), True, True, True, True)
+                F.SetPropertiesFrom(Me)
+                EntitySet.Add(F)
             Next
         End Sub
     End Class
