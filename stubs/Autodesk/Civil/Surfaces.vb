@@ -67,6 +67,7 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim Shows = Boundaries.Where(Function(B) B.Kind = SurfaceBoundaryType.Show).ToList()
             TriList.Clear()
             Built = True
+            Index = Nothing
             For Each T As Integer() In Lst
                 Dim Cx As Double = (Pts(T(0)).X + Pts(T(1)).X + Pts(T(2)).X) / 3
                 Dim Cy As Double = (Pts(T(0)).Y + Pts(T(1)).Y + Pts(T(2)).Y) / 3
@@ -124,8 +125,45 @@ Namespace Autodesk.Civil.DatabaseServices
             Return Pts.ToList()
         End Function
 
+        ''' <summary>Stand-in's own: triangles by square cells (origin x, origin y, cell size; cell key to triangle numbers).</summary>
+        Friend Index As Tuple(Of Double, Double, Double, Dictionary(Of Long, List(Of Integer)))
+
+        Private Function Cells() As Tuple(Of Double, Double, Double, Dictionary(Of Long, List(Of Integer)))
+            If Index IsNot Nothing Then Return Index
+            Dim T As StateList(Of Integer()) = Tris
+            Dim X0 As Double = Pts.Min(Function(P) P.X), Y0 As Double = Pts.Min(Function(P) P.Y)
+            Dim W As Double = Math.Max(Pts.Max(Function(P) P.X) - X0, Pts.Max(Function(P) P.Y) - Y0)
+            Dim Sz As Double = Math.Max(W / Math.Max(1, Math.Sqrt(T.Count)), 0.000001)
+            Dim D As New Dictionary(Of Long, List(Of Integer))
+            For K As Integer = 0 To T.Count - 1
+                Dim A As Point3d = Pts(T(K)(0)), B As Point3d = Pts(T(K)(1)), C As Point3d = Pts(T(K)(2))
+                For Ix As Long = CLng(Math.Floor((Math.Min(A.X, Math.Min(B.X, C.X)) - X0) / Sz)) To CLng(Math.Floor((Math.Max(A.X, Math.Max(B.X, C.X)) - X0) / Sz))
+                    For Iy As Long = CLng(Math.Floor((Math.Min(A.Y, Math.Min(B.Y, C.Y)) - Y0) / Sz)) To CLng(Math.Floor((Math.Max(A.Y, Math.Max(B.Y, C.Y)) - Y0) / Sz))
+                        Dim Key As Long = Ix * 1000003L + Iy
+                        Dim L As List(Of Integer) = Nothing
+                        If Not D.TryGetValue(Key, L) Then L = New List(Of Integer) : D(Key) = L
+                        L.Add(K)
+                    Next
+                Next
+            Next
+            Index = Tuple.Create(X0, Y0, Sz, D)
+            Return Index
+        End Function
+
         ''' <summary>Stand-in's own: the triangle holding (X, Y) and its weights, or -1.</summary>
         Friend Function Locate(ByVal X As Double, ByVal Y As Double, ByRef W As Double()) As Integer
+            If Tris.Count > 32 Then
+                Dim Ix As Tuple(Of Double, Double, Double, Dictionary(Of Long, List(Of Integer))) = Cells()
+                Dim Key As Long = CLng(Math.Floor((X - Ix.Item1) / Ix.Item3)) * 1000003L + CLng(Math.Floor((Y - Ix.Item2) / Ix.Item3))
+                Dim L As List(Of Integer) = Nothing
+                If Not Ix.Item4.TryGetValue(Key, L) Then Return -1
+                For Each K As Integer In L
+                    Dim T As Integer() = Tris(K)
+                    Dim Ws As Double() = Delaunay.Weights(Pts(T(0)), Pts(T(1)), Pts(T(2)), X, Y)
+                    If Ws IsNot Nothing AndAlso Ws(0) >= -0.000000001 AndAlso Ws(1) >= -0.000000001 AndAlso Ws(2) >= -0.000000001 Then W = Ws : Return K
+                Next
+                Return -1
+            End If
             For K As Integer = 0 To Tris.Count - 1
                 Dim T As Integer() = Tris(K)
                 Dim Ws As Double() = Delaunay.Weights(Pts(T(0)), Pts(T(1)), Pts(T(2)), X, Y)
