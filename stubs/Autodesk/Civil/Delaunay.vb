@@ -6,7 +6,7 @@ Namespace Autodesk.Civil.DatabaseServices
     Friend NotInheritable Class Delaunay
         Private Structure Tri
             Public A As Integer, B As Integer, C As Integer
-            Public Cx As Double, Cy As Double, R2 As Double
+            Public Cx As Double, Cy As Double, R2 As Double, Rx As Double
         End Structure
 
         ''' <summary>Triangles (counter-clockwise index triples) of the points, by their XY.</summary>
@@ -31,11 +31,15 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim Tris As New List(Of Tri) From {Make(N, N + 1, N + 2, X, Y)}
             Dim Seen As New HashSet(Of String)
             Dim Eps As Double = Sz * 0.000000001
-            For I As Integer = 0 To N - 1
+            ' Points in order of X: a triangle whose circle ends left of the point can take no later point, and is done.
+            Dim Done As New List(Of Tri)
+            Dim Order As Integer() = Enumerable.Range(0, N).OrderBy(Function(K) X(K)).ToArray()
+            For Each I As Integer In Order
                 If Not Seen.Add(Math.Round(X(I) / Eps).ToString() & "," & Math.Round(Y(I) / Eps).ToString()) Then Continue For
                 Dim Edges As New Dictionary(Of Long, Integer())
                 Dim Keep As New List(Of Tri)(Tris.Count + 2)
                 For Each T As Tri In Tris
+                    If T.Rx < X(I) Then Done.Add(T) : Continue For
                     Dim Dx As Double = X(I) - T.Cx, Dy As Double = Y(I) - T.Cy
                     If Dx * Dx + Dy * Dy < T.R2 Then
                         AddEdge(Edges, T.A, T.B) : AddEdge(Edges, T.B, T.C) : AddEdge(Edges, T.C, T.A)
@@ -48,7 +52,8 @@ Namespace Autodesk.Civil.DatabaseServices
                 Next
                 Tris = Keep
             Next
-            For Each T As Tri In Tris
+            Done.AddRange(Tris)
+            For Each T As Tri In Done
                 If T.A >= N OrElse T.B >= N OrElse T.C >= N Then Continue For
                 Dim Ar As Double = (X(T.B) - X(T.A)) * (Y(T.C) - Y(T.A)) - (X(T.C) - X(T.A)) * (Y(T.B) - Y(T.A))
                 If Math.Abs(Ar) <= Eps * Eps Then Continue For
@@ -68,13 +73,14 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim Ax As Double = X(A), Ay As Double = Y(A), Bx As Double = X(B), By As Double = Y(B), Cx As Double = X(C), Cy As Double = Y(C)
             Dim D As Double = 2 * (Ax * (By - Cy) + Bx * (Cy - Ay) + Cx * (Ay - By))
             If Math.Abs(D) < 1.0E-300 Then
-                T.Cx = 0 : T.Cy = 0 : T.R2 = Double.MaxValue
+                T.Cx = 0 : T.Cy = 0 : T.R2 = Double.MaxValue : T.Rx = Double.MaxValue
                 Return T
             End If
             Dim A2 As Double = Ax * Ax + Ay * Ay, B2 As Double = Bx * Bx + By * By, C2 As Double = Cx * Cx + Cy * Cy
             T.Cx = (A2 * (By - Cy) + B2 * (Cy - Ay) + C2 * (Ay - By)) / D
             T.Cy = (A2 * (Cx - Bx) + B2 * (Ax - Cx) + C2 * (Bx - Ax)) / D
             T.R2 = (Ax - T.Cx) * (Ax - T.Cx) + (Ay - T.Cy) * (Ay - T.Cy)
+            T.Rx = T.Cx + Math.Sqrt(T.R2) * (1 + 0.000000001)
             Return T
         End Function
 
