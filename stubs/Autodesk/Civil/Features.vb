@@ -353,6 +353,12 @@ Namespace Autodesk.Civil.DatabaseServices
         Friend Overrides Function ClosedCurve() As Boolean
             Return True
         End Function
+        Public Overrides Sub TransformBy(ByVal Transform As Matrix3d)
+            For I As Integer = 0 To Boundary.Count - 1
+                Boundary(I) = Boundary(I).TransformBy(Transform)
+            Next
+            DischargePoint = DischargePoint.TransformBy(Transform)
+        End Sub
         Public ReadOnly Property BoundaryPolyline3d As Point3dCollection
             Get
                 Return New Point3dCollection(Boundary.ToArray())
@@ -399,6 +405,11 @@ Namespace Autodesk.Civil.DatabaseServices
         Friend Overrides Function ExtentPoints() As IEnumerable(Of Point3d)
             Return Outline.ToList()
         End Function
+        Public Overrides Sub TransformBy(ByVal Transform As Matrix3d)
+            For I As Integer = 0 To Outline.Count - 1
+                Outline(I) = Outline(I).TransformBy(Transform)
+            Next
+        End Sub
         Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
             Dim Pl As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(Outline.ToArray()), True)
             Pl.SetPropertiesFrom(Me)
