@@ -341,7 +341,7 @@ Friend Module AliCmdUtils
 
                             LabMvd += 1
                         Catch Err As System.Exception
-                            SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Unable to recreate label at (" & SupExtPoint2d.ToStringXY(SupExtPoint3d.To2D(StaOfs.Location), "0.00") & ")", True)
+                            SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Unable to recreate label at (" & SupExtPoint2d.ToStringXY(StaOfs.Location, "0.00") & ")", True)
                         End Try
                     ElseIf TypeOf (LabEnt) Is AlignmentTangentLabel Then
                         Dim TanLab As AlignmentTangentLabel = CType(LabEnt, AlignmentTangentLabel)
