@@ -74,7 +74,7 @@ Module EpaSwmmCmdUtils
                         If Not ItmLst.Contains(DatKey) Then
                             ItmLst.Add(DatKey)
                             ItmAreDic.Add(DatKey, AcPol.Area)
-                            ItmPntDic.Add(DatKey, Points(AcPol, 0))
+                            ItmPntDic.Add(DatKey, SupExtEntity.Points(AcPol, 0))
                         End If
                         '
                     Case "AeccDbFeatureLine"
@@ -85,7 +85,7 @@ Module EpaSwmmCmdUtils
                         If Not ItmLst.Contains(DatKey) Then
                             ItmLst.Add(DatKey)
                             ItmAreDic.Add(DatKey, AeFtL.Area)
-                            ItmPntDic.Add(DatKey, Points(AeFtL, 0))
+                            ItmPntDic.Add(DatKey, SupExtEntity.Points(AeFtL, 0))
                         End If
                         '
                     Case "AeccDbCatchmentArea"
@@ -96,7 +96,7 @@ Module EpaSwmmCmdUtils
                             ' Catchments give their area through Area2d, while polylines and
                             ' feature lines use Area.
                             ItmAreDic.Add(DatKey, AeCatArea.Area2d)
-                            ItmPntDic.Add(DatKey, Points(AeCatArea, 0))
+                            ItmPntDic.Add(DatKey, SupExtEntity.Points(AeCatArea, 0))
                         End If
                         '
                 End Select

@@ -1076,7 +1076,7 @@ Public Class GridSurface
 
         '-----------------------
 
-        If _ExtBox.Encloses(ChkPnt, True) = True Then
+        If SupExtExtents3d.Encloses(_ExtBox, ChkPnt, True) = True Then
 
             ' Low and high indices bracket the point. Equal pairs mean the point lies on a grid
             ' line.
@@ -1223,7 +1223,7 @@ Public Class GridSurface
                     'current easting
                     Dim TmpPnt As New Point3d(CurEas, CurNor, _ElvDat(IndNam, ColNam))
                     'current point
-                    If ExtBox.Encloses(TmpPnt, True) = True Then
+                    If SupExtExtents3d.Encloses(ExtBox, TmpPnt, True) = True Then
                         GetPoints.Add(New Point3d(CurEas, CurNor, _ElvDat(IndNam, ColNam)))
                     End If
                 End If
@@ -1948,7 +1948,7 @@ Public Class GridSurface
         '   Inputs: PntLoc          Input point
         '-----------------------
 
-        If _ExtBox.Encloses(PntLoc, True) = True Then
+        If SupExtExtents3d.Encloses(_ExtBox, PntLoc, True) = True Then
             ' RetRng 0 returns the lower index, so a point lands on the south-west node of its
             ' cell, not the nearest node. Example: MinPoint.X 100, CelWid 5 and X 114.9 give
             ' column 2 (110), not 3.

@@ -101,7 +101,7 @@ Partial Public Module SurCmdUtils
                         intHed.NumTri = lstTri.Count
                         '3.0 Write the TIN File
                         Dim strTmpFil As String = Path.GetTempPath & "tempfile.mst"
-                        ComSurFileIO.WriteTinFile(strTmpFil, FileType.Ascii, intHed, lstTinEdg.ToArray, lstTri.ToArray, lstPnt3d.ToArray, Nothing)
+                        ComSurFileIO.WriteTinFile(strTmpFil, 0, intHed, lstTinEdg.ToArray, lstTri.ToArray, lstPnt3d.ToArray, Nothing)
                         '4.0 Import The TIN File
                         Surfaces.ImportTin(strTmpFil, edtRes2.StringResult, "")
                         '5.0 Cleanup Gracefully
@@ -177,7 +177,7 @@ Partial Public Module SurCmdUtils
                                     ' Rounding the start and end to the interval can place outer
                                     ' samples outside the surface extents. Those cells are skipped
                                     ' and keep no elevation.
-                                    If extObj.Encloses(pnt3dCur, False) = True Then
+                                    If SupExtExtents3d.Encloses(extObj, pnt3dCur, False) = True Then
                                         Try
                                             ' Points inside the extents but off the TIN, in a hole
                                             ' or outside an irregular border, throw
@@ -248,7 +248,7 @@ Partial Public Module SurCmdUtils
                         intHed.NumPts = lstPnt3d.Count : intHed.NumTri = lstTri.Count
                         '3.0 Write the TIN File
                         Dim strTmpFil As String = Path.GetTempPath & "tempfile.mst"
-                        ComSurFileIO.WriteTinFile(strTmpFil, FileType.Ascii, intHed, lstTinEdg.ToArray, lstTri.ToArray, lstPnt3d.ToArray, Nothing)
+                        ComSurFileIO.WriteTinFile(strTmpFil, 0, intHed, lstTinEdg.ToArray, lstTri.ToArray, lstPnt3d.ToArray, Nothing)
                         '4.0 Import The TIN File
                         Surfaces.ImportTin(strTmpFil, edtRes2.StringResult, "") '16.0 Import the tin File to a surface
                     End If

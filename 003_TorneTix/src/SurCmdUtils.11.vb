@@ -313,7 +313,7 @@ Partial Public Module SurCmdUtils
                                         Dim V3 As AutoCAD.Geometry.Point3d = TRI.Vertex3.Location
                                         Dim TPP As New Triangle(V1, V2, V3, 0)
                                         Dim Slp As Double = TPP.Slope
-                                        Dim P3d As Autodesk.AutoCAD.Geometry.Point3d = TPP.Item(-1)
+                                        Dim P3d As Autodesk.AutoCAD.Geometry.Point3d = TPP.Centroid
                                         EleLst.Add(Slp)
                                         P3dLst.Add(New KeyValuePair(Of AutoCAD.Geometry.Point3d, Double)(P3d, Slp))
                                     Next

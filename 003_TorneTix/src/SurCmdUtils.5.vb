@@ -17,14 +17,14 @@ Partial Public Module SurCmdUtils
         Call SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> Select Surface Objects ...", True)
         Dim PrSsetRes = SupExtEditor.ActEdt().GetSelection()
         If PrSsetRes.Status <> PromptStatus.OK Then Exit Sub
-        Using ImpFileDlg = New Forms.SaveFileDialog
+        Using ImpFileDlg = New System.Windows.Forms.SaveFileDialog
             With ImpFileDlg
                 .Filter = "All Supported Formats|*.csv;*.txt;*.mpb|Comma Separated X,Y,Z File (*.csv)|*.csv|Mass Points Binary (*.mpb)|*.mpb|Space Separated X Y Z File (*.txt)|*.txt"
                 .Title = "Specify Output File"
                 .FileName = IO.Path.ChangeExtension(SupExtEditor.DwgFull(SupExtEditor.ActEdt()), ".csv")
             End With
             'Display the dialog to collect file name
-            If ImpFileDlg.ShowDialog() = Forms.DialogResult.OK Then
+            If ImpFileDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Dim FilePath = ImpFileDlg.FileName
                 Dim FilePts = New List(Of Point3d)
                 ' GetObject needs an active transaction. Objects are only read, so the commit

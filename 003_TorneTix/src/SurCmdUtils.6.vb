@@ -182,11 +182,11 @@ Partial Public Module SurCmdUtils
                                     ' Only faces whose winding differs from the requested one are
                                     ' opened for write and reversed. Faces that already match are
                                     ' left untouched.
-                                    If Not PrcFace.IsClockwise = FaceClkWise Then
+                                    If Not SupExtFace.IsClockwise(PrcFace) = FaceClkWise Then
                                         ' The face was opened for read, so it must be upgraded
                                         ' before Reverse can change it.
                                         PrcFace.UpgradeOpen()
-                                        PrcFace.Reverse()
+                                        SupExtFace.Reverse(PrcFace)
                                     End If
                                 Next
 
@@ -350,7 +350,7 @@ Partial Public Module SurCmdUtils
 
                                             ' The entered value is the target elevation, not a
                                             ' difference.
-                                            Face.Flatten(ZResult.Value)
+                                            SupExtFace.Flatten(Face, ZResult.Value)
 
                                         Next
 
@@ -486,7 +486,7 @@ Partial Public Module SurCmdUtils
                                                 SP.Easting = LocRes.Value.X
                                                 SP.Elevation = Z
                                                 SPs.Add(SP)
-                                                Dim AddedSPs As List(Of SurveyPoint) = Points.Add(SPs, True, "")
+                                                Dim AddedSPs As List(Of ObjectId) = Points.Add(SPs, True, "")
                                                 ' Fewer points returned than sent means the point
                                                 ' was not created.
                                                 If AddedSPs.Count < SPs.Count Then
@@ -620,7 +620,7 @@ Partial Public Module SurCmdUtils
                                         ObjID.GetObject(OpenMode.ForRead)
 
                                     'Allow only triangles for the moment
-                                    If PrcFace.IsTriangle Then
+                                    If SupExtFace.IsTriangle(PrcFace) Then
 
                                         Using NVEC As New Line
 
@@ -628,14 +628,14 @@ Partial Public Module SurCmdUtils
                                             ' layer with current properties.
                                             NVEC.SetDatabaseDefaults()
                                             Dim NV As Vector3d =
-                                                PrcFace.Normal
+                                                SupExtFace.Normal(PrcFace)
                                             ' The normal is scaled by the entered factor, and a
                                             ' negative factor points it to the other side of the
                                             ' face.
                                             NV = NV.MultiplyBy(FacRes.Value)
                                             ' The line starts at the face centroid, so its length
                                             ' is the scaled normal's length.
-                                            NVEC.StartPoint = PrcFace.Centroid
+                                            NVEC.StartPoint = SupExtFace.Centroid(PrcFace)
                                             NVEC.EndPoint = NVEC.StartPoint.Add(NV)
                                             ActSpc.AppendEntity(NVEC)
                                             PrcTrn.AddNewlyCreatedDBObject(NVEC, True)
@@ -658,7 +658,7 @@ Partial Public Module SurCmdUtils
                                     Dim PrcFace As Face = ObjID.GetObject(OpenMode.ForRead)
 
                                     'Allow only triangles for the moment
-                                    If PrcFace.IsTriangle Then
+                                    If SupExtFace.IsTriangle(PrcFace) Then
 
                                         ' The clone keeps the source vertices and leaves the
                                         ' original face in place.
@@ -670,7 +670,7 @@ Partial Public Module SurCmdUtils
                                             NFACE.ColorIndex = 256
 
                                             Dim NV As Vector3d =
-                                                PrcFace.Normal
+                                                SupExtFace.Normal(PrcFace)
                                             NV = NV.MultiplyBy(FacRes.Value)
                                             ' The copy is moved along the face normal scaled by
                                             ' the entered distance; a negative distance moves it
@@ -951,7 +951,7 @@ Partial Public Module SurCmdUtils
 
                                     ' The source faces are kept, and the subdivided faces are
                                     ' added in addition to them.
-                                    Dim SubFaces As List(Of Face) = PrcFace.SubDivide(RowsRes.Value)
+                                    Dim SubFaces As List(Of Face) = SupExtFace.SubDivide(PrcFace, RowsRes.Value)
 
                                     For Each SubFace As Face In SubFaces
                                         ' Database defaults give every new face the current layer

@@ -85,8 +85,8 @@ Partial Public Module SurCmdUtils
             If VurHorIni IsNot Nothing Then
               ' Stations are measured on a flattened copy, so the interval is a plan distance
               ' rather than a slope length.
-              Dim VurFlt As Curve = VurHorIni.Flattened()
-              Dim TotVurLen As Double = VurFlt.Length2D()
+              Dim VurFlt As Curve = SupExtCurve.Flattened(VurHorIni)
+              Dim TotVurLen As Double = SupExtCurve.Length2D(VurFlt)
 
               ' Every Surfaces.Intersection call in the loop falls between Activate and Deactivate
               ' on the same surface name.
@@ -100,7 +100,7 @@ Partial Public Module SurCmdUtils
                 '									Get the closest point to the Flatttened Vertical from the 3DPolyline
                 Dim OnlPntOrg As Point3d = VurHorIni.GetClosestPointTo(OnlPntFlt, False)
                 '									Determine the direction of the Vertical from the Flattened Line.
-                Dim VurDir As Double = VurFlt.DirectionAtPoint(OnlPntFlt, 0.01)
+                Dim VurDir As Double = SupExtCurve.DirectionAtPoint(VurFlt, OnlPntFlt, 0.01)
                 ' The two directions differ by 180, so UsPntFlt and DsPntFlt lie on opposite sides
                 ' of the station, each 1.0 unit from it.
                 Dim VurDirOnl As Double = VurDir + 270

@@ -52,7 +52,7 @@ Partial Public Module SurCmdUtils
                         GenSystem.DoEvents()
 
                         For Each tin1 As Triangle In tinTri1
-                            Dim pnt00 As Point3d = tin1.Item(-1)
+                            Dim pnt00 As Point3d = tin1.Centroid
                             ' Offsetting the first point by the triangle normal gives a second
                             ' point. Together they define the line that is projected onto the
                             ' secondary surface.

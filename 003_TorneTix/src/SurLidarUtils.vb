@@ -865,7 +865,7 @@ Public Module SurLidarUtils
                                 ' A step above 1 adds " (N Steps)" to the output name, so outputs
                                 ' sampled at different steps do not overwrite each other.
                                 strTarget = IIf(intVal > 1, GenSystem.FileNameAppended(strTarget, " (" & intVal & " Steps)", ""), strTarget)
-                                fileSave.AddList(fileGrid.AllPoints(intVal))
+                                fileSave.AddList(fileGrid.Points(intVal))
                                 fileSave.SetClassValue(2)
                                 fileSave.Export(strTarget)
                             End Using

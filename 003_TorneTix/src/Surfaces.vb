@@ -851,7 +851,7 @@ Public Module Surfaces
                 ElseIf GenSystem.ExtContains(TorneTix.GridSupport.GrdImportFilters, IO.Path.GetExtension(ImpFil)) Then
                     Dim GrdFil As New GridFile
                     GrdFil.Import(ImpFil)
-                    SrcLst.AddRange(GrdFil(1).ToArray)
+                    SrcLst.AddRange(GrdFil.Points(1).ToArray)
                     GrdFil = Nothing
                 ElseIf GenSystem.ExtContains(TorneTix.TinSupport.TinImportFilters, IO.Path.GetExtension(ImpFil)) Then
                     Dim TinFil As New TinFile

@@ -1211,7 +1211,7 @@ Public Class TinFile
                     ' of 1 and length of 18 in the header.
                     Dim TriEvl As TinSupport.TinTriangle = _TriLst(0)
                     Dim TriCen As New Triangle(_PntLst(_TriLst(0).Id1), _PntLst(_TriLst(0).Id2), _PntLst(_TriLst(0).Id3), 0)
-                    Dim DlnCen As Point3d = TriCen(-1)
+                    Dim DlnCen As Point3d = TriCen.Centroid
                     OutTtm.WriteDouble(DlnCen.Y - UseCen.Y)
                     OutTtm.WriteDouble(DlnCen.X - UseCen.X)
                     OutTtm.WriteInt16(1)

@@ -113,9 +113,9 @@ Namespace Autodesk.Civil.DatabaseServices
             Return Id
         End Function
         ''' <summary>The anchor with the surface's elevation there.</summary>
-        Public ReadOnly Property Location As Point3d
+        Public ReadOnly Property Location As Point2d
             Get
-                Return Anchor
+                Return New Point2d(Anchor.X, Anchor.Y)
             End Get
         End Property
     End Class
@@ -154,15 +154,15 @@ Namespace Autodesk.Civil.DatabaseServices
                 Return If(Second.HasValue, SurfaceSlopeLabelType.TwoPoints, SurfaceSlopeLabelType.OnePoint)
             End Get
         End Property
-        Public ReadOnly Property Location As Point3d
+        Public ReadOnly Property Location As Point2d
             Get
-                Return Anchor
+                Return New Point2d(Anchor.X, Anchor.Y)
             End Get
         End Property
-        Public ReadOnly Property Location2 As Point3d
+        Public ReadOnly Property Location2 As Point2d
             Get
                 If Not Second.HasValue Then Throw New InvalidOperationException("a one-point slope label has no second location")
-                Return Second.Value
+                Return New Point2d(Second.Value.X, Second.Value.Y)
             End Get
         End Property
         ''' <summary>The slope: between the two points, or of the surface at the one point.</summary>
