@@ -421,6 +421,189 @@ Public Class GridFile
 
     End Sub
 
+    ''' <summary>
+    ''' Writes the grid in the format its extension names (the exportable formats of
+    ''' GridSupport.GrdFiltDict that this class reads back, plus CSV and DXF points). FilOpt is
+    ''' GridSupport.GrdOutputOption: 1 (Carlson) is not written. Returns True if the file was written.
+    ''' MinPoint and MaxPoint are cell centres, as Import leaves them; row 0 is the south row.
+    ''' </summary>
+    Public Function Export(FilNam As String, Optional FilOpt As Integer = 0) As Boolean
+
+        If _ElvDat Is Nothing OrElse _NumRow < 1 OrElse _NumCol < 1 Then Return False
+
+        Dim CulInf As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
+        Dim RetBol As Boolean = True
+
+        Try
+            Dim CorEas As Double = _MinEas - (_CelWid * 0.5)
+            Dim CorNor As Double = _MinNor - (_CelHgt * 0.5)
+            Dim ValMin As Double = Double.MaxValue
+            Dim ValMax As Double = Double.MinValue
+            For RowInd As Int32 = 0 To _NumRow - 1
+                For ColInd As Int32 = 0 To _NumCol - 1
+                    If _ElvDat(RowInd, ColInd) <> _NulVal Then
+                        ValMin = Math.Min(ValMin, _ElvDat(RowInd, ColInd))
+                        ValMax = Math.Max(ValMax, _ElvDat(RowInd, ColInd))
+                    End If
+                Next
+            Next
+            If ValMin > ValMax Then ValMin = 0 : ValMax = 0
+
+            Select Case Path.GetExtension(FilNam).ToUpper
+
+                Case ".ASC"
+                    Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                        OutFil.WriteLine("ncols " & _NumCol)
+                        OutFil.WriteLine("nrows " & _NumRow)
+                        OutFil.WriteLine("xllcorner " & CorEas.ToString("R"))
+                        OutFil.WriteLine("yllcorner " & CorNor.ToString("R"))
+                        OutFil.WriteLine("cellsize " & _CelWid.ToString("R"))
+                        OutFil.WriteLine("NODATA_value " & _NulVal.ToString("R"))
+                        For RowInd As Int32 = _NumRow - 1 To 0 Step -1
+                            Dim RowVal As New List(Of String)
+                            For ColInd As Int32 = 0 To _NumCol - 1
+                                RowVal.Add(_ElvDat(RowInd, ColInd).ToString("R"))
+                            Next
+                            OutFil.WriteLine(String.Join(" ", RowVal))
+                        Next
+                    End Using
+
+                Case ".CSV"
+                    Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                        For RowInd As Int32 = 0 To _NumRow - 1
+                            For ColInd As Int32 = 0 To _NumCol - 1
+                                If _ElvDat(RowInd, ColInd) <> _NulVal Then
+                                    Dim CurPnt As Point3d = GridNodePnt(RowInd, ColInd)
+                                    OutFil.WriteLine(String.Format("{0},{1},{2}", CurPnt.X, CurPnt.Y, CurPnt.Z))
+                                End If
+                            Next
+                        Next
+                    End Using
+
+                Case ".DXF"
+                    Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                        OutFil.WriteLine("  0" & vbCrLf & "SECTION" & vbCrLf & "  2" & vbCrLf & "ENTITIES")
+                        For RowInd As Int32 = 0 To _NumRow - 1
+                            For ColInd As Int32 = 0 To _NumCol - 1
+                                If _ElvDat(RowInd, ColInd) <> _NulVal Then
+                                    Dim CurPnt As Point3d = GridNodePnt(RowInd, ColInd)
+                                    OutFil.WriteLine("  0" & vbCrLf & "POINT" & vbCrLf & "  8" & vbCrLf & "0")
+                                    OutFil.WriteLine(" 10" & vbCrLf & CurPnt.X & vbCrLf & " 20" & vbCrLf & CurPnt.Y & vbCrLf & " 30" & vbCrLf & CurPnt.Z)
+                                End If
+                            Next
+                        Next
+                        OutFil.WriteLine("  0" & vbCrLf & "ENDSEC" & vbCrLf & "  0" & vbCrLf & "EOF")
+                    End Using
+
+                Case ".FLT"
+                    Using OutFil As New StreamWriter(Path.ChangeExtension(FilNam, ".hdr"), False, System.Text.Encoding.Default)
+                        OutFil.WriteLine("ncols " & _NumCol)
+                        OutFil.WriteLine("nrows " & _NumRow)
+                        OutFil.WriteLine("xllcorner " & CorEas.ToString("R"))
+                        OutFil.WriteLine("yllcorner " & CorNor.ToString("R"))
+                        OutFil.WriteLine("cellsize " & _CelWid.ToString("R"))
+                        OutFil.WriteLine("NODATA_value " & _NulVal.ToString("R"))
+                        OutFil.WriteLine("byteorder LSBFIRST")
+                    End Using
+                    Using OutFil As New BinaryWriter(File.Open(FilNam, FileMode.Create))
+                        For RowInd As Int32 = _NumRow - 1 To 0 Step -1
+                            For ColInd As Int32 = 0 To _NumCol - 1
+                                OutFil.Write(CSng(_ElvDat(RowInd, ColInd)))
+                            Next
+                        Next
+                    End Using
+
+                Case ".GRD"
+                    If FilOpt = 1 Then
+                        RetBol = False
+                    Else
+                        ' Surfer ASCII grid; blanks lie outside the Z range, as Import reads them.
+                        Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                            OutFil.WriteLine("DSAA")
+                            OutFil.WriteLine(_NumCol & " " & _NumRow)
+                            OutFil.WriteLine(CorEas.ToString("R") & " " & (CorEas + _CelWid * (_NumCol - 1)).ToString("R"))
+                            OutFil.WriteLine(CorNor.ToString("R") & " " & (CorNor + _CelHgt * (_NumRow - 1)).ToString("R"))
+                            OutFil.WriteLine(ValMin.ToString("R") & " " & ValMax.ToString("R"))
+                            For RowInd As Int32 = 0 To _NumRow - 1
+                                Dim RowVal As New List(Of String)
+                                For ColInd As Int32 = 0 To _NumCol - 1
+                                    RowVal.Add(IIf(_ElvDat(RowInd, ColInd) = _NulVal, "1.70141e+38", _ElvDat(RowInd, ColInd).ToString("R")))
+                                Next
+                                OutFil.WriteLine(String.Join(" ", RowVal))
+                            Next
+                        End Using
+                    End If
+
+                Case ".GXF"
+                    Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                        OutFil.WriteLine("#TITLE" & vbCrLf & _DesStr)
+                        OutFil.WriteLine("#POINTS" & vbCrLf & _NumCol)
+                        OutFil.WriteLine("#ROWS" & vbCrLf & _NumRow)
+                        OutFil.WriteLine("#PTSEPARATION" & vbCrLf & _CelWid.ToString("R"))
+                        OutFil.WriteLine("#RWSEPARATION" & vbCrLf & _CelHgt.ToString("R"))
+                        OutFil.WriteLine("#XORIGIN" & vbCrLf & CorEas.ToString("R"))
+                        OutFil.WriteLine("#YORIGIN" & vbCrLf & CorNor.ToString("R"))
+                        OutFil.WriteLine("#ROTATION" & vbCrLf & _RotAng.ToString("R"))
+                        OutFil.WriteLine("#DUMMY" & vbCrLf & _NulVal.ToString("R"))
+                        OutFil.WriteLine("#ZMINIMUM" & vbCrLf & ValMin.ToString("R"))
+                        OutFil.WriteLine("#ZMAXIMUM" & vbCrLf & ValMax.ToString("R"))
+                        OutFil.WriteLine("#GRID")
+                        For RowInd As Int32 = 0 To _NumRow - 1
+                            Dim RowVal As New List(Of String)
+                            For ColInd As Int32 = 0 To _NumCol - 1
+                                RowVal.Add(_ElvDat(RowInd, ColInd).ToString("R"))
+                            Next
+                            OutFil.Write(String.Join(" ", RowVal) & IIf(RowInd < _NumRow - 1, vbCrLf, ""))
+                        Next
+                    End Using
+
+                Case ".MSG"
+                    ' The header and the array go out with FilePut, as Import reads them with FileGet.
+                    Dim HedVal As New GridSupport.GridHeader
+                    HedVal.HdrStr = GridSupport.GrdIds
+                    HedVal.HdrVer = 1
+                    HedVal.DesStr = _DesStr
+                    HedVal.PrjCod = CInt(Val(_PrjCod))
+                    HedVal.CreNam = _CreNam
+                    HedVal.DatTim = _DatTim
+                    HedVal.EasMin = _MinEas
+                    HedVal.NorMin = _MinNor
+                    HedVal.EasMax = _MaxEas
+                    HedVal.NorMax = _MaxNor
+                    HedVal.ElvMin = ValMin
+                    HedVal.ElvMax = ValMax
+                    HedVal.NumRow = _NumRow
+                    HedVal.NumCol = _NumCol
+                    HedVal.CelWid = _CelWid
+                    HedVal.CelHgt = _CelHgt
+                    HedVal.Rotate = _RotAng
+                    HedVal.NulVal = _NulVal
+                    If File.Exists(FilNam) Then File.Delete(FilNam)
+                    Dim FilCnt As Int32 = FreeFile()
+                    FileOpen(FilCnt, FilNam, Microsoft.VisualBasic.OpenMode.Binary)
+                    FilePut(FilCnt, HedVal)
+                    FilePut(FilCnt, _ElvDat)
+                    FileClose(FilCnt)
+
+                Case Else
+                    RetBol = False
+
+            End Select
+
+        Catch ex As Exception
+            RetBol = False
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = CulInf
+        End Try
+
+        If Not RetBol AndAlso _EchRes Then
+            SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Grid Format Not Written: " & Path.GetFileName(FilNam), True)
+        End If
+        Return RetBol
+
+    End Function
+
     Public Sub Import(FilNam As String, Optional HdrOnl As Boolean = False)
 
         Dim CulInf As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
