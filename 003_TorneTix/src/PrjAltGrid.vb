@@ -19,7 +19,7 @@ Public Class PrjAltGrid
         Me.Hide()
         Dim CorOne As PromptPointResult = ActEdt.GetPoint(vbLf & "First corner: ")
         If CorOne.Status = PromptStatus.OK Then
-            Dim CorTwo As PromptCornerResult = ActEdt.GetCorner(vbLf & "Other corner: ", CorOne.Value)
+            Dim CorTwo As PromptPointResult = ActEdt.GetCorner(vbLf & "Other corner: ", CorOne.Value)
             If CorTwo.Status = PromptStatus.OK Then
                 Dim LinCnt As Integer = DrawGrid(New Extents3d(CorOne.Value, CorTwo.Value), GrdStp)
                 EchoString(ActEdt, "DS> Grid Lines: " & LinCnt.ToString, True)

@@ -2,6 +2,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.Civil.DatabaseServices
 Imports DotNetSupp
 Imports System.IO
 
@@ -430,7 +431,7 @@ Public Module PrjCmdUtils
     Public Sub OsmGetData()
         Dim CorOne As PromptPointResult = SupExtEditor.ActEdt.GetPoint(vbLf + "First corner: ")
         If CorOne.Status <> PromptStatus.OK Then Exit Sub
-        Dim CorTwo As PromptCornerResult = SupExtEditor.ActEdt.GetCorner(vbLf + "Other corner: ", CorOne.Value)
+        Dim CorTwo As PromptPointResult = SupExtEditor.ActEdt.GetCorner(vbLf + "Other corner: ", CorOne.Value)
         If CorTwo.Status <> PromptStatus.OK Then Exit Sub
         Dim BoxExt As New Extents3d(CorOne.Value, CorTwo.Value)
         Dim GeoExt As Extents3d = Project.TransformExtents(Project.DwgCodeGet, Project.GeoSys, BoxExt)
@@ -472,7 +473,7 @@ Public Module PrjCmdUtils
         If LevRes.Status <> PromptStatus.OK Then Exit Sub
         Dim CorOne As PromptPointResult = SupExtEditor.ActEdt.GetPoint(vbLf + "First corner: ")
         If CorOne.Status <> PromptStatus.OK Then Exit Sub
-        Dim CorTwo As PromptCornerResult = SupExtEditor.ActEdt.GetCorner(vbLf + "Other corner: ", CorOne.Value)
+        Dim CorTwo As PromptPointResult = SupExtEditor.ActEdt.GetCorner(vbLf + "Other corner: ", CorOne.Value)
         If CorTwo.Status <> PromptStatus.OK Then Exit Sub
         Dim GeoExt As Extents3d = Project.TransformExtents(Project.DwgCodeGet, Project.GeoSys, New Extents3d(CorOne.Value, CorTwo.Value))
         Dim TilWin As Project.RowColWind = Project.TileWindow(GeoExt, LevRes.Value)

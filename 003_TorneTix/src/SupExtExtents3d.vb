@@ -41,6 +41,7 @@ Public Module SupExtExtents3d
 #End Region
 
 #Region "Encloses"
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Encloses(ByVal ExtBox As Extents3d, ByVal ChkPnt As Point3d, ByVal Use2d As Boolean) As Boolean
         If ChkPnt.X < ExtBox.MinPoint.X OrElse ChkPnt.X > ExtBox.MaxPoint.X Then Return False
         If ChkPnt.Y < ExtBox.MinPoint.Y OrElse ChkPnt.Y > ExtBox.MaxPoint.Y Then Return False
@@ -51,6 +52,7 @@ Public Module SupExtExtents3d
     ''' <summary>
     ''' True when ChkExt lies wholly inside ExtBox.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Encloses(ByVal ExtBox As Extents3d, ByVal ChkExt As Extents3d, ByVal Use2d As Boolean) As Boolean
         Return Encloses(ExtBox, ChkExt.MinPoint, Use2d) AndAlso Encloses(ExtBox, ChkExt.MaxPoint, Use2d)
     End Function
@@ -78,6 +80,7 @@ Public Module SupExtExtents3d
     ''' <summary>
     ''' False for an empty box (a minimum above its maximum, as a new Extents3d holds).
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function IsValid(ByVal ExtBox As Extents3d) As Boolean
         Return ExtBox.MinPoint.X <= ExtBox.MaxPoint.X AndAlso ExtBox.MinPoint.Y <= ExtBox.MaxPoint.Y AndAlso ExtBox.MinPoint.Z <= ExtBox.MaxPoint.Z
     End Function
