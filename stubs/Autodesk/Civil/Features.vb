@@ -182,6 +182,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A survey figure: a feature line of the survey database.</summary>
+    <Autodesk.AutoCAD.Runtime.ClassName("AeccDbSvFigure")>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_SVFIGURE")>
     Public Class SurveyFigure
         Inherits FeatureLine
@@ -331,6 +332,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A catchment area: its boundary, discharge point and hydrology values.</summary>
+    <Autodesk.AutoCAD.Runtime.ClassName("AeccDbCatchmentArea")>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_CATCHMENT")>
     Public Class Catchment
         Inherits CivilEntity

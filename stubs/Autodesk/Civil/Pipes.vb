@@ -439,6 +439,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A fitting of a pressure network.</summary>
+    <Autodesk.AutoCAD.Runtime.ClassName("AeccDbFitting")>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_PRESSURE_FITTING")>
     Public Class PressureFitting
         Inherits Part

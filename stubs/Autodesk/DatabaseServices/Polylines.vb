@@ -320,6 +320,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
     End Class
 
+    <Autodesk.AutoCAD.Runtime.ClassName("AcDb3dPolyline")>
     <DxfName("POLYLINE")>
     Public Class Polyline3d
         Inherits VertexPolyline(Of PolylineVertex3d)
@@ -388,6 +389,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     ''' <summary>The old-style 2D polyline: vertices at Elevation, positions' Z ignored.</summary>
+    <Autodesk.AutoCAD.Runtime.ClassName("AcDb2dPolyline")>
     <DxfName("POLYLINE")>
     Public Class Polyline2d
         Inherits VertexPolyline(Of Vertex2d)

@@ -111,7 +111,8 @@ Namespace Autodesk.AutoCAD.Runtime
         Public ReadOnly Property Type As Type
         Private Sub New(ByVal T As Type)
             Type = T
-            Name = "AcDb" & T.Name
+            Dim Cls As ClassNameAttribute = CType(Attribute.GetCustomAttribute(T, GetType(ClassNameAttribute), False), ClassNameAttribute)
+            Name = If(Cls IsNot Nothing, Cls.ClassName, If(T.Namespace IsNot Nothing AndAlso T.Namespace.StartsWith("Autodesk.Civil"), "AeccDb", "AcDb") & T.Name)
             Dim Att As DxfNameAttribute = CType(Attribute.GetCustomAttribute(T, GetType(DxfNameAttribute)), DxfNameAttribute)
             DxfName = If(Att Is Nothing, T.Name.ToUpperInvariant(), Att.DxfName)
         End Sub
@@ -133,6 +134,16 @@ Namespace Autodesk.AutoCAD.Runtime
         Public Overrides Function ToString() As String
             Return Name
         End Function
+    End Class
+
+    ''' <summary>Stand-in's own: the runtime class name where it is not AcDb (AeccDb for Civil) and the .NET name.</summary>
+    <AttributeUsage(AttributeTargets.Class)>
+    Public Class ClassNameAttribute
+        Inherits Attribute
+        Public ReadOnly Property ClassName As String
+        Public Sub New(ByVal ClassName As String)
+            Me.ClassName = ClassName
+        End Sub
     End Class
 
     ''' <summary>Stand-in's own: the DXF name of a class where it is not its upper-case .NET name.</summary>
