@@ -284,7 +284,7 @@ Public Module CivCommon
             Next
             ' Names match ignoring case, and a new site is created only when none matches. A name
             ' rejected by IsValid returns ObjectId.Null.
-            If NewSit.IsValid = False Then NewSit = Site.Create(CivDoc, SitNam)
+            If NewSit.IsValid = False Then NewSit = Autodesk.Civil.DatabaseServices.Site.Create(CivDoc, SitNam)
         End If
 
         AddSite = NewSit

@@ -182,6 +182,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A survey figure: a feature line of the survey database.</summary>
+    <Autodesk.AutoCAD.Runtime.ClassName("AeccDbSvFigure")>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_SVFIGURE")>
     Public Class SurveyFigure
         Inherits FeatureLine
@@ -331,6 +332,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A catchment area: its boundary, discharge point and hydrology values.</summary>
+    <Autodesk.AutoCAD.Runtime.ClassName("AeccDbCatchmentArea")>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_CATCHMENT")>
     Public Class Catchment
         Inherits CivilEntity
@@ -353,6 +355,12 @@ Namespace Autodesk.Civil.DatabaseServices
         Friend Overrides Function ClosedCurve() As Boolean
             Return True
         End Function
+        Public Overrides Sub TransformBy(ByVal Transform As Matrix3d)
+            For I As Integer = 0 To Boundary.Count - 1
+                Boundary(I) = Boundary(I).TransformBy(Transform)
+            Next
+            DischargePoint = DischargePoint.TransformBy(Transform)
+        End Sub
         Public ReadOnly Property BoundaryPolyline3d As Point3dCollection
             Get
                 Return New Point3dCollection(Boundary.ToArray())
@@ -390,7 +398,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A view frame of a plan production set: its outline.</summary>
-    <Autodesk.AutoCAD.Runtime.DxfName("AECC_VIEW_FRAME")>
+    <Autodesk.AutoCAD.Runtime.DxfName("AECC_VIEWFRAME")>
     Public Class ViewFrame
         Inherits CivilEntity
         Friend Outline As New StateList(Of Point3d)
@@ -399,6 +407,11 @@ Namespace Autodesk.Civil.DatabaseServices
         Friend Overrides Function ExtentPoints() As IEnumerable(Of Point3d)
             Return Outline.ToList()
         End Function
+        Public Overrides Sub TransformBy(ByVal Transform As Matrix3d)
+            For I As Integer = 0 To Outline.Count - 1
+                Outline(I) = Outline(I).TransformBy(Transform)
+            Next
+        End Sub
         Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
             Dim Pl As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(Outline.ToArray()), True)
             Pl.SetPropertiesFrom(Me)
