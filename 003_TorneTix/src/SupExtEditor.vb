@@ -56,8 +56,9 @@ Public Module SupExtEditor
     Private Function acedSetFunHelp(ByVal functionName As String, ByVal helpFile As String, ByVal helpTopic As String, ByVal cmd As Integer) As Integer
     End Function
 
-    <DllImport("accore.dll", CallingConvention:=CallingConvention.Cdecl)>
+    ' Computed in managed code (ManagedTrans), as the host's native library is not at hand.
     Private Function acedTrans(ByVal point As Double(), ByVal fromRb As IntPtr, ByVal toRb As IntPtr, ByVal disp As Integer, ByVal result As Double()) As Integer
+        Return ManagedTrans.Trans(point, fromRb, toRb, disp, result)
     End Function
 
 #Region " Editor Properties "

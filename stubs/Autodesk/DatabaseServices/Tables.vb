@@ -96,6 +96,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
         Private Pinned As System.Runtime.InteropServices.GCHandle
+        ''' <summary>The buffer behind a pointer that UnmanagedObject gave.</summary>
+        Public Shared Function Create(ByVal UnmanagedPointer As IntPtr, ByVal AutoDelete As Boolean) As ResultBuffer
+            Return FromUnmanagedObject(UnmanagedPointer)
+        End Function
         Friend Shared Function FromUnmanagedObject(ByVal Ptr As IntPtr) As ResultBuffer
             Return CType(System.Runtime.InteropServices.GCHandle.FromIntPtr(Ptr).Target, ResultBuffer)
         End Function
