@@ -568,14 +568,14 @@ Namespace Autodesk.AutoCAD.EditorInput
             Return Result(Sel)
         End Function
 
-        ''' <summary>Where the fence's legs cross the curve (Nothing where the curve's maths does not cover it).</summary>
+        ''' <summary>Where the fence's legs cross the curve as seen in plan, whatever their heights (Nothing where the curve's maths does not cover it).</summary>
         Private Shared Function FenceCrossings(ByVal Crv As Curve, ByVal Pts As Point3d()) As Point3d()
             Dim Hits As New List(Of Point3d)
             For I As Integer = 0 To Pts.Length - 2
                 Dim Leg As New Line(Pts(I), Pts(I + 1))
                 Dim Col As New Point3dCollection()
                 Try
-                    Crv.IntersectWith(Leg, Intersect.OnBothOperands, Col, IntPtr.Zero, IntPtr.Zero)
+                    Crv.IntersectWith(Leg, Intersect.OnBothOperands, New Plane(Point3d.Origin, Vector3d.ZAxis), Col, IntPtr.Zero, IntPtr.Zero)
                 Catch Ex As Runtime.Exception
                     Return Nothing
                 End Try
