@@ -49,13 +49,23 @@ Namespace DotNetSupp
             Return If(Ext, "").Trim.TrimStart("*"c).TrimStart("."c)
         End Function
 
+        ' An entry may also be a description with its patterns, "Surfer Grid (*.grd)" or "X (*.a;*.b)".
+        Private Function EntryExts(ByVal Ent As String) As List(Of String)
+            Dim Txt As String = If(Ent, "")
+            Dim Opn As Integer = Txt.LastIndexOf("(*")
+            If Opn >= 0 AndAlso Txt.IndexOf(")"c, Opn) > Opn Then Txt = Txt.Substring(Opn + 1, Txt.IndexOf(")"c, Opn) - Opn - 1)
+            Return Txt.Split(";"c).Select(Function(e) BareExt(e)).Where(Function(e) e.Length > 0).ToList
+        End Function
+
         ''' <summary>A file dialog filter: "All supported|*.a;*.b|A files (*.a)|*.a|...|All files (*.*)|*.*".</summary>
         Public Function ExtFilters(ByVal ExtLst As List(Of String)) As String
-            Dim Exts As List(Of String) = If(ExtLst, New List(Of String)).Select(Function(e) BareExt(e)).Where(Function(e) e.Length > 0).ToList
+            Dim Ents As List(Of String) = If(ExtLst, New List(Of String)).Where(Function(e) EntryExts(e).Count > 0).ToList
+            Dim Exts As List(Of String) = Ents.SelectMany(Function(e) EntryExts(e)).ToList
             Dim Parts As New List(Of String)
             If Exts.Count > 1 Then Parts.Add("All supported|" & String.Join(";", Exts.Select(Function(e) "*." & e.ToLower)))
-            For Each Ext As String In Exts
-                Parts.Add(Ext.ToUpper & " files (*." & Ext.ToLower & ")|*." & Ext.ToLower)
+            For Each Ent As String In Ents
+                Dim Pat As String = String.Join(";", EntryExts(Ent).Select(Function(e) "*." & e.ToLower))
+                Parts.Add(If(Ent.Contains("(*"), Ent, EntryExts(Ent)(0).ToUpper & " files (" & Pat & ")") & "|" & Pat)
             Next
             Parts.Add("All files (*.*)|*.*")
             Return String.Join("|", Parts)
@@ -76,7 +86,7 @@ Namespace DotNetSupp
             If ExtLst Is Nothing Then Return False
             Dim Bar As String = BareExt(Ext)
             If Bar.Length = 0 Then Return False
-            Return ExtLst.Any(Function(e) String.Equals(BareExt(e), Bar, StringComparison.OrdinalIgnoreCase))
+            Return ExtLst.Any(Function(e) EntryExts(e).Any(Function(x) String.Equals(x, Bar, StringComparison.OrdinalIgnoreCase)))
         End Function
 #End Region
 

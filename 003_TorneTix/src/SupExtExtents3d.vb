@@ -74,6 +74,16 @@ Public Module SupExtExtents3d
     End Function
 #End Region
 
+#Region "Initialize"
+    ''' <summary>
+    ''' Resets the box to the widest one, so every point and box lies inside it (no limit).
+    ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
+    Public Sub Initialize(ByRef ExtBox As Extents3d)
+        ExtBox = New Extents3d(New Point3d(Double.MinValue, Double.MinValue, Double.MinValue), New Point3d(Double.MaxValue, Double.MaxValue, Double.MaxValue))
+    End Sub
+#End Region
+
 #Region "IsValid"
     ''' <summary>
     ''' False for an empty box (a minimum above its maximum, as a new Extents3d holds).

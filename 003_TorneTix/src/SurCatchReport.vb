@@ -198,9 +198,9 @@ Public Class SurCatchReport
                                             ' Closed 2D polylines are the boundary and open ones
                                             ' the flow path. Only the first of each kind is kept.
                                             If ObjPln.Closed And ObjBndSrf.Count = 0 Then
-                                                ObjBndSrf = Points(ObjPln, 0)
+                                                ObjBndSrf = SupExtEntity.Points(ObjPln, 0)
                                             ElseIf Not ObjPln.Closed And ObjFloSeg.Count = 0 Then
-                                                ObjFloSeg = Points(ObjPln, 0)
+                                                ObjFloSeg = SupExtEntity.Points(ObjPln, 0)
                                             End If
                                         End Using
                                     ElseIf TypeOf (DBO) Is Polyline3d Then
@@ -208,9 +208,9 @@ Public Class SurCatchReport
                                             ' 3D polylines have no count check, so a later one
                                             ' replaces an earlier boundary or flow path.
                                             If ObjP3d.Closed Then
-                                                ObjBndSrf = Points(ObjP3d, 0)
+                                                ObjBndSrf = SupExtEntity.Points(ObjP3d, 0)
                                             Else
-                                                ObjFloSeg = Points(ObjP3d, 0)
+                                                ObjFloSeg = SupExtEntity.Points(ObjP3d, 0)
                                             End If
                                         End Using
                                     End If
@@ -527,7 +527,7 @@ Public Class SurCatchReport
                                                             Case "Time of Concentration"
                                                                 ' The value is multiplied by 60 and labelled in
                                                                 ' minutes, e.g. 0.25 becomes "15 MIN.".
-                                                                ObjMasDic.Add("CatTimCon", ToInteger(MultiplyBy(ToDouble(Variant01.ToString), 60)).ToString & " MIN.")
+                                                                ObjMasDic.Add("CatTimCon", GenDouble.ToInteger(MultiplyBy(ToDouble(Variant01.ToString), 60)).ToString & " MIN.")
                                                             Case "Hydraulically Most Distant Point"
                                                                 ObjMasDic.Add("CatHydPnt", FormatPoint(Variant01.ToString, 3))
                                                             Case "Discharge Point"

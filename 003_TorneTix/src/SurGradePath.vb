@@ -166,7 +166,7 @@ Public Class SurGradePath
                                 ' The view pans only when the point has left it, so the arrows
                                 ' drawn next stay on screen.
                                 If PanSwp.Checked = True Then
-                                    Dim CurExt As Autodesk.AutoCAD.Geometry.Extents3d = SupExtEditor.Extents(ActEdt)
+                                    Dim CurExt As Extents3d = SupExtEditor.Extents(ActEdt)
                                     If SupExtExtents3d.Encloses(CurExt, ObjPnt, True) = False Then
                                         Call SupExtEditor.ZoomCenter(ActEdt, ObjPnt, 0)
                                     End If

@@ -178,7 +178,7 @@ Public Class SurGridRecon
                             CelWid.Text = Ent.GeometricExtents.Width.ToString("F8")
                         End If
                     End If
-                    Pnts.AddRange(Ent.Points(-1))
+                    Pnts.AddRange(SupExtEntity.Points(Ent, -1))
                 Next
                 ' Points are filtered before extents are taken, so removed points do not widen the
                 ' grid.

@@ -196,7 +196,7 @@ Partial Public Class SurMassPoints
                             ElseIf GenSystem.ExtContains(GridSupport.GrdImportFilters, System.IO.Path.GetExtension(FilNme)) Then
                                 Dim GrdObj As New GridFile
                                 Call GrdObj.Import(FilNme, False)
-                                SurPts = GrdObj(1)
+                                SurPts = GrdObj.Points(1)
                                 GrdObj = Nothing
                             ElseIf GenSystem.ExtContains(TinSupport.TinImportFilters, System.IO.Path.GetExtension(FilNme)) Then
                                 Dim TinObj As New TinFile

@@ -75,8 +75,8 @@ Public Class SurPadDesign
             Dim SrcEnt As Entity = ResEnt.ObjectId.GetObject(OpenMode.ForRead)
             ' Only a closed outline is built; otherwise GetBnd stays False and the dialog closes
             ' without drawing or reporting.
-            If SupExtPoint3d.IsClosed(SrcEnt) = True Then
-                BndPts3d = Points(GenFigures.GetData(SrcEnt))
+            If SupExtEntity.IsClosed(SrcEnt) = True Then
+                BndPts3d = Vertex3dList.Points(GenFigures.GetData(SrcEnt))
                 'new layer
                 FcsLay = LayerAdd(ActDbs, SurNam.Text + "-FACES", -1)
                 ' Finish faces go on the outline's own layer, and ground faces go on the new

@@ -8,6 +8,16 @@ Public Class SurPlotAll
 
 #Region "Data Structures"
     ''' <summary>
+    ''' The kinds of mesh DsRectMesh.Type holds (missing from the first commit; named as the form calls them).
+    ''' </summary>
+    Private Class Math
+        Public Enum PolyMeshType As Byte
+            QuadSimpleMesh = 0
+            PolyFaceMesh = 1
+            SubDMesh = 2
+        End Enum
+    End Class
+    ''' <summary>
     ''' This grid mesh description is filled by Accept_Click and consumed by PolyMeshAdd.
     ''' </summary>
     Private Structure DsRectMesh

@@ -61,7 +61,7 @@ Public Class SurTplDesign
                                 BlkNtt.Add(SubMtx.Text, SupExtPoint3d.To2D(SubMtx.Location))
                             ElseIf TypeOf SubEnt Is Polyline Then
                                 Dim SubPol As Polyline = SubEnt
-                                For Each CurPnt As Point3d In SubPol.Points
+                                For Each CurPnt As Point3d In SupExtCurve.Points(SubPol)
                                     BlkPtc.Add(New Point2d(CurPnt.X, CurPnt.Y))
                                 Next
                             ElseIf TypeOf SubEnt Is Ray Then
@@ -73,8 +73,8 @@ Public Class SurTplDesign
                         ' but grouping still runs.
                         If BlkPtc.Count > 1 Then
                             Dim OffCrv As Curve = CurEnt
-                            Dim OffFlt As Curve = OffCrv.Flattened
-                            Dim OffLen As Double = OffFlt.Length2D
+                            Dim OffFlt As Curve = SupExtCurve.Flattened(OffCrv)
+                            Dim OffLen As Double = SupExtCurve.Length2D(OffFlt)
                             ' The conversion to Integer rounds to the nearest step count, and the
                             ' spacing is then stretched to fit. Example: length 103 with interval
                             ' 10 gives 10 steps 10.3 apart.
@@ -89,8 +89,8 @@ Public Class SurTplDesign
                                 ' Stations are measured in plan on the flattened copy; the
                                 ' parameter is then read back on the original curve to pick up its
                                 ' elevation.
-                                Dim PthPnt As Point3d = OffFlt.PointAtDist(OffDst, True)
-                                Dim DirAng As Double = OffFlt.DirectionAtPoint(PthPnt, 0.01)
+                                Dim PthPnt As Point3d = SupExtCurve.PointAtDist(OffFlt, OffDst, True)
+                                Dim DirAng As Double = SupExtCurve.DirectionAtPoint(OffFlt, PthPnt, 0.01)
                                 Dim TanPrm As Double = OffFlt.GetParameterAtPoint(PthPnt)
                                 Dim SrfPnt As Point3d = OffCrv.GetPointAtParameter(TanPrm)
                                 ' Template vertices with negative X go to the LftAng side,
@@ -260,7 +260,7 @@ Public Class SurTplDesign
                 Dim BlkRec As BlockTableRecord = BlockRecByName(ActDbs, BlkLst.Text, OpenMode.ForRead)
                 ' Each host product needs its own way to render the preview.
                 If ProductType(ActEdt) = ProductEnum.AutoCAD Then
-                    PrvImg.Image = BlkRec.ImageCapture(PrvImg.Width, PrvImg.Height, 0.95)
+                    PrvImg.Image = SupExtBlockRec.ImageCapture(BlkRec, PrvImg.Width, PrvImg.Height, 0.95)
                 ElseIf ProductType(ActEdt) = ProductEnum.BricsCAD Then
                     PrvImg.Image = BlkRec.PreviewIcon
                     PrvImg.SizeMode = PictureBoxSizeMode.StretchImage

@@ -21,7 +21,7 @@ Public Class SurWebElev
         If KeyReq And Not GenStrings.IsValid(GrdApi.Text) Then Errs = "Selected Server Requires Api Key"
         If GrdMth.Checked AndAlso WrkPts.Count = 0 Then Errs = "No Grid Points Designated"
         ' A tile window is valid only after both corners were picked.
-        If TilMth.Checked AndAlso Not TilExt.IsValid Then Errs = "No Tile Window Designated"
+        If TilMth.Checked AndAlso Not SupExtExtents3d.IsValid(TilExt) Then Errs = "No Tile Window Designated"
         If Errs = "" Then
             Dim Ptslst As New List(Of Point3d)
             Dim WebSrv As New ComWebElev(GrdSrv.SelectedIndex)
@@ -68,7 +68,7 @@ Public Class SurWebElev
                 If Ptslst.Count > 0 Then
                     If OutPts.Checked Then
                         Dim StrTim As Date = Now
-                        Dim NewLay As ObjectId = ActDbs.LayerAdd(PntLay.Text, -1)
+                        Dim NewLay As ObjectId = SupExtDatabase.LayerAdd(ActDbs, PntLay.Text, -1)
                         EchoString(ActEdt, "DS> Creating Point Objects ... ", False)
                         GenSystem.DoEvents()
                         For Each Pt3d As Point3d In Ptslst
@@ -87,7 +87,7 @@ Public Class SurWebElev
                         End Using
                     ElseIf OutMes.Checked Then
                         Dim StrTim As Date = Now
-                        Dim NewLay As ObjectId = ActDbs.LayerAdd(MesLay.Text, -1)
+                        Dim NewLay As ObjectId = SupExtDatabase.LayerAdd(ActDbs, MesLay.Text, -1)
                         EchoString(ActEdt, "DS> Creating Mesh ... ", False)
                         GenSystem.DoEvents()
                         Dim SmgObj As New SubDMesh
