@@ -114,7 +114,7 @@ Partial Public Class EntDataDraw
 
             Dim PrcMrk As DateTime = Now
 
-            Dim TabLst As List(Of String) = TableList(ObjectId.Null)
+            Dim TabLst As List(Of String) = TableList(Autodesk.AutoCAD.DatabaseServices.ObjectId.Null)
 
             EchoString(ActEdt, "DS> Evaluating Rules ... ", False) : GenSystem.DoEvents()
 
@@ -281,7 +281,7 @@ Partial Public Class EntDataDraw
                                 Dim LspClr As String = PrcGrd.Item(7, Xct).Value
                                 Dim LspLtp As String = PrcGrd.Item(8, Xct).Value
 
-                                Dim LspPnt As List(Of Point3d) = Points(LspEnt, 0)
+                                Dim LspPnt As List(Of Point3d) = SupExtEntity.Points(LspEnt, 0)
 
                                 ' Rows with a blank Option draw nothing.
                                 If GenStrings.IsValid(LspVal) = True Then

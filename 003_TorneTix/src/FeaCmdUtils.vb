@@ -431,7 +431,7 @@ Module FeaCmdUtils
                               Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForRead)
                               Dim ptVerts As List(Of Vertex3d) = GenFigures.GetData(objFtLin)
                               Dim ptMds As List(Of Point3d) = MidPoints(objFtLin)
-                              Dim ptLst As List(Of Point3d) = Points(objFtLin, pDistRes.Value)
+                              Dim ptLst As List(Of Point3d) = SupExtEntity.Points(objFtLin, pDistRes.Value)
 
                               For Each pnt In ptLst
 
@@ -696,7 +696,7 @@ Module FeaCmdUtils
                             ' The label shows surface minus line, placed three text heights north
                             ' and one and a half east of the point. Example: surface 101.250 over
                             ' point 100.000 prints 1.250 in colour 3.
-                            DrawText(ActEdt, East(North(pntID, dblTxtS * 3), dblTxtS * 1.5), Subtract(dblEL, pntID.Z).ToString("0.000"), dblTxtS, 45, clrId)
+                            DrawText(ActEdt, East(North(pntID, dblTxtS * 3), dblTxtS * 1.5), GenDouble.Subtract(dblEL, pntID.Z).ToString("0.000"), dblTxtS, 45, clrId)
 
                           End If
 

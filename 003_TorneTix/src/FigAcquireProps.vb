@@ -342,7 +342,7 @@ Public Class FigAcquireProps
             ImpFil.InitialDirectory = SupExtEditor.DwgPath(ActEdt)
             ' This defaults to the same file name that the form loads at startup.
             ImpFil.FileName = IO.Path.ChangeExtension(SupExtEditor.DwgFull(ActEdt), ".fpp")
-            If ImpFil.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If ImpFil.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Call GridLoad(ImpFil.FileName)
             End If
         End Using
@@ -358,7 +358,7 @@ Public Class FigAcquireProps
             ExpFil.Title = "Specify Data File"
             ExpFil.InitialDirectory = SupExtEditor.DwgPath(ActEdt)
             ExpFil.FileName = IO.Path.ChangeExtension(SupExtEditor.DwgFull(ActEdt), ".fpp")
-            If ExpFil.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If ExpFil.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Call GridSave(ExpFil.FileName)
             End If
         End Using
