@@ -119,7 +119,7 @@ Public Class SurGridRecon
         FormShow(ActEdt, Me, False)
     End Sub
 
-    Private Sub CelHgt_Validated(sender As Object, e As EventArgs)
+    Private Sub CelHgt_Validated(sender As Object, e As EventArgs) Handles CelHgt.Validated
         If ToDouble(CelHgt.Text) > 0 Then
             ' The row count spans both ends of the extent. For example, Y from 0 to 20 with height
             ' 5 gives 20/5+1 = 5 rows. CInt rounds to the nearest whole number, so an extent of 22
@@ -130,7 +130,7 @@ Public Class SurGridRecon
         End If
     End Sub
 
-    Private Sub CelWid_Validated(sender As Object, e As EventArgs)
+    Private Sub CelWid_Validated(sender As Object, e As EventArgs) Handles CelWid.Validated
         If ToDouble(CelWid.Text) > 0 Then
             ' The column count follows the same rule along X. For example, X from 0 to 20 with
             ' width 5 gives 5 columns.
