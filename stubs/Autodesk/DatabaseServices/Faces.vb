@@ -4,7 +4,7 @@ Imports Autodesk.AutoCAD.Runtime
 
 Namespace Autodesk.AutoCAD.DatabaseServices
 
-    <Autodesk.AutoCAD.Runtime.ClassName("AcDbPoint")>
+    <Autodesk.AutoCAD.Runtime.ClassName("AcDbPoint"), Autodesk.AutoCAD.Runtime.DxfName("POINT")>
     Public Class DBPoint
         Inherits Entity
         Public Property Position As Point3d
@@ -77,6 +77,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     ''' <summary>A three- or four-sided face (3DFACE) with its edges' visibility.</summary>
+    <Autodesk.AutoCAD.Runtime.DxfName("3DFACE")>
     Public Class Face
         Inherits CornerEntity
         Friend EdgeVisible As New StateList(Of Boolean) From {True, True, True, True}
