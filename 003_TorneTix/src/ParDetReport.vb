@@ -34,22 +34,22 @@ Public Class ParDetReport
     ''' selected.
     ''' </summary>
     Private Sub FldBot_Click(sender As Object, e As EventArgs) Handles FldBot.Click
-        FldGrd.MoveRowsToBottom()
+        MoveRowsToBottom(FldGrd)
         If ParLst.SelectedIndex > -1 Then GenReport()
     End Sub
 
     Private Sub FldDnn_Click(sender As Object, e As EventArgs) Handles FldDnn.Click
-        FldGrd.MoveRowsDown()
+        MoveRowsDown(FldGrd)
         If ParLst.SelectedIndex > -1 Then GenReport()
     End Sub
 
     Private Sub FldTop_Click(sender As Object, e As EventArgs) Handles FldTop.Click
-        FldGrd.MoveRowsToTop()
+        MoveRowsToTop(FldGrd)
         If ParLst.SelectedIndex > -1 Then GenReport()
     End Sub
 
     Private Sub FldUpp_Click(sender As Object, e As EventArgs) Handles FldUpp.Click
-        FldGrd.MoveRowsUp()
+        MoveRowsUp(FldGrd)
         If ParLst.SelectedIndex > -1 Then GenReport()
     End Sub
 

@@ -195,7 +195,7 @@ Public Module Parcels
          End Using
          For ExtIdx As Integer = 0 To RtnVar.Count - 1
             Dim MatChd As Boolean = False
-            Dim PntLoc As Point2d = RtnVar.Item(ExtIdx).PntLoc
+            Dim PntLoc As Point3d = RtnVar.Item(ExtIdx).PntLoc
             Dim LabVal As String = RtnVar.Item(ExtIdx).LabStr
             Dim ValLst As New List(Of String)(LabVal.Split(CChar(" ")))
             ' A label of exactly two words with a numeric first word and a second word starting

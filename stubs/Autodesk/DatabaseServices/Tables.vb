@@ -291,12 +291,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim I As Integer = Values.IndexOf(Child)
             If I >= 0 Then Keys.RemoveAt(I) : Values.RemoveAt(I)
         End Sub
-        Public Function GetEnumerator() As IEnumerator(Of DBDictionaryEntry) Implements IEnumerable(Of DBDictionaryEntry).GetEnumerator
+        Public Function GetEnumerator() As DbDictionaryEnumerator
             Dim Lst As New List(Of DBDictionaryEntry)
             For I As Integer = 0 To Keys.Count - 1
                 If Not Values(I).IsErased Then Lst.Add(New DBDictionaryEntry(Keys(I), Values(I).ObjectId))
             Next
-            Return Lst.GetEnumerator()
+            Return New DbDictionaryEnumerator(Lst)
+        End Function
+        Private Function GetEnumeratorT() As IEnumerator(Of DBDictionaryEntry) Implements IEnumerable(Of DBDictionaryEntry).GetEnumerator
+            Return GetEnumerator()
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
