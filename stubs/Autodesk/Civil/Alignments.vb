@@ -192,9 +192,9 @@ Namespace Autodesk.Civil.DatabaseServices
 
     Public Class Station
         Public ReadOnly Property RawStation As Double
-        Public ReadOnly Property Location As Point3d
+        Public ReadOnly Property Location As Point2d
         Public ReadOnly Property StationType As StationTypes
-        Friend Sub New(ByVal Raw As Double, ByVal Loc As Point3d, ByVal Kind As StationTypes)
+        Friend Sub New(ByVal Raw As Double, ByVal Loc As Point2d, ByVal Kind As StationTypes)
             RawStation = Raw : Location = Loc : StationType = Kind
         End Sub
     End Class
@@ -398,16 +398,16 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim S As Double = StartingStation
             Dim E As Double = 0, N As Double = 0
             If (Types And StationTypes.GeometryPoint) <> 0 Then
-                PointLocation(S, 0, E, N) : Lst.Add(New Station(S, New Point3d(E, N, 0), StationTypes.GeometryPoint))
+                PointLocation(S, 0, E, N) : Lst.Add(New Station(S, New Point2d(E, N), StationTypes.GeometryPoint))
                 For Each P As AlignmentPiece In Pieces
                     S += P.ToSeg().Length
-                    PointLocation(S, 0, E, N) : Lst.Add(New Station(S, New Point3d(E, N, 0), StationTypes.GeometryPoint))
+                    PointLocation(S, 0, E, N) : Lst.Add(New Station(S, New Point2d(E, N), StationTypes.GeometryPoint))
                 Next
             End If
             If Interval > 0 AndAlso (Types And StationTypes.Major) <> 0 Then
                 Dim X As Double = Math.Ceiling(StartingStation / Interval) * Interval
                 While X <= EndingStation + 0.000001
-                    PointLocation(Math.Min(X, EndingStation), 0, E, N) : Lst.Add(New Station(X, New Point3d(E, N, 0), StationTypes.Major))
+                    PointLocation(Math.Min(X, EndingStation), 0, E, N) : Lst.Add(New Station(X, New Point2d(E, N), StationTypes.Major))
                     X += Interval
                 End While
             End If
