@@ -372,7 +372,7 @@ Public Class PntAddDiff
             If Points.GroupMakeTemp() Then
 
                 ' CheckAdd is used so the temporary group name is listed before it is selected.
-                GenStrings.CheckAdd(GrpLst, "TempPointGroup")
+                GenForms.CheckAdd(GrpLst, "TempPointGroup")
                 GrpLst.Text = "TempPointGroup"
 
             End If

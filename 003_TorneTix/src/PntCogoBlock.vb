@@ -300,7 +300,7 @@ Public Class PntCogoBlock
     Using myTransaction = ActDbs.TransactionManager.StartTransaction()
       If GroupMakeTemp() Then
         ' CheckAdd keeps a repeated temporary group from being listed twice.
-        GenStrings.CheckAdd(GrpLst, "TempPointGroup")
+        GenForms.CheckAdd(GrpLst, "TempPointGroup")
         ' Selecting the group raises SelectedIndexChanged, which reloads the field grid from the
         ' new group.
         GrpLst.Text = "TempPointGroup"

@@ -234,7 +234,7 @@ Public Class PntEditClusters
             If Points.GroupMakeTemp Then
                 ' Setting Text on the drop-down list selects the item, which rebuilds the grid
                 ' through SelectedIndexChanged.
-                GenStrings.CheckAdd(GrpLst, "TempPointGroup")
+                GenForms.CheckAdd(GrpLst, "TempPointGroup")
                 GrpLst.Text = "TempPointGroup"
             End If
             tr.Commit()

@@ -121,7 +121,7 @@ Public Class PntGroupMgr
         If ObjPER.Status = PromptStatus.OK Then
 
           Dim ObjEnt As Entity = ObjPER.ObjectId.GetObject(OpenMode.ForRead)
-          Dim ObjPts As List(Of Point3d) = ObjEnt.Points(-1)
+          Dim ObjPts As List(Of Point3d) = SupExtEntity.Points(ObjEnt, -1)
 
           ' At least three vertices are needed to enclose an area.
           If ObjPts.Count > 2 Then
@@ -132,7 +132,7 @@ Public Class PntGroupMgr
               Dim ObjPnt As New Point3d(CDbl(WrkGrd.Item(2, I).Value), _
                                         CDbl(WrkGrd.Item(1, I).Value), 0)
 
-              If ObjPnt.PntInPoly(ObjPts.Extents, ObjPts, False) Then
+              If SupExtMath.PntInPoly(ObjPnt, SupExtPoint3d.Extents(ObjPts), ObjPts, False) Then
                 WrkGrd.Rows(I).Selected = CmdSel
               End If
 

@@ -304,7 +304,7 @@ Public Class PntInqCompare
 
             If Points.GroupMakeTemp() Then
 
-                GenStrings.CheckAdd(GrpLst, "TempPointGroup")
+                GenForms.CheckAdd(GrpLst, "TempPointGroup")
                 ' Setting the text changes the selection, which raises SelectedIndexChanged and
                 ' regenerates the report.
                 GrpLst.Text = "TempPointGroup"

@@ -173,7 +173,7 @@ Partial Public Module PntCmdUtils
 
                   Dim NewPth As String = ImgFil
                   Dim ObjId As ObjectId = CurPnt.ObjectId
-                  Dim SrvPnt As Entity = ObjId.GetObject(OpenMode.ForWrite)
+                  Dim SrvPnt As Entity = ObjId.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
 
                   ' Paths are made relative to the drawing file before comparing. A link stored in
                   ' the other form is therefore not matched and stays.

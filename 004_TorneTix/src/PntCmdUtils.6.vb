@@ -44,7 +44,7 @@ Partial Public Module PntCmdUtils
                                 ' carries on, so one failure never stops the other points.
                                 Try
                                     cpt.PointNumber = GenStrings.ToInteger(cpt.PointName)
-                                Catch ex As Exception
+                                Catch ex As System.Exception
                                     EchoString(ActEdt, "DS> Error Setting Number to " & GenStrings.ToInteger(cpt.PointName).ToString, True)
                                 End Try
                             End If
@@ -55,7 +55,7 @@ Partial Public Module PntCmdUtils
                             Dim cpt As CogoPoint = sp.ObjectId.GetObject(OpenMode.ForWrite)
                             Try
                                 cpt.PointName = cpt.PointNumber.ToString
-                            Catch ex As Exception
+                            Catch ex As System.Exception
                                 EchoString(ActEdt, "DS> Error Setting Name to " & cpt.PointNumber.ToString, True)
                             End Try
                         Next

@@ -671,7 +671,7 @@ Partial Public Module PntCmdUtils
                                                             ' Only points within the tolerance of the closest
                                                             ' point on the segment move. All others keep their
                                                             ' location and stay out of Ptr.
-                                                            If Pnt.Location.Distance(Por.Point.To3D, False) <= Pdr.Value Then
+                                                            If SupExtMath.Distance(Pnt.Location, Por.Point.To3D, False) <= Pdr.Value Then
                                                                 ' Pnt.Location is updated in place, so the next
                                                                 ' sample line measures from the snapped position. A
                                                                 ' point within tolerance of several samples is moved

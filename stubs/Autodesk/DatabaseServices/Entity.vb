@@ -148,6 +148,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Enum
 
     Public Class HyperLink
+        Implements IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
         Public Property Name As String = ""
         Public Property Description As String = ""
         Public Property SubLocation As String = ""
@@ -156,7 +159,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     ''' <summary>A view of an entity's hyperlinks.</summary>
     Public Class HyperLinkCollection
-        Implements IEnumerable(Of HyperLink)
+        Implements IEnumerable(Of HyperLink), IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
         Private ReadOnly Lst As List(Of HyperLink)
         Friend Sub New(ByVal Lst As List(Of HyperLink))
             Me.Lst = Lst
