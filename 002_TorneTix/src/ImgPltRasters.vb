@@ -99,8 +99,8 @@ Public Class ImgPltRasters
                                 PrcGrd.Item("ResCol", RwIdx).Value = "Plot File Complete"
 
                                 'write the world file data
-                                Dim PntMin As AcGe.Point3d = ActEdt.TransPaperToModel(SupExtPoint2d.To3D(PltExt2d.MinPoint))
-                                Dim PntMax As AcGe.Point3d = ActEdt.TransPaperToModel(SupExtPoint2d.To3D(PltExt2d.MaxPoint))
+                                Dim PntMin As AcGe.Point3d = SupExtEditor.TransPaperToModel(ActEdt, SupExtPoint2d.To3D(PltExt2d.MinPoint))
+                                Dim PntMax As AcGe.Point3d = SupExtEditor.TransPaperToModel(ActEdt, SupExtPoint2d.To3D(PltExt2d.MaxPoint))
                                 Dim MdlWid As Double = PntMax.X - PntMin.X
                                 Dim MdlHgt As Double = PntMax.Y - PntMin.Y
                                 ' Ground units per pixel, for example 1700 model units over 3400
@@ -171,7 +171,7 @@ Public Class ImgPltRasters
         OutRep.Checked = CBool(RegGetValue("C3DTools", ObjKey, "OutRep", True))
         PPiLst.Text = RegGetValue("C3DTools", ObjKey, "PpiLst", "200")
 
-        OutFol.Text = ActEdt.DwgPath
+        OutFol.Text = DwgPath(ActEdt)
         PrcGrd.SuspendLayout()
         Using AcTrn As AcDb.Transaction = ActDbs.TransactionManager.StartTransaction()
             Dim LyoDic As Dictionary(Of String, AcDb.ObjectId) = LayoutDictionary(ActDbs)

@@ -285,6 +285,27 @@ Partial Module FigCmdUtils
 
     Public Sub Delete()
         SupExtEditor.SetCommandHelp(SupExtEditor.ActEdt, "")
+        ' Each picked point removes the figure vertex nearest to it in plan; Enter ends.
+        Dim FigRes As PromptEntityResult = VertexFigure()
+        If FigRes Is Nothing Then Exit Sub
+        Dim DelCnt As Integer = 0
+        Do
+            Dim PntRes As PromptPointResult = SupExtEditor.ActEdt.GetPoint(New PromptPointOptions(vbCrLf & "DS> Vertex to Delete:"))
+            If PntRes.Status <> PromptStatus.OK Then Exit Do
+            Using ComTrans As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+                Dim FigEnt As Autodesk.AutoCAD.DatabaseServices.Entity = FigRes.ObjectId.GetObject(OpenMode.ForWrite)
+                Dim FigVtx As List(Of Vertex3d) = GenFigures.GetData(FigEnt)
+                If FigVtx.Count > 2 Then
+                    FigVtx.RemoveAt(VertexNearest(FigVtx, PntRes.Value))
+                    GenFigures.SetData(FigEnt, FigVtx)
+                    DelCnt += 1
+                Else
+                    SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> A Figure Keeps At Least Two Vertices !!!", True)
+                End If
+                ComTrans.Commit()
+            End Using
+        Loop
+        SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Vertices Deleted: " & CStr(DelCnt), True)
     End Sub
 
     ''' <summary>
@@ -393,7 +414,7 @@ Partial Module FigCmdUtils
                     Dim MdlSpc_Rec As BlockTableRecord = SupExtDatabase.ModelSpace(SupExtDatabase.ActDbs, OpenMode.ForWrite)
                     For Each CurFeaId As ObjectId In CurSet.Value.GetObjectIds
                         Dim FigOff As Curve = DirectCast(CurFeaId.GetObject(OpenMode.ForRead), Curve)
-                        Dim FigEnt As Entity = DirectCast(CurFeaId.GetObject(OpenMode.ForWrite), Entity)
+                        Dim FigEnt As Autodesk.AutoCAD.DatabaseServices.Entity = DirectCast(CurFeaId.GetObject(OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity)
                         ' Keys are distances along the curve, so vertices come out in order
                         ' along the figure. A point at an existing distance is skipped.
                         ' Original vertices are added first and win ties.

@@ -208,8 +208,8 @@ Module GeoBoreSupport
         CoreBlockCheck = False
         Using AcTrn As Transaction = ActDbs.TransactionManager.StartTransaction
             'check if block is defined
-            If Not BlockList(ActDbs, False, False).Contains(GeoBorBlk) Then
-                Dim BlkOid As ObjectId = BlockAdd(ActDbs, GeoBorBlk)
+            If Not BlockList(ActDbs, False, False).Contains(MapDefault.GeoBorBlk) Then
+                Dim BlkOid As ObjectId = BlockAdd(ActDbs, MapDefault.GeoBorBlk)
                 Dim BlkObj As BlockTableRecord = CType(BlkOid.GetObject(OpenMode.ForWrite), BlockTableRecord)
                 Dim VecLis As New List(Of String)
                 VecLis.Add("PO,0,0.0,0.0")

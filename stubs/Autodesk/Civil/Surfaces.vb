@@ -11,10 +11,18 @@ Namespace Autodesk.Civil.DatabaseServices
         Inherits CivilEntity
 
         Friend Pts As New StateList(Of Point3d)
-        Friend Tris As New StateList(Of Integer())
+        Friend TriList As New StateList(Of Integer())
+        ''' <summary>Stand-in's own: whether the triangles are made (a drawing read from file makes them on first use).</summary>
+        <NoFile> Friend Property Built As Boolean
+        Friend ReadOnly Property Tris As StateList(Of Integer())
+            Get
+                If Not Built Then Build()
+                Return TriList
+            End Get
+        End Property
         Friend Boundaries As New StateList(Of SurfaceBoundaryData)
-        Friend Breaklines As New StateList(Of Point3d())
-        Friend DeletedEdges As New StateList(Of Point3d())
+        Friend Breaklines As New StateList(Of Double())
+        Friend DeletedEdges As New StateList(Of Double())
         Friend OperationList As New StateList(Of SurfaceOperation)
         Friend Revision As Integer
         Friend Snapshot As Boolean
@@ -57,14 +65,16 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim Outers = Boundaries.Where(Function(B) B.Kind = SurfaceBoundaryType.Outer OrElse B.Kind = SurfaceBoundaryType.DataClip).ToList()
             Dim Hides = Boundaries.Where(Function(B) B.Kind = SurfaceBoundaryType.Hide).ToList()
             Dim Shows = Boundaries.Where(Function(B) B.Kind = SurfaceBoundaryType.Show).ToList()
-            Tris.Clear()
+            TriList.Clear()
+            Built = True
+            Index = Nothing
             For Each T As Integer() In Lst
                 Dim Cx As Double = (Pts(T(0)).X + Pts(T(1)).X + Pts(T(2)).X) / 3
                 Dim Cy As Double = (Pts(T(0)).Y + Pts(T(1)).Y + Pts(T(2)).Y) / 3
                 If Outers.Count > 0 AndAlso Not Outers.Any(Function(B) Delaunay.Inside(B.Points, Cx, Cy)) Then Continue For
                 If Hides.Any(Function(B) Delaunay.Inside(B.Points, Cx, Cy)) AndAlso Not Shows.Any(Function(B) Delaunay.Inside(B.Points, Cx, Cy)) Then Continue For
-                If DeletedEdges.Any(Function(E) HasEdge(T, E)) Then Continue For
-                Tris.Add(T)
+                If DeletedEdges.Any(Function(E) HasEdge(T, Flat.ToPoints(E))) Then Continue For
+                TriList.Add(T)
             Next
         End Sub
 
@@ -115,8 +125,45 @@ Namespace Autodesk.Civil.DatabaseServices
             Return Pts.ToList()
         End Function
 
+        ''' <summary>Stand-in's own: triangles by square cells (origin x, origin y, cell size; cell key to triangle numbers).</summary>
+        Friend Index As Tuple(Of Double, Double, Double, Dictionary(Of Long, List(Of Integer)))
+
+        Private Function Cells() As Tuple(Of Double, Double, Double, Dictionary(Of Long, List(Of Integer)))
+            If Index IsNot Nothing Then Return Index
+            Dim T As StateList(Of Integer()) = Tris
+            Dim X0 As Double = Pts.Min(Function(P) P.X), Y0 As Double = Pts.Min(Function(P) P.Y)
+            Dim W As Double = Math.Max(Pts.Max(Function(P) P.X) - X0, Pts.Max(Function(P) P.Y) - Y0)
+            Dim Sz As Double = Math.Max(W / Math.Max(1, Math.Sqrt(T.Count)), 0.000001)
+            Dim D As New Dictionary(Of Long, List(Of Integer))
+            For K As Integer = 0 To T.Count - 1
+                Dim A As Point3d = Pts(T(K)(0)), B As Point3d = Pts(T(K)(1)), C As Point3d = Pts(T(K)(2))
+                For Ix As Long = CLng(Math.Floor((Math.Min(A.X, Math.Min(B.X, C.X)) - X0) / Sz)) To CLng(Math.Floor((Math.Max(A.X, Math.Max(B.X, C.X)) - X0) / Sz))
+                    For Iy As Long = CLng(Math.Floor((Math.Min(A.Y, Math.Min(B.Y, C.Y)) - Y0) / Sz)) To CLng(Math.Floor((Math.Max(A.Y, Math.Max(B.Y, C.Y)) - Y0) / Sz))
+                        Dim Key As Long = Ix * 1000003L + Iy
+                        Dim L As List(Of Integer) = Nothing
+                        If Not D.TryGetValue(Key, L) Then L = New List(Of Integer) : D(Key) = L
+                        L.Add(K)
+                    Next
+                Next
+            Next
+            Index = Tuple.Create(X0, Y0, Sz, D)
+            Return Index
+        End Function
+
         ''' <summary>Stand-in's own: the triangle holding (X, Y) and its weights, or -1.</summary>
         Friend Function Locate(ByVal X As Double, ByVal Y As Double, ByRef W As Double()) As Integer
+            If Tris.Count > 32 Then
+                Dim Ix As Tuple(Of Double, Double, Double, Dictionary(Of Long, List(Of Integer))) = Cells()
+                Dim Key As Long = CLng(Math.Floor((X - Ix.Item1) / Ix.Item3)) * 1000003L + CLng(Math.Floor((Y - Ix.Item2) / Ix.Item3))
+                Dim L As List(Of Integer) = Nothing
+                If Not Ix.Item4.TryGetValue(Key, L) Then Return -1
+                For Each K As Integer In L
+                    Dim T As Integer() = Tris(K)
+                    Dim Ws As Double() = Delaunay.Weights(Pts(T(0)), Pts(T(1)), Pts(T(2)), X, Y)
+                    If Ws IsNot Nothing AndAlso Ws(0) >= -0.000000001 AndAlso Ws(1) >= -0.000000001 AndAlso Ws(2) >= -0.000000001 Then W = Ws : Return K
+                Next
+                Return -1
+            End If
             For K As Integer = 0 To Tris.Count - 1
                 Dim T As Integer() = Tris(K)
                 Dim Ws As Double() = Delaunay.Weights(Pts(T(0)), Pts(T(1)), Pts(T(2)), X, Y)
@@ -376,11 +423,12 @@ Namespace Autodesk.Civil.DatabaseServices
             Return Ids
         End Function
 
+        ''' <summary>A 3D face a triangle.</summary>
         Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
             For Each T As Integer() In Tris
-                Dim Pl As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(New Point3d() {Pts(T(0)), Pts(T(1)), Pts(T(2))}), True)
-                Pl.SetPropertiesFrom(Me)
-                EntitySet.Add(Pl)
+                Dim F As New Face(Pts(T(0)), Pts(T(1)), Pts(T(2)), Pts(T(2)), True, True, True, True)
+                F.SetPropertiesFrom(Me)
+                EntitySet.Add(F)
             Next
         End Sub
     End Class
@@ -389,8 +437,27 @@ Namespace Autodesk.Civil.DatabaseServices
     Friend Class SurfaceBoundaryData
         Friend Name As String = ""
         Friend Kind As SurfaceBoundaryType
-        Friend Points As Point3d() = New Point3d() {}
+        Friend Coords As Double() = New Double() {}
         Friend NonDestructive As Boolean
+        Friend Property Points As Point3d()
+            Get
+                Return Flat.ToPoints(Coords)
+            End Get
+            Set(ByVal Value As Point3d())
+                Coords = Flat.FromPoints(Value)
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>Stand-in's own: points kept as flat x,y,z coordinates (the form the drawing file keeps).</summary>
+    Friend NotInheritable Class Flat
+        Friend Shared Function FromPoints(ByVal Pts As IEnumerable(Of Point3d)) As Double()
+            Return Pts.SelectMany(Function(P) New Double() {P.X, P.Y, P.Z}).ToArray()
+        End Function
+        Friend Shared Function ToPoints(ByVal C As Double()) As Point3d()
+            If C Is Nothing Then Return New Point3d() {}
+            Return Enumerable.Range(0, C.Length \ 3).Select(Function(I) New Point3d(C(3 * I), C(3 * I + 1), C(3 * I + 2))).ToArray()
+        End Function
     End Class
 
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_TIN_SURFACE")>
@@ -495,7 +562,7 @@ Namespace Autodesk.Civil.DatabaseServices
         End Sub
         Public Sub DeleteLines(ByVal Edges As IEnumerable)
             For Each E As TinSurfaceEdge In Edges
-                DeletedEdges.Add(New Point3d() {E.Vertex1.Location, E.Vertex2.Location})
+                DeletedEdges.Add(Flat.FromPoints(New Point3d() {E.Vertex1.Location, E.Vertex2.Location}))
             Next
             Build()
         End Sub
