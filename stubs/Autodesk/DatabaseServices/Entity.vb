@@ -159,9 +159,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     ''' <summary>A view of an entity's hyperlinks.</summary>
     Public Class HyperLinkCollection
-        Implements IEnumerable(Of HyperLink), IDisposable
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
+        Implements IEnumerable(Of HyperLink)
         Private ReadOnly Lst As List(Of HyperLink)
         Friend Sub New(ByVal Lst As List(Of HyperLink))
             Me.Lst = Lst
