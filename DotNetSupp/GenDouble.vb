@@ -140,9 +140,9 @@ Namespace DotNetSupp
         <Extension>
         Public Function Average(ByVal Lst As List(Of Double), Optional ByVal Wgt As List(Of Double) = Nothing) As Double
             If Safe(Lst).Count = 0 Then Return 0.0
-            If Wgt Is Nothing OrElse Wgt.Count <> Lst.Count Then Return Lst.Average
+            If Wgt Is Nothing OrElse Wgt.Count <> Lst.Count Then Return Enumerable.Average(Lst)
             Dim SumWgt As Double = Wgt.Sum
-            If SumWgt = 0.0 Then Return Lst.Average
+            If SumWgt = 0.0 Then Return Enumerable.Average(Lst)
             Dim SumVal As Double = 0.0
             For Idx As Integer = 0 To Lst.Count - 1
                 SumVal += Lst(Idx) * Wgt(Idx)

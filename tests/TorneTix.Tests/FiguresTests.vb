@@ -49,6 +49,230 @@ Public Class FiguresTests
         Assert.Equal({New Point2d(10, 5), New Point2d(10, 0), New Point2d(0, 0)}, Verts(Doc, Oid))
     End Sub
 
+
+    ''' <summary>The entities of model space of one .NET type.</summary>
+    Friend Shared Function AllOf(Of T As Entity)(ByVal Doc As Document) As List(Of T)
+        Dim Lst As New List(Of T)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            For Each Oid As ObjectId In Spc
+                Dim Ent As DBObject = Tr.GetObject(Oid, OpenMode.ForRead)
+                If TypeOf Ent Is T Then Lst.Add(CType(Ent, T))
+            Next
+            Tr.Commit()
+        End Using
+        Return Lst
+    End Function
+
+    ''' <summary>The text the command wrote so far.</summary>
+    Friend Shared Function Out() As String
+        Return TestHost.Output.ToString()
+    End Function
+
+    ' FigAreSld: a closed 100 x 100 square, the right side picked, target area 12000: the side slides out until the area is 12000.
+    <Fact>
+    Public Sub AreaSlideReachesTarget()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, True, 0, 0, 100, 0, 100, 100, 0, 100)
+        HostIOFeed(H(Oid) & " 100,50", "12000")
+        FigCmdUtils.AreaSlide()
+        Assert.Equal(12000.0, Math.Round(AllOf(Of Polyline)(Doc)(0).Area, 2))
+        Assert.Contains("(0.00% Variance)", Out())
+    End Sub
+
+    ' FigGeoAud: a bow-tie polyline audited for Intersects is flagged; a plain L is not.
+    <Fact>
+    Public Sub AuditFindsSelfIntersection()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Bow As ObjectId = AddPoly(Doc, False, 0, 0, 10, 10, 10, 0, 0, 10)
+        HostIOFeed(H(Bow), "Intersects")
+        FigCmdUtils.Audit()
+        Assert.Contains("Use the GMCLEAR command", Out())
+        Dim Ell As ObjectId = AddPoly(Doc, False, 20, 0, 30, 0, 30, 10)
+        HostIOFeed(H(Ell), "Intersects")
+        FigCmdUtils.Audit()
+        Assert.Contains("No errors detected", Out())
+    End Sub
+
+    ' FigBrkOpt Distance: a 250 long polyline broken every 100 gives pieces of 100, 100 and 50.
+    <Fact>
+    Public Sub BreakByDistance()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 250, 0)
+        HostIOFeed(H(Oid), "Distance", "100")
+        FigCmdUtils.Break()
+        Dim Lens As Double() = AllOf(Of Curve)(Doc).Select(Function(C) Math.Round(C.GetDistanceAtParameter(C.EndParam), 6)).OrderBy(Function(L) L).ToArray()
+        Assert.Equal({50.0, 100.0, 100.0}, Lens)
+    End Sub
+
+    ' FigClsOpt Standard: an open polyline becomes closed.
+    <Fact>
+    Public Sub CloseStandard()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0, 10, 10)
+        HostIOFeed(H(Oid), "Standard")
+        FigCmdUtils.Close()
+        Assert.True(AllOf(Of Polyline)(Doc)(0).Closed)
+    End Sub
+
+
+    ''' <summary>Appends a 3D polyline through the given X,Y,Z triples; returns it.</summary>
+    Friend Shared Function AddPoly3d(ByVal Doc As Document, ByVal Closed As Boolean, ParamArray XYZ As Double()) As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Col As New Point3dCollection()
+            For I As Integer = 0 To XYZ.Length - 1 Step 3
+                Col.Add(New Point3d(XYZ(I), XYZ(I + 1), XYZ(I + 2)))
+            Next
+            Dim Pln As New Polyline3d(Poly3dType.SimplePoly, Col, Closed)
+            Dim Oid As ObjectId = Spc.AppendEntity(Pln)
+            T.AddNewlyCreatedDBObject(Pln, True)
+            T.Commit()
+            Return Oid
+        End Using
+    End Function
+
+    ''' <summary>The vertices of a 3D polyline.</summary>
+    Friend Shared Function Verts3d(ByVal Doc As Document, ByVal Oid As ObjectId) As Point3d()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Lst As New List(Of Point3d)
+            For Each Vid As ObjectId In CType(T.GetObject(Oid, OpenMode.ForRead), Polyline3d)
+                Lst.Add(CType(T.GetObject(Vid, OpenMode.ForRead), PolylineVertex3d).Position)
+            Next
+            T.Commit()
+            Return Lst.ToArray()
+        End Using
+    End Function
+
+    ''' <summary>A TIN surface on a plane z = Z0 + Gx*x + Gy*y over 0..200 x 0..200.</summary>
+    Friend Shared Function AddPlaneTin(ByVal Doc As Document, ByVal Z0 As Double, ByVal Gx As Double, ByVal Gy As Double) As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Oid As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(Doc.Database, "Ground")
+            Dim Sur As Autodesk.Civil.DatabaseServices.TinSurface = CType(T.GetObject(Oid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.TinSurface)
+            Dim Col As New Point3dCollection()
+            For X As Double = -100 To 300 Step 100
+                For Y As Double = -100 To 300 Step 100
+                    Col.Add(New Point3d(X, Y, Z0 + Gx * X + Gy * Y))
+                Next
+            Next
+            Sur.AddVertices(Col)
+            T.Commit()
+            Return Oid
+        End Using
+    End Function
+
+    Friend Shared Function R(ByVal P As Point3d, Optional ByVal D As Integer = 4) As Point3d
+        Return New Point3d(Math.Round(P.X, D), Math.Round(P.Y, D), Math.Round(P.Z, D))
+    End Function
+
+    ' FigVtxCom: a cubic-spline 3D polyline is rebuilt as a simple one in its place (same id).
+    <Fact>
+    Public Sub CommitFittedPolyline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Col As New Point3dCollection({New Point3d(0, 0, 1), New Point3d(10, 5, 2), New Point3d(20, 0, 3)})
+            Dim Pln As New Polyline3d(Poly3dType.CubicSplinePoly, Col, False)
+            Oid = Spc.AppendEntity(Pln)
+            T.AddNewlyCreatedDBObject(Pln, True)
+            T.Commit()
+        End Using
+        HostIOFeed(H(Oid))
+        FigCmdUtils.Commit()
+        Dim Lst As List(Of Polyline3d) = AllOf(Of Polyline3d)(Doc)
+        Assert.Single(Lst)
+        Assert.Equal(Oid, Lst(0).ObjectId)
+        Assert.Equal(Poly3dType.SimplePoly, Lst(0).PolyType)
+        Assert.Equal({New Point3d(0, 0, 1), New Point3d(10, 5, 2), New Point3d(20, 0, 3)}, Verts3d(Doc, Oid))
+    End Sub
+
+    ' FigAutCon: COGO points EP at 0,0 / 20,0 / 10,0 and a TC point, picked near 0,0 with match EP: one feature line 0 → 10 → 20.
+    <Fact>
+    Public Sub ConnectPointsByDescription()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Cogo = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.CogoPoints
+            Cogo.Add(New Point3d(0, 0, 1), "EP", False)
+            Cogo.Add(New Point3d(20, 0, 3), "EP", False)
+            Cogo.Add(New Point3d(10, 0, 2), "EP", False)
+            Cogo.Add(New Point3d(10, 10, 9), "TC", False)
+            T.Commit()
+        End Using
+        HostIOFeed("All", "-1,0", "EP")
+        FigCmdUtils.Connect()
+        Dim Fls = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc)
+        Assert.Single(Fls)
+        Dim Pts As Point3dCollection = Fls(0).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints)
+        Assert.Equal({New Point3d(0, 0, 1), New Point3d(10, 0, 2), New Point3d(20, 0, 3)}, Pts.Cast(Of Point3d).ToArray())
+    End Sub
+
+    ' FigCnvTyp 3dPoly: a polyline becomes a 3D polyline through the same vertices, the original erased (DELOBJ 1).
+    <Fact>
+    Public Sub ConvertTo3dPoly()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddPoly(Doc, False, 0, 0, 10, 0, 10, 10)
+        Application.SetSystemVariable("DELOBJ", 1)
+        HostIOFeed("ALL", "3dPoly")
+        FigCmdUtils.Convert()
+        Assert.Empty(AllOf(Of Polyline)(Doc))
+        Dim P3 As List(Of Polyline3d) = AllOf(Of Polyline3d)(Doc)
+        Assert.Single(P3)
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0)}, Verts3d(Doc, P3(0).ObjectId))
+    End Sub
+
+    ' FigVtxDen: a 30 long polyline densified to 10 gets vertices every 10.
+    <Fact>
+    Public Sub DensifyVertices()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 30, 0)
+        HostIOFeed(H(Oid), "10")
+        FigCmdUtils.Densify()
+        Assert.Equal({New Point2d(0, 0), New Point2d(10, 0), New Point2d(20, 0), New Point2d(30, 0)}, Verts(Doc, Oid))
+    End Sub
+
+    ' FigVtxDel: the vertex picked near 10,0 goes from 0,0 → 10,0 → 10,10 → 20,10.
+    <Fact>
+    Public Sub DeleteVertex()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0, 10, 10, 20, 10)
+        HostIOFeed(H(Oid) & " 10,0", "10.1,0.1", "")
+        FigCmdUtils.Delete()
+        Assert.Equal({New Point2d(0, 0), New Point2d(10, 10), New Point2d(20, 10)}, Verts(Doc, Oid))
+    End Sub
+
+    ' FigElvOpt Raise: a 3D polyline at 10/12 raised by 2.5 ends at 12.5/14.5.
+    <Fact>
+    Public Sub ElevationsRaise()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 10, 0, 12)
+        HostIOFeed(H(Oid), "Raise", "2.5")
+        FigCmdUtils.Elevations()
+        Assert.Equal({12.5, 14.5}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
+    End Sub
+
+    ' FigElvOpt Surface/Vertices: the figure is levelled at the mean of the surface elevations below its vertices (z = 100 + 0.1x: 100, 105, 105).
+    <Fact>
+    Public Sub ElevationsFromSurface()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddPlaneTin(Doc, 100, 0.1, 0)
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 50, 0, 0, 50, 50, 0)
+        HostIOFeed(H(Oid), "Surface", "Vertices")
+        FigCmdUtils.Elevations()
+        Assert.Equal({103.333333, 103.333333, 103.333333}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
+    End Sub
+
+    ' FigDifCmd Figure: two parallel 3D polylines 2 apart in elevation: the report tells the vertical difference.
+    <Fact>
+    Public Sub DifferenceOfFigures()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim A As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 100, 0, 10)
+        Dim B As ObjectId = AddPoly3d(Doc, False, 0, 0, 12, 100, 0, 12)
+        HostIOFeed(H(A) & " 50,0", "Figure", H(B) & " 50,0")
+        FigCmdUtils.Difference()
+        Assert.Contains("2.0", Out())
+    End Sub
+
     Friend Shared Sub HostIOFeed(ParamArray Lines As String())
         Autodesk.StandIn.HostIO.Feed(Lines)
     End Sub
