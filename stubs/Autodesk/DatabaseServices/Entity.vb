@@ -148,6 +148,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Enum
 
     Public Class HyperLink
+        Implements IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
         Public Property Name As String = ""
         Public Property Description As String = ""
         Public Property SubLocation As String = ""
