@@ -1,0 +1,152 @@
+Imports WF = System.Windows.Forms
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.Civil.ApplicationServices
+Imports Autodesk.Civil.DatabaseServices
+Imports Autodesk.StandIn
+
+' Alignments and sections: each job through the program's own code behind the licence check, on a drawing built in the
+' stand-in. The alignment "Main" runs 100 east from (0,0) and then turns left on a quarter circle of radius 50 to (150,50).
+Public Class AlignmentTests
+
+    Private Shared Function NewAlignment(ParamArray Lines As String()) As ObjectId
+        Dim Doc As Document = TestHost.NewDrawing(Lines)
+        FormDriver.Clear()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(CivilApplication.ActiveDocument, "Main", "", "0", "Standard", "Standard")
+            Dim AliObj As Alignment = Tr.GetObject(AliOid, OpenMode.ForWrite)
+            AliObj.Entities.AddFixedLine(New Point3d(0, 0, 0), New Point3d(100, 0, 0))
+            AliObj.Entities.AddFixedCurve(New Point3d(100, 0, 0), New Point3d(150, 50, 0), 50, False)
+            Tr.Commit()
+            Return AliOid
+        End Using
+    End Function
+
+    Private Shared Function Ctl(Of T As WF.Control)(ByVal Frm As WF.Control, ByVal Name As String) As T
+        Return CType(Frm.Controls.Find(Name, True)(0), T)
+    End Function
+
+    Private Shared Function AllOf(Of T As DBObject)() As List(Of T)
+        Dim Db As Database = Application.DocumentManager.MdiActiveDocument.Database
+        Dim RetLst As New List(Of T)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            For Each Oid As ObjectId In Ms
+                Dim Obj As DBObject = Tr.GetObject(Oid, OpenMode.ForRead)
+                If TypeOf Obj Is T Then RetLst.Add(CType(Obj, T))
+            Next
+        End Using
+        Return RetLst
+    End Function
+
+    Private Shared Function TempName(ByVal Ext As String) As String
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-ali-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Return IO.Path.Combine(Dir, "data" & Ext)
+    End Function
+
+    ' AliDetRep: the details of the alignment, one row per vertex and one per segment.
+    <Fact>
+    Public Sub AliDetRepListsVerticesAndSegments()
+        NewAlignment()
+        Dim CsvNam As String = TempName(".csv")
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "ExpFil").Text = CsvNam
+                                    Ctl(Of WF.Button)(F, "LstExp").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliDetReport())
+        Dim CsvLns As String() = IO.File.ReadAllLines(CsvNam)
+        Assert.Contains("Alignment: Main", CsvLns)
+        Assert.Contains(CsvLns, Function(L) L.StartsWith(",,,Line,") AndAlso L.Contains("100.000"))
+        ' the quarter circle: length 50·π/2, radius 50
+        Assert.Contains(CsvLns, Function(L) L.StartsWith(",,,Curve,") AndAlso L.EndsWith(",78.540,50.000"))
+    End Sub
+
+    ' AliPntAdd: a point at station 50, offset 10 (right of an eastward line is south), elevation 12.5.
+    <Fact>
+    Public Sub AliPntAddPutsAPointAtStationAndOffset()
+        NewAlignment()
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "StaVal").Text = "50"
+                                    Ctl(Of WF.TextBox)(F, "OfsVal").Text = "10"
+                                    Ctl(Of WF.TextBox)(F, "ElvVal").Text = "12.5"
+                                    Ctl(Of WF.TextBox)(F, "PntNum").Text = "7"
+                                    Ctl(Of WF.Button)(F, "PntAdd").PerformClick()
+                                    Assert.Equal(1, Ctl(Of WF.DataGridView)(F, "PntGrd").Rows.Count)
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliPntAdd())
+        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)()
+        Assert.Single(PntLst)
+        Assert.Equal(7UI, PntLst(0).PointNumber)
+        Assert.Equal(50.0, PntLst(0).Easting, 6)
+        Assert.Equal(-10.0, PntLst(0).Northing, 6)
+        Assert.Equal(12.5, PntLst(0).Elevation, 6)
+    End Sub
+
+    ' AliPntImp: a station/offset file; the line off the alignment and the line that does not parse are skipped.
+    <Fact>
+    Public Sub AliPntImpAddsThePointsOfAFile()
+        NewAlignment()
+        Dim FilNam As String = TempName(".csv")
+        IO.File.WriteAllLines(FilNam, {"Pnt,Sta,Ofs,Elv,Des", "1,0,5,10,EP", "2,100,-5,11,EP", "3,999,0,0,OFF", "4,abc,0,0,BAD"})
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.ComboBox)(F, "FmtLst").SelectedIndex = 0
+                                    Ctl(Of WF.CheckBox)(F, "SkpHdr").Checked = True
+                                    Ctl(Of WF.TextBox)(F, "FilNam").Text = FilNam
+                                    Ctl(Of WF.Button)(F, "PntImp").PerformClick()
+                                    Assert.Equal("2 points added, 2 lines skipped.", Ctl(Of WF.Label)(F, "StaLbl").Text)
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliPntImport())
+        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)().OrderBy(Function(P) P.PointNumber).ToList
+        Assert.Equal(2, PntLst.Count)
+        Assert.Equal(New Point3d(0, -5, 10), New Point3d(PntLst(0).Easting, PntLst(0).Northing, PntLst(0).Elevation))
+        Assert.Equal(100.0, PntLst(1).Easting, 6)
+        Assert.Equal(5.0, PntLst(1).Northing, 6)
+        Assert.Equal("EP", PntLst(1).RawDescription)
+    End Sub
+
+    ' AliLabEdg: one text per edge, the line's bearing and distance and the curve's radius and length, on the layer given.
+    <Fact>
+    Public Sub AliLabEdgLabelsEachEdge()
+        NewAlignment()
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "LayNam").Text = "ALI-LAB"
+                                    Ctl(Of WF.Button)(F, "LabAdd").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliLabEdges())
+        Dim TxtLst As List(Of DBText) = AllOf(Of DBText)()
+        Assert.Equal(2, TxtLst.Count)
+        Assert.All(TxtLst, Sub(T) Assert.Equal("ALI-LAB", T.Layer))
+        Assert.Contains(TxtLst, Function(T) T.TextString.EndsWith(" 100.00"))
+        Assert.Contains(TxtLst, Function(T) T.TextString = "R=50.00 L=78.54")
+    End Sub
+
+    ' SecSmpLid: lidar points within the band of a sample line become a 3D polyline along it, at their elevations.
+    <Fact>
+    Public Sub SecSmpLidSamplesLidarAlongSampleLines()
+        Dim AliOid As ObjectId = NewAlignment()
+        Using Tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Dim GrpOid As ObjectId = SampleLineGroup.Create("SLG", AliOid)
+            SampleLine.Create("SL-50", GrpOid, New Point2dCollection({New Point2d(50, 20), New Point2d(50, -20)}))
+            Tr.Commit()
+        End Using
+        Dim LasNam As String = TempName(".las")
+        Using LidWrt As New TorneTix.LidarWriter
+            LidWrt.SetPoint(50.2, 10, 101) : LidWrt.AddPoint()
+            LidWrt.SetPoint(49.9, -10, 99) : LidWrt.AddPoint()
+            LidWrt.SetPoint(53, 0, 500) : LidWrt.AddPoint()
+            Assert.True(LidWrt.SaveAs(LasNam))
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "FilNam").Text = LasNam
+                                    Ctl(Of WF.TextBox)(F, "WidVal").Text = "1.0"
+                                    Ctl(Of WF.Button)(F, "SmpPrc").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.SecSampleLidar())
+        Dim PlyLst As List(Of Polyline3d) = AllOf(Of Polyline3d)()
+        Assert.Single(PlyLst)
+    End Sub
+
+End Class
