@@ -149,4 +149,70 @@ Public Class AlignmentTests
         Assert.Single(PlyLst)
     End Sub
 
+    ' A sample line group "SLG" on the alignment with sample lines across it at stations 60 and 20 (made in that order).
+    Private Shared Function NewSampleLines(ByVal AliOid As ObjectId) As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpOid As ObjectId = SampleLineGroup.Create("SLG", AliOid)
+            SampleLine.Create("B", GrpOid, New Point2dCollection({New Point2d(60, 20), New Point2d(60, -20)}))
+            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 20), New Point2d(20, -20)}))
+            Tr.Commit()
+            Return GrpOid
+        End Using
+    End Function
+
+    Private Shared Function SampleNames(ByVal GrpOid As ObjectId) As List(Of String)
+        Dim RetLst As New List(Of String)
+        Using Tr As Transaction = GrpOid.Database.TransactionManager.StartTransaction
+            Dim GrpObj As SampleLineGroup = Tr.GetObject(GrpOid, OpenMode.ForRead)
+            For Each SmpOid As ObjectId In GrpObj.GetSampleLineIds
+                Dim SmpObj As SampleLine = Tr.GetObject(SmpOid, OpenMode.ForRead)
+                RetLst.Add(SmpObj.Station.ToString("0") & ":" & SmpObj.Name)
+            Next
+        End Using
+        RetLst.Sort()
+        Return RetLst
+    End Function
+
+    ' AliSetPrp: the picked alignment gets the name, description and begin station typed in the dialog.
+    <Fact>
+    Public Sub AliSetPrpSetsNameDescriptionAndBeginStation()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString()})
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Assert.Equal("Main", Ctl(Of WF.TextBox)(F, "AliNam").Text)
+                                    Ctl(Of WF.TextBox)(F, "AliNam").Text = "Road A"
+                                    Ctl(Of WF.TextBox)(F, "AliDes").Text = "Access road"
+                                    Ctl(Of WF.TextBox)(F, "AliBeg").Text = "1000"
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliProperties())
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim AliObj As Alignment = Tr.GetObject(AliOid, OpenMode.ForRead)
+            Assert.Equal("Road A", AliObj.Name)
+            Assert.Equal("Access road", AliObj.Description)
+            Assert.Equal(1000.0, AliObj.StartingStation, 6)
+            Assert.Equal(1178.54, AliObj.EndingStation, 2)
+        End Using
+    End Sub
+
+    ' SecSmpRen: numbered names in station order, with the prefix and suffix typed.
+    <Fact>
+    Public Sub SecSmpRenNumbersSampleLinesByStation()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId = NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "Number", "XS-", "/R", "10"})
+        TorneTix.SecCmdUtils.SampleRename()
+        Assert.Equal({"20:XS-10/R", "60:XS-11/R"}, SampleNames(GrpOid).ToArray)
+    End Sub
+
+    ' SecSmpRen: Station names each line by its station.
+    <Fact>
+    Public Sub SecSmpRenNamesSampleLinesByStation()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId = NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "Station", "S ", "E", "Normal"})
+        TorneTix.SecCmdUtils.SampleRename()
+        Assert.Equal({"20:S 0+20.00E", "60:S 0+60.00E"}, SampleNames(GrpOid).ToArray)
+    End Sub
+
 End Class
