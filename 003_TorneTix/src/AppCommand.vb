@@ -428,9 +428,9 @@ Public Class AppCommand
                         Using ArcObj As Arc = CType(ObjOid.GetObject(OpenMode.ForWrite), Arc)
                             Dim XdcObj = DsObj.GetXDataForApplication("DSCT_UPDATE").AsArray
                             Dim ArcTyp As String = CType(XdcObj(2).Value, String)
-                            Dim OidSta As ObjectId = ObjMix2Oid(XdcObj(3).Value)
-                            Dim OidInt As ObjectId = ObjMix2Oid(XdcObj(4).Value)
-                            Dim OidEnd As ObjectId = ObjMix2Oid(XdcObj(5).Value)
+                            Dim OidSta As ObjectId = SupExtObjectId.ObjMix2Oid(XdcObj(3).Value)
+                            Dim OidInt As ObjectId = SupExtObjectId.ObjMix2Oid(XdcObj(4).Value)
+                            Dim OidEnd As ObjectId = SupExtObjectId.ObjMix2Oid(XdcObj(5).Value)
                             Dim CogSta, CogInt, CogEnd As Point3d
                             ' Both this check and the one below must pass. If a referenced
                             ' point cannot be resolved, the segment keeps its current
@@ -460,8 +460,8 @@ Public Class AppCommand
                     ElseIf ObjOid.ObjectClass.Name = "AcDbLine" Then
                         Using LinObj As Line = CType(ObjOid.GetObject(OpenMode.ForWrite), Line)
                             Dim XdcObj = DsObj.GetXDataForApplication("DSCT_UPDATE").AsArray
-                            Dim OidSta As ObjectId = ObjMix2Oid(XdcObj(2).Value)
-                            Dim OidEnd As ObjectId = ObjMix2Oid(XdcObj(3).Value)
+                            Dim OidSta As ObjectId = SupExtObjectId.ObjMix2Oid(XdcObj(2).Value)
+                            Dim OidEnd As ObjectId = SupExtObjectId.ObjMix2Oid(XdcObj(3).Value)
                             Dim CogSta, CogEnd As Point3d
                             If OidSta.IsValid AndAlso OidEnd.IsValid Then
                                 Dim PntSta = CType(OidSta.GetObject(OpenMode.ForRead), CogoPoint)
@@ -478,7 +478,7 @@ Public Class AppCommand
                 ' element 2, written to point UDPs. Only CogoPoints are handled.
                 Case "SO1"  'Stations
                     Dim StaTxt As Object = XdcDat(2).Value
-                    Dim StaOid As ObjectId = ObjMix2Oid(StaTxt)
+                    Dim StaOid As ObjectId = SupExtObjectId.ObjMix2Oid(StaTxt)
                     If TypeOf DsObj Is CogoPoint Then
                         Dim StaPnt As CogoPoint = CType(DsObj, CogoPoint)
                         Dim StaAlg As Double, OfsAlg As Double

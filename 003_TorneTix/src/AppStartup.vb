@@ -162,7 +162,7 @@ Public Class AppStartup : Implements IExtensionApplication
                 ' HovTri(2) is the key for the last drawn triangle, so graphics are redrawn only
                 ' when the cursor enters a different triangle. Holding Shift keeps the earlier
                 ' drawings, so several triangles can build up.
-                Dim HovTri As Triangle = Surfaces.GetTriangleAt(HovLoc, AppSupport.AppHovSur) : If HovTri IsNot Nothing Then : Dim TriCen As Point3d = HovTri(2) : If TriCen.Equals(AppSupport.AppHovCen) = False Then : If My.Computer.Keyboard.ShiftKeyDown = False Then
+                Dim HovTri As Triangle = Surfaces.GetTriangleAt(HovLoc, AppSupport.AppHovSur) : If HovTri IsNot Nothing Then : Dim TriCen As Point3d = HovTri.Centroid(2) : If TriCen.Equals(AppSupport.AppHovCen) = False Then : If My.Computer.Keyboard.ShiftKeyDown = False Then
                             SupExtEditor.DrawClear(SupExtEditor.ActEdt)
                         End If
 
