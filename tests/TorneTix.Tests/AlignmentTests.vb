@@ -215,4 +215,116 @@ Public Class AlignmentTests
         Assert.Equal({"20:S 0+20.00E", "60:S 0+60.00E"}, SampleNames(GrpOid).ToArray)
     End Sub
 
+    Private Shared Function NewPoint(ByVal X As Double, ByVal Y As Double) As ObjectId
+        Using Tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Dim PntOid As ObjectId = CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(X, Y, 0), False)
+            Tr.Commit()
+            Return PntOid
+        End Using
+    End Function
+
+    Private Shared Function PointAt(ByVal PntOid As ObjectId) As CogoPoint
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Return Tr.GetObject(PntOid, OpenMode.ForRead)
+        End Using
+    End Function
+
+    ' AliMakPol: a polyline copy of the alignment in model space (three vertices, the curve as a bulge).
+    <Fact>
+    Public Sub AliMakPolAddsAPolylineCopy()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.CreatePolys()
+        Dim PlyLst As List(Of Polyline) = AllOf(Of Polyline)()
+        Assert.Single(PlyLst)
+        Assert.Equal(3, PlyLst(0).NumberOfVertices)
+        Assert.Equal(New Point2d(150, 50), PlyLst(0).GetPoint2dAt(2))
+        Assert.Equal(178.54, PlyLst(0).Length, 2)
+        Assert.Contains("Total of (1) Polylines added", TestHost.Output.ToString())
+    End Sub
+
+    ' AliZomSta: a station on the alignment is zoomed to; one past its end is reported; Enter ends.
+    <Fact>
+    Public Sub AliZomStaReportsStationsOutOfRange()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "50", "500", ""})
+        TorneTix.AliCmdUtils.ZoomSta()
+        Dim OutTxt As String = TestHost.Output.ToString()
+        Assert.Contains("Alignment: Main (0.00 > 178.54)", OutTxt)
+        Assert.Single(OutTxt.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.Contains("Station Outside Range (0.00 > 178.54)")))
+    End Sub
+
+    ' AliPntInv: two picked points, their stations and offsets and the station difference.
+    <Fact>
+    Public Sub AliPntInvReportsStationsAndDifference()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "10,5", "60,-5", ""})
+        TorneTix.AliCmdUtils.PointInverse()
+        Dim OutTxt As String = TestHost.Output.ToString()
+        Assert.Contains("S:10.0000  O:-5.0000", OutTxt)
+        Assert.Contains("Station Difference: 50.0000", OutTxt)
+        Assert.Contains("S:60.0000  O:5.0000", OutTxt)
+    End Sub
+
+    ' AliSnpPts: the selected points move onto the alignment at the offset typed, keeping their station.
+    <Fact>
+    Public Sub AliSnpPtsMovesPointsToTheOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim OneOid As ObjectId = NewPoint(30, 2)
+        Dim TwoOid As ObjectId = NewPoint(70, -8)
+        HostIO.Feed({AliOid.Handle.ToString(), "Drawing", OneOid.Handle.ToString() & " " & TwoOid.Handle.ToString(), "5"})
+        TorneTix.AliCmdUtils.SnapPoints()
+        Assert.Equal(New Point2d(30, -5), New Point2d(PointAt(OneOid).Easting, PointAt(OneOid).Northing))
+        Assert.Equal(New Point2d(70, -5), New Point2d(PointAt(TwoOid).Easting, PointAt(TwoOid).Northing))
+    End Sub
+
+    ' AliPntRot: each point's marker turns to the alignment's direction at its station (east on the line, 45° half way round the curve).
+    <Fact>
+    Public Sub AliPntRotTurnsPointsAlongTheAlignment()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim OneOid As ObjectId = NewPoint(40, 3)
+        Dim TwoOid As ObjectId = NewPoint(100 + 50 * Math.Sin(Math.PI / 4), 50 - 50 * Math.Cos(Math.PI / 4))
+        HostIO.Feed({"Drawing", OneOid.Handle.ToString() & " " & TwoOid.Handle.ToString(), AliOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.RotatePts()
+        Assert.Equal(0.0, PointAt(OneOid).MarkerRotation, 3)
+        Assert.Equal(Math.PI / 4, PointAt(TwoOid).MarkerRotation, 3)
+    End Sub
+
+    ' SO2: the point at station 50, offset 10 goes to the pending prompt as "x,y".
+    <Fact>
+    Public Sub SO2SendsThePointAtStationAndOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "50", "10"})
+        TorneTix.AliCmdUtils.StaOffTrans(2)
+        CommandRunner.RunPending()
+        Assert.Contains("Command: 50,-10", TestHost.Output.ToString())
+    End Sub
+
+    ' AliGenCmd: a polyline becomes an alignment of the same lines and arcs, named ALI<handle>, and the polyline goes.
+    <Fact>
+    Public Sub AliGenCmdReplacesAPolylineByAnAlignment()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim PlyOid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Ply As New Polyline()
+            Ply.AddVertexAt(0, New Point2d(0, 0), 0, 0, 0)
+            Ply.AddVertexAt(1, New Point2d(100, 0), Math.Tan(Math.PI / 8), 0, 0)
+            Ply.AddVertexAt(2, New Point2d(150, 50), 0, 0, 0)
+            Ply.Layer = "0"
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            PlyOid = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            Tr.Commit()
+        End Using
+        HostIO.Feed({PlyOid.Handle.ToString(), "1", "1"})
+        TorneTix.AliCmdUtils.GenCommand()
+        Assert.Empty(AllOf(Of Polyline)())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("ALI" & PlyOid.Handle.ToString(), AliLst(0).Name)
+        Assert.Equal(2, AliLst(0).Entities.Count)
+        Assert.Equal(178.54, AliLst(0).Length, 2)
+    End Sub
+
 End Class
