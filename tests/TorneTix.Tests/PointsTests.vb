@@ -42,4 +42,95 @@ Public Class PointsTests
         Assert.Equal({2.0, 4.0, 6.0, 8.0, 10.0}, Pts.Select(Function(P) Math.Round(P.Easting, 6)).ToArray())
     End Sub
 
+    Private Shared Function XY(ByVal Pts As List(Of CogoPoint)) As String()
+        Return Pts.Select(Function(P) String.Format("{0:0.###},{1:0.###},{2:0.###}", P.Easting, P.Northing, P.Elevation)).ToArray()
+    End Function
+
+    ' PntAddLin: along 0,0,100 -> 0,10,110, distances 5 and 10 then Enter give points on the line with graded elevations.
+    <Fact>
+    Public Sub AddPointsOnLine()
+        Dim Doc As Document = TestHost.NewDrawing("0,0,100", "0,10,110", "5", "10", "")
+        PntCmdUtils.OnLine()
+        Assert.Equal({"0,5,105", "0,10,110"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntAddOfs: on the line 0,0 -> 0,10 at distance 5, left offset 2 and right offset 3 give a point each side.
+    <Fact>
+    Public Sub AddOffsetPoints()
+        Dim Doc As Document = TestHost.NewDrawing("0,0,50", "0,10,50", "5", "2", "3", "")
+        PntCmdUtils.Offset()
+        Assert.Equal({"-2,5,50", "3,5,50"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntAddSlp: from 0,0,100 to 30,40 (50 away) at 2 percent, one point at the end point 1.0 higher.
+    <Fact>
+    Public Sub AddPointOnSlope()
+        Dim Doc As Document = TestHost.NewDrawing("0,0,100", "30,40,0", "2")
+        PntCmdUtils.OnSlope()
+        Assert.Equal({"30,40,101"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntEdtAvg: three points averaged; point 1 (typed as its number) is kept and moved to the average, the others are erased.
+    <Fact>
+    Public Sub AveragePoints()
+        Dim Doc As Document = TestHost.NewDrawing("All", "1")
+        AddCogos(Doc, {0, 0, 0, "A"}, {2, 0, 0, "B"}, {4, 3, 3, "C"})
+        PntCmdUtils.Average()
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"2,1,1"}, XY(Pts))
+        Assert.Equal(1UI, Pts(0).PointNumber)
+    End Sub
+
+    ' PntAddCen: the Average centre of a closed square polyline becomes a point.
+    <Fact>
+    Public Sub AddCentroidPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "Average")
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Pl As New Polyline()
+            Pl.AddVertexAt(0, New Point2d(0, 0), 0, 0, 0) : Pl.AddVertexAt(1, New Point2d(4, 0), 0, 0, 0)
+            Pl.AddVertexAt(2, New Point2d(4, 4), 0, 0, 0) : Pl.AddVertexAt(3, New Point2d(0, 4), 0, 0, 0)
+            Pl.Closed = True
+            Ms.AppendEntity(Pl) : T.AddNewlyCreatedDBObject(Pl, True)
+            T.Commit()
+        End Using
+        PntCmdUtils.Centroids()
+        Assert.Equal({"2,2,0"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntEdtDup: of two points at the same place with the same description, the second is erased; the third stays.
+    <Fact>
+    Public Sub RemoveDuplicatePoints()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Yes", "Yes")
+        AddCogos(Doc, {1, 1, 5, "MH"}, {1, 1, 5, "MH"}, {2, 2, 5, "MH"})
+        PntCmdUtils.Duplicates()
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({1UI, 3UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+    End Sub
+
+    ' PntCnvNod: a circle and a drawing point become survey points at their centre and position.
+    <Fact>
+    Public Sub ConvertNodesToPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Cir As New Circle(New Point3d(5, 6, 7), Vector3d.ZAxis, 1)
+            Ms.AppendEntity(Cir) : T.AddNewlyCreatedDBObject(Cir, True)
+            Dim Pnt As New DBPoint(New Point3d(1, 2, 3))
+            Ms.AppendEntity(Pnt) : T.AddNewlyCreatedDBObject(Pnt, True)
+            T.Commit()
+        End Using
+        PntCmdUtils.ConvertNodes()
+        Assert.Equal({"1,2,3", "5,6,7"}, XY(Cogos(Doc)).OrderBy(Function(S) S).ToArray())
+    End Sub
+
+    ' PntNamNum: numbers copied to names.
+    <Fact>
+    Public Sub NumbersToNames()
+        Dim Doc As Document = TestHost.NewDrawing("All", "nAmes")
+        AddCogos(Doc, {1, 1, 1, "A"}, {2, 2, 2, "B"})
+        PntCmdUtils.NameNumber()
+        Assert.Equal({"1", "2"}, Cogos(Doc).Select(Function(P) P.PointName).ToArray())
+    End Sub
+
 End Class

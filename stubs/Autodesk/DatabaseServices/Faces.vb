@@ -4,7 +4,7 @@ Imports Autodesk.AutoCAD.Runtime
 
 Namespace Autodesk.AutoCAD.DatabaseServices
 
-    <Autodesk.AutoCAD.Runtime.ClassName("AcDbPoint")>
+    <Autodesk.AutoCAD.Runtime.ClassName("AcDbPoint"), DxfName("POINT")>
     Public Class DBPoint
         Inherits Entity
         Public Property Position As Point3d
