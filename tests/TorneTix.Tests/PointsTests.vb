@@ -133,4 +133,81 @@ Public Class PointsTests
         Assert.Equal({"1", "2"}, Cogos(Doc).Select(Function(P) P.PointName).ToArray())
     End Sub
 
+    ' PntIntPts: the lines 0,0-10,10 and 0,10-10,0 cross at 5,5; elevation 12 and description IP are asked for.
+    <Fact>
+    Public Sub IntersectFourPoints()
+        MapDefault.PntPmtElv = True : MapDefault.PntPmtDes = True
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "10,10", "0,10", "10,0", "12", "IP")
+        PntCmdUtils.Isect4Points()
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"5,5,12"}, XY(Pts))
+        Assert.Equal("IP", Pts(0).RawDescription)
+    End Sub
+
+    ' PntIntDis: circles of radius 5 about 0,0 and 8,0 meet at 4,3 and 4,-3; the pick near 4,2 takes 4,3.
+    <Fact>
+    Public Sub IntersectDistanceDistance()
+        MapDefault.PntPmtElv = True : MapDefault.PntPmtDes = True
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "5", "8,0", "5", "4,2", "7", "DD")
+        PntCmdUtils.IsectDisDis()
+        Assert.Equal({"4,3,7"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntEdtRen: All from 100 renumbers the points 100, 101, 102.
+    <Fact>
+    Public Sub RenumberAll()
+        Dim Doc As Document = TestHost.NewDrawing("All", "100", "No")
+        AddCogos(Doc, {0, 0, 0, "A"}, {1, 0, 0, "B"}, {2, 0, 0, "C"})
+        PntCmdUtils.Renumber()
+        Assert.Equal({100UI, 101UI, 102UI}, Cogos(Doc).Select(Function(P) P.PointNumber).ToArray())
+    End Sub
+
+    ' PntEdtScl: scaled by 2 about 0,0 with elevations, 1,2,3 goes to 2,4,6.
+    <Fact>
+    Public Sub ScalePoints()
+        Dim Doc As Document = TestHost.NewDrawing("All", "0,0,0", "2", "Yes")
+        AddCogos(Doc, {1, 2, 3, "A"})
+        PntCmdUtils.Scale()
+        Assert.Equal({"2,4,6"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntInqLst: each selected point is listed with number, northing, easting, elevation and description.
+    <Fact>
+    Public Sub ListPoints()
+        Dim Doc As Document = TestHost.NewDrawing("All")
+        AddCogos(Doc, {10, 20, 30, "TREE"})
+        PntCmdUtils.List()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("20", Out) : Assert.Contains("TREE", Out)
+        Assert.Matches("1\s+20\.?0*\s+10\.?0*\s+30\.?0*\s+TREE", Out)
+    End Sub
+
+    ' PntSetNxt: the next point number set to 50 is the number the next new point takes.
+    <Fact>
+    Public Sub SetNextNumber()
+        Dim Doc As Document = TestHost.NewDrawing("50", "0,0,1", "0,10,11", "5", "")
+        PntCmdUtils.SetNext()
+        PntCmdUtils.OnLine()
+        Assert.Equal({50UI}, Cogos(Doc).Select(Function(P) P.PointNumber).ToArray())
+    End Sub
+
+    ' PntDrwWrp: the Graham hull of a square's corners and its centre is a closed 3D polyline through the four corners.
+    <Fact>
+    Public Sub DrawConvexHull()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Graham")
+        AddCogos(Doc, {0, 0, 0, ""}, {4, 0, 0, ""}, {4, 4, 0, ""}, {0, 4, 0, ""}, {2, 2, 0, ""})
+        PntCmdUtils.Shrink()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            Dim Pl As Polyline3d = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of Polyline3d).Single()
+            Assert.True(Pl.Closed)
+            Dim Vts As New List(Of String)
+            For Each Vid As ObjectId In Pl
+                Dim V As PolylineVertex3d = CType(T.GetObject(Vid, OpenMode.ForRead), PolylineVertex3d)
+                Vts.Add(String.Format("{0:0},{1:0}", V.Position.X, V.Position.Y))
+            Next
+            Assert.Equal({"0,0", "0,4", "4,0", "4,4"}, Vts.OrderBy(Function(V) V).ToArray())
+        End Using
+    End Sub
+
 End Class
