@@ -3,6 +3,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.Civil.ApplicationServices
 Imports Autodesk.Civil.DatabaseServices
+Imports Autodesk.StandIn
 Imports TorneTix
 
 ''' <summary>The Points area: one test a job (commands called behind the licence check), then the rules they rest on.</summary>
@@ -208,6 +209,64 @@ Public Class PointsTests
             Next
             Assert.Equal({"0,0", "0,4", "4,0", "4,4"}, Vts.OrderBy(Function(V) V).ToArray())
         End Using
+    End Sub
+
+    Private Shared Function Ctl(Of T As System.Windows.Forms.Control)(ByVal Frm As System.Windows.Forms.Form, ByVal Name As String) As T
+        Return CType(Frm.Controls.Find(Name, True).Single(), T)
+    End Function
+
+    ' PntEdtElv: Absolute sets every selected point to elevation 42.5.
+    <Fact>
+    Public Sub SetAbsoluteElevation()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Absolute", "42.5")
+        AddCogos(Doc, {0, 0, 1, "A"}, {5, 5, 9, "B"})
+        PntCmdUtils.Elevation()
+        Assert.Equal({"0,0,42.5", "5,5,42.5"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntInqSta: with points 1, 2 and 5 used, 3-4 and 6 up are echoed as free.
+    <Fact>
+    Public Sub EchoUsedAndFreeNumbers()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {0, 0, 0, ""}, {1, 0, 0, ""}, {2, 0, 0, ""})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivilApplication.ActiveDocument.CogoPoints.SetPointNumber(Ids(2), 5UI)
+            T.Commit()
+        End Using
+        PntCmdUtils.Status()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("DS> Used: 1-2,5", Out)
+        Assert.Contains("DS> Free: 3-4,6-2147483647", Out)
+    End Sub
+
+    ' PntFilExp: the dialog writes the points of group "_All Points" to an .auf file, one "number,northing,easting,elevation,description" line each.
+    <Fact>
+    Public Sub ExportPointFile()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31, "POLE"})
+        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts2-export.auf")
+        If IO.File.Exists(OutFil) Then IO.File.Delete(OutFil)
+        FormDriver.Drive(New PntFileExport(), Sub(F)
+                                                  Ctl(Of System.Windows.Forms.ComboBox)(F, "GrpLst").Text = "_All Points"
+                                                  Ctl(Of System.Windows.Forms.TextBox)(F, "OutFil").Text = OutFil
+                                                  Ctl(Of System.Windows.Forms.Button)(F, "Accept").PerformClick()
+                                              End Sub)
+        Assert.Equal({"1,20,10,30,TREE", "2,21,11,31,POLE"}, IO.File.ReadAllLines(OutFil))
+    End Sub
+
+    ' PntFilImp: an .auf file read through the dialog becomes COGO points in the drawing.
+    <Fact>
+    Public Sub ImportPointFile()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim InpFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts2-import.auf")
+        IO.File.WriteAllLines(InpFil, {"7,100,200,10,MH", "8,110,210,11,CB"})
+        FormDriver.Drive(New PntFileImport(), Sub(F)
+                                                  Ctl(Of System.Windows.Forms.TextBox)(F, "InpFil").Text = InpFil
+                                                  Ctl(Of System.Windows.Forms.Button)(F, "Accept").PerformClick()
+                                              End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"200,100,10", "210,110,11"}, XY(Pts))
+        Assert.Equal({"MH", "CB"}, Pts.Select(Function(P) P.RawDescription).ToArray())
     End Sub
 
 End Class
