@@ -74,7 +74,7 @@ Namespace DotNetSupp
         ''' <summary>The extensions as one text, "*.a;*.b" (a single text is returned as given).</summary>
         Public Function ExtString(ByVal ExtLst As List(Of String)) As String
             If ExtLst Is Nothing Then Return ""
-            Return String.Join(";", ExtLst.Select(Function(e) BareExt(e)).Where(Function(e) e.Length > 0).Select(Function(e) "*." & e))
+            Return String.Join(";", ExtLst.SelectMany(Function(e) EntryExts(e)).Select(Function(e) "*." & e))
         End Function
 
         Public Function ExtString(ByVal Str As String) As String
