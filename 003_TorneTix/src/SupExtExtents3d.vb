@@ -97,18 +97,22 @@ Public Module SupExtExtents3d
 #End Region
 
 #Region "Corners"
+    <System.Runtime.CompilerServices.Extension()>
     Public Function LowerLeft(ByVal ExtBox As Extents3d) As Point3d
         Return New Point3d(ExtBox.MinPoint.X, ExtBox.MinPoint.Y, ExtBox.MinPoint.Z)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function LowerRight(ByVal ExtBox As Extents3d) As Point3d
         Return New Point3d(ExtBox.MaxPoint.X, ExtBox.MinPoint.Y, ExtBox.MinPoint.Z)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function UpperLeft(ByVal ExtBox As Extents3d) As Point3d
         Return New Point3d(ExtBox.MinPoint.X, ExtBox.MaxPoint.Y, ExtBox.MinPoint.Z)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function UpperRight(ByVal ExtBox As Extents3d) As Point3d
         Return New Point3d(ExtBox.MaxPoint.X, ExtBox.MaxPoint.Y, ExtBox.MinPoint.Z)
     End Function
