@@ -1,0 +1,576 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports TorneTix
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Application
+Imports CivDbs = Autodesk.Civil.DatabaseServices
+
+''' <summary>
+''' The Surfaces dialog commands: each dialog opened as its command opens it (behind the licence check), driven
+''' through its controls, with the drawing or the files checked afterwards.
+''' </summary>
+
+Public Class SurfaceDialogTests
+
+#Region "Helpers"
+
+    ''' <summary>A control (or tool-strip item) of a form by its field name.</summary>
+    Private Shared Function Ctl(Of T)(ByVal Frm As Form, ByVal Name As String) As T
+        Dim Prp As PropertyInfo = Frm.GetType().GetProperty(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+        Return CType(Prp.GetValue(Frm), T)
+    End Function
+
+    ''' <summary>Calls a member of the form the way one of its file dialogs would have.</summary>
+    Private Shared Sub Invoke(ByVal Frm As Form, ByVal Name As String, ParamArray Args As Object())
+        Frm.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Frm, Args)
+    End Sub
+
+    Private Shared Sub Click(ByVal Frm As Form, ByVal Name As String)
+        Ctl(Of Button)(Frm, Name).PerformClick()
+    End Sub
+
+    ''' <summary>A Civil TIN surface made of the given points.</summary>
+    Private Shared Function AddTin(ByVal Db As Database, ByVal Name As String, ByVal Pts As IEnumerable(Of Point3d)) As ObjectId
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Id As ObjectId = CivDbs.TinSurface.Create(Db, Name)
+            Dim Sur As CivDbs.TinSurface = Tr.GetObject(Id, OpenMode.ForWrite)
+            Sur.AddVertices(New Point3dCollection(Pts.ToArray))
+            Tr.Commit()
+            Return Id
+        End Using
+    End Function
+
+    ''' <summary>The points of a plane z = Z0 + Sx·x + Sy·y on a Step grid over [X0, X1] × [Y0, Y1].</summary>
+    Private Shared Function Plane(ByVal X0 As Double, ByVal X1 As Double, ByVal Y0 As Double, ByVal Y1 As Double, ByVal StpVal As Double, ByVal Z0 As Double, ByVal Sx As Double, ByVal Sy As Double) As List(Of Point3d)
+        Dim Pts As New List(Of Point3d)
+        For X As Double = X0 To X1 + 0.000001 Step StpVal
+            For Y As Double = Y0 To Y1 + 0.000001 Step StpVal
+                Pts.Add(New Point3d(X, Y, Z0 + Sx * X + Sy * Y))
+            Next
+        Next
+        Return Pts
+    End Function
+
+    Private Shared Function AddEntity(ByVal Db As Database, ByVal Ent As Entity) As ObjectId
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForWrite)
+            Dim Id As ObjectId = Ms.AppendEntity(Ent)
+            Tr.AddNewlyCreatedDBObject(Ent, True)
+            Tr.Commit()
+            Return Id
+        End Using
+    End Function
+
+    ''' <summary>The model-space entities of a type, read in a transaction of their own.</summary>
+    Private Shared Function ModelEntities(Of T As Entity)(ByVal Db As Database) As List(Of T)
+        Dim Res As New List(Of T)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForRead)
+            For Each Id As ObjectId In Ms
+                Dim Ent As T = TryCast(Tr.GetObject(Id, OpenMode.ForRead), T)
+                If Ent IsNot Nothing Then Res.Add(Ent)
+            Next
+            Tr.Commit()
+        End Using
+        Return Res
+    End Function
+
+    Private Shared Function LayerOf(ByVal Ent As Entity) As String
+        Return Ent.Layer
+    End Function
+
+    Private Shared Function TempFile(ByVal Ext As String) As String
+        Return IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N") & Ext)
+    End Function
+
+#End Region
+
+#Region "Jobs"
+
+    ' SurGrdVec: a plane rising 0.1 a unit eastward, vectors every 50 units 5 long: 9 vectors, each 5 west and 0.5 down.
+    <Fact>
+    Public Sub GradeVectorsPointDownhill()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "Ground", Plane(0, 100, 0, 100, 10, 100, 0.1, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of NumericUpDown)(F, "GrdInt").Value = 50
+                                    Ctl(Of NumericUpDown)(F, "VecLen").Value = 5
+                                    Ctl(Of CheckBox)(F, "GrdLab").Checked = False
+                                    Ctl(Of ComboBox)(F, "LayNam").Text = "GV"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurGradeVecs())
+        Dim Lns As List(Of Line) = ModelEntities(Of Line)(Doc.Database)
+        Assert.Equal(9, Lns.Count)
+        For Each Ln As Line In Lns
+            Assert.Equal("GV", Ln.Layer)
+            Assert.Equal(-5.0, Ln.EndPoint.X - Ln.StartPoint.X, 6)
+            Assert.Equal(0.0, Ln.EndPoint.Y - Ln.StartPoint.Y, 6)
+            Assert.Equal(-0.5, Ln.EndPoint.Z - Ln.StartPoint.Z, 6)
+            Assert.Equal(100 + 0.1 * Ln.StartPoint.X, Ln.StartPoint.Z, 6)
+        Next
+    End Sub
+
+    ' SurMulPrc: A (z 100 over 0–100) and B (z 110 over 50–150), Highest every 25: 15 nodes of the shared 50–100 strip, all 110.
+    <Fact>
+    Public Sub MultiSurfaceHighest()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "A", Plane(0, 100, 0, 100, 25, 100, 0, 0))
+        AddTin(Doc.Database, "B", Plane(50, 150, 0, 100, 25, 110, 0, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Lst As CheckedListBox = Ctl(Of CheckedListBox)(F, "SurLst")
+                                    Lst.SetItemChecked(0, True) : Lst.SetItemChecked(1, True)
+                                    Ctl(Of ComboBox)(F, "OpeLst").SelectedIndex = 0
+                                    Ctl(Of NumericUpDown)(F, "GrdInt").Value = 25
+                                    Ctl(Of TextBox)(F, "NewNam").Text = "Top"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurMultiProc())
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Sur As CivDbs.TinSurface = Tr.GetObject(Surfaces.GetObjectId("Top"), OpenMode.ForRead)
+            Dim Prp As CivDbs.GeneralSurfaceProperties = Sur.GetGeneralProperties
+            Assert.Equal(15, Prp.NumberOfPoints)
+            Assert.Equal(50.0, Prp.MinimumCoordinateX, 6)
+            Assert.Equal(100.0, Prp.MaximumCoordinateX, 6)
+            Assert.Equal(110.0, Prp.MinimumElevation, 6)
+            Assert.Equal(110.0, Prp.MaximumElevation, 6)
+            Tr.Commit()
+        End Using
+    End Sub
+
+    ' SurSolMak: a 2-triangle surface at z 100–110, solids to fixed elevation 90: one solid a triangle on layer SOL, bottoms at 90.
+    <Fact>
+    Public Sub MakeSolidsToElevation()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "Pad", {New Point3d(0, 0, 100), New Point3d(10, 0, 105), New Point3d(10, 10, 110), New Point3d(0, 10, 105)})
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of RadioButton)(F, "BotElv").Checked = True
+                                    Ctl(Of NumericUpDown)(F, "BotVal").Value = 90
+                                    Ctl(Of ComboBox)(F, "LayNam").Text = "SOL"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurMakeSolid())
+        Dim Sols As List(Of Solid3d) = ModelEntities(Of Solid3d)(Doc.Database)
+        Assert.Equal(2, Sols.Count)
+        For Each Sol As Solid3d In Sols
+            Assert.Equal("SOL", Sol.Layer)
+            Assert.Equal(90.0, Sol.GeometricExtents.MinPoint.Z, 6)
+            Assert.True(Sol.GeometricExtents.MaxPoint.Z >= 105)
+        Next
+    End Sub
+
+    ' SurTinRec: two 3D faces sharing an edge, selected with ALL, written as a VTP TIN: 4 points, 2 triangles.
+    <Fact>
+    Public Sub TinReconstructFromFaces()
+        Dim Doc = TestHost.NewDrawing("ALL")
+        Dim P1 As New Point3d(0, 0, 10), P2 As New Point3d(10, 0, 11), P3 As New Point3d(10, 10, 12), P4 As New Point3d(0, 10, 11)
+        AddEntity(Doc.Database, New Face(P1, P2, P3, True, True, True, True))
+        AddEntity(Doc.Database, New Face(P1, P3, P4, True, True, True, True))
+        Dim Fil As String = TempFile(".itf")
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of CheckBox)(F, "IgnZer").Checked = True
+                                        Click(F, "ObjSel")
+                                        Ctl(Of TextBox)(F, "TarFil").Text = Fil
+                                        Click(F, "Accept")
+                                    End Sub)
+            Assert.Equal(DialogResult.OK, AcApp.ShowModalDialog(New SurTinRecon()))
+            Dim Tin As New TinFile
+            Tin.Import(Fil, False)
+            Assert.Equal(4, Tin.Points.Count)
+            Assert.Equal(2, Tin.Triangles.Count)
+            Assert.Contains(P3, Tin.Points)
+        Finally
+            IO.File.Delete(Fil)
+        End Try
+    End Sub
+
+    ' SurGrdEdt: a 3 x 3 grid at z 10 (Surfer ASCII), raised by 2.5 inside a closed square round the centre node only.
+    <Fact>
+    Public Sub GridEditRaisesInsideBoundary()
+        Dim Src As String = TempFile(".asc"), Tar As String = TempFile(".asc")
+        Dim Hed As New GridSupport.GridHeader With {.DesStr = "test", .EasMin = 0, .NorMin = 0, .EasMax = 20, .NorMax = 20, .ElvMin = 10, .ElvMax = 10,
+            .NumRow = 3, .NumCol = 3, .CelWid = 10, .CelHgt = 10, .NulVal = -32767}
+        Dim Dat(2, 2) As Double
+        For R As Integer = 0 To 2 : For C As Integer = 0 To 2 : Dat(R, C) = 10 : Next : Next
+        ComSurFileIO.WriteGridFile(Src, 0, Hed, Dat)
+        Dim Pln As New Polyline()
+        Pln.AddVertexAt(0, New Point2d(5, 5), 0, 0, 0) : Pln.AddVertexAt(1, New Point2d(15, 5), 0, 0, 0)
+        Pln.AddVertexAt(2, New Point2d(15, 15), 0, 0, 0) : Pln.AddVertexAt(3, New Point2d(5, 15), 0, 0, 0)
+        Pln.Closed = True
+        Dim Doc = TestHost.NewDrawing()
+        Dim PlnId As ObjectId = AddEntity(Doc.Database, Pln)
+        HostIO.Feed(PlnId.Handle.ToString)
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Invoke(F, "OpenGrid", Src)
+                                        Click(F, "AreSel")
+                                        Ctl(Of ComboBox)(F, "OpeLst").SelectedIndex = 1
+                                        Ctl(Of NumericUpDown)(F, "OpeVal").Value = 2.5D
+                                        Ctl(Of TextBox)(F, "TarFil").Text = Tar
+                                        Click(F, "Accept")
+                                    End Sub)
+            Assert.Equal(DialogResult.OK, AcApp.ShowModalDialog(New SurGridEdit()))
+            Dim Grd As New GridFile
+            Grd.Import(Tar, False)
+            Assert.True(Grd.IsValid)
+            Assert.Equal(12.5, Grd.GridNodePnt(1, 1).Z, 6)
+            Assert.Equal(10.0, Grd.GridNodePnt(0, 0).Z, 6)
+            Assert.Equal(10.0, Grd.GridNodePnt(2, 1).Z, 6)
+        Finally
+            IO.File.Delete(Src) : IO.File.Delete(Tar)
+        End Try
+    End Sub
+
+    ' SurGrdRec: 9 points on a 10-unit lattice (z = row + col), cell 10 x 10: a 3 x 3 grid file with each node's z.
+    <Fact>
+    Public Sub GridReconFromPoints()
+        Dim Doc = TestHost.NewDrawing("ALL")
+        For R As Integer = 0 To 2
+            For C As Integer = 0 To 2
+                AddEntity(Doc.Database, New DBPoint(New Point3d(C * 10, R * 10, 100 + R + C)))
+            Next
+        Next
+        Dim Fil As String = TempFile(".asc")
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Click(F, "ObjSel")
+                                        Ctl(Of TextBox)(F, "CelWid").Text = "10"
+                                        Ctl(Of TextBox)(F, "CelHgt").Text = "10"
+                                        Ctl(Of Label)(F, "NumRow").Text = "3"
+                                        Ctl(Of Label)(F, "NumCol").Text = "3"
+                                        Ctl(Of TextBox)(F, "TarFil").Text = Fil
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurGridRecon())
+            Dim Grd As New GridFile
+            Grd.Import(Fil, False)
+            Assert.True(Grd.IsValid)
+            Assert.Equal(3, Grd.RowCount)
+            Assert.Equal(3, Grd.ColumnCount)
+            Assert.Equal(104.0, Grd.GridNodePnt(2, 2).Z, 6)
+            Assert.Equal(101.0, Grd.GridNodePnt(0, 1).Z, 6)
+        Finally
+            IO.File.Delete(Fil)
+        End Try
+    End Sub
+
+    ' SurMasPts: an XYZ file of 5 points (z 5, 12, 15, 20, 31), elevation filter 10–20, drawn as points: 3 points on MP.
+    <Fact>
+    Public Sub MassPointsElevationFilterToPoints()
+        Dim Dir As String = IO.Path.GetTempPath.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar & "tt-surd-" & Guid.NewGuid.ToString("N")
+        ' The dialog joins folder and file with a backslash, as on the host's system.
+        Dim Fil As String = Dir & "\" & "pts.xyz"
+        IO.Directory.CreateDirectory(Dir)
+        IO.File.WriteAllLines(Fil, {"1 1 5", "2 2 12", "3 3 15", "4 4 20", "5 5 31"})
+        Dim Doc = TestHost.NewDrawing()
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of DataGridView)(F, "PrcGrd").Rows.Add("pts.xyz", Dir, "", "")
+                                        Ctl(Of CheckBox)(F, "BndApp").Checked = False
+                                        Ctl(Of CheckBox)(F, "DisApp").Checked = False
+                                        Ctl(Of CheckBox)(F, "FacApp").Checked = False
+                                        Ctl(Of CheckBox)(F, "IntApp").Checked = False
+                                        Ctl(Of CheckBox)(F, "ElvApp").Checked = True
+                                        Ctl(Of NumericUpDown)(F, "ElvMin").Value = 10
+                                        Ctl(Of NumericUpDown)(F, "ElvMax").Value = 20
+                                        Ctl(Of RadioButton)(F, "OutPts").Checked = True
+                                        Ctl(Of TextBox)(F, "PntLay").Text = "MP"
+                                        Click(F, "PrcTog")
+                                        F.Close()
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurMassPoints())
+            Dim Pts As List(Of DBPoint) = ModelEntities(Of DBPoint)(Doc.Database)
+            Assert.Equal(3, Pts.Count)
+            Assert.All(Pts, Sub(P) Assert.Equal("MP", P.Layer))
+            Assert.Equal({12.0, 15.0, 20.0}, Pts.Select(Function(P) P.Position.Z).OrderBy(Function(Z) Z).ToArray)
+        Finally
+            IO.Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
+
+    ' SurExtObj: a 9-point TIN "G", points only, layer "<Surface>-Points": 9 points on layer G-Points.
+    <Fact>
+    Public Sub ExtractSurfacePoints()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(0, 20, 0, 20, 10, 50, 0, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of ListBox)(F, "SurLst").SetSelected(0, True)
+                                    For Each Tog As String In {"BdrTog", "FacTog", "MajTog", "MinTog"}
+                                        Ctl(Of CheckBox)(F, Tog).Checked = False
+                                    Next
+                                    Ctl(Of CheckBox)(F, "PntTog").Checked = True
+                                    Ctl(Of TextBox)(F, "PntLay").Text = "<Surface>-Points"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurExtractObjs())
+        Dim Pts As List(Of DBPoint) = ModelEntities(Of DBPoint)(Doc.Database)
+        Assert.Equal(9, Pts.Count)
+        Assert.All(Pts, Sub(P) Assert.Equal("G-Points", P.Layer))
+        Assert.All(Pts, Sub(P) Assert.Equal(50.0, P.Position.Z, 6))
+    End Sub
+
+    ' SurFilExp: TIN "G" exported as LandXML into a folder: the folder holds G.xml naming the surface.
+    <Fact>
+    Public Sub ExportSurfaceToFolder()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(0, 20, 0, 20, 10, 50, 0.1, 0))
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of ListBox)(F, "TinLst").SetSelected(0, True)
+                                        Dim Fmt As ComboBox = Ctl(Of ComboBox)(F, "TinFmt")
+                                        Fmt.SelectedIndex = Fmt.Items.IndexOf("LandXML Single Surface (*.xml)")
+                                        Ctl(Of TextBox)(F, "FolNam").Text = Dir
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurFileExport())
+            Dim Fil As String = IO.Path.Combine(Dir, "G.xml")
+            Assert.True(IO.File.Exists(Fil), TestHost.Output.ToString)
+            Assert.Contains("G", IO.File.ReadAllText(Fil))
+        Finally
+            IO.Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
+    ' SurFilCvt: a 3 x 3 ASCII grid converted to CSV points: 9 lines, the north-east node 10 + 4.
+    <Fact>
+    Public Sub ConvertGridToCsv()
+        TestHost.NewDrawing()
+        Dim Src As String = TempFile(".asc"), Tar As String = TempFile(".csv")
+        Dim Hed As New GridSupport.GridHeader With {.DesStr = "test", .EasMin = 0, .NorMin = 0, .EasMax = 20, .NorMax = 20, .ElvMin = 10, .ElvMax = 14,
+            .NumRow = 3, .NumCol = 3, .CelWid = 10, .CelHgt = 10, .NulVal = -32767}
+        Dim Dat(2, 2) As Double
+        For R As Integer = 0 To 2 : For C As Integer = 0 To 2 : Dat(R, C) = 10 + R + C : Next : Next
+        ComSurFileIO.WriteGridFile(Src, 0, Hed, Dat)
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of TabControl)(F, "TabCon").SelectedIndex = 0
+                                        Ctl(Of RadioButton)(F, "SrcGrd").Checked = True
+                                        Ctl(Of RadioButton)(F, "SrcGrd").PerformClick()
+                                        Ctl(Of RadioButton)(F, "TarCsv").Checked = True
+                                        Ctl(Of TextBox)(F, "SrcFil").Text = Src
+                                        Ctl(Of TextBox)(F, "TarFil").Text = Tar
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurConvert())
+            Dim Lns As String() = IO.File.ReadAllLines(Tar).Where(Function(L) L.Trim.Length > 0).ToArray
+            Assert.Equal(9, Lns.Length)
+            Assert.Contains(Lns, Function(L) L.Replace(" ", "").StartsWith("20,20,14"))
+        Finally
+            IO.File.Delete(Src) : IO.File.Delete(Tar)
+        End Try
+    End Sub
+
+    ' SurGrdPth (TIN method): a plane rising 10 % eastward, path at 5 % from (55,55) picked northward: a feature line
+    ' whose every leg climbs 5 %.
+    <Fact>
+    Public Sub GradePathOnTin()
+        Dim Doc = TestHost.NewDrawing("55,55", "55,100")
+        AddTin(Doc.Database, "G", Plane(0, 100, 0, 100, 10, 100, 0.1, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of RadioButton)(F, "MthTin").Checked = True
+                                    Ctl(Of ComboBox)(F, "SurNam").Text = "G"
+                                    Ctl(Of NumericUpDown)(F, "PerGrd").Value = 5
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurGradePath())
+        ' The path's 3D polyline becomes a feature line.
+        Dim Fls As List(Of CivDbs.FeatureLine) = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database)
+        Assert.Single(Fls)
+        Dim Vts As List(Of Point3d) = Fls(0).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList
+        Assert.True(Vts.Count >= 2, TestHost.Output.ToString)
+        For I As Integer = 1 To Vts.Count - 1
+            Dim Run As Double = New Point2d(Vts(I).X, Vts(I).Y).GetDistanceTo(New Point2d(Vts(I - 1).X, Vts(I - 1).Y))
+            Assert.Equal(0.05, Math.Abs(Vts(I).Z - Vts(I - 1).Z) / Run, 2)
+        Next
+    End Sub
+
+#End Region
+
+#Region "Rules and error paths"
+
+    ' SurMasPts filters: throw-out keeps z within 0.1 of a multiple of 5; the distance filter (2D, any) drops the
+    ' point 0.5 from a kept one; the factor (Multiply 2) doubles the elevations written to a CLD-less XYZ file.
+    <Fact>
+    Public Sub MassPointsFilters()
+        Dim Dir As String = IO.Path.GetTempPath.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar & "tt-surd-" & Guid.NewGuid.ToString("N")
+        Dim Fil As String = Dir & "\" & "pts.xyz"
+        IO.Directory.CreateDirectory(Dir)
+        IO.File.WriteAllLines(Fil, {"0 0 10", "0.5 0 10.05", "10 0 12", "20 0 15", "30 0 14.95"})
+        Dim Doc = TestHost.NewDrawing()
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of DataGridView)(F, "PrcGrd").Rows.Add("pts.xyz", Dir, "", "")
+                                        Ctl(Of CheckBox)(F, "BndApp").Checked = False
+                                        Ctl(Of CheckBox)(F, "ElvApp").Checked = False
+                                        Ctl(Of CheckBox)(F, "IntApp").Checked = True
+                                        Ctl(Of NumericUpDown)(F, "IntVal").Value = 5
+                                        Ctl(Of NumericUpDown)(F, "IntTol").Value = 0.1D
+                                        Ctl(Of CheckBox)(F, "DisApp").Checked = True
+                                        Ctl(Of NumericUpDown)(F, "DisTol").Value = 1
+                                        Ctl(Of ComboBox)(F, "DisRel").SelectedIndex = 0
+                                        Ctl(Of ComboBox)(F, "DisMod").SelectedIndex = 0
+                                        Ctl(Of CheckBox)(F, "FacApp").Checked = True
+                                        Ctl(Of ComboBox)(F, "FacOpt").SelectedIndex = 3
+                                        Ctl(Of NumericUpDown)(F, "FacVal").Value = 2
+                                        Ctl(Of RadioButton)(F, "OutPts").Checked = True
+                                        Ctl(Of TextBox)(F, "PntLay").Text = "MP"
+                                        Click(F, "PrcTog")
+                                        F.Close()
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurMassPoints())
+            ' Distance drops (0.5,0); elevation factor doubles; throw-out (after factor) keeps multiples of 5 ± 0.1.
+            Dim Zs As Double() = ModelEntities(Of DBPoint)(Doc.Database).Select(Function(P) P.Position.Z).OrderBy(Function(Z) Z).ToArray
+            Assert.Equal({20.0, 30.0}, Zs.Select(Function(Z) Math.Round(Z, 6)).ToArray)
+        Finally
+            IO.Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
+    ' SurMasPts: Start with no files asks for them and draws nothing.
+    <Fact>
+    Public Sub MassPointsNeedFiles()
+        Dim Doc = TestHost.NewDrawing()
+        FormDriver.OnNextDialog(Sub(F)
+                                    Click(F, "PrcTog")
+                                    Assert.Equal("Start", Ctl(Of Button)(F, "PrcTog").Text)
+                                End Sub)
+        AcApp.ShowModalDialog(New SurMassPoints())
+        Assert.Contains("No Files Specified!", TestHost.Output.ToString)
+        Assert.Empty(ModelEntities(Of DBPoint)(Doc.Database))
+    End Sub
+
+    ' SurMasPts: the class toolbar checks all, none, or inverts the class rows; Reset Defaults lists codes 0–18 in order.
+    <Fact>
+    Public Sub MassPointsClassButtons()
+        TestHost.NewDrawing()
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "ClaGrd")
+                                    Assert.Equal(19, Grd.RowCount)
+                                    Assert.Equal("Ground", Grd(1, 2).Value)
+                                    Ctl(Of ToolStripButton)(F, "ClaNon").PerformClick()
+                                    Assert.All(Grd.Rows.Cast(Of DataGridViewRow), Sub(R) Assert.False(CBool(R.Cells(0).Value)))
+                                    Grd(0, 2).Value = True
+                                    Ctl(Of ToolStripButton)(F, "ClaInv").PerformClick()
+                                    Assert.False(CBool(Grd(0, 2).Value))
+                                    Assert.True(CBool(Grd(0, 3).Value))
+                                    Ctl(Of ToolStripButton)(F, "ClaAll").PerformClick()
+                                    Assert.All(Grd.Rows.Cast(Of DataGridViewRow), Sub(R) Assert.True(CBool(R.Cells(0).Value)))
+                                    ' A filter's inputs follow its check box.
+                                    Ctl(Of CheckBox)(F, "ElvApp").Checked = False
+                                    Assert.False(Ctl(Of NumericUpDown)(F, "ElvMin").Enabled)
+                                    Ctl(Of CheckBox)(F, "ElvApp").Checked = True
+                                    Assert.True(Ctl(Of NumericUpDown)(F, "ElvMin").Enabled)
+                                    Ctl(Of RadioButton)(F, "OutFil").Checked = True
+                                    Assert.True(Ctl(Of Button)(F, "ExtSel").Enabled)
+                                    Assert.False(Ctl(Of TextBox)(F, "PntLay").Enabled)
+                                End Sub)
+        AcApp.ShowModalDialog(New SurMassPoints())
+    End Sub
+
+    ' SurMulPrc: Difference takes exactly two surfaces; with three it says so and makes no surface.
+    <Fact>
+    Public Sub MultiSurfaceDifferenceNeedsTwo()
+        Dim Doc = TestHost.NewDrawing()
+        For Each Nam As String In {"A", "B", "C"}
+            AddTin(Doc.Database, Nam, Plane(0, 10, 0, 10, 10, 1, 0, 0))
+        Next
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Lst As CheckedListBox = Ctl(Of CheckedListBox)(F, "SurLst")
+                                    For I As Integer = 0 To 2 : Lst.SetItemChecked(I, True) : Next
+                                    Ctl(Of ComboBox)(F, "OpeLst").SelectedIndex = 3
+                                    Ctl(Of TextBox)(F, "NewNam").Text = "Diff"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurMultiProc())
+        Assert.Contains("Difference Takes Two Surfaces!", TestHost.Output.ToString)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Assert.True(Surfaces.GetObjectId("Diff").IsNull)
+            Tr.Commit()
+        End Using
+    End Sub
+
+    ' SurMulPrc.Combine: Difference of two planes is first minus second at every shared node; Average the mean.
+    <Fact>
+    Public Sub MultiSurfaceCombineRules()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "A", Plane(0, 20, 0, 20, 10, 50, 0, 0))
+        AddTin(Doc.Database, "B", Plane(0, 20, 0, 20, 10, 40, 0.5, 0))
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Lst As New List(Of CivDbs.Surface) From {Tr.GetObject(Surfaces.GetObjectId("A"), OpenMode.ForRead), Tr.GetObject(Surfaces.GetObjectId("B"), OpenMode.ForRead)}
+            Dim Dif As List(Of Point3d) = SurMultiProc.Combine(Lst, 3, 10)
+            Assert.Equal(9, Dif.Count)
+            Assert.All(Dif, Sub(P) Assert.Equal(10 - 0.5 * P.X, P.Z, 6))
+            Dim Avg As List(Of Point3d) = SurMultiProc.Combine(Lst, 2, 10)
+            Assert.All(Avg, Sub(P) Assert.Equal(45 + 0.25 * P.X, P.Z, 6))
+            Tr.Commit()
+        End Using
+    End Sub
+
+    ' SurSolMak: a depth of zero is refused; no solid is made.
+    <Fact>
+    Public Sub MakeSolidNeedsDepth()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "Pad", Plane(0, 10, 0, 10, 10, 100, 0, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of RadioButton)(F, "BotDep").Checked = True
+                                    Ctl(Of NumericUpDown)(F, "BotVal").Value = 0
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurMakeSolid())
+        Assert.Contains("The Depth Must be Above Zero!", TestHost.Output.ToString)
+        Assert.Empty(ModelEntities(Of Solid3d)(Doc.Database))
+    End Sub
+
+    ' SurTinRec: fewer than three points (nothing selected) is refused and no file is written.
+    <Fact>
+    Public Sub TinReconNeedsPoints()
+        TestHost.NewDrawing()
+        Dim Fil As String = TempFile(".itf")
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of TextBox)(F, "TarFil").Text = Fil
+                                    Click(F, "Accept")
+                                End Sub)
+        Assert.Equal(DialogResult.Cancel, AcApp.ShowModalDialog(New SurTinRecon()))
+        Assert.Contains("Select at Least Three Points!", TestHost.Output.ToString)
+        Assert.False(IO.File.Exists(Fil))
+    End Sub
+
+    ' SurGrdEdt.EditNodes: with no boundary every node changes; Clear to Null leaves null nodes alone.
+    <Fact>
+    Public Sub GridEditRules()
+        Dim Src As String = TempFile(".asc")
+        Dim Hed As New GridSupport.GridHeader With {.DesStr = "test", .EasMin = 0, .NorMin = 0, .EasMax = 10, .NorMax = 10, .ElvMin = 1, .ElvMax = 1,
+            .NumRow = 2, .NumCol = 2, .CelWid = 10, .CelHgt = 10, .NulVal = -32767}
+        Dim Dat(,) As Double = {{1, 1}, {1, -32767}}
+        Try
+            ComSurFileIO.WriteGridFile(Src, 0, Hed, Dat)
+            TestHost.NewDrawing()
+            Dim Grd As New GridFile
+            Grd.Import(Src, False)
+            Assert.Equal(4, SurGridEdit.EditNodes(Grd, New List(Of Point3d), 0, 7))
+            Assert.Equal(7.0, Grd.GridNodePnt(1, 1).Z, 6)
+            Grd.Import(Src, False)
+            Assert.Equal(3, SurGridEdit.EditNodes(Grd, New List(Of Point3d), 2, 0))
+        Finally
+            IO.File.Delete(Src)
+        End Try
+    End Sub
+
+    ' SurGrdEdt: OK without a grid asks for one.
+    <Fact>
+    Public Sub GridEditNeedsGrid()
+        TestHost.NewDrawing()
+        FormDriver.OnNextDialog(Sub(F) Click(F, "Accept"))
+        Assert.Equal(DialogResult.Cancel, AcApp.ShowModalDialog(New SurGridEdit()))
+        Assert.Contains("Open a Source Grid!", TestHost.Output.ToString)
+    End Sub
+
+#End Region
+
+End Class
