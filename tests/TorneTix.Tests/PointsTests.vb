@@ -3,6 +3,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.Civil.ApplicationServices
 Imports Autodesk.Civil.DatabaseServices
+Imports Autodesk.StandIn
 Imports TorneTix
 
 ''' <summary>The Points area: one test a job (commands called behind the licence check), then the rules they rest on.</summary>
@@ -40,6 +41,232 @@ Public Class PointsTests
         Dim Pts As List(Of CogoPoint) = Cogos(Doc)
         Assert.Equal({101.0, 102.0, 103.0, 104.0, 105.0}, Pts.Select(Function(P) Math.Round(P.Elevation, 6)).ToArray())
         Assert.Equal({2.0, 4.0, 6.0, 8.0, 10.0}, Pts.Select(Function(P) Math.Round(P.Easting, 6)).ToArray())
+    End Sub
+
+    Private Shared Function XY(ByVal Pts As List(Of CogoPoint)) As String()
+        Return Pts.Select(Function(P) String.Format("{0:0.###},{1:0.###},{2:0.###}", P.Easting, P.Northing, P.Elevation)).ToArray()
+    End Function
+
+    ' PntAddLin: along 0,0,100 -> 0,10,110, distances 5 and 10 then Enter give points on the line with graded elevations.
+    <Fact>
+    Public Sub AddPointsOnLine()
+        Dim Doc As Document = TestHost.NewDrawing("0,0,100", "0,10,110", "5", "10", "")
+        PntCmdUtils.OnLine()
+        Assert.Equal({"0,5,105", "0,10,110"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntAddOfs: on the line 0,0 -> 0,10 at distance 5, left offset 2 and right offset 3 give a point each side.
+    <Fact>
+    Public Sub AddOffsetPoints()
+        Dim Doc As Document = TestHost.NewDrawing("0,0,50", "0,10,50", "5", "2", "3", "")
+        PntCmdUtils.Offset()
+        Assert.Equal({"-2,5,50", "3,5,50"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntAddSlp: from 0,0,100 to 30,40 (50 away) at 2 percent, one point at the end point 1.0 higher.
+    <Fact>
+    Public Sub AddPointOnSlope()
+        Dim Doc As Document = TestHost.NewDrawing("0,0,100", "30,40,0", "2")
+        PntCmdUtils.OnSlope()
+        Assert.Equal({"30,40,101"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntEdtAvg: three points averaged; point 1 (typed as its number) is kept and moved to the average, the others are erased.
+    <Fact>
+    Public Sub AveragePoints()
+        Dim Doc As Document = TestHost.NewDrawing("All", "1")
+        AddCogos(Doc, {0, 0, 0, "A"}, {2, 0, 0, "B"}, {4, 3, 3, "C"})
+        PntCmdUtils.Average()
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"2,1,1"}, XY(Pts))
+        Assert.Equal(1UI, Pts(0).PointNumber)
+    End Sub
+
+    ' PntAddCen: the Average centre of a closed square polyline becomes a point.
+    <Fact>
+    Public Sub AddCentroidPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "Average")
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Pl As New Polyline()
+            Pl.AddVertexAt(0, New Point2d(0, 0), 0, 0, 0) : Pl.AddVertexAt(1, New Point2d(4, 0), 0, 0, 0)
+            Pl.AddVertexAt(2, New Point2d(4, 4), 0, 0, 0) : Pl.AddVertexAt(3, New Point2d(0, 4), 0, 0, 0)
+            Pl.Closed = True
+            Ms.AppendEntity(Pl) : T.AddNewlyCreatedDBObject(Pl, True)
+            T.Commit()
+        End Using
+        PntCmdUtils.Centroids()
+        Assert.Equal({"2,2,0"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntEdtDup: of two points at the same place with the same description, the second is erased; the third stays.
+    <Fact>
+    Public Sub RemoveDuplicatePoints()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Yes", "Yes")
+        AddCogos(Doc, {1, 1, 5, "MH"}, {1, 1, 5, "MH"}, {2, 2, 5, "MH"})
+        PntCmdUtils.Duplicates()
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({1UI, 3UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+    End Sub
+
+    ' PntCnvNod: a circle and a drawing point become survey points at their centre and position.
+    <Fact>
+    Public Sub ConvertNodesToPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Cir As New Circle(New Point3d(5, 6, 7), Vector3d.ZAxis, 1)
+            Ms.AppendEntity(Cir) : T.AddNewlyCreatedDBObject(Cir, True)
+            Dim Pnt As New DBPoint(New Point3d(1, 2, 3))
+            Ms.AppendEntity(Pnt) : T.AddNewlyCreatedDBObject(Pnt, True)
+            T.Commit()
+        End Using
+        PntCmdUtils.ConvertNodes()
+        Assert.Equal({"1,2,3", "5,6,7"}, XY(Cogos(Doc)).OrderBy(Function(S) S).ToArray())
+    End Sub
+
+    ' PntNamNum: numbers copied to names.
+    <Fact>
+    Public Sub NumbersToNames()
+        Dim Doc As Document = TestHost.NewDrawing("All", "nAmes")
+        AddCogos(Doc, {1, 1, 1, "A"}, {2, 2, 2, "B"})
+        PntCmdUtils.NameNumber()
+        Assert.Equal({"1", "2"}, Cogos(Doc).Select(Function(P) P.PointName).ToArray())
+    End Sub
+
+    ' PntIntPts: the lines 0,0-10,10 and 0,10-10,0 cross at 5,5; elevation 12 and description IP are asked for.
+    <Fact>
+    Public Sub IntersectFourPoints()
+        MapDefault.PntPmtElv = True : MapDefault.PntPmtDes = True
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "10,10", "0,10", "10,0", "12", "IP")
+        PntCmdUtils.Isect4Points()
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"5,5,12"}, XY(Pts))
+        Assert.Equal("IP", Pts(0).RawDescription)
+    End Sub
+
+    ' PntIntDis: circles of radius 5 about 0,0 and 8,0 meet at 4,3 and 4,-3; the pick near 4,2 takes 4,3.
+    <Fact>
+    Public Sub IntersectDistanceDistance()
+        MapDefault.PntPmtElv = True : MapDefault.PntPmtDes = True
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "5", "8,0", "5", "4,2", "7", "DD")
+        PntCmdUtils.IsectDisDis()
+        Assert.Equal({"4,3,7"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntEdtRen: All from 100 renumbers the points 100, 101, 102.
+    <Fact>
+    Public Sub RenumberAll()
+        Dim Doc As Document = TestHost.NewDrawing("All", "100", "No")
+        AddCogos(Doc, {0, 0, 0, "A"}, {1, 0, 0, "B"}, {2, 0, 0, "C"})
+        PntCmdUtils.Renumber()
+        Assert.Equal({100UI, 101UI, 102UI}, Cogos(Doc).Select(Function(P) P.PointNumber).ToArray())
+    End Sub
+
+    ' PntEdtScl: scaled by 2 about 0,0 with elevations, 1,2,3 goes to 2,4,6.
+    <Fact>
+    Public Sub ScalePoints()
+        Dim Doc As Document = TestHost.NewDrawing("All", "0,0,0", "2", "Yes")
+        AddCogos(Doc, {1, 2, 3, "A"})
+        PntCmdUtils.Scale()
+        Assert.Equal({"2,4,6"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntInqLst: each selected point is listed with number, northing, easting, elevation and description.
+    <Fact>
+    Public Sub ListPoints()
+        Dim Doc As Document = TestHost.NewDrawing("All")
+        AddCogos(Doc, {10, 20, 30, "TREE"})
+        PntCmdUtils.List()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("20", Out) : Assert.Contains("TREE", Out)
+        Assert.Matches("1\s+20\.?0*\s+10\.?0*\s+30\.?0*\s+TREE", Out)
+    End Sub
+
+    ' PntSetNxt: the next point number set to 50 is the number the next new point takes.
+    <Fact>
+    Public Sub SetNextNumber()
+        Dim Doc As Document = TestHost.NewDrawing("50", "0,0,1", "0,10,11", "5", "")
+        PntCmdUtils.SetNext()
+        PntCmdUtils.OnLine()
+        Assert.Equal({50UI}, Cogos(Doc).Select(Function(P) P.PointNumber).ToArray())
+    End Sub
+
+    ' PntDrwWrp: the Graham hull of a square's corners and its centre is a closed 3D polyline through the four corners.
+    <Fact>
+    Public Sub DrawConvexHull()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Graham")
+        AddCogos(Doc, {0, 0, 0, ""}, {4, 0, 0, ""}, {4, 4, 0, ""}, {0, 4, 0, ""}, {2, 2, 0, ""})
+        PntCmdUtils.Shrink()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            Dim Pl As Polyline3d = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of Polyline3d).Single()
+            Assert.True(Pl.Closed)
+            Dim Vts As New List(Of String)
+            For Each Vid As ObjectId In Pl
+                Dim V As PolylineVertex3d = CType(T.GetObject(Vid, OpenMode.ForRead), PolylineVertex3d)
+                Vts.Add(String.Format("{0:0},{1:0}", V.Position.X, V.Position.Y))
+            Next
+            Assert.Equal({"0,0", "0,4", "4,0", "4,4"}, Vts.OrderBy(Function(V) V).ToArray())
+        End Using
+    End Sub
+
+    Private Shared Function Ctl(Of T As System.Windows.Forms.Control)(ByVal Frm As System.Windows.Forms.Form, ByVal Name As String) As T
+        Return CType(Frm.Controls.Find(Name, True).Single(), T)
+    End Function
+
+    ' PntEdtElv: Absolute sets every selected point to elevation 42.5.
+    <Fact>
+    Public Sub SetAbsoluteElevation()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Absolute", "42.5")
+        AddCogos(Doc, {0, 0, 1, "A"}, {5, 5, 9, "B"})
+        PntCmdUtils.Elevation()
+        Assert.Equal({"0,0,42.5", "5,5,42.5"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntInqSta: with points 1, 2 and 5 used, 3-4 and 6 up are echoed as free.
+    <Fact>
+    Public Sub EchoUsedAndFreeNumbers()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {0, 0, 0, ""}, {1, 0, 0, ""}, {2, 0, 0, ""})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivilApplication.ActiveDocument.CogoPoints.SetPointNumber(Ids(2), 5UI)
+            T.Commit()
+        End Using
+        PntCmdUtils.Status()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("DS> Used: 1-2,5", Out)
+        Assert.Contains("DS> Free: 3-4,6-2147483647", Out)
+    End Sub
+
+    ' PntFilExp: the dialog writes the points of group "_All Points" to an .auf file, one "number,northing,easting,elevation,description" line each.
+    <Fact>
+    Public Sub ExportPointFile()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31, "POLE"})
+        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts2-export.auf")
+        If IO.File.Exists(OutFil) Then IO.File.Delete(OutFil)
+        FormDriver.Drive(New PntFileExport(), Sub(F)
+                                                  Ctl(Of System.Windows.Forms.ComboBox)(F, "GrpLst").Text = "_All Points"
+                                                  Ctl(Of System.Windows.Forms.TextBox)(F, "OutFil").Text = OutFil
+                                                  Ctl(Of System.Windows.Forms.Button)(F, "Accept").PerformClick()
+                                              End Sub)
+        Assert.Equal({"1,20,10,30,TREE", "2,21,11,31,POLE"}, IO.File.ReadAllLines(OutFil))
+    End Sub
+
+    ' PntFilImp: an .auf file read through the dialog becomes COGO points in the drawing.
+    <Fact>
+    Public Sub ImportPointFile()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim InpFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts2-import.auf")
+        IO.File.WriteAllLines(InpFil, {"7,100,200,10,MH", "8,110,210,11,CB"})
+        FormDriver.Drive(New PntFileImport(), Sub(F)
+                                                  Ctl(Of System.Windows.Forms.TextBox)(F, "InpFil").Text = InpFil
+                                                  Ctl(Of System.Windows.Forms.Button)(F, "Accept").PerformClick()
+                                              End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"200,100,10", "210,110,11"}, XY(Pts))
+        Assert.Equal({"MH", "CB"}, Pts.Select(Function(P) P.RawDescription).ToArray())
     End Sub
 
 End Class
