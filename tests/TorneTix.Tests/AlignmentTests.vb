@@ -327,4 +327,71 @@ Public Class AlignmentTests
         Assert.Equal(178.54, AliLst(0).Length, 2)
     End Sub
 
+    ' AliPntUdp and the SO1 update: the points are linked to the alignment and get their station and offset as UDPs of
+    ' "C3DTools.Alignment"; moved later, the update of linked points rewrites them.
+    <Fact>
+    Public Sub AliPntUdpLinksPointsAndSO1UpdatesThem()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim PntOid As ObjectId = NewPoint(30, 2)
+        HostIO.Feed({AliOid.Handle.ToString(), "Yes", "Yes", "Drawing", PntOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.PointStaOfs()
+        Dim ExtDic As Dictionary(Of String, String)
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForRead)
+            Assert.Equal("DSCT_UPDATE", CStr(PntObj.XData.AsArray()(0).Value))
+            Assert.Equal("SO1", CStr(PntObj.XData.AsArray()(1).Value))
+            ExtDic = TorneTix.Points.Extended(PntObj)
+        End Using
+        Assert.Equal(30.0, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 6)
+        Assert.Equal(-2.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
+        Assert.Contains("30", ExtDic("C3DTools.Alignment|Station"))
+
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForWrite)
+            PntObj.Easting = 80 : PntObj.Northing = -6
+            Tr.Commit()
+        End Using
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            TorneTix.AppCommand.ObjectUpdate(New List(Of ObjectId) From {PntOid})
+            Tr.Commit()
+        End Using
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            ExtDic = TorneTix.Points.Extended(Tr.GetObject(PntOid, OpenMode.ForRead))
+        End Using
+        Assert.Equal(80.0, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 6)
+        Assert.Equal(6.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
+    End Sub
+
+    ' SO3: the same point sent in 3D mode.
+    <Fact>
+    Public Sub SO3SendsThePointAtStationAndOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "100", "-5"})
+        TorneTix.AliCmdUtils.StaOffTrans(3)
+        CommandRunner.RunPending()
+        Assert.Contains("Command: 100,5", TestHost.Output.ToString())
+    End Sub
+
+    ' SecSmpExt: Absolute puts both ends of every sample line at that distance from its middle vertex.
+    <Fact>
+    Public Sub SecSmpExtSetsSampleLineEnds()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            GrpOid = SampleLineGroup.Create("SLG", AliOid)
+            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 12), New Point2d(20, 0), New Point2d(20, -8)}))
+            Tr.Commit()
+        End Using
+        HostIO.Feed({AliOid.Handle.ToString(), "Absolute", "30"})
+        TorneTix.SecCmdUtils.SampleExtend()
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpObj As SampleLineGroup = Tr.GetObject(GrpOid, OpenMode.ForRead)
+            Dim SmpObj As SampleLine = Tr.GetObject(GrpObj.GetSampleLineIds()(0), OpenMode.ForRead)
+            Assert.Equal("A", SmpObj.Name)
+            Assert.Equal(3, SmpObj.Vertices.Count)
+            Assert.Equal(30.0, SmpObj.Vertices(0).Location.Y, 6)
+            Assert.Equal(-30.0, SmpObj.Vertices(2).Location.Y, 6)
+        End Using
+    End Sub
+
 End Class
