@@ -122,7 +122,7 @@ Public Module PrjCmdUtils
             'the classification and the three UDPs of this system
             Dim ClsNam As String = "C3DTools.AltCoord"
             Dim ClsCol As UDPClassificationCollection = UDPClassificationCollection.GetPointUDPClassifications(SupExtDatabase.ActDbs)
-            Dim ClsObj As UDPClassification = IIf(ClsCol.Contains(ClsNam), ClsCol.Item(ClsNam), Nothing)
+            Dim ClsObj As UDPClassification = If(ClsCol.Contains(ClsNam), ClsCol.Item(ClsNam), Nothing)
             If ClsObj Is Nothing Then ClsObj = ClsCol.Add(ClsNam)
             Dim IsPrj As Boolean = Project.IsProjected(AltSys)
             For Each UdpNam In {"Northing", "Easting", "Elevation"}
@@ -488,9 +488,14 @@ Public Module PrjCmdUtils
                     Dim TilNam As String = LevRes.Value.ToString + "/" + ColVal.ToString + "/" + RowVal.ToString
                     Dim TilSrv As String = WebService("SlpTil")
                     If GenStrings.IsValid(TilSrv) Then
-                        Using WebCli As New Net.WebClient
-                            WebCli.DownloadFile(TilSrv.TrimEnd("/"c) + "/" + TilNam + ".png", Path.Combine(TilFol, TilNam.Replace("/", "_") + ".png"))
-                        End Using
+                        Try
+                            Using WebCli As New Net.WebClient
+                                WebCli.DownloadFile(TilSrv.TrimEnd("/"c) + "/" + TilNam + ".png", Path.Combine(TilFol, TilNam.Replace("/", "_") + ".png"))
+                            End Using
+                        Catch ex As Net.WebException
+                            'a tile the server does not have is outlined all the same
+                            SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Tile not fetched: " + TilNam, True)
+                        End Try
                     End If
                     Dim TilPts As List(Of Point3d) = Project.FromLatLon(Project.TileExtents(RowVal, ColVal, LevRes.Value))
                     Dim AcPoly As New Polyline

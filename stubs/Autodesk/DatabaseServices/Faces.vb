@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.Runtime
 
 Namespace Autodesk.AutoCAD.DatabaseServices
 
+    <DxfName("POINT")>
     Public Class DBPoint
         Inherits Entity
         Public Property Position As Point3d
