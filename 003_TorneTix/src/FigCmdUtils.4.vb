@@ -150,7 +150,7 @@ Partial Module FigCmdUtils
                                         ' shown to two decimals. Figure elevation and difference
                                         ' are shown to three.
                                         Call EvaGrd.Rows.Add(srcDis.ToString("0.00"), SrcPt.Y.ToString("0.00"), SrcPt.X.ToString("0.00"), SrcPt.Z.ToString("0.000"),
-                                                            surEle.ToString("0.00"), Subtract(SrcPt.Z, surEle).ToString("0.000"))
+                                                            surEle.ToString("0.00"), GenDouble.Subtract(SrcPt.Z, surEle).ToString("0.000"))
 
                                     Next
 
