@@ -244,7 +244,7 @@ Partial Friend Module FigCmdUtils
                                         If FigNam.IsValid Then
                                             ' A name-only row heads the point rows of each figure
                                             ' in the report.
-                                            DatGrd.Rows.Add(FigNam, "", "", "", "", "", "", "", "", "", "")
+                                            DatGrd.Rows.Add(FigNam, "", "", "", "", "", "", "", "", "")
                                             Dim CurCur As Curve = CType(CurEnt, Curve)
                                             For Each Pnt As SurveyPoint In PntLst
                                                 ' This is a cheap bounding-box test that skips the

@@ -273,6 +273,252 @@ Public Class FiguresTests
         Assert.Contains("2.0", Out())
     End Sub
 
+
+    Friend Shared Sub AddCogo(ByVal X As Double, ByVal Y As Double, ByVal Z As Double, ByVal Desc As String)
+        Using T As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(X, Y, Z), Desc, False)
+            T.Commit()
+        End Using
+    End Sub
+
+    ' FFV: a 3D polyline followed from its first to its third vertex finds three points to hand to the running command.
+    <Fact>
+    Public Sub FollowFindsVertices()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 1, 10, 0, 2, 10, 10, 3, 20, 10, 4)
+        HostIOFeed(H(Oid), "0,0", "10,10")
+        FigCmdUtils.Follow()
+        Assert.Contains("Object (3) Total Points.", Out())
+    End Sub
+
+    ' FigGrdElv Elevations: a 3D polyline graded from 100 at its start to 110 at its end gets 105 at its midpoint vertex.
+    <Fact>
+    Public Sub GradeByElevations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 50, 0, 0, 100, 0, 0)
+        HostIOFeed(H(Oid), "Elevations", "", "", "100", "110")
+        FigCmdUtils.Grade()
+        Assert.Equal({100.0, 105.0, 110.0}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
+    End Sub
+
+    ' FigVtxIns Picked: a vertex is inserted at 5,0 after the first vertex.
+    <Fact>
+    Public Sub InsertPickedVertex()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0, 10, 10)
+        HostIOFeed(H(Oid), "Picked", "5,0", "0,0", "")
+        FigCmdUtils.Insert()
+        Assert.Equal({New Point2d(0, 0), New Point2d(5, 0), New Point2d(10, 0), New Point2d(10, 10)}, Verts(Doc, Oid))
+    End Sub
+
+    ' FigVtxLin: the collinear middle vertex of 0,0 → 5,0 → 10,0 → 10,10 is removed.
+    <Fact>
+    Public Sub LinearRemovesCollinear()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 5, 0, 10, 0, 10, 10)
+        HostIOFeed(H(Oid), "0.05")
+        FigCmdUtils.Linear()
+        Assert.Equal({New Point2d(0, 0), New Point2d(10, 0), New Point2d(10, 10)}, Verts(Doc, Oid))
+    End Sub
+
+    ' FigDrwOfs: a 3D polyline offset 5 horizontally and 1 down on the Normal side gives one new curve 5 away, 1 lower.
+    <Fact>
+    Public Sub OffsetsDrawn()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 100, 0, 10)
+        HostIOFeed(H(Oid), "5", "-1", "Normal")
+        FigCmdUtils.Offsets()
+        Dim News = AllOf(Of Curve)(Doc).Where(Function(C) C.ObjectId <> Oid).ToList()
+        Assert.Single(News)
+        Assert.Equal(5.0, Math.Abs(Math.Round(News(0).StartPoint.Y, 6)))
+        Assert.Equal(9.0, Math.Round(News(0).StartPoint.Z, 6))
+    End Sub
+
+    ' FigChgOrg: a closed square re-origined at 10,10 starts there.
+    <Fact>
+    Public Sub OriginMoved()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        HostIOFeed(H(Oid) & " 5,0", "10,10")
+        FigCmdUtils.Origin()
+        Assert.Equal(New Point2d(10, 10), Verts(Doc, Oid)(0))
+        Assert.Equal(4, Verts(Doc, Oid).Length)
+    End Sub
+
+    ' FigDatOut List: the vertex rows (station, northing, easting, elevation) of a 3D polyline are listed; its vertices are read 1e-8 of a parameter inside the ends, its station is the 3D length (50.0056).
+    <Fact>
+    Public Sub OutputListsVertices()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 7.5, 30, 40, 8.25)
+        HostIOFeed(H(Oid), "List")
+        FigCmdUtils.Output()
+        Assert.Contains("Northing", Out())
+        Assert.Contains("8.24999", Out())
+        Assert.Contains("50.0056", Out())
+    End Sub
+
+    ' FigPntRep: of two points 3 and 30 off a figure, the one between 1 and 5 is reported and joined to the figure by a line.
+    <Fact>
+    Public Sub PointReportNearFigure()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 100, 0, 100, 20)
+        AddCogo(50, 3, 0, "X")
+        AddCogo(50, 30, 0, "Y")
+        HostIOFeed(H(Oid), "All", "1", "5", "Yes")
+        FigCmdUtils.PointReport()
+        Dim Ln As Line = Assert.Single(AllOf(Of Line)(Doc))
+        Assert.Equal(New Point3d(50, 0, 0), R(Ln.EndPoint))
+    End Sub
+
+    ' FigRemArc: a polyline with a half-circle bulge loses its arc (no bulges left, more vertices).
+    <Fact>
+    Public Sub RemoveArcsToChords()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Pln As New Polyline()
+            Pln.AddVertexAt(0, New Point2d(0, 0), 1, 0, 0)
+            Pln.AddVertexAt(1, New Point2d(20, 0), 0, 0, 0)
+            Oid = Spc.AppendEntity(Pln) : T.AddNewlyCreatedDBObject(Pln, True) : T.Commit()
+        End Using
+        HostIOFeed(H(Oid), "0.1")
+        FigCmdUtils.RemoveArcs()
+        Dim Pl As Polyline = AllOf(Of Polyline)(Doc)(0)
+        Assert.True(Pl.NumberOfVertices > 4)
+        Assert.All(Enumerable.Range(0, Pl.NumberOfVertices), Sub(I) Assert.Equal(0.0, Pl.GetBulgeAt(I)))
+    End Sub
+
+    ' FigSclOpt Length: a 10 long polyline scaled from 0,0 to length 25 ends at 25,0.
+    <Fact>
+    Public Sub ScaleToLength()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        HostIOFeed(H(Oid) & " 5,0", "0,0", "Length", "25")
+        FigCmdUtils.Scale()
+        Assert.Equal(New Point2d(25, 0), Verts(Doc, Oid)(1))
+    End Sub
+
+    ' FigSetClk clockWise: a counterclockwise square comes back clockwise.
+    <Fact>
+    Public Sub SetClockwise()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        HostIOFeed(H(Oid), "clockWise")
+        FigCmdUtils.SetClkWise()
+        Dim V As Point2d() = Verts(Doc, Oid)
+        Dim Sum As Double = 0
+        For I As Integer = 0 To V.Length - 1
+            Dim J As Integer = (I + 1) Mod V.Length
+            Sum += V(I).X * V(J).Y - V(J).X * V(I).Y
+        Next
+        Assert.True(Sum < 0)
+    End Sub
+
+    ' FigSegAdj Elevation: the last segment 10,0,10 → 20,0,12 (grade 0.2) extended along its grade to elevation 14 ends at 30,0,14.
+    <Fact>
+    Public Sub SegmentEndElevation()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 10, 0, 10, 20, 0, 12)
+        HostIOFeed(H(Oid) & " 18,0", "Elevation", "14")
+        FigCmdUtils.Segment()
+        Assert.Equal(New Point3d(30, 0, 14), R(Verts3d(Doc, Oid).Last))
+    End Sub
+
+    ' FigSelCmd Length: of a 5 and a 50 long polyline, limits 10..100 keep only the long one.
+    <Fact>
+    Public Sub SelectByLength()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddPoly(Doc, False, 0, 0, 5, 0)
+        Dim Lng As ObjectId = AddPoly(Doc, False, 0, 10, 50, 10)
+        HostIOFeed("ALL", "Length", "10", "100")
+        FigCmdUtils.SelectBy()
+        Assert.Equal({Lng}, Doc.Editor.SelectImplied().Value.GetObjectIds())
+    End Sub
+
+    ' FigSnpPts: a vertex 0.05 from a COGO point snaps onto it with tolerance 0.1.
+    <Fact>
+    Public Sub SnapToPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 10.05, 0, 0)
+        AddCogo(10, 0, 12, "P")
+        HostIOFeed(H(Oid), "0.1", "No")
+        FigCmdUtils.Snap()
+        Assert.Equal(New Point3d(10, 0, 12), Verts3d(Doc, Oid).Last)
+    End Sub
+
+    ' FigExtInf Report: the longest segment of a 3-4-5 polyline is reported.
+    <Fact>
+    Public Sub StatisticsReport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 3, 0, 3, 4, 10, 4)
+        HostIOFeed(H(Oid), "Report", "List")
+        FigCmdUtils.Statistics()
+        Assert.Contains("7", Out())
+    End Sub
+
+    ' FigSegStr: the vertices between 0,0 and 20,0 are put on the straight line between them.
+    <Fact>
+    Public Sub StraightenBetween()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 3, 20, 0, 20, 10)
+        HostIOFeed(H(Oid), "0,0", "20,0")
+        FigCmdUtils.Straighten()
+        Assert.Equal(0.0, Math.Round(Verts(Doc, Oid)(1).Y, 6))
+    End Sub
+
+    ' FigDrwTrv: from 0,0, North 100, East 50: a figure 0,0 → 0,100 → 50,100.
+    <Fact>
+    Public Sub TraverseDraws()
+        Dim Doc As Document = TestHost.NewDrawing()
+        HostIOFeed("0,0", "North", "100", "East", "50", "")
+        FigCmdUtils.Traverse()
+        Dim C As Curve = AllOf(Of Curve)(Doc).Single()
+        Assert.Equal(New Point3d(50, 100, 0), R(C.EndPoint))
+    End Sub
+
+    ' FigVtxEdt: the vertex at 10,0 moved to 12,1 with elevation 7.
+    <Fact>
+    Public Sub VertexEditMovesVertex()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 10, 0, 0, 20, 0, 0)
+        HostIOFeed(H(Oid) & " 10,0", "10,0", "12,1", "7", "")
+        FigCmdUtils.VertexEdit()
+        Assert.Equal(New Point3d(12, 1, 7), Verts3d(Doc, Oid)(1))
+    End Sub
+
+    ' FigDrwMir: a polyline mirrored about the Y axis, source kept: a copy at -10,0.
+    <Fact>
+    Public Sub MirrorCopy()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        HostIOFeed(H(Oid), "0,0", "0,10", "No")
+        FigCmdUtils.Mirror()
+        Dim Cs As List(Of Polyline) = AllOf(Of Polyline)(Doc)
+        Assert.Equal(2, Cs.Count)
+        Assert.Contains(Cs, Function(P) R(P.EndPoint) = New Point3d(-10, 0, 0))
+    End Sub
+
+    ' FigMrkOpt Ends: the two ends of a polyline are marked.
+    <Fact>
+    Public Sub MarkEnds()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0, 20, 5)
+        HostIOFeed(H(Oid), "Ends")
+        FigCmdUtils.Mark()
+        Assert.Contains("2", Out())
+    End Sub
+
+    ' FigVtxWed: vertices closer than 1 to the last kept one are weeded.
+    <Fact>
+    Public Sub WeedClose()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 0.5, 0, 10, 0, 10.2, 0.1, 20, 0)
+        HostIOFeed(H(Oid), "1")
+        FigCmdUtils.Weed()
+        Assert.Equal(3, Verts(Doc, Oid).Length)
+    End Sub
+
     Friend Shared Sub HostIOFeed(ParamArray Lines As String())
         Autodesk.StandIn.HostIO.Feed(Lines)
     End Sub
