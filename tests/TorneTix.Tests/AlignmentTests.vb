@@ -394,4 +394,34 @@ Public Class AlignmentTests
         End Using
     End Sub
 
+    ' AliBlkPlc: a block from the table goes in at its station and offset, with its scale, rotation and layer, tagged
+    ' with the alignment; placing again with "delete earlier" on replaces it.
+    <Fact>
+    Public Sub AliBlkPlcInsertsBlocksAlongTheAlignment()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForWrite)
+            Dim BlkDef As New BlockTableRecord() With {.Name = "MK"}
+            Bt.Add(BlkDef)
+            Tr.AddNewlyCreatedDBObject(BlkDef, True)
+            Tr.Commit()
+        End Using
+        For Run As Integer = 1 To 2
+            FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                        Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "WrkGrd")
+                                        Grd.Rows.Add("MK", "50", "10", "2", "30", "SIGNS", "")
+                                        CType(Ctl(Of WF.ToolStrip)(F, "RanBar").Items("DelOld"), WF.ToolStripButton).Checked = True
+                                        Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                    End Sub)
+            Application.ShowModalDialog(New TorneTix.AliBlkPlace())
+        Next
+        Dim BlkLst As List(Of BlockReference) = AllOf(Of BlockReference)()
+        Assert.Single(BlkLst)
+        Assert.Equal(New Point3d(50, -10, 0), BlkLst(0).Position)
+        Assert.Equal(2.0, BlkLst(0).ScaleFactors.X, 6)
+        Assert.Equal(Math.PI / 6, BlkLst(0).Rotation, 6)
+        Assert.Equal("SIGNS", BlkLst(0).Layer)
+    End Sub
+
 End Class
