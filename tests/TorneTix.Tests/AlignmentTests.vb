@@ -424,4 +424,30 @@ Public Class AlignmentTests
         Assert.Equal("SIGNS", BlkLst(0).Layer)
     End Sub
 
+    Private Shared Function Labels() As List(Of StationOffsetLabel)
+        Return AllOf(Of StationOffsetLabel)()
+    End Function
+
+    ' AliLabOfs: a station/offset label at each picked point on the alignment (Block mode), in a loop that Enter ends.
+    <Fact>
+    Public Sub AliLabOfsLabelsPickedPoints()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "20,5", "1", "1", "70,-3", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Dim LabLst As List(Of StationOffsetLabel) = Labels()
+        Assert.Equal(2, LabLst.Count)
+        Assert.All(LabLst, Sub(L) Assert.Equal(AliOid, L.FeatureId))
+        Assert.Contains(LabLst, Function(L) L.Location = New Point2d(20, 5))
+        Assert.Contains(LabLst, Function(L) L.Location = New Point2d(70, -3))
+    End Sub
+
+    ' AliLabOfs, Vertices: one label at each vertex of the alignment.
+    <Fact>
+    Public Sub AliLabOfsLabelsTheVertices()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "Vertices", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Assert.Equal(3, Labels().Count)
+    End Sub
+
 End Class
