@@ -450,4 +450,16 @@ Public Class AlignmentTests
         Assert.Equal(3, Labels().Count)
     End Sub
 
+    ' AliLabMov, Offset: the selected labels move to the offset typed at their station.
+    <Fact>
+    Public Sub AliLabMovMovesLabelsToAnOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "30,4", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Dim LabOid As ObjectId = Labels()(0).ObjectId
+        HostIO.Feed({AliOid.Handle.ToString(), LabOid.Handle.ToString(), "Offset", "12"})
+        TorneTix.AliCmdUtils.LabelMove()
+        Assert.Equal(New Point3d(30, -12, 0), Labels()(0).LabelLocation)
+    End Sub
+
 End Class
