@@ -462,4 +462,39 @@ Public Class AlignmentTests
         Assert.Equal(New Point3d(30, -12, 0), Labels()(0).LabelLocation)
     End Sub
 
+    Private Shared Function Tsi(Of T As WF.ToolStripItem)(ByVal Frm As WF.Control, ByVal Bar As String, ByVal Name As String) As T
+        Return CType(Ctl(Of WF.ToolStrip)(Frm, Bar).Items(Name), T)
+    End Function
+
+    ' AliSmpFig: at each station of the grid, the offset and elevation where each figure of the alignment's site
+    ' crosses the perpendicular (elevation from the figure itself).
+    <Fact>
+    Public Sub AliSmpFigSamplesFiguresAtStations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim CivDoc As CivilDocument = CivilApplication.ActiveDocument
+            Dim SitOid As ObjectId = Autodesk.Civil.DatabaseServices.Site.Create(CivDoc, "S1")
+            Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(CivDoc, "Main", "S1", "0", "Standard", "Standard")
+            Dim AliObj As Alignment = Tr.GetObject(AliOid, OpenMode.ForWrite)
+            AliObj.Entities.AddFixedLine(New Point3d(0, 0, 0), New Point3d(100, 0, 0))
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 10, 5), New Point3d(100, 10, 7)}), False)
+            Dim PlyOid As ObjectId = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            FeatureLine.Create("EP", PlyOid, SitOid)
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Tsi(Of WF.ToolStripTextBox)(F, "BotBar", "SrcDis").Text = "50"
+                                    Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "StaGrd")
+                                    Grd.Rows.Add("50")
+                                    Tsi(Of WF.ToolStripButton)(F, "StaBar", "StaPrc").PerformClick()
+                                    Assert.Equal("10.000", CStr(Grd("_EP_Ofs", 0).Value))
+                                    Assert.Equal("6.000", CStr(Grd("_EP_Elv", 0).Value))
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliSample())
+    End Sub
+
 End Class
