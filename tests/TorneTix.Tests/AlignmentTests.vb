@@ -497,4 +497,25 @@ Public Class AlignmentTests
         Application.ShowModalDialog(New TorneTix.AliSample())
     End Sub
 
+    ' AliJoiMul: the other alignment's segments move onto the primary one, and the other is erased.
+    <Fact>
+    Public Sub AliJoiMulJoinsAlignments()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim ExtOid As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            ExtOid = Autodesk.Civil.DatabaseServices.Alignment.Create(CivilApplication.ActiveDocument, "Ext", "", "0", "Standard", "Standard")
+            Dim ExtObj As Alignment = Tr.GetObject(ExtOid, OpenMode.ForWrite)
+            ExtObj.Entities.AddFixedLine(New Point3d(150, 50, 0), New Point3d(150, 150, 0))
+            Tr.Commit()
+        End Using
+        HostIO.Feed({AliOid.Handle.ToString(), ExtOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.JoinMulti()
+        Assert.Contains("1 Segments, 0 Labels, 0 Points Moved To Primary", TestHost.Output.ToString())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("Main", AliLst(0).Name)
+        Assert.Equal(3, AliLst(0).Entities.Count)
+        Assert.Equal(278.54, AliLst(0).Length, 2)
+    End Sub
+
 End Class
