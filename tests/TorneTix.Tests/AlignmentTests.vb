@@ -518,4 +518,62 @@ Public Class AlignmentTests
         Assert.Equal(278.54, AliLst(0).Length, 2)
     End Sub
 
+    Private Shared Function ToolItem(Of T As WF.ToolStripItem)(ByVal Frm As WF.Control, ByVal Name As String) As T
+        For Each Bar As WF.ToolStrip In AllControls(Frm).OfType(Of WF.ToolStrip)()
+            If Bar.Items.ContainsKey(Name) Then Return CType(Bar.Items(Name), T)
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function AllControls(ByVal Frm As WF.Control) As List(Of WF.Control)
+        Dim RetLst As New List(Of WF.Control)
+        For Each Sub1 As WF.Control In Frm.Controls
+            RetLst.Add(Sub1)
+            RetLst.AddRange(AllControls(Sub1))
+        Next
+        Return RetLst
+    End Function
+
+    ' ProStaElv: from a picked 3D figure, an alignment along it, a design profile of its distances and elevations, and a
+    ' profile view at the point given.
+    <Fact>
+    Public Sub ProStaElvBuildsAlignmentProfileAndView()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim PlyOid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 10), New Point3d(60, 0, 11), New Point3d(100, 0, 13)}), False)
+            PlyOid = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            Tr.Commit()
+        End Using
+        HostIO.Feed({PlyOid.Handle.ToString(), "500,0"})
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
+                                    Assert.Equal(4, Ctl(Of WF.DataGridView)(F, "ProGrd").RowCount)
+                                    Ctl(Of WF.TextBox)(F, "AliNam").Text = "CL"
+                                    Ctl(Of WF.TextBox)(F, "ProNam").Text = "FG"
+                                    For Each StyNam As String In {"AliSty", "AliSet", "ProSty", "ProSet", "VueSty", "VueSet"}
+                                        Ctl(Of WF.ComboBox)(F, StyNam).Text = "Standard"
+                                    Next
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.ProStaElevData())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("CL", AliLst(0).Name)
+        Assert.Equal(100.0, AliLst(0).Length, 4)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim PrfOid As ObjectId = AliLst(0).GetProfileIds()(0)
+            Dim PrfObj As Profile = Tr.GetObject(PrfOid, OpenMode.ForRead)
+            Assert.Equal("FG", PrfObj.Name)
+            Assert.Equal({10.0, 11.0, 13.0}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Elevation, 3)).ToArray)
+            ' the stations are the distances along the 3D figure
+            Assert.Equal({0.0, Math.Round(Math.Sqrt(3601), 3), Math.Round(Math.Sqrt(3601) + Math.Sqrt(1604), 3)}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Station, 3)).ToArray)
+            Assert.Equal(1, AliLst(0).GetProfileViewIds().Count)
+        End Using
+    End Sub
+
 End Class
