@@ -576,4 +576,40 @@ Public Class AlignmentTests
         End Using
     End Sub
 
+    ' SecAutLbl: a section polyline tagged with the alignment is listed with its station with their surface, offset range
+    ' and elevation range.
+    <Fact>
+    Public Sub SecAutLblListsTheAlignmentsSections()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Rat As RegAppTable = Tr.GetObject(Db.RegAppTableId, OpenMode.ForWrite)
+            Dim Rar As New RegAppTableRecord() With {.Name = "DSMW_SECSRC"}
+            Rat.Add(Rar)
+            Tr.AddNewlyCreatedDBObject(Rar, True)
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            For Each StaVal As Double In {20}
+                Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(StaVal, 10, 101), New Point3d(StaVal, 0, 100), New Point3d(StaVal, -12, 99)}), False)
+                Ms.AppendEntity(Ply)
+                Tr.AddNewlyCreatedDBObject(Ply, True)
+                Ply.XData = New ResultBuffer(New TypedValue(1001, "DSMW_SECSRC"), New TypedValue(1000, "SEC"), New TypedValue(1005, AliOid.Handle),
+                                             New TypedValue(1000, "EG"), New TypedValue(1000, "0+" & StaVal.ToString("00.00")))
+            Next
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "SecGrd")
+                                    Assert.Equal(1, Grd.RowCount)
+                                    Assert.Equal(20.0, CDbl(Grd(1, 0).Value))
+                                    Assert.Equal("EG", CStr(Grd(2, 0).Value))
+                                    Assert.Equal(-10.0, CDbl(Grd(3, 0).Value), 6)
+                                    Assert.Equal(12.0, CDbl(Grd(4, 0).Value), 6)
+                                    Assert.Equal(99.0, CDbl(Grd(5, 0).Value), 6)
+                                    Assert.Equal(101.0, CDbl(Grd(6, 0).Value), 6)
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.SecAutoLabel())
+    End Sub
+
 End Class
