@@ -113,6 +113,8 @@ Public Class AlignmentTests
         NewAlignment()
         FormDriver.OnNextDialog(Sub(F As WF.Form)
                                     Ctl(Of WF.TextBox)(F, "LayNam").Text = "ALI-LAB"
+                                    Ctl(Of WF.TextBox)(F, "TxtHgt").Text = "2.5"
+                                    Ctl(Of WF.TextBox)(F, "TxtOfs").Text = "1.0"
                                     Ctl(Of WF.Button)(F, "LabAdd").PerformClick()
                                 End Sub)
         Application.ShowModalDialog(New TorneTix.AliLabEdges())
@@ -610,6 +612,59 @@ Public Class AlignmentTests
                                     Ctl(Of WF.Button)(F, "Accept").PerformClick()
                                 End Sub)
         Application.ShowModalDialog(New TorneTix.SecAutoLabel())
+    End Sub
+
+    ' Rules these jobs rest on: stations are read along the alignment and a point beyond its ends has none; the dialogs
+    ' refuse what they cannot place (a station off the alignment, a value that is no number, a missing lidar file, a text
+    ' height of zero) and add nothing; the licence keeps the area's commands from running from the host.
+    <Fact>
+    Public Sub RulesAndErrorPaths()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim StaVal As Double, OfsVal As Double, NorVal As Double, EasVal As Double
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Assert.True(TorneTix.Alignments.StationOffset(AliOid, 7, 40, StaVal, OfsVal))
+            Assert.Equal(40.0, StaVal, 6)
+            Assert.Equal(-7.0, OfsVal, 6)
+            Assert.False(TorneTix.Alignments.StationOffset(AliOid, 0, -30, StaVal, OfsVal))
+            Assert.Equal(0.0, StaVal)
+            Assert.True(TorneTix.Alignments.PointLocation(AliOid, 100 + 25 * Math.PI, 0, NorVal, EasVal))
+            Assert.Equal(150.0, EasVal, 6)
+            Assert.Equal(50.0, NorVal, 6)
+            Assert.False(TorneTix.Alignments.PointLocation(AliOid, 500, 0, NorVal, EasVal))
+            Assert.Equal({"<None> | Main"}, TorneTix.Alignments.GetList().ToArray)
+        End Using
+
+        For Each BadSta As String In {"500", "abc"}
+            FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                        Ctl(Of WF.TextBox)(F, "StaVal").Text = BadSta
+                                        Ctl(Of WF.Button)(F, "PntAdd").PerformClick()
+                                    End Sub)
+            Application.ShowModalDialog(New TorneTix.AliPntAdd())
+        Next
+        Assert.Empty(AllOf(Of CogoPoint)())
+
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "TxtHgt").Text = "0"
+                                    Ctl(Of WF.Button)(F, "LabAdd").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliLabEdges())
+        Assert.Empty(AllOf(Of DBText)())
+
+        NewSampleLines(AliOid)
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "FilNam").Text = TempName(".las")
+                                    Ctl(Of WF.Button)(F, "SmpPrc").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.SecSampleLidar())
+        Assert.Empty(AllOf(Of Polyline3d)())
+        Assert.Contains("Lidar file not readable", TestHost.Output.ToString())
+
+        For Each CmdNam As String In {"AliPntAdd", "AliDetRep", "SecSmpRen", "SecVueSel"}
+            TestHost.Output.GetStringBuilder().Clear()
+            CommandRunner.Execute(CmdNam)
+            Assert.Contains("not licensed", TestHost.Output.ToString())
+        Next
+        Assert.Empty(AllOf(Of CogoPoint)())
     End Sub
 
 End Class
