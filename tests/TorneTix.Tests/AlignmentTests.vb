@@ -155,8 +155,8 @@ Public Class AlignmentTests
     Private Shared Function NewSampleLines(ByVal AliOid As ObjectId) As ObjectId
         Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
             Dim GrpOid As ObjectId = SampleLineGroup.Create("SLG", AliOid)
-            SampleLine.Create("B", GrpOid, New Point2dCollection({New Point2d(60, 20), New Point2d(60, -20)}))
-            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 20), New Point2d(20, -20)}))
+            SampleLine.Create("B", GrpOid, New Point2dCollection({New Point2d(60, 20), New Point2d(60, 0), New Point2d(60, -20)}))
+            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 20), New Point2d(20, 0), New Point2d(20, -20)}))
             Tr.Commit()
             Return GrpOid
         End Using
@@ -665,6 +665,31 @@ Public Class AlignmentTests
             Assert.Contains("not licensed", TestHost.Output.ToString())
         Next
         Assert.Empty(AllOf(Of CogoPoint)())
+    End Sub
+
+    ' SecSmpExp: COGO points at the offsets typed on each sample line, at the surface's elevation there.
+    <Fact>
+    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheSurface()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim SurOid As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(Db, "EG")
+            Dim SurObj As Autodesk.Civil.DatabaseServices.TinSurface = Tr.GetObject(SurOid, OpenMode.ForWrite)
+            ' a plane rising 0.1 a unit east and 0.2 a unit north
+            Dim Pts As New Point3dCollection
+            For Each XY As Point2d In {New Point2d(-50, -50), New Point2d(200, -50), New Point2d(200, 200), New Point2d(-50, 200), New Point2d(75, 75)}
+                Pts.Add(New Point3d(XY.X, XY.Y, 100 + 0.1 * XY.X + 0.2 * XY.Y))
+            Next
+            SurObj.AddVertices(Pts)
+            Tr.Commit()
+        End Using
+        NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "-10,10", "Yes", "List"})
+        TorneTix.SecCmdUtils.SampleExport()
+        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)()
+        Assert.Equal(4, PntLst.Count)
+        Assert.All(PntLst, Sub(P) Assert.Equal(100 + 0.1 * P.Easting + 0.2 * P.Northing, P.Elevation, 6))
+        Assert.Equal({"20,-10", "20,10", "60,-10", "60,10"}, PntLst.Select(Function(P) P.Easting.ToString("0") & "," & P.Northing.ToString("0")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
     End Sub
 
 End Class
