@@ -413,7 +413,7 @@ Public Class AlignmentTests
             FormDriver.OnNextDialog(Sub(F As WF.Form)
                                         Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "WrkGrd")
                                         Grd.Rows.Add("MK", "50", "10", "2", "30", "SIGNS", "")
-                                        CType(Ctl(Of WF.ToolStrip)(F, "RanBar").Items("DelOld"), WF.ToolStripButton).Checked = True
+                                        ToolItem(Of WF.ToolStripButton)(F, "DelOld").Checked = True
                                         Ctl(Of WF.Button)(F, "Accept").PerformClick()
                                     End Sub)
             Application.ShowModalDialog(New TorneTix.AliBlkPlace())
@@ -464,10 +464,6 @@ Public Class AlignmentTests
         Assert.Equal(New Point3d(30, -12, 0), Labels()(0).LabelLocation)
     End Sub
 
-    Private Shared Function Tsi(Of T As WF.ToolStripItem)(ByVal Frm As WF.Control, ByVal Bar As String, ByVal Name As String) As T
-        Return CType(Ctl(Of WF.ToolStrip)(Frm, Bar).Items(Name), T)
-    End Function
-
     ' AliSmpFig: at each station of the grid, the offset and elevation where each figure of the alignment's site
     ' crosses the perpendicular (elevation from the figure itself).
     <Fact>
@@ -489,10 +485,10 @@ Public Class AlignmentTests
             Tr.Commit()
         End Using
         FormDriver.OnNextDialog(Sub(F As WF.Form)
-                                    Tsi(Of WF.ToolStripTextBox)(F, "BotBar", "SrcDis").Text = "50"
+                                    ToolItem(Of WF.ToolStripTextBox)(F, "SrcDis").Text = "50"
                                     Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "StaGrd")
                                     Grd.Rows.Add("50")
-                                    Tsi(Of WF.ToolStripButton)(F, "StaBar", "StaPrc").PerformClick()
+                                    ToolItem(Of WF.ToolStripButton)(F, "StaPrc").PerformClick()
                                     Assert.Equal("10.000", CStr(Grd("_EP_Ofs", 0).Value))
                                     Assert.Equal("6.000", CStr(Grd("_EP_Elv", 0).Value))
                                 End Sub)
