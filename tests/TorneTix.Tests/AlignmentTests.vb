@@ -374,7 +374,7 @@ Public Class AlignmentTests
         Assert.Contains("Command: 100,5", TestHost.Output.ToString())
     End Sub
 
-    ' SecSmpExt: Absolute puts both ends of every sample line at that distance from its middle vertex.
+    ' SecSmpExt: Absolute puts both ends of every sample line at that distance from its middle vertex; Increment adds to it.
     <Fact>
     Public Sub SecSmpExtSetsSampleLineEnds()
         Dim AliOid As ObjectId = NewAlignment()
@@ -393,6 +393,15 @@ Public Class AlignmentTests
             Assert.Equal(3, SmpObj.Vertices.Count)
             Assert.Equal(30.0, SmpObj.Vertices(0).Location.Y, 6)
             Assert.Equal(-30.0, SmpObj.Vertices(2).Location.Y, 6)
+        End Using
+        ' Increment lengthens both sides by the value typed.
+        HostIO.Feed({AliOid.Handle.ToString(), "Increment", "5"})
+        TorneTix.SecCmdUtils.SampleExtend()
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpObj As SampleLineGroup = Tr.GetObject(GrpOid, OpenMode.ForRead)
+            Dim SmpObj As SampleLine = Tr.GetObject(GrpObj.GetSampleLineIds()(0), OpenMode.ForRead)
+            Assert.Equal(35.0, SmpObj.Vertices(0).Location.Y, 6)
+            Assert.Equal(-35.0, SmpObj.Vertices(2).Location.Y, 6)
         End Using
     End Sub
 
@@ -686,6 +695,16 @@ Public Class AlignmentTests
         Assert.Equal(4, PntLst.Count)
         Assert.All(PntLst, Sub(P) Assert.Equal(100 + 0.1 * P.Easting + 0.2 * P.Northing, P.Elevation, 6))
         Assert.Equal({"20,-10", "20,10", "60,-10", "60,10"}, PntLst.Select(Function(P) P.Easting.ToString("0") & "," & P.Northing.ToString("0")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
+    End Sub
+
+    ' SecSmpRen, Retain: the names are kept between the prefix and suffix.
+    <Fact>
+    Public Sub SecSmpRenRetainsNamesWithPrefixAndSuffix()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId = NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "Retain", "P-", "-S"})
+        TorneTix.SecCmdUtils.SampleRename()
+        Assert.Equal({"20:P-A-S", "60:P-B-S"}, SampleNames(GrpOid).ToArray)
     End Sub
 
 End Class
