@@ -10,7 +10,7 @@ Namespace Autodesk.StandIn
     ''' A dialog with no handler queued is closed at once with Cancel. Message boxes (MsgBox, MessageBox.Show) are answered by
     ''' a WinForms timer with the next answer queued by AnswerNextMessageBox, else with their first button; each is echoed.
     ''' </summary>
-    Public NotInheritable Class FormDriver
+    Partial Public NotInheritable Class FormDriver
 
         Private Shared ReadOnly Scripts As New Queue(Of Action(Of Form))
         Private Shared ReadOnly Answers As New Queue(Of DialogResult)
@@ -90,6 +90,7 @@ Namespace Autodesk.StandIn
         End Function
 
         Private Shared Sub AnswerMessageBoxes(ByVal Sender As Object, ByVal E As EventArgs)
+            AnswerFileDialogs()
             For Each F As Form In Application.OpenForms.Cast(Of Form)().ToList()
                 If Not F.GetType().Name.Contains("MessageBox") OrElse Not F.Visible OrElse F.DialogResult <> DialogResult.None Then Continue For
                 Dim Answer As DialogResult = If(Answers.Count > 0, Answers.Dequeue(), FirstButton(F))
