@@ -192,10 +192,10 @@ Namespace Autodesk.Civil.DatabaseServices
 
     Public Class Station
         Public ReadOnly Property RawStation As Double
-        Public ReadOnly Property Location As Point3d
+        Public ReadOnly Property Location As Point2d
         Public ReadOnly Property StationType As StationTypes
         Friend Sub New(ByVal Raw As Double, ByVal Loc As Point3d, ByVal Kind As StationTypes)
-            RawStation = Raw : Location = Loc : StationType = Kind
+            RawStation = Raw : Location = New Point2d(Loc.X, Loc.Y) : StationType = Kind
         End Sub
     End Class
 
