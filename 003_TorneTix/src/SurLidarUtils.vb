@@ -2642,7 +2642,7 @@ Public Module SurLidarUtils
                                             Dim dblAzim As Double = SupExtMath.Azimuth(prsBase.Value, pntCur)
                                             Dim dblDist As Double = SupExtMath.Distance(prsBase.Value, pntCur, False)
                                             Dim dblUpdt As Double = dblAzim + prsRotat.Value
-                                            Dim pntUpdt As Point3d = SupExtMath.PntPolar(prsBase.Value, dblUpdt, dblDist, Double.MinValue)
+                                            Dim pntUpdt As Point3d = SupExtMath.PntPolar(prsBase.Value, dblUpdt, dblDist, pntCur.Z)
 
 
                                             lazOnly.SetPoint(pntUpdt.X, pntUpdt.Y, pntUpdt.Z)
