@@ -1,6 +1,6 @@
 '   Copies a lidar file into another through LidarReader and LidarWriter: every point with its class, intensity
-'   and colour. The target's kind follows its name; a compressed (.laz) target is refused by LASzip, and then
-'   nothing is written and False is returned.
+'   and colour. LidarWriter does not ask LASzip to compress, so a .laz target gets plain point records; a target
+'   LASzip can't write leaves False returned.
 
 Public Class LidarConverter
 

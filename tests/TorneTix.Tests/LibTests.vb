@@ -115,16 +115,17 @@ Public Class LibTests
     End Sub
 
     <Fact>
-    Public Sub CompressedLidarIsRefusedAndNothingIsWritten()
+    Public Sub LazNamedTargetGetsPlainRecordsAndMissingFileIsRefused()
         Dim LasNam As String = TempName(".las")
         Using LidWrt As New LidarWriter
             LidWrt.SetPoint(1, 2, 3) : LidWrt.AddPoint()
             Assert.True(LidWrt.SaveAs(LasNam))
             Dim LazNam As String = IO.Path.ChangeExtension(LasNam, ".laz")
-            Assert.False(LidWrt.SaveAs(LazNam))
-            Assert.False(IO.File.Exists(LazNam))
-            Assert.False(LidarConverter.ProcessFile(LasNam, LazNam))
-            Assert.False(IO.File.Exists(LazNam))
+            Assert.True(LidarConverter.ProcessFile(LasNam, LazNam))
+            Using LidRdr As New LidarReader
+                Assert.True(LidRdr.Open(LazNam))
+                Assert.Equal(1UI, LidRdr.PointCount)
+            End Using
         End Using
         Using LidRdr As New LidarReader
             Assert.False(LidRdr.Open(IO.Path.ChangeExtension(LasNam, ".missing")))
