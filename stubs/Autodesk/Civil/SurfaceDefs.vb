@@ -333,8 +333,8 @@ Namespace Autodesk.Civil.DatabaseServices
     Public Structure GridLocation
         Public ReadOnly Property RowIndex As Integer
         Public ReadOnly Property ColumnIndex As Integer
-        Public Sub New(ByVal RowIndex As Integer, ByVal ColumnIndex As Integer)
-            _RowIndex = RowIndex : _ColumnIndex = ColumnIndex
+        Public Sub New(ByVal ColumnIndex As Integer, ByVal RowIndex As Integer)
+            _ColumnIndex = ColumnIndex : _RowIndex = RowIndex
         End Sub
     End Structure
 
@@ -486,7 +486,7 @@ Namespace Autodesk.Civil.DatabaseServices
         End Sub
         Public ReadOnly Property GridLocation As GridLocation
             Get
-                Return New GridLocation(Row, Col)
+                Return New GridLocation(Col, Row)
             End Get
         End Property
         Public ReadOnly Property Location As Point3d
