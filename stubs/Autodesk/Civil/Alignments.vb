@@ -192,6 +192,7 @@ Namespace Autodesk.Civil.DatabaseServices
 
     Public Class Station
         Public ReadOnly Property RawStation As Double
+        ''' <summary>The station's plan location.</summary>
         Public ReadOnly Property Location As Point2d
         Public ReadOnly Property StationType As StationTypes
         Friend Sub New(ByVal Raw As Double, ByVal Loc As Point3d, ByVal Kind As StationTypes)
