@@ -1,0 +1,292 @@
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports TorneTix
+Imports CivDb = Autodesk.Civil.DatabaseServices
+
+' The Surfaces area: surface commands (SurCmdUtils), surface files (TIN/grid), lidar files and the lidar editor palette,
+' EPA SWMM input. Each test builds its input in the stand-in, feeds the lines a user would type and calls what the
+' command calls (behind the licence check).
+Public Class SurfaceTests
+
+    Private Shared Function TempName(ByVal Ext As String) As String
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-sur-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Return IO.Path.Combine(Dir, "data" & Ext)
+    End Function
+
+    ''' <summary>A TIN surface named Name from the points given as x,y,z triples.</summary>
+    Private Shared Function MakeTin(ByVal Db As Database, ByVal Name As String, ParamArray Xyz As Double()) As ObjectId
+        Dim Id As ObjectId
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction()
+            Id = CivDb.TinSurface.Create(Db, Name)
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForWrite), CivDb.TinSurface)
+            Dim Col As New Point3dCollection
+            For I As Integer = 0 To Xyz.Length - 1 Step 3
+                Col.Add(New Point3d(Xyz(I), Xyz(I + 1), Xyz(I + 2)))
+            Next
+            Sur.AddVertices(Col)
+            Tr.Commit()
+        End Using
+        Return Id
+    End Function
+
+    Private Shared Function ModelEntities(Of T As Entity)(ByVal Db As Database) As List(Of T)
+        Dim Res As New List(Of T)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(Tr.GetObject(Db.BlockTableId, OpenMode.ForRead), BlockTable)
+            Dim Ms As BlockTableRecord = CType(Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForRead), BlockTableRecord)
+            For Each Id As ObjectId In Ms
+                Dim Ent As T = TryCast(Tr.GetObject(Id, OpenMode.ForRead), T)
+                If Ent IsNot Nothing Then Res.Add(Ent)
+            Next
+        End Using
+        Return Res
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(ByVal Owner As Control, ByVal Name As String) As T
+        Return CType(Owner.Controls.Find(Name, True)(0), T)
+    End Function
+
+    ' SurDrwBnd: the only surface is taken without a prompt; its triangles are merged into one closed outline.
+    <Fact>
+    Public Sub SurDrwBnd_DrawsTheSurfaceOutline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        MakeTin(Doc.Database, "EG", 0, 0, 10, 20, 0, 11, 20, 10, 12, 0, 10, 13, 10, 5, 15)
+        SurCmdUtils.DrawBoundary()
+        Dim Pls As List(Of Polyline) = ModelEntities(Of Polyline)(Doc.Database)
+        Assert.Single(Pls)
+        Assert.True(Pls(0).Closed)
+        Assert.Equal(200.0, Pls(0).Area, 6)
+    End Sub
+
+    ' SurLidEdt: the palette lists a file's classes with their counts; Reclassify gives the checked class the new number,
+    ' Delete drops the checked class's points, each rewriting the file.
+    <Fact>
+    Public Sub SurLidEdt_PaletteReclassifiesAndDeletesClasses()
+        Dim FilNam As String = TempName(".las")
+        Using LidWrt As New LidarWriter
+            LidWrt.HasIntensity = True
+            LidWrt.SetPoint(100, 200, 10) : LidWrt.SetClass(2) : LidWrt.AddPoint()
+            LidWrt.SetPoint(101, 200, 11) : LidWrt.AddPoint()
+            LidWrt.SetPoint(102, 201, 12) : LidWrt.SetClass(6) : LidWrt.AddPoint()
+            LidWrt.SetPoint(103, 202, 13) : LidWrt.SetClass(5) : LidWrt.AddPoint()
+            Assert.True(LidWrt.SaveAs(FilNam))
+        End Using
+        TestHost.NewDrawing()
+        Using Pal As New SurLidarEdit
+            Ctl(Of TextBox)(Pal, "LidFil").Text = FilNam
+            Ctl(Of Button)(Pal, "LidLod").PerformClick()
+            Dim ClsLst As CheckedListBox = Ctl(Of CheckedListBox)(Pal, "ClsLst")
+            Assert.Equal({"Class 002 (2)", "Class 005 (1)", "Class 006 (1)"}, ClsLst.Items.Cast(Of String).ToArray)
+            Assert.StartsWith("4 Points", Ctl(Of Label)(Pal, "LidInf").Text)
+            ClsLst.SetItemChecked(2, True)
+            Ctl(Of NumericUpDown)(Pal, "ClsNew").Value = 2
+            Ctl(Of Button)(Pal, "ClsRec").PerformClick()
+            Assert.Equal({"Class 002 (3)", "Class 005 (1)"}, ClsLst.Items.Cast(Of String).ToArray)
+            ClsLst.SetItemChecked(1, True)
+            Ctl(Of Button)(Pal, "ClsDel").PerformClick()
+            Assert.Equal({"Class 002 (3)"}, ClsLst.Items.Cast(Of String).ToArray)
+        End Using
+        Using LidRdr As New LidarReader
+            Assert.True(LidRdr.Open(FilNam))
+            Assert.Equal(3UI, LidRdr.PointCount)
+            Assert.Equal({2, 2, 2}, LidRdr.AllPointClass.ToArray)
+        End Using
+    End Sub
+
+    Private Shared Function Hex(ByVal Id As ObjectId) As String
+        Return Id.Handle.ToString()
+    End Function
+
+    Private Shared Function WriteLas(ByVal FilNam As String, ParamArray XyzC As Double()) As String
+        Using LidWrt As New LidarWriter
+            LidWrt.HasIntensity = True
+            LidWrt.HasColor = True
+            For I As Integer = 0 To XyzC.Length - 1 Step 4
+                LidWrt.SetPoint(XyzC(I), XyzC(I + 1), XyzC(I + 2)) : LidWrt.SetClass(CInt(XyzC(I + 3))) : LidWrt.AddPoint()
+            Next
+            Assert.True(LidWrt.SaveAs(FilNam))
+        End Using
+        Return FilNam
+    End Function
+
+    Private Shared Function ReadLas(ByVal FilNam As String) As List(Of Point3d)
+        Using LidRdr As New LidarReader
+            Assert.True(LidRdr.Open(FilNam))
+            Return LidRdr.AllPointCoords
+        End Using
+    End Function
+
+    Private Shared Sub AssertNear(ByVal Expected As Point3d, ByVal Actual As Point3d, Optional ByVal Tol As Double = 0.002)
+        Assert.True(Expected.DistanceTo(Actual) <= Tol, "expected " & Expected.ToString() & " got " & Actual.ToString())
+    End Sub
+
+    ' SurEdgPrc: the surface is picked, Delete with a maximum length of 15 drops the long edges out to the far point.
+    <Fact>
+    Public Sub SurEdgPrc_DeletesEdgesLongerThanTheMaximum()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 1, 10, 0, 2, 10, 10, 3, 0, 10, 4, 40, 5, 5)
+        HostIO.Feed({Hex(Id), "Delete", "15"})
+        SurCmdUtils.EdgeProcess()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal(2, Sur.Triangles.Count)
+            For Each Tri As CivDb.TinSurfaceTriangle In Sur.Triangles
+                Assert.True(Tri.Vertex1.Location.X <= 10 AndAlso Tri.Vertex2.Location.X <= 10 AndAlso Tri.Vertex3.Location.X <= 10)
+            Next
+        End Using
+    End Sub
+
+    ' SurCnvTyp: a TIN picked and converted to a grid surface at interval 10 keeps the TIN's elevations at the grid nodes.
+    <Fact>
+    Public Sub SurCnvTyp_ConvertsTinToGrid()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 0, 100, 0, 100, 100, 100, 100, 0, 100, 0)
+        HostIO.Feed({Hex(Id), "EGGRID", "10"})
+        SurCmdUtils.Convert()
+        Dim CivDoc As Autodesk.Civil.ApplicationServices.CivilDocument = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Grd As CivDb.GridSurface = Nothing
+            For Each SurId As ObjectId In CivDoc.GetSurfaceIds
+                Dim Sur As CivDb.Surface = CType(Tr.GetObject(SurId, OpenMode.ForRead), CivDb.Surface)
+                If Sur.Name = "EGGRID" Then Grd = CType(Sur, CivDb.GridSurface)
+            Next
+            Assert.NotNull(Grd)
+            Assert.Equal(50.0, Grd.FindElevationAtXY(50, 50), 6)
+            Assert.Equal(30.0, Grd.FindElevationAtXY(30, 70), 6)
+        End Using
+    End Sub
+
+    ' SurStyVis: the first run gives every surface the "_No Display" style, the second gives each its own style back.
+    <Fact>
+    Public Sub SurStyVis_TogglesSurfacesToNoDisplayAndBack()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 0, 10, 0, 1, 0, 10, 2)
+        Dim OwnSty As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            OwnSty = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.Surface).StyleId
+        End Using
+        SurCmdUtils.Visibility()
+        Dim CivDoc As Autodesk.Civil.ApplicationServices.CivilDocument = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal(CivDoc.Styles.SurfaceStyles.Item("_No Display"), CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.Surface).StyleId)
+        End Using
+        SurCmdUtils.Visibility()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal(OwnSty, CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.Surface).StyleId)
+        End Using
+    End Sub
+
+    ' SurTinGrd: a TIN sampled at interval 10 over a window, written as an ESRI ASCII grid the grid file class reads back.
+    <Fact>
+    Public Sub SurTinGrd_WritesGridFileOfTheTin()
+        Dim Doc As Document = TestHost.NewDrawing()
+        MakeTin(Doc.Database, "EG", 0, 0, 0, 100, 0, 50, 100, 100, 50, 0, 100, 0)
+        Dim FilNam As String = TempName(".asc")
+        FormDriver.AnswerNextFileDialog(FilNam)
+        HostIO.Feed({"10", "0,0", "100,100"})
+        SurCmdUtils.TinToGrid()
+        Assert.True(IO.File.Exists(FilNam))
+        Dim Grd As New GridFile
+        Grd.Import(FilNam)
+        Assert.True(Grd.IsValid)
+        Dim Pts As List(Of Point3d) = Grd.Points(1)
+        Assert.NotEmpty(Pts)
+        For Each P As Point3d In Pts
+            Assert.Equal(P.X / 2, P.Z, 3)
+        Next
+    End Sub
+
+    ' SurLidRot: two lidar files picked, base point 100,200 and 90 degrees clockwise: each " (Rotated)" copy holds its
+    ' points turned about the base point, elevations and classes kept.
+    <Fact>
+    Public Sub SurLidRot_WritesRotatedCopies()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 100, 210, 5, 2, 100, 205, 6, 6)
+        HostIO.Feed({"100,200", "90"})
+        FormDriver.AnswerNextFileDialog(Fil1)
+        SurLidarUtils.Rotate()
+        Dim Pts As List(Of Point3d) = ReadLas(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Rotated)", ".laz"))
+        Assert.Equal(2, Pts.Count)
+        AssertNear(New Point3d(110, 200, 5), Pts(0))
+        AssertNear(New Point3d(105, 200, 6), Pts(1))
+    End Sub
+
+    ' SurLidScl: base point 100,200, factor 2, XY: the " (Scaled)" copy has plan positions scaled about the base point,
+    ' elevations kept.
+    <Fact>
+    Public Sub SurLidScl_WritesScaledCopies()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 100, 210, 5, 2, 120, 205, 6, 6)
+        HostIO.Feed({"100,200", "2", "XY"})
+        FormDriver.AnswerNextFileDialog(Fil1)
+        SurLidarUtils.Scale()
+        Dim Pts As List(Of Point3d) = ReadLas(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Scaled)", ".laz"))
+        Assert.Equal(2, Pts.Count)
+        AssertNear(New Point3d(100, 220, 5), Pts(0))
+        AssertNear(New Point3d(140, 210, 6), Pts(1))
+    End Sub
+
+    ' SurLidCom: two files picked and a target named: the target holds the points of both.
+    <Fact>
+    Public Sub SurLidCom_CombinesFiles()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 1, 2, 3, 2)
+        Dim Fil2 As String = WriteLas(TempName(".las"), 4, 5, 6, 2, 7, 8, 9, 6)
+        Dim Target As String = TempName(".laz")
+        FormDriver.AnswerNextFileDialog(Fil1, Fil2)
+        FormDriver.AnswerNextFileDialog(Target)
+        SurLidarUtils.CombineFiles()
+        Dim Pts As List(Of Point3d) = ReadLas(Target)
+        Assert.Equal(3, Pts.Count)
+        AssertNear(New Point3d(7, 8, 9), Pts(2))
+    End Sub
+
+    ' SurLidSpl: Classes: one " (Class NNN)" file per class with that class's points.
+    <Fact>
+    Public Sub SurLidSpl_SplitsByClass()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 1, 2, 3, 2, 4, 5, 6, 6, 7, 8, 9, 2)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"Classes"})
+        SurLidarUtils.SplitFile()
+        Assert.Equal(2, ReadLas(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Class 002)", ".laz")).Count)
+        Assert.Equal(1, ReadLas(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Class 006)", ".laz")).Count)
+    End Sub
+
+    ' SurLidLst: with class counts, LidarReport.htm beside the files names each file, its point count and classes.
+    <Fact>
+    Public Sub SurLidLst_WritesReport()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 1, 2, 3, 2, 4, 5, 6, 6, 7, 8, 9, 2)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"Yes"})
+        ' The report is then opened with the desktop's viewer for .htm files; this machine has none.
+        Try
+            SurLidarUtils.ListReport()
+        Catch Ex As System.ComponentModel.Win32Exception
+        End Try
+        Dim Report As String = IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(Fil1), "LidarReport.htm"))
+        Assert.Contains("data", Report, StringComparison.OrdinalIgnoreCase)
+        Assert.Contains("3", Report)
+    End Sub
+
+    ' SurLidTil: a file picked: a closed outline of its extents is drawn.
+    <Fact>
+    Public Sub SurLidTil_DrawsFileExtents()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 100, 200, 3, 2, 150, 260, 6, 6)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"No"})
+        SurLidarUtils.DrawTiles()
+        Dim Ents As List(Of Entity) = ModelEntities(Of Entity)(Doc.Database)
+        Assert.NotEmpty(Ents)
+        Dim Ext As Extents3d = Ents(0).GeometricExtents
+        AssertNear(New Point3d(100, 200, 0), New Point3d(Ext.MinPoint.X, Ext.MinPoint.Y, 0))
+        AssertNear(New Point3d(150, 260, 0), New Point3d(Ext.MaxPoint.X, Ext.MaxPoint.Y, 0))
+    End Sub
+
+End Class
