@@ -5,15 +5,17 @@ Imports System.Text
 Namespace DotNetSupp
 
     ''' <summary>
-    ''' Binary reading and writing with a byte order. Writers take an order flag: 1 (and any non-zero) writes
-    ''' little-endian (as BinaryWriter does), 0 big-endian; without one they write little-endian. Readers take
-    ''' BigEnd: True reads big-endian (shapefile headers, ESRI grid headers).
+    ''' Binary reading and writing. Writers write little-endian (as BinaryWriter does) and take a count: the value
+    ''' is written that many times (callers pass 1; CloudFile's LAS header passes 5 for its five zero return
+    ''' counts). Readers take BigEnd: True reads big-endian (shapefile headers, ESRI grid headers).
     ''' </summary>
     Public Module GenBinary
 
-        Private Sub Put(ByVal Wrt As BinaryWriter, ByVal Byt() As Byte, ByVal Order As Integer)
-            If (Order = 0) = BitConverter.IsLittleEndian Then Array.Reverse(Byt)
-            Wrt.Write(Byt)
+        Private Sub Put(ByVal Wrt As BinaryWriter, ByVal Byt() As Byte, ByVal Count As Integer)
+            If Not BitConverter.IsLittleEndian Then Array.Reverse(Byt)
+            For Rep As Integer = 1 To Count
+                Wrt.Write(Byt)
+            Next
         End Sub
 
         Private Function Take(ByVal Rdr As BinaryReader, ByVal Cnt As Integer, ByVal BigEnd As Boolean) As Byte()

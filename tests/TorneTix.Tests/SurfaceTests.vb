@@ -115,7 +115,7 @@ Public Class SurfaceTests
 
     Private Shared Function ReadLas(ByVal FilNam As String) As List(Of Point3d)
         Using LidRdr As New LidarReader
-            Assert.True(LidRdr.Open(FilNam))
+            Assert.True(LidRdr.Open(FilNam), TestHost.Output.ToString())
             Return LidRdr.AllPointCoords
         End Using
     End Function
@@ -287,6 +287,89 @@ Public Class SurfaceTests
         Dim Ext As Extents3d = Ents(0).GeometricExtents
         AssertNear(New Point3d(100, 200, 0), New Point3d(Ext.MinPoint.X, Ext.MinPoint.Y, 0))
         AssertNear(New Point3d(150, 260, 0), New Point3d(Ext.MaxPoint.X, Ext.MaxPoint.Y, 0))
+    End Sub
+
+    Private Shared Function AddPoints(ByVal Db As Database, ParamArray Xyz As Double()) As List(Of ObjectId)
+        Dim Ids As New List(Of ObjectId)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(Tr.GetObject(Db.BlockTableId, OpenMode.ForRead), BlockTable)
+            Dim Ms As BlockTableRecord = CType(Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
+            For I As Integer = 0 To Xyz.Length - 1 Step 3
+                Dim Pnt As New DBPoint(New Point3d(Xyz(I), Xyz(I + 1), Xyz(I + 2)))
+                Ids.Add(Ms.AppendEntity(Pnt))
+                Tr.AddNewlyCreatedDBObject(Pnt, True)
+            Next
+            Tr.Commit()
+        End Using
+        Return Ids
+    End Function
+
+    ' SurExpPts: objects selected (points, one twice at elevation 0) and a .csv named: one x,y,z line per distinct point
+    ' with an elevation.
+    <Fact>
+    Public Sub SurExpPts_WritesObjectPointsToCsv()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As List(Of ObjectId) = AddPoints(Doc.Database, 0, 0, 10, 20, 0, 11, 20, 10, 12, 0, 10, 13, 20, 10, 12, 5, 5, 0)
+        Dim FilNam As String = TempName(".csv")
+        HostIO.Feed({String.Join(" ", Ids.Select(Function(I) Hex(I)))})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        SurCmdUtils.ExportPts()
+        Dim Lines As String() = IO.File.ReadAllLines(FilNam)
+        Assert.Equal(4, Lines.Length)
+        Dim Got As List(Of Point3d) = Lines.Select(Function(L) L.Split(","c)).Select(Function(P) New Point3d(Double.Parse(P(0), Globalization.CultureInfo.InvariantCulture), Double.Parse(P(1), Globalization.CultureInfo.InvariantCulture), Double.Parse(P(2), Globalization.CultureInfo.InvariantCulture))).ToList
+        Assert.Contains(New Point3d(20, 10, 12), Got)
+        Assert.Contains(New Point3d(0, 0, 10), Got)
+    End Sub
+
+    ' SurLidMak: a target named, Objects, three points selected: the lidar file holds those points. The target is a .las:
+    ' CloudFile asks LASzip to compress a .laz, which the stand-in does not do.
+    <Fact>
+    Public Sub SurLidMak_WritesDrawingPointsToLidar()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As List(Of ObjectId) = AddPoints(Doc.Database, 100, 200, 5, 110, 205, 6, 120, 210, 7)
+        Dim Target As String = TempName(".las")
+        FormDriver.AnswerNextFileDialog(Target)
+        HostIO.Feed({"Objects", String.Join(" ", Ids.Select(Function(I) Hex(I)))})
+        SurLidarUtils.DrawingMake()
+        Dim Pts As List(Of Point3d) = ReadLas(Target)
+        Assert.Equal(3, Pts.Count)
+        AssertNear(New Point3d(120, 210, 7), Pts.OrderBy(Function(P) P.X).Last)
+    End Sub
+
+    ' SurMulCmd: the surfaces selected, Snapshot gives each a snapshot, Unsnap takes it away.
+    <Fact>
+    Public Sub SurMulCmd_SnapshotsAndUnsnapsSurfaces()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id1 As ObjectId = MakeTin(Doc.Database, "A", 0, 0, 0, 10, 0, 1, 0, 10, 2)
+        Dim Id2 As ObjectId = MakeTin(Doc.Database, "B", 0, 0, 5, 10, 0, 6, 0, 10, 7)
+        HostIO.Feed({"ALL", "Snapshot"})
+        SurCmdUtils.MultiCommands()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.True(CType(Tr.GetObject(Id1, OpenMode.ForRead), CivDb.Surface).HasSnapshot)
+            Assert.True(CType(Tr.GetObject(Id2, OpenMode.ForRead), CivDb.Surface).HasSnapshot)
+        End Using
+        HostIO.Feed({Hex(Id2), "Unsnap"})
+        SurCmdUtils.MultiCommands()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.True(CType(Tr.GetObject(Id1, OpenMode.ForRead), CivDb.Surface).HasSnapshot)
+            Assert.False(CType(Tr.GetObject(Id2, OpenMode.ForRead), CivDb.Surface).HasSnapshot)
+        End Using
+    End Sub
+
+    ' SurQuiMak: four points selected, Standard: a new TIN surface through them.
+    <Fact>
+    Public Sub SurQuiMak_MakesTinFromSelectedPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As List(Of ObjectId) = AddPoints(Doc.Database, 0, 0, 10, 50, 0, 20, 50, 50, 30, 0, 50, 20)
+        HostIO.Feed({String.Join(" ", Ids.Select(Function(I) Hex(I))), "Standard"})
+        SurCmdUtils.QuickMake()
+        Dim CivDoc As Autodesk.Civil.ApplicationServices.CivilDocument = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument
+        Assert.Equal(1, CivDoc.GetSurfaceIds.Count)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(CivDoc.GetSurfaceIds(0), OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal(4, Sur.Vertices.Count)
+            Assert.Equal(15.0, Sur.FindElevationAtXY(25, 0), 6)
+        End Using
     End Sub
 
 End Class
