@@ -434,6 +434,8 @@ Public Class GridFile
         Dim CulInf As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         Dim RetBol As Boolean = True
+        ' Text without a byte-order mark, as Import's line readers (LineInput) expect.
+        Dim TxtEnc As New System.Text.UTF8Encoding(False)
 
         Try
             Dim CorEas As Double = _MinEas - (_CelWid * 0.5)
@@ -453,7 +455,7 @@ Public Class GridFile
             Select Case Path.GetExtension(FilNam).ToUpper
 
                 Case ".ASC"
-                    Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                    Using OutFil As New StreamWriter(FilNam, False, TxtEnc)
                         OutFil.WriteLine("ncols " & _NumCol)
                         OutFil.WriteLine("nrows " & _NumRow)
                         OutFil.WriteLine("xllcorner " & CorEas.ToString("R"))
@@ -470,7 +472,7 @@ Public Class GridFile
                     End Using
 
                 Case ".CSV"
-                    Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                    Using OutFil As New StreamWriter(FilNam, False, TxtEnc)
                         For RowInd As Int32 = 0 To _NumRow - 1
                             For ColInd As Int32 = 0 To _NumCol - 1
                                 If _ElvDat(RowInd, ColInd) <> _NulVal Then
@@ -482,7 +484,7 @@ Public Class GridFile
                     End Using
 
                 Case ".DXF"
-                    Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                    Using OutFil As New StreamWriter(FilNam, False, TxtEnc)
                         OutFil.WriteLine("  0" & vbCrLf & "SECTION" & vbCrLf & "  2" & vbCrLf & "ENTITIES")
                         For RowInd As Int32 = 0 To _NumRow - 1
                             For ColInd As Int32 = 0 To _NumCol - 1
@@ -497,7 +499,7 @@ Public Class GridFile
                     End Using
 
                 Case ".FLT"
-                    Using OutFil As New StreamWriter(Path.ChangeExtension(FilNam, ".hdr"), False, System.Text.Encoding.Default)
+                    Using OutFil As New StreamWriter(Path.ChangeExtension(FilNam, ".hdr"), False, TxtEnc)
                         OutFil.WriteLine("ncols " & _NumCol)
                         OutFil.WriteLine("nrows " & _NumRow)
                         OutFil.WriteLine("xllcorner " & CorEas.ToString("R"))
@@ -519,7 +521,7 @@ Public Class GridFile
                         RetBol = False
                     Else
                         ' Surfer ASCII grid; blanks lie outside the Z range, as Import reads them.
-                        Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                        Using OutFil As New StreamWriter(FilNam, False, TxtEnc)
                             OutFil.WriteLine("DSAA")
                             OutFil.WriteLine(_NumCol & " " & _NumRow)
                             OutFil.WriteLine(CorEas.ToString("R") & " " & (CorEas + _CelWid * (_NumCol - 1)).ToString("R"))
@@ -536,7 +538,7 @@ Public Class GridFile
                     End If
 
                 Case ".GXF"
-                    Using OutFil As New StreamWriter(FilNam, False, System.Text.Encoding.Default)
+                    Using OutFil As New StreamWriter(FilNam, False, TxtEnc)
                         OutFil.WriteLine("#TITLE" & vbCrLf & _DesStr)
                         OutFil.WriteLine("#POINTS" & vbCrLf & _NumCol)
                         OutFil.WriteLine("#ROWS" & vbCrLf & _NumRow)

@@ -372,4 +372,77 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    Private Shared Function AddPolyline(ByVal Db As Database, ParamArray Xy As Double()) As ObjectId
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(Tr.GetObject(Db.BlockTableId, OpenMode.ForRead), BlockTable)
+            Dim Ms As BlockTableRecord = CType(Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
+            Dim Pl As New Polyline
+            For I As Integer = 0 To Xy.Length - 1 Step 2
+                Pl.AddVertexAt(I \ 2, New Point2d(Xy(I), Xy(I + 1)), 0, 0, 0)
+            Next
+            Pl.Closed = True
+            Dim Id As ObjectId = Ms.AppendEntity(Pl)
+            Tr.AddNewlyCreatedDBObject(Pl, True)
+            Tr.Commit()
+            Return Id
+        End Using
+    End Function
+
+    ' EpaSwmMak: one closed polyline selected and an .inp named: the input file has a subcatchment named by the
+    ' polyline's handle, with its area in acres, and its outline.
+    <Fact>
+    Public Sub EpaSwmMak_WritesSwmmInputFromPolygons()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = AddPolyline(Doc.Database, 0, 0, 660, 0, 660, 660, 0, 660)
+        Dim FilNam As String = TempName(".inp")
+        HostIO.Feed({Hex(Id)})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        EpaSwmmCmdUtils.MakeInput()
+        Dim Inp As String = IO.File.ReadAllText(FilNam)
+        Assert.Contains("[SUBCATCHMENTS]", Inp)
+        Assert.Contains("[SUBAREAS]", Inp)
+        Dim Key As String = Id.Handle.Value.ToString("X").ToUpper
+        Dim SubLine As String = Inp.Split({vbCrLf, vbLf}, StringSplitOptions.None).SkipWhile(Function(L) L <> "[SUBCATCHMENTS]").Skip(1).First(Function(L) L.StartsWith(Key))
+        Assert.Contains("10.000", SubLine)
+    End Sub
+
+    ' Grid files: each format GridFile.Export writes (ESRI ASCII, Surfer ASCII, GXF, float grid with header, the
+    ' program's own .msg) reads back through Import with the same nodes and elevations; a null node stays null.
+    <Theory>
+    <InlineData(".asc")>
+    <InlineData(".grd")>
+    <InlineData(".gxf")>
+    <InlineData(".flt")>
+    <InlineData(".msg")>
+    Public Sub GridFileWrittenIsReadBack(ByVal Ext As String)
+        TestHost.NewDrawing()
+        Dim Src As New GridFile
+        Src.CellWidth = 5 : Src.CellHeight = 5 : Src.ColumnCount = 3 : Src.RowCount = 2
+        Src.MinPoint = New Point3d(1002.5, 2002.5, 0) : Src.MaxPoint = New Point3d(1012.5, 2007.5, 0)
+        Src.Elevations = New Double(,) {{10, 11, 12}, {13, Src.NullValue, 15}}
+        Dim FilNam As String = TempName(Ext)
+        Assert.True(Src.Export(FilNam, 2))
+        Dim Got As New GridFile
+        Got.Import(FilNam)
+        Assert.True(Got.IsValid)
+        Assert.Equal(3, Got.ColumnCount)
+        Assert.Equal(2, Got.RowCount)
+        Dim Pts As List(Of Point3d) = Got.Points(1)
+        Assert.Equal(5, Pts.Count)
+        Assert.Contains(New Point3d(1002.5, 2002.5, 10), Pts)
+        Assert.Contains(New Point3d(1012.5, 2007.5, 15), Pts)
+    End Sub
+
+    ' Grid files: a format Export does not write (Carlson grid, option 1) gives False and no file.
+    <Fact>
+    Public Sub GridFileUnwrittenFormatGivesFalse()
+        TestHost.NewDrawing()
+        Dim Src As New GridFile With {.CellWidth = 1, .CellHeight = 1, .ColumnCount = 1, .RowCount = 1, .EchoOutput = False}
+        Src.Elevations = New Double(,) {{1}}
+        Dim FilNam As String = TempName(".grd")
+        Assert.False(Src.Export(FilNam, 1))
+        Assert.False(IO.File.Exists(FilNam))
+        Assert.False(New GridFile().Export(TempName(".asc")))
+    End Sub
+
 End Class
