@@ -16,9 +16,9 @@ Public Class PrjExcelParse
         If XCol.SelectedIndex < 0 Or YCol.SelectedIndex < 0 Then Exit Sub
         Dim SrcPts As New List(Of Point3d), SrcNam As New List(Of String)
         For Each DatRow As DataRow In WrkDat.Rows
-            Dim ZVal As Double = IIf(ZCol.SelectedIndex > 0, GenStrings.ToDouble(DatRow(ZCol.SelectedIndex - 1).ToString), 0.0)
+            Dim ZVal As Double = If(ZCol.SelectedIndex > 0, GenStrings.ToDouble(DatRow(ZCol.SelectedIndex - 1).ToString), 0.0)
             SrcPts.Add(New Point3d(GenStrings.ToDouble(DatRow(XCol.SelectedIndex).ToString), GenStrings.ToDouble(DatRow(YCol.SelectedIndex).ToString), ZVal))
-            SrcNam.Add(IIf(NamCol.SelectedIndex > 0, DatRow(NamCol.SelectedIndex - 1).ToString, ""))
+            SrcNam.Add(If(NamCol.SelectedIndex > 0, DatRow(NamCol.SelectedIndex - 1).ToString, ""))
         Next
         Dim DwgPts As List(Of Point3d) = Project.TransformPoints(SysNam.Text, Project.DwgCodeGet, SrcPts)
         Using DocLck = ActDoc.LockDocument

@@ -3,6 +3,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.Civil.ApplicationServices
 Imports Autodesk.Civil.DatabaseServices
+Imports WinForms = System.Windows.Forms
 Imports TorneTix
 Imports DotNetSupp
 
@@ -287,6 +288,371 @@ Public Class ProjectionTests
         PrjCmdUtils.GeoCoding()
         Assert.Contains("Web service GeoCod not set!", TestHost.Output.ToString)
         Assert.Empty(Model(Of Entity)(Doc))
+    End Sub
+
+    '
+    ' Dialogs and palettes, driven through their controls
+    '
+    Private Shared Function Ctl(Of T As WinForms.Control)(Frm As WinForms.Control, CtlNam As String) As T
+        Return CType(Frm.Controls.Find(CtlNam, True).Single, T)
+    End Function
+    Private Shared Sub Click(Frm As WinForms.Control, CtlNam As String)
+        Ctl(Of WinForms.Button)(Frm, CtlNam).PerformClick()
+    End Sub
+    Private Shared Function Inv(Val As Double) As String
+        Return Val.ToString(Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    ' PrjCnvLlc: latitude/longitude to drawing coordinates and back.
+    <Fact>
+    Public Sub ConvertLatLonDialog()
+        UtmDrawing()
+        Dim CrdX As String = "", LatStr As String = ""
+        Autodesk.StandIn.FormDriver.Drive(New PrjCnvLatLon, Sub(F)
+                                                                Ctl(Of WinForms.TextBox)(F, "LatVal").Text = "34" : Ctl(Of WinForms.TextBox)(F, "LonVal").Text = "-117"
+                                                                Click(F, "ToDwg")
+                                                                CrdX = Ctl(Of WinForms.TextBox)(F, "CrdX").Text
+                                                                Ctl(Of WinForms.TextBox)(F, "CrdY").Text = Inv(NorthAt34 + 1109.0)
+                                                                Click(F, "ToGeo")
+                                                                LatStr = Ctl(Of WinForms.TextBox)(F, "LatVal").Text
+                                                            End Sub)
+        Assert.Equal(500000.0, Double.Parse(CrdX), 3)
+        Assert.Equal(34.01, Double.Parse(LatStr), 3)
+    End Sub
+
+    ' PrjCrdEnt: a coordinate typed in LL84 becomes a point in the drawing's system.
+    <Fact>
+    Public Sub CoordEntryDialogAddsPoint()
+        Dim Doc = UtmDrawing()
+        Autodesk.StandIn.FormDriver.Drive(New PrjCoordEntry, Sub(F)
+                                                                 Assert.Equal("LL84", Ctl(Of WinForms.TextBox)(F, "SysNam").Text)
+                                                                 Ctl(Of WinForms.TextBox)(F, "CrdX").Text = "-117" : Ctl(Of WinForms.TextBox)(F, "CrdY").Text = "34" : Ctl(Of WinForms.TextBox)(F, "CrdZ").Text = "5"
+                                                                 Click(F, "Accept")
+                                                             End Sub)
+        Dim Pnt As DBPoint = Model(Of DBPoint)(Doc).Single
+        Assert.Equal(500000.0, Pnt.Position.X, 3)
+        Assert.Equal(NorthAt34, Pnt.Position.Y, 2)
+        Assert.Equal(5.0, Pnt.Position.Z)
+    End Sub
+
+    ' PrjAltLst: picked points listed with their LL84 coordinates, written to a CSV file.
+    <Fact>
+    Public Sub AltListDialogExports()
+        UtmDrawing("500000," & Inv(NorthAt34), "")
+        Dim CsvFil As String = IO.Path.Combine(NewFolder, "alt.csv")
+        Autodesk.StandIn.FormDriver.Drive(New PrjAltList, Sub(F)
+                                                              Click(F, "PntSel")
+                                                              Ctl(Of WinForms.TextBox)(F, "ExpFil").Text = CsvFil
+                                                              Click(F, "LstExp")
+                                                          End Sub)
+        Dim CsvLns() As String = IO.File.ReadAllLines(CsvFil)
+        Assert.Equal("Number,X,Y,Z,LL84 X,LL84 Y", CsvLns(0))
+        Assert.Equal("1,500000.000," & NorthAt34.ToString("F3", Globalization.CultureInfo.InvariantCulture) & ",0.000,-117.00000000,34.00000000", CsvLns(1))
+    End Sub
+
+    ' PrjAltGrd: the LL84 grid over a window: the meridian 117 W is the vertical line at easting 500000, labelled at its foot.
+    <Fact>
+    Public Sub AltGridDialogDrawsGrid()
+        Dim Doc = UtmDrawing("499000," & Inv(NorthAt34 - 1000), "501000," & Inv(NorthAt34 + 1000))
+        Autodesk.StandIn.FormDriver.Drive(New PrjAltGrid, Sub(F)
+                                                              Assert.Equal("0.01", Ctl(Of WinForms.TextBox)(F, "GrdInt").Text)
+                                                              Click(F, "Accept")
+                                                          End Sub)
+        Dim Lines As List(Of Polyline) = Model(Of Polyline)(Doc)
+        Assert.True(Lines.Count >= 3, Lines.Count.ToString)
+        Assert.True(Lines.All(Function(L) L.Layer = "ALT-GRID"))
+        Assert.Contains(Lines, Function(L) Enumerable.Range(0, L.NumberOfVertices).All(Function(I) Math.Abs(L.GetPoint2dAt(I).X - 500000) < 0.01))
+        Assert.Contains(Model(Of DBText)(Doc), Function(T) T.TextString = "-117.000000")
+        Assert.Contains("Grid Lines: " & Lines.Count, TestHost.Output.ToString)
+    End Sub
+
+    ' PrjFndSys: the systems in metres whose extents hold a coordinate; the chosen one is assigned to the drawing.
+    <Fact>
+    Public Sub FindSystemDialogAssigns()
+        TestHost.NewDrawing()
+        Application.SetSystemVariable("INSUNITS", 6)
+        Autodesk.StandIn.FormDriver.Drive(New PrjFindSystem, Sub(F)
+                                                                 Ctl(Of WinForms.TextBox)(F, "CrdX").Text = "500000" : Ctl(Of WinForms.TextBox)(F, "CrdY").Text = Inv(NorthAt34)
+                                                                 Click(F, "FndSys")
+                                                                 Dim SysLst As WinForms.ListBox = Ctl(Of WinForms.ListBox)(F, "SysLst")
+                                                                 Assert.Contains("UTM84-11N", SysLst.Items.Cast(Of String))
+                                                                 Assert.DoesNotContain("LL84", SysLst.Items.Cast(Of String))
+                                                                 SysLst.SelectedItem = "UTM84-11N"
+                                                                 Assert.Contains("UTM", Ctl(Of WinForms.Label)(F, "SysDes").Text)
+                                                                 Click(F, "Accept")
+                                                             End Sub)
+        Assert.Equal("UTM84-11N", Project.DwgCodeGet)
+    End Sub
+
+    ' PrjDwgSys: a system typed by its EPSG code is assigned; an unknown name is refused with a message.
+    <Fact>
+    Public Sub DwgSysDialogAssigns()
+        TestHost.NewDrawing()
+        Autodesk.StandIn.FormDriver.Drive(New PrjDwgSysSet, Sub(F)
+                                                                Ctl(Of WinForms.TextBox)(F, "SysNam").Text = "NoSuchSystem"
+                                                                Click(F, "Accept")
+                                                            End Sub)
+        Assert.False(Project.SystemAssigned)
+        Assert.Contains("Coordinate system not found: NoSuchSystem", TestHost.Output.ToString)
+        Dim UniStr As String = ""
+        Autodesk.StandIn.FormDriver.Drive(New PrjDwgSysSet, Sub(F)
+                                                                Ctl(Of WinForms.TextBox)(F, "SysNam").Text = "32611"
+                                                                Ctl(Of WinForms.TextBox)(F, "SysNam").Focus()
+                                                                Ctl(Of WinForms.TextBox)(F, "SysNam").Text = "UTM84-11N"
+                                                                Click(F, "Accept")
+                                                            End Sub)
+        Assert.Equal("UTM84-11N", Project.DwgCodeGet)
+    End Sub
+
+    ' PrjObjTrn: selected objects moved from LL84 into the drawing's system.
+    <Fact>
+    Public Sub ObjectTransformDialogMovesObjects()
+        Dim Doc = UtmDrawing()
+        Dim LinOid As ObjectId = AddEnt(Doc, New Line(New Point3d(-117.0, 34.0, 0), New Point3d(-117.0, 34.01, 0)))
+        HostIOFeed(LinOid.Handle.ToString)
+        Autodesk.StandIn.FormDriver.Drive(New PrjObjectTran, Sub(F)
+                                                                 Assert.Equal("LL84", Ctl(Of WinForms.TextBox)(F, "SrcNam").Text)
+                                                                 Assert.Equal(DwgSys, Ctl(Of WinForms.TextBox)(F, "TarNam").Text)
+                                                                 Click(F, "Accept")
+                                                             End Sub)
+        Dim Lin As Line = Model(Of Line)(Doc).Single
+        Assert.Equal(500000.0, Lin.StartPoint.X, 3)
+        Assert.Equal(NorthAt34, Lin.StartPoint.Y, 2)
+        Assert.Equal(1109.0, Lin.Length, 0)
+        Assert.Contains("Objects Transformed: 1", TestHost.Output.ToString)
+    End Sub
+
+    ' PrjXmlFil: a LandXML file's CgPoints (northing easting elevation) written in another system, the file naming it.
+    <Fact>
+    Public Sub LandXmlFileDialogTransforms()
+        UtmDrawing()
+        Dim Fol As String = NewFolder()
+        Dim InpFil As String = IO.Path.Combine(Fol, "in.xml"), OutFil As String = IO.Path.Combine(Fol, "out.xml")
+        IO.File.WriteAllText(InpFil, "<LandXML><CoordinateSystem name=""LL84""/><CgPoints><CgPoint name=""1"">34.0 -117.0 12.5</CgPoint></CgPoints></LandXML>")
+        Autodesk.StandIn.FormDriver.Drive(New PrjLandXmlFile, Sub(F)
+                                                                  Ctl(Of WinForms.TextBox)(F, "InpFil").Text = InpFil : Ctl(Of WinForms.TextBox)(F, "OutFil").Text = OutFil
+                                                                  Click(F, "Accept")
+                                                              End Sub)
+        Dim OutDoc = XDocument.Load(OutFil)
+        Dim Vals() As Double = OutDoc.Descendants("CgPoint").Single.Value.Split(" "c).Select(Function(V) Double.Parse(V, Globalization.CultureInfo.InvariantCulture)).ToArray
+        Assert.Equal(NorthAt34, Vals(0), 2)
+        Assert.Equal(500000.0, Vals(1), 3)
+        Assert.Equal(12.5, Vals(2))
+        Assert.Equal(DwgSys, OutDoc.Descendants("CoordinateSystem").Single.@name)
+        Assert.Equal("32611", OutDoc.Descendants("CoordinateSystem").Single.@epsgCode)
+        Assert.Contains("Points Transformed: 1", TestHost.Output.ToString)
+    End Sub
+
+    ' PrjDwgHar: the points of another drawing (in LL84) copied into this one, moved into its system.
+    <Fact>
+    Public Sub DwgHarvestDialogCopiesPoints()
+        Dim DwgFil As String = IO.Path.Combine(NewFolder, "Src.dwg")
+        Dim SrcDoc = TestHost.NewDrawing()
+        Project.DwgCodeSet("LL84")
+        AddEnt(SrcDoc, New DBPoint(New Point3d(-117.0, 34.0, 3.0)))
+        SrcDoc.Database.SaveAs(DwgFil, DwgVersion.Current)
+        Dim Doc = UtmDrawing()
+        Autodesk.StandIn.FormDriver.Drive(New PrjDwgHarvest, Sub(F)
+                                                                 Ctl(Of WinForms.TextBox)(F, "FilNam").Text = DwgFil : Click(F, "FilAdd")
+                                                                 Ctl(Of WinForms.TextBox)(F, "FilNam").Text = IO.Path.Combine(NewFolder, "Missing.dwg") : Click(F, "FilAdd")
+                                                                 Assert.Equal(1, Ctl(Of WinForms.ListBox)(F, "FilLst").Items.Count)
+                                                                 Click(F, "Accept")
+                                                             End Sub)
+        Dim Pnt As DBPoint = Model(Of DBPoint)(Doc).Single
+        Assert.Equal(500000.0, Pnt.Position.X, 3)
+        Assert.Equal(NorthAt34, Pnt.Position.Y, 2)
+        Assert.Contains("Points Harvested: 1", TestHost.Output.ToString)
+    End Sub
+
+    ' PrjExlPrc: sheet rows (CSV) with longitude, latitude and a name become named points in the drawing's system.
+    <Fact>
+    Public Sub ExcelParseDialogAddsPoints()
+        Dim Doc = UtmDrawing()
+        Dim CsvFil As String = IO.Path.Combine(NewFolder, "sheet.csv")
+        IO.File.WriteAllLines(CsvFil, {"Lon,Lat,Name", "-117.0,34.0,Well"})
+        Autodesk.StandIn.FormDriver.Drive(New PrjExcelParse, Sub(F)
+                                                                 Assert.Equal("LL84", Ctl(Of WinForms.TextBox)(F, "SysNam").Text)
+                                                                 Ctl(Of WinForms.TextBox)(F, "FilNam").Text = CsvFil : Click(F, "FilRed")
+                                                                 Ctl(Of WinForms.ComboBox)(F, "NamCol").SelectedItem = "Name"
+                                                                 Click(F, "Accept")
+                                                             End Sub)
+        Dim Pnt As DBPoint = Model(Of DBPoint)(Doc).Single
+        Assert.Equal(500000.0, Pnt.Position.X, 3)
+        Assert.Equal(NorthAt34, Pnt.Position.Y, 2)
+        Assert.Equal("Well", Model(Of DBText)(Doc).Single.TextString)
+    End Sub
+
+    ' PrjGnsQue: a place name looked up by the local place-name service, the chosen place marked.
+    <Fact>
+    Public Sub GnisQueryDialogMarksPlace()
+        Dim DatFol As String = NewFolder()
+        IO.File.WriteAllLines(IO.Path.Combine(DatFol, "places.csv"), {"name,class,state,lat,lon", "Cedar Spring,Spring,CA,34.0,-117.0", "Cedar Peak,Summit,CA,35.0,-118.0"})
+        Using Srv As New GeoWebService.LocalGeoServer(DatFol)
+            GenRegistry.RegPutValue(AppSupport.AppKey, "PrjWebSrv", "GnsQue", Srv.BaseUrl)
+            Dim Doc = UtmDrawing()
+            Autodesk.StandIn.FormDriver.Drive(New PrjGnisQuery, Sub(F)
+                                                                    Ctl(Of WinForms.TextBox)(F, "QryNam").Text = "Cedar"
+                                                                    Click(F, "QryRun")
+                                                                    Dim ResLst As WinForms.ListBox = Ctl(Of WinForms.ListBox)(F, "ResLst")
+                                                                    Assert.Equal(2, ResLst.Items.Count)
+                                                                    ResLst.SelectedIndex = 0
+                                                                    Click(F, "Accept")
+                                                                End Sub)
+            Dim Mrk As GeoPositionMarker = Model(Of GeoPositionMarker)(Doc).Single
+            Assert.Equal("Cedar Spring", Mrk.Text)
+            Assert.Equal("Spring", Mrk.Notes)
+            Assert.Equal(500000.0, Mrk.Position.X, 3)
+        End Using
+    End Sub
+
+    ' PrjGpsTrk (and LGP): the receiver's GGA fix becomes the last GPS position in drawing coordinates.
+    <Fact>
+    Public Sub GpsTrackPaletteReadsFix()
+        UtmDrawing()
+        Dim NmeFil As String = IO.Path.Combine(NewFolder, "gps.nmea")
+        IO.File.WriteAllLines(NmeFil, {"$GPRMC,120000,A,3400.000,N,11700.000,W,0.0,0.0,010120,,", "$GPGGA,120000,3400.000,N,11700.000,W,1,08,0.9,123.4,M,,M,,*47"})
+        Using Frm As New WinForms.Form, GpsTrk As New PrjGpsTrack
+            Frm.Controls.Add(GpsTrk) : Frm.Show()
+            Ctl(Of WinForms.TextBox)(GpsTrk, "PrtNam").Text = NmeFil
+            Click(GpsTrk, "GpsStr")
+            Assert.True(GpsTrk.ReadNext)
+            Assert.Equal(500000.0, AppSupport.AppLstGps.X, 3)
+            Assert.Equal(NorthAt34, AppSupport.AppLstGps.Y, 2)
+            Assert.Equal(123.4, AppSupport.AppLstGps.Z, 6)
+            Assert.False(GpsTrk.ReadNext)
+        End Using
+        'a port that is not there
+        Using Frm As New WinForms.Form, GpsTrk As New PrjGpsTrack
+            Frm.Controls.Add(GpsTrk) : Frm.Show()
+            Ctl(Of WinForms.TextBox)(GpsTrk, "PrtNam").Text = IO.Path.Combine(NewFolder, "none")
+            Click(GpsTrk, "GpsStr")
+            Assert.False(GpsTrk.ReadNext)
+            Assert.Contains("does not exist", Ctl(Of WinForms.Label)(GpsTrk, "GpsPos").Text)
+        End Using
+    End Sub
+
+    ' PrjCurTrk: the cursor place shown in drawing units, latitude/longitude and the alternate system.
+    <Fact>
+    Public Sub CursorTrackPaletteShowsPlace()
+        UtmDrawing()
+        AppSupport.AppAltSph = "<YD>\P<XD>"
+        Using Frm As New WinForms.Form, CurTrk As New PrjCursorTrack
+            Frm.Controls.Add(CurTrk) : Frm.Show()
+            CurTrk.Track(New Point3d(500000, NorthAt34, 0))
+            Assert.Equal("500000.000, " & NorthAt34.ToString("F3"), Ctl(Of WinForms.Label)(CurTrk, "DwgCrd").Text)
+            Assert.Equal("34.000000  -117.000000", Ctl(Of WinForms.Label)(CurTrk, "AltCrd").Text)
+            Assert.NotEqual("", Ctl(Of WinForms.Label)(CurTrk, "GeoCrd").Text)
+        End Using
+    End Sub
+
+    ' PrjAltSys: the alternate system typed by its EPSG code is resolved to its name; Accept keeps it, its templates and decimals.
+    <Fact>
+    Public Sub AltSysDialogSetsAlternate()
+        UtmDrawing()
+        GenRegistry.RegPutValue("C3DTools", "PrjAltCrd", "AltSys", "2230")
+        Dim AliStr As String = "", UniStr As String = ""
+        Autodesk.StandIn.FormDriver.Drive(New PrjAltSysSet, Sub(F)
+                                                                Assert.Equal("CA83-VIF", Ctl(Of WinForms.TextBox)(F, "SysNam").Text)
+                                                                AliStr = Ctl(Of WinForms.Label)(F, "SysAli").Text
+                                                                Ctl(Of WinForms.TextBox)(F, "PlnTpl").Text = "E=<X> N=<Y>"
+                                                                Ctl(Of WinForms.NumericUpDown)(F, "DecFld").Value = 3
+                                                                Click(F, "Accept")
+                                                            End Sub)
+        Assert.Equal("2230", AliStr)
+        Assert.Equal("CA83-VIF", AppSupport.AppAltSys)
+        Assert.Equal("E=<X> N=<Y>", AppSupport.AppAltPln)
+        Assert.Equal(3, AppSupport.AppAltDec)
+        Assert.Equal("CA83-VIF", GenRegistry.RegGetValue("C3DTools", "PrjAltCrd", "AltSys", ""))
+        GenRegistry.RegPutValue("C3DTools", "PrjAltCrd", "AltSys", "LL84")
+        'the planar template labels a point in the new alternate system (US feet)
+        Dim AltPnt As Point3d = Project.TransformPoint("LL84", "CA83-VIF", New Point3d(-116.25, 32.1666666666667, 0))
+        Assert.Equal("E=6561666.7 N=1640416.7", Project.TemplateUpdate(AppSupport.AppAltPln, "CA83-VIF", AltPnt, 1))
+    End Sub
+
+    ' The system picker (Project.SelectSystem, ComSysSelect): opens on the system passed in; Accept returns the chosen row, Cancel nothing.
+    <Fact>
+    Public Sub SystemPickerReturnsChoice()
+        UtmDrawing()
+        Autodesk.StandIn.FormDriver.OnNextDialog(Sub(F)
+                                                     Dim WrkGrd As WinForms.DataGridView = Ctl(Of WinForms.DataGridView)(F, "WrkGrd")
+                                                     Assert.Equal("UTM84-11N", CStr(WrkGrd.Rows(WrkGrd.CurrentCell.RowIndex).Cells(0).Value))
+                                                     Click(F, "Accept")
+                                                 End Sub)
+        Assert.Equal("UTM84-11N", Project.SelectSystem("UTM84-11N"))
+        Autodesk.StandIn.FormDriver.OnNextDialog(Sub(F) Click(F, "Cancel"))
+        Assert.Equal("", Project.SelectSystem("UTM84-11N"))
+    End Sub
+
+    ' PrjBlkPlc: with no data file read, nothing is placed and the user is told.
+    <Fact>
+    Public Sub BlockPlaceWithoutData()
+        Dim Doc = UtmDrawing()
+        Autodesk.StandIn.FormDriver.Drive(New PrjBlkPlace, Sub(F) Click(F, "Accept"))
+        Assert.Contains("No Data Records Loaded From File", TestHost.Output.ToString)
+        Assert.Empty(Model(Of BlockReference)(Doc))
+    End Sub
+
+    '
+    ' Rules the jobs rest on
+    '
+    ' Transforms: same system gives the point back; a system that does not exist gives the origin (TransformPoint) or nothing changed (TemplateUpdate of LL84).
+    <Fact>
+    Public Sub TransformRules()
+        UtmDrawing()
+        Dim Pnt As New Point3d(1, 2, 3)
+        Assert.Equal(Pnt, Project.TransformPoint("LL84", "LL84", Pnt))
+        Assert.Equal(New Point3d, Project.TransformPoint("LL84", "NoSuchSystem", Pnt))
+        Dim Ext As Extents3d = Project.TransformExtents("LL84", DwgSys, New Extents3d(New Point3d(-117.01, 33.99, 0), New Point3d(-116.99, 34.01, 0)))
+        Assert.True(Ext.MinPoint.X < 500000 And Ext.MaxPoint.X > 500000)
+        Assert.Equal(2, Project.ToLatLon(New List(Of Point3d) From {New Point3d(500000, NorthAt34, 0), New Point3d(500000, NorthAt34, 0)}).Count)
+        Assert.Equal(-117.0, Project.ToLatLon(New Point3d(500000, NorthAt34, 0)).X, 9)
+        Assert.Equal(New Point3d(500000, Math.Round(NorthAt34, 1), 0), Project.FromLatLon(New Point3d(-117, 34, 0), 1))
+        Assert.Equal("DEG", Project.TemplateUpdate("DEG", "LL84", Pnt))
+        Assert.Equal("N:2.00 E:1.00", Project.TemplateUpdate("N:<Y> E:<X>", DwgSys, Pnt))
+        Assert.Equal(32611, Project.FindEpsgFromAlias(DwgSys))
+        Assert.Equal("UTM84-11N", Project.FindAliasFromEpsg(32611))
+        Assert.Equal("", Project.FindAliasFromEpsg(1))
+        Assert.Equal("UTM, WGS84 Datum", Project.FindCategory(DwgSys))
+        Assert.Contains(Project.Systems("USA, California"), Function(R) R.AutCod = "CA83-VIF" And R.EpsCod = 2230)
+    End Sub
+
+    ' ProjectX (as ComSupport and MapImport call it): points, lists and extents moved between two systems.
+    <Fact>
+    Public Sub ProjectXTransforms()
+        Using PrjObj As New ProjectX("LL84", DwgSys)
+            Dim Pnt As New Point3d(-117.0, 34.0, 7.0)
+            PrjObj.TransformPoint(Pnt)
+            Assert.Equal(500000.0, Pnt.X, 3)
+            Assert.Equal(7.0, Pnt.Z)
+            Dim HorVal As Double = -117.0, VerVal As Double = 34.0, ElvVal As Double = 1.0
+            PrjObj.TransformXYZ(HorVal, VerVal, ElvVal)
+            Assert.Equal(NorthAt34, VerVal, 2)
+            Dim Ext As New Extents3d(New Point3d(-117.0, 34.0, 0), New Point3d(-116.99, 34.01, 0))
+            PrjObj.TransformExtents(Ext)
+            Assert.Equal(500000.0, Ext.MinPoint.X, 3)
+        End Using
+    End Sub
+
+    ' GGA sentences: only a fix gives a place (south and west negative); other sentences and no-fix ones are refused.
+    <Fact>
+    Public Sub GgaParseRules()
+        Dim GeoPnt As Point3d
+        Assert.True(PrjGpsTrack.ParseGga("$GPGGA,120000,3330.000,S,07015.000,W,1,08,0.9,10.0,M,,M,,*47", GeoPnt))
+        Assert.Equal(New Point3d(-70.25, -33.5, 10.0), GeoPnt)
+        Assert.False(PrjGpsTrack.ParseGga("$GPGGA,120000,3330.000,S,07015.000,W,0,08,0.9,10.0,M,,M,,*47", GeoPnt))
+        Assert.False(PrjGpsTrack.ParseGga("$GPRMC,120000,A,3400.000,N,11700.000,W,0.0,0.0,010120,,", GeoPnt))
+        Assert.False(PrjGpsTrack.ParseGga("", GeoPnt))
+    End Sub
+
+    ' The geocoding answer: a flat JSON array of objects, string and number values, escapes kept.
+    <Fact>
+    Public Sub JsonRecordRules()
+        Dim RecLst = PrjCmdUtils.JsonRecords("[{""name"":""A \""B\"""",""lat"":34.5,""lon"":-117},{""name"":""C""}]")
+        Assert.Equal(2, RecLst.Count)
+        Assert.Equal("34.5", RecLst(0)("lat"))
+        Assert.Equal("-117", RecLst(0)("lon"))
+        Assert.Equal("C", RecLst(1)("name"))
+        Assert.Empty(PrjCmdUtils.JsonRecords(""))
     End Sub
 
 End Class

@@ -60,8 +60,12 @@ Namespace Autodesk.StandIn
             Dim Failure As System.Exception = Nothing
             ' Shown is raised once in a form's life; a timer on this thread runs the handler each time the form is up in its modal loop.
             Dim Starter As New Timer With {.Interval = 20}
+            ' The handler waits for the form's own Shown handlers (which may fill controls or show a message box) to finish.
+            Dim WasShown As Boolean = False
+            Dim OnShown As EventHandler = Sub(S As Object, E As EventArgs) WasShown = True
+            AddHandler Form.Shown, OnShown
             AddHandler Starter.Tick, Sub(S As Object, E As EventArgs)
-                                         If Not Form.Visible OrElse Not Form.IsHandleCreated Then Return
+                                         If Not WasShown OrElse Not Form.Visible OrElse Not Form.IsHandleCreated Then Return
                                          Starter.Stop()
                                          Try
                                              If Handler Is Nothing Then
@@ -83,6 +87,7 @@ Namespace Autodesk.StandIn
             Finally
                 Starter.Stop()
                 Starter.Dispose()
+                RemoveHandler Form.Shown, OnShown
             End Try
             If Failure IsNot Nothing Then Throw New InvalidOperationException("The dialog's script failed: " & Failure.Message, Failure)
             HostIO.Write("[Dialog] " & Form.Text & " -> " & Res.ToString() & vbLf)
