@@ -132,7 +132,7 @@ Module ParCmdUtils
                             ' exists. A failed outline stays in place, turned red (color 1) and
                             ' highlighted, and is listed below.
                             SupExtDatabase.ObjectErase(SupExtDatabase.ActDbs(), curOid)
-                            SupExtDatabase.ObjectErase(SupExtDatabase.ActDbs(), labMatch.LabOid)
+                            If labMatch.LabOid.IsValid Then SupExtDatabase.ObjectErase(SupExtDatabase.ActDbs(), labMatch.LabOid)
                         Else
                             plnObj.ColorIndex = 1
                             plnObj.Highlight()

@@ -79,6 +79,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     ''' <summary>A single line of text.</summary>
+    <Autodesk.AutoCAD.Runtime.DxfName("TEXT")>
     <Autodesk.AutoCAD.Runtime.ClassName("AcDbText")>
     Public Class DBText
         Inherits Entity

@@ -1,0 +1,189 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.Civil.ApplicationServices
+Imports Autodesk.StandIn
+Imports TorneTix
+Imports CivDbs = Autodesk.Civil.DatabaseServices
+
+''' <summary>Parcels: one test a job (what the command calls, behind the licence check), then the rules they rest on.</summary>
+Public Class ParcelsTests
+
+    ''' <summary>Appends a lightweight polyline through the X,Y pairs to model space.</summary>
+    Friend Shared Function AddPoly(ByVal Doc As Document, ByVal Closed As Boolean, ParamArray XY As Double()) As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Pln As New Polyline()
+            For I As Integer = 0 To XY.Length - 1 Step 2
+                Pln.AddVertexAt(I \ 2, New Point2d(XY(I), XY(I + 1)), 0, 0, 0)
+            Next
+            Pln.Closed = Closed
+            Dim Oid As ObjectId = Spc.AppendEntity(Pln)
+            T.AddNewlyCreatedDBObject(Pln, True)
+            T.Commit()
+            Return Oid
+        End Using
+    End Function
+
+    ''' <summary>Appends any entity to model space.</summary>
+    Friend Shared Function AddEnt(ByVal Doc As Document, ByVal Ent As Entity) As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Oid As ObjectId = Spc.AppendEntity(Ent)
+            T.AddNewlyCreatedDBObject(Ent, True)
+            T.Commit()
+            Return Oid
+        End Using
+    End Function
+
+    ''' <summary>A parcel "Site|Name" made by the program from a closed polyline through the X,Y pairs.</summary>
+    Friend Shared Function AddParcel(ByVal Doc As Document, ByVal SitPar As String, ParamArray XY As Double()) As ObjectId
+        Dim Pid As ObjectId = AddPoly(Doc, True, XY)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Oid As ObjectId = Parcels.AddPolyline(SitPar, Pid)
+            T.Commit()
+            Return Oid
+        End Using
+    End Function
+
+    ''' <summary>Every live parcel of the drawing as "Site|Name" → area.</summary>
+    Friend Shared Function ParcelAreas(ByVal Doc As Document) As SortedDictionary(Of String, Double)
+        Dim Res As New SortedDictionary(Of String, Double)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            For Each Sid As ObjectId In CivilApplication.ActiveDocument.GetSiteIds()
+                Dim Sit As CivDbs.Site = CType(T.GetObject(Sid, OpenMode.ForRead), CivDbs.Site)
+                For Each Pid As ObjectId In Sit.GetParcelIds()
+                    Dim Par As CivDbs.Parcel = CType(T.GetObject(Pid, OpenMode.ForRead), CivDbs.Parcel)
+                    If Not Par.IsErased Then Res(Sit.Name & "|" & Par.Name) = Math.Round(Par.Area, 6)
+                Next
+            Next
+            T.Commit()
+        End Using
+        Return Res
+    End Function
+
+    ''' <summary>The live entities of model space of one type.</summary>
+    Friend Shared Function Ents(Of T As Entity)(ByVal Doc As Document) As List(Of T)
+        Dim Lst As New List(Of T)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            For Each Oid As ObjectId In Spc
+                Dim E As T = TryCast(Tr.GetObject(Oid, OpenMode.ForRead), T)
+                If E IsNot Nothing AndAlso Not E.IsErased Then Lst.Add(E)
+            Next
+            Tr.Commit()
+        End Using
+        Return Lst
+    End Function
+
+    Friend Shared Function H(ByVal Oid As ObjectId) As String
+        Return Oid.Handle.ToString()
+    End Function
+
+    ' ParCnvObj: a closed 10 x 10 polyline with the text "LOT7" inside becomes parcel Common|LOT7 of area 100; the polyline and text go.
+    <Fact>
+    Public Sub ConvertPolylineToParcel()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pid As ObjectId = AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim Tid As ObjectId = AddEnt(Doc, New DBText() With {.TextString = "LOT7", .Position = New Point3d(5, 5, 0), .Height = 1})
+        HostIO.Feed(H(Pid) & " " & H(Tid))
+        ParCmdUtils.Convert()
+        Assert.Equal(New Dictionary(Of String, Double) From {{"Common|LOT7", 100.0}}, ParcelAreas(Doc).ToDictionary(Function(K) K.Key, Function(K) K.Value))
+        Assert.Empty(Ents(Of Polyline)(Doc))
+        Assert.Empty(Ents(Of DBText)(Doc))
+    End Sub
+
+    ' ParRenMul: parcels "Lot 1" and "Lot 2", find "Lot", replace with "Unit".
+    <Fact>
+    Public Sub RenameParcels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim P1 As ObjectId = AddParcel(Doc, "S1|Lot 1", 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim P2 As ObjectId = AddParcel(Doc, "S1|Lot 2", 10, 0, 20, 0, 20, 10, 10, 10)
+        HostIO.Feed(H(P1) & " " & H(P2), "Lot", "Unit")
+        ParCmdUtils.RenameMulti()
+        Assert.Equal({"S1|Unit 1", "S1|Unit 2"}, ParcelAreas(Doc).Keys.ToArray())
+    End Sub
+
+    ' ParSelMul: of parcels of area 100 and 400, Area between 50 and 150 selects one.
+    <Fact>
+    Public Sub SelectParcelsByArea()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        HostIO.Feed("Area", "50", "150")
+        ParCmdUtils.SelectMulti()
+        Assert.Contains("Total of (1) Parcels Selected", TestHost.Output.ToString())
+    End Sub
+
+    ' ParDelMul: both parcels selected are erased and counted.
+    <Fact>
+    Public Sub DeleteParcels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim P1 As ObjectId = AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim P2 As ObjectId = AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        AddParcel(Doc, "S1|C", 50, 0, 60, 0, 60, 10, 50, 10)
+        HostIO.Feed(H(P1) & " " & H(P2))
+        ParCmdUtils.DeleteMulti()
+        Assert.Contains("Total of (2) Parcels Deleted", TestHost.Output.ToString())
+        Assert.Equal({"S1|C"}, ParcelAreas(Doc).Keys.ToArray())
+    End Sub
+
+    ' ParDrwPol: a 10 x 10 parcel with offset 0 is drawn as a closed polyline of area 100.
+    <Fact>
+    Public Sub DrawParcelPolyline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim P1 As ObjectId = AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim Before As Integer = Ents(Of Polyline)(Doc).Count
+        HostIO.Feed(H(P1), "0")
+        ParCmdUtils.DrawPolylines()
+        Dim Plns As List(Of Polyline) = Ents(Of Polyline)(Doc)
+        Assert.Equal(Before + 1, Plns.Count)
+        Assert.Equal(4, Plns.Last().NumberOfVertices)
+        Assert.True(Plns.Last().Closed)
+        Assert.Equal(100.0, Math.Round(Plns.Last().Area, 6))
+    End Sub
+
+    ' ParSitRep: site S1 with parcels A (100) and B (400), listed on the command line.
+    <Fact>
+    Public Sub SiteReportList()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        HostIO.Feed("List")
+        ParCmdUtils.SiteReport()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("Site Area Report", Out)
+        Assert.Matches("S1", Out)
+        Assert.Matches("A\s+100", Out)
+        Assert.Matches("B\s+400", Out)
+    End Sub
+
+    ' ParBrkAll: two crossing lines break into four pieces.
+    <Fact>
+    Public Sub BreakAllAtCrossings()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 5, 0), New Point3d(10, 5, 0)))
+        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(5, 0, 0), New Point3d(5, 10, 0)))
+        HostIO.Feed(H(L1) & " " & H(L2))
+        ParCmdUtils.BreakAll()
+        Assert.Contains("Total of (4) Objects Remain", TestHost.Output.ToString())
+        Assert.Equal(4, Ents(Of Line)(Doc).Count)
+    End Sub
+
+    ' ParDedInp: from 0,0 bearing N90E 100 then N0E 100, End: two lines drawn, closure reported, script written.
+    <Fact>
+    Public Sub DeedEntryDrawsCalls()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par2deed")
+        IO.Directory.CreateDirectory(Dir)
+        Dim Doc As Document = TestHost.NewDrawing("LOT9", "0,0", "190", "100", "100", "100", "End")
+        Application.SetSystemVariable("DWGPREFIX", Dir & IO.Path.DirectorySeparatorChar)
+        ParCmdUtils.DeedEntry()
+        Dim Lins As List(Of Line) = Ents(Of Line)(Doc)
+        Assert.Equal(2, Lins.Count)
+        Assert.True(Lins(1).EndPoint.IsEqualTo(New Point3d(100, 100, 0), New Tolerance(0.000001, 0.000001)), Lins(1).EndPoint.ToString())
+        Assert.Contains("CloDis: 141.4214", TestHost.Output.ToString())
+        Dim Scr As String() = IO.File.ReadAllLines(IO.Path.Combine(Dir, "LOT9.scr"))
+        Assert.Equal({"ParDedInp", "LOT9", "0,0", "190", "100", "100", "100", "E"}, Scr.Take(8).ToArray())
+    End Sub
+
+End Class
