@@ -28,6 +28,7 @@ Namespace Autodesk.AutoCAD.Colors
         End Sub
 
         Public Shared Function FromColorIndex(ByVal Method As ColorMethod, ByVal Index As Short) As Color
+            If Method = ColorMethod.None Then Return New Color(ColorMethod.None, 257, 0, 0, 0)
             If Index = 256 OrElse Method = ColorMethod.ByLayer Then Return New Color(ColorMethod.ByLayer, 256, 0, 0, 0)
             If Index = 0 OrElse Method = ColorMethod.ByBlock Then Return New Color(ColorMethod.ByBlock, 0, 0, 0, 0)
             If Index < 0 OrElse Index > 256 Then Throw New ArgumentOutOfRangeException(NameOf(Index))

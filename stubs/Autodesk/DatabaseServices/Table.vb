@@ -96,6 +96,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     ''' <summary>A table: rows by columns of cells, placed down and right from its position (top left corner).</summary>
+    <DxfName("ACAD_TABLE")>
     Public Class Table
         Inherits BlockReference
 
@@ -108,7 +109,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Direction As Vector3d = Vector3d.XAxis
         Friend Suppressed As Boolean
 
+        ''' <summary>A new table has no rows and one column (the program's table set-up inserts the rest around it).</summary>
         Public Sub New()
+            ColumnWidths.Add(60) : ColumnNames.Add("")
         End Sub
 
         Friend ReadOnly Property NumRows As Integer

@@ -1,0 +1,126 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports System.Windows.Forms
+Imports TorneTix
+
+''' <summary>Legends (legal descriptions and legend tables): one test a job, then the rules they rest on.</summary>
+Public Class LegendsTests
+
+    ' ParWrtDes: a closed 100 x 100 square from 1000,1000 is written out as calls; the closure is perfect.
+    <Fact>
+    Public Sub WriteLegalDescription()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pid As ObjectId = ParcelsTests.AddPoly(Doc, True, 1000, 1000, 1100, 1000, 1100, 1100, 1000, 1100)
+        Dim Txt As String = "", Rat As String = ""
+        FormDriver.Drive(New ParLegWriter(), Sub(F As ParLegWriter)
+                                                 HostIO.Feed(ParcelsTests.H(Pid), "")
+                                                 F.SelPln.PerformClick()
+                                                 Txt = F.RtfBox.Text
+                                                 Rat = F.CloRat.Text
+                                             End Sub)
+        Assert.Contains("N:1000.00, E:1000.00", Txt)
+        Assert.Contains("bearing of N 90°00'00"" E a distance of 100.00 feet", Txt)
+        Assert.Contains("bearing of S 0°00'00"" E a distance of 100.00 feet to the point of beginning", Txt)
+        Assert.Contains("containing 10000.00 square feet or 0.230 acres", Txt)
+        Assert.Equal("1/Infinity", Rat)
+    End Sub
+
+    ' ParRedTxt: the writer's text of a square read back gives four calls, and "to drawing" draws a closed 4-vertex polyline.
+    <Fact>
+    Public Sub ReadLegalDescription()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pid As ObjectId = ParcelsTests.AddPoly(Doc, True, 1000, 1000, 1100, 1000, 1100, 1100, 1000, 1100)
+        Dim Txt As String = ""
+        FormDriver.Drive(New ParLegWriter(), Sub(F As ParLegWriter)
+                                                 HostIO.Feed(ParcelsTests.H(Pid), "")
+                                                 F.SelPln.PerformClick()
+                                                 Txt = F.RtfBox.Text
+                                             End Sub)
+        Dim Rows As Integer = 0
+        HostIO.Feed("0,0")
+        FormDriver.Drive(New ParLegReader(), Sub(F As ParLegReader)
+                                                 F.RtfBox.Text = Txt
+                                                 F.TbrRed.PerformClick()
+                                                 Rows = F.CalGrd.Rows.Count
+                                                 F.TbrAcd.PerformClick()
+                                             End Sub)
+        Assert.Equal(4, Rows)
+        Dim Plns As List(Of Polyline) = ParcelsTests.Ents(Of Polyline)(Doc)
+        Assert.Equal(2, Plns.Count)
+        Assert.Equal(10000.0, Math.Round(Plns.Last().Area, 3))
+    End Sub
+
+    ''' <summary>Adds linetype records (name, comments) and one line in each linetype to model space.</summary>
+    Private Shared Sub AddLinetypeLines(ByVal Doc As Document, ByVal Y As Double, ParamArray NamCom As String())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ltt As LinetypeTable = CType(T.GetObject(Doc.Database.LinetypeTableId, OpenMode.ForWrite), LinetypeTable)
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            For I As Integer = 0 To NamCom.Length - 1 Step 2
+                If Not Ltt.Has(NamCom(I)) Then
+                    Dim Rec As New LinetypeTableRecord() With {.Name = NamCom(I), .Comments = NamCom(I + 1)}
+                    Ltt.Add(Rec)
+                    T.AddNewlyCreatedDBObject(Rec, True)
+                End If
+                Dim Lin As New Line(New Point3d(0, Y + I, 0), New Point3d(50, Y + I, 0)) With {.Linetype = NamCom(I)}
+                Spc.AppendEntity(Lin)
+                T.AddNewlyCreatedDBObject(Lin, True)
+            Next
+            T.Commit()
+        End Using
+    End Sub
+
+    ''' <summary>The legend table of model space: Name=Description, row by row below the title and headers.</summary>
+    Private Shared Function LegendRows(ByVal Doc As Document) As List(Of String)
+        Dim Rows As New List(Of String)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Tbl As Table = ParcelsTests.Ents(Of Table)(Doc).Single()
+            Dim NamCol As Integer = -1, DesCol As Integer = -1
+            For C As Integer = 0 To Tbl.Columns.Count - 1
+                If Tbl.Columns(C).Name = "Name" Then NamCol = C
+                If Tbl.Columns(C).Name = "Description" Then DesCol = C
+            Next
+            For R As Integer = 2 To Tbl.Rows.Count - 1
+                Rows.Add(CStr(Tbl.Cells(R, NamCol).Value) & "=" & CStr(Tbl.Cells(R, DesCol).Value))
+            Next
+            T.Commit()
+        End Using
+        Return Rows
+    End Function
+
+    ' GenLtpLeg: lines drawn in FENCE and GAS; a new legend at 0,0 lists each linetype used and its comment, tagged LL1, with its sample blocks.
+    <Fact>
+    Public Sub LinetypeLegendPlaced()
+        Dim Doc As Document = TestHost.NewDrawing("0,0")
+        AddLinetypeLines(Doc, 0, "FENCE", "Fence ---x---", "GAS", "Gas line")
+        GenLegends.LtypeLegend()
+        Dim Rows As List(Of String) = LegendRows(Doc)
+        Assert.Contains("FENCE=Fence ---x---", Rows)
+        Assert.Contains("GAS=Gas line", Rows)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Tbl As Table = ParcelsTests.Ents(Of Table)(Doc).Single()
+            Assert.Equal("LL1", CStr(Tbl.GetXDataForApplication("DSCT_UPDATE").AsArray()(1).Value))
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
+            Assert.True(Bt.Has("ZLT-FENCE"))
+            Assert.True(Bt.Has("ZLT-GAS"))
+            T.Commit()
+        End Using
+    End Sub
+
+    ' LL1 update: once the legend exists, a line in WATER is drawn; the command run again refreshes the same table with WATER, asking nothing.
+    <Fact>
+    Public Sub LinetypeLegendUpdated()
+        Dim Doc As Document = TestHost.NewDrawing("0,0")
+        AddLinetypeLines(Doc, 0, "FENCE", "Fence ---x---")
+        GenLegends.LtypeLegend()
+        Assert.DoesNotContain("WATER=Water main", LegendRows(Doc))
+        AddLinetypeLines(Doc, 10, "WATER", "Water main")
+        GenLegends.LtypeLegend()
+        Assert.Contains("Updating Existing Linetype Table ... Done.", TestHost.Output.ToString())
+        Dim Rows As List(Of String) = LegendRows(Doc)
+        Assert.Contains("FENCE=Fence ---x---", Rows)
+        Assert.Contains("WATER=Water main", Rows)
+    End Sub
+
+End Class
