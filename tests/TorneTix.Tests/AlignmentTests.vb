@@ -335,6 +335,10 @@ Public Class AlignmentTests
     Public Sub AliPntUdpLinksPointsAndSO1UpdatesThem()
         Dim AliOid As ObjectId = NewAlignment()
         Dim PntOid As ObjectId = NewPoint(30, 2)
+        ' the station and offset templates of the Options
+        TorneTix.MapDefault.AliStaFmt = "0+00.00"
+        TorneTix.MapDefault.AliStaTpl = "[ST]"
+        TorneTix.MapDefault.AliOfsTpl = "[OF]L/R"
         HostIO.Feed({AliOid.Handle.ToString(), "Yes", "Yes", "Drawing", PntOid.Handle.ToString()})
         TorneTix.AliCmdUtils.PointStaOfs()
         Dim ExtDic As Dictionary(Of String, String)
@@ -346,7 +350,8 @@ Public Class AlignmentTests
         End Using
         Assert.Equal(30.0, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 6)
         Assert.Equal(-2.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
-        Assert.Contains("30", ExtDic("C3DTools.Alignment|Station"))
+        Assert.Equal("0+30.00", ExtDic("C3DTools.Alignment|Station"))
+        Assert.EndsWith("L", ExtDic("C3DTools.Alignment|Offset"))
 
         Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
             Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForWrite)
