@@ -677,15 +677,11 @@ Public Class AlignmentTests
         Assert.Empty(AllOf(Of CogoPoint)())
     End Sub
 
-    ' SecSmpExp: COGO points at the offsets typed on each sample line, at the surface's elevation there.
-    <Fact>
-    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheSurface()
-        Dim AliOid As ObjectId = NewAlignment()
-        Dim Db As Database = AliOid.Database
+    ' A TIN surface "EG": a plane rising 0.1 a unit east and 0.2 a unit north.
+    Private Shared Sub NewPlane(ByVal Db As Database)
         Using Tr As Transaction = Db.TransactionManager.StartTransaction
             Dim SurOid As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(Db, "EG")
             Dim SurObj As Autodesk.Civil.DatabaseServices.TinSurface = Tr.GetObject(SurOid, OpenMode.ForWrite)
-            ' a plane rising 0.1 a unit east and 0.2 a unit north
             Dim Pts As New Point3dCollection
             For Each XY As Point2d In {New Point2d(-50, -50), New Point2d(200, -50), New Point2d(200, 200), New Point2d(-50, 200), New Point2d(75, 75)}
                 Pts.Add(New Point3d(XY.X, XY.Y, 100 + 0.1 * XY.X + 0.2 * XY.Y))
@@ -693,6 +689,14 @@ Public Class AlignmentTests
             SurObj.AddVertices(Pts)
             Tr.Commit()
         End Using
+    End Sub
+
+    ' SecSmpExp: COGO points at the offsets typed on each sample line, at the surface's elevation there.
+    <Fact>
+    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheSurface()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        NewPlane(Db)
         NewSampleLines(AliOid)
         HostIO.Feed({AliOid.Handle.ToString(), "-10,10", "Yes", "List"})
         TorneTix.SecCmdUtils.SampleExport()
@@ -710,6 +714,28 @@ Public Class AlignmentTests
         HostIO.Feed({AliOid.Handle.ToString(), "Retain", "P-", "-S"})
         TorneTix.SecCmdUtils.SampleRename()
         Assert.Equal({"20:P-A-S", "60:P-B-S"}, SampleNames(GrpOid).ToArray)
+    End Sub
+
+    ' SecHecExp: a HEC-RAS geometry file of the alignment as the reach and one cross-section a sample line, cut from the
+    ' surface, written where the file dialog says.
+    <Fact>
+    Public Sub SecHecExpWritesAGeometryFile()
+        Dim AliOid As ObjectId = NewAlignment()
+        NewPlane(AliOid.Database)
+        NewSampleLines(AliOid)
+        Dim FilNam As String = TempName(".geo")
+        HostIO.Feed({AliOid.Handle.ToString(), ""})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        TorneTix.SecCmdUtils.HecRasExport()
+        Dim GeoTxt As String = IO.File.ReadAllText(FilNam)
+        Assert.Contains("NUMBER OF CROSS-SECTIONS: 2", GeoTxt)
+        Assert.Contains("BEGIN STREAM NETWORK:", GeoTxt)
+        Assert.Contains("REACH ID: Main", GeoTxt)
+        Assert.Contains("150.00, 50.00, 125.00, 178.54", GeoTxt)
+        Assert.Contains("STATION: 60.00", GeoTxt)
+        Assert.Contains("STATION: 20.00", GeoTxt)
+        ' the surface line of the section at station 60, elevations from the plane
+        Assert.Contains("60.00, 0.00, 106.00", GeoTxt)
     End Sub
 
 End Class
