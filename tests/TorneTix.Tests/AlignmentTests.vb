@@ -738,4 +738,24 @@ Public Class AlignmentTests
         Assert.Contains("60.00, 0.00, 106.00", GeoTxt)
     End Sub
 
+    ' SecHecImp: a HEC-RAS GIS export read through the file dialog; its centerline and cut lines are drawn on layers named
+    ' by the project and the line kind, each cut line labelled with its station.
+    <Fact>
+    Public Sub SecHecImpDrawsCenterlineAndCutLines()
+        TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim FilNam As String = IO.Path.Combine(IO.Path.GetDirectoryName(TempName(".sdf")), "river.RASexport.sdf")
+        IO.File.WriteAllLines(FilNam, {"BEGIN STREAM NETWORK:", "REACH:", "  STREAM ID: R1", "  REACH ID: Main", "  CENTERLINE:",
+                                       "    0, 0, 0", "    100, 0, 0", "END:", "END STREAM NETWORK:", "", "BEGIN CROSS-SECTIONS:",
+                                       "  CROSS-SECTION:", "    STREAM ID: R1", "    REACH ID: Main", "    STATION: 60", "    CUT LINE:",
+                                       "      60, 20", "      60, -20", "  END:", "END CROSS-SECTIONS:"})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        TorneTix.SecCmdUtils.HecRasImport()
+        Dim EntLst As List(Of Entity) = AllOf(Of Entity)()
+        Dim CenLin As Entity = EntLst.Single(Function(E) E.Layer = "river (CENTERLINE)" AndAlso TypeOf E Is Curve)
+        Assert.Equal(100.0, CType(CenLin, Curve).GetDistanceAtParameter(CType(CenLin, Curve).EndParam), 6)
+        Assert.Single(EntLst.Where(Function(E) E.Layer = "river (CUT LINE)" AndAlso TypeOf E Is Curve))
+        Assert.Contains(EntLst.OfType(Of MText)(), Function(M) M.Layer = "river (CUT LINE)" AndAlso M.Contents = "0+60.00")
+    End Sub
+
 End Class
