@@ -339,7 +339,8 @@ Public Module SupExtWebBrowser
 			WrkWeb.Navigate(HtmFil)
 
 			'wait and be patient ...
-			While WrkWeb.IsBusy
+			' A browser with no page engine behind it (Mono's without one) stays Uninitialized and busy for good; it is not waited for.
+			While WrkWeb.IsBusy AndAlso WrkWeb.ReadyState <> WebBrowserReadyState.Uninitialized
 				' Navigate returns before the page loads. Pumping messages until IsBusy clears
 				' makes DocumentText and Document hold the new report when this returns, and the
 				' caller waits until then.

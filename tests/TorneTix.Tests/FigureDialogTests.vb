@@ -1,0 +1,113 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports System.Windows.Forms
+Imports TorneTix
+Imports TorneTix.Tests.FiguresTests
+
+''' <summary>The dialogs of the Figures area, opened as their commands open them and driven through their controls.</summary>
+Public Class FigureDialogTests
+
+    ''' <summary>Shows the dialog the way the command does (Application.ShowModalDialog) with the handler run once it is up.</summary>
+    Private Shared Sub Drive(Of T As Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
+        FormDriver.Clear()
+        FormDriver.OnNextDialog(Sub(F As Form) Handler(CType(F, T)))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg)
+    End Sub
+
+    Private Shared Function Report() As String
+        Return IO.File.ReadAllText(IO.Path.GetTempPath + "tempfile.htm")
+    End Function
+
+    ' FigSumRep: the one figure of the drawing picked in the list gives a report row with its vertex count and 2D length.
+    <Fact>
+    Public Sub SummaryReport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 30, 40, 30, 50)
+        Drive(New FigSumReport(), Sub(F) F.FigLst.SetSelected(0, True))
+        Dim Htm As String = Report()
+        Assert.Contains("Figure Summary", Htm)
+        Assert.Contains(Oid.Handle.ToString(), Htm)
+        Assert.Contains("60.0", Htm)
+    End Sub
+
+    ' FigDetRep: the picked figure's report lists its vertices.
+    <Fact>
+    Public Sub DetailReport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddPoly3d(Doc, False, 0, 0, 101.25, 30, 40, 99.5)
+        Drive(New FigDetReport(), Sub(F) F.FigLst.SetSelected(0, True))
+        Dim Htm As String = Report()
+        Assert.Contains("101.25", Htm)
+        Assert.Contains("99.5", Htm)
+    End Sub
+
+    ' FigConCnt: a closed square with two COGO points inside and one outside counts 2 points.
+    <Fact>
+    Public Sub ContentCount()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        AddCogo(2, 2, 0, "A") : AddCogo(8, 5, 0, "B") : AddCogo(20, 5, 0, "C")
+        Dim Rows As New List(Of String)
+        Drive(New FigContentCount(), Sub(F)
+                                         F.CntPnt.Checked = True
+                                         F.FigAll.PerformClick()
+                                         F.CntGen.PerformClick()
+                                         For Each Row As DataGridViewRow In F.ResGrd.Rows
+                                             If Not Row.IsNewRow Then Rows.Add(CStr(Row.Cells(1).Value) & "=" & CStr(Row.Cells(2).Value))
+                                         Next
+                                     End Sub)
+        Assert.Equal({"Points=2"}, Rows.ToArray())
+    End Sub
+
+    ' FigLnkOfs: a base 3D polyline offset 5 to the left: one new figure 5 away, and the base carries the FLO link to it.
+    <Fact>
+    Public Sub LinkedOffsets()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 100, 0, 10)
+        HostIOFeed(H(Oid))
+        Drive(New FigLinkOffsets(), Sub(F)
+                                        F.BasSel.PerformClick()
+                                        F.OfsDir.Text = "Left"
+                                        F.OfsGrd.Rows.Add(5.0, 0.0)
+                                        F.Accept.PerformClick()
+                                    End Sub)
+        Dim News = AllOf(Of Curve)(Doc).Where(Function(C) C.ObjectId <> Oid).ToList()
+        Assert.Single(News)
+        Assert.Equal(5.0, Math.Round(Math.Abs(News(0).StartPoint.Y), 6))
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bas As Entity = CType(T.GetObject(Oid, OpenMode.ForRead), Entity)
+            Dim Lnk As TypedValue() = Bas.GetXDataForApplication(AppSupport.AidFigOfs).AsArray()
+            Assert.Equal(News(0).Handle.ToString(), CStr(Lnk(6).Value))
+            Assert.Equal("FLO", CStr(Bas.GetXDataForApplication(AppSupport.AidUpdSig).AsArray()(1).Value))
+        End Using
+    End Sub
+
+    ' FigSubDiv: a 100 x 100 square divided in 4 against a line along X: three dividing lines, parts of 2500 each.
+    <Fact>
+    Public Sub SubdivideEqualAreas()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fig As ObjectId = AddPoly(Doc, True, 0, 0, 100, 0, 100, 100, 0, 100)
+        Dim Ref As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Ln As New Line(New Point3d(0, -10, 0), New Point3d(100, -10, 0))
+            Ref = Spc.AppendEntity(Ln) : T.AddNewlyCreatedDBObject(Ln, True) : T.Commit()
+        End Using
+        HostIOFeed(H(Fig), H(Ref))
+        Dim Parts As New List(Of Double)
+        Drive(New FigSubdivide(), Sub(F)
+                                      F.DivCnt.Value = 4
+                                      F.FigSel.PerformClick()
+                                      F.RefSel.PerformClick()
+                                      F.Accept.PerformClick()
+                                      For Each Row As DataGridViewRow In F.ResGrd.Rows
+                                          If Not Row.IsNewRow Then Parts.Add(CDbl(Row.Cells(1).Value))
+                                      Next
+                                  End Sub)
+        Assert.Equal({2500.0, 2500.0, 2500.0, 2500.0}, Parts.Select(Function(A) Math.Round(A, 1)).ToArray())
+        Assert.Equal(4, AllOf(Of Line)(Doc).Count)
+    End Sub
+
+End Class
