@@ -159,7 +159,8 @@ Partial Module FigCmdUtils
           Dim Dists As List(Of Double) = SupExtPoint3d.Distances(Pnts)
           ' A spacing counts as dense when it is at most 1.75 times the shortest spacing. A
           ' shortest spacing of 0.4 gives a threshold of 0.7.
-          Dim MinDist As Double = GenDouble.Minimum(Dists) * 1.75
+          ' Distances starts with 0 (no leg ends at the first point); the shortest spacing is taken over the legs.
+          Dim MinDist As Double = GenDouble.Minimum(Dists.GetRange(1, Dists.Count - 1)) * 1.75
           Dim Ranges As New List(Of GenInteger.IntegerPair)
           ' Arc rebuilding is tried only when the figure is longer than ten thresholds. With a
           ' threshold of 0.7, the length must exceed 7.

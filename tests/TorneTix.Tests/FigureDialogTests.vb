@@ -110,4 +110,25 @@ Public Class FigureDialogTests
         Assert.Equal(4, AllOf(Of Line)(Doc).Count)
     End Sub
 
+    ' FigLabInf: with lines checked in FigLabelOpt and OK, the overrule turns on for lines with the default slope colours 0.0 .. 1.0 by 0.1; run again, it turns off.
+    <Fact>
+    Public Sub LabelOverruleToggles()
+        TestHost.NewDrawing()
+        ' The program's start (AppStartup.Initialize) makes the overrule object.
+        If AppSupport.AppOvrObj Is Nothing Then AppSupport.AppOvrObj = New RegenOverrule()
+        AppSupport.AppOvrObj.PrcActTog = False
+        FormDriver.Clear()
+        FormDriver.OnNextDialog(Sub(F As Form)
+                                    CType(F, FigLabelOpt).LabLin.Checked = True
+                                    CType(F, FigLabelOpt).Accept.PerformClick()
+                                End Sub)
+        FigCmdUtils.Overrules()
+        Assert.True(AppSupport.AppOvrObj.PrcActTog)
+        Assert.True(AppSupport.AppOvrObj.PrcLinObj)
+        Assert.Equal(11, AppSupport.AppOvrObj.DrwSlpDic.Count)
+        FigCmdUtils.Overrules()
+        Assert.False(AppSupport.AppOvrObj.PrcActTog)
+        Assert.Contains("Overrule Labels Turned Off", FiguresTests.Out())
+    End Sub
+
 End Class

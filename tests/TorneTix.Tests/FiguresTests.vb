@@ -519,6 +519,51 @@ Public Class FiguresTests
         Assert.Equal(3, Verts(Doc, Oid).Length)
     End Sub
 
+
+    ' FigResArc: 19 points 5 degrees apart on a radius-50 arc, then a long straight: the dense run is rebuilt as an arc (a bulge appears, fewer vertices).
+    <Fact>
+    Public Sub RestoreArcsFromDenseVertices()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim XY As New List(Of Double)
+        For A As Integer = 0 To 90 Step 5
+            XY.Add(50 * Math.Cos(A * Math.PI / 180)) : XY.Add(50 * Math.Sin(A * Math.PI / 180))
+        Next
+        XY.Add(-100) : XY.Add(50)
+        Dim Oid As ObjectId = AddPoly(Doc, False, XY.ToArray())
+        HostIOFeed(H(Oid))
+        FigCmdUtils.RestoreArcs()
+        Dim Pl As Polyline = AllOf(Of Polyline)(Doc)(0)
+        Assert.True(Pl.NumberOfVertices < 20)
+        Assert.Contains(Enumerable.Range(0, Pl.NumberOfVertices), Function(I) Pl.GetBulgeAt(I) <> 0)
+    End Sub
+
+    ' FigPrjSur: from a base at elevation 100 along X over a flat surface at 90, the side picked at 50,20 with 10% slope projects down to the surface 100 away: 50,0,100 → 50,100,90.
+    <Fact>
+    Public Sub ProjectSlopeToSurface()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddPlaneTin(Doc, 90, 0, 0)
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 100, 100, 0, 100)
+        HostIOFeed(H(Oid), "10", "50,20", "*Cancel*")
+        FigCmdUtils.Project()
+        Dim Prj As Curve = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single()
+        Assert.Equal(New Point3d(50, 0, 100), R(Prj.StartPoint))
+        Assert.Equal(New Point3d(50, 100, 90), R(Prj.EndPoint))
+    End Sub
+
+    ' FigDrwDay: a figure at 110 over a flat surface at 100, fill slope 25%: the daylight line lies 40 off the figure on the picked side, at 100, with a projection line from each vertex.
+    <Fact>
+    Public Sub DaylightToSurface()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddPlaneTin(Doc, 100, 0, 0)
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 50, 110, 100, 50, 110)
+        HostIOFeed("Fill", "25", "Override", "None", H(Oid), "50,60")
+        FigCmdUtils.Daylight()
+        Dim Day As Curve = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single()
+        Assert.Equal(90.0, Math.Round(Day.StartPoint.Y, 4))
+        Assert.Equal(100.0, Math.Round(Day.StartPoint.Z, 4))
+        Assert.Equal(2, AllOf(Of Line)(Doc).Count)
+    End Sub
+
     Friend Shared Sub HostIOFeed(ParamArray Lines As String())
         Autodesk.StandIn.HostIO.Feed(Lines)
     End Sub
