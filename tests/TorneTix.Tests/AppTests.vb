@@ -1,0 +1,248 @@
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.Civil.ApplicationServices
+Imports Autodesk.Civil.DatabaseServices
+Imports Autodesk.StandIn
+Imports Microsoft.Win32
+Imports TorneTix
+Imports Application = Autodesk.AutoCAD.ApplicationServices.Application
+
+''' <summary>The start: Initialize as the host calls it, the events it joins, the licence gate at the host prompt, the About box and every command once.</summary>
+Public Class AppTests
+
+    Private Shared ReadOnly Property DllPath As String
+        Get
+            Return IO.Path.GetDirectoryName(GetType(AppStartup).Assembly.Location) & "\TorneTix.dll"
+        End Get
+    End Property
+
+    ' Initialize registered the plug-in for autoloading; a moved DLL gets its new LOADER path, and the menu and banner are there.
+    <Fact>
+    Public Sub InitializeRegistersForAutoloadAndFollowsAMovedDll()
+        TestHost.NewDrawing()
+        Dim KeyNam As String = SupExtEditor.ProductKeyFull(SupExtEditor.ActEdt) & "\Applications\C3DTools"
+        Using Key As RegistryKey = Registry.CurrentUser.OpenSubKey(KeyNam, True)
+            Assert.NotNull(Key)
+            Assert.Equal(DllPath.ToUpper, Key.GetValue("LOADER").ToString.ToUpper)
+            Assert.Equal(2, CInt(Key.GetValue("LOADCTRLS")))
+            Assert.Equal(1, CInt(Key.GetValue("MANAGED")))
+            Assert.NotNull(Key.GetValue("DESCRIPTION"))
+            Key.SetValue("LOADER", "/elsewhere/TorneTix.dll")
+        End Using
+
+        Dim App As New AppStartup()
+        App.Initialize()
+        App.Terminate()
+        Using Key As RegistryKey = Registry.CurrentUser.OpenSubKey(KeyNam)
+            Assert.Equal(DllPath, Key.GetValue("LOADER").ToString)
+        End Using
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("*** C3DTools Autoloading Registration Updated ***", Out)
+        Assert.Contains("DS> AlreMex C3DTools", Out)
+        Assert.Contains(Application.LoadedMenus, Function(M) M.EndsWith("C3DTools.cuix"))
+        Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(DllPath), "C3DTools.cuix")))
+    End Sub
+
+    Private Shared MovedTo As Point3d
+    Private Shared MovedPnt As ObjectId
+
+    ''' <summary>The test's own command: moves a COGO point the way a user's edit would.</summary>
+    Public Shared Sub MovePointCommand()
+        Using T As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Dim P As CogoPoint = CType(T.GetObject(MovedPnt, OpenMode.ForWrite), CogoPoint)
+            P.Easting = MovedTo.X : P.Northing = MovedTo.Y : P.Elevation = MovedTo.Z
+            T.Commit()
+        End Using
+    End Sub
+
+    ' A command that moves a COGO point linked (DSCS_LNKGEOUPD) to a line tagged PLG: CommandEnded runs ObjectUpdate and the line follows.
+    <Fact>
+    Public Sub CommandEndedUpdatesTheLinkedLine()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Db As Database = Doc.Database
+        Dim PntA, PntB, LinId As ObjectId
+        Using T As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Rat As RegAppTable = CType(T.GetObject(Db.RegAppTableId, OpenMode.ForWrite), RegAppTable)
+            For Each Nam As String In {"DSCT_UPDATE", "DSCS_LNKGEOUPD"}
+                If Not Rat.Has(Nam) Then Dim Rec As New RegAppTableRecord() With {.Name = Nam} : Rat.Add(Rec) : T.AddNewlyCreatedDBObject(Rec, True)
+            Next
+            PntA = CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(0, 0, 0), "A", False)
+            PntB = CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(10, 0, 0), "B", False)
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForWrite), BlockTableRecord)
+            Dim Lin As New Line(New Point3d(0, 0, 0), New Point3d(10, 0, 0))
+            LinId = Ms.AppendEntity(Lin) : T.AddNewlyCreatedDBObject(Lin, True)
+            Dim HndA As String = PntA.Handle.ToString, HndB As String = PntB.Handle.ToString
+            Lin.XData = New ResultBuffer(New TypedValue(1001, "DSCT_UPDATE"), New TypedValue(1000, "PLG"), New TypedValue(1000, HndA), New TypedValue(1000, HndB))
+            Dim Pa As CogoPoint = CType(T.GetObject(PntA, OpenMode.ForWrite), CogoPoint)
+            Pa.XData = New ResultBuffer(New TypedValue(1001, "DSCS_LNKGEOUPD"), New TypedValue(1005, Lin.Handle))
+            T.Commit()
+        End Using
+
+        AppSupport.AppDynUpd = True
+        MovedPnt = PntA : MovedTo = New Point3d(2, 3, 4)
+        CommandRunner.Commands("TTXMOVEPNT") = New CommandRunner.CommandEntry With {.Name = "TTXMOVEPNT", .Method = GetType(AppTests).GetMethod("MovePointCommand")}
+        Try
+            CommandRunner.Execute("TTXMOVEPNT")
+        Finally
+            CommandRunner.Commands.Remove("TTXMOVEPNT")
+        End Try
+
+        Using T As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Lin As Line = CType(T.GetObject(LinId, OpenMode.ForRead), Line)
+            Assert.Equal(New Point3d(2, 3, 4), Lin.StartPoint)
+            Assert.Equal(New Point3d(10, 0, 0), Lin.EndPoint)
+        End Using
+        Assert.Empty(AppSupport.AppUpdLst)
+        Assert.False(AppSupport.AppUpdAct)
+    End Sub
+
+    ' At the host prompt an Always command runs its job and a licensed one refuses.
+    <Fact>
+    Public Sub TheHostAppliesTheLicenceGate()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Hnd As String
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Lin As New Line(New Point3d(0, 0, 0), New Point3d(5, 5, 0))
+            Ms.AppendEntity(Lin) : T.AddNewlyCreatedDBObject(Lin, True)
+            Hnd = Lin.Handle.ToString
+            T.Commit()
+        End Using
+        HostIO.Feed({Hnd})
+        CommandRunner.Execute("PickTest")
+        CommandRunner.Execute("UpdSelLnk")
+        CommandRunner.Execute("AliCnvEnt")
+        CommandRunner.Execute("SurVolInc")
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("""AcDbLine"",""LINE""", Out)
+        Assert.Contains("DS> No Updateable Objects Found !!!", Out)
+        Assert.Contains("not licensed (module Alignment)", Out)
+        Assert.Contains("not licensed (module Surface)", Out)
+        Assert.DoesNotContain("Error in", Out)
+    End Sub
+
+    ' The About box: version, MAC address, the module list; a wrong-length code is refused, a 24-character one is stored and licenses nothing.
+    <Fact>
+    Public Sub AboutBoxTakesTheLicenceCode()
+        TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim Codes As New Queue(Of String)({"SHORT", "ABCDEFGHIJKLMNOPQRSTUVWX"})
+        Dim Answerer As New Timer With {.Interval = 50}
+        AddHandler Answerer.Tick, Sub()
+                                      For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+                                          If TypeOf F Is AppAbout OrElse F.GetType.Name.Contains("MessageBox") OrElse Not F.Visible Then Continue For
+                                          Dim Box As TextBox = F.Controls.Find("", True).OfType(Of TextBox)().FirstOrDefault()
+                                          If Box Is Nothing Then Box = AllControls(F).OfType(Of TextBox)().FirstOrDefault()
+                                          If Box Is Nothing OrElse Codes.Count = 0 Then Continue For
+                                          Box.Text = Codes.Dequeue()
+                                          F.DialogResult = DialogResult.OK
+                                      Next
+                                  End Sub
+        Dim Items As New List(Of String), Checked As Integer = -1, Mac As String = "", Ver As String = ""
+        Answerer.Start()
+        Try
+            FormDriver.Drive(New AppAbout(), Sub(F As AppAbout)
+                                                 Ver = F.Controls.Find("PrdVer", True)(0).Text
+                                                 Mac = F.Controls.Find("PriMac", True)(0).Text
+                                                 Dim Lic As Button = CType(F.Controls.Find("ModLic", True)(0), Button)
+                                                 Lic.PerformClick()
+                                                 Assert.Contains("not 24 characters", TestHost.Output.ToString())
+                                                 Lic.PerformClick()
+                                                 Dim Lst As CheckedListBox = CType(F.Controls.Find("ModLst", True)(0), CheckedListBox)
+                                                 For Each It As Object In Lst.Items : Items.Add(It.ToString) : Next
+                                                 Checked = Lst.CheckedItems.Count
+                                             End Sub)
+        Finally
+            Answerer.Stop()
+        End Try
+        Assert.StartsWith("Version ", Ver)
+        Assert.Equal(DotNetSupp.GenSystem.GetMacAddress, Mac)
+        Assert.Equal({"Alignments", "Base", "GeoTech", "Parcels", "Points", "Sections", "Surfaces"}, Items)
+        Assert.Equal(0, Checked)
+        Assert.Equal("ABCDEFGHIJKLMNOPQRSTUVWX", CStr(DotNetSupp.GenRegistry.RegGetValue("C3DTools", "License", "Code", "")))
+        Assert.Equal(0, AppLicense.SysLicValue)
+        Assert.False(AppLicense.SysLicValidate(AppLicense.LicFlags.Surface))
+    End Sub
+
+    Private Shared Iterator Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
+        For Each C As Control In Parent.Controls
+            Yield C
+            For Each D As Control In AllControls(C) : Yield D : Next
+        Next
+    End Function
+
+    ' The options dialog shows the C3DTools tab (CivOptions); its OK saves the settings through MapDefault.
+    <Fact>
+    Public Sub OptionsTabSavesThroughMapDefault()
+        TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim Tpl As String = "STA " & Now.Ticks.ToString
+        FormDriver.OnNextDialog(Sub(F As Form)
+                                    Dim Opt As Control = AllControls(F).First(Function(C) TypeOf C Is CivOptions)
+                                    AllControls(Opt).First(Function(C) C.Name = "StaTxt").Text = Tpl
+                                    CType(AllControls(Opt).First(Function(C) C.Name = "DynUpd"), CheckBox).Checked = True
+                                    CType(AllControls(F).First(Function(C) C.Name = "OK"), Button).PerformClick()
+                                End Sub)
+        Assert.Equal(DialogResult.OK, Application.ShowOptionsDialog())
+        Assert.Equal(Tpl, MapDefault.AliStaTpl)
+        Assert.True(MapDefault.GenDynUpd)
+        Assert.True(AppSupport.AppDynUpd)
+    End Sub
+
+    ' Each form whose designer reads keys from its .resx opens (and closes) without failing for want of a resource.
+    <Fact>
+    Public Sub FormsWithResxKeysOpen()
+        TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim Failed As New List(Of String)
+        For Each Make As Func(Of Form) In New Func(Of Form)() {Function() New AppAbout(), Function() New CrvCalcDia(), Function() New DisOrdByLayer(), Function() New GeoBoreEditor(), Function() New ParObjData(), Function() New PntDwgImport(), Function() New PntEditTransform(), Function() New SurReview(), Function() New SurVolumeIncr()}
+            Try
+                FormDriver.Drive(Make(), Sub(F As Form) F.Close())
+            Catch Ex As Exception
+                Failed.Add(Ex.ToString)
+            End Try
+        Next
+        Assert.Empty(Failed)
+    End Sub
+
+    ' (dsmw_maketin …) answers at the host prompt: nil for surface files that hold no points.
+    <Fact>
+    Public Sub MakeTinLispAnswers()
+        TestHost.NewDrawing()
+        CommandRunner.Execute("(dsmw_maketin ""/nonexistent/a.tin"" ""T1"" ""0,0"" ""10,10"")")
+        Assert.Contains("nil", TestHost.Output.ToString())
+    End Sub
+
+    ''' <summary>Commands whose job waits on what the stand-in can't answer: SurCatRep's report waits for Mono's WebBrowser, which never stops being busy.</summary>
+    Private Shared ReadOnly Waits As String() = {"SurCatRep"}
+
+    ' Every registered command once at the host prompt with its first prompts cancelled: none throws out of the host.
+    <Fact>
+    Public Sub EveryCommandAnswersAtThePrompt()
+        Dim Thrown As New List(Of String)
+        ' A window the program shows itself (a common file or folder dialog, a form's own ShowDialog) is cancelled after a second, as a user would.
+        Dim Seen As New Dictionary(Of Form, Integer)
+        Dim Closer As New Timer With {.Interval = 250}
+        AddHandler Closer.Tick, Sub()
+                                    For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+                                        If F.GetType.Name.Contains("MessageBox") OrElse Not F.Visible OrElse Not F.Modal Then Continue For
+                                        Seen(F) = If(Seen.ContainsKey(F), Seen(F), 0) + 1
+                                        If Seen(F) > 4 Then F.DialogResult = DialogResult.Cancel
+                                    Next
+                                End Sub
+        Closer.Start()
+        For Each Nam As String In CommandRunner.Commands.Keys.ToList()
+            If Waits.Contains(Nam, StringComparer.OrdinalIgnoreCase) Then Continue For
+            TestHost.NewDrawing()
+            FormDriver.Clear()
+            CommandRunner.Execute(Nam)
+            Dim Out As String = TestHost.Output.ToString()
+            If Out.Contains("Error in " & Nam) Then Thrown.Add(Nam & ": " & Out.Substring(Out.IndexOf("Error in ")).Split(ChrW(10))(0))
+        Next
+        Closer.Stop()
+        Assert.True(Thrown.Count = 0, String.Join(vbLf, Thrown))
+    End Sub
+
+End Class
