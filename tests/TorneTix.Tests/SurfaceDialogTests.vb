@@ -390,6 +390,83 @@ Public Class SurfaceDialogTests
         Next
     End Sub
 
+    ' SurIncVol (one surface): a flat 10 x 10 surface at 10, elevations 0 to 10 every 5: cut 1000, 500, 0 between the
+    ' surface and a plane raised to each elevation.
+    <Fact>
+    Public Sub IncrementalVolumesAgainstPlanes()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(0, 10, 0, 10, 10, 10, 0, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of CheckBox)(F, "SecTog").Checked = False
+                                    Ctl(Of ComboBox)(F, "PriNam").Text = "G"
+                                    Ctl(Of NumericUpDown)(F, "BegElv").Value = 0
+                                    Ctl(Of NumericUpDown)(F, "EndElv").Value = 10
+                                    Ctl(Of NumericUpDown)(F, "IntVal").Value = 5
+                                    Click(F, "AddInt")
+                                    Assert.Equal(3, Ctl(Of ListBox)(F, "ElvLst").Items.Count)
+                                    Ctl(Of ToolStripButton)(F, "PrcLst").PerformClick()
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "ResGrd")
+                                    Assert.Equal(3, Grd.RowCount)
+                                    Assert.Equal({1000.0, 500.0, 0.0}, Enumerable.Range(0, 3).Select(Function(I) Math.Round(CDbl(Grd(3, I).Value), 3)).ToArray)
+                                    Assert.Equal({0.0, 5.0, 10.0}, Enumerable.Range(0, 3).Select(Function(I) CDbl(Grd(1, I).Value)).ToArray)
+                                End Sub)
+        AcApp.ShowModalDialog(New SurVolumeIncr())
+        ' The work surfaces are gone again: only G is left.
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Assert.Equal({"G"}, Surfaces.GetNameDict().Keys.ToArray)
+            Tr.Commit()
+        End Using
+    End Sub
+
+    ' SurVolCal: base plane at 0 and comparison plane at 2 over 10 x 10, fill factor 1.5: unadjusted fill 200, adjusted 300.
+    <Fact>
+    Public Sub VolumesBetweenPlanes()
+        TestHost.NewDrawing()
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Bas As TabControl = Ctl(Of TabControl)(F, "BasCon"), Cmp As TabControl = Ctl(Of TabControl)(F, "CmpCon")
+                                    Bas.SelectedTab = Ctl(Of TabPage)(F, "BasPg3")
+                                    Cmp.SelectedTab = Ctl(Of TabPage)(F, "CmpPg3")
+                                    For Each Nam As String In {"Bas", "Cmp"}
+                                        Ctl(Of TextBox)(F, Nam & "Llx").Text = "0" : Ctl(Of TextBox)(F, Nam & "Lly").Text = "0"
+                                        Ctl(Of TextBox)(F, Nam & "Urx").Text = "10" : Ctl(Of TextBox)(F, Nam & "Ury").Text = "10"
+                                    Next
+                                    Ctl(Of NumericUpDown)(F, "BasElv").Value = 0
+                                    Ctl(Of NumericUpDown)(F, "CmpElv").Value = 2
+                                    Ctl(Of TextBox)(F, "CutFac").Text = "1"
+                                    Ctl(Of TextBox)(F, "FilFac").Text = "1.5"
+                                    Ctl(Of ToolStripButton)(F, "CalVol").PerformClick()
+                                    Dim Res As DataGridView = Ctl(Of DataGridView)(F, "ResGrd")
+                                    Dim Val = Function(Fld As String) CDbl(Res.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells(0).Value) = Fld).Cells(1).Value)
+                                    Assert.Equal(200.0, Val("Unadjusted Fill:"), 6)
+                                    Assert.Equal(0.0, Val("Unadjusted Cut:"), 6)
+                                    Assert.Equal(300.0, Val("Adjusted Fill:"), 6)
+                                End Sub)
+        AcApp.ShowModalDialog(New SurVolumes())
+    End Sub
+
+    ' SurManDia: two surfaces listed; choosing "Old" shows its details, Delete removes it from the drawing and the list.
+    <Fact>
+    Public Sub ManagerDeletesSurface()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "Keep", Plane(0, 10, 0, 10, 10, 1, 0, 0))
+        AddTin(Doc.Database, "Old", Plane(0, 10, 0, 10, 10, 2, 0, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "SurGrd")
+                                    Assert.Equal(2, Grd.RowCount)
+                                    Dim Idx As Integer = Grd.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells(0).Value) = "Old").Index
+                                    Grd.CurrentCell = Grd(0, Idx)
+                                    Grd.Rows(Idx).Selected = True
+                                    Assert.True(Ctl(Of DataGridView)(F, "RepGrd").RowCount > 0)
+                                    Ctl(Of ToolStripButton)(F, "SurDel").PerformClick()
+                                    Assert.Equal(1, Grd.RowCount)
+                                End Sub)
+        AcApp.ShowModalDialog(New SurManager())
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Assert.Equal({"Keep"}, Surfaces.GetNameDict().Keys.ToArray)
+            Tr.Commit()
+        End Using
+    End Sub
+
 #End Region
 
 #Region "Rules and error paths"
