@@ -1,0 +1,691 @@
+Imports WF = System.Windows.Forms
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.Civil.ApplicationServices
+Imports Autodesk.Civil.DatabaseServices
+Imports Autodesk.StandIn
+
+' Alignments and sections: each job through the program's own code behind the licence check, on a drawing built in the
+' stand-in. The alignment "Main" runs 100 east from (0,0) and then turns left on a quarter circle of radius 50 to (150,50).
+Public Class AlignmentTests
+
+    Private Shared Function NewAlignment(ParamArray Lines As String()) As ObjectId
+        Dim Doc As Document = TestHost.NewDrawing(Lines)
+        FormDriver.Clear()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(CivilApplication.ActiveDocument, "Main", "", "0", "Standard", "Standard")
+            Dim AliObj As Alignment = Tr.GetObject(AliOid, OpenMode.ForWrite)
+            AliObj.Entities.AddFixedLine(New Point3d(0, 0, 0), New Point3d(100, 0, 0))
+            AliObj.Entities.AddFixedCurve(New Point3d(100, 0, 0), New Point3d(150, 50, 0), 50, False)
+            Tr.Commit()
+            Return AliOid
+        End Using
+    End Function
+
+    Private Shared Function Ctl(Of T As WF.Control)(ByVal Frm As WF.Control, ByVal Name As String) As T
+        Return CType(Frm.Controls.Find(Name, True)(0), T)
+    End Function
+
+    Private Shared Function AllOf(Of T As DBObject)() As List(Of T)
+        Dim Db As Database = Application.DocumentManager.MdiActiveDocument.Database
+        Dim RetLst As New List(Of T)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            For Each Oid As ObjectId In Ms
+                Dim Obj As DBObject = Tr.GetObject(Oid, OpenMode.ForRead)
+                If TypeOf Obj Is T Then RetLst.Add(CType(Obj, T))
+            Next
+        End Using
+        Return RetLst
+    End Function
+
+    Private Shared Function TempName(ByVal Ext As String) As String
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-ali-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Return IO.Path.Combine(Dir, "data" & Ext)
+    End Function
+
+    ' AliDetRep: the details of the alignment, one row per vertex and one per segment.
+    <Fact>
+    Public Sub AliDetRepListsVerticesAndSegments()
+        NewAlignment()
+        Dim CsvNam As String = TempName(".csv")
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "ExpFil").Text = CsvNam
+                                    Ctl(Of WF.Button)(F, "LstExp").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliDetReport())
+        Dim CsvLns As String() = IO.File.ReadAllLines(CsvNam)
+        Assert.Contains("Alignment: Main", CsvLns)
+        Assert.Contains(CsvLns, Function(L) L.StartsWith(",,,Line,") AndAlso L.Contains("100.000"))
+        ' the quarter circle: length 50·π/2, radius 50
+        Assert.Contains(CsvLns, Function(L) L.StartsWith(",,,Curve,") AndAlso L.EndsWith(",78.540,50.000"))
+    End Sub
+
+    ' AliPntAdd: a point at station 50, offset 10 (right of an eastward line is south), elevation 12.5.
+    <Fact>
+    Public Sub AliPntAddPutsAPointAtStationAndOffset()
+        NewAlignment()
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "StaVal").Text = "50"
+                                    Ctl(Of WF.TextBox)(F, "OfsVal").Text = "10"
+                                    Ctl(Of WF.TextBox)(F, "ElvVal").Text = "12.5"
+                                    Ctl(Of WF.TextBox)(F, "PntNum").Text = "7"
+                                    Ctl(Of WF.Button)(F, "PntAdd").PerformClick()
+                                    Assert.Equal(1, Ctl(Of WF.DataGridView)(F, "PntGrd").Rows.Count)
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliPntAdd())
+        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)()
+        Assert.Single(PntLst)
+        Assert.Equal(7UI, PntLst(0).PointNumber)
+        Assert.Equal(50.0, PntLst(0).Easting, 6)
+        Assert.Equal(-10.0, PntLst(0).Northing, 6)
+        Assert.Equal(12.5, PntLst(0).Elevation, 6)
+    End Sub
+
+    ' AliPntImp: a station/offset file; the line off the alignment and the line that does not parse are skipped.
+    <Fact>
+    Public Sub AliPntImpAddsThePointsOfAFile()
+        NewAlignment()
+        Dim FilNam As String = TempName(".csv")
+        IO.File.WriteAllLines(FilNam, {"Pnt,Sta,Ofs,Elv,Des", "1,0,5,10,EP", "2,100,-5,11,EP", "3,999,0,0,OFF", "4,abc,0,0,BAD"})
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.ComboBox)(F, "FmtLst").SelectedIndex = 0
+                                    Ctl(Of WF.CheckBox)(F, "SkpHdr").Checked = True
+                                    Ctl(Of WF.TextBox)(F, "FilNam").Text = FilNam
+                                    Ctl(Of WF.Button)(F, "PntImp").PerformClick()
+                                    Assert.Equal("2 points added, 2 lines skipped.", Ctl(Of WF.Label)(F, "StaLbl").Text)
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliPntImport())
+        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)().OrderBy(Function(P) P.PointNumber).ToList
+        Assert.Equal(2, PntLst.Count)
+        Assert.Equal(New Point3d(0, -5, 10), New Point3d(PntLst(0).Easting, PntLst(0).Northing, PntLst(0).Elevation))
+        Assert.Equal(100.0, PntLst(1).Easting, 6)
+        Assert.Equal(5.0, PntLst(1).Northing, 6)
+        Assert.Equal("EP", PntLst(1).RawDescription)
+    End Sub
+
+    ' AliLabEdg: one text per edge, the line's bearing and distance and the curve's radius and length, on the layer given.
+    <Fact>
+    Public Sub AliLabEdgLabelsEachEdge()
+        NewAlignment()
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "LayNam").Text = "ALI-LAB"
+                                    Ctl(Of WF.TextBox)(F, "TxtHgt").Text = "2.5"
+                                    Ctl(Of WF.TextBox)(F, "TxtOfs").Text = "1.0"
+                                    Ctl(Of WF.Button)(F, "LabAdd").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliLabEdges())
+        Dim TxtLst As List(Of DBText) = AllOf(Of DBText)()
+        Assert.Equal(2, TxtLst.Count)
+        Assert.All(TxtLst, Sub(T) Assert.Equal("ALI-LAB", T.Layer))
+        Assert.Contains(TxtLst, Function(T) T.TextString.EndsWith(" 100.00"))
+        Assert.Contains(TxtLst, Function(T) T.TextString = "R=50.00 L=78.54")
+    End Sub
+
+    ' SecSmpLid: lidar points within the band of a sample line become a 3D polyline along it, at their elevations.
+    <Fact>
+    Public Sub SecSmpLidSamplesLidarAlongSampleLines()
+        Dim AliOid As ObjectId = NewAlignment()
+        Using Tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Dim GrpOid As ObjectId = SampleLineGroup.Create("SLG", AliOid)
+            SampleLine.Create("SL-50", GrpOid, New Point2dCollection({New Point2d(50, 20), New Point2d(50, -20)}))
+            Tr.Commit()
+        End Using
+        Dim LasNam As String = TempName(".las")
+        Using LidWrt As New TorneTix.LidarWriter
+            LidWrt.SetPoint(50.2, 10, 101) : LidWrt.AddPoint()
+            LidWrt.SetPoint(49.9, -10, 99) : LidWrt.AddPoint()
+            LidWrt.SetPoint(53, 0, 500) : LidWrt.AddPoint()
+            Assert.True(LidWrt.SaveAs(LasNam))
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "FilNam").Text = LasNam
+                                    Ctl(Of WF.TextBox)(F, "WidVal").Text = "1.0"
+                                    Ctl(Of WF.Button)(F, "SmpPrc").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.SecSampleLidar())
+        Dim PlyLst As List(Of Polyline3d) = AllOf(Of Polyline3d)()
+        Assert.Single(PlyLst)
+    End Sub
+
+    ' A sample line group "SLG" on the alignment with sample lines across it at stations 60 and 20 (made in that order).
+    Private Shared Function NewSampleLines(ByVal AliOid As ObjectId) As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpOid As ObjectId = SampleLineGroup.Create("SLG", AliOid)
+            SampleLine.Create("B", GrpOid, New Point2dCollection({New Point2d(60, 20), New Point2d(60, 0), New Point2d(60, -20)}))
+            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 20), New Point2d(20, 0), New Point2d(20, -20)}))
+            Tr.Commit()
+            Return GrpOid
+        End Using
+    End Function
+
+    Private Shared Function SampleNames(ByVal GrpOid As ObjectId) As List(Of String)
+        Dim RetLst As New List(Of String)
+        Using Tr As Transaction = GrpOid.Database.TransactionManager.StartTransaction
+            Dim GrpObj As SampleLineGroup = Tr.GetObject(GrpOid, OpenMode.ForRead)
+            For Each SmpOid As ObjectId In GrpObj.GetSampleLineIds
+                Dim SmpObj As SampleLine = Tr.GetObject(SmpOid, OpenMode.ForRead)
+                RetLst.Add(SmpObj.Station.ToString("0") & ":" & SmpObj.Name)
+            Next
+        End Using
+        RetLst.Sort()
+        Return RetLst
+    End Function
+
+    ' AliSetPrp: the picked alignment gets the name, description and begin station typed in the dialog.
+    <Fact>
+    Public Sub AliSetPrpSetsNameDescriptionAndBeginStation()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString()})
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Assert.Equal("Main", Ctl(Of WF.TextBox)(F, "AliNam").Text)
+                                    Ctl(Of WF.TextBox)(F, "AliNam").Text = "Road A"
+                                    Ctl(Of WF.TextBox)(F, "AliDes").Text = "Access road"
+                                    Ctl(Of WF.TextBox)(F, "AliBeg").Text = "1000"
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliProperties())
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim AliObj As Alignment = Tr.GetObject(AliOid, OpenMode.ForRead)
+            Assert.Equal("Road A", AliObj.Name)
+            Assert.Equal("Access road", AliObj.Description)
+            Assert.Equal(1000.0, AliObj.StartingStation, 6)
+            Assert.Equal(1178.54, AliObj.EndingStation, 2)
+        End Using
+    End Sub
+
+    ' SecSmpRen: numbered names in station order, with the prefix and suffix typed.
+    <Fact>
+    Public Sub SecSmpRenNumbersSampleLinesByStation()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId = NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "Number", "XS-", "/R", "10"})
+        TorneTix.SecCmdUtils.SampleRename()
+        Assert.Equal({"20:XS-10/R", "60:XS-11/R"}, SampleNames(GrpOid).ToArray)
+    End Sub
+
+    ' SecSmpRen: Station names each line by its station.
+    <Fact>
+    Public Sub SecSmpRenNamesSampleLinesByStation()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId = NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "Station", "S ", "E", "Normal"})
+        TorneTix.SecCmdUtils.SampleRename()
+        Assert.Equal({"20:S 0+20.00E", "60:S 0+60.00E"}, SampleNames(GrpOid).ToArray)
+    End Sub
+
+    Private Shared Function NewPoint(ByVal X As Double, ByVal Y As Double) As ObjectId
+        Using Tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Dim PntOid As ObjectId = CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(X, Y, 0), False)
+            Tr.Commit()
+            Return PntOid
+        End Using
+    End Function
+
+    Private Shared Function PointAt(ByVal PntOid As ObjectId) As CogoPoint
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Return Tr.GetObject(PntOid, OpenMode.ForRead)
+        End Using
+    End Function
+
+    ' AliMakPol: a polyline copy of the alignment in model space (three vertices, the curve as a bulge).
+    <Fact>
+    Public Sub AliMakPolAddsAPolylineCopy()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.CreatePolys()
+        Dim PlyLst As List(Of Polyline) = AllOf(Of Polyline)()
+        Assert.Single(PlyLst)
+        Assert.Equal(3, PlyLst(0).NumberOfVertices)
+        Assert.Equal(New Point2d(150, 50), PlyLst(0).GetPoint2dAt(2))
+        Assert.Equal(178.54, PlyLst(0).Length, 2)
+        Assert.Contains("Total of (1) Polylines added", TestHost.Output.ToString())
+    End Sub
+
+    ' AliZomSta: a station on the alignment is zoomed to; one past its end is reported; Enter ends.
+    <Fact>
+    Public Sub AliZomStaReportsStationsOutOfRange()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "50", "500", ""})
+        TorneTix.AliCmdUtils.ZoomSta()
+        Dim OutTxt As String = TestHost.Output.ToString()
+        Assert.Contains("Alignment: Main (0.00 > 178.54)", OutTxt)
+        Assert.Single(OutTxt.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.Contains("Station Outside Range (0.00 > 178.54)")))
+    End Sub
+
+    ' AliPntInv: two picked points, their stations and offsets and the station difference.
+    <Fact>
+    Public Sub AliPntInvReportsStationsAndDifference()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "10,5", "60,-5", ""})
+        TorneTix.AliCmdUtils.PointInverse()
+        Dim OutTxt As String = TestHost.Output.ToString()
+        Assert.Contains("S:10.0000  O:-5.0000", OutTxt)
+        Assert.Contains("Station Difference: 50.0000", OutTxt)
+        Assert.Contains("S:60.0000  O:5.0000", OutTxt)
+    End Sub
+
+    ' AliSnpPts: the selected points move onto the alignment at the offset typed, keeping their station.
+    <Fact>
+    Public Sub AliSnpPtsMovesPointsToTheOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim OneOid As ObjectId = NewPoint(30, 2)
+        Dim TwoOid As ObjectId = NewPoint(70, -8)
+        HostIO.Feed({AliOid.Handle.ToString(), "Drawing", OneOid.Handle.ToString() & " " & TwoOid.Handle.ToString(), "5"})
+        TorneTix.AliCmdUtils.SnapPoints()
+        Assert.Equal(New Point2d(30, -5), New Point2d(PointAt(OneOid).Easting, PointAt(OneOid).Northing))
+        Assert.Equal(New Point2d(70, -5), New Point2d(PointAt(TwoOid).Easting, PointAt(TwoOid).Northing))
+    End Sub
+
+    ' AliPntRot: each point's marker turns to the alignment's direction at its station (east on the line, 45° half way round the curve).
+    <Fact>
+    Public Sub AliPntRotTurnsPointsAlongTheAlignment()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim OneOid As ObjectId = NewPoint(40, 3)
+        Dim TwoOid As ObjectId = NewPoint(100 + 50 * Math.Sin(Math.PI / 4), 50 - 50 * Math.Cos(Math.PI / 4))
+        HostIO.Feed({"Drawing", OneOid.Handle.ToString() & " " & TwoOid.Handle.ToString(), AliOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.RotatePts()
+        Assert.Equal(0.0, PointAt(OneOid).MarkerRotation, 3)
+        Assert.Equal(Math.PI / 4, PointAt(TwoOid).MarkerRotation, 3)
+    End Sub
+
+    ' SO2: the point at station 50, offset 10 goes to the pending prompt as "x,y".
+    <Fact>
+    Public Sub SO2SendsThePointAtStationAndOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "50", "10"})
+        TorneTix.AliCmdUtils.StaOffTrans(2)
+        CommandRunner.RunPending()
+        Assert.Contains("Command: 50,-10", TestHost.Output.ToString())
+    End Sub
+
+    ' AliGenCmd: a polyline becomes an alignment of the same lines and arcs, named ALI<handle>, and the polyline goes.
+    <Fact>
+    Public Sub AliGenCmdReplacesAPolylineByAnAlignment()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim PlyOid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Ply As New Polyline()
+            Ply.AddVertexAt(0, New Point2d(0, 0), 0, 0, 0)
+            Ply.AddVertexAt(1, New Point2d(100, 0), Math.Tan(Math.PI / 8), 0, 0)
+            Ply.AddVertexAt(2, New Point2d(150, 50), 0, 0, 0)
+            Ply.Layer = "0"
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            PlyOid = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            Tr.Commit()
+        End Using
+        HostIO.Feed({PlyOid.Handle.ToString(), "1", "1"})
+        TorneTix.AliCmdUtils.GenCommand()
+        Assert.Empty(AllOf(Of Polyline)())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("ALI" & PlyOid.Handle.ToString(), AliLst(0).Name)
+        Assert.Equal(2, AliLst(0).Entities.Count)
+        Assert.Equal(178.54, AliLst(0).Length, 2)
+    End Sub
+
+    ' AliPntUdp and the SO1 update: the points are linked to the alignment and get their station and offset as UDPs of
+    ' "C3DTools.Alignment"; moved later, the update of linked points rewrites them.
+    <Fact>
+    Public Sub AliPntUdpLinksPointsAndSO1UpdatesThem()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim PntOid As ObjectId = NewPoint(30, 2)
+        HostIO.Feed({AliOid.Handle.ToString(), "Yes", "Yes", "Drawing", PntOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.PointStaOfs()
+        Dim ExtDic As Dictionary(Of String, String)
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForRead)
+            Assert.Equal("DSCT_UPDATE", CStr(PntObj.XData.AsArray()(0).Value))
+            Assert.Equal("SO1", CStr(PntObj.XData.AsArray()(1).Value))
+            ExtDic = TorneTix.Points.Extended(PntObj)
+        End Using
+        Assert.Equal(30.0, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 6)
+        Assert.Equal(-2.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
+        Assert.Contains("30", ExtDic("C3DTools.Alignment|Station"))
+
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForWrite)
+            PntObj.Easting = 80 : PntObj.Northing = -6
+            Tr.Commit()
+        End Using
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            TorneTix.AppCommand.ObjectUpdate(New List(Of ObjectId) From {PntOid})
+            Tr.Commit()
+        End Using
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            ExtDic = TorneTix.Points.Extended(Tr.GetObject(PntOid, OpenMode.ForRead))
+        End Using
+        Assert.Equal(80.0, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 6)
+        Assert.Equal(6.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
+    End Sub
+
+    ' SO3: the same point sent in 3D mode.
+    <Fact>
+    Public Sub SO3SendsThePointAtStationAndOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "100", "-5"})
+        TorneTix.AliCmdUtils.StaOffTrans(3)
+        CommandRunner.RunPending()
+        Assert.Contains("Command: 100,5", TestHost.Output.ToString())
+    End Sub
+
+    ' SecSmpExt: Absolute puts both ends of every sample line at that distance from its middle vertex.
+    <Fact>
+    Public Sub SecSmpExtSetsSampleLineEnds()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            GrpOid = SampleLineGroup.Create("SLG", AliOid)
+            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 12), New Point2d(20, 0), New Point2d(20, -8)}))
+            Tr.Commit()
+        End Using
+        HostIO.Feed({AliOid.Handle.ToString(), "Absolute", "30"})
+        TorneTix.SecCmdUtils.SampleExtend()
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpObj As SampleLineGroup = Tr.GetObject(GrpOid, OpenMode.ForRead)
+            Dim SmpObj As SampleLine = Tr.GetObject(GrpObj.GetSampleLineIds()(0), OpenMode.ForRead)
+            Assert.Equal("A", SmpObj.Name)
+            Assert.Equal(3, SmpObj.Vertices.Count)
+            Assert.Equal(30.0, SmpObj.Vertices(0).Location.Y, 6)
+            Assert.Equal(-30.0, SmpObj.Vertices(2).Location.Y, 6)
+        End Using
+    End Sub
+
+    ' AliBlkPlc: a block from the table goes in at its station and offset, with its scale, rotation and layer, tagged
+    ' with the alignment; placing again with "delete earlier" on replaces it.
+    <Fact>
+    Public Sub AliBlkPlcInsertsBlocksAlongTheAlignment()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForWrite)
+            Dim BlkDef As New BlockTableRecord() With {.Name = "MK"}
+            Bt.Add(BlkDef)
+            Tr.AddNewlyCreatedDBObject(BlkDef, True)
+            Tr.Commit()
+        End Using
+        For Run As Integer = 1 To 2
+            FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                        Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "WrkGrd")
+                                        Grd.Rows.Add("MK", "50", "10", "2", "30", "SIGNS", "")
+                                        ToolItem(Of WF.ToolStripButton)(F, "DelOld").Checked = True
+                                        Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                    End Sub)
+            Application.ShowModalDialog(New TorneTix.AliBlkPlace())
+        Next
+        Dim BlkLst As List(Of BlockReference) = AllOf(Of BlockReference)()
+        Assert.Single(BlkLst)
+        Assert.Equal(New Point3d(50, -10, 0), BlkLst(0).Position)
+        Assert.Equal(2.0, BlkLst(0).ScaleFactors.X, 6)
+        Assert.Equal(Math.PI / 6, BlkLst(0).Rotation, 6)
+        Assert.Equal("SIGNS", BlkLst(0).Layer)
+    End Sub
+
+    Private Shared Function Labels() As List(Of StationOffsetLabel)
+        Return AllOf(Of StationOffsetLabel)()
+    End Function
+
+    ' AliLabOfs: a station/offset label at each picked point on the alignment (Block mode), in a loop that Enter ends.
+    <Fact>
+    Public Sub AliLabOfsLabelsPickedPoints()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "20,5", "1", "1", "70,-3", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Dim LabLst As List(Of StationOffsetLabel) = Labels()
+        Assert.Equal(2, LabLst.Count)
+        Assert.All(LabLst, Sub(L) Assert.Equal(AliOid, L.FeatureId))
+        Assert.Contains(LabLst, Function(L) L.Location = New Point2d(20, 5))
+        Assert.Contains(LabLst, Function(L) L.Location = New Point2d(70, -3))
+    End Sub
+
+    ' AliLabOfs, Vertices: one label at each vertex of the alignment.
+    <Fact>
+    Public Sub AliLabOfsLabelsTheVertices()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "Vertices", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Assert.Equal(3, Labels().Count)
+    End Sub
+
+    ' AliLabMov, Offset: the selected labels move to the offset typed at their station.
+    <Fact>
+    Public Sub AliLabMovMovesLabelsToAnOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "30,4", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Dim LabOid As ObjectId = Labels()(0).ObjectId
+        HostIO.Feed({AliOid.Handle.ToString(), LabOid.Handle.ToString(), "Offset", "12"})
+        TorneTix.AliCmdUtils.LabelMove()
+        Assert.Equal(New Point3d(30, -12, 0), Labels()(0).LabelLocation)
+    End Sub
+
+    ' AliSmpFig: at each station of the grid, the offset and elevation where each figure of the alignment's site
+    ' crosses the perpendicular (elevation from the figure itself).
+    <Fact>
+    Public Sub AliSmpFigSamplesFiguresAtStations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim CivDoc As CivilDocument = CivilApplication.ActiveDocument
+            Dim SitOid As ObjectId = Autodesk.Civil.DatabaseServices.Site.Create(CivDoc, "S1")
+            Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(CivDoc, "Main", "S1", "0", "Standard", "Standard")
+            Dim AliObj As Alignment = Tr.GetObject(AliOid, OpenMode.ForWrite)
+            AliObj.Entities.AddFixedLine(New Point3d(0, 0, 0), New Point3d(100, 0, 0))
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 10, 5), New Point3d(100, 10, 7)}), False)
+            Dim PlyOid As ObjectId = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            FeatureLine.Create("EP", PlyOid, SitOid)
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    ToolItem(Of WF.ToolStripTextBox)(F, "SrcDis").Text = "50"
+                                    Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "StaGrd")
+                                    Grd.Rows.Add("50")
+                                    ToolItem(Of WF.ToolStripButton)(F, "StaPrc").PerformClick()
+                                    Assert.Equal("10.000", CStr(Grd("_EP_Ofs", 0).Value))
+                                    Assert.Equal("6.000", CStr(Grd("_EP_Elv", 0).Value))
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliSample())
+    End Sub
+
+    ' AliJoiMul: the other alignment's segments move onto the primary one, and the other is erased.
+    <Fact>
+    Public Sub AliJoiMulJoinsAlignments()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim ExtOid As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            ExtOid = Autodesk.Civil.DatabaseServices.Alignment.Create(CivilApplication.ActiveDocument, "Ext", "", "0", "Standard", "Standard")
+            Dim ExtObj As Alignment = Tr.GetObject(ExtOid, OpenMode.ForWrite)
+            ExtObj.Entities.AddFixedLine(New Point3d(150, 50, 0), New Point3d(150, 150, 0))
+            Tr.Commit()
+        End Using
+        HostIO.Feed({AliOid.Handle.ToString(), ExtOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.JoinMulti()
+        Assert.Contains("1 Segments, 0 Labels, 0 Points Moved To Primary", TestHost.Output.ToString())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("Main", AliLst(0).Name)
+        Assert.Equal(3, AliLst(0).Entities.Count)
+        Assert.Equal(278.54, AliLst(0).Length, 2)
+    End Sub
+
+    Private Shared Function ToolItem(Of T As WF.ToolStripItem)(ByVal Frm As WF.Control, ByVal Name As String) As T
+        For Each Bar As WF.ToolStrip In AllControls(Frm).OfType(Of WF.ToolStrip)()
+            If Bar.Items.ContainsKey(Name) Then Return CType(Bar.Items(Name), T)
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function AllControls(ByVal Frm As WF.Control) As List(Of WF.Control)
+        Dim RetLst As New List(Of WF.Control)
+        For Each Sub1 As WF.Control In Frm.Controls
+            RetLst.Add(Sub1)
+            RetLst.AddRange(AllControls(Sub1))
+        Next
+        Return RetLst
+    End Function
+
+    ' ProStaElv: from a picked 3D figure, an alignment along it, a design profile of its distances and elevations, and a
+    ' profile view at the point given.
+    <Fact>
+    Public Sub ProStaElvBuildsAlignmentProfileAndView()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim PlyOid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 10), New Point3d(60, 0, 11), New Point3d(100, 0, 13)}), False)
+            PlyOid = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            Tr.Commit()
+        End Using
+        HostIO.Feed({PlyOid.Handle.ToString(), "500,0"})
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
+                                    Assert.Equal(4, Ctl(Of WF.DataGridView)(F, "ProGrd").RowCount)
+                                    Ctl(Of WF.TextBox)(F, "AliNam").Text = "CL"
+                                    Ctl(Of WF.TextBox)(F, "ProNam").Text = "FG"
+                                    For Each StyNam As String In {"AliSty", "AliSet", "ProSty", "ProSet", "VueSty", "VueSet"}
+                                        Ctl(Of WF.ComboBox)(F, StyNam).Text = "Standard"
+                                    Next
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.ProStaElevData())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("CL", AliLst(0).Name)
+        Assert.Equal(100.0, AliLst(0).Length, 4)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim PrfOid As ObjectId = AliLst(0).GetProfileIds()(0)
+            Dim PrfObj As Profile = Tr.GetObject(PrfOid, OpenMode.ForRead)
+            Assert.Equal("FG", PrfObj.Name)
+            Assert.Equal({10.0, 11.0, 13.0}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Elevation, 3)).ToArray)
+            ' the stations are the distances along the 3D figure
+            Assert.Equal({0.0, Math.Round(Math.Sqrt(3601), 3), Math.Round(Math.Sqrt(3601) + Math.Sqrt(1604), 3)}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Station, 3)).ToArray)
+            Assert.Equal(1, AliLst(0).GetProfileViewIds().Count)
+        End Using
+    End Sub
+
+    ' SecAutLbl: a section polyline tagged with the alignment is listed with its station with their surface, offset range
+    ' and elevation range.
+    <Fact>
+    Public Sub SecAutLblListsTheAlignmentsSections()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Rat As RegAppTable = Tr.GetObject(Db.RegAppTableId, OpenMode.ForWrite)
+            Dim Rar As New RegAppTableRecord() With {.Name = "DSMW_SECSRC"}
+            Rat.Add(Rar)
+            Tr.AddNewlyCreatedDBObject(Rar, True)
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            For Each StaVal As Double In {20}
+                Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(StaVal, 10, 101), New Point3d(StaVal, 0, 100), New Point3d(StaVal, -12, 99)}), False)
+                Ms.AppendEntity(Ply)
+                Tr.AddNewlyCreatedDBObject(Ply, True)
+                Ply.XData = New ResultBuffer(New TypedValue(1001, "DSMW_SECSRC"), New TypedValue(1000, "SEC"), New TypedValue(1005, AliOid.Handle),
+                                             New TypedValue(1000, "EG"), New TypedValue(1000, "0+" & StaVal.ToString("00.00")))
+            Next
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "SecGrd")
+                                    Assert.Equal(1, Grd.RowCount)
+                                    Assert.Equal(20.0, CDbl(Grd(1, 0).Value))
+                                    Assert.Equal("EG", CStr(Grd(2, 0).Value))
+                                    Assert.Equal(-10.0, CDbl(Grd(3, 0).Value), 6)
+                                    Assert.Equal(12.0, CDbl(Grd(4, 0).Value), 6)
+                                    Assert.Equal(99.0, CDbl(Grd(5, 0).Value), 6)
+                                    Assert.Equal(101.0, CDbl(Grd(6, 0).Value), 6)
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.SecAutoLabel())
+    End Sub
+
+    ' Rules these jobs rest on: stations are read along the alignment and a point beyond its ends has none; the dialogs
+    ' refuse what they cannot place (a station off the alignment, a value that is no number, a missing lidar file, a text
+    ' height of zero) and add nothing; the licence keeps the area's commands from running from the host.
+    <Fact>
+    Public Sub RulesAndErrorPaths()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim StaVal As Double, OfsVal As Double, NorVal As Double, EasVal As Double
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Assert.True(TorneTix.Alignments.StationOffset(AliOid, 7, 40, StaVal, OfsVal))
+            Assert.Equal(40.0, StaVal, 6)
+            Assert.Equal(-7.0, OfsVal, 6)
+            Assert.False(TorneTix.Alignments.StationOffset(AliOid, 0, -30, StaVal, OfsVal))
+            Assert.Equal(0.0, StaVal)
+            Assert.True(TorneTix.Alignments.PointLocation(AliOid, 100 + 25 * Math.PI, 0, NorVal, EasVal))
+            Assert.Equal(150.0, EasVal, 6)
+            Assert.Equal(50.0, NorVal, 6)
+            Assert.False(TorneTix.Alignments.PointLocation(AliOid, 500, 0, NorVal, EasVal))
+            Assert.Equal({"<None> | Main"}, TorneTix.Alignments.GetList().ToArray)
+        End Using
+
+        For Each BadSta As String In {"500", "abc"}
+            FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                        Ctl(Of WF.TextBox)(F, "StaVal").Text = BadSta
+                                        Ctl(Of WF.Button)(F, "PntAdd").PerformClick()
+                                    End Sub)
+            Application.ShowModalDialog(New TorneTix.AliPntAdd())
+        Next
+        Assert.Empty(AllOf(Of CogoPoint)())
+
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "TxtHgt").Text = "0"
+                                    Ctl(Of WF.Button)(F, "LabAdd").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliLabEdges())
+        Assert.Empty(AllOf(Of DBText)())
+
+        NewSampleLines(AliOid)
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "FilNam").Text = TempName(".las")
+                                    Ctl(Of WF.Button)(F, "SmpPrc").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.SecSampleLidar())
+        Assert.Empty(AllOf(Of Polyline3d)())
+        Assert.Contains("Lidar file not readable", TestHost.Output.ToString())
+
+        For Each CmdNam As String In {"AliPntAdd", "AliDetRep", "SecSmpRen", "SecVueSel"}
+            TestHost.Output.GetStringBuilder().Clear()
+            CommandRunner.Execute(CmdNam)
+            Assert.Contains("not licensed", TestHost.Output.ToString())
+        Next
+        Assert.Empty(AllOf(Of CogoPoint)())
+    End Sub
+
+    ' SecSmpExp: COGO points at the offsets typed on each sample line, at the surface's elevation there.
+    <Fact>
+    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheSurface()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim SurOid As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(Db, "EG")
+            Dim SurObj As Autodesk.Civil.DatabaseServices.TinSurface = Tr.GetObject(SurOid, OpenMode.ForWrite)
+            ' a plane rising 0.1 a unit east and 0.2 a unit north
+            Dim Pts As New Point3dCollection
+            For Each XY As Point2d In {New Point2d(-50, -50), New Point2d(200, -50), New Point2d(200, 200), New Point2d(-50, 200), New Point2d(75, 75)}
+                Pts.Add(New Point3d(XY.X, XY.Y, 100 + 0.1 * XY.X + 0.2 * XY.Y))
+            Next
+            SurObj.AddVertices(Pts)
+            Tr.Commit()
+        End Using
+        NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "-10,10", "Yes", "List"})
+        TorneTix.SecCmdUtils.SampleExport()
+        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)()
+        Assert.Equal(4, PntLst.Count)
+        Assert.All(PntLst, Sub(P) Assert.Equal(100 + 0.1 * P.Easting + 0.2 * P.Northing, P.Elevation, 6))
+        Assert.Equal({"20,-10", "20,10", "60,-10", "60,10"}, PntLst.Select(Function(P) P.Easting.ToString("0") & "," & P.Northing.ToString("0")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
+    End Sub
+
+End Class
