@@ -14,6 +14,11 @@ Imports CivDbs = Autodesk.Civil.DatabaseServices
 
 Public Class SurfaceDialogTests
 
+    ' A dialog that failed to open leaves no script behind for the next test.
+    Public Sub New()
+        FormDriver.Clear()
+    End Sub
+
 #Region "Helpers"
 
     ''' <summary>A control (or tool-strip item) of a form by its field name.</summary>
