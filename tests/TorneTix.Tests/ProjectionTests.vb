@@ -452,12 +452,14 @@ Public Class ProjectionTests
         AddEnt(SrcDoc, New DBPoint(New Point3d(-117.0, 34.0, 3.0)))
         SrcDoc.Database.SaveAs(DwgFil, DwgVersion.Current)
         Dim Doc = UtmDrawing()
-        Autodesk.StandIn.FormDriver.Drive(New PrjDwgHarvest, Sub(F)
+        'PrjDwgHar needs no licence: run as the host runs the command
+        Autodesk.StandIn.FormDriver.OnNextDialog(Sub(F)
                                                                  Ctl(Of WinForms.TextBox)(F, "FilNam").Text = DwgFil : Click(F, "FilAdd")
                                                                  Ctl(Of WinForms.TextBox)(F, "FilNam").Text = IO.Path.Combine(NewFolder, "Missing.dwg") : Click(F, "FilAdd")
                                                                  Assert.Equal(1, Ctl(Of WinForms.ListBox)(F, "FilLst").Items.Count)
                                                                  Click(F, "Accept")
                                                              End Sub)
+        Autodesk.StandIn.CommandRunner.Execute("PrjDwgHar")
         Dim Pnt As DBPoint = Model(Of DBPoint)(Doc).Single
         Assert.Equal(500000.0, Pnt.Position.X, 3)
         Assert.Equal(NorthAt34, Pnt.Position.Y, 2)
@@ -590,6 +592,72 @@ Public Class ProjectionTests
         Autodesk.StandIn.FormDriver.Drive(New PrjBlkPlace, Sub(F) Click(F, "Accept"))
         Assert.Contains("No Data Records Loaded From File", TestHost.Output.ToString)
         Assert.Empty(Model(Of BlockReference)(Doc))
+    End Sub
+
+    ''' <summary>Answers the next open-file dialog as a user would: types the file name and presses its Open button.</summary>
+    Private Shared Sub AnswerFileDialog(FilNam As String)
+        Dim FilTim As New WinForms.Timer With {.Interval = 30}
+        AddHandler FilTim.Tick, Sub()
+                                    For Each FilFrm As WinForms.Form In WinForms.Application.OpenForms.Cast(Of WinForms.Form).ToList
+                                        If Not FilFrm.GetType.FullName.Contains("CommonDialog") OrElse Not FilFrm.Visible Then Continue For
+                                        FilTim.Stop() : FilTim.Dispose()
+                                        Dim AllCtl As New List(Of WinForms.Control)
+                                        Dim Walk As Action(Of WinForms.Control) = Nothing
+                                        Walk = Sub(C)
+                                                   AllCtl.Add(C)
+                                                   For Each Sub1 As WinForms.Control In C.Controls
+                                                       Walk(Sub1)
+                                                   Next
+                                               End Sub
+                                        Walk(FilFrm)
+                                        AllCtl.OfType(Of WinForms.ComboBox).First(Function(C) C.DropDownStyle = WinForms.ComboBoxStyle.DropDown).Text = FilNam
+                                        AllCtl.OfType(Of WinForms.Button).First(Function(B) B.Text.Replace("&", "") = "Open").PerformClick()
+                                        Exit For
+                                    Next
+                                End Sub
+        FilTim.Start()
+    End Sub
+
+    ' PrjBlkPlc: CSV rows (longitude, latitude, elevation, layer) placed as inserts of a block built from the columns, at their drawing places.
+    <Fact>
+    Public Sub BlockPlaceFromCsv()
+        Dim Doc = UtmDrawing()
+        Dim CsvFil As String = IO.Path.Combine(NewFolder, "blocks.csv")
+        IO.File.WriteAllLines(CsvFil, {"Longitude,Latitude,Elevation,Layer", "-117.0,34.0,12.0,WELLS", "-117.0,34.001,13.0,WELLS"})
+        Autodesk.StandIn.FormDriver.Drive(New PrjBlkPlace, Sub(F)
+                                                               AnswerFileDialog(CsvFil)
+                                                               Click(F, "FilSel")
+                                                               Assert.Equal("[Longitude]", Ctl(Of WinForms.ComboBox)(F, "BlkHor").Text)
+                                                               Assert.Equal("[Latitude]", Ctl(Of WinForms.ComboBox)(F, "BlkVer").Text)
+                                                               Click(F, "BlkBld")
+                                                               Ctl(Of WinForms.ComboBox)(F, "BlkScl").Text = "1.0"
+                                                               Ctl(Of WinForms.ComboBox)(F, "BlkLay").Text = "[Layer]"
+                                                               Click(F, "Accept")
+                                                           End Sub)
+        Dim Ins As List(Of BlockReference) = Model(Of BlockReference)(Doc)
+        Assert.Equal(2, Ins.Count)
+        Assert.Equal(500000.0, Ins(0).Position.X, 3)
+        Assert.Equal(NorthAt34, Ins(0).Position.Y, 2)
+        Assert.Equal(12.0, Ins(0).Position.Z, 6)
+        Assert.Equal("WELLS", Ins(1).Layer)
+    End Sub
+
+    ' PrjGooMap Link: a picked point as a map link holding its latitude and longitude.
+    <Fact>
+    Public Sub GooMapLinkFromPoint()
+        GenRegistry.RegPutValue(AppSupport.AppKey, "PrjWebSrv", "OsmMap", "http://localhost/map")
+        UtmDrawing("Link", "500000," & Inv(NorthAt34))
+        PrjCmdUtils.GooMapCmds()
+        Assert.Contains("DS> http://localhost/map?q=34.0000000,-117.0000000", TestHost.Output.ToString)
+    End Sub
+
+    ' PrjExtOpt: a drawing file that is not there is reported and nothing is assigned.
+    <Fact>
+    Public Sub ExternalDrawingMissing()
+        UtmDrawing("", IO.Path.Combine(NewFolder, "None.dwg"), "")
+        PrjCmdUtils.SetExternalDwgs()
+        Assert.Contains("Not found: ", TestHost.Output.ToString)
+        Assert.Contains("Drawings Assigned: 0", TestHost.Output.ToString)
     End Sub
 
     '
