@@ -20,6 +20,8 @@ Public NotInheritable Class TestHost
             End If
         End SyncLock
         Output.GetStringBuilder().Clear()
+        ' Each test starts with the host's state as at start (system variables, no scripted dialog left over).
+        HostSession.Reset()
         HostIO.Feed(Lines)
         Return Application.DocumentManager.AddDocument(New Database(True, False), "Test.dwg")
     End Function
