@@ -47,9 +47,54 @@ Namespace Autodesk.AutoCAD.EditorInput
         Public Sub TurnForcedPickOff()
             ForcedPick = False
         End Sub
-        ''' <summary>Object snap at a point: the stand-in has no cursor aperture, so no object is under it and the point stays.</summary>
+        ''' <summary>
+        ''' Object snap at a point: of the curves and points within the aperture (as PickedAt), the snap point of the named modes
+        ''' (_END, _MID, _CEN, _NOD, _NEA; END and MID by segment of a polyline) nearest the input. No object there: the point stays.
+        ''' </summary>
         Public Function Snap(ByVal SnapMode As String, ByVal Input As Point3d) As Point3d
-            Return Input
+            Dim Modes As String() = SnapMode.ToUpperInvariant().Replace("_", "").Split(","c).Select(Function(M) M.Trim()).ToArray()
+            Dim Best As Point3d = Input, BestDis As Double = Double.MaxValue
+            Using Tr As Transaction = Document.Database.TransactionManager.StartTransaction()
+                For Each Pth As FullSubentityPath In PickedAt(Input)
+                    Dim Ent As Entity = CType(Tr.GetObject(Pth.GetObjectIds()(0), OpenMode.ForRead), Entity)
+                    Dim Cands As New List(Of Point3d)
+                    Dim Crv As Curve = TryCast(Ent, Curve)
+                    If Crv IsNot Nothing Then
+                        Dim Last As Integer = CInt(Math.Ceiling(Crv.EndParam - 0.000000001))
+                        Dim Segs As Boolean = TypeOf Crv Is Polyline OrElse TypeOf Crv Is Polyline2d OrElse TypeOf Crv Is Polyline3d
+                        If Modes.Contains("END") Then
+                            Cands.Add(Crv.StartPoint) : Cands.Add(Crv.EndPoint)
+                            If Segs Then
+                                For I As Integer = 1 To Last - 1
+                                    Cands.Add(Crv.GetPointAtParameter(I))
+                                Next
+                            End If
+                        End If
+                        If Modes.Contains("MID") Then
+                            If Segs Then
+                                For I As Integer = 0 To Last - 1
+                                    Cands.Add(Crv.GetPointAtParameter(Math.Min(I + 0.5, Crv.EndParam)))
+                                Next
+                            ElseIf Not Crv.Closed Then
+                                Cands.Add(Crv.GetPointAtDist(Crv.GetDistanceAtParameter(Crv.EndParam) / 2))
+                            End If
+                        End If
+                        If Modes.Contains("CEN") Then
+                            If TypeOf Crv Is Arc Then Cands.Add(CType(Crv, Arc).Center)
+                            If TypeOf Crv Is Circle Then Cands.Add(CType(Crv, Circle).Center)
+                        End If
+                        If Modes.Contains("NEA") Then Cands.Add(Crv.GetClosestPointTo(Input, False))
+                    ElseIf TypeOf Ent Is DBPoint AndAlso Modes.Contains("NOD") Then
+                        Cands.Add(CType(Ent, DBPoint).Position)
+                    End If
+                    For Each Q As Point3d In Cands
+                        Dim D As Double = New Point2d(Q.X, Q.Y).GetDistanceTo(New Point2d(Input.X, Input.Y))
+                        If D < BestDis Then BestDis = D : Best = Q
+                    Next
+                Next
+                Tr.Commit()
+            End Using
+            Return Best
         End Function
 
         ''' <summary>Stand-in's own: raises PointMonitor for a cursor position (the stand-in moves no cursor by itself).</summary>

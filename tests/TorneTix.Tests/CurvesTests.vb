@@ -1,0 +1,149 @@
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports TorneTix
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Application
+
+''' <summary>The Curves area: one test a job (what the command calls, behind the licence check), then the rules they rest on.</summary>
+Public Class CurvesTests
+
+    ''' <summary>Appends an entity to model space; returns its id.</summary>
+    Friend Shared Function AddEnt(ByVal Doc As Document, ByVal Ent As Entity) As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Oid As ObjectId = Ms.AppendEntity(Ent)
+            T.AddNewlyCreatedDBObject(Ent, True)
+            T.Commit()
+            Return Oid
+        End Using
+    End Function
+
+    Private Shared Function Arcs(ByVal Doc As Document) As List(Of Arc)
+        Return FiguresTests.AllOf(Of Arc)(Doc)
+    End Function
+
+    Private Shared Function Near(ByVal A As Point3d, ByVal X As Double, ByVal Y As Double, Optional ByVal Tol As Double = 0.0001) As Boolean
+        Return Math.Abs(A.X - X) < Tol AndAlso Math.Abs(A.Y - Y) < Tol
+    End Function
+
+    ' CrvGenCom: the quarter arc 0..90 degrees of radius 10 gets its complement, the arc from 90 back round to 0 (three quarters).
+    <Fact>
+    Public Sub ComplementOfArc()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddEnt(Doc, New Arc(Point3d.Origin, 10, 0, Math.PI / 2))
+        HostIO.Feed(FiguresTests.H(Oid))
+        CrvCmdUtils.Complement()
+        Dim Lst As List(Of Arc) = Arcs(Doc)
+        Assert.Equal(2, Lst.Count)
+        Assert.Equal(Math.PI / 2, Lst(0).EndAngle, 9)
+        Assert.Equal(Math.PI / 2, Lst(1).StartAngle, 9)
+        Assert.Equal(0.0, Lst(1).EndAngle, 9)
+        Assert.Equal(15 * Math.PI, Lst(1).Length, 6)
+    End Sub
+
+    ' CrvGenDrl: segment 0,0 -> 100,0, Left, radius 100, arc length 50: the arc leaves 100,0 tangent, centre 100,100.
+    <Fact>
+    Public Sub ArcFromDirectionRadiusLength()
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "100,0", "Left", "100", "50")
+        CrvCmdUtils.DirRadLen()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 100, 100), A.Center.ToString())
+        Assert.Equal(100.0, A.Radius, 6)
+        Assert.Equal(50.0, A.Length, 6)
+        Assert.True(Near(A.StartPoint, 100, 0) OrElse Near(A.EndPoint, 100, 0))
+    End Sub
+
+    ' CrvQuiFit: four picked points on the circle of radius 10 round 0,0, then Enter: the best-fit arc has that centre and radius.
+    <Fact>
+    Public Sub QuickFitArc()
+        Dim S As Double = 10 / Math.Sqrt(2)
+        Dim Doc As Document = TestHost.NewDrawing("10,0", S & "," & S, "0,10", "-10,0", "")
+        CrvCmdUtils.QuickFit()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 0, 0), A.Center.ToString())
+        Assert.Equal(10.0, A.Radius, 6)
+    End Sub
+
+    ' CrvQuiFit with only two points: nothing is drawn and the user is told.
+    <Fact>
+    Public Sub QuickFitNeedsThreePoints()
+        Dim Doc As Document = TestHost.NewDrawing("10,0", "0,10", "")
+        CrvCmdUtils.QuickFit()
+        Assert.Empty(Arcs(Doc))
+        Assert.Contains("Insufficient Points Picked", FiguresTests.Out())
+    End Sub
+
+    ' CrvGenPpp: 10,0 then 0,10 then -10,0: the half circle of radius 10 round 0,0 through the top.
+    <Fact>
+    Public Sub ArcThroughThreePoints()
+        Dim Doc As Document = TestHost.NewDrawing("10,0", "0,10", "-10,0")
+        CrvCmdUtils.PntPntPnt()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 0, 0), A.Center.ToString())
+        Assert.Equal(10.0, A.Radius, 6)
+        Assert.Equal(10 * Math.PI, A.Length, 6)
+        Assert.True(Near(A.GetPointAtDist(A.Length / 2), 0, 10))
+    End Sub
+
+    ' CrvGenRdd: begin 0,0, radius 10, in toward the radius point at 90 degrees (north), out to the end at 0 degrees (east):
+    ' centre 0,10, end 10,10, a quarter arc.
+    <Fact>
+    Public Sub ArcFromRadiusAndDirections()
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "10", "90", "0")
+        CrvCmdUtils.RadDirDir()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 0, 10), A.Center.ToString())
+        Assert.Equal(10.0, A.Radius, 6)
+        Assert.Equal(5 * Math.PI, A.Length, 6)
+        Assert.True((Near(A.StartPoint, 0, 0) AndAlso Near(A.EndPoint, 10, 10)) OrElse (Near(A.StartPoint, 10, 10) AndAlso Near(A.EndPoint, 0, 0)))
+    End Sub
+
+    ' CrvGenRpp: left end -10,0, right end 10,0, radius 10: a half circle between them, centre 0,0.
+    <Fact>
+    Public Sub ArcFromRadiusAndEnds()
+        Dim Doc As Document = TestHost.NewDrawing("-10,0", "10,0", "10")
+        CrvCmdUtils.RadPntPnt()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 0, 0), A.Center.ToString())
+        Assert.Equal(10.0, A.Radius, 6)
+        Assert.Equal(10 * Math.PI, A.Length, 6)
+    End Sub
+
+    ' CrvGenPtt: through 40,20, tangent to the X axis line (picked near 80,0) and the Y axis line (picked near 0,80):
+    ' the arc's centre is as far from both lines as from the point (radius 20 or 100).
+    <Fact>
+    Public Sub ArcThroughPointTangentToTwo()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(100, 0, 0)))
+        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(0, 100, 0)))
+        HostIO.Feed("40,20", FiguresTests.H(L1) & " 80,0", FiguresTests.H(L2) & " 0,80")
+        CrvCmdUtils.PntTanTan()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.Equal(A.Radius, A.Center.X, 4)
+        Assert.Equal(A.Radius, A.Center.Y, 4)
+        Assert.Equal(A.Radius, A.Center.DistanceTo(New Point3d(40, 20, 0)), 4)
+        Assert.True(Math.Abs(A.Radius - 20) < 0.0001 OrElse Math.Abs(A.Radius - 100) < 0.0001, A.Radius.ToString())
+    End Sub
+
+    ' CrvCalDia: "Radius, Length" with R 100 and L 50 gives delta 28.64788976 degrees and chord 2R sin(delta/2).
+    <Fact>
+    Public Sub CurveCalculatorRadiusLength()
+        TestHost.NewDrawing()
+        Dim Chd As String = "", Dlt As String = ""
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As CrvCalcDia = CType(F, CrvCalcDia)
+                                    Frm.CmdLst.Text = "Radius, Length"
+                                    Frm.RadDis.Text = "100"
+                                    Frm.ArcLen.Text = "50"
+                                    Frm.CalVal.PerformClick()
+                                    Chd = Frm.ChdLen.Text : Dlt = Frm.DelAng.Text
+                                    Frm.Close()
+                                End Sub)
+        AcApp.ShowModalDialog(New CrvCalcDia())
+        Assert.Equal(28.64788976, CDbl(Dlt), 6)
+        Assert.Equal(200 * Math.Sin(0.25), CDbl(Chd), 6)
+    End Sub
+
+End Class
