@@ -12,8 +12,33 @@ Imports DotNetSupp
 ''' On the central meridian (117 W) a UTM easting is 500000; latitude 34 N lies at northing 3762155.978.
 ''' </summary>
 Public Class ProjectionTests
+    Implements IDisposable
 
     Private Const DwgSys As String = "UTM84-11N"
+    ' the settings these tests change, put back after each test
+    Private ReadOnly OldAlt() As Object = {AppSupport.AppAltSys, AppSupport.AppAltSph, AppSupport.AppAltPln, AppSupport.AppAltDec, AppSupport.AppLstGps}
+    Private ReadOnly OldReg As New Dictionary(Of String, Object)
+    Private Shared ReadOnly RegKeys() As String = {"PrjAltCrd|AltSys", "PrjAltCrd|SphTpl", "PrjAltCrd|PlnTpl", "PrjAltCrd|AltDec", "PrjWebSrv|GeoCod", "PrjWebSrv|GnsQue", "PrjWebSrv|OsmMap", "PrjWebSrv|SlpTil", "PrjGpsTrk|PrtNam"}
+
+    Public Sub New()
+        For Each RegKey In RegKeys
+            OldReg(RegKey) = GenRegistry.RegGetValue(AppSupport.AppKey, RegKey.Split("|"c)(0), RegKey.Split("|"c)(1), Nothing)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        AppSupport.AppAltSys = OldAlt(0) : AppSupport.AppAltSph = OldAlt(1) : AppSupport.AppAltPln = OldAlt(2) : AppSupport.AppAltDec = OldAlt(3) : AppSupport.AppLstGps = OldAlt(4)
+        For Each RegKey In RegKeys
+            Using SubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\" & AppSupport.AppKey & "\" & RegKey.Split("|"c)(0), True)
+                If OldReg(RegKey) Is Nothing Then
+                    If SubKey IsNot Nothing Then SubKey.DeleteValue(RegKey.Split("|"c)(1), False)
+                Else
+                    GenRegistry.RegPutValue(AppSupport.AppKey, RegKey.Split("|"c)(0), RegKey.Split("|"c)(1), OldReg(RegKey))
+                End If
+            End Using
+        Next
+        Autodesk.StandIn.FormDriver.Clear()
+    End Sub
     Private Const NorthAt34 As Double = 3762155.978
 
     ''' <summary>A fresh drawing in UTM 11N with LL84 as the alternate system.</summary>
@@ -370,7 +395,8 @@ Public Class ProjectionTests
     <Fact>
     Public Sub FindSystemDialogAssigns()
         TestHost.NewDrawing()
-        Application.SetSystemVariable("INSUNITS", 6)
+        Dim OldUni As Object = Application.GetSystemVariable("INSUNITS")
+        Application.SetSystemVariable("INSUNITS", CShort(6))
         Autodesk.StandIn.FormDriver.Drive(New PrjFindSystem, Sub(F)
                                                                  Ctl(Of WinForms.TextBox)(F, "CrdX").Text = "500000" : Ctl(Of WinForms.TextBox)(F, "CrdY").Text = Inv(NorthAt34)
                                                                  Click(F, "FndSys")
@@ -381,6 +407,7 @@ Public Class ProjectionTests
                                                                  Assert.Contains("UTM", Ctl(Of WinForms.Label)(F, "SysDes").Text)
                                                                  Click(F, "Accept")
                                                              End Sub)
+        Application.SetSystemVariable("INSUNITS", OldUni)
         Assert.Equal("UTM84-11N", Project.DwgCodeGet)
     End Sub
 
@@ -594,30 +621,6 @@ Public Class ProjectionTests
         Assert.Empty(Model(Of BlockReference)(Doc))
     End Sub
 
-    ''' <summary>Answers the next open-file dialog as a user would: types the file name and presses its Open button.</summary>
-    Private Shared Sub AnswerFileDialog(FilNam As String)
-        Dim FilTim As New WinForms.Timer With {.Interval = 30}
-        AddHandler FilTim.Tick, Sub()
-                                    For Each FilFrm As WinForms.Form In WinForms.Application.OpenForms.Cast(Of WinForms.Form).ToList
-                                        If Not FilFrm.GetType.FullName.Contains("CommonDialog") OrElse Not FilFrm.Visible Then Continue For
-                                        FilTim.Stop() : FilTim.Dispose()
-                                        Dim AllCtl As New List(Of WinForms.Control)
-                                        Dim Walk As Action(Of WinForms.Control) = Nothing
-                                        Walk = Sub(C)
-                                                   AllCtl.Add(C)
-                                                   For Each Sub1 As WinForms.Control In C.Controls
-                                                       Walk(Sub1)
-                                                   Next
-                                               End Sub
-                                        Walk(FilFrm)
-                                        AllCtl.OfType(Of WinForms.ComboBox).First(Function(C) C.DropDownStyle = WinForms.ComboBoxStyle.DropDown).Text = FilNam
-                                        AllCtl.OfType(Of WinForms.Button).First(Function(B) B.Text.Replace("&", "") = "Open").PerformClick()
-                                        Exit For
-                                    Next
-                                End Sub
-        FilTim.Start()
-    End Sub
-
     ' PrjBlkPlc: CSV rows (longitude, latitude, elevation, layer) placed as inserts of a block built from the columns, at their drawing places.
     <Fact>
     Public Sub BlockPlaceFromCsv()
@@ -625,7 +628,7 @@ Public Class ProjectionTests
         Dim CsvFil As String = IO.Path.Combine(NewFolder, "blocks.csv")
         IO.File.WriteAllLines(CsvFil, {"Longitude,Latitude,Elevation,Layer", "-117.0,34.0,12.0,WELLS", "-117.0,34.001,13.0,WELLS"})
         Autodesk.StandIn.FormDriver.Drive(New PrjBlkPlace, Sub(F)
-                                                               AnswerFileDialog(CsvFil)
+                                                               Autodesk.StandIn.FormDriver.AnswerNextFileDialog(CsvFil)
                                                                Click(F, "FilSel")
                                                                Assert.Equal("[Longitude]", Ctl(Of WinForms.ComboBox)(F, "BlkHor").Text)
                                                                Assert.Equal("[Latitude]", Ctl(Of WinForms.ComboBox)(F, "BlkVer").Text)
