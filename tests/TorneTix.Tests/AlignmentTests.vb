@@ -113,6 +113,8 @@ Public Class AlignmentTests
         NewAlignment()
         FormDriver.OnNextDialog(Sub(F As WF.Form)
                                     Ctl(Of WF.TextBox)(F, "LayNam").Text = "ALI-LAB"
+                                    Ctl(Of WF.TextBox)(F, "TxtHgt").Text = "2.5"
+                                    Ctl(Of WF.TextBox)(F, "TxtOfs").Text = "1.0"
                                     Ctl(Of WF.Button)(F, "LabAdd").PerformClick()
                                 End Sub)
         Application.ShowModalDialog(New TorneTix.AliLabEdges())
@@ -153,8 +155,8 @@ Public Class AlignmentTests
     Private Shared Function NewSampleLines(ByVal AliOid As ObjectId) As ObjectId
         Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
             Dim GrpOid As ObjectId = SampleLineGroup.Create("SLG", AliOid)
-            SampleLine.Create("B", GrpOid, New Point2dCollection({New Point2d(60, 20), New Point2d(60, -20)}))
-            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 20), New Point2d(20, -20)}))
+            SampleLine.Create("B", GrpOid, New Point2dCollection({New Point2d(60, 20), New Point2d(60, 0), New Point2d(60, -20)}))
+            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 20), New Point2d(20, 0), New Point2d(20, -20)}))
             Tr.Commit()
             Return GrpOid
         End Using
@@ -325,6 +327,365 @@ Public Class AlignmentTests
         Assert.Equal("ALI" & PlyOid.Handle.ToString(), AliLst(0).Name)
         Assert.Equal(2, AliLst(0).Entities.Count)
         Assert.Equal(178.54, AliLst(0).Length, 2)
+    End Sub
+
+    ' AliPntUdp and the SO1 update: the points are linked to the alignment and get their station and offset as UDPs of
+    ' "C3DTools.Alignment"; moved later, the update of linked points rewrites them.
+    <Fact>
+    Public Sub AliPntUdpLinksPointsAndSO1UpdatesThem()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim PntOid As ObjectId = NewPoint(30, 2)
+        HostIO.Feed({AliOid.Handle.ToString(), "Yes", "Yes", "Drawing", PntOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.PointStaOfs()
+        Dim ExtDic As Dictionary(Of String, String)
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForRead)
+            Assert.Equal("DSCT_UPDATE", CStr(PntObj.XData.AsArray()(0).Value))
+            Assert.Equal("SO1", CStr(PntObj.XData.AsArray()(1).Value))
+            ExtDic = TorneTix.Points.Extended(PntObj)
+        End Using
+        Assert.Equal(30.0, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 6)
+        Assert.Equal(-2.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
+        Assert.Contains("30", ExtDic("C3DTools.Alignment|Station"))
+
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForWrite)
+            PntObj.Easting = 80 : PntObj.Northing = -6
+            Tr.Commit()
+        End Using
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            TorneTix.AppCommand.ObjectUpdate(New List(Of ObjectId) From {PntOid})
+            Tr.Commit()
+        End Using
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            ExtDic = TorneTix.Points.Extended(Tr.GetObject(PntOid, OpenMode.ForRead))
+        End Using
+        Assert.Equal(80.0, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 6)
+        Assert.Equal(6.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
+    End Sub
+
+    ' SO3: the same point sent in 3D mode.
+    <Fact>
+    Public Sub SO3SendsThePointAtStationAndOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "100", "-5"})
+        TorneTix.AliCmdUtils.StaOffTrans(3)
+        CommandRunner.RunPending()
+        Assert.Contains("Command: 100,5", TestHost.Output.ToString())
+    End Sub
+
+    ' SecSmpExt: Absolute puts both ends of every sample line at that distance from its middle vertex.
+    <Fact>
+    Public Sub SecSmpExtSetsSampleLineEnds()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            GrpOid = SampleLineGroup.Create("SLG", AliOid)
+            SampleLine.Create("A", GrpOid, New Point2dCollection({New Point2d(20, 12), New Point2d(20, 0), New Point2d(20, -8)}))
+            Tr.Commit()
+        End Using
+        HostIO.Feed({AliOid.Handle.ToString(), "Absolute", "30"})
+        TorneTix.SecCmdUtils.SampleExtend()
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpObj As SampleLineGroup = Tr.GetObject(GrpOid, OpenMode.ForRead)
+            Dim SmpObj As SampleLine = Tr.GetObject(GrpObj.GetSampleLineIds()(0), OpenMode.ForRead)
+            Assert.Equal("A", SmpObj.Name)
+            Assert.Equal(3, SmpObj.Vertices.Count)
+            Assert.Equal(30.0, SmpObj.Vertices(0).Location.Y, 6)
+            Assert.Equal(-30.0, SmpObj.Vertices(2).Location.Y, 6)
+        End Using
+    End Sub
+
+    ' AliBlkPlc: a block from the table goes in at its station and offset, with its scale, rotation and layer, tagged
+    ' with the alignment; placing again with "delete earlier" on replaces it.
+    <Fact>
+    Public Sub AliBlkPlcInsertsBlocksAlongTheAlignment()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForWrite)
+            Dim BlkDef As New BlockTableRecord() With {.Name = "MK"}
+            Bt.Add(BlkDef)
+            Tr.AddNewlyCreatedDBObject(BlkDef, True)
+            Tr.Commit()
+        End Using
+        For Run As Integer = 1 To 2
+            FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                        Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "WrkGrd")
+                                        Grd.Rows.Add("MK", "50", "10", "2", "30", "SIGNS", "")
+                                        ToolItem(Of WF.ToolStripButton)(F, "DelOld").Checked = True
+                                        Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                    End Sub)
+            Application.ShowModalDialog(New TorneTix.AliBlkPlace())
+        Next
+        Dim BlkLst As List(Of BlockReference) = AllOf(Of BlockReference)()
+        Assert.Single(BlkLst)
+        Assert.Equal(New Point3d(50, -10, 0), BlkLst(0).Position)
+        Assert.Equal(2.0, BlkLst(0).ScaleFactors.X, 6)
+        Assert.Equal(Math.PI / 6, BlkLst(0).Rotation, 6)
+        Assert.Equal("SIGNS", BlkLst(0).Layer)
+    End Sub
+
+    Private Shared Function Labels() As List(Of StationOffsetLabel)
+        Return AllOf(Of StationOffsetLabel)()
+    End Function
+
+    ' AliLabOfs: a station/offset label at each picked point on the alignment (Block mode), in a loop that Enter ends.
+    <Fact>
+    Public Sub AliLabOfsLabelsPickedPoints()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "20,5", "1", "1", "70,-3", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Dim LabLst As List(Of StationOffsetLabel) = Labels()
+        Assert.Equal(2, LabLst.Count)
+        Assert.All(LabLst, Sub(L) Assert.Equal(AliOid, L.FeatureId))
+        Assert.Contains(LabLst, Function(L) L.Location = New Point2d(20, 5))
+        Assert.Contains(LabLst, Function(L) L.Location = New Point2d(70, -3))
+    End Sub
+
+    ' AliLabOfs, Vertices: one label at each vertex of the alignment.
+    <Fact>
+    Public Sub AliLabOfsLabelsTheVertices()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "Vertices", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Assert.Equal(3, Labels().Count)
+    End Sub
+
+    ' AliLabMov, Offset: the selected labels move to the offset typed at their station.
+    <Fact>
+    Public Sub AliLabMovMovesLabelsToAnOffset()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "30,4", "1", "1", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Dim LabOid As ObjectId = Labels()(0).ObjectId
+        HostIO.Feed({AliOid.Handle.ToString(), LabOid.Handle.ToString(), "Offset", "12"})
+        TorneTix.AliCmdUtils.LabelMove()
+        Assert.Equal(New Point3d(30, -12, 0), Labels()(0).LabelLocation)
+    End Sub
+
+    ' AliSmpFig: at each station of the grid, the offset and elevation where each figure of the alignment's site
+    ' crosses the perpendicular (elevation from the figure itself).
+    <Fact>
+    Public Sub AliSmpFigSamplesFiguresAtStations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim CivDoc As CivilDocument = CivilApplication.ActiveDocument
+            Dim SitOid As ObjectId = Autodesk.Civil.DatabaseServices.Site.Create(CivDoc, "S1")
+            Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(CivDoc, "Main", "S1", "0", "Standard", "Standard")
+            Dim AliObj As Alignment = Tr.GetObject(AliOid, OpenMode.ForWrite)
+            AliObj.Entities.AddFixedLine(New Point3d(0, 0, 0), New Point3d(100, 0, 0))
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 10, 5), New Point3d(100, 10, 7)}), False)
+            Dim PlyOid As ObjectId = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            FeatureLine.Create("EP", PlyOid, SitOid)
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    ToolItem(Of WF.ToolStripTextBox)(F, "SrcDis").Text = "50"
+                                    Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "StaGrd")
+                                    Grd.Rows.Add("50")
+                                    ToolItem(Of WF.ToolStripButton)(F, "StaPrc").PerformClick()
+                                    Assert.Equal("10.000", CStr(Grd("_EP_Ofs", 0).Value))
+                                    Assert.Equal("6.000", CStr(Grd("_EP_Elv", 0).Value))
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliSample())
+    End Sub
+
+    ' AliJoiMul: the other alignment's segments move onto the primary one, and the other is erased.
+    <Fact>
+    Public Sub AliJoiMulJoinsAlignments()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim ExtOid As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            ExtOid = Autodesk.Civil.DatabaseServices.Alignment.Create(CivilApplication.ActiveDocument, "Ext", "", "0", "Standard", "Standard")
+            Dim ExtObj As Alignment = Tr.GetObject(ExtOid, OpenMode.ForWrite)
+            ExtObj.Entities.AddFixedLine(New Point3d(150, 50, 0), New Point3d(150, 150, 0))
+            Tr.Commit()
+        End Using
+        HostIO.Feed({AliOid.Handle.ToString(), ExtOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.JoinMulti()
+        Assert.Contains("1 Segments, 0 Labels, 0 Points Moved To Primary", TestHost.Output.ToString())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("Main", AliLst(0).Name)
+        Assert.Equal(3, AliLst(0).Entities.Count)
+        Assert.Equal(278.54, AliLst(0).Length, 2)
+    End Sub
+
+    Private Shared Function ToolItem(Of T As WF.ToolStripItem)(ByVal Frm As WF.Control, ByVal Name As String) As T
+        For Each Bar As WF.ToolStrip In AllControls(Frm).OfType(Of WF.ToolStrip)()
+            If Bar.Items.ContainsKey(Name) Then Return CType(Bar.Items(Name), T)
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function AllControls(ByVal Frm As WF.Control) As List(Of WF.Control)
+        Dim RetLst As New List(Of WF.Control)
+        For Each Sub1 As WF.Control In Frm.Controls
+            RetLst.Add(Sub1)
+            RetLst.AddRange(AllControls(Sub1))
+        Next
+        Return RetLst
+    End Function
+
+    ' ProStaElv: from a picked 3D figure, an alignment along it, a design profile of its distances and elevations, and a
+    ' profile view at the point given.
+    <Fact>
+    Public Sub ProStaElvBuildsAlignmentProfileAndView()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim PlyOid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 10), New Point3d(60, 0, 11), New Point3d(100, 0, 13)}), False)
+            PlyOid = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            Tr.Commit()
+        End Using
+        HostIO.Feed({PlyOid.Handle.ToString(), "500,0"})
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
+                                    Assert.Equal(4, Ctl(Of WF.DataGridView)(F, "ProGrd").RowCount)
+                                    Ctl(Of WF.TextBox)(F, "AliNam").Text = "CL"
+                                    Ctl(Of WF.TextBox)(F, "ProNam").Text = "FG"
+                                    For Each StyNam As String In {"AliSty", "AliSet", "ProSty", "ProSet", "VueSty", "VueSet"}
+                                        Ctl(Of WF.ComboBox)(F, StyNam).Text = "Standard"
+                                    Next
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.ProStaElevData())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("CL", AliLst(0).Name)
+        Assert.Equal(100.0, AliLst(0).Length, 4)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim PrfOid As ObjectId = AliLst(0).GetProfileIds()(0)
+            Dim PrfObj As Profile = Tr.GetObject(PrfOid, OpenMode.ForRead)
+            Assert.Equal("FG", PrfObj.Name)
+            Assert.Equal({10.0, 11.0, 13.0}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Elevation, 3)).ToArray)
+            ' the stations are the distances along the 3D figure
+            Assert.Equal({0.0, Math.Round(Math.Sqrt(3601), 3), Math.Round(Math.Sqrt(3601) + Math.Sqrt(1604), 3)}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Station, 3)).ToArray)
+            Assert.Equal(1, AliLst(0).GetProfileViewIds().Count)
+        End Using
+    End Sub
+
+    ' SecAutLbl: a section polyline tagged with the alignment is listed with its station with their surface, offset range
+    ' and elevation range.
+    <Fact>
+    Public Sub SecAutLblListsTheAlignmentsSections()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Rat As RegAppTable = Tr.GetObject(Db.RegAppTableId, OpenMode.ForWrite)
+            Dim Rar As New RegAppTableRecord() With {.Name = "DSMW_SECSRC"}
+            Rat.Add(Rar)
+            Tr.AddNewlyCreatedDBObject(Rar, True)
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            For Each StaVal As Double In {20}
+                Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(StaVal, 10, 101), New Point3d(StaVal, 0, 100), New Point3d(StaVal, -12, 99)}), False)
+                Ms.AppendEntity(Ply)
+                Tr.AddNewlyCreatedDBObject(Ply, True)
+                Ply.XData = New ResultBuffer(New TypedValue(1001, "DSMW_SECSRC"), New TypedValue(1000, "SEC"), New TypedValue(1005, AliOid.Handle),
+                                             New TypedValue(1000, "EG"), New TypedValue(1000, "0+" & StaVal.ToString("00.00")))
+            Next
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "SecGrd")
+                                    Assert.Equal(1, Grd.RowCount)
+                                    Assert.Equal(20.0, CDbl(Grd(1, 0).Value))
+                                    Assert.Equal("EG", CStr(Grd(2, 0).Value))
+                                    Assert.Equal(-10.0, CDbl(Grd(3, 0).Value), 6)
+                                    Assert.Equal(12.0, CDbl(Grd(4, 0).Value), 6)
+                                    Assert.Equal(99.0, CDbl(Grd(5, 0).Value), 6)
+                                    Assert.Equal(101.0, CDbl(Grd(6, 0).Value), 6)
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.SecAutoLabel())
+    End Sub
+
+    ' Rules these jobs rest on: stations are read along the alignment and a point beyond its ends has none; the dialogs
+    ' refuse what they cannot place (a station off the alignment, a value that is no number, a missing lidar file, a text
+    ' height of zero) and add nothing; the licence keeps the area's commands from running from the host.
+    <Fact>
+    Public Sub RulesAndErrorPaths()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim StaVal As Double, OfsVal As Double, NorVal As Double, EasVal As Double
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Assert.True(TorneTix.Alignments.StationOffset(AliOid, 7, 40, StaVal, OfsVal))
+            Assert.Equal(40.0, StaVal, 6)
+            Assert.Equal(-7.0, OfsVal, 6)
+            Assert.False(TorneTix.Alignments.StationOffset(AliOid, 0, -30, StaVal, OfsVal))
+            Assert.Equal(0.0, StaVal)
+            Assert.True(TorneTix.Alignments.PointLocation(AliOid, 100 + 25 * Math.PI, 0, NorVal, EasVal))
+            Assert.Equal(150.0, EasVal, 6)
+            Assert.Equal(50.0, NorVal, 6)
+            Assert.False(TorneTix.Alignments.PointLocation(AliOid, 500, 0, NorVal, EasVal))
+            Assert.Equal({"<None> | Main"}, TorneTix.Alignments.GetList().ToArray)
+        End Using
+
+        For Each BadSta As String In {"500", "abc"}
+            FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                        Ctl(Of WF.TextBox)(F, "StaVal").Text = BadSta
+                                        Ctl(Of WF.Button)(F, "PntAdd").PerformClick()
+                                    End Sub)
+            Application.ShowModalDialog(New TorneTix.AliPntAdd())
+        Next
+        Assert.Empty(AllOf(Of CogoPoint)())
+
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "TxtHgt").Text = "0"
+                                    Ctl(Of WF.Button)(F, "LabAdd").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliLabEdges())
+        Assert.Empty(AllOf(Of DBText)())
+
+        NewSampleLines(AliOid)
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.TextBox)(F, "FilNam").Text = TempName(".las")
+                                    Ctl(Of WF.Button)(F, "SmpPrc").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.SecSampleLidar())
+        Assert.Empty(AllOf(Of Polyline3d)())
+        Assert.Contains("Lidar file not readable", TestHost.Output.ToString())
+
+        For Each CmdNam As String In {"AliPntAdd", "AliDetRep", "SecSmpRen", "SecVueSel"}
+            TestHost.Output.GetStringBuilder().Clear()
+            CommandRunner.Execute(CmdNam)
+            Assert.Contains("not licensed", TestHost.Output.ToString())
+        Next
+        Assert.Empty(AllOf(Of CogoPoint)())
+    End Sub
+
+    ' SecSmpExp: COGO points at the offsets typed on each sample line, at the surface's elevation there.
+    <Fact>
+    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheSurface()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim SurOid As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(Db, "EG")
+            Dim SurObj As Autodesk.Civil.DatabaseServices.TinSurface = Tr.GetObject(SurOid, OpenMode.ForWrite)
+            ' a plane rising 0.1 a unit east and 0.2 a unit north
+            Dim Pts As New Point3dCollection
+            For Each XY As Point2d In {New Point2d(-50, -50), New Point2d(200, -50), New Point2d(200, 200), New Point2d(-50, 200), New Point2d(75, 75)}
+                Pts.Add(New Point3d(XY.X, XY.Y, 100 + 0.1 * XY.X + 0.2 * XY.Y))
+            Next
+            SurObj.AddVertices(Pts)
+            Tr.Commit()
+        End Using
+        NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "-10,10", "Yes", "List"})
+        TorneTix.SecCmdUtils.SampleExport()
+        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)()
+        Assert.Equal(4, PntLst.Count)
+        Assert.All(PntLst, Sub(P) Assert.Equal(100 + 0.1 * P.Easting + 0.2 * P.Northing, P.Elevation, 6))
+        Assert.Equal({"20,-10", "20,10", "60,-10", "60,10"}, PntLst.Select(Function(P) P.Easting.ToString("0") & "," & P.Northing.ToString("0")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
     End Sub
 
 End Class
