@@ -10,7 +10,7 @@ Public Class EntityDataTests
     Private Const XdKey As String = "XD¦DSMW_XDATA"
 
     ''' <summary>Writes name/value pairs to an object's extended-data table, as the program's own writer does.</summary>
-    Friend Shared Sub SetData(ByVal Doc As Document, ByVal Oid As ObjectId, ParamArray NamVal As String())
+    Friend Shared Sub SetEntData(ByVal Doc As Document, ByVal Oid As ObjectId, ParamArray NamVal As String())
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Dic As New Dictionary(Of String, String)
             For I As Integer = 0 To NamVal.Length - 1 Step 2
@@ -21,7 +21,7 @@ Public Class EntityDataTests
         End Using
     End Sub
 
-    Friend Shared Function GetData(ByVal Doc As Document, ByVal Oid As ObjectId) As Dictionary(Of String, String)
+    Friend Shared Function GetEntData(ByVal Doc As Document, ByVal Oid As ObjectId) As Dictionary(Of String, String)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Dic As Dictionary(Of String, String) = EntityData.GetDataDict(Oid, XdKey)
             T.Commit()
@@ -35,10 +35,10 @@ Public Class EntityDataTests
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Src As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
         Dim Tar As ObjectId = AddPoly(Doc, False, 0, 5, 10, 5)
-        SetData(Doc, Src, "Owner", "Smith")
+        SetEntData(Doc, Src, "Owner", "Smith")
         HostIOFeed(H(Src), H(Tar))
         EntDataCmds.Copy()
-        Assert.Equal("Smith", GetData(Doc, Tar)("Owner"))
+        Assert.Equal("Smith", GetEntData(Doc, Tar)("Owner"))
     End Sub
 
     ' EntDatDel No: the field stays with an empty value; Yes: the table goes.
@@ -46,10 +46,10 @@ Public Class EntityDataTests
     Public Sub DeleteData()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
-        SetData(Doc, Oid, "Owner", "Smith")
+        SetEntData(Doc, Oid, "Owner", "Smith")
         HostIOFeed(H(Oid), "No")
         EntDataCmds.Delete()
-        Assert.Equal("", GetData(Doc, Oid)("Owner"))
+        Assert.Equal("", GetEntData(Doc, Oid)("Owner"))
         Assert.Contains("modified on 1 objects", Out())
         HostIOFeed(H(Oid), "Yes")
         EntDataCmds.Delete()
@@ -63,7 +63,7 @@ Public Class EntityDataTests
     Public Sub ElevateFromField()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
-        SetData(Doc, Oid, "ELEV", "12.5", "NAME", "A")
+        SetEntData(Doc, Oid, "ELEV", "12.5", "NAME", "A")
         HostIOFeed(H(Oid), "1")
         EntDataCmds.Elevate()
         Assert.Equal(12.5, AllOf(Of Polyline)(Doc)(0).Elevation)
@@ -75,13 +75,13 @@ Public Class EntityDataTests
     Public Sub ExplodeKeepsData()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0, 10, 10)
-        SetData(Doc, Oid, "Owner", "Smith")
+        SetEntData(Doc, Oid, "Owner", "Smith")
         HostIOFeed(H(Oid))
         EntDataCmds.Explode()
         Dim Lns As List(Of Line) = AllOf(Of Line)(Doc)
         Assert.Equal(2, Lns.Count)
         Assert.Empty(AllOf(Of Polyline)(Doc))
-        Assert.All(Lns, Sub(L) Assert.Equal("Smith", GetData(Doc, L.ObjectId)("Owner")))
+        Assert.All(Lns, Sub(L) Assert.Equal("Smith", GetEntData(Doc, L.ObjectId)("Owner")))
     End Sub
 
     ' EntDatBrk: a 100 long polyline broken between 40 and 60 leaves two pieces, both with the data.
@@ -89,12 +89,12 @@ Public Class EntityDataTests
     Public Sub BreakKeepsData()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 100, 0)
-        SetData(Doc, Oid, "Owner", "Smith")
+        SetEntData(Doc, Oid, "Owner", "Smith")
         HostIOFeed(H(Oid), "40,0", "60,0")
         EntDataCmds.Break()
         Dim Pcs As List(Of Curve) = AllOf(Of Curve)(Doc)
         Assert.Equal(3, Pcs.Count)
-        Assert.All(Pcs, Sub(C) Assert.Equal("Smith", GetData(Doc, C.ObjectId)("Owner")))
+        Assert.All(Pcs, Sub(C) Assert.Equal("Smith", GetEntData(Doc, C.ObjectId)("Owner")))
     End Sub
 
     ' EntDatFnd: of two objects, the one whose Owner contains "smi" is selected.
@@ -103,8 +103,8 @@ Public Class EntityDataTests
         Dim Doc As Document = TestHost.NewDrawing()
         Dim A As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
         Dim B As ObjectId = AddPoly(Doc, False, 0, 5, 10, 5)
-        SetData(Doc, A, "Owner", "Smith")
-        SetData(Doc, B, "Owner", "Jones")
+        SetEntData(Doc, A, "Owner", "Smith")
+        SetEntData(Doc, B, "Owner", "Jones")
         HostIOFeed("ALL", "Own*", "smi")
         EntDataCmds.FindValue()
         Assert.Equal({A}, Doc.Editor.SelectImplied().Value.GetObjectIds())
@@ -118,7 +118,7 @@ Public Class EntityDataTests
         Dim A As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
         AddPoly(Doc, False, 0, 5, 10, 5)
         AddPoly(Doc, False, 0, 9, 10, 9)
-        SetData(Doc, A, "Owner", "Smith")
+        SetEntData(Doc, A, "Owner", "Smith")
         HostIOFeed("Present", "ALL")
         EntDataCmds.Highlight()
         Assert.Contains("DS> 1 Qualifying Objects Found.", Out())
@@ -132,7 +132,7 @@ Public Class EntityDataTests
     Public Sub ConvertToPropertySet()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
-        SetData(Doc, Oid, "Owner", "Smith")
+        SetEntData(Doc, Oid, "Owner", "Smith")
         HostIOFeed("1", "Propset", "No")
         EntDataCmds.Convert()
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()

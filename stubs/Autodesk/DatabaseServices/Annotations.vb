@@ -572,6 +572,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Enum
 
     ''' <summary>A multileader: leaders (each with a dogleg) of leader lines (each a list of vertices), and its text or block.</summary>
+    <Autodesk.AutoCAD.Runtime.DxfName("MULTILEADER")>
     Public Class MLeader
         Inherits Entity
         Friend LineLeader As New StateList(Of Integer)
@@ -837,6 +838,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     ''' <summary>An image placed in the drawing: its corner and its width and height vectors (Orientation).</summary>
+    <Autodesk.AutoCAD.Runtime.DxfName("IMAGE")>
     Public Class RasterImage
         Inherits Entity
         Public Property ImageDefId As ObjectId

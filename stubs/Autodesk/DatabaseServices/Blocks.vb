@@ -5,6 +5,7 @@ Imports Autodesk.AutoCAD.Runtime
 Namespace Autodesk.AutoCAD.DatabaseServices
 
     ''' <summary>An insert of a block: its place, rotation, scale and normal, and the attributes it owns.</summary>
+    <Autodesk.AutoCAD.Runtime.DxfName("INSERT")>
     Public Class BlockReference
         Inherits Entity
 

@@ -251,6 +251,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Enum
 
     ''' <summary>A block's attribute definition (ATTDEF).</summary>
+    <Autodesk.AutoCAD.Runtime.DxfName("ATTDEF")>
     Public Class AttributeDefinition
         Inherits DBText
         Public Property Tag As String = ""
@@ -270,6 +271,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     ''' <summary>An attribute of a block reference (ATTRIB).</summary>
+    <Autodesk.AutoCAD.Runtime.DxfName("ATTRIB")>
     Public Class AttributeReference
         Inherits DBText
         Public Property Tag As String = ""

@@ -1,0 +1,103 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports System.Windows.Forms
+Imports TorneTix
+Imports TorneTix.Tests.FiguresTests
+Imports TorneTix.Tests.EntityDataTests
+
+''' <summary>The dialogs of the Entity data and Civil object tools areas, opened as their commands open them and driven through their controls.</summary>
+Public Class EntityDataDialogTests
+
+    Private Shared Sub Drive(Of T As Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
+        FormDriver.Clear()
+        FormDriver.OnNextDialog(Sub(F As Form) Handler(CType(F, T)))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg)
+    End Sub
+
+    ' EntDatLab: the template "Own: [Owner]" applied to a square carrying Owner=Smith puts an MText "Own: Smith" at its middle.
+    <Fact>
+    Public Sub LabelFromTemplate()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        SetEntData(Doc, Oid, "Owner", "Smith")
+        HostIOFeed(H(Oid))
+        Drive(New EntDataLabel(), Sub(F)
+                                      F.DelOld.Checked = False
+                                      F.DatTpl.Text = "Own: [Owner]"
+                                      F.Accept.PerformClick()
+                                  End Sub)
+        Dim Lab As MText = AllOf(Of MText)(Doc).Single()
+        Assert.Equal("Own: Smith", Lab.Contents)
+        Assert.Equal(New Point3d(5, 5, 0), R(Lab.Location))
+    End Sub
+
+    ' EntDatCon Layers: a text on layer ROAD inside a square whose table has a ROAD field fills that field with the text.
+    <Fact>
+    Public Sub ContainedTextToData()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        SetEntData(Doc, Oid, "ROAD", "")
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Txt As New DBText() With {.Position = New Point3d(5, 5, 0), .TextString = "Main St", .Layer = "ROAD"}
+            Spc.AppendEntity(Txt) : T.AddNewlyCreatedDBObject(Txt, True)
+            Dim Out As New DBText() With {.Position = New Point3d(50, 5, 0), .TextString = "Far Rd", .Layer = "ROAD"}
+            Spc.AppendEntity(Out) : T.AddNewlyCreatedDBObject(Out, True)
+            T.Commit()
+        End Using
+        HostIOFeed(H(Oid))
+        Drive(New EntDataCont(), Sub(F)
+                                     F.OptLay.Checked = True
+                                     F.ObjSel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal("Main St", GetEntData(Doc, Oid)("ROAD"))
+    End Sub
+
+    ' EntDatPrp: the dialog offers the table's fields and the object properties to map; its Accept (as written in the first commit) changes nothing.
+    <Fact>
+    Public Sub PropertyMapOffersFields()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        SetEntData(Doc, Oid, "ELEV", "7", "NAME", "A")
+        Dim Flds As New List(Of String), Prps As New List(Of String)
+        HostIOFeed(H(Oid))
+        Drive(New EntDataProp(), Sub(F)
+                                     For Each Itm As Object In CType(F.WrkGrd.Columns("DatFld"), DataGridViewComboBoxColumn).Items : Flds.Add(CStr(Itm)) : Next
+                                     For Each Itm As Object In CType(F.WrkGrd.Columns("ObjPrp"), DataGridViewComboBoxColumn).Items : Prps.Add(CStr(Itm)) : Next
+                                     F.SelObj.PerformClick()
+                                     F.WrkGrd.Rows.Add()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Contains("ELEV", Flds)
+        Assert.Contains("Elevation", Prps)
+        Assert.Equal(0.0, AllOf(Of Polyline)(Doc)(0).Elevation)
+    End Sub
+
+    ' CivNamRep: "Pile" replaced by "Stockpile" in names renames the surface "Pile Ground" once Accept commits.
+    <Fact>
+    Public Sub ReplaceInCivilNames()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Sid As ObjectId = AddPlaneTin(Doc, 100, 0, 0)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CType(T.GetObject(Sid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Surface).Name = "Pile Ground"
+            T.Commit()
+        End Using
+        Dim Rows As Integer
+        Drive(New CivObjReplace(), Sub(F)
+                                       F.IncNam.Checked = True
+                                       F.FndStr.Text = "Pile"
+                                       F.RepStr.Text = "Stockpile"
+                                       F.PrcChg.PerformClick()
+                                       Rows = F.PrcGrd.Rows.Cast(Of DataGridViewRow).Count(Function(Rw) Not Rw.IsNewRow)
+                                       F.Accept.PerformClick()
+                                   End Sub)
+        Assert.Equal(1, Rows)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal("Stockpile Ground", CType(T.GetObject(Sid, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Surface).Name)
+        End Using
+    End Sub
+
+End Class
