@@ -30,7 +30,7 @@ Public Class AppStartup : Implements IExtensionApplication
         Dim AppLodCok As String = SupExtEditor.ProductKeyFull(SupExtEditor.ActEdt) & "\Applications\C3DTools"
         ' A missing Description value counts as unregistered. If the value exists, only the LOADER
         ' path is checked and refreshed, so the other values are left as they are.
-        If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & AppLodCok, "Description", Nothing) = Nothing Then
+        If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & AppLodCok, "DESCRIPTION", Nothing) = Nothing Then
             Dim AppLodCky As RegistryKey = Nothing : AppLodCky = Registry.CurrentUser.CreateSubKey(AppLodCok)
             AppLodCky.SetValue("DESCRIPTION", AppLodDsc, RegistryValueKind.String)
             AppLodCky.SetValue("LOADER", AppLodDll, RegistryValueKind.String)
