@@ -218,12 +218,13 @@ Public Class AppTests
         Dim Thrown As New List(Of String)
         ' A window the program shows itself (a common file or folder dialog, a form's own ShowDialog) is cancelled after a second, as a user would.
         Dim Seen As New Dictionary(Of Form, Integer)
-        Dim Closer As New Timer With {.Interval = 250}
+        Dim Closer As New Timer With {.Interval = 5}
         AddHandler Closer.Tick, Sub()
                                     For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
-                                        If F.GetType.Name.Contains("MessageBox") OrElse Not F.Visible OrElse Not F.Modal Then Continue For
+                                        If F.GetType.Name.Contains("MessageBox") OrElse Not F.Visible Then Continue For
+                                        If Not F.Modal Then Seen(F) = 0 : Continue For
                                         Seen(F) = If(Seen.ContainsKey(F), Seen(F), 0) + 1
-                                        If Seen(F) > 4 Then F.DialogResult = DialogResult.Cancel
+                                        If Seen(F) > 200 Then F.DialogResult = DialogResult.Cancel
                                     Next
                                 End Sub
         Closer.Start()
@@ -232,10 +233,20 @@ Public Class AppTests
             TestHost.NewDrawing()
             FormDriver.Clear()
             CommandRunner.Execute(Nam)
+            ' The forms the command left open or undisposed are disposed here, on the window thread, not later by the finalizer.
+            For Each F As Form In Seen.Keys.ToList() : If Not F.IsDisposed Then F.Dispose()
+            Next : Seen.Clear()
             Dim Out As String = TestHost.Output.ToString()
             If Out.Contains("Error in " & Nam) AndAlso Not Known.Contains(Nam) Then Thrown.Add(Nam & ": " & Out.Substring(Out.IndexOf("Error in ")).Split(ChrW(10))(0))
         Next
         Closer.Stop()
+        ' The forms the commands left undisposed are finalized now, while the display is up, the window thread answering their calls.
+        GC.Collect()
+        Dim Finals As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() GC.WaitForPendingFinalizers())
+        Dim Until As Date = Now.AddSeconds(60)
+        While Not Finals.IsCompleted AndAlso Now < Until
+            Windows.Forms.Application.DoEvents() : Threading.Thread.Sleep(10)
+        End While
         Assert.True(Thrown.Count = 0, String.Join(vbLf, Thrown))
     End Sub
 
