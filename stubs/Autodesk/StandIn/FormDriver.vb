@@ -10,7 +10,7 @@ Namespace Autodesk.StandIn
     ''' A dialog with no handler queued is closed at once with Cancel. Message boxes (MsgBox, MessageBox.Show) are answered by
     ''' a WinForms timer with the next answer queued by AnswerNextMessageBox, else with their first button; each is echoed.
     ''' </summary>
-    Public NotInheritable Class FormDriver
+    Partial Public NotInheritable Class FormDriver
 
         Private Shared ReadOnly Scripts As New Queue(Of Action(Of Form))
         Private Shared ReadOnly Answers As New Queue(Of DialogResult)
@@ -60,8 +60,12 @@ Namespace Autodesk.StandIn
             Dim Failure As System.Exception = Nothing
             ' Shown is raised once in a form's life; a timer on this thread runs the handler each time the form is up in its modal loop.
             Dim Starter As New Timer With {.Interval = 20}
+            ' The handler waits for the form's own Shown handlers (which may fill controls or show a message box) to finish.
+            Dim WasShown As Boolean = False
+            Dim OnShown As EventHandler = Sub(S As Object, E As EventArgs) WasShown = True
+            AddHandler Form.Shown, OnShown
             AddHandler Starter.Tick, Sub(S As Object, E As EventArgs)
-                                         If Not Form.Visible OrElse Not Form.IsHandleCreated Then Return
+                                         If Not WasShown OrElse Not Form.Visible OrElse Not Form.IsHandleCreated Then Return
                                          Starter.Stop()
                                          Try
                                              If Handler Is Nothing Then
@@ -83,6 +87,7 @@ Namespace Autodesk.StandIn
             Finally
                 Starter.Stop()
                 Starter.Dispose()
+                RemoveHandler Form.Shown, OnShown
             End Try
             If Failure IsNot Nothing Then Throw New InvalidOperationException("The dialog's script failed: " & Failure.Message, Failure)
             HostIO.Write("[Dialog] " & Form.Text & " -> " & Res.ToString() & vbLf)
@@ -90,6 +95,7 @@ Namespace Autodesk.StandIn
         End Function
 
         Private Shared Sub AnswerMessageBoxes(ByVal Sender As Object, ByVal E As EventArgs)
+            AnswerFileDialogs()
             For Each F As Form In Application.OpenForms.Cast(Of Form)().ToList()
                 If Not F.GetType().Name.Contains("MessageBox") OrElse Not F.Visible OrElse F.DialogResult <> DialogResult.None Then Continue For
                 Dim Answer As DialogResult = If(Answers.Count > 0, Answers.Dequeue(), FirstButton(F))
