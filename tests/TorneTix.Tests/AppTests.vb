@@ -80,6 +80,7 @@ Public Class AppTests
             T.Commit()
         End Using
 
+        Dim OldDyn As Boolean = AppSupport.AppDynUpd
         AppSupport.AppDynUpd = True
         MovedPnt = PntA : MovedTo = New Point3d(2, 3, 4)
         CommandRunner.Commands("TTXMOVEPNT") = New CommandRunner.CommandEntry With {.Name = "TTXMOVEPNT", .Method = GetType(AppTests).GetMethod("MovePointCommand")}
@@ -87,6 +88,7 @@ Public Class AppTests
             CommandRunner.Execute("TTXMOVEPNT")
         Finally
             CommandRunner.Commands.Remove("TTXMOVEPNT")
+            AppSupport.AppDynUpd = OldDyn
         End Try
 
         Using T As Transaction = Db.TransactionManager.StartTransaction()
@@ -185,10 +187,15 @@ Public Class AppTests
                                     CType(AllControls(Opt).First(Function(C) C.Name = "DynUpd"), CheckBox).Checked = True
                                     CType(AllControls(F).First(Function(C) C.Name = "OK"), Button).PerformClick()
                                 End Sub)
-        Assert.Equal(DialogResult.OK, Application.ShowOptionsDialog())
-        Assert.Equal(Tpl, MapDefault.AliStaTpl)
-        Assert.True(MapDefault.GenDynUpd)
-        Assert.True(AppSupport.AppDynUpd)
+        Dim OldTpl As String = MapDefault.AliStaTpl, OldDyn As Boolean = MapDefault.GenDynUpd, OldApp As Boolean = AppSupport.AppDynUpd
+        Try
+            Assert.Equal(DialogResult.OK, Application.ShowOptionsDialog())
+            Assert.Equal(Tpl, MapDefault.AliStaTpl)
+            Assert.True(MapDefault.GenDynUpd)
+            Assert.True(AppSupport.AppDynUpd)
+        Finally
+            MapDefault.AliStaTpl = OldTpl : MapDefault.GenDynUpd = OldDyn : AppSupport.AppDynUpd = OldApp
+        End Try
     End Sub
 
     ' Each form whose designer reads image keys from its .resx opens (and closes) without failing for want of a resource.
