@@ -560,14 +560,14 @@ Public Class ProjectionTests
         End Using
     End Sub
 
-    ' PrjCurTrk: the cursor place shown in drawing units, latitude/longitude and the alternate system.
+    ' PrjCurTrk: as the cursor moves, its place shown in drawing units, latitude/longitude and the alternate system.
     <Fact>
     Public Sub CursorTrackPaletteShowsPlace()
-        UtmDrawing()
+        Dim Doc = UtmDrawing()
         AppSupport.AppAltSph = "<YD>\P<XD>"
         Using Frm As New WinForms.Form, CurTrk As New PrjCursorTrack
             Frm.Controls.Add(CurTrk) : Frm.Show()
-            CurTrk.Track(New Point3d(500000, NorthAt34, 0))
+            Doc.Editor.MoveCursor(New Point3d(500000, NorthAt34, 0))
             Assert.Equal("500000.000, " & NorthAt34.ToString("F3"), Ctl(Of WinForms.Label)(CurTrk, "DwgCrd").Text)
             Assert.Equal("34.000000  -117.000000", Ctl(Of WinForms.Label)(CurTrk, "AltCrd").Text)
             Assert.NotEqual("", Ctl(Of WinForms.Label)(CurTrk, "GeoCrd").Text)
