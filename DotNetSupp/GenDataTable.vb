@@ -363,24 +363,25 @@ Namespace DotNetSupp
             Tbl.Merge(Src, False, MissingSchemaAction.Add)
         End Sub
 
-        ''' <summary>Shows the rows in the grid: its columns are matched by name (or made when it has none).</summary>
+        ''' <summary>
+        ''' Loads the grid's rows into the table (both callers hand a new table and then save it): a column per grid
+        ''' column by its name, made when the table lacks it (typed as the grid column's value type, else text); the
+        ''' new-row placeholder is left out; empty cells stay DBNull.
+        ''' </summary>
         Public Sub LoadGrid(ByVal Tbl As DataTable, ByVal Grd As DataGridView)
-            Grd.Rows.Clear()
-            If Grd.Columns.Count = 0 Then
-                For Each Col As DataColumn In Tbl.Columns
-                    Grd.Columns.Add(Col.ColumnName, Col.Caption)
-                Next
-            End If
-            For Each Row As DataRow In Tbl.Rows
-                Dim Idx As Integer = Grd.Rows.Add()
+            For Each GrdCol As DataGridViewColumn In Grd.Columns
+                If Not Tbl.Columns.Contains(GrdCol.Name) Then Tbl.Columns.Add(GrdCol.Name, If(GrdCol.ValueType, GetType(String)))
+            Next
+            For Each GrdRow As DataGridViewRow In Grd.Rows
+                If GrdRow.IsNewRow Then Continue For
+                Dim Row As DataRow = Tbl.NewRow()
                 For Each GrdCol As DataGridViewColumn In Grd.Columns
-                    Dim Nam As String = If(Tbl.Columns.Contains(GrdCol.Name), GrdCol.Name, If(Tbl.Columns.Contains(GrdCol.DataPropertyName), GrdCol.DataPropertyName, Nothing))
-                    If Nam IsNot Nothing Then
-                        Grd.Rows(Idx).Cells(GrdCol.Index).Value = Row(Nam)
-                    ElseIf GrdCol.Index < Tbl.Columns.Count AndAlso Not Tbl.Columns.Cast(Of DataColumn).Any(Function(c) Grd.Columns.Contains(c.ColumnName)) Then
-                        Grd.Rows(Idx).Cells(GrdCol.Index).Value = Row(GrdCol.Index)
+                    Dim Val As Object = GrdRow.Cells(GrdCol.Index).Value
+                    If Val IsNot Nothing AndAlso Not IsDBNull(Val) AndAlso Not (TypeOf Val Is String AndAlso CStr(Val) = "" AndAlso Tbl.Columns(GrdCol.Name).DataType IsNot GetType(String)) Then
+                        Row(GrdCol.Name) = Val
                     End If
                 Next
+                Tbl.Rows.Add(Row)
             Next
         End Sub
 #End Region
