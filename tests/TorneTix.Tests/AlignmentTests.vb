@@ -335,6 +335,10 @@ Public Class AlignmentTests
     Public Sub AliPntUdpLinksPointsAndSO1UpdatesThem()
         Dim AliOid As ObjectId = NewAlignment()
         Dim PntOid As ObjectId = NewPoint(30, 2)
+        ' the station and offset templates of the Options
+        TorneTix.MapDefault.AliStaFmt = "0+00.00"
+        TorneTix.MapDefault.AliStaTpl = "[ST]"
+        TorneTix.MapDefault.AliOfsTpl = "[OF]L/R"
         HostIO.Feed({AliOid.Handle.ToString(), "Yes", "Yes", "Drawing", PntOid.Handle.ToString()})
         TorneTix.AliCmdUtils.PointStaOfs()
         Dim ExtDic As Dictionary(Of String, String)
@@ -346,7 +350,8 @@ Public Class AlignmentTests
         End Using
         Assert.Equal(30.0, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 6)
         Assert.Equal(-2.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
-        Assert.Contains("30", ExtDic("C3DTools.Alignment|Station"))
+        Assert.Equal("0+30.00", ExtDic("C3DTools.Alignment|Station"))
+        Assert.EndsWith("L", ExtDic("C3DTools.Alignment|Offset"))
 
         Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
             Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForWrite)
@@ -374,7 +379,7 @@ Public Class AlignmentTests
         Assert.Contains("Command: 100,5", TestHost.Output.ToString())
     End Sub
 
-    ' SecSmpExt: Absolute puts both ends of every sample line at that distance from its middle vertex.
+    ' SecSmpExt: Absolute puts both ends of every sample line at that distance from its middle vertex; Increment adds to it.
     <Fact>
     Public Sub SecSmpExtSetsSampleLineEnds()
         Dim AliOid As ObjectId = NewAlignment()
@@ -393,6 +398,15 @@ Public Class AlignmentTests
             Assert.Equal(3, SmpObj.Vertices.Count)
             Assert.Equal(30.0, SmpObj.Vertices(0).Location.Y, 6)
             Assert.Equal(-30.0, SmpObj.Vertices(2).Location.Y, 6)
+        End Using
+        ' Increment lengthens both sides by the value typed.
+        HostIO.Feed({AliOid.Handle.ToString(), "Increment", "5"})
+        TorneTix.SecCmdUtils.SampleExtend()
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpObj As SampleLineGroup = Tr.GetObject(GrpOid, OpenMode.ForRead)
+            Dim SmpObj As SampleLine = Tr.GetObject(GrpObj.GetSampleLineIds()(0), OpenMode.ForRead)
+            Assert.Equal(35.0, SmpObj.Vertices(0).Location.Y, 6)
+            Assert.Equal(-35.0, SmpObj.Vertices(2).Location.Y, 6)
         End Using
     End Sub
 
@@ -663,15 +677,11 @@ Public Class AlignmentTests
         Assert.Empty(AllOf(Of CogoPoint)())
     End Sub
 
-    ' SecSmpExp: COGO points at the offsets typed on each sample line, at the surface's elevation there.
-    <Fact>
-    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheSurface()
-        Dim AliOid As ObjectId = NewAlignment()
-        Dim Db As Database = AliOid.Database
+    ' A TIN surface "EG": a plane rising 0.1 a unit east and 0.2 a unit north.
+    Private Shared Sub NewPlane(ByVal Db As Database)
         Using Tr As Transaction = Db.TransactionManager.StartTransaction
             Dim SurOid As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(Db, "EG")
             Dim SurObj As Autodesk.Civil.DatabaseServices.TinSurface = Tr.GetObject(SurOid, OpenMode.ForWrite)
-            ' a plane rising 0.1 a unit east and 0.2 a unit north
             Dim Pts As New Point3dCollection
             For Each XY As Point2d In {New Point2d(-50, -50), New Point2d(200, -50), New Point2d(200, 200), New Point2d(-50, 200), New Point2d(75, 75)}
                 Pts.Add(New Point3d(XY.X, XY.Y, 100 + 0.1 * XY.X + 0.2 * XY.Y))
@@ -679,6 +689,14 @@ Public Class AlignmentTests
             SurObj.AddVertices(Pts)
             Tr.Commit()
         End Using
+    End Sub
+
+    ' SecSmpExp: COGO points at the offsets typed on each sample line, at the surface's elevation there.
+    <Fact>
+    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheSurface()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim Db As Database = AliOid.Database
+        NewPlane(Db)
         NewSampleLines(AliOid)
         HostIO.Feed({AliOid.Handle.ToString(), "-10,10", "Yes", "List"})
         TorneTix.SecCmdUtils.SampleExport()
@@ -686,6 +704,58 @@ Public Class AlignmentTests
         Assert.Equal(4, PntLst.Count)
         Assert.All(PntLst, Sub(P) Assert.Equal(100 + 0.1 * P.Easting + 0.2 * P.Northing, P.Elevation, 6))
         Assert.Equal({"20,-10", "20,10", "60,-10", "60,10"}, PntLst.Select(Function(P) P.Easting.ToString("0") & "," & P.Northing.ToString("0")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
+    End Sub
+
+    ' SecSmpRen, Retain: the names are kept between the prefix and suffix.
+    <Fact>
+    Public Sub SecSmpRenRetainsNamesWithPrefixAndSuffix()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId = NewSampleLines(AliOid)
+        HostIO.Feed({AliOid.Handle.ToString(), "Retain", "P-", "-S"})
+        TorneTix.SecCmdUtils.SampleRename()
+        Assert.Equal({"20:P-A-S", "60:P-B-S"}, SampleNames(GrpOid).ToArray)
+    End Sub
+
+    ' SecHecExp: a HEC-RAS geometry file of the alignment as the reach and one cross-section a sample line, cut from the
+    ' surface, written where the file dialog says.
+    <Fact>
+    Public Sub SecHecExpWritesAGeometryFile()
+        Dim AliOid As ObjectId = NewAlignment()
+        NewPlane(AliOid.Database)
+        NewSampleLines(AliOid)
+        Dim FilNam As String = TempName(".geo")
+        HostIO.Feed({AliOid.Handle.ToString(), ""})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        TorneTix.SecCmdUtils.HecRasExport()
+        Dim GeoTxt As String = IO.File.ReadAllText(FilNam)
+        Assert.Contains("NUMBER OF CROSS-SECTIONS: 2", GeoTxt)
+        Assert.Contains("BEGIN STREAM NETWORK:", GeoTxt)
+        Assert.Contains("REACH ID: Main", GeoTxt)
+        Assert.Contains("150.00, 50.00, 125.00, 178.54", GeoTxt)
+        Assert.Contains("STATION: 60.00", GeoTxt)
+        Assert.Contains("STATION: 20.00", GeoTxt)
+        ' the surface line of the section at station 60, elevations from the plane
+        Assert.Contains("60.00, 0.00, 106.00", GeoTxt)
+    End Sub
+
+    ' SecHecImp: a HEC-RAS GIS export read through the file dialog; its centerline and cut lines are drawn on layers named
+    ' by the project and the line kind, each cut line labelled with its station.
+    <Fact>
+    Public Sub SecHecImpDrawsCenterlineAndCutLines()
+        TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim FilNam As String = IO.Path.Combine(IO.Path.GetDirectoryName(TempName(".sdf")), "river.RASexport.sdf")
+        IO.File.WriteAllLines(FilNam, {"BEGIN STREAM NETWORK:", "REACH:", "  STREAM ID: R1", "  REACH ID: Main", "  CENTERLINE:",
+                                       "    0, 0, 0", "    100, 0, 0", "END:", "END STREAM NETWORK:", "", "BEGIN CROSS-SECTIONS:",
+                                       "  CROSS-SECTION:", "    STREAM ID: R1", "    REACH ID: Main", "    STATION: 60", "    CUT LINE:",
+                                       "      60, 20", "      60, -20", "  END:", "END CROSS-SECTIONS:"})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        TorneTix.SecCmdUtils.HecRasImport()
+        Dim EntLst As List(Of Entity) = AllOf(Of Entity)()
+        Dim CenLin As Entity = EntLst.Single(Function(E) E.Layer = "river (CENTERLINE)" AndAlso TypeOf E Is Curve)
+        Assert.Equal(100.0, CType(CenLin, Curve).GetDistanceAtParameter(CType(CenLin, Curve).EndParam), 6)
+        Assert.Single(EntLst.Where(Function(E) E.Layer = "river (CUT LINE)" AndAlso TypeOf E Is Curve))
+        Assert.Contains(EntLst.OfType(Of MText)(), Function(M) M.Layer = "river (CUT LINE)" AndAlso M.Contents = "0+60.00")
     End Sub
 
 End Class
