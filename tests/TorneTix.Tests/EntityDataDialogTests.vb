@@ -37,13 +37,13 @@ Public Class EntityDataDialogTests
     <Fact>
     Public Sub ContainedTextToData()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId = AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim Oid As ObjectId = AddPoly(Doc, True, 0, 0, 100, 0, 100, 100, 0, 100)
         SetEntData(Doc, Oid, "ROAD", "")
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
-            Dim Txt As New DBText() With {.Position = New Point3d(5, 5, 0), .TextString = "Main St", .Layer = "ROAD"}
+            Dim Txt As New DBText() With {.Position = New Point3d(20, 20, 0), .Height = 1, .TextString = "Main St", .Layer = "ROAD"}
             Spc.AppendEntity(Txt) : T.AddNewlyCreatedDBObject(Txt, True)
-            Dim Out As New DBText() With {.Position = New Point3d(50, 5, 0), .TextString = "Far Rd", .Layer = "ROAD"}
+            Dim Out As New DBText() With {.Position = New Point3d(500, 5, 0), .Height = 1, .TextString = "Far Rd", .Layer = "ROAD"}
             Spc.AppendEntity(Out) : T.AddNewlyCreatedDBObject(Out, True)
             T.Commit()
         End Using
@@ -53,6 +53,7 @@ Public Class EntityDataDialogTests
                                      F.ObjSel.PerformClick()
                                      F.Accept.PerformClick()
                                  End Sub)
+        Console.WriteLine("CONT>> " & Out())
         Assert.Equal("Main St", GetEntData(Doc, Oid)("ROAD"))
     End Sub
 

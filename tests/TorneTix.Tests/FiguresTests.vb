@@ -144,10 +144,11 @@ Public Class FiguresTests
         End Using
     End Function
 
-    ''' <summary>A TIN surface on a plane z = Z0 + Gx*x + Gy*y over 0..200 x 0..200.</summary>
+    Private Shared SurCnt As Integer
+    ''' <summary>A TIN surface on a plane z = Z0 + Gx*x + Gy*y over -100..300 x -100..300, each under a name of its own (Surfaces keeps the last surface it intersected by name).</summary>
     Friend Shared Function AddPlaneTin(ByVal Doc As Document, ByVal Z0 As Double, ByVal Gx As Double, ByVal Gy As Double) As ObjectId
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Oid As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(Doc.Database, "Ground")
+            Dim Oid As ObjectId = Autodesk.Civil.DatabaseServices.TinSurface.Create(Doc.Database, "Ground" & Threading.Interlocked.Increment(SurCnt))
             Dim Sur As Autodesk.Civil.DatabaseServices.TinSurface = CType(T.GetObject(Oid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.TinSurface)
             Dim Col As New Point3dCollection()
             For X As Double = -100 To 300 Step 100
