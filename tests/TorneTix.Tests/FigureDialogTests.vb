@@ -131,4 +131,30 @@ Public Class FigureDialogTests
         Assert.Contains("Overrule Labels Turned Off", FiguresTests.Out())
     End Sub
 
+    ' FeaEdtCmd eXport then Import: a feature line through 0,0,10 / 30,40,12 written to a .fef file comes back in a new drawing with the same points.
+    <Fact>
+    Public Sub FeatureLinesExportImport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 30, 40, 12)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivFeature.FeatureAdd(Pln, "", "Standard", Nothing)
+            T.Commit()
+        End Using
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".fef")
+        FormDriver.ClearFileDialogs()
+        FormDriver.AnswerNextFileDialog(Fil)
+        HostIOFeed("eXport", "ALL")
+        FeaCmdUtils.EditCommands()
+        Dim Lns As String() = IO.File.ReadAllLines(Fil)
+        Assert.Equal("1.0", Lns(0))
+        Assert.Contains("30,40,12,0", Lns)
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        FormDriver.AnswerNextFileDialog(Fil)
+        HostIOFeed("Import")
+        FeaCmdUtils.EditCommands()
+        Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc2).Single()
+        Assert.Equal({New Point3d(0, 0, 10), New Point3d(30, 40, 12)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
+        IO.File.Delete(Fil)
+    End Sub
+
 End Class
