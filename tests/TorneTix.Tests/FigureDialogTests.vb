@@ -157,4 +157,40 @@ Public Class FigureDialogTests
         IO.File.Delete(Fil)
     End Sub
 
+    ' FigSitCmd: a feature line in site A is backed up, moved to site B (picked in the list), then restored to A.
+    <Fact>
+    Public Sub SiteBackupMoveRestore()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim SitA, SitB As ObjectId
+        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 30, 40, 12)
+        Dim Fid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            SitA = Autodesk.Civil.DatabaseServices.Site.Create(Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument, "Site A")
+            SitB = Autodesk.Civil.DatabaseServices.Site.Create(Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument, "Site B")
+            Fid = CivFeature.FeatureAdd(Pln, "Site A", "Standard", Nothing)
+            T.Commit()
+        End Using
+        Dim SiteOf = Function() As ObjectId
+                         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                             Return CType(T.GetObject(Fid, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.FeatureLine).SiteId
+                         End Using
+                     End Function
+        Assert.Equal(SitA, SiteOf())
+        HostIOFeed(H(Fid), "Backup")
+        FigCmdUtils.Site()
+        FormDriver.Clear()
+        FormDriver.OnNextDialog(Sub(F As Form)
+                                    Dim Lst As DotNetSupp.GenSelectCls = CType(F, DotNetSupp.GenSelectCls)
+                                    Lst.LstBox.SelectedItem = "Site B"
+                                    Lst.OkBtn.PerformClick()
+                                End Sub)
+        HostIOFeed(H(Fid), "Move")
+        FigCmdUtils.Site()
+        Assert.Equal(SitB, SiteOf())
+        HostIOFeed(H(Fid), "Restore", "No")
+        FigCmdUtils.Site()
+        Assert.Equal(SitA, SiteOf())
+        Assert.Contains("Restore method complete, 1 objects processed.", FiguresTests.Out())
+    End Sub
+
 End Class
