@@ -131,4 +131,66 @@ Public Class FigureDialogTests
         Assert.Contains("Overrule Labels Turned Off", FiguresTests.Out())
     End Sub
 
+    ' FeaEdtCmd eXport then Import: a feature line through 0,0,10 / 30,40,12 written to a .fef file comes back in a new drawing with the same points.
+    <Fact>
+    Public Sub FeatureLinesExportImport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 30, 40, 12)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivFeature.FeatureAdd(Pln, "", "Standard", Nothing)
+            T.Commit()
+        End Using
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".fef")
+        FormDriver.ClearFileDialogs()
+        FormDriver.AnswerNextFileDialog(Fil)
+        HostIOFeed("eXport", "ALL")
+        FeaCmdUtils.EditCommands()
+        Dim Lns As String() = IO.File.ReadAllLines(Fil)
+        Assert.Equal("1.0", Lns(0))
+        Assert.Contains("30,40,12,0", Lns)
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        FormDriver.AnswerNextFileDialog(Fil)
+        HostIOFeed("Import")
+        FeaCmdUtils.EditCommands()
+        Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc2).Single()
+        Assert.Equal({New Point3d(0, 0, 10), New Point3d(30, 40, 12)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
+        IO.File.Delete(Fil)
+    End Sub
+
+    ' FigSitCmd: a feature line in site A is backed up, moved to site B (picked in the list), then restored to A.
+    <Fact>
+    Public Sub SiteBackupMoveRestore()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim SitA, SitB As ObjectId
+        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 30, 40, 12)
+        Dim Fid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            SitA = Autodesk.Civil.DatabaseServices.Site.Create(Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument, "Site A")
+            SitB = Autodesk.Civil.DatabaseServices.Site.Create(Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument, "Site B")
+            Fid = CivFeature.FeatureAdd(Pln, "Site A", "Standard", Nothing)
+            T.Commit()
+        End Using
+        Dim SiteOf = Function() As ObjectId
+                         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                             Return CType(T.GetObject(Fid, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.FeatureLine).SiteId
+                         End Using
+                     End Function
+        Assert.Equal(SitA, SiteOf())
+        HostIOFeed(H(Fid), "Backup")
+        FigCmdUtils.Site()
+        FormDriver.Clear()
+        FormDriver.OnNextDialog(Sub(F As Form)
+                                    Dim Lst As DotNetSupp.GenSelectCls = CType(F, DotNetSupp.GenSelectCls)
+                                    Lst.LstBox.SelectedItem = "Site B"
+                                    Lst.OkBtn.PerformClick()
+                                End Sub)
+        HostIOFeed(H(Fid), "Move")
+        FigCmdUtils.Site()
+        Assert.Equal(SitB, SiteOf())
+        HostIOFeed(H(Fid), "Restore", "No")
+        FigCmdUtils.Site()
+        Assert.Equal(SitA, SiteOf())
+        Assert.Contains("Restore method complete, 1 objects processed.", FiguresTests.Out())
+    End Sub
+
 End Class
