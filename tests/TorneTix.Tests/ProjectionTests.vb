@@ -12,8 +12,33 @@ Imports DotNetSupp
 ''' On the central meridian (117 W) a UTM easting is 500000; latitude 34 N lies at northing 3762155.978.
 ''' </summary>
 Public Class ProjectionTests
+    Implements IDisposable
 
     Private Const DwgSys As String = "UTM84-11N"
+    ' the settings these tests change, put back after each test
+    Private ReadOnly OldAlt() As Object = {AppSupport.AppAltSys, AppSupport.AppAltSph, AppSupport.AppAltPln, AppSupport.AppAltDec, AppSupport.AppLstGps}
+    Private ReadOnly OldReg As New Dictionary(Of String, Object)
+    Private Shared ReadOnly RegKeys() As String = {"PrjAltCrd|AltSys", "PrjAltCrd|SphTpl", "PrjAltCrd|PlnTpl", "PrjAltCrd|AltDec", "PrjWebSrv|GeoCod", "PrjWebSrv|GnsQue", "PrjWebSrv|OsmMap", "PrjWebSrv|SlpTil", "PrjGpsTrk|PrtNam"}
+
+    Public Sub New()
+        For Each RegKey In RegKeys
+            OldReg(RegKey) = GenRegistry.RegGetValue(AppSupport.AppKey, RegKey.Split("|"c)(0), RegKey.Split("|"c)(1), Nothing)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        AppSupport.AppAltSys = OldAlt(0) : AppSupport.AppAltSph = OldAlt(1) : AppSupport.AppAltPln = OldAlt(2) : AppSupport.AppAltDec = OldAlt(3) : AppSupport.AppLstGps = OldAlt(4)
+        For Each RegKey In RegKeys
+            Using SubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\" & AppSupport.AppKey & "\" & RegKey.Split("|"c)(0), True)
+                If OldReg(RegKey) Is Nothing Then
+                    If SubKey IsNot Nothing Then SubKey.DeleteValue(RegKey.Split("|"c)(1), False)
+                Else
+                    GenRegistry.RegPutValue(AppSupport.AppKey, RegKey.Split("|"c)(0), RegKey.Split("|"c)(1), OldReg(RegKey))
+                End If
+            End Using
+        Next
+        Autodesk.StandIn.FormDriver.Clear()
+    End Sub
     Private Const NorthAt34 As Double = 3762155.978
 
     ''' <summary>A fresh drawing in UTM 11N with LL84 as the alternate system.</summary>
@@ -370,7 +395,8 @@ Public Class ProjectionTests
     <Fact>
     Public Sub FindSystemDialogAssigns()
         TestHost.NewDrawing()
-        Application.SetSystemVariable("INSUNITS", 6)
+        Dim OldUni As Object = Application.GetSystemVariable("INSUNITS")
+        Application.SetSystemVariable("INSUNITS", CShort(6))
         Autodesk.StandIn.FormDriver.Drive(New PrjFindSystem, Sub(F)
                                                                  Ctl(Of WinForms.TextBox)(F, "CrdX").Text = "500000" : Ctl(Of WinForms.TextBox)(F, "CrdY").Text = Inv(NorthAt34)
                                                                  Click(F, "FndSys")
@@ -381,6 +407,7 @@ Public Class ProjectionTests
                                                                  Assert.Contains("UTM", Ctl(Of WinForms.Label)(F, "SysDes").Text)
                                                                  Click(F, "Accept")
                                                              End Sub)
+        Application.SetSystemVariable("INSUNITS", OldUni)
         Assert.Equal("UTM84-11N", Project.DwgCodeGet)
     End Sub
 
@@ -452,12 +479,14 @@ Public Class ProjectionTests
         AddEnt(SrcDoc, New DBPoint(New Point3d(-117.0, 34.0, 3.0)))
         SrcDoc.Database.SaveAs(DwgFil, DwgVersion.Current)
         Dim Doc = UtmDrawing()
-        Autodesk.StandIn.FormDriver.Drive(New PrjDwgHarvest, Sub(F)
+        'PrjDwgHar needs no licence: run as the host runs the command
+        Autodesk.StandIn.FormDriver.OnNextDialog(Sub(F)
                                                                  Ctl(Of WinForms.TextBox)(F, "FilNam").Text = DwgFil : Click(F, "FilAdd")
                                                                  Ctl(Of WinForms.TextBox)(F, "FilNam").Text = IO.Path.Combine(NewFolder, "Missing.dwg") : Click(F, "FilAdd")
                                                                  Assert.Equal(1, Ctl(Of WinForms.ListBox)(F, "FilLst").Items.Count)
                                                                  Click(F, "Accept")
                                                              End Sub)
+        Autodesk.StandIn.CommandRunner.Execute("PrjDwgHar")
         Dim Pnt As DBPoint = Model(Of DBPoint)(Doc).Single
         Assert.Equal(500000.0, Pnt.Position.X, 3)
         Assert.Equal(NorthAt34, Pnt.Position.Y, 2)
@@ -531,14 +560,14 @@ Public Class ProjectionTests
         End Using
     End Sub
 
-    ' PrjCurTrk: the cursor place shown in drawing units, latitude/longitude and the alternate system.
+    ' PrjCurTrk: as the cursor moves, its place shown in drawing units, latitude/longitude and the alternate system.
     <Fact>
     Public Sub CursorTrackPaletteShowsPlace()
-        UtmDrawing()
+        Dim Doc = UtmDrawing()
         AppSupport.AppAltSph = "<YD>\P<XD>"
         Using Frm As New WinForms.Form, CurTrk As New PrjCursorTrack
             Frm.Controls.Add(CurTrk) : Frm.Show()
-            CurTrk.Track(New Point3d(500000, NorthAt34, 0))
+            Doc.Editor.MoveCursor(New Point3d(500000, NorthAt34, 0))
             Assert.Equal("500000.000, " & NorthAt34.ToString("F3"), Ctl(Of WinForms.Label)(CurTrk, "DwgCrd").Text)
             Assert.Equal("34.000000  -117.000000", Ctl(Of WinForms.Label)(CurTrk, "AltCrd").Text)
             Assert.NotEqual("", Ctl(Of WinForms.Label)(CurTrk, "GeoCrd").Text)
@@ -590,6 +619,48 @@ Public Class ProjectionTests
         Autodesk.StandIn.FormDriver.Drive(New PrjBlkPlace, Sub(F) Click(F, "Accept"))
         Assert.Contains("No Data Records Loaded From File", TestHost.Output.ToString)
         Assert.Empty(Model(Of BlockReference)(Doc))
+    End Sub
+
+    ' PrjBlkPlc: CSV rows (longitude, latitude, elevation, layer) placed as inserts of a block built from the columns, at their drawing places.
+    <Fact>
+    Public Sub BlockPlaceFromCsv()
+        Dim Doc = UtmDrawing()
+        Dim CsvFil As String = IO.Path.Combine(NewFolder, "blocks.csv")
+        IO.File.WriteAllLines(CsvFil, {"Longitude,Latitude,Elevation,Layer", "-117.0,34.0,12.0,WELLS", "-117.0,34.001,13.0,WELLS"})
+        Autodesk.StandIn.FormDriver.Drive(New PrjBlkPlace, Sub(F)
+                                                               Autodesk.StandIn.FormDriver.AnswerNextFileDialog(CsvFil)
+                                                               Click(F, "FilSel")
+                                                               Assert.Equal("[Longitude]", Ctl(Of WinForms.ComboBox)(F, "BlkHor").Text)
+                                                               Assert.Equal("[Latitude]", Ctl(Of WinForms.ComboBox)(F, "BlkVer").Text)
+                                                               Click(F, "BlkBld")
+                                                               Ctl(Of WinForms.ComboBox)(F, "BlkScl").Text = "1.0"
+                                                               Ctl(Of WinForms.ComboBox)(F, "BlkLay").Text = "[Layer]"
+                                                               Click(F, "Accept")
+                                                           End Sub)
+        Dim Ins As List(Of BlockReference) = Model(Of BlockReference)(Doc)
+        Assert.Equal(2, Ins.Count)
+        Assert.Equal(500000.0, Ins(0).Position.X, 3)
+        Assert.Equal(NorthAt34, Ins(0).Position.Y, 2)
+        Assert.Equal(12.0, Ins(0).Position.Z, 6)
+        Assert.Equal("WELLS", Ins(1).Layer)
+    End Sub
+
+    ' PrjGooMap Link: a picked point as a map link holding its latitude and longitude.
+    <Fact>
+    Public Sub GooMapLinkFromPoint()
+        GenRegistry.RegPutValue(AppSupport.AppKey, "PrjWebSrv", "OsmMap", "http://localhost/map")
+        UtmDrawing("Link", "500000," & Inv(NorthAt34))
+        PrjCmdUtils.GooMapCmds()
+        Assert.Contains("DS> http://localhost/map?q=34.0000000,-117.0000000", TestHost.Output.ToString)
+    End Sub
+
+    ' PrjExtOpt: a drawing file that is not there is reported and nothing is assigned.
+    <Fact>
+    Public Sub ExternalDrawingMissing()
+        UtmDrawing("", IO.Path.Combine(NewFolder, "None.dwg"), "")
+        PrjCmdUtils.SetExternalDwgs()
+        Assert.Contains("Not found: ", TestHost.Output.ToString)
+        Assert.Contains("Drawings Assigned: 0", TestHost.Output.ToString)
     End Sub
 
     '
