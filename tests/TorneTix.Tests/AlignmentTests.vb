@@ -784,4 +784,60 @@ Public Class AlignmentTests
         Assert.Equal({"Station,Elevation", "0,100", "60,103", "178.54,101"}, IO.File.ReadAllLines(CsvNam))
     End Sub
 
+    ' A drawing with the alignment, its sample lines and a section view of the line at station 60, written as the
+    ' stand-in's drawing file (the view is added in the file, as a drawing made elsewhere would bring it) and opened.
+    Private Shared Sub OpenWithSectionView()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim GrpOid As ObjectId = NewSampleLines(AliOid)
+        Dim SmpHnd As String = ""
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpObj As SampleLineGroup = Tr.GetObject(GrpOid, OpenMode.ForRead)
+            For Each SmpOid As ObjectId In GrpObj.GetSampleLineIds
+                If CType(Tr.GetObject(SmpOid, OpenMode.ForRead), SampleLine).Name = "B" Then SmpHnd = SmpOid.Handle.ToString()
+            Next
+        End Using
+        Dim DwgNam As String = TempName(".dwg")
+        AliOid.Database.SaveAs(DwgNam, DwgVersion.Current)
+        Dim DwgLns As List(Of String) = IO.File.ReadAllLines(DwgNam).ToList
+        Dim NxtIdx As Integer = DwgLns.FindIndex(Function(L) L.Trim.StartsWith("NextHandle = "))
+        Dim VueHnd As Long = System.Convert.ToInt64(DwgLns(NxtIdx).Split("="c)(1).Trim, 16)
+        DwgLns(NxtIdx) = "  NextHandle = " & (VueHnd + 1).ToString("X")
+        Dim MsIdx As Integer = DwgLns.FindIndex(Function(L) L.StartsWith("OBJECT ") AndAlso L.EndsWith(" Autodesk.AutoCAD.DatabaseServices.BlockTableRecord 1"))
+        DwgLns.Insert(MsIdx + 1, "  Entities[] = " & VueHnd.ToString("X"))
+        DwgLns.AddRange({"OBJECT " & VueHnd.ToString("X") & " Autodesk.Civil.DatabaseServices.SectionView " & DwgLns(MsIdx).Split(" "c)(1),
+                         "  SampleLineId = " & SmpHnd, "  Location = 200,100,0", "  ElevationMin = 90", "  ElevationMax = 110",
+                         "  OffsetLeft = 20", "  OffsetRight = 20", "  Name = ""SV-60""", "  Layer = ""0"""})
+        IO.File.WriteAllLines(DwgNam, DwgLns)
+        Application.DocumentManager.Open(DwgNam)
+    End Sub
+
+    ' SecVueSiz, Specified: the selected section views take the offsets and elevations typed.
+    <Fact>
+    Public Sub SecVueSizSetsViewLimits()
+        OpenWithSectionView()
+        Dim VueLst As List(Of SectionView) = AllOf(Of SectionView)()
+        Assert.Single(VueLst)
+        HostIO.Feed({VueLst(0).ObjectId.Handle.ToString(), "Specified", "30", "35", "80", "120"})
+        TorneTix.SecCmdUtils.ViewResize()
+        VueLst = AllOf(Of SectionView)()
+        Assert.Equal(30.0, VueLst(0).OffsetLeft)
+        Assert.Equal(35.0, VueLst(0).OffsetRight)
+        Assert.Equal(80.0, VueLst(0).ElevationMin)
+        Assert.Equal(120.0, VueLst(0).ElevationMax)
+        Assert.False(VueLst(0).IsOffsetRangeAutomatic)
+    End Sub
+
+    ' SecVueSel: the palette lists the drawing's section views; picking one shows its offset and elevation range.
+    <Fact>
+    Public Sub SecVueSelListsSectionViews()
+        OpenWithSectionView()
+        Using Pal As New TorneTix.SecViewSelect()
+            Pal.LoadViews()
+            Dim VueLst As WF.ListBox = Ctl(Of WF.ListBox)(Pal, "VueLst")
+            Assert.Equal({"SV-60"}, VueLst.Items.Cast(Of String).ToArray)
+            VueLst.SelectedIndex = 0
+            Assert.Equal("Offsets 20.00 > 20.00, Elevations 90.00 > 110.00", Ctl(Of WF.Label)(Pal, "VueDat").Text)
+        End Using
+    End Sub
+
 End Class
