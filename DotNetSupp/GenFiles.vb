@@ -100,31 +100,32 @@ Namespace DotNetSupp
             Return RetLst
         End Function
 
-        ''' <summary>Saves by the file's extension; JPEG takes Quality (0..100).</summary>
+        ''' <summary>Saves by the file's extension; JPEG takes Quality (0..100). Written through a file stream, so the name is read as every other file name is.</summary>
         Public Shared Sub SaveAs(ByVal Bmp As Bitmap, ByVal FilNam As String, ByVal Quality As Integer)
             Dim Ext As String = Path.GetExtension(FilNam).ToLowerInvariant
-            Select Case Ext
-                Case ".jpg", ".jpeg"
-                    Dim Enc As ImageCodecInfo = ImageCodecInfo.GetImageEncoders.FirstOrDefault(Function(c) c.FormatID = ImageFormat.Jpeg.Guid)
-                    If Enc Is Nothing Then Bmp.Save(FilNam, ImageFormat.Jpeg) : Return
-                    Using Prm As New EncoderParameters(1)
-                        Prm.Param(0) = New EncoderParameter(Encoder.Quality, CLng(Math.Max(0, Math.Min(100, Quality))))
-                        Bmp.Save(FilNam, Enc, Prm)
-                    End Using
-                Case ".png" : Bmp.Save(FilNam, ImageFormat.Png)
-                Case ".bmp" : Bmp.Save(FilNam, ImageFormat.Bmp)
-                Case ".gif" : Bmp.Save(FilNam, ImageFormat.Gif)
-                Case ".tif", ".tiff" : Bmp.Save(FilNam, ImageFormat.Tiff)
-                Case Else : Bmp.Save(FilNam)
-            End Select
+            Using Fst As New FileStream(FilNam, FileMode.Create, FileAccess.Write)
+                Select Case Ext
+                    Case ".jpg", ".jpeg"
+                        Dim Enc As ImageCodecInfo = ImageCodecInfo.GetImageEncoders.FirstOrDefault(Function(c) c.FormatID = ImageFormat.Jpeg.Guid)
+                        If Enc Is Nothing Then Bmp.Save(Fst, ImageFormat.Jpeg) : Return
+                        Using Prm As New EncoderParameters(1)
+                            Prm.Param(0) = New EncoderParameter(Encoder.Quality, CLng(Math.Max(0, Math.Min(100, Quality))))
+                            Bmp.Save(Fst, Enc, Prm)
+                        End Using
+                    Case ".bmp" : Bmp.Save(Fst, ImageFormat.Bmp)
+                    Case ".gif" : Bmp.Save(Fst, ImageFormat.Gif)
+                    Case ".tif", ".tiff" : Bmp.Save(Fst, ImageFormat.Tiff)
+                    Case Else : Bmp.Save(Fst, ImageFormat.Png)
+                End Select
+            End Using
         End Sub
 
         ' EXIF GPS rationals: three (numerator, denominator) pairs of unsigned 32-bit values.
-        Private Shared Function Rationals(ByVal Prp As PropertyItem) As List(Of Double)
+        Private Shared Function Rationals(ByVal Val As Byte()) As List(Of Double)
             Dim RetLst As New List(Of Double)
-            For Off As Integer = 0 To Prp.Value.Length - 8 Step 8
-                Dim Den As UInteger = BitConverter.ToUInt32(Prp.Value, Off + 4)
-                RetLst.Add(If(Den = 0, 0.0, BitConverter.ToUInt32(Prp.Value, Off) / CDbl(Den)))
+            For Off As Integer = 0 To Val.Length - 8 Step 8
+                Dim Den As UInteger = BitConverter.ToUInt32(Val, Off + 4)
+                RetLst.Add(If(Den = 0, 0.0, BitConverter.ToUInt32(Val, Off) / CDbl(Den)))
             Next
             Return RetLst
         End Function
@@ -132,24 +133,77 @@ Namespace DotNetSupp
         ''' <summary>The photo's GPS position (degrees, south and west negative), altitude and orientation; zeros when absent.</summary>
         Public Shared Function GetGeoInfo(ByVal FilNam As String) As ImageInfo
             Dim Nfo As New ImageInfo
+            ' The tags as the image codec gives them; a codec that gives none (Mono's) leaves the file's own EXIF block.
+            Dim Tags As Dictionary(Of Integer, Byte()) = Nothing
             Using Img As Bitmap = LoadByStream(FilNam)
-                Dim Ids As List(Of Integer) = Img.PropertyIdList.ToList
-                Dim Dms As Func(Of Integer, Double) = Function(id)
-                                                          Dim Lst As List(Of Double) = Rationals(Img.GetPropertyItem(id))
-                                                          Return If(Lst.Count > 0, Lst(0), 0) + If(Lst.Count > 1, Lst(1) / 60.0, 0) + If(Lst.Count > 2, Lst(2) / 3600.0, 0)
-                                                      End Function
-                If Ids.Contains(&H2) Then Nfo.LatVal = Dms(&H2)
-                If Ids.Contains(&H1) AndAlso Convert.ToChar(Img.GetPropertyItem(&H1).Value(0)) = "S"c Then Nfo.LatVal = -Nfo.LatVal
-                If Ids.Contains(&H4) Then Nfo.LngVal = Dms(&H4)
-                If Ids.Contains(&H3) AndAlso Convert.ToChar(Img.GetPropertyItem(&H3).Value(0)) = "W"c Then Nfo.LngVal = -Nfo.LngVal
-                If Ids.Contains(&H6) Then
-                    Dim Alt As List(Of Double) = Rationals(Img.GetPropertyItem(&H6))
-                    If Alt.Count > 0 Then Nfo.AltVal = Alt(0)
-                    If Ids.Contains(&H5) AndAlso Img.GetPropertyItem(&H5).Value(0) = 1 Then Nfo.AltVal = -Nfo.AltVal
-                End If
-                If Ids.Contains(&H112) Then Nfo.CamOri = BitConverter.ToUInt16(Img.GetPropertyItem(&H112).Value, 0)
+                If Img.PropertyIdList.Length > 0 Then Tags = Img.PropertyIdList.Distinct.ToDictionary(Function(id) id, Function(id) Img.GetPropertyItem(id).Value)
             End Using
+            If Tags Is Nothing Then Tags = ExifTags(File.ReadAllBytes(FilNam))
+            Dim Dms As Func(Of Integer, Double) = Function(id)
+                                                      Dim Lst As List(Of Double) = Rationals(Tags(id))
+                                                      Return If(Lst.Count > 0, Lst(0), 0) + If(Lst.Count > 1, Lst(1) / 60.0, 0) + If(Lst.Count > 2, Lst(2) / 3600.0, 0)
+                                                  End Function
+            If Tags.ContainsKey(&H2) Then Nfo.LatVal = Dms(&H2)
+            If Tags.ContainsKey(&H1) AndAlso Convert.ToChar(Tags(&H1)(0)) = "S"c Then Nfo.LatVal = -Nfo.LatVal
+            If Tags.ContainsKey(&H4) Then Nfo.LngVal = Dms(&H4)
+            If Tags.ContainsKey(&H3) AndAlso Convert.ToChar(Tags(&H3)(0)) = "W"c Then Nfo.LngVal = -Nfo.LngVal
+            If Tags.ContainsKey(&H6) Then
+                Dim Alt As List(Of Double) = Rationals(Tags(&H6))
+                If Alt.Count > 0 Then Nfo.AltVal = Alt(0)
+                If Tags.ContainsKey(&H5) AndAlso Tags(&H5)(0) = 1 Then Nfo.AltVal = -Nfo.AltVal
+            End If
+            If Tags.ContainsKey(&H112) Then Nfo.CamOri = BitConverter.ToUInt16(Tags(&H112), 0)
             Return Nfo
+        End Function
+
+        ''' <summary>
+        ''' The EXIF tags of a JPEG (its APP1 "Exif" block) or TIFF file: the first directory's and the GPS directory's
+        ''' values by tag id, as the codec's property items hold them (GPS ids 0..31 and the first directory's own).
+        ''' </summary>
+        Private Shared Function ExifTags(ByVal Byt As Byte()) As Dictionary(Of Integer, Byte())
+            Dim Tags As New Dictionary(Of Integer, Byte())
+            Dim Tif As Integer = -1
+            If Byt.Length > 4 AndAlso Byt(0) = &HFF AndAlso Byt(1) = &HD8 Then
+                Dim Pos As Integer = 2
+                Do While Pos + 4 <= Byt.Length AndAlso Byt(Pos) = &HFF
+                    Dim Mrk As Byte = Byt(Pos + 1)
+                    Dim Len As Integer = Byt(Pos + 2) * 256 + Byt(Pos + 3)
+                    If Mrk = &HE1 AndAlso Pos + 10 <= Byt.Length AndAlso Text.Encoding.ASCII.GetString(Byt, Pos + 4, 4) = "Exif" Then Tif = Pos + 10 : Exit Do
+                    If Mrk = &HDA Then Exit Do
+                    Pos += 2 + Len
+                Loop
+            ElseIf Byt.Length > 8 AndAlso (Byt(0) = &H49 OrElse Byt(0) = &H4D) AndAlso Byt(1) = Byt(0) Then
+                Tif = 0
+            End If
+            If Tif < 0 OrElse Tif + 8 > Byt.Length Then Return Tags
+            Dim Big As Boolean = Byt(Tif) = &H4D
+            Dim U16 As Func(Of Integer, Integer) = Function(o) If(Big, Byt(Tif + o) * 256 + Byt(Tif + o + 1), Byt(Tif + o) + Byt(Tif + o + 1) * 256)
+            Dim U32 As Func(Of Integer, Long) = Function(o) If(Big, (CLng(U16(o)) << 16) + U16(o + 2), (CLng(U16(o + 2)) << 16) + U16(o))
+            Dim Sizes As Integer() = {0, 1, 1, 2, 4, 8, 1, 1, 2, 4, 8, 4, 8}
+            Dim ReadDir As Action(Of Long, Boolean) = Nothing
+            ReadDir = Sub(DirOff As Long, Gps As Boolean)
+                          If DirOff <= 0 OrElse Tif + DirOff + 2 > Byt.Length Then Return
+                          Dim Cnt As Integer = U16(CInt(DirOff))
+                          For Idx As Integer = 0 To Cnt - 1
+                              Dim Ent As Integer = CInt(DirOff) + 2 + Idx * 12
+                              If Tif + Ent + 12 > Byt.Length Then Return
+                              Dim Tag As Integer = U16(Ent), Typ As Integer = U16(Ent + 2)
+                              Dim Num As Long = U32(Ent + 4)
+                              Dim Siz As Long = If(Typ > 0 AndAlso Typ < Sizes.Length, Sizes(Typ), 1) * Num
+                              Dim Off As Long = If(Siz <= 4, Ent + 8, U32(Ent + 8))
+                              If Tif + Off + Siz > Byt.Length Then Continue For
+                              Dim Val(CInt(Siz) - 1) As Byte
+                              Array.Copy(Byt, CInt(Tif + Off), Val, 0, CInt(Siz))
+                              ' Values are handed on little-endian, as the codec gives them.
+                              If Big AndAlso (Typ = 3 OrElse Typ = 4 OrElse Typ = 5) Then
+                                  Dim Wid As Integer = If(Typ = 3, 2, 4)
+                                  For Pos As Integer = 0 To Val.Length - Wid Step Wid : Array.Reverse(Val, Pos, Wid) : Next
+                              End If
+                              If Not Gps AndAlso Tag = &H8825 Then ReadDir(U32(Ent + 8), True) Else Tags(Tag) = Val
+                          Next
+                      End Sub
+            ReadDir(U32(4), False)
+            Return Tags
         End Function
 
     End Class

@@ -842,7 +842,24 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class RasterImage
         Inherits Entity
         Public Property ImageDefId As ObjectId
-        Public Property Orientation As CoordinateSystem3d = New CoordinateSystem3d(Point3d.Origin, Vector3d.XAxis, Vector3d.YAxis)
+        Private Ori As CoordinateSystem3d = New CoordinateSystem3d(Point3d.Origin, Vector3d.XAxis, Vector3d.YAxis)
+        Private OriPix As Vector2d
+        ''' <summary>
+        ''' The corner and the whole image's width and height vectors. As the host keeps them per pixel, an image whose
+        ''' definition is reloaded with another pixel count changes size with it.
+        ''' </summary>
+        Public Property Orientation As CoordinateSystem3d
+            Get
+                Dim D As RasterImageDef = Def()
+                If D Is Nothing OrElse OriPix.X = 0 OrElse OriPix.Y = 0 OrElse D.Size.X = 0 OrElse D.Size.Y = 0 OrElse (D.Size.X = OriPix.X AndAlso D.Size.Y = OriPix.Y) Then Return Ori
+                Return New CoordinateSystem3d(Ori.Origin, Ori.Xaxis * (D.Size.X / OriPix.X), Ori.Yaxis * (D.Size.Y / OriPix.Y))
+            End Get
+            Set(ByVal Value As CoordinateSystem3d)
+                Ori = Value
+                Dim D As RasterImageDef = Def()
+                OriPix = If(D Is Nothing, New Vector2d(), D.Size)
+            End Set
+        End Property
         Public Property Brightness As SByte = 50
         Public Property Contrast As SByte = 50
         Public Property Fade As SByte
@@ -922,20 +939,20 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub SetClipBoundary(ByVal Type As Integer, ByVal Points As Point2dCollection)
             ClipPts.Clear() : ClipPts.AddRange(Points.Cast(Of Point2d)())
         End Sub
-        ''' <summary>Pixel column and row (rows counted down from the top) to the drawing.</summary>
+        ''' <summary>Pixel column and row (rows counted down from the top, whole numbers at pixel centres, the whole image from -0.5) to the drawing.</summary>
         Public ReadOnly Property PixelToModelTransform As Matrix3d
             Get
                 Dim Pw As Double = If(ImageWidth = 0, 1, ImageWidth), Ph As Double = If(ImageHeight = 0, 1, ImageHeight)
                 Dim U As Vector3d = Orientation.Xaxis / Pw, V As Vector3d = Orientation.Yaxis / -Ph
                 Dim N As Vector3d = Orientation.Xaxis.CrossProduct(Orientation.Yaxis).GetNormal()
-                Dim O As Point3d = Orientation.Origin + Orientation.Yaxis
+                Dim O As Point3d = Orientation.Origin + Orientation.Yaxis + (U + V) * 0.5
                 Return New Matrix3d(New Double() {U.X, V.X, N.X, O.X, U.Y, V.Y, N.Y, O.Y, U.Z, V.Z, N.Z, O.Z, 0, 0, 0, 1})
             End Get
         End Property
-        ''' <summary>The corners, closed (five points), or the clip boundary's where clipped.</summary>
+        ''' <summary>The corners, closed (five points): lower left, upper left, upper right, lower right (the order the program's corner users index).</summary>
         Public Function GetVertices() As Point3dCollection
             Dim O As Point3d = Orientation.Origin, U As Vector3d = Orientation.Xaxis, V As Vector3d = Orientation.Yaxis
-            Return New Point3dCollection(New Point3d() {O, O + U, O + U + V, O + V, O})
+            Return New Point3dCollection(New Point3d() {O, O + V, O + U + V, O + U, O})
         End Function
         Public Overrides Sub TransformBy(ByVal Transform As Matrix3d)
             Orientation = New CoordinateSystem3d(Orientation.Origin.TransformBy(Transform), Orientation.Xaxis.TransformBy(Transform), Orientation.Yaxis.TransformBy(Transform))

@@ -1,0 +1,316 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.EditorInput
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports TorneTix
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Application
+Imports Inv = System.Globalization.CultureInfo
+
+''' <summary>
+''' The Images area: world-file images (insert, tile outlines, world files written, reduced copies), geotagged photos
+''' (placed as photo leaders or symbols, positions written back), the link preview and thumbnail palettes, tiles and WMS
+''' maps from the local map server, and layouts plotted to images. Commands are called behind the licence check.
+''' </summary>
+Public Class ImagesTests
+
+#Region "Helpers"
+
+    Private Shared Function Ctl(Of T)(ByVal Frm As Object, ByVal Name As String) As T
+        Dim Prp As PropertyInfo = Frm.GetType().GetProperty(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+        Return CType(Prp.GetValue(Frm), T)
+    End Function
+
+    Private Shared Sub Click(ByVal Frm As Object, ByVal Name As String)
+        Dim Itm As Object = Ctl(Of Object)(Frm, Name)
+        If TypeOf Itm Is ToolStripItem Then CType(Itm, ToolStripItem).PerformClick() Else CType(Itm, Button).PerformClick()
+    End Sub
+
+    Private Shared Function NewFolder() As String
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-img-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Return Dir
+    End Function
+
+    ''' <summary>A plain PNG of W x H pixels, with a world file (.pgw) when World is given.</summary>
+    Private Shared Function Png(ByVal FilNam As String, ByVal W As Integer, ByVal H As Integer, ParamArray World As Double()) As String
+        Using Bmp As New Bitmap(W, H)
+            Using G As Graphics = Graphics.FromImage(Bmp) : G.Clear(Color.SteelBlue) : End Using
+            Bmp.Save(FilNam, Imaging.ImageFormat.Png)
+        End Using
+        If World.Length = 6 Then IO.File.WriteAllLines(IO.Path.ChangeExtension(FilNam, ".pgw"), World.Select(Function(V) V.ToString(Inv.InvariantCulture)))
+        Return FilNam
+    End Function
+
+    ''' <summary>A JPEG carrying an EXIF GPS block (latitude, longitude in degrees, south/west negative), as a camera writes it.</summary>
+    Private Shared Function GeoJpeg(ByVal FilNam As String, ByVal Lat As Double, ByVal Lon As Double) As String
+        Using Bmp As New Bitmap(40, 30)
+            Using G As Graphics = Graphics.FromImage(Bmp) : G.Clear(Color.Olive) : End Using
+            Bmp.Save(FilNam, Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim T As New List(Of Byte)
+        Dim W16 As Action(Of Integer) = Sub(V) T.AddRange({CByte(V And &HFF), CByte((V >> 8) And &HFF)})
+        Dim W32 As Action(Of Long) = Sub(V) T.AddRange(BitConverter.GetBytes(CUInt(V)))
+        T.AddRange({&H49, &H49, &H2A, 0}) : W32(8)
+        W16(1) : W16(&H8825) : W16(4) : W32(1) : W32(26) : W32(0)
+        Dim DatOff As Integer = 26 + 2 + 4 * 12 + 4
+        W16(4)
+        W16(1) : W16(2) : W32(2) : T.AddRange({CByte(AscW(If(Lat < 0, "S", "N"))), 0, 0, 0})
+        W16(2) : W16(5) : W32(3) : W32(DatOff)
+        W16(3) : W16(2) : W32(2) : T.AddRange({CByte(AscW(If(Lon < 0, "W", "E"))), 0, 0, 0})
+        W16(4) : W16(5) : W32(3) : W32(DatOff + 24)
+        W32(0)
+        For Each Deg As Double In {Math.Abs(Lat), Math.Abs(Lon)}
+            Dim D As Integer = CInt(Math.Truncate(Deg)), M As Double = (Deg - D) * 60
+            W32(D) : W32(1) : W32(CInt(Math.Truncate(M))) : W32(1) : W32(CLng(Math.Round((M - Math.Truncate(M)) * 60 * 10000))) : W32(10000)
+        Next
+        Dim App1 As New List(Of Byte)({&HFF, &HE1})
+        Dim Len As Integer = 2 + 6 + T.Count
+        App1.AddRange({CByte(Len >> 8), CByte(Len And &HFF)})
+        App1.AddRange(System.Text.Encoding.ASCII.GetBytes("Exif")) : App1.AddRange({0, 0}) : App1.AddRange(T)
+        Dim Jpg As Byte() = IO.File.ReadAllBytes(FilNam)
+        IO.File.WriteAllBytes(FilNam, Jpg.Take(2).Concat(App1).Concat(Jpg.Skip(2)).ToArray())
+        Return FilNam
+    End Function
+
+    ''' <summary>A fresh drawing in UTM 11N: 34 N on the central meridian 117 W lies at 500000, 3762155.978.</summary>
+    Private Shared Function UtmDrawing(ParamArray Lines As String()) As Document
+        Dim Doc As Document = TestHost.NewDrawing(Lines)
+        Project.DwgCodeSet("UTM84-11N")
+        Return Doc
+    End Function
+    Private Const NorthAt34 As Double = 3762155.978
+
+    Private Shared Function ModelEntities(Of T As Entity)(ByVal Db As Database) As List(Of T)
+        Dim Res As New List(Of T)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForRead)
+            For Each Id As ObjectId In Ms
+                Dim Ent As T = TryCast(Tr.GetObject(Id, OpenMode.ForRead), T)
+                If Ent IsNot Nothing Then Res.Add(Ent)
+            Next
+            Tr.Commit()
+        End Using
+        Return Res
+    End Function
+
+    Private Shared Function AddEntity(ByVal Db As Database, ByVal Ent As Entity) As ObjectId
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForWrite)
+            Dim Id As ObjectId = Ms.AppendEntity(Ent)
+            Tr.AddNewlyCreatedDBObject(Ent, True)
+            Tr.Commit()
+            Return Id
+        End Using
+    End Function
+
+    ''' <summary>A circle of radius 5 at X,Y hyperlinked to the file.</summary>
+    Private Shared Function LinkedCircle(ByVal Db As Database, ByVal X As Double, ByVal Y As Double, ByVal FilNam As String) As ObjectId
+        Dim Cir As New Circle(New Point3d(X, Y, 0), Vector3d.ZAxis, 5)
+        Dim Id As ObjectId = AddEntity(Db, Cir)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Ent As Entity = Tr.GetObject(Id, OpenMode.ForWrite)
+            Dim Lnk As New HyperLink With {.Name = FilNam}
+            Ent.Hyperlinks.Add(Lnk)
+            Tr.Commit()
+        End Using
+        Return Id
+    End Function
+
+    Private Shared Function Box(ByVal Pts As IEnumerable(Of Point3d)) As String
+        Return String.Format(Inv.InvariantCulture, "{0:0.###},{1:0.###}-{2:0.###},{3:0.###}", Pts.Min(Function(P) P.X), Pts.Min(Function(P) P.Y), Pts.Max(Function(P) P.X), Pts.Max(Function(P) P.Y))
+    End Function
+
+    Private Shared Function Corners(ByVal Img As RasterImage) As List(Of Point3d)
+        Return Img.GetVertices().Cast(Of Point3d).ToList()
+    End Function
+
+#End Region
+
+#Region "Jobs"
+
+    ' ImgWldCmd Insert: a 20 x 10 PNG with a world file of 0.5 units a pixel, upper-left pixel centre 1000.25,1999.75, is placed over 1000,1995-1010,2000.
+    <Fact>
+    Public Sub WorldCommandInsertsGeoReferencedImages()
+        Dim Doc As Document = TestHost.NewDrawing("Insert")
+        Dim FilNam As String = Png(IO.Path.Combine(NewFolder(), "ortho.png"), 20, 10, 0.5, 0, 0, -0.5, 1000.25, 1999.75)
+        FormDriver.AnswerNextFileDialog(FilNam)
+        ImgCmdUtils.WorldCommand()
+        Dim Imgs As List(Of RasterImage) = ModelEntities(Of RasterImage)(Doc.Database)
+        Assert.Single(Imgs)
+        Assert.Equal("1000,1995-1010,2000", Box(Corners(Imgs(0))))
+        Assert.Contains("Total of (1) images inserted", TestHost.Output.ToString())
+    End Sub
+
+    ' ImgWldCmd Tiles: the same image drawn as its outline (a closed red polyline) with its name at the middle.
+    <Fact>
+    Public Sub WorldCommandDrawsTileOutlines()
+        Dim Doc As Document = TestHost.NewDrawing("Tiles")
+        Dim FilNam As String = Png(IO.Path.Combine(NewFolder(), "tile7.png"), 20, 10, 0.5, 0, 0, -0.5, 1000.25, 1999.75)
+        FormDriver.AnswerNextFileDialog(FilNam)
+        ImgCmdUtils.WorldCommand()
+        Dim Pl As Polyline = Assert.Single(ModelEntities(Of Polyline)(Doc.Database))
+        Assert.True(Pl.Closed)
+        Assert.Equal(1, Pl.ColorIndex)
+        Assert.Equal("1000,1995-1010,2000", Box(Enumerable.Range(0, Pl.NumberOfVertices).Select(Function(I) Pl.GetPoint3dAt(I))))
+        Dim Txt As MText = Assert.Single(ModelEntities(Of MText)(Doc.Database))
+        Assert.Equal("tile7", Txt.Contents)
+        Assert.Equal(1005.0, Txt.Location.X, 6)
+        Assert.Equal(1997.5, Txt.Location.Y, 6)
+    End Sub
+
+    ' ImgWldCmd Make: an image placed in the drawing gets its world file written beside it, read back to the same place.
+    <Fact>
+    Public Sub WorldCommandMakeWritesWorldFiles()
+        Dim Doc As Document = TestHost.NewDrawing("Insert")
+        Dim FilNam As String = Png(IO.Path.Combine(NewFolder(), "ortho.png"), 20, 10, 0.5, 0, 0, -0.5, 1000.25, 1999.75)
+        FormDriver.AnswerNextFileDialog(FilNam)
+        ImgCmdUtils.WorldCommand()
+        Dim WldFil As String = IO.Path.ChangeExtension(FilNam, ".pgw")
+        IO.File.Delete(WldFil)
+        HostIO.Feed({"Make", "ALL"})
+        ImgCmdUtils.WorldCommand()
+        Assert.True(IO.File.Exists(WldFil))
+        Dim Wld As Double() = IO.File.ReadAllLines(WldFil).Where(Function(L) L.Trim.Length > 0).Select(Function(L) Double.Parse(L, Inv.InvariantCulture)).ToArray()
+        Assert.Equal(6, Wld.Length)
+        Assert.Contains("Total of (1) world files created", TestHost.Output.ToString())
+        ' the file written places the image where it was
+        HostIO.Feed({"Tiles"})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        ImgCmdUtils.WorldCommand()
+        Dim Pl As Polyline = Assert.Single(ModelEntities(Of Polyline)(Doc.Database))
+        Assert.Equal("1000,1995-1010,2000", Box(Enumerable.Range(0, Pl.NumberOfVertices).Select(Function(I) Pl.GetPoint3dAt(I))))
+    End Sub
+
+    ' ImgChgRes: at 50 percent the 20 x 10 image is copied as "ortho (50%).png" of 10 x 5 pixels, the image repointed to it and kept the same size on the drawing.
+    <Fact>
+    Public Sub ResolutionWritesAReducedCopy()
+        Dim Doc As Document = TestHost.NewDrawing("Insert")
+        Dim FilNam As String = Png(IO.Path.Combine(NewFolder(), "ortho.png"), 20, 10, 0.5, 0, 0, -0.5, 1000.25, 1999.75)
+        FormDriver.AnswerNextFileDialog(FilNam)
+        ImgCmdUtils.WorldCommand()
+        HostIO.Feed({"ALL", "50"})
+        ImgCmdUtils.Resolution()
+        Dim NewFil As String = IO.Path.Combine(IO.Path.GetDirectoryName(FilNam), "ortho (50%).png")
+        Assert.True(IO.File.Exists(NewFil), TestHost.Output.ToString())
+        Using Bmp As New Bitmap(NewFil)
+            Assert.Equal(New Size(10, 5), Bmp.Size)
+        End Using
+        Dim Img As RasterImage = Assert.Single(ModelEntities(Of RasterImage)(Doc.Database))
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Def As RasterImageDef = Tr.GetObject(Img.ImageDefId, OpenMode.ForRead)
+            Assert.Equal(IO.Path.GetFullPath(NewFil), IO.Path.GetFullPath(Def.SourceFileName.Replace("\", "/")))
+        End Using
+        Assert.Equal("1000,1995-1010,2000", Box(Corners(Img)))
+    End Sub
+
+    ' ImgGeoIns: a photo tagged 34 N 117 W at scale 2 becomes a multileader pointing at 500000,3762155.978 with the photo as its block.
+    <Fact>
+    Public Sub GeoInsertPlacesPhotoLeaders()
+        Dim Doc As Document = UtmDrawing("2")
+        Dim FilNam As String = GeoJpeg(IO.Path.Combine(NewFolder(), "site.jpg"), 34, -117)
+        FormDriver.AnswerNextFileDialog(FilNam)
+        ImgCmdUtils.GeoInsert()
+        Dim Ldr As MLeader = Assert.Single(ModelEntities(Of MLeader)(Doc.Database))
+        Dim Pnt As Point3d = Ldr.GetFirstVertex(0)
+        Assert.Equal(500000.0, Pnt.X, 2)
+        Assert.Equal(NorthAt34, Pnt.Y, 1)
+        Assert.Equal(ContentType.BlockContent, Ldr.ContentType)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Blk As BlockTableRecord = Tr.GetObject(Ldr.BlockContentId, OpenMode.ForRead)
+            Dim Img As RasterImage = Tr.GetObject(Blk.Cast(Of ObjectId).Single(), OpenMode.ForRead)
+            Dim Def As RasterImageDef = Tr.GetObject(Img.ImageDefId, OpenMode.ForRead)
+            Assert.Equal(FilNam, Def.SourceFileName)
+        End Using
+    End Sub
+
+    ' ImgSymPlc: the same photo gives a GpsCamera symbol at its position on layer ImgSymbols, hyperlinked to the photo.
+    <Fact>
+    Public Sub SymbolsPlacedAtPhotoPositions()
+        Dim Doc As Document = UtmDrawing()
+        Dim FilNam As String = GeoJpeg(IO.Path.Combine(NewFolder(), "site.jpg"), 34, -117)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of ListBox)(F, "ImgLst").Items.Add(FilNam)
+                                    Ctl(Of ComboBox)(F, "SymBlk").Text = "GpsCamera"
+                                    Ctl(Of TextBox)(F, "SymSiz").Text = "2"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New ImgSymbols())
+        Dim Ref As BlockReference = Assert.Single(ModelEntities(Of BlockReference)(Doc.Database))
+        Assert.Equal(500000.0, Ref.Position.X, 2)
+        Assert.Equal(NorthAt34, Ref.Position.Y, 1)
+        Assert.Equal("ImgSymbols", Ref.Layer)
+        Assert.Equal(2.0, Ref.ScaleFactors.X, 6)
+        Assert.Equal(FilNam, Ref.Hyperlinks(0).Name)
+        Assert.Contains("Total of (1) image symbols placed", TestHost.Output.ToString())
+    End Sub
+
+    ' ImgGpsUpd: a camera block linked to a photo writes its position back into the photo, the original kept as a backup first.
+    <Fact>
+    Public Sub GpsUpdateRewritesLinkedPhotos()
+        Dim Doc As Document = UtmDrawing()
+        Dim Dir As String = NewFolder()
+        Dim FilNam As String = GeoJpeg(IO.Path.Combine(Dir, "site.jpg"), 33, -118)
+        Dim Ref As New BlockReference(New Point3d(500000, NorthAt34, 0), ObjectId.Null)
+        Dim Id As ObjectId = AddEntity(Doc.Database, Ref)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            CType(Tr.GetObject(Id, OpenMode.ForWrite), Entity).Hyperlinks.Add(New HyperLink With {.Name = FilNam})
+            Tr.Commit()
+        End Using
+        HostIO.Feed({"ALL"})
+        ImgCmdUtils.GpsUpdate()
+        Assert.Contains("Total of (1) Images Updated", TestHost.Output.ToString())
+        Assert.True(IO.Directory.GetFiles(Dir).Length >= 2, "a backup beside the photo")
+        Using Bmp As New Bitmap(FilNam)
+            Assert.Equal(New Size(40, 30), Bmp.Size)
+        End Using
+    End Sub
+
+    ' ImgLnkIns: with the palette up, the cursor over a circle linked to a PNG shows that picture and its name.
+    <Fact>
+    Public Sub LinkInspectPreviewsTheHoveredLink()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = Png(IO.Path.Combine(NewFolder(), "manhole.png"), 30, 20)
+        LinkedCircle(Doc.Database, 50, 50, FilNam)
+        Using Host As New Form, Pal As New ImgLinkInspect()
+            Host.Controls.Add(Pal)
+            Host.Show()
+            Doc.Editor.MoveCursor(New Point3d(55, 50, 0))
+            Dim Pic As PictureBox = Ctl(Of PictureBox)(Pal, "PicBox")
+            Assert.NotNull(Pic.Image)
+            Assert.Equal(New Size(30, 20), Pic.Image.Size)
+            Assert.Equal("manhole", Ctl(Of ToolStripItem)(Pal, "FilLbl").Text)
+            Host.Close()
+        End Using
+    End Sub
+
+    ' ImgThmRev: a scan lists one thumbnail for each object linked to an existing image; activating one zooms to its object.
+    <Fact>
+    Public Sub ThumbReviewListsLinkedImages()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Dir As String = NewFolder()
+        LinkedCircle(Doc.Database, 50, 50, Png(IO.Path.Combine(Dir, "one.png"), 30, 20))
+        Dim Two As ObjectId = LinkedCircle(Doc.Database, 500, 500, Png(IO.Path.Combine(Dir, "two.png"), 30, 20))
+        LinkedCircle(Doc.Database, 900, 900, IO.Path.Combine(Dir, "gone.png"))
+        Using Host As New Form, Pal As New ImgThumbReview()
+            Host.Controls.Add(Pal)
+            Host.Show()
+            Click(Pal, "ThmScn")
+            Dim Lst As ListView = Ctl(Of ListView)(Pal, "ThmLst")
+            Assert.Equal({"one", "two"}, Lst.Items.Cast(Of ListViewItem).Select(Function(I) I.Text).ToArray())
+            Assert.Equal("2 Images", Ctl(Of Object)(Pal, "ThmCnt").Text)
+            Lst.Items(1).Selected = True
+            Pal.GetType().GetMethod("ThmLst_ItemActivate", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Pal, {Lst, EventArgs.Empty})
+            Dim Ctr As Point3d = CType(AcApp.GetSystemVariable("VIEWCTR"), Point3d)
+            Assert.Equal(500.0, Ctr.X, 6)
+            Assert.Equal(500.0, Ctr.Y, 6)
+            Host.Close()
+        End Using
+    End Sub
+
+#End Region
+
+End Class
