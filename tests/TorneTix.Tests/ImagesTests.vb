@@ -311,6 +311,104 @@ Public Class ImagesTests
         End Using
     End Sub
 
+    ''' <summary>The local map server's data: a 200 x 200 image over 117.01..116.99 W, 33.99..34.01 N (0.0001 degrees a pixel).</summary>
+    Private Shared Function MapData() As String
+        Dim Dir As String = NewFolder()
+        Png(IO.Path.Combine(Dir, "source.png"), 200, 200)
+        IO.File.WriteAllLines(IO.Path.Combine(Dir, "source.pgw"), {"0.0001", "0", "0", "-0.0001", "-117.00995", "34.00995"})
+        Return Dir
+    End Function
+
+    ' ImgTmsTil: a 20-unit window about 500000,3762155.978 at level 17 from the local tile server: each tile fetched is saved with its world file and inserted.
+    <Fact>
+    Public Sub TmsTilesFetchedAndInserted()
+        Dim Doc As Document = UtmDrawing()
+        Dim OutDir As String = NewFolder()
+        Using Srv As New MapServer.LocalMapServer(MapData())
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of TextBox)(F, "TilSrv").Text = Srv.BaseUrl & "{z}/{x}/{y}.png"
+                                        Ctl(Of NumericUpDown)(F, "TilLev").Value = 17
+                                        Ctl(Of TextBox)(F, "WinMin").Text = "499990," & (NorthAt34 - 10).ToString(Inv.InvariantCulture)
+                                        Ctl(Of TextBox)(F, "WinMax").Text = "500010," & (NorthAt34 + 10).ToString(Inv.InvariantCulture)
+                                        Ctl(Of TextBox)(F, "TilFol").Text = OutDir
+                                        Ctl(Of ComboBox)(F, "TilLay").Text = "Tiles"
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New ImgTmsTiles())
+            Dim Imgs As List(Of RasterImage) = ModelEntities(Of RasterImage)(Doc.Database)
+            Assert.True(Imgs.Count >= 1, TestHost.Output.ToString())
+            Assert.Equal(Srv.Requests.Count, Imgs.Count)
+            Assert.True(Srv.Requests.All(Function(R) R.StartsWith("/17/")))
+            Assert.True(Imgs.All(Function(I) I.Layer = "Tiles"))
+            Assert.Equal(Imgs.Count, IO.Directory.GetFiles(OutDir, "Tile_17_*.pgw").Length)
+            ' the tiles together cover the window
+            Dim All As List(Of Point3d) = Imgs.SelectMany(Function(I) Corners(I)).ToList()
+            Assert.True(All.Min(Function(P) P.X) <= 499990 AndAlso All.Max(Function(P) P.X) >= 500010)
+            Assert.True(All.Min(Function(P) P.Y) <= NorthAt34 - 10 AndAlso All.Max(Function(P) P.Y) >= NorthAt34 + 10)
+        End Using
+    End Sub
+
+    ' ImgWmsGet: the same window as a 64 x 64 WMS map: one GetMap request with the window in degrees, the image saved with a world file and inserted over the window.
+    <Fact>
+    Public Sub WmsMapFetchedAndInserted()
+        Dim Doc As Document = UtmDrawing()
+        Dim ImgFil As String = IO.Path.Combine(NewFolder(), "wms.png")
+        Using Srv As New MapServer.LocalMapServer(MapData())
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of TextBox)(F, "WmsSrv").Text = Srv.BaseUrl
+                                        Ctl(Of TextBox)(F, "WmsLay").Text = "source"
+                                        Ctl(Of ComboBox)(F, "WmsFmt").Text = "image/png"
+                                        Ctl(Of NumericUpDown)(F, "WmsWid").Value = 64
+                                        Ctl(Of NumericUpDown)(F, "WmsHgt").Value = 64
+                                        Ctl(Of TextBox)(F, "WinMin").Text = "499990," & (NorthAt34 - 10).ToString(Inv.InvariantCulture)
+                                        Ctl(Of TextBox)(F, "WinMax").Text = "500010," & (NorthAt34 + 10).ToString(Inv.InvariantCulture)
+                                        Ctl(Of TextBox)(F, "ImgFil").Text = ImgFil
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New ImgWmsBuild())
+            Assert.Single(Srv.Requests)
+            Assert.Contains("REQUEST=GetMap", Srv.Requests(0))
+            Using Bmp As New Bitmap(ImgFil)
+                Assert.Equal(New Size(64, 64), Bmp.Size)
+            End Using
+            Assert.True(IO.File.Exists(IO.Path.ChangeExtension(ImgFil, ".pgw")))
+            Dim Img As RasterImage = Assert.Single(ModelEntities(Of RasterImage)(Doc.Database))
+            Dim Cor As List(Of Point3d) = Corners(Img)
+            Assert.Equal(499990.0, Cor.Min(Function(P) P.X), 0)
+            Assert.Equal(500010.0, Cor.Max(Function(P) P.X), 0)
+            Assert.Equal(NorthAt34 - 10, Cor.Min(Function(P) P.Y), 0)
+            Assert.Equal(NorthAt34 + 10, Cor.Max(Function(P) P.Y), 0)
+        End Using
+    End Sub
+
+    ' ImgPltRas: each layout is plotted at 120 x 90 pixels to a PNG in the chosen folder with a world file beside it; the grid reports the result.
+    <Fact>
+    Public Sub PlotLayoutsToRasters()
+        TestHost.NewDrawing()
+        Dim OutDir As String = NewFolder() & IO.Path.DirectorySeparatorChar
+        Dim Res As String = ""
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of CheckBox)(F, "OutRep").Checked = False
+                                    Ctl(Of Object)(F, "OutFmt").Text = "PNG"
+                                    Ctl(Of Object)(F, "OutFol").Text = OutDir
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "PrcGrd")
+                                    Assert.True(Grd.Rows.Count > 0)
+                                    For Each Row As DataGridViewRow In Grd.Rows
+                                        Row.Cells("WidPix").Value = 120 : Row.Cells("HgtPix").Value = 90
+                                    Next
+                                    Click(F, "Accept")
+                                    Res = CStr(Grd.Item("ResCol", 0).Value)
+                                End Sub)
+        AcApp.ShowModalDialog(New ImgPltRasters())
+        Assert.Equal("Plot File Complete", Res)
+        Dim Pngs As String() = IO.Directory.GetFiles(OutDir, "*.png")
+        Assert.NotEmpty(Pngs)
+        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(Pngs(0), ".pgw")))
+        Using Bmp As New Bitmap(Pngs(0))
+            Assert.Equal(New Size(120, 90), Bmp.Size)
+        End Using
+    End Sub
+
 #End Region
 
 End Class
