@@ -279,4 +279,59 @@ Public Class GeologyTests
 
 #End Region
 
+#Region "Rules"
+
+    ' Import: a file that is no core log and one with a blank name are skipped; a hole already in the drawing is skipped, or moved and refilled with Update.
+    <Fact>
+    Public Sub ImportSkipsBadFilesAndUpdatesExistingHoles()
+        TestHost.NewDrawing()
+        Dim Dir As String = NewFolder()
+        Dim NotLog As String = IO.Path.Combine(Dir, "notes.txt")
+        IO.File.WriteAllLines(NotLog, {"just text"})
+        Import(False, CoreFile(Dir, "BH1", 100, 200, 50, "TS¦Topsoil¦1.5¦Top"), NotLog, CoreFile(Dir, "", 1, 2, 3, "TS¦Topsoil¦1¦Top"))
+        Assert.Contains("Boreholes Imported (1), Updated (0), Skipped (2)", TestHost.Output.ToString())
+        Import(False, CoreFile(Dir, "BH1", 110, 210, 55, "CL¦Clay¦4¦Clay"))
+        Assert.Equal(New Point3d(100, 200, 50), Position(Holes()("BH1")))
+        Import(True, CoreFile(Dir, "BH1", 110, 210, 55, "CL¦Clay¦4¦Clay", "SD¦Sand¦1¦Clay"))
+        Dim Hol As Dictionary(Of String, ObjectId) = Holes()
+        Assert.Single(Hol)
+        Assert.Equal(New Point3d(110, 210, 55), Position(Hol("BH1")))
+        Assert.Equal({"CL", "SD"}, Layers(Hol("BH1")).Rows.Cast(Of DataRow).Select(Function(R) CStr(R("Code"))).ToArray())
+    End Sub
+
+    ' Strata table: a layer whose code the table lists takes its colour and layer for cylinders; other codes keep the dialog layer's defaults.
+    <Fact>
+    Public Sub StrataTableColoursCylinders()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Dir As String = NewFolder()
+        TwoHoles(Dir)
+        Dim Cst As String = IO.Path.Combine(Dir, "strata.cst")
+        IO.File.WriteAllLines(Cst, {"MapWorks Strata Table 3.0", "1", "CL¦Clay¦SOLID¦3¦1¦0¦GEO-CL¦¦"}, System.Text.Encoding.Default)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of RadioButton)(F, "DrwCir").Checked = True
+                                    Ctl(Of TextBox)(F, "DrwRad").Text = "5"
+                                    Click(F, "Accept")
+                                End Sub)
+        WithStrataTable(Cst, Sub() AcApp.ShowModalDialog(New GeoBoreCylinders()))
+        Dim Cir As List(Of Circle) = ModelEntities(Of Circle)(Doc.Database)
+        Assert.Equal(2, Cir.Where(Function(C) C.Layer = "GEO-CL" AndAlso C.ColorIndex = 3).Count())
+        Assert.Equal(3, Cir.Where(Function(C) C.Layer <> "GEO-CL").Count())
+    End Sub
+
+    ' With no hole selected the drawing dialogs do nothing but say so.
+    <Fact>
+    Public Sub NothingSelectedDrawsNothing()
+        Dim Doc As Document = TestHost.NewDrawing()
+        TwoHoles(NewFolder())
+        FormDriver.OnNextDialog(Sub(F)
+                                    Click(F, "SelNon")
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New GeoBoreColumns())
+        Assert.Contains("Nothing to Do!", TestHost.Output.ToString())
+        Assert.Empty(ModelEntities(Of Polyline)(Doc.Database))
+    End Sub
+
+#End Region
+
 End Class
