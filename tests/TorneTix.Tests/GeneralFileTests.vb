@@ -1,0 +1,178 @@
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports TorneTix
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Application
+
+''' <summary>The General area, its file and report jobs: one test a job (what the command calls, behind the licence check), then the rules they rest on.</summary>
+Public Class GeneralFileTests
+
+    Private Shared Function R(ByVal P As Point3d) As String
+        Return String.Format("{0:0.###},{1:0.###},{2:0.###}", P.X, P.Y, P.Z)
+    End Function
+
+    Private Shared Function TempFile(ByVal Name As String) As String
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw3-tests")
+        IO.Directory.CreateDirectory(Dir)
+        Return IO.Path.Combine(Dir, Name)
+    End Function
+
+    ' GenPntImp: an X,Y,Z file of two points and a line that is not three fields: two DBPoints at those coordinates.
+    <Fact>
+    Public Sub PointImportAddsPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil As String = TempFile("pntimp.csv")
+        IO.File.WriteAllLines(Fil, {"1,2,3", "4.5,6,7", "header,only"})
+        FormDriver.AnswerNextFileDialog(Fil)
+        GenCmdUtils.PointImport()
+        Assert.Equal({"1,2,3", "4.5,6,7"}, FiguresTests.AllOf(Of DBPoint)(Doc).Select(Function(P) R(P.Position)).ToArray())
+    End Sub
+
+    ' GenPntImp cancelled at the file dialog: nothing is added.
+    <Fact>
+    Public Sub PointImportCancelled()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.AnswerNextFileDialog()
+        GenCmdUtils.PointImport()
+        Assert.Empty(FiguresTests.AllOf(Of DBPoint)(Doc))
+    End Sub
+
+    ' GenPntExp: a line 0,0,0 -> 3,4,5 selected (ALL), X,Y,Z file: its two points, one a line.
+    <Fact>
+    Public Sub PointExportWritesPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        CurvesTests.AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(3, 4, 5)))
+        Dim Fil As String = TempFile("pntexp.csv")
+        IO.File.Delete(Fil)
+        FormDriver.AnswerNextFileDialog(Fil)
+        GenCmdUtils.PointExport()
+        Assert.Equal({"0,0,0", "3,4,5"}, IO.File.ReadAllLines(Fil))
+    End Sub
+
+    ' GenPntExp then GenPntImp: the exported points come back as DBPoints.
+    <Fact>
+    Public Sub PointExportThenImport()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        FiguresTests.AddPoly3d(Doc, False, 1, 1, 1, 2, 3, 4, 5, 6, 7)
+        Dim Fil As String = TempFile("pntrnd.txt")
+        IO.File.Delete(Fil)
+        FormDriver.AnswerNextFileDialog(Fil)
+        GenCmdUtils.PointExport()
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        FormDriver.AnswerNextFileDialog(Fil)
+        GenCmdUtils.PointImport()
+        Assert.Equal({"1,1,1", "2,3,4", "5,6,7"}, FiguresTests.AllOf(Of DBPoint)(Doc2).Select(Function(P) R(P.Position)).ToArray())
+    End Sub
+
+    ' TrmFxlCmd: a feature file with one layer (red), one symbol (circle + line) and one point code: the layer, the block
+    ' and the description key exist, and the counts are echoed.
+    <Fact>
+    Public Sub TrimbleFxlImport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil As String = TempFile("codes.fxl")
+        IO.File.WriteAllText(Fil,
+            "<FeatureDefinition>" &
+            "<LayerDefinitions><LayerDefinition><Name>TREES</Name><Color>FF0000</Color><LineStyleName>Solid</LineStyleName></LayerDefinition></LayerDefinitions>" &
+            "<SymbolDefinitions><SymbolDefinition Name=""TREE""><Component>" &
+            "<Arc><Location X=""0"" Y=""0"" /><Radius>2</Radius><StartAngle>0</StartAngle><DeltaAngle>360</DeltaAngle></Arc>" &
+            "<Line><Point X=""-1"" Y=""0"" /><Point X=""1"" Y=""0"" /></Line>" &
+            "</Component></SymbolDefinition></SymbolDefinitions>" &
+            "<PointFeatureDefinitions><PointFeatureDefinition Code=""TR"" Layer=""TREES"" /></PointFeatureDefinitions>" &
+            "</FeatureDefinition>")
+        FormDriver.AnswerNextFileDialog(Fil)
+        GenCmdUtils.TrimbleFXL()
+        Assert.Contains("DS> Imported 1 Layers, 1 Blocks, 1 Keys", FiguresTests.Out())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Lt As LayerTable = CType(T.GetObject(Doc.Database.LayerTableId, OpenMode.ForRead), LayerTable)
+            Assert.True(Lt.Has("TREES"))
+            Dim Ltr As LayerTableRecord = CType(T.GetObject(Lt("TREES"), OpenMode.ForRead), LayerTableRecord)
+            Assert.Equal(1, CInt(Ltr.Color.ColorIndex))
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
+            Assert.True(Bt.Has("TREE"))
+            Dim Btr As BlockTableRecord = CType(T.GetObject(Bt("TREE"), OpenMode.ForRead), BlockTableRecord)
+            Dim Kinds As New List(Of String)
+            For Each Oid As ObjectId In Btr
+                Kinds.Add(T.GetObject(Oid, OpenMode.ForRead).GetType().Name)
+            Next
+            Assert.Equal({"Circle", "Line"}, Kinds.OrderBy(Function(K) K).ToArray())
+            Dim Cir As Circle = (From Oid As ObjectId In Btr.Cast(Of ObjectId)() Let E = T.GetObject(Oid, OpenMode.ForRead) Where TypeOf E Is Circle Select CType(E, Circle)).Single()
+            Assert.Equal(2.0, Cir.Radius, 6)
+            Dim Ks = Autodesk.Civil.DatabaseServices.PointDescriptionKeySetCollection.GetPointDescriptionKeySets(Doc.Database)
+            Assert.True(Ks.Contains("codes"))
+            T.Commit()
+        End Using
+    End Sub
+
+    ' ObjCrdTrn, Helmert by three point pairs moved by (100,50): the selected line moves by (100,50); report listed.
+    <Fact>
+    Public Sub TransformByPointPairs()
+        Dim Doc As Document = TestHost.NewDrawing("Helmert", "Points",
+                                                  "0,0", "10,0", "0,10", "100,50", "110,50", "100,60",
+                                                  "ALL", "List", "No")
+        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, New Line(New Point3d(1, 2, 0), New Point3d(5, 5, 0)))
+        Try
+            GenCmdUtils.Transform()
+            Dim Ln As Line = FiguresTests.AllOf(Of Line)(Doc).Single()
+            Assert.Equal("101,52,0 105,55,0", R(Ln.StartPoint) & " " & R(Ln.EndPoint))
+            Assert.Contains("Tranformation Report", FiguresTests.Out())
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ObjCrdTrn", "CanRec", False)
+        End Try
+    End Sub
+
+    ' ObjCrdTrn, Lines: only two lines where three are needed: the points are not set and nothing moves.
+    <Fact>
+    Public Sub TransformNeedsThreeLines()
+        Dim Doc As Document = TestHost.NewDrawing("Affine", "Lines", "ALL")
+        CurvesTests.AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(1, 1, 0)))
+        CurvesTests.AddEnt(Doc, New Line(New Point3d(5, 0, 0), New Point3d(6, 1, 0)))
+        GenCmdUtils.Transform()
+        Assert.Contains("DS> Points Not Set !!!", FiguresTests.Out())
+        Assert.Equal("0,0,0", R(FiguresTests.AllOf(Of Line)(Doc)(0).StartPoint))
+    End Sub
+
+    ' GenTblOut: a table (title, header A/B, one row 1/2) picked, List output: 2 columns, 1 row, listed under the title.
+    <Fact>
+    Public Sub TableOutputLists()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Tbl As New Table()
+        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, Tbl)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Tbl = CType(T.GetObject(Oid, OpenMode.ForWrite), Table)
+            Tbl.SetSize(3, 2)
+            Tbl.Cells(0, 0).TextString = "Stakes"
+            Tbl.Cells(1, 0).TextString = "Name"
+            Tbl.Cells(1, 1).TextString = "Value"
+            Tbl.Cells(2, 0).TextString = "P1"
+            Tbl.Cells(2, 1).TextString = "12.5"
+            T.Commit()
+        End Using
+        HostIO.Feed({FiguresTests.H(Oid), "List"})
+        GenCmdUtils.TableOutput()
+        Dim O As String = FiguresTests.Out()
+        Assert.Contains("DS> Found (2) Columns, (1) Rows.", O)
+        Assert.Contains("Stakes", O)
+        Assert.Contains("P1  12.5", O)
+    End Sub
+
+    ' GenVueFrm: Ucs toggles the UCS setting (echoed in the status line), World resets the snap angle, eXit ends.
+    <Fact>
+    Public Sub ViewFrameViewsUcsAndWorld()
+        Dim Doc As Document = TestHost.NewDrawing("Ucs", "World", "eXit")
+        AcApp.SetSystemVariable("SNAPANG", 0.5)
+        Dim Was As Boolean = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "GenFrmVue", "SetUcs", False)
+        Try
+            GenCmdUtils.ViewFrameViews()
+            Dim O As String = FiguresTests.Out()
+            Assert.Contains("Ucs:" & Was.ToString(), O)
+            Assert.Contains("Ucs:" & (Not Was).ToString(), O)
+            Assert.Equal(0.0, CDbl(AcApp.GetSystemVariable("SNAPANG")))
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenFrmVue", "SetUcs", Was)
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenFrmVue", "PriOpt", "Set")
+        End Try
+    End Sub
+
+End Class
