@@ -175,4 +175,72 @@ Public Class GeneralFileTests
         End Try
     End Sub
 
+    Private Shared Function Ctl(Of T)(ByVal Owner As Control, ByVal Name As String) As T
+        Dim Prp As Reflection.PropertyInfo = Owner.GetType().GetProperty(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
+        Return CType(Prp.GetValue(Owner), T)
+    End Function
+
+    ' MapFilExt: a 3 x 3 Surfer grid 0..20 x 0..20, z 10 to 14: a closed outline round 0,0-20,20 and a label
+    ' with the file name, size and point count.
+    <Fact>
+    Public Sub FileExtentsDrawsOutline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil As String = TempFile("extgrid.asc")
+        Dim Hed As New GridSupport.GridHeader With {.DesStr = "test", .EasMin = 0, .NorMin = 0, .EasMax = 20, .NorMax = 20, .ElvMin = 10, .ElvMax = 14,
+            .NumRow = 3, .NumCol = 3, .CelWid = 10, .CelHgt = 10, .NulVal = -32767}
+        Dim Dat(2, 2) As Double
+        For Rw As Integer = 0 To 2 : For Cl As Integer = 0 To 2 : Dat(Rw, Cl) = 10 + Rw + Cl : Next : Next
+        ComSurFileIO.WriteGridFile(Fil, 0, Hed, Dat)
+        FormDriver.AnswerNextFileDialog(Fil)
+        GenCmdUtils.FileExtents()
+        Dim Pl As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
+        Assert.True(Pl.Closed)
+        ' the header-only read of this grid format gives no elevation range: the outline stays flat
+        Assert.Equal(0.0, Pl.Thickness, 6)
+        Dim Ext As Extents3d = Pl.GeometricExtents
+        Assert.Equal("0,0 20,20", String.Format("{0:0.###},{1:0.###} {2:0.###},{3:0.###}", Ext.MinPoint.X, Ext.MinPoint.Y, Ext.MaxPoint.X, Ext.MaxPoint.Y))
+        Dim Mt As MText = FiguresTests.AllOf(Of MText)(Doc).Single()
+        Assert.Equal("extgrid\P(20.00w 20.00h)\P(9) Points", Mt.Contents)
+    End Sub
+
+    ' ImpMulFil: each chosen .dgn file goes to the Map importer as a DGN V7/V8 source (the stand-in's importer reads none).
+    <Fact>
+    Public Sub ImportFilesHandsDgnToMapImporter()
+        TestHost.NewDrawing()
+        Dim Fil As String = TempFile("plan.dgn")
+        IO.File.WriteAllText(Fil, "")
+        FormDriver.AnswerNextFileDialog(Fil)
+        Dim Ex As Exception = Xunit.Record.Exception(Sub() GenCmdUtils.ImportFiles())
+        Dim Imp = Autodesk.Gis.Map.HostMapApplicationServices.Application.Importer
+        Assert.Equal("DGN_V7_V8", Imp.FormatName)
+        Assert.Equal(Fil, Imp.FileName)
+        Assert.IsType(Of NotSupportedException)(Ex)
+    End Sub
+
+    ' GenDmsDec: -33 30' 36", 151 12' 0" converted to decimal degrees: -33.51, 151.2.
+    <Fact>
+    Public Sub DmsToDecimalPalette()
+        TestHost.NewDrawing()
+        Using Frm As New Form, Dms As New GenDmsConv
+            Frm.Controls.Add(Dms) : Frm.Show()
+            Ctl(Of NumericUpDown)(Dms, "DmsLad").Value = -33D
+            Ctl(Of NumericUpDown)(Dms, "DmsLam").Value = 30D
+            Ctl(Of NumericUpDown)(Dms, "DmsLas").Value = 36D
+            Ctl(Of NumericUpDown)(Dms, "DmsLod").Value = 151D
+            Ctl(Of NumericUpDown)(Dms, "DmsLom").Value = 12D
+            Ctl(Of NumericUpDown)(Dms, "DmsLos").Value = 0D
+            Ctl(Of Button)(Dms, "DmsCnv").PerformClick()
+            Assert.Equal((-33.51).ToString("n8"), Ctl(Of TextBox)(Dms, "DmsLat").Text)
+            Assert.Equal((151.2).ToString("n8"), Ctl(Of TextBox)(Dms, "DmsLon").Text)
+            Ctl(Of TabControl)(Dms, "TabCon").SelectedTab = Ctl(Of TabPage)(Dms, "DecPag")
+            'and back: the decimal page gives the degrees, minutes and seconds
+            Ctl(Of NumericUpDown)(Dms, "DecLad").Value = -33.51D
+            Ctl(Of NumericUpDown)(Dms, "DecLod").Value = 151.2D
+            Ctl(Of Button)(Dms, "DecCnv").PerformClick()
+            Assert.Equal(DotNetSupp.GenConvert.Dd2Dms(-33.51, 4), Ctl(Of TextBox)(Dms, "DecLat").Text)
+            Assert.Equal(DotNetSupp.GenConvert.Dd2Dms(151.2, 4), Ctl(Of TextBox)(Dms, "DecLon").Text)
+            Frm.Close()
+        End Using
+    End Sub
+
 End Class
