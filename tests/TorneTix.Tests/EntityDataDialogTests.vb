@@ -101,4 +101,24 @@ Public Class EntityDataDialogTests
         End Using
     End Sub
 
+    ' EntDatMan: the object's row in the grid editor, its Owner cell edited to Jones and OK: the object's data reads Jones.
+    <Fact>
+    Public Sub GridEditorWritesEditedCells()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        SetEntData(Doc, Oid, "Owner", "Smith")
+        Dim Seen As String = ""
+        Drive(New EntDataGrid(), Sub(F)
+                                     Dim Cel As DataGridViewCell = F.WrkGrd.Rows(0).Cells("Owner")
+                                     Seen = CStr(Cel.Value)
+                                     F.WrkGrd.CurrentCell = Cel
+                                     F.WrkGrd.BeginEdit(True)
+                                     F.WrkGrd.EditingControl.Text = "Jones"
+                                     F.WrkGrd.EndEdit()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal("Smith", Seen)
+        Assert.Equal("Jones", GetEntData(Doc, Oid)("Owner"))
+    End Sub
+
 End Class
