@@ -121,4 +121,30 @@ Public Class EntityDataDialogTests
         Assert.Equal("Jones", GetEntData(Doc, Oid)("Owner"))
     End Sub
 
+    ' EntDatFlt: the palette as the command builds it follows the selection (the one selected object's Owner=Smith shows); edited to Jones and saved, the object's data reads Jones.
+    <Fact>
+    Public Sub FloatingEditorFollowsSelection()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        SetEntData(Doc, Oid, "Owner", "Smith")
+        Dim Pal As New Autodesk.AutoCAD.Windows.PaletteSet("EntDatFlt", "EntDatFlt", New Guid("196CBE4C-D1AE-4042-924A-693AC7542B5C"))
+        Pal.Visible = True
+        Dim Flt As New EntDataFloat()
+        Pal.Add("EntDatFlt", Flt)
+        Flt.Dock = DockStyle.Fill
+        Try
+            System.Windows.Forms.Application.DoEvents()
+            Doc.Editor.SetImpliedSelection({Oid})
+            Assert.Equal("(1) Objects Selected", Flt.StaLab.Text)
+            Dim Row As DataGridViewRow = Flt.WrkGrd.Rows.Cast(Of DataGridViewRow).Single(Function(Rw) CStr(Rw.Cells(0).Value) = "Owner")
+            Assert.Equal("Smith", CStr(Row.Cells(1).Value))
+            Row.Cells(1).Value = "Jones"
+            Flt.ObjSav.PerformClick()
+            Assert.Equal("Jones", GetEntData(Doc, Oid)("Owner"))
+        Finally
+            Pal.Visible = False
+            Flt.Dispose()
+        End Try
+    End Sub
+
 End Class
