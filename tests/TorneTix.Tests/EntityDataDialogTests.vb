@@ -147,4 +147,24 @@ Public Class EntityDataDialogTests
         End Try
     End Sub
 
+    ' EntDatDrw: the rule "CLASS = A" with MTEXT "Class [CLASS]" draws "Class A" inside the square whose CLASS is A, nothing for the one whose CLASS is B.
+    <Fact>
+    Public Sub DrawFromRules()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim A As ObjectId = AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim B As ObjectId = AddPoly(Doc, True, 20, 0, 30, 0, 30, 10, 20, 10)
+        SetEntData(Doc, A, "CLASS", "A")
+        SetEntData(Doc, B, "CLASS", "B")
+        HostIOFeed("ALL")
+        Drive(New EntDataDraw(), Sub(F)
+                                     F.DelOld.Checked = False
+                                     F.PrcGrd.Rows.Add(True, "CLASS = A", "MTEXT", "Class [CLASS]", "", "", "", "", "", "")
+                                     F.ObjSel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Dim Txt As MText = AllOf(Of MText)(Doc).Single()
+        Assert.Equal("Class A", Txt.Contents)
+        Assert.Equal(New Point3d(5, 5, 0), R(Txt.Location))
+    End Sub
+
 End Class
