@@ -84,6 +84,59 @@ Public Class FigureDialogTests
         End Using
     End Sub
 
+    ''' <summary>A base 3D polyline 0,0,10 → 100,0,10 linked by FigLnkOfs to one offset 5 to its left; returns the base and the offset.</summary>
+    Private Shared Function LinkOffset(ByVal Doc As Document) As ObjectId()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 100, 0, 10)
+        HostIOFeed(H(Oid))
+        Drive(New FigLinkOffsets(), Sub(F)
+                                        F.BasSel.PerformClick()
+                                        F.OfsDir.Text = "Left"
+                                        F.OfsGrd.Rows.Add(5.0, 0.0)
+                                        F.Accept.PerformClick()
+                                    End Sub)
+        Return {Oid, AllOf(Of Curve)(Doc).Single(Function(C) C.ObjectId <> Oid).ObjectId}
+    End Function
+
+    ''' <summary>Moves the base's last vertex to 200,0,10, as an edit of the figure would.</summary>
+    Private Shared Sub StretchBase(ByVal Doc As Document, ByVal Oid As ObjectId)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Pl As Polyline3d = CType(T.GetObject(Oid, OpenMode.ForRead), Polyline3d)
+            Dim Last As ObjectId = Pl.Cast(Of ObjectId).Last()
+            CType(T.GetObject(Last, OpenMode.ForWrite), PolylineVertex3d).Position = New Point3d(200, 0, 10)
+            T.Commit()
+        End Using
+    End Sub
+
+    ' Update FLO: the base of a linked offset stretched to 200 long; the update rebuilds the offset under its old handle, now 200 long, 5 away.
+    <Fact>
+    Public Sub LinkedOffsetFollowsItsBase()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As ObjectId() = LinkOffset(Doc)
+        Dim OfsHan As Handle = Ids(1).Handle
+        StretchBase(Doc, Ids(0))
+        AppCommand.ObjectUpdate(New List(Of ObjectId) From {Ids(0)})
+        Dim Ofs As Curve = AllOf(Of Curve)(Doc).Single(Function(C) C.ObjectId <> Ids(0))
+        Assert.Equal(OfsHan, Ofs.Handle)
+        Assert.Equal(200.0, Math.Round(Math.Max(Ofs.StartPoint.X, Ofs.EndPoint.X), 6))
+        Assert.Equal(5.0, Math.Round(Math.Abs(Ofs.EndPoint.Y), 6))
+    End Sub
+
+    ' Update FL1: an object whose update data points at the linked base hands the update on to it.
+    <Fact>
+    Public Sub FieldObjectUpdateHandsOn()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As ObjectId() = LinkOffset(Doc)
+        StretchBase(Doc, Ids(0))
+        Dim Ptr As ObjectId = AddPoly(Doc, False, 0, 50, 10, 50)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CType(T.GetObject(Ptr, OpenMode.ForWrite), Entity).XData = New ResultBuffer(New TypedValue(1001, AppSupport.AidUpdSig), New TypedValue(1000, "FL1"), New TypedValue(1000, Ids(0).Handle.ToString()))
+            T.Commit()
+        End Using
+        AppCommand.ObjectUpdate(New List(Of ObjectId) From {Ptr})
+        Dim Ofs As Curve = AllOf(Of Curve)(Doc).Single(Function(C) C.ObjectId <> Ids(0) AndAlso C.ObjectId <> Ptr)
+        Assert.Equal(200.0, Math.Round(Math.Max(Ofs.StartPoint.X, Ofs.EndPoint.X), 6))
+    End Sub
+
     ' FigSubDiv: a 100 x 100 square divided in 4 against a line along X: three dividing lines, parts of 2500 each.
     <Fact>
     Public Sub SubdivideEqualAreas()
