@@ -565,6 +565,33 @@ Public Class FiguresTests
         Assert.Equal(2, AllOf(Of Line)(Doc).Count)
     End Sub
 
+
+    ''' <summary>Input whose lines are worked out when asked for, as a user reads the screen before typing (e.g. picks a tag the command just drew).</summary>
+    Private Class LiveInput
+        Inherits IO.TextReader
+        Private ReadOnly Lines As Queue(Of Func(Of String))
+        Public Sub New(ParamArray Lines As Func(Of String)())
+            Me.Lines = New Queue(Of Func(Of String))(Lines)
+        End Sub
+        Public Overrides Function ReadLine() As String
+            Return If(Lines.Count > 0, Lines.Dequeue()(), Nothing)
+        End Function
+    End Class
+
+    ' FigVtxTag: the tag drawn at the second vertex (elevation 12) picked and set to 15: the vertex rises to 15 and the temporary tags are gone afterwards.
+    <Fact>
+    Public Sub TagEditSetsElevation()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 10, 0, 12)
+        Autodesk.StandIn.HostIO.Input = New LiveInput(Function() H(Oid),
+                                                      Function() AllOf(Of MText)(Doc).Single(Function(M) Math.Round(M.Location.X, 3) = 10).Handle.ToString(),
+                                                      Function() "15",
+                                                      Function() "eXit")
+        FigCmdUtils.TagEdit()
+        Assert.Equal({10.0, 15.0}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
+        Assert.Empty(AllOf(Of MText)(Doc))
+    End Sub
+
     Friend Shared Sub HostIOFeed(ParamArray Lines As String())
         Autodesk.StandIn.HostIO.Feed(Lines)
     End Sub
