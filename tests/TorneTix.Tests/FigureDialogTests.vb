@@ -246,4 +246,28 @@ Public Class FigureDialogTests
         Assert.Contains("Restore method complete, 1 objects processed.", FiguresTests.Out())
     End Sub
 
+    ' Update PLG: a line tied to two COGO points (its update data names their handles) follows them when one moves.
+    <Fact>
+    Public Sub ParcelLineFollowsItsPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim P1, P2, Lid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Cogo = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.CogoPoints
+            P1 = Cogo.Add(New Point3d(0, 0, 5), "A", False)
+            P2 = Cogo.Add(New Point3d(10, 0, 5), "B", False)
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Ln As New Line(New Point3d(0, 0, 0), New Point3d(10, 0, 0))
+            Lid = Spc.AppendEntity(Ln) : T.AddNewlyCreatedDBObject(Ln, True)
+            Ln.XData = New ResultBuffer(New TypedValue(1001, AppSupport.AidUpdSig), New TypedValue(1000, "PLG"), New TypedValue(1005, P1.Handle), New TypedValue(1005, P2.Handle))
+            T.Commit()
+        End Using
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CType(T.GetObject(P2, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.CogoPoint).Easting = 30
+            T.Commit()
+        End Using
+        AppCommand.ObjectUpdate(New List(Of ObjectId) From {Lid})
+        Dim L As Line = AllOf(Of Line)(Doc).Single()
+        Assert.Equal(New Point3d(30, 0, 5), R(L.EndPoint))
+    End Sub
+
 End Class
