@@ -44,8 +44,15 @@ Public Module SupExtEditor
     Private Function acedRedraw(ByVal name As Long(), ByVal mode As Integer) As Integer
     End Function
 
-    <DllImport("accore.dll", CharSet:=CharSet.Auto, CallingConvention:=CallingConvention.Cdecl)>
+    ' Run through the host's managed Editor.Command (the host's native library is not at hand): RTNORM, or RTERROR when the
+    ' host refuses the command.
     Private Function acedCmdS(ByVal BufPtr As IntPtr) As Integer
+        Try
+            ActEdt.Command(ResultBuffer.Create(BufPtr, False).AsArray.Select(Function(TypVal) TypVal.Value).ToArray)
+            Return 5100
+        Catch CmdExc As Autodesk.AutoCAD.Runtime.Exception
+            Return -5001
+        End Try
     End Function
 
     <DllImport("accore.dll", CallingConvention:=CallingConvention.Cdecl)>

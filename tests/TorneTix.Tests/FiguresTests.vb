@@ -592,6 +592,36 @@ Public Class FiguresTests
         Assert.Empty(AllOf(Of MText)(Doc))
     End Sub
 
+
+    ' FigVtxFil polyline: the corner of 0,0 → 10,0 → 10,10 filleted with radius 2 becomes 8,0 → (quarter arc, bulge tan 22.5°) → 10,2.
+    <Fact>
+    Public Sub FilletPolylineCorner()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0, 10, 10)
+        HostIOFeed(H(Oid), "2", "0.1")
+        FigCmdUtils.Fillet()
+        Dim V As Point2d() = Verts(Doc, Oid).Select(Function(P) New Point2d(Math.Round(P.X, 6), Math.Round(P.Y, 6))).ToArray()
+        Assert.Equal({New Point2d(0, 0), New Point2d(8, 0), New Point2d(10, 2), New Point2d(10, 10)}, V)
+        Assert.Equal(Math.Round(Math.Tan(Math.PI / 8), 6), Math.Round(AllOf(Of Polyline)(Doc)(0).GetBulgeAt(1), 6))
+    End Sub
+
+    ' FigVtxFil 3D polyline: the corner of 0,0 → 10,0 → 10,10 at elevation 5 is replaced by points on a radius-2 arc (middle ordinate 0.1); no helper lines or arcs are left.
+    <Fact>
+    Public Sub Fillet3dPolylineCorner()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 5, 10, 0, 5, 10, 10, 5)
+        HostIOFeed(H(Oid), "2", "0.1")
+        FigCmdUtils.Fillet()
+        Dim V As Point3d() = Verts3d(Doc, Oid)
+        Assert.DoesNotContain(V, Function(P) R(P) = New Point3d(10, 0, 5))
+        Assert.Contains(V, Function(P) R(P) = New Point3d(8, 0, 5))
+        Assert.Contains(V, Function(P) R(P) = New Point3d(10, 2, 5))
+        Dim Ctr As New Point3d(8, 2, 5)
+        Assert.All(V.Where(Function(P) P.X > 8.0001 AndAlso P.Y < 1.9999), Sub(P) Assert.Equal(2.0, Math.Round(P.DistanceTo(Ctr), 6)))
+        Assert.Empty(AllOf(Of Line)(Doc))
+        Assert.Empty(AllOf(Of Arc)(Doc))
+    End Sub
+
     Friend Shared Sub HostIOFeed(ParamArray Lines As String())
         Autodesk.StandIn.HostIO.Feed(Lines)
     End Sub
