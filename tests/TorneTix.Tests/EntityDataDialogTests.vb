@@ -167,4 +167,24 @@ Public Class EntityDataDialogTests
         Assert.Equal(New Point3d(5, 5, 0), R(Txt.Location))
     End Sub
 
+    ' CivCmdUtils.NoteCommands (no command calls it): a multileader "Hello" converted Forward becomes a general note label with that text, and Reverse (Template) gives a multileader "Hello" back.
+    <Fact>
+    Public Sub NoteLabelsToAndFromMultileaders()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            SupExtBlockRec.AddMleader(Spc, New Point3d(0, 0, 0), New Point3d(10, 5, 0), "Hello")
+            T.Commit()
+        End Using
+        HostIOFeed("Forward", "ALL")
+        CivCmdUtils.NoteCommands()
+        Assert.Empty(AllOf(Of MLeader)(Doc))
+        Dim Nte As Autodesk.Civil.DatabaseServices.NoteLabel = AllOf(Of Autodesk.Civil.DatabaseServices.NoteLabel)(Doc).Single()
+        Assert.Equal("Hello", Nte.GetTextComponentOverride(Nte.GetTextComponentIds()(0)))
+        HostIOFeed("Reverse", "ALL", "Template")
+        CivCmdUtils.NoteCommands()
+        Assert.Empty(AllOf(Of Autodesk.Civil.DatabaseServices.NoteLabel)(Doc))
+        Assert.Equal("Hello", AllOf(Of MLeader)(Doc).Single().MText.Text)
+    End Sub
+
 End Class
