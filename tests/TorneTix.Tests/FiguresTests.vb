@@ -622,6 +622,32 @@ Public Class FiguresTests
         Assert.Empty(AllOf(Of Arc)(Doc))
     End Sub
 
+
+    ' FigDelLbl: of two general segment labels (from a drawing file, as the host's labelling made them), the one on the selected figure goes, the other stays.
+    <Fact>
+    Public Sub DeleteLabelsOfSelectedFigures()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim A As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        Dim B As ObjectId = AddPoly(Doc, False, 0, 5, 10, 5)
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".dwg")
+        Doc.Database.SaveAs(Fil, DwgVersion.Current)
+        ' Two labels written into model space of the file: handle 100 on A, 101 on B.
+        Dim Txt As String = IO.File.ReadAllText(Fil)
+        Txt = Txt.Replace("  Entities[] = " & B.Handle.ToString() & vbLf, "  Entities[] = " & B.Handle.ToString() & vbLf & "  Entities[] = 100" & vbLf & "  Entities[] = 101" & vbLf)
+        Dim Spc As String = SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database).Handle.ToString()
+        Txt &= "OBJECT 100 Autodesk.Civil.DatabaseServices.GeneralSegmentLabel " & Spc & vbLf & "  FeatureId = " & A.Handle.ToString() & vbLf
+        Txt &= "OBJECT 101 Autodesk.Civil.DatabaseServices.GeneralSegmentLabel " & Spc & vbLf & "  FeatureId = " & B.Handle.ToString() & vbLf
+        IO.File.WriteAllText(Fil, Txt)
+        Dim Db As New Database(False, True)
+        Db.ReadDwgFile(Fil, IO.FileShare.Read, True, "")
+        Dim Doc2 As Document = Application.DocumentManager.AddDocument(Db, "Labels.dwg")
+        Autodesk.StandIn.HostIO.Feed(A.Handle.ToString())
+        FigCmdUtils.DeleteLabels()
+        Dim Lbls = AllOf(Of Autodesk.Civil.DatabaseServices.GeneralSegmentLabel)(Doc2)
+        Assert.Equal({B.Handle.ToString()}, Lbls.Select(Function(L) L.FeatureId.Handle.ToString()).ToArray())
+        IO.File.Delete(Fil)
+    End Sub
+
     Friend Shared Sub HostIOFeed(ParamArray Lines As String())
         Autodesk.StandIn.HostIO.Feed(Lines)
     End Sub
