@@ -126,7 +126,7 @@ Public Class AppTests
     End Sub
 
     ' The About box: version, MAC address, the module list; a wrong-length code is refused, a 24-character one is stored and licenses nothing.
-    <Fact(Skip:="AppAbout's designer names images of ImgLst (SetKeyName), which Mono refuses on an empty ImageList; its .resx has no ImageListStreamer yet")>
+    <Fact>
     Public Sub AboutBoxTakesTheLicenceCode()
         TestHost.NewDrawing()
         FormDriver.Clear()
@@ -135,8 +135,7 @@ Public Class AppTests
         AddHandler Answerer.Tick, Sub()
                                       For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
                                           If TypeOf F Is AppAbout OrElse F.GetType.Name.Contains("MessageBox") OrElse Not F.Visible Then Continue For
-                                          Dim Box As TextBox = F.Controls.Find("", True).OfType(Of TextBox)().FirstOrDefault()
-                                          If Box Is Nothing Then Box = AllControls(F).OfType(Of TextBox)().FirstOrDefault()
+                                          Dim Box As TextBox = AllControls(F).OfType(Of TextBox)().FirstOrDefault()
                                           If Box Is Nothing OrElse Codes.Count = 0 Then Continue For
                                           Box.Text = Codes.Dequeue()
                                           F.DialogResult = DialogResult.OK
@@ -204,7 +203,8 @@ Public Class AppTests
         TestHost.NewDrawing()
         FormDriver.Clear()
         Dim Failed As New List(Of String)
-        For Each Make As Func(Of Form) In New Func(Of Form)() {Function() New CrvCalcDia(), Function() New DisOrdByLayer(), Function() New ParObjData(), Function() New PntDwgImport()}
+        For Each Make As Func(Of Form) In New Func(Of Form)() {Function() New CrvCalcDia(), Function() New DisOrdByLayer(), Function() New ParObjData(), Function() New PntDwgImport(),
+                                                         Function() New AppAbout(), Function() New GeoBoreEditor(), Function() New PntEditTransform(), Function() New SurReview(), Function() New SurVolumeIncr()}
             Try
                 FormDriver.Drive(Make(), Sub(F As Form) F.Close())
             Catch Ex As Exception
@@ -216,8 +216,6 @@ Public Class AppTests
 
     ''' <summary>Commands whose job waits on what the stand-in can't answer: SurCatRep's report waits for Mono's WebBrowser, which never stops being busy.</summary>
     Private Shared ReadOnly Waits As String() = {"SurCatRep"}
-    ''' <summary>Commands whose form has an ImageList whose images are named in its designer: Mono needs the .resx's ImageListStreamer, not made yet.</summary>
-    Private Shared ReadOnly Known As String() = {"AboutTorneTix", "SurIncVol"}
 
     ' Every registered command once at the host prompt with its first prompts cancelled: none throws out of the host.
     <Fact>
@@ -244,7 +242,7 @@ Public Class AppTests
             For Each F As Form In Seen.Keys.ToList() : If Not F.IsDisposed Then F.Dispose()
             Next : Seen.Clear()
             Dim Out As String = TestHost.Output.ToString()
-            If Out.Contains("Error in " & Nam) AndAlso Not Known.Contains(Nam) Then Thrown.Add(Nam & ": " & Out.Substring(Out.IndexOf("Error in ")).Split(ChrW(10))(0))
+            If Out.Contains("Error in " & Nam) Then Thrown.Add(Nam & ": " & Out.Substring(Out.IndexOf("Error in ")).Split(ChrW(10))(0))
         Next
         Closer.Stop()
         ' The forms the commands left undisposed are finalized now, while the display is up, the window thread answering their calls.
