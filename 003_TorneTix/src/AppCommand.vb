@@ -841,7 +841,7 @@ Public Class AppCommand
     ''' Session commands run in application context, where AutoCAD does not lock the document.
     ''' Anything the called code writes must take the lock itself.
     ''' </summary>
-    <CommandMethod("SO2", CommandFlags.Session)>
+    <CommandMethod("SO2", CommandFlags.Session Or CommandFlags.Transparent)>
     Public Shared Sub StaOfs2D()
         If SysLicValidate(16) Then AliCmdUtils.StaOffTrans(2)
     End Sub
@@ -849,7 +849,7 @@ Public Class AppCommand
     ''' <summary>
     ''' Runs in application context, as SO2 does.
     ''' </summary>
-    <CommandMethod("SO3", CommandFlags.Session)>
+    <CommandMethod("SO3", CommandFlags.Session Or CommandFlags.Transparent)>
     Public Shared Sub StaOfs3D()
         If SysLicValidate(16) Then AliCmdUtils.StaOffTrans(3)
     End Sub
@@ -1010,7 +1010,7 @@ Public Class AppCommand
     ''' <summary>
     ''' Runs in application context, so the called code must lock the document before writing.
     ''' </summary>
-    <CommandMethod("FFV", CommandFlags.Session)>
+    <CommandMethod("FFV", CommandFlags.Session Or CommandFlags.Transparent)>
     Public Shared Sub FigFolVtx()
         If SysLicValidate(1) Then FigCmdUtils.Follow()
     End Sub
@@ -1536,7 +1536,7 @@ Public Class AppCommand
     ''' editor report the entity under the cursor while hovering. AppLstOid is cleared on both
     ''' switches.
     ''' </summary>
-    <CommandMethod("HPP", CommandFlags.Session)>
+    <CommandMethod("HPP", CommandFlags.Session Or CommandFlags.Transparent)>
     Public Shared Sub PointPump()
         If SysLicValidate(4) Then
             AppLstOid = Nothing
@@ -1931,7 +1931,7 @@ Public Class AppCommand
     ''' <summary>
     ''' Runs in application context; the called code must lock the document before writing.
     ''' </summary>
-    <CommandMethod("AC", CommandFlags.Session)>
+    <CommandMethod("AC", CommandFlags.Session Or CommandFlags.Transparent)>
     Public Shared Sub PrjAltEnt()
         If SysLicValidate(1) Then If SystemAssigned() Then PrjCmdUtils.AltCrdEntry() Else EchoString(ActEdt, "DS> Current Drawing System Not Assigned!", True)
     End Sub
@@ -1941,7 +1941,7 @@ Public Class AppCommand
     ''' point prompt of the command in progress. Nothing is sent until AppLstGps holds a valid
     ''' point.
     ''' </summary>
-    <CommandMethod("LGP", CommandFlags.Session)>
+    <CommandMethod("LGP", CommandFlags.Session Or CommandFlags.Transparent)>
     Public Shared Sub PrjGpsPos()
         If SysLicValidate(1) Then
             If AppLstGps.IsValid Then
@@ -2682,7 +2682,7 @@ Public Class AppCommand
     ''' <summary>
     ''' Runs in application context; the called code must lock the document before writing.
     ''' </summary>
-    <CommandMethod("UC", CommandFlags.Session)>
+    <CommandMethod("UC", CommandFlags.Session Or CommandFlags.Transparent)>
     Public Shared Sub GenUniCnv()
         If SysLicValidate(1) Then GenCmdUtils.UnitConvert()
     End Sub

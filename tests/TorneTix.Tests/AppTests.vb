@@ -174,6 +174,69 @@ Public Class AppTests
         Next
     End Function
 
+    ''' <summary>The TIN surfaces of the drawing by name, with their vertices.</summary>
+    Private Shared Function SurfaceVertices(ByVal Db As Database) As Dictionary(Of String, List(Of Point3d))
+        Dim Res As New Dictionary(Of String, List(Of Point3d))
+        Using T As Transaction = Db.TransactionManager.StartTransaction()
+            For Each Id As ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
+                Dim Sur As Autodesk.Civil.DatabaseServices.TinSurface = TryCast(T.GetObject(Id, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.TinSurface)
+                If Sur IsNot Nothing Then Res(Sur.Name) = Sur.Vertices.Select(Function(V) V.Location).ToList()
+            Next
+        End Using
+        Return Res
+    End Function
+
+    ' (dsmw_maketin '(file …) name min max) at the host prompt: an XYZ file of 6 points makes TIN "EG" of all six (no window,
+    ' nil corners) and "EGW" of the 3 inside the window (4,4)-(11,11); a missing file answers nil, a short call reports an error.
+    <Fact>
+    Public Sub LispMakeTinAnswersAtThePrompt()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-app2-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Fil As String = IO.Path.Combine(Dir, "pts.xyz")
+        IO.File.WriteAllLines(Fil, {"0 0 1", "10 0 2", "10 10 3", "0 10 4", "5 5 9", "6 8 7"})
+        Try
+            Assert.True(CommandRunner.Execute("(dsmw_maketin '(""" & Fil & """) ""EG"" nil nil)"))
+            Assert.True(CommandRunner.Execute("(dsmw_maketin (list """ & Fil & """ """ & Dir & "/none.xyz"") ""EGW"" '(4 4 0) '(11.0 11.0 0))"))
+            Assert.True(CommandRunner.Execute("(dsmw_maketin '(""" & Dir & "/none.xyz"") ""EGN"" '(0 0 0) '(1 1 0))"))
+            Assert.True(CommandRunner.Execute("(dsmw_maketin ""EG"")"))
+            Assert.True(CommandRunner.Execute("(dsmw_maketin '(""" & Fil & """"))
+        Finally
+            IO.Directory.Delete(Dir, True)
+        End Try
+        Dim Lines As String() = TestHost.Output.ToString().Split(ChrW(10)).Select(Function(L) L.Trim()).Where(Function(L) L <> "").ToArray()
+        Assert.Equal({"T", "T", "nil", "; error: Index was outside the bounds of the array.", "; error: malformed list on input"}, Lines)
+        Dim Surs As Dictionary(Of String, List(Of Point3d)) = SurfaceVertices(Doc.Database)
+        Assert.Equal({"EG", "EGW"}, Surs.Keys.OrderBy(Function(K) K).ToArray())
+        Assert.Equal(6, Surs("EG").Count)
+        Assert.Equal({3.0, 7.0, 9.0}, Surs("EGW").Select(Function(P) P.Z).OrderBy(Function(Z) Z).ToArray())
+    End Sub
+
+    ' A transparent command typed inside another command's prompt runs there (here UC, which the licence check refuses) and
+    ' the outer command resumes with the next answer; a command not marked transparent is refused inside a prompt.
+    <Fact>
+    Public Sub TransparentCommandRunsInsideAPrompt()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Hnd As String
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Lin As New Line(New Point3d(0, 0, 0), New Point3d(5, 5, 0))
+            Ms.AppendEntity(Lin) : T.AddNewlyCreatedDBObject(Lin, True)
+            Hnd = Lin.Handle.ToString
+            T.Commit()
+        End Using
+        HostIO.Feed({"'UC", "'AliCnvEnt", Hnd})
+        CommandRunner.Execute("PickTest")
+        Dim Out As String = TestHost.Output.ToString()
+        Dim Ran As Integer = Out.IndexOf("not licensed (module NumShot)")
+        Assert.True(Ran > 0, Out)
+        Assert.True(Out.IndexOf(">>") < Ran)
+        Assert.True(Out.IndexOf("Resuming PICKTEST command.") > Ran)
+        Assert.Contains("** That command may not be invoked transparently **", Out)
+        Assert.True(Out.IndexOf("""AcDbLine"",""LINE""") > Out.IndexOf("Resuming PICKTEST command."))
+        Assert.DoesNotContain("Error in", Out)
+    End Sub
+
     ' The options dialog shows the C3DTools tab (CivOptions); its OK saves the settings through MapDefault.
     <Fact>
     Public Sub OptionsTabSavesThroughMapDefault()

@@ -167,30 +167,106 @@ Namespace Autodesk.StandIn
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Runs (name arg …) typed at the prompt. Arguments reach the function as the host passes them: strings as Text, integers
+        ''' as Int32, reals as Double, nil and T, a quoted list (or (list …)) of two or three numbers as a Point2d / Point3d, any
+        ''' other list between ListBegin and ListEnd. An unbound symbol is nil. A failing call is reported with "; error:".
+        ''' </summary>
         Private Shared Sub RunLisp(ByVal Line As String)
-            Dim Parts As List(Of String) = LispTokens(Line.Trim("("c, ")"c))
-            If Parts.Count = 0 OrElse Not LispFunctions.ContainsKey(Parts(0)) Then
-                HostIO.Write("; error: no function definition: " & If(Parts.Count = 0, "nil", Parts(0).ToUpperInvariant()) & vbLf)
-                Return
-            End If
+            Dim Toks As List(Of String) = LispTokens(Line)
+            Dim Pos As Integer = 1
             Dim Vals As New List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue)
-            For Each P As String In Parts.Skip(1)
-                Dim D As Double
-                If P.StartsWith("""") Then
-                    Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, P.Trim(""""c)))
-                ElseIf Integer.TryParse(P, Nothing) Then
-                    Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Int32, Integer.Parse(P)))
-                ElseIf Double.TryParse(P, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, D) Then
-                    Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, D))
-                Else
-                    Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, P))
+            Try
+                If Toks.Count < 2 OrElse Toks(0) <> "(" Then Throw New FormatException("malformed list on input")
+                Dim Nam As String = Toks(1)
+                If Not LispFunctions.ContainsKey(Nam) Then
+                    HostIO.Write("; error: no function definition: " & If(Nam = ")", "nil", Nam.ToUpperInvariant()) & vbLf)
+                    Return
                 End If
-            Next
-            Dim Result As Object = Invoke(LispFunctions(Parts(0)), New Autodesk.AutoCAD.DatabaseServices.ResultBuffer(Vals.ToArray()))
-            HostIO.Write(LispText(Result) & vbLf)
+                Pos = 2
+                While Pos < Toks.Count AndAlso Toks(Pos) <> ")"
+                    LispArg(Toks, Pos, Vals)
+                End While
+                If Pos >= Toks.Count Then Throw New FormatException("malformed list on input")
+                Dim Result As Object = Invoke(LispFunctions(Nam), New Autodesk.AutoCAD.DatabaseServices.ResultBuffer(Vals.ToArray()))
+                HostIO.Write(LispText(Result) & vbLf)
+            Catch Ex As TargetInvocationException
+                HostIO.Write("; error: " & Ex.InnerException.Message & vbLf)
+            Catch Ex As FormatException
+                HostIO.Write("; error: " & Ex.Message & vbLf)
+            End Try
         End Sub
 
-        ''' <summary>A LISP function's result as the host prints it: nil, T, numbers, "strings", (lists).</summary>
+        ''' <summary>Reads one argument at Pos (moving past it) and adds what the host passes for it.</summary>
+        Private Shared Sub LispArg(ByVal Toks As List(Of String), ByRef Pos As Integer, ByVal Vals As List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue))
+            Dim Tok As String = Toks(Pos)
+            Pos += 1
+            Dim D As Double
+            If Tok = "'" Then
+                If Pos >= Toks.Count Then Throw New FormatException("malformed list on input")
+                If Toks(Pos) = "(" Then
+                    Pos += 1 : LispList(Toks, Pos, Vals)
+                Else
+                    Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, Toks(Pos).ToUpperInvariant())) : Pos += 1
+                End If
+            ElseIf Tok = "(" Then
+                ' The functions a call's arguments may use: (list …) makes the list its arguments name, (quote x) is 'x.
+                If Pos >= Toks.Count Then Throw New FormatException("malformed list on input")
+                If String.Equals(Toks(Pos), "list", StringComparison.OrdinalIgnoreCase) Then
+                    Pos += 1 : LispList(Toks, Pos, Vals)
+                ElseIf String.Equals(Toks(Pos), "quote", StringComparison.OrdinalIgnoreCase) Then
+                    Toks(Pos) = "'" : LispArg(Toks, Pos, Vals)
+                    If Pos >= Toks.Count OrElse Toks(Pos) <> ")" Then Throw New FormatException("malformed list on input")
+                    Pos += 1
+                Else
+                    Throw New FormatException("no function definition: " & If(Pos < Toks.Count, Toks(Pos).ToUpperInvariant(), "nil"))
+                End If
+            ElseIf Tok = ")" Then
+                Throw New FormatException("extra right paren on input")
+            ElseIf Tok.StartsWith("""") Then
+                If Tok.Length < 2 OrElse Not Tok.EndsWith("""") Then Throw New FormatException("malformed string on input")
+                Dim Txt As String = System.Text.RegularExpressions.Regex.Replace(Tok.Substring(1, Tok.Length - 2), "\\(.)", Function(M) If(M.Groups(1).Value = "n", vbLf, If(M.Groups(1).Value = "t", vbTab, M.Groups(1).Value)))
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, Txt))
+            ElseIf Integer.TryParse(Tok, Nothing) Then
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Int32, Integer.Parse(Tok)))
+            ElseIf Double.TryParse(Tok, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, D) Then
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, D))
+            ElseIf String.Equals(Tok, "T", StringComparison.OrdinalIgnoreCase) Then
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.T_atom))
+            Else
+                ' nil, and any symbol no value is bound to.
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Nil))
+            End If
+        End Sub
+
+        ''' <summary>Reads a list's items up to its closing paren: two or three numbers make a point, () is nil, else ListBegin … ListEnd.</summary>
+        Private Shared Sub LispList(ByVal Toks As List(Of String), ByRef Pos As Integer, ByVal Vals As List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue))
+            Dim Items As New List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue)
+            While Pos < Toks.Count AndAlso Toks(Pos) <> ")"
+                ' Inside a quoted list every item is a datum: a sub-list needs no quote of its own.
+                If Toks(Pos) = "(" AndAlso (Pos + 1 >= Toks.Count OrElse Not String.Equals(Toks(Pos + 1), "list", StringComparison.OrdinalIgnoreCase)) Then
+                    Pos += 1 : LispList(Toks, Pos, Items)
+                Else
+                    LispArg(Toks, Pos, Items)
+                End If
+            End While
+            If Pos >= Toks.Count Then Throw New FormatException("malformed list on input")
+            Pos += 1
+            Dim Nums As Boolean = Items.All(Function(V) CInt(V.TypeCode) = LispDataType.Int32 OrElse CInt(V.TypeCode) = LispDataType.Double)
+            If Items.Count = 0 Then
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Nil))
+            ElseIf Nums AndAlso Items.Count = 3 Then
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Point3d, New Autodesk.AutoCAD.Geometry.Point3d(Convert.ToDouble(Items(0).Value), Convert.ToDouble(Items(1).Value), Convert.ToDouble(Items(2).Value))))
+            ElseIf Nums AndAlso Items.Count = 2 Then
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Point2d, New Autodesk.AutoCAD.Geometry.Point2d(Convert.ToDouble(Items(0).Value), Convert.ToDouble(Items(1).Value))))
+            Else
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin))
+                Vals.AddRange(Items)
+                Vals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListEnd))
+            End If
+        End Sub
+
+        ''' <summary>A LISP function's result as the host prints it: nil, T, numbers, "strings", (lists); a buffer of one atom is that atom.</summary>
         Private Shared Function LispText(ByVal Result As Object) As String
             If Result Is Nothing Then Return "nil"
             If TypeOf Result Is Boolean Then Return If(CBool(Result), "T", "nil")
@@ -209,12 +285,13 @@ Namespace Autodesk.StandIn
                     Case Else : Parts.Add(LispText(V.Value))
                 End Select
             Next
+            If Parts.Count = 1 AndAlso Parts(0) <> "(" Then Return Parts(0)
             Return "(" & String.Join(" ", Parts).Replace("( ", "(").Replace(" )", ")") & ")"
         End Function
 
         Private Shared Function LispTokens(ByVal Text As String) As List(Of String)
             Dim Lst As New List(Of String)
-            For Each M As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(Text, """[^""]*""|\S+")
+            For Each M As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(Text, """(?:\\.|[^""\\])*""?|[()']|[^\s()']+")
                 Lst.Add(M.Value)
             Next
             Return Lst
