@@ -237,6 +237,29 @@ Public Class AppTests
         Assert.DoesNotContain("Error in", Out)
     End Sub
 
+    ' SurCatRep at the host prompt in a drawing without catchments: the dialog opens, says so, writes its report (title,
+    ' drawing header, the Name column and no rows) into the browser's page and closes: the wait on the browser ends.
+    <Fact>
+    Public Sub CatchmentReportFinishes()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim HtmFil As String = IO.Path.GetTempPath + "tempfile.htm"
+        If IO.File.Exists(HtmFil) Then IO.File.Delete(HtmFil)
+        Dim Title As String = ""
+        FormDriver.OnNextDialog(Sub(F As Form) Title = F.Text)
+        CommandRunner.Execute("SurCatRep")
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("DS> No Catchment Objects Found !!!", Out)
+        Assert.DoesNotContain("Error in", Out)
+        Assert.Equal("C3DTools Catchment Report", Title)
+        Dim Htm As String = IO.File.ReadAllText(HtmFil)
+        Assert.Contains("<title>Catchment Detail Report</title>", Htm)
+        Assert.Contains("Drawing:", Htm)
+        Assert.Contains("&nbsp;Name&nbsp;", Htm)
+        Assert.DoesNotContain("<td>", Htm.Substring(Htm.IndexOf("&nbsp;Name&nbsp;")))
+        Assert.EndsWith("</body></html>", Htm)
+    End Sub
+
     ' The options dialog shows the C3DTools tab (CivOptions); its OK saves the settings through MapDefault.
     <Fact>
     Public Sub OptionsTabSavesThroughMapDefault()
@@ -277,8 +300,8 @@ Public Class AppTests
         Assert.Empty(Failed)
     End Sub
 
-    ''' <summary>Commands whose job waits on what the stand-in can't answer: SurCatRep's report waits for Mono's WebBrowser, which never stops being busy.</summary>
-    Private Shared ReadOnly Waits As String() = {"SurCatRep"}
+    ''' <summary>Commands whose job waits on what the stand-in can't answer: none now (the reports no longer wait on a browser that has no page engine).</summary>
+    Private Shared ReadOnly Waits As String() = {}
 
     ' Every registered command once at the host prompt with its first prompts cancelled: none throws out of the host.
     <Fact>
