@@ -472,6 +472,107 @@ Public Class SurfaceDialogTests
         End Using
     End Sub
 
+    ' SurWebElv (grid method, USGS, points): a UTM drawing, a 60 x 60 window every 30 from the local elevation
+    ' service (elevation 1234.5 everywhere): 9 points at 1234.5 on layer WEB.
+    <Fact>
+    Public Sub WebElevationsToPoints()
+        Dim Doc = TestHost.NewDrawing("500000,3762000", "500060,3762060")
+        Project.DwgCodeSet("UTM84-11N")
+        Using Rsp As New WebElev.ElevResponder(Function(Lon As Double, Lat As Double) 1234.5)
+            Rsp.Start()
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of ComboBox)(F, "GrdSrv").SelectedIndex = 3
+                                        Ctl(Of RadioButton)(F, "GrdMth").Checked = True
+                                        Ctl(Of NumericUpDown)(F, "GrdInt").Value = 30
+                                        Click(F, "GrdPik")
+                                        Ctl(Of RadioButton)(F, "OutPts").Checked = True
+                                        Ctl(Of TextBox)(F, "PntLay").Text = "WEB"
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurWebElev())
+        End Using
+        Dim Pts As List(Of DBPoint) = ModelEntities(Of DBPoint)(Doc.Database)
+        Assert.Equal(9, Pts.Count)
+        Assert.All(Pts, Sub(P) Assert.Equal(1234.5, P.Position.Z, 6))
+        Assert.All(Pts, Sub(P) Assert.Equal("WEB", P.Layer))
+        Assert.Contains(Pts, Function(P) Math.Abs(P.Position.X - 500060) < 0.01 AndAlso Math.Abs(P.Position.Y - 3762060) < 0.01)
+    End Sub
+
+    ' SurTplDes: template block TPL (edges 5 out 1 down, centre labelled CL) swept every 10 along a 50-long path at 100:
+    ' 6 sections and the CL line become feature lines; section edges at 99, the CL line at 100.
+    <Fact>
+    Public Sub TemplateSweepAlongPath()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(-20, 70, -20, 20, 10, 100, 0, 0))
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite)
+            Dim Blk As New BlockTableRecord With {.Name = "TPL"}
+            Bt.Add(Blk)
+            Tr.AddNewlyCreatedDBObject(Blk, True)
+            Dim Tpl As New Polyline()
+            Tpl.AddVertexAt(0, New Point2d(-5, -1), 0, 0, 0) : Tpl.AddVertexAt(1, New Point2d(0, 0), 0, 0, 0) : Tpl.AddVertexAt(2, New Point2d(5, -1), 0, 0, 0)
+            Blk.AppendEntity(Tpl) : Tr.AddNewlyCreatedDBObject(Tpl, True)
+            Dim Lab As New MText With {.Contents = "CL", .Location = New Point3d(0, 0, 0)}
+            Blk.AppendEntity(Lab) : Tr.AddNewlyCreatedDBObject(Lab, True)
+            Tr.Commit()
+        End Using
+        Dim PthId As ObjectId = AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 100), New Point3d(50, 0, 100)}), False))
+        HostIO.Feed(PthId.Handle.ToString)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of ComboBox)(F, "SurNam").Text = "G"
+                                    Dim Lst As ListBox = Ctl(Of ListBox)(F, "BlkLst")
+                                    Lst.SelectedIndex = Lst.Items.IndexOf("TPL")
+                                    Ctl(Of NumericUpDown)(F, "TarInt").Value = 10
+                                    Ctl(Of CheckBox)(F, "GrpRes").Checked = False
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurTplDesign())
+        Dim Fls As List(Of CivDbs.FeatureLine) = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database)
+        Assert.Equal(7, Fls.Count)
+        Dim Pts = Fls.Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
+        Assert.Equal(6, Pts.Where(Function(L) L.Count = 3).Count)
+        Assert.All(Pts.Where(Function(L) L.Count = 3), Sub(L) Assert.Equal(99.0, L(0).Z, 6))
+        Assert.Contains(Pts, Function(L) L.Count = 6 AndAlso L.All(Function(P) Math.Abs(P.Z - 100) < 0.000001))
+    End Sub
+
+    ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and
+    ' Draw puts its extents in the drawing as a closed 20 x 20 polyline.
+    <Fact>
+    Public Sub ReviewGridFileAndDrawExtents()
+        Dim Doc = TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Hed As New GridSupport.GridHeader With {.DesStr = "test", .EasMin = 0, .NorMin = 0, .EasMax = 20, .NorMax = 20, .ElvMin = 10, .ElvMax = 14,
+            .NumRow = 3, .NumCol = 3, .CelWid = 10, .CelHgt = 10, .NulVal = -32767}
+        Dim Dat(2, 2) As Double
+        For R As Integer = 0 To 2 : For C As Integer = 0 To 2 : Dat(R, C) = 10 + R + C : Next : Next
+        ComSurFileIO.WriteGridFile(IO.Path.Combine(Dir, "g.asc"), 0, Hed, Dat)
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        ' The folder as the tree hands it on when chosen.
+                                        F.GetType().GetField("CurPth", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(F, Dir)
+                                        Invoke(F, "FileListFill")
+                                        Dim Lst As DataGridView = Ctl(Of DataGridView)(F, "FilLst")
+                                        Assert.Equal(1, Lst.RowCount)
+                                        Assert.Equal("g.asc", Lst(0, 0).Value)
+                                        Lst.CurrentCell = Lst(0, 0)
+                                        Invoke(F, "FilLst_Click", Lst, EventArgs.Empty)
+                                        Dim Res As DataGridView = Ctl(Of DataGridView)(F, "ResGrd")
+                                        Dim Val = Function(Fld As String) CStr(Res.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells(0).Value) = Fld).Cells(1).Value)
+                                        Assert.Equal("3", Val("Rows:"))
+                                        Assert.Equal(20.0, CDbl(Val("URX:")), 3)
+                                        Click(F, "ExtDrw")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurReview())
+            Dim Pls As List(Of Polyline) = ModelEntities(Of Polyline)(Doc.Database)
+            Assert.Single(Pls)
+            Assert.True(Pls(0).Closed)
+            Assert.Equal(400.0, Pls(0).Area, 3)
+        Finally
+            IO.Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
 #End Region
 
 #Region "Rules and error paths"
