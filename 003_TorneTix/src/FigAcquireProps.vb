@@ -230,7 +230,7 @@ Public Class FigAcquireProps
                             Dim DxfTyps As New List(Of String)
                             If ParLst.SelectedItems.Count > 0 Then DxfTyps.Add("AeccDbFace")
                             If CatLst.SelectedItems.Count > 0 Then DxfTyps.Add("AeccDbCatchmentArea")
-                            Call EntityData.SetDataInit(TblNam, DxfTyps)
+                            Call EntityData.SetDataInit(TblNam.Substring(3), DxfTyps)
                         End If
 
                         Dim FldNams As List(Of String) = GenDataTable.FieldNames(EntityData.FieldList(TblNam))

@@ -270,4 +270,37 @@ Public Class FigureDialogTests
         Assert.Equal(New Point3d(30, 0, 5), R(L.EndPoint))
     End Sub
 
+    ' FigAcqPrp: parcel S1|A (10 x 10 square) with TREE blocks at (5,5), (2,8) and (20,5): the row "BlkInsCnt / TREE" added
+    ' through the dialog's own controls writes TREE-BlkInsCnt = 2 to the parcel's new property set PS¦FigureExtended. The
+    ' dialog is opened taller than its designed size: Mono lays its Parcels box out 4 px high at that size, and Mono's ListBox
+    ' then scrolls its top item past the end when Load selects every parcel (EnsureVisible with zero visible rows) and throws.
+    <Fact>
+    Public Sub AcquirePropsCountsBlocksInParcels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Par As ObjectId = ParcelsTests.AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = CType(Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            Dim BlkDef As New BlockTableRecord() With {.Name = "TREE"}
+            Dim BlkId As ObjectId = Bt.Add(BlkDef)
+            Tr.AddNewlyCreatedDBObject(BlkDef, True)
+            Tr.Commit()
+            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(5, 5, 0), BlkId))
+            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(2, 8, 0), BlkId))
+            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(20, 5, 0), BlkId))
+        End Using
+        Dim Dlg As New FigAcquireProps() With {.Height = 800}
+        Drive(Dlg, Sub(F)
+                       Assert.Equal({"A"}, F.ParLst.SelectedItems.Cast(Of String)().ToArray())
+                       F.ProLst.SelectedItem = "BlkInsCnt"
+                       F.ObjLst.SelectedItem = "TREE"
+                       F.OutAdd.PerformClick()
+                       F.Accept.PerformClick()
+                   End Sub)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Dic As Dictionary(Of String, String) = EntityData.GetDataDict(Par, "PS¦FigureExtended")
+            T.Commit()
+            Assert.Equal("2", Dic("TREE-BlkInsCnt"))
+        End Using
+    End Sub
+
 End Class
