@@ -88,8 +88,8 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         UseBlockSymbol = 2
     End Enum
     Public Enum LabelDisplayModeType
-        Tag = 0
-        Multiline = 1
+        Multiline = 0
+        Tag = 1
     End Enum
 
     Public Class SurfaceStyle
@@ -102,7 +102,7 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Public Property Contents As String = ""
     End Class
     Public Class LabelStyleLabelProperties
-        Public ReadOnly Property DisplayMode As New Autodesk.Civil.Settings.[Property](Of LabelDisplayModeType)(LabelDisplayModeType.Tag)
+        Public ReadOnly Property DisplayMode As New Autodesk.Civil.Settings.[Property](Of LabelDisplayModeType)(LabelDisplayModeType.Multiline)
         Public ReadOnly Property Visibility As New Autodesk.Civil.Settings.[Property](Of Boolean)(True)
     End Class
     Public Class LabelStyleProperties
