@@ -445,4 +445,462 @@ Public Class SurfaceTests
         Assert.False(New GridFile().Export(TempName(".asc")))
     End Sub
 
+#Region "Surface commands (2)"
+
+    Private Shared Function Surfaces(ByVal Db As Database) As List(Of CivDb.Surface)
+        Dim Res As New List(Of CivDb.Surface)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction()
+            For Each Id As ObjectId In Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.GetSurfaceIds
+                Res.Add(CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.Surface))
+            Next
+        End Using
+        Return Res
+    End Function
+
+    Private Shared Function AddEntity(ByVal Db As Database, ByVal Ent As Entity) As ObjectId
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(Tr.GetObject(Db.BlockTableId, OpenMode.ForRead), BlockTable)
+            Dim Ms As BlockTableRecord = CType(Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
+            Dim Id As ObjectId = Ms.AppendEntity(Ent)
+            Tr.AddNewlyCreatedDBObject(Ent, True)
+            Tr.Commit()
+            Return Id
+        End Using
+    End Function
+
+    ''' <summary>The points of the plane z = Z0 + Sx·x on a grid of step Stp over [0, Size]².</summary>
+    Private Shared Function PlaneXyz(ByVal Size As Double, ByVal Stp As Double, ByVal Z0 As Double, ByVal Sx As Double) As Double()
+        Dim Res As New List(Of Double)
+        For X As Double = 0 To Size + 0.000001 Step Stp
+            For Y As Double = 0 To Size + 0.000001 Step Stp
+                Res.AddRange({X, Y, Z0 + Sx * X})
+            Next
+        Next
+        Return Res.ToArray
+    End Function
+
+    ''' <summary>An ESRI ASCII grid of 3 × 2 nodes, cell 5, lower-left node at 1002.5,2002.5 (z 10 11 12 / 13 14 15).</summary>
+    Private Shared Function WriteAsc(ByVal FilNam As String) As String
+        Dim Src As New GridFile
+        Src.CellWidth = 5 : Src.CellHeight = 5 : Src.ColumnCount = 3 : Src.RowCount = 2
+        Src.MinPoint = New Point3d(1002.5, 2002.5, 0) : Src.MaxPoint = New Point3d(1012.5, 2007.5, 0)
+        Src.Elevations = New Double(,) {{10, 11, 12}, {13, 14, 15}}
+        Src.EchoOutput = False
+        Assert.True(Src.Export(FilNam, 2))
+        Return FilNam
+    End Function
+
+    ' SurShoSta: the surface picked and List output: the statistics table is written to the command line with the
+    ' point and triangle counts and the plan area.
+    <Fact>
+    Public Sub SurShoSta_ListsSurfaceStatistics()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim OldOut As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "TblOut", "List")
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 10, 10, 0, 11, 10, 10, 12, 0, 10, 13, 5, 5, 15)
+        HostIO.Feed({Hex(Id), "List"})
+        SurCmdUtils.ShowStats()
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AppGenSet", "TblOut", OldOut)
+        Dim Txt As String = TestHost.Output.ToString()
+        Assert.Contains("EG Details", Txt)
+        Assert.Matches("Number of Points\s+5", Txt)
+        Assert.Matches("Number of Triangles\s+4", Txt)
+        Assert.Matches("2D Surface Area\s+100\.0000", Txt)
+    End Sub
+
+    ' SurDelPts: no limit, Contour rule at interval 1 and tolerance 0.01: the vertex 0.37 above its contour goes, the
+    ' vertices on whole elevations stay.
+    <Fact>
+    Public Sub SurDelPts_ContourRuleDeletesOffContourPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 10, 10, 0, 11, 10, 10, 12, 0, 10, 13, 5, 5, 10.37)
+        HostIO.Feed({Hex(Id), "", "Contour", "1", "0.01"})
+        SurCmdUtils.DeletePoints()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal(4, Sur.Vertices.Count)
+            For Each Vtx As CivDb.TinSurfaceVertex In Sur.Vertices
+                Assert.Equal(Math.Round(Vtx.Location.Z), Vtx.Location.Z, 6)
+            Next
+        End Using
+    End Sub
+
+    ' SurDrwMes: interval 50 over a 100 × 100 window of the plane z = 10 + x/10, Average labels: a 3 × 3 mesh of 4
+    ' faces with the sampled elevations, and one label per cell holding the mean of its corners.
+    <Fact>
+    Public Sub SurDrwMes_DrawsSampledMeshWithAverageLabels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 25, 10, 0.1))
+        HostIO.Feed({Hex(Id), "50", "0,0", "100,100", "Average"})
+        SurCmdUtils.DrawMesh()
+        Dim Msh As SubDMesh = Assert.Single(ModelEntities(Of SubDMesh)(Doc.Database))
+        Assert.Equal(9, Msh.Vertices.Count)
+        For Each P As Point3d In Msh.Vertices
+            Assert.Equal(10 + P.X / 10, P.Z, 6)
+        Next
+        Dim Labs As List(Of MText) = ModelEntities(Of MText)(Doc.Database)
+        Assert.Equal(4, Labs.Count)
+        Dim Lab As MText = Labs.Single(Function(M) Math.Abs(M.Location.X - 25) < 0.001 AndAlso Math.Abs(M.Location.Y - 25) < 0.001)
+        Assert.Equal(12.5, Double.Parse(Lab.Contents, Globalization.CultureInfo.InvariantCulture), 6)
+    End Sub
+
+    ' SurTrmBnd: a TIN over 0–100 trimmed by the square 20–60 at vertex interval: a second surface whose vertices all
+    ' lie in the square, the first one left whole.
+    <Fact>
+    Public Sub SurTrmBnd_MakesTrimmedCopy()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 10, 50, 0.2))
+        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 20, 20, 60, 20, 60, 60, 20, 60)
+        HostIO.Feed({Hex(Id), Hex(Bnd), "0"})
+        SurCmdUtils.TrimBounds()
+        Dim Surs As List(Of CivDb.Surface) = Surfaces(Doc.Database)
+        Assert.Equal(2, Surs.Count)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Org As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal(121, Org.Vertices.Count)
+            Dim Trm As CivDb.TinSurface = CType(Tr.GetObject(Surs.Single(Function(S) S.Name <> "EG").ObjectId, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.True(Trm.Vertices.Count >= 25)
+            For Each Vtx As CivDb.TinSurfaceVertex In Trm.Vertices
+                Assert.InRange(Vtx.Location.X, 19.999, 60.001)
+                Assert.InRange(Vtx.Location.Y, 19.999, 60.001)
+                Assert.Equal(50 + 0.2 * Vtx.Location.X, Vtx.Location.Z, 6)
+            Next
+        End Using
+    End Sub
+
+    ' SurSolSpl: a 100 × 100 × 10 box (z −5 to 5) split at 0: a top TIN at 5 and a bottom TIN at −5.
+    <Fact>
+    Public Sub SurSolSpl_SplitsSolidIntoTopAndBottomSurfaces()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Box As New Solid3d
+        Box.CreateBox(100, 100, 10)
+        Dim Id As ObjectId = AddEntity(Doc.Database, Box)
+        HostIO.Feed({Hex(Id), "0"})
+        SurCmdUtils.SplitSolid()
+        Dim Surs As List(Of CivDb.Surface) = Surfaces(Doc.Database)
+        Assert.Equal(2, Surs.Count)
+        Assert.Equal(5.0, Surs.Single(Function(S) S.Name.EndsWith("-TOP")).FindElevationAtXY(10, 10), 6)
+        Assert.Equal(-5.0, Surs.Single(Function(S) S.Name.EndsWith("-BOT")).FindElevationAtXY(-10, 20), 6)
+    End Sub
+
+    ' SurFilImp: an ESRI ASCII grid file opened: a grid surface named after the file with the file's elevations.
+    <Fact>
+    Public Sub SurFilImp_ImportsGridFileAsSurface()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = WriteAsc(TempName(".asc"))
+        FormDriver.AnswerNextFileDialog(FilNam)
+        SurCmdUtils.Import()
+        Dim Sur As CivDb.Surface = Assert.Single(Surfaces(Doc.Database))
+        Assert.Equal("data", Sur.Name)
+        Assert.Equal(10.0, Sur.FindElevationAtXY(1002.5, 2002.5), 6)
+        Assert.Equal(15.0, Sur.FindElevationAtXY(1012.5, 2007.5), 6)
+    End Sub
+
+    ' SurMulDem: two DEM files, Separate: one grid surface per file; Combined: one TIN holding the file's nodes.
+    <Fact>
+    Public Sub SurMulDem_ImportsDemsSeparateAndCombined()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil1 As String = WriteAsc(TempName(".asc"))
+        Dim Fil2 As String = IO.Path.Combine(IO.Path.GetDirectoryName(Fil1), "more.asc")
+        IO.File.Copy(Fil1, Fil2)
+        FormDriver.AnswerNextFileDialog(Fil1, Fil2)
+        HostIO.Feed({"Separate"})
+        SurCmdUtils.MultiDEM()
+        Dim Surs As List(Of CivDb.Surface) = Surfaces(Doc.Database)
+        Assert.Equal(2, Surs.Count)
+        Assert.All(Surs, Sub(S) Assert.IsType(Of CivDb.GridSurface)(S))
+        Assert.Equal(14.0, Surs(0).FindElevationAtXY(1007.5, 2007.5), 6)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"Combined"})
+        SurCmdUtils.MultiDEM()
+        Surs = Surfaces(Doc.Database)
+        Assert.Equal(3, Surs.Count)
+        Dim Tin As CivDb.TinSurface = Surs.OfType(Of CivDb.TinSurface).Single
+        Assert.Equal(6, Tin.Vertices.Count)
+        Assert.Equal(12.0, Tin.FindElevationAtXY(1012.5, 2002.5), 6)
+    End Sub
+
+    ' SurPthAud: a grid surface from a DEM that has since moved into a folder under the drawing's: it is reported
+    ' missing and its definition is pointed at the file found there; a DEM still in place is reported found.
+    <Fact>
+    Public Sub SurPthAud_FindsMovedDemFiles()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteAsc(TempName(".asc"))
+        Dim DwgDir As String = IO.Path.GetDirectoryName(Fil1)
+        Dim Doc As Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.AddDocument(New Database(True, False), IO.Path.Combine(DwgDir, "Site.dwg"))
+        Dim Fil2 As String = WriteAsc(TempName(".asc"))
+        Dim Moved As String = IO.Path.Combine(DwgDir, "dem", "moved.asc")
+        Dim Gone As String = IO.Path.Combine(IO.Path.GetDirectoryName(Fil2), "moved.asc")
+        IO.File.Copy(Fil2, Gone)
+        Dim GridId As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivDb.GridSurface.CreateFromDEM(Doc.Database, Fil1)
+            GridId = CivDb.GridSurface.CreateFromDEM(Doc.Database, Gone)
+            Tr.Commit()
+        End Using
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Moved))
+        IO.File.Move(Gone, Moved)
+        SurCmdUtils.PathAudit()
+        Dim Txt As String = TestHost.Output.ToString()
+        Assert.Contains(Fil1 & " (Found)", Txt)
+        Assert.Contains("Missing: " & Gone, Txt)
+        Assert.Contains("Changed: " & Moved, Txt)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Grd As CivDb.GridSurface = CType(Tr.GetObject(GridId, OpenMode.ForRead), CivDb.GridSurface)
+            Assert.Equal(Moved, CType(Grd.DEMFilesDefinition.Item(0), CivDb.SurfaceOperationAddDEMFile).DEMFileName)
+        End Using
+    End Sub
+
+    ' SurPntEdt: Boundary by a closed polyline round 10–60, Absolute 50: the four vertices inside are set to 50, the
+    ' others keep their elevations.
+    <Fact>
+    Public Sub SurPntEdt_SetsVerticesInsideBoundary()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 25, 10, 0))
+        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 10, 10, 60, 10, 60, 60, 10, 60)
+        HostIO.Feed({"Boundary", Hex(Bnd), "Absolute", "50"})
+        SurCmdUtils.PointEdit()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Dim High As List(Of Point3d) = Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location).Where(Function(P) P.Z > 10).ToList
+            Assert.Equal(4, High.Count)
+            Assert.All(High, Sub(P) Assert.Equal(50.0, P.Z, 6))
+            Assert.All(High, Sub(P) Assert.InRange(P.X, 25, 50))
+            Assert.Equal(10.0, Sur.FindElevationAtXY(75, 75), 6)
+        End Using
+    End Sub
+
+    ' SurCnvSec: Tag: a mark point, station 100 and elevation 55.5: a station/elevation MText at the point.
+    <Fact>
+    Public Sub SurCnvSec_TagsSectionPoint()
+        Dim Doc As Document = TestHost.NewDrawing()
+        HostIO.Feed({"Tag", "10,20", "100", "55.5"})
+        SurCmdUtils.SectToPlan()
+        Dim Tag As MText = Assert.Single(ModelEntities(Of MText)(Doc.Database))
+        Assert.Equal("100\P55.5", Tag.Contents)
+        AssertNear(New Point3d(10, 20, 0), Tag.Location)
+    End Sub
+
+    ' SurConLab: Import of a .clc file with two label lines gives two contour label groups on the only surface; Export
+    ' of all of them writes the same definition back.
+    <Fact>
+    Public Sub SurConLab_ImportsAndExportsContourLabels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        MakeTin(Doc.Database, "EG", PlaneXyz(100, 50, 10, 0.1))
+        Dim Clc As String = TempName(".clc")
+        IO.File.WriteAllLines(Clc, {"Contour Label Definition", "1.0", "2", "2", "10,10", "90,10", "3", "10,50", "50,60", "90,50"})
+        FormDriver.AnswerNextFileDialog(Clc)
+        HostIO.Feed({"Import"})
+        SurCmdUtils.ContourLabels()
+        Assert.Contains("(2) of (2) Records Created.", TestHost.Output.ToString())
+        Assert.Equal(2, ModelEntities(Of CivDb.SurfaceContourLabelGroup)(Doc.Database).Count)
+        Dim Out As String = TempName(".clc")
+        FormDriver.AnswerNextFileDialog(Out)
+        HostIO.Feed({"Export", "ALL"})
+        SurCmdUtils.ContourLabels()
+        Assert.Equal(IO.File.ReadAllLines(Clc), IO.File.ReadAllLines(Out))
+    End Sub
+
+    ' SurElvLab: High: a spot elevation label at the surface's highest vertex.
+    <Fact>
+    Public Sub SurElvLab_LabelsHighPoint()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 10, 10, 0, 11, 10, 10, 12, 0, 10, 13, 5, 5, 17)
+        HostIO.Feed({Hex(Id), "High"})
+        SurCmdUtils.ElevLabels()
+        Dim Lab As CivDb.SurfaceElevationLabel = Assert.Single(ModelEntities(Of CivDb.SurfaceElevationLabel)(Doc.Database))
+        Assert.Equal(New Point2d(5, 5), Lab.Location)
+        Assert.Equal(Id, Lab.FeatureId)
+    End Sub
+
+    ' SurSlpLab: Add at two selected points (vertex interval): one slope label at each point.
+    <Fact>
+    Public Sub SurSlpLab_AddsSlopeLabelsAtObjects()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 50, 10, 0.1))
+        Dim Pts As List(Of ObjectId) = AddPoints(Doc.Database, 20, 30, 0, 70, 40, 0)
+        HostIO.Feed({Hex(Id), "Add", Hex(Pts(0)) & " " & Hex(Pts(1)), "0"})
+        SurCmdUtils.SlopeLabels()
+        Dim Labs As List(Of CivDb.SurfaceSlopeLabel) = ModelEntities(Of CivDb.SurfaceSlopeLabel)(Doc.Database)
+        Assert.Equal(2, Labs.Count)
+        Assert.Contains(New Point2d(20, 30), Labs.Select(Function(L) L.Location))
+        Assert.Contains(New Point2d(70, 40), Labs.Select(Function(L) L.Location))
+    End Sub
+
+    ' SurFacCmd: Elevation / Elevate by 5 on all 3D faces: every corner 5 higher.
+    <Fact>
+    Public Sub SurFacCmd_ElevatesFaces()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = AddEntity(Doc.Database, New Face(New Point3d(0, 0, 1), New Point3d(10, 0, 2), New Point3d(10, 10, 3), New Point3d(0, 10, 4), True, True, True, True))
+        HostIO.Feed({"Elevation", "ALL", "Elevate", "5"})
+        SurCmdUtils.FaceCmds()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Fce As Face = CType(Tr.GetObject(Id, OpenMode.ForRead), Face)
+            For I As Short = 0 To 3
+                Assert.Equal(I + 6.0, Fce.GetVertexAt(I).Z, 6)
+            Next
+        End Using
+    End Sub
+
+    ' dsmw_maketin: (dsmw_maketin '("data.asc") "LISPTIN" p1 p2) with a window round the upper row of the grid file:
+    ' T, and a TIN named LISPTIN holding the three nodes inside the window.
+    <Fact>
+    Public Sub DsmwMakeTin_MakesTinFromFilePointsInWindow()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = WriteAsc(TempName(".asc"))
+        Dim OldDir As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = IO.Path.GetDirectoryName(FilNam)
+        Dim Res As ResultBuffer
+        Try
+            Res = AppCommand.dsmw_makesurface(New ResultBuffer(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin), New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, "data.asc"),
+                New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd), New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, "LISPTIN"),
+                New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Point3d, New Point3d(1000, 2005, 0)), New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Point3d, New Point3d(1020, 2010, 0))))
+        Finally
+            Environment.CurrentDirectory = OldDir
+        End Try
+        Assert.Equal(CInt(Autodesk.AutoCAD.Runtime.LispDataType.T_atom), CInt(Res.AsArray(0).TypeCode))
+        Dim Sur As CivDb.TinSurface = CType(Assert.Single(Surfaces(Doc.Database)), CivDb.TinSurface)
+        Assert.Equal("LISPTIN", Sur.Name)
+        Assert.Equal(3, Sur.Vertices.Count)
+        Assert.All(Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex), Sub(V) Assert.Equal(2007.5, V.Location.Y, 6))
+    End Sub
+
+#End Region
+
+#Region "Lidar commands (2)"
+
+    ' SurLidCnv: a .las file picked: a .laz beside it with the same points and classes.
+    <Fact>
+    Public Sub SurLidCnv_ConvertsLasToLaz()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 1, 2, 3, 2, 4, 5, 6, 6)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        SurLidarUtils.ConvertFiles()
+        Dim Laz As String = IO.Path.ChangeExtension(Fil1, ".laz")
+        Dim Pts As List(Of Point3d) = ReadLas(Laz)
+        Assert.Equal(2, Pts.Count)
+        AssertNear(New Point3d(4, 5, 6), Pts(1))
+        Using LidRdr As New LidarReader
+            LidRdr.Open(Laz)
+            Assert.Equal({2, 6}, LidRdr.AllPointClass.ToArray)
+        End Using
+    End Sub
+
+    ' SurLidCrp: a file and a closed square picked: the " (Cropped)" copy keeps only the points inside the square.
+    <Fact>
+    Public Sub SurLidCrp_CropsToBoundary()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 5, 5, 1, 2, 15, 5, 2, 2, 8, 9, 3, 6)
+        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 0, 0, 10, 0, 10, 10, 0, 10)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({Hex(Bnd)})
+        SurLidarUtils.CropBoundary()
+        Dim Pts As List(Of Point3d) = ReadLas(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Cropped)", ".laz"))
+        Assert.Equal(2, Pts.Count)
+        AssertNear(New Point3d(5, 5, 1), Pts(0))
+        AssertNear(New Point3d(8, 9, 3), Pts(1))
+    End Sub
+
+    ' SurLidCol: a file and a red image over 0–10 picked: the " (Colored)" copy has the point over the image red,
+    ' the point off it keeps its colour.
+    <Fact>
+    Public Sub SurLidCol_ColorsPointsFromImage()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Png As String = TempName(".png")
+        Using Bmp As New Drawing.Bitmap(4, 4)
+            Using G As Drawing.Graphics = Drawing.Graphics.FromImage(Bmp)
+                G.Clear(Drawing.Color.Red)
+            End Using
+            Bmp.Save(Png, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim ImgId As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Def As RasterImageDef = SupExtDatabase.ImageLoad(Doc.Database, Png)
+            Dim Img As New RasterImage
+            Img.ImageDefId = Def.ObjectId
+            Img.Orientation = New CoordinateSystem3d(Point3d.Origin, New Vector3d(10, 0, 0), New Vector3d(0, 10, 0))
+            ImgId = SupExtDatabase.ModelSpace(Doc.Database, OpenMode.ForWrite).AppendEntity(Img)
+            Tr.AddNewlyCreatedDBObject(Img, True)
+            Img.AssociateRasterDef(Def)
+            Tr.Commit()
+        End Using
+        Dim Fil1 As String = WriteLas(TempName(".las"), 5, 5, 1, 2, 50, 50, 2, 2)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({Hex(ImgId)})
+        SurLidarUtils.ColorByImage()
+        Using LidRdr As New LidarReader
+            Assert.True(LidRdr.Open(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Colored)", ".laz")))
+            LidRdr.GetPoint()
+            Assert.Equal(Drawing.Color.Red.ToArgb, LidRdr.Color.ToArgb)
+            LidRdr.GetPoint()
+            Assert.NotEqual(Drawing.Color.Red.ToArgb, LidRdr.Color.ToArgb)
+        End Using
+    End Sub
+
+    ' SurLidExt: Spots / Nearest at 101,201 then Enter, then eXit: a geo marker at the nearest class-2 point labelled
+    ' with its elevation, and the index cached beside the file.
+    <Fact>
+    Public Sub SurLidExt_MarksNearestSpot()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 100, 200, 5, 2, 110, 210, 6, 2, 101, 201, 9, 6)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"Spots", "Nearest", "101,201", "", "eXit"})
+        SurLidarUtils.ExtractOpts()
+        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(Fil1, ".tmp")))
+        Dim Mrk As GeoPositionMarker = Assert.Single(ModelEntities(Of GeoPositionMarker)(Doc.Database))
+        AssertNear(New Point3d(100, 200, 5), Mrk.Position)
+        Assert.Equal("5.000", Mrk.MText.Contents)
+    End Sub
+
+    ' SurLidPad: ground points on a 5-unit grid over 0–20 and a lone far triple, minimum length 10 and area 100: one
+    ' closed outline of the 20 × 20 block.
+    <Fact>
+    Public Sub SurLidPad_DrawsPadOutline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim XyzC As New List(Of Double)
+        For X As Double = 0 To 20 Step 5
+            For Y As Double = 0 To 20 Step 5
+                XyzC.AddRange({X, Y, 10, 2})
+            Next
+        Next
+        XyzC.AddRange({100, 100, 10, 2, 103, 100, 10, 2, 100, 103, 10, 2})
+        Dim Fil1 As String = WriteLas(TempName(".las"), XyzC.ToArray)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"10", "100"})
+        SurLidarUtils.BuildingPads()
+        Dim Pl As Polyline = Assert.Single(ModelEntities(Of Polyline)(Doc.Database))
+        Assert.True(Pl.Closed)
+        Assert.Equal(400.0, Pl.Area, 3)
+    End Sub
+
+    ' SurLidPlt: warning answered Yes, class 2 and a window round 0–10: one DBPoint per class-2 point inside.
+    <Fact>
+    Public Sub SurLidPlt_PlotsClassPointsInWindow()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 1, 2, 3, 2, 4, 5, 6, 6, 7, 8, 9, 2, 50, 50, 1, 2)
+        FormDriver.AnswerNextMessageBox(DialogResult.Yes)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"2", "0,0", "10,10"})
+        SurLidarUtils.PlotPoints()
+        Dim Pts As List(Of DBPoint) = ModelEntities(Of DBPoint)(Doc.Database)
+        Assert.Equal(2, Pts.Count)
+        AssertNear(New Point3d(1, 2, 3), Pts(0).Position)
+        AssertNear(New Point3d(7, 8, 9), Pts(1).Position)
+    End Sub
+
+    ' SurLidPrj: a point at 117 W 34 N picked in LL84 and sent to UTM84-11N: the copy holds easting 500000 and
+    ' northing 3762155.978.
+    <Fact>
+    Public Sub SurLidPrj_ReprojectsFile()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), -117, 34, 10, 2)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"LL84", "UTM84-11N"})
+        SurLidarUtils.ProjectTo()
+        Dim Target As String = IO.Path.GetDirectoryName(Fil1) & "\" & IO.Path.GetFileNameWithoutExtension(Fil1) & " (UTM84-11N).laz"
+        Dim Pts As List(Of Point3d) = ReadLas(Target)
+        AssertNear(New Point3d(500000, 3762155.978, 10), Assert.Single(Pts), 0.01)
+    End Sub
+
+#End Region
+
 End Class
