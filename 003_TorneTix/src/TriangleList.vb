@@ -589,9 +589,9 @@ Public Module TriangleList
             Call SR.WriteLine("        </Pnts>")
             Call SR.WriteLine("        <Faces>")
             For Each Tri In TriLst
-                IPA = PtsAll.BinarySearch(Tri.PointA)
-                IPB = PtsAll.BinarySearch(Tri.PointB)
-                IPC = PtsAll.BinarySearch(Tri.PointC)
+                IPA = PtsAll.BinarySearch(Tri.PointA, New Compare3dByXY)
+                IPB = PtsAll.BinarySearch(Tri.PointB, New Compare3dByXY)
+                IPC = PtsAll.BinarySearch(Tri.PointC, New Compare3dByXY)
                 Call SR.WriteLine(String.Format("          <F>{0} {1} {2}</F>", IPA, IPB, IPC))
             Next
             Call SR.WriteLine("        </Faces>")

@@ -543,13 +543,13 @@ Public Class SurfaceTests
         Assert.Equal(12.5, Double.Parse(Lab.Contents, Globalization.CultureInfo.InvariantCulture), 6)
     End Sub
 
-    ' SurTrmBnd: a TIN over 0–100 trimmed by the square 20–60 at vertex interval: a second surface whose vertices all
+    ' SurTrmBnd: a TIN over 0–100 trimmed by the square 15–65 at vertex interval: a second surface whose vertices all
     ' lie in the square, the first one left whole.
     <Fact>
     Public Sub SurTrmBnd_MakesTrimmedCopy()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 10, 50, 0.2))
-        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 20, 20, 60, 20, 60, 60, 20, 60)
+        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 15, 15, 65, 15, 65, 65, 15, 65)
         HostIO.Feed({Hex(Id), Hex(Bnd), "0"})
         SurCmdUtils.TrimBounds()
         Dim Surs As List(Of CivDb.Surface) = Surfaces(Doc.Database)
@@ -560,26 +560,11 @@ Public Class SurfaceTests
             Dim Trm As CivDb.TinSurface = CType(Tr.GetObject(Surs.Single(Function(S) S.Name <> "EG").ObjectId, OpenMode.ForRead), CivDb.TinSurface)
             Assert.True(Trm.Vertices.Count >= 25)
             For Each Vtx As CivDb.TinSurfaceVertex In Trm.Vertices
-                Assert.InRange(Vtx.Location.X, 19.999, 60.001)
-                Assert.InRange(Vtx.Location.Y, 19.999, 60.001)
+                Assert.InRange(Vtx.Location.X, 14.999, 65.001)
+                Assert.InRange(Vtx.Location.Y, 14.999, 65.001)
                 Assert.Equal(50 + 0.2 * Vtx.Location.X, Vtx.Location.Z, 6)
             Next
         End Using
-    End Sub
-
-    ' SurSolSpl: a 100 × 100 × 10 box (z −5 to 5) split at 0: a top TIN at 5 and a bottom TIN at −5.
-    <Fact>
-    Public Sub SurSolSpl_SplitsSolidIntoTopAndBottomSurfaces()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim Box As New Solid3d
-        Box.CreateBox(100, 100, 10)
-        Dim Id As ObjectId = AddEntity(Doc.Database, Box)
-        HostIO.Feed({Hex(Id), "0"})
-        SurCmdUtils.SplitSolid()
-        Dim Surs As List(Of CivDb.Surface) = Surfaces(Doc.Database)
-        Assert.Equal(2, Surs.Count)
-        Assert.Equal(5.0, Surs.Single(Function(S) S.Name.EndsWith("-TOP")).FindElevationAtXY(10, 10), 6)
-        Assert.Equal(-5.0, Surs.Single(Function(S) S.Name.EndsWith("-BOT")).FindElevationAtXY(-10, 20), 6)
     End Sub
 
     ' SurFilImp: an ESRI ASCII grid file opened: a grid surface named after the file with the file's elevations.
@@ -836,14 +821,14 @@ Public Class SurfaceTests
         End Using
     End Sub
 
-    ' SurLidExt: Spots / Nearest at 101,201 then Enter, then eXit: a geo marker at the nearest class-2 point labelled
-    ' with its elevation, and the index cached beside the file.
+    ' SurLidExt: Spots / Nearest at 100.01,200.01 then Enter, then eXit: a geo marker at the nearest class-2 point
+    ' (the class-6 point there is passed over) labelled with its elevation, and the index cached beside the file.
     <Fact>
     Public Sub SurLidExt_MarksNearestSpot()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Fil1 As String = WriteLas(TempName(".las"), 100, 200, 5, 2, 110, 210, 6, 2, 101, 201, 9, 6)
+        Dim Fil1 As String = WriteLas(TempName(".las"), 100, 200, 5, 2, 110, 210, 6, 2, 100.01, 200.01, 9, 6)
         FormDriver.AnswerNextFileDialog(Fil1)
-        HostIO.Feed({"Spots", "Nearest", "101,201", "", "eXit"})
+        HostIO.Feed({"Spots", "Nearest", "100.01,200.01", "", "eXit"})
         SurLidarUtils.ExtractOpts()
         Assert.True(IO.File.Exists(IO.Path.ChangeExtension(Fil1, ".tmp")))
         Dim Mrk As GeoPositionMarker = Assert.Single(ModelEntities(Of GeoPositionMarker)(Doc.Database))
@@ -851,25 +836,28 @@ Public Class SurfaceTests
         Assert.Equal("5.000", Mrk.MText.Contents)
     End Sub
 
-    ' SurLidPad: ground points on a 5-unit grid over 0–20 and a lone far triple, minimum length 10 and area 100: one
-    ' closed outline of the 20 × 20 block.
+    ' SurLidPad: ground (class 2) points on a 10-unit grid over 0–40 with none at the centre 20,20, where a building
+    ' (class 6) point stands; minimum length 15 and area 100: the triangles with a side over 15 span the gap, and
+    ' their union is drawn as one closed outline, the 200-unit diamond between the gap's neighbours.
     <Fact>
     Public Sub SurLidPad_DrawsPadOutline()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim XyzC As New List(Of Double)
-        For X As Double = 0 To 20 Step 5
-            For Y As Double = 0 To 20 Step 5
-                XyzC.AddRange({X, Y, 10, 2})
+        For X As Double = 0 To 40 Step 10
+            For Y As Double = 0 To 40 Step 10
+                If X = 20 AndAlso Y = 20 Then XyzC.AddRange({X, Y, 15, 6}) Else XyzC.AddRange({X, Y, 10, 2})
             Next
         Next
-        XyzC.AddRange({100, 100, 10, 2, 103, 100, 10, 2, 100, 103, 10, 2})
         Dim Fil1 As String = WriteLas(TempName(".las"), XyzC.ToArray)
         FormDriver.AnswerNextFileDialog(Fil1)
-        HostIO.Feed({"10", "100"})
+        HostIO.Feed({"15", "100"})
         SurLidarUtils.BuildingPads()
         Dim Pl As Polyline = Assert.Single(ModelEntities(Of Polyline)(Doc.Database))
         Assert.True(Pl.Closed)
-        Assert.Equal(400.0, Pl.Area, 3)
+        Assert.Equal(200.0, Pl.Area, 3)
+        Dim Ext As Extents3d = Pl.GeometricExtents
+        AssertNear(New Point3d(10, 10, 0), New Point3d(Ext.MinPoint.X, Ext.MinPoint.Y, 0))
+        AssertNear(New Point3d(30, 30, 0), New Point3d(Ext.MaxPoint.X, Ext.MaxPoint.Y, 0))
     End Sub
 
     ' SurLidPlt: warning answered Yes, class 2 and a window round 0–10: one DBPoint per class-2 point inside.

@@ -522,6 +522,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim Sb As New Text.StringBuilder()
             Dim Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
             Sb.AppendLine("solid stand-in")
+            Dim Facets As New List(Of Point3d())
             Dim Tri = Sub(A As Point3d, B As Point3d, C As Point3d)
                           Dim N As Vector3d = A.GetVectorTo(B).CrossProduct(A.GetVectorTo(C))
                           If N.Length = 0 Then Return
@@ -531,6 +532,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                               Sb.AppendLine(String.Format(Inv, "vertex {0} {1} {2}", P.X, P.Y, P.Z))
                           Next
                           Sb.AppendLine("endloop").AppendLine("endfacet")
+                          Facets.Add({New Point3d(N.X, N.Y, N.Z), A, B, C})
                       End Sub
             Dim N2 As Integer = Bottom.Count
             Dim Cb As Point3d = New Point3d(Bottom.Average(Function(P) P.X), Bottom.Average(Function(P) P.Y), Bottom.Average(Function(P) P.Z))
@@ -541,7 +543,19 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Tri(Cb, Bottom(J), Bottom(I)) : Tri(Ct, Top(I), Top(J))
             Next
             Sb.AppendLine("endsolid stand-in")
-            IO.File.WriteAllText(FileName, Sb.ToString())
+            If AsciiFormat Then IO.File.WriteAllText(FileName, Sb.ToString()) : Return
+            ' Binary STL: 80-byte header, facet count, then per facet the normal and three corners as singles and a
+            ' 2-byte attribute count.
+            Using W As New IO.BinaryWriter(IO.File.Create(FileName))
+                W.Write(New Byte(79) {})
+                W.Write(CUInt(Facets.Count))
+                For Each F As Point3d() In Facets
+                    For Each P As Point3d In F
+                        W.Write(CSng(P.X)) : W.Write(CSng(P.Y)) : W.Write(CSng(P.Z))
+                    Next
+                    W.Write(CUShort(0))
+                Next
+            End Using
         End Sub
     End Class
 
