@@ -891,4 +891,96 @@ Public Class SurfaceTests
 
 #End Region
 
+#Region "EPA SWMM dialogs"
+
+    ''' <summary>A table section of a SWMM input file: header, dashes by the column widths, rows, blank line.</summary>
+    Private Shared Function SwmmTable(ByVal Section As String, ByVal Widths As Integer(), ByVal Header As String(), ParamArray Rows As String()()) As String
+        Dim Sb As New Text.StringBuilder
+        Sb.AppendLine(Section)
+        Sb.AppendLine(";;" & String.Join(" ", Header.Select(Function(H, I) H.PadRight(Widths(I)))))
+        Sb.AppendLine(";;" & String.Join(" ", Widths.Select(Function(W) New String("-"c, W))))
+        For Each Row As String() In Rows
+            Sb.AppendLine(String.Join(" ", Row.Select(Function(V, I) V.PadRight(Widths(I) + 2))))
+        Next
+        Sb.AppendLine()
+        Return Sb.ToString
+    End Function
+
+    ''' <summary>A SWMM input file: subcatchment S1 (outlet J1, area 5) with its polygon 0–100, junctions J1 at 100,200
+    ''' and J2 at 500,200, J3 at 300,400, conduit C1 from J1 to J2.</summary>
+    Private Shared Function WriteSwmm(ByVal FilNam As String) As String
+        Dim W4 As Integer() = {14, 16, 16, 8}
+        Dim Inp As String = "[TITLE]" & vbLf & vbLf &
+            SwmmTable("[SUBCATCHMENTS]", W4, {"Name", "Rain Gage", "Outlet", "Area"}, {"S1", "RG1", "J1", "5"}) &
+            SwmmTable("[JUNCTIONS]", {14, 10}, {"Name", "Elevation"}, {"J1", "100"}, {"J2", "95"}, {"J3", "97"}) &
+            SwmmTable("[CONDUITS]", {14, 16, 16, 10}, {"Name", "From Node", "To Node", "Length"}, {"C1", "J1", "J2", "400"}) &
+            SwmmTable("[COORDINATES]", {14, 18, 18}, {"Node", "X-Coord", "Y-Coord"}, {"J1", "100.000", "200.000"}, {"J2", "500.000", "200.000"}, {"J3", "300.000", "400.000"}) &
+            SwmmTable("[POLYGONS]", {14, 18, 18}, {"Subcatchment", "X-Coord", "Y-Coord"}, {"S1", "0", "0"}, {"S1", "100", "0"}, {"S1", "100", "100"}, {"S1", "0", "100"})
+        IO.File.WriteAllText(FilNam, Inp.Replace(vbCrLf, vbLf))
+        Return FilNam
+    End Function
+
+    ' EpaSwmImp: an input file opened in the dialog and Accept: the subcatchment's outline on layer Polygons with its
+    ' name/area label, the three nodes as geo markers on EPA-SWMM-COORDINATES, and conduit C1 drawn from J1 to J2.
+    <Fact>
+    Public Sub EpaSwmImp_DrawsCatchmentsNodesAndConduits()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Inp As String = WriteSwmm(TempName(".inp"))
+        FormDriver.OnNextDialog(Sub(F)
+                                    FormDriver.AnswerNextFileDialog(Inp)
+                                    Ctl(Of Button)(F, "FilSel").PerformClick()
+                                    Ctl(Of Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New EpaSwmmImport())
+        Dim Pls As List(Of Polyline) = ModelEntities(Of Polyline)(Doc.Database)
+        Dim Gon As Polyline = Pls.Single(Function(P) P.Closed AndAlso P.Layer = "Polygons" AndAlso P.NumberOfVertices = 4)
+        Assert.Equal(10000.0, Gon.Area, 6)
+        Dim Con As Polyline = Pls.Single(Function(P) P.Layer = "EPA-SWMM-CONDUITS")
+        AssertNear(New Point3d(100, 200, 0), Con.StartPoint)
+        AssertNear(New Point3d(500, 200, 0), Con.EndPoint)
+        Dim Mrks As List(Of GeoPositionMarker) = ModelEntities(Of GeoPositionMarker)(Doc.Database)
+        Assert.Equal(3, Mrks.Count)
+        Assert.All(Mrks, Sub(M) Assert.Equal("EPA-SWMM-COORDINATES", M.Layer))
+        Dim Txts As List(Of String) = ModelEntities(Of MText)(Doc.Database).Select(Function(M) M.Contents).ToList
+        Assert.Contains("C1", Txts)
+        Assert.Contains(Txts, Function(T) T.StartsWith("S1") AndAlso T.Contains("5"))
+    End Sub
+
+    ' EpaSwmSur: the input file's coordinates fill the grid (name, northing, easting); the report's Node Depth Summary
+    ' gives each node its elevation (columns 52–58); Accept with surface only: a TIN through the three nodes.
+    <Fact>
+    Public Sub EpaSwmSur_MakesSurfaceFromNodeElevations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Inp As String = WriteSwmm(TempName(".inp"))
+        Dim Rpt As String = IO.Path.ChangeExtension(Inp, ".rpt")
+        Dim Row = Function(Nam As String, Elv As String) ("  " & Nam).PadRight(52) & Elv.PadLeft(7) & "     0  01:00"
+        IO.File.WriteAllText(Rpt, String.Join(vbLf, {"", "  EPA STORM WATER MANAGEMENT MODEL", "", "  ******************", "  Node Depth Summary", "  ******************", "",
+            "  ---------------------------------------------------------------------", "  Node                 Type       Depth    Depth      HGL   Occurrence",
+            "  ---------------------------------------------------------------------", Row("J1", "101.500"), Row("J2", "96.000"), Row("J3", "98.250"), "", ""}))
+        FormDriver.OnNextDialog(Sub(F)
+                                    FormDriver.AnswerNextFileDialog(Inp)
+                                    Ctl(Of Button)(F, "InpSel").PerformClick()
+                                    FormDriver.AnswerNextFileDialog(Rpt)
+                                    Ctl(Of Button)(F, "RepSel").PerformClick()
+                                    Dim Sec As ComboBox = Ctl(Of ComboBox)(F, "SecLst")
+                                    Sec.SelectedIndex = Sec.Items.IndexOf("Node Depth Summary")
+                                    Ctl(Of Button)(F, "CalElv").PerformClick()
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "PntGrd")
+                                    Assert.Equal(3, Grd.RowCount)
+                                    Assert.Equal("101.500", CStr(Grd.Item(3, 0).Value))
+                                    Ctl(Of CheckBox)(F, "GenPts").Checked = False
+                                    Ctl(Of CheckBox)(F, "GenSur").Checked = True
+                                    Ctl(Of TextBox)(F, "SurNam").Text = "SWMM"
+                                    Ctl(Of Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New EpaSwmmSurface())
+        Dim Sur As CivDb.TinSurface = CType(Assert.Single(Surfaces(Doc.Database)), CivDb.TinSurface)
+        Assert.Equal("SWMM", Sur.Name)
+        Assert.Equal(3, Sur.Vertices.Count)
+        Assert.Equal(101.5, Sur.FindElevationAtXY(100, 200), 6)
+        Assert.Equal(98.25, Sur.FindElevationAtXY(300, 400), 6)
+    End Sub
+
+#End Region
+
 End Class
