@@ -983,4 +983,90 @@ Public Class SurfaceTests
 
 #End Region
 
+#Region "Rules and error paths (2)"
+
+    ' SurTrmBnd: a boundary of fewer than three points (a line) is refused with a message and no surface is made.
+    <Fact>
+    Public Sub SurTrmBnd_NeedsThreePointBoundary()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 50, 10, 0))
+        Dim Lin As ObjectId = AddEntity(Doc.Database, New Line(New Point3d(10, 10, 0), New Point3d(60, 60, 0)))
+        HostIO.Feed({Hex(Id), Hex(Lin), "0"})
+        SurCmdUtils.TrimBounds()
+        Assert.Contains("DS> Requires 3 or more points!", TestHost.Output.ToString())
+        Assert.Single(Surfaces(Doc.Database))
+    End Sub
+
+    ' SurDrwMes: Enter at the label option draws the mesh without labels.
+    <Fact>
+    Public Sub SurDrwMes_EnterDrawsNoLabels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 25, 10, 0.1))
+        HostIO.Feed({Hex(Id), "50", "0,0", "100,100", ""})
+        SurCmdUtils.DrawMesh()
+        Assert.Single(ModelEntities(Of SubDMesh)(Doc.Database))
+        Assert.Empty(ModelEntities(Of MText)(Doc.Database))
+    End Sub
+
+    ' SurConLab: an import file without the definition header creates nothing.
+    <Fact>
+    Public Sub SurConLab_ImportNeedsDefinitionHeader()
+        Dim Doc As Document = TestHost.NewDrawing()
+        MakeTin(Doc.Database, "EG", PlaneXyz(100, 50, 10, 0.1))
+        Dim Clc As String = TempName(".clc")
+        IO.File.WriteAllLines(Clc, {"Something Else", "1.0", "1", "2", "10,10", "90,10"})
+        FormDriver.AnswerNextFileDialog(Clc)
+        HostIO.Feed({"Import"})
+        SurCmdUtils.ContourLabels()
+        Assert.Contains("(0) of (0) Records Created.", TestHost.Output.ToString())
+        Assert.Empty(ModelEntities(Of CivDb.SurfaceContourLabelGroup)(Doc.Database))
+    End Sub
+
+    ' dsmw_maketin: a path that does not exist is dropped; with no file left the function returns nil and makes nothing.
+    <Fact>
+    Public Sub DsmwMakeTin_MissingFileGivesNil()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Res As ResultBuffer = AppCommand.dsmw_makesurface(New ResultBuffer(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin), New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, "no-such-file.asc"),
+            New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd), New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, "LISPTIN"),
+            New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Point3d, New Point3d(0, 0, 0)), New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Point3d, New Point3d(10, 10, 0))))
+        Assert.Equal(CInt(Autodesk.AutoCAD.Runtime.LispDataType.Nil), CInt(Res.AsArray(0).TypeCode))
+        Assert.Empty(Surfaces(Doc.Database))
+    End Sub
+
+    ' SurLidExt: the index built on the first run is cached beside the file and loaded on the next.
+    <Fact>
+    Public Sub SurLidExt_ReusesCachedIndex()
+        TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 100, 200, 5, 2, 110, 210, 6, 2)
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"eXit"})
+        SurLidarUtils.ExtractOpts()
+        Assert.Contains("Building Data Index", TestHost.Output.ToString())
+        TestHost.NewDrawing()
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"eXit"})
+        SurLidarUtils.ExtractOpts()
+        Assert.Contains("Loading Cached Data", TestHost.Output.ToString())
+        Assert.DoesNotContain("Building Data Index", TestHost.Output.ToString())
+    End Sub
+
+    ' EpaSwmSur: Accept with fewer than three points refuses with a message and makes no surface.
+    <Fact>
+    Public Sub EpaSwmSur_NeedsThreePoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Msg As String = Nothing
+        FormDriver.OnNextDialog(Sub(F)
+                                    FormDriver.AnswerNextMessageBox(DialogResult.OK)
+                                    Ctl(Of Button)(F, "Accept").Enabled = True
+                                    Ctl(Of Button)(F, "Accept").PerformClick()
+                                    Msg = TestHost.Output.ToString()
+                                    F.Close()
+                                End Sub)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New EpaSwmmSurface())
+        Assert.Contains("Insuffient Number of Points", Msg)
+        Assert.Empty(Surfaces(Doc.Database))
+    End Sub
+
+#End Region
+
 End Class
