@@ -191,7 +191,7 @@ Partial Public Module PntCmdUtils
                                 ' the angle between them sets the direction.
                                 Dim nPnt As Point3d = ActEdt.Snap("_NEA", surPnt.Location)
                                 Dim ePnt As Point3d = ActEdt.Snap("_END", nPnt)
-                                Dim ang As Double = SupExtMath.AngleMath(nPnt, ePnt)
+                                Dim ang As Double = DotNetSupp.GenConvert.Rad2Deg(SupExtMath.AngleMath(nPnt, ePnt))
                                 ' The relative angle is read in degrees and added before the
                                 ' conversion to radians.
                                 ang += pdr.Value

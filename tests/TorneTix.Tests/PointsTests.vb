@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.Civil.ApplicationServices
 Imports Autodesk.Civil.DatabaseServices
 Imports Autodesk.StandIn
+Imports DotNetSupp
 Imports TorneTix
 
 ''' <summary>The Points area: one test a job (commands called behind the licence check), then the rules they rest on.</summary>
@@ -267,6 +268,287 @@ Public Class PointsTests
         Dim Pts As List(Of CogoPoint) = Cogos(Doc)
         Assert.Equal({"200,100,10", "210,110,11"}, XY(Pts))
         Assert.Equal({"MH", "CB"}, Pts.Select(Function(P) P.RawDescription).ToArray())
+    End Sub
+
+    ''' <summary>Appends entities to model space.</summary>
+    Private Shared Function AddEnts(ByVal Doc As Document, ParamArray Ents As Entity()) As List(Of ObjectId)
+        Dim Ids As New List(Of ObjectId)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            For Each E As Entity In Ents
+                Ids.Add(Ms.AppendEntity(E)) : T.AddNewlyCreatedDBObject(E, True)
+            Next
+            T.Commit()
+        End Using
+        Return Ids
+    End Function
+
+    ''' <summary>The model-space entities of one type.</summary>
+    Private Shared Function Ents(Of E As Entity)(ByVal Doc As Document) As List(Of E)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            Return Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of E).ToList()
+        End Using
+    End Function
+
+    ' PntIntBrg: from 0,0 at 45 degrees and from 10,0 at 135 degrees the bearings meet at 5,5; elevation 7 and description BB.
+    <Fact>
+    Public Sub IntersectBearingBearing()
+        MapDefault.PntPmtElv = True : MapDefault.PntPmtDes = True
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "45", "10,0", "135", "7", "BB")
+        PntCmdUtils.IsectBrgBrg()
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"5,5,7"}, XY(Pts))
+        Assert.Equal("BB", Pts(0).RawDescription)
+    End Sub
+
+    ' PntIntBrd: the ray east from 0,0 cuts the circle of radius 5 about 10,3 at 6,0 and 14,0; the pick near 14,1 takes 14,0.
+    <Fact>
+    Public Sub IntersectBearingDistance()
+        MapDefault.PntPmtElv = True : MapDefault.PntPmtDes = True
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "0", "10,3", "5", "14,1", "8", "BD")
+        PntCmdUtils.IsectBrgDis()
+        Assert.Equal({"14,0,8"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntLeaCmd: Radial about 0,0 at radius 10 puts the label of the point at 3,4 at 6,8.
+    <Fact>
+    Public Sub LeadersRadial()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Radial", "0,0", "10")
+        AddCogos(Doc, {3, 4, 0, "A"})
+        Try
+            PntCmdUtils.Leaders()
+            Dim Lab As Point3d = Cogos(Doc)(0).LabelLocation
+            Assert.Equal("6,8", String.Format("{0:0.###},{1:0.###}", Lab.X, Lab.Y))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntLeaCmd", "UseMth", "Radial")
+        End Try
+    End Sub
+
+    ' PntLeaCmd: Displacement from 0,0 to 5,0 moves the label of the point at 100,200 to 105,200.
+    <Fact>
+    Public Sub LeadersDisplacement()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Displacement", "0,0", "5,0")
+        AddCogos(Doc, {100, 200, 0, "A"})
+        Try
+            PntCmdUtils.Leaders()
+            Dim Lab As Point3d = Cogos(Doc)(0).LabelLocation
+            Assert.Equal("105,200", String.Format("{0:0.###},{1:0.###}", Lab.X, Lab.Y))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntLeaCmd", "UseMth", "Radial")
+        End Try
+    End Sub
+
+    ' PntLabNea: from a pick at 0,0 the chain runs 0,0 -> 3,0 -> 10,0, one aligned dimension per pair.
+    <Fact>
+    Public Sub LabelNearestChain()
+        Dim Doc As Document = TestHost.NewDrawing("All", "0,0")
+        AddCogos(Doc, {0, 0, 0, "A"}, {10, 0, 0, "B"}, {3, 0, 0, "C"})
+        PntCmdUtils.LabelNear()
+        Dim Dims As List(Of String) = Ents(Of AlignedDimension)(Doc).Select(Function(D) String.Format("{0:0}-{1:0}", D.XLine1Point.X, D.XLine2Point.X)).ToList()
+        Assert.Equal({"0-3", "3-10"}, Dims.OrderBy(Function(D) D).ToArray())
+    End Sub
+
+    ' PntEdtRot: snapped to the line 0,0-10,10 the point at 3,3 takes the direction towards the line's near end (225 degrees) plus the relative 10.
+    <Fact>
+    Public Sub RotateToGeometry()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Yes", "10")
+        AddEnts(Doc, New Line(New Point3d(0, 0, 0), New Point3d(10, 10, 0)))
+        AddCogos(Doc, {3, 3, 0, "A"})
+        Try
+            PntCmdUtils.Rotate()
+            Assert.Equal(235.0, Math.Round(Cogos(Doc)(0).MarkerRotation * 180 / Math.PI, 6))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntEdtRot", "SnpGeo", "No")
+        End Try
+    End Sub
+
+    ' PntEdtSnp: Line moves the point at 2,3,7 onto the line along the x axis, keeping its elevation.
+    <Fact>
+    Public Sub SnapToLine()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Lid As ObjectId = AddEnts(Doc, New Line(New Point3d(0, 0, 0), New Point3d(10, 0, 0)))(0)
+        AddCogos(Doc, {2, 3, 7, "A"})
+        HostIO.Feed({"All", "Line", Lid.Handle.ToString()})
+        Try
+            PntCmdUtils.Snap()
+            Assert.Equal({"2,0,7"}, XY(Cogos(Doc)))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntEdtSnp", "SnpMth", "Line")
+        End Try
+    End Sub
+
+    ' PntInqSel: Number 2 to 3 selects points 2 and 3 (the pick-first set).
+    <Fact>
+    Public Sub SelectByNumberRange()
+        Dim Doc As Document = TestHost.NewDrawing("Number", "2", "3")
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {0, 0, 0, "A"}, {1, 0, 0, "B"}, {2, 0, 0, "C"}, {3, 0, 0, "D"})
+        PntCmdUtils.Selects()
+        Assert.Contains("DS> Total of [2] Points Found/Selected.", TestHost.Output.ToString())
+        Assert.Equal({Ids(1), Ids(2)}, Doc.Editor.SelectImplied().Value.GetObjectIds())
+    End Sub
+
+    ' PntInqSel: Rawdesc TREE* picks the two trees; Elevation 5 to 10 picks the points within (limits inclusive).
+    <Fact>
+    Public Sub SelectByDescriptionAndElevation()
+        Dim Doc As Document = TestHost.NewDrawing("Rawdesc", "TREE*")
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {0, 0, 5, "TREE 1"}, {1, 0, 11, "POLE"}, {2, 0, 10, "TREE 2"})
+        Try
+            PntCmdUtils.Selects()
+            Assert.Equal({Ids(0), Ids(2)}, Doc.Editor.SelectImplied().Value.GetObjectIds())
+            HostIO.Feed({"Elevation", "5", "10"})
+            PntCmdUtils.Selects()
+            Assert.Equal({Ids(0), Ids(2)}, Doc.Editor.SelectImplied().Value.GetObjectIds())
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntInqSel", "DefMth", "Number")
+        End Try
+    End Sub
+
+    ' PntInqInv: Normal between 0,0,0 and 3,4,2 reports horizontal distance 5, rise 2 and a 40 percent grade.
+    <Fact>
+    Public Sub InverseNormal()
+        TestHost.NewDrawing("Normal", "0,0,0", "3,4,2", "*Cancel*")
+        PntCmdUtils.Inverse()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("HD:5.0000", Out)
+        Assert.Contains("DZ:2.0000", Out)
+        Assert.Contains("SL:40.0000%", Out)
+    End Sub
+
+    ' PntInqHyp: the description PHOTO-123 with the mask [^-]+$ links the point to 123.jpg of the image folder.
+    <Fact>
+    Public Sub HyperLinkImages()
+        Dim Doc As Document = TestHost.NewDrawing("Relative", "No", "", "All")
+        Dim Fol As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-images")
+        IO.Directory.CreateDirectory(Fol)
+        IO.File.WriteAllBytes(IO.Path.Combine(Fol, "123.jpg"), {0})
+        GenRegistry.RegPutValue("C3DTools", "PntHypDes", "ImgFol", Fol)
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {1, 1, 0, "PHOTO-123"})
+        Try
+            PntCmdUtils.HyperLink()
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Dim Ent As Entity = CType(T.GetObject(Ids(0), OpenMode.ForRead), Entity)
+                Assert.Equal(1, Ent.Hyperlinks.Count)
+                Assert.Equal("123", Ent.Hyperlinks(0).Description)
+                Assert.EndsWith("123.jpg", Ent.Hyperlinks(0).Name)
+            End Using
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntHypDes", "RelPth", "Yes")
+        End Try
+    End Sub
+
+    ' PntDrwLin: Polyline through three flat picks makes a lightweight polyline with those vertices.
+    <Fact>
+    Public Sub DrawPolylineThroughPoints()
+        Dim Doc As Document = TestHost.NewDrawing("Polyline", "0,0,0", "10,0,0", "10,10,0", "*Cancel*")
+        Try
+            PntCmdUtils.DrawLinear()
+            Dim Pl As Polyline = Ents(Of Polyline)(Doc).Single()
+            Assert.Equal(3, Pl.NumberOfVertices)
+            Assert.Equal(New Point2d(10, 10), Pl.GetPoint2dAt(2))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntDrwLin", "ObjTyp", "Line")
+        End Try
+    End Sub
+
+    ' PntDrwLin: Line between two typed point numbers draws the line between those COGO points.
+    <Fact>
+    Public Sub DrawLineBetweenPointNumbers()
+        Dim Doc As Document = TestHost.NewDrawing("Line", "1", "2")
+        AddCogos(Doc, {1, 2, 3, "A"}, {4, 6, 3, "B"})
+        PntCmdUtils.DrawLinear()
+        Dim Ln As Line = Ents(Of Line)(Doc).Single()
+        Assert.Equal(5.0, Ln.Length, 6)
+    End Sub
+
+    ' PntCnvLea: a leader with its arrow at 10,10 and the text TREE next to its tail becomes a point at 10,10 described TREE.
+    <Fact>
+    Public Sub ConvertLeadersToPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "0.75")
+        Dim Lea As New Leader()
+        Lea.AppendVertex(New Point3d(10, 10, 0)) : Lea.AppendVertex(New Point3d(15, 15, 0))
+        Dim Txt As New MText() With {.Location = New Point3d(16, 15, 0), .Contents = "TREE", .TextHeight = 1}
+        AddEnts(Doc, Lea, Txt)
+        Try
+            PntCmdUtils.ConvertLeaders()
+            Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+            Assert.Equal({"10,10,0"}, XY(Pts))
+            Assert.Equal("TREE", Pts(0).RawDescription)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntCnvLea", "SclOpt", 0.75)
+        End Try
+    End Sub
+
+    ''' <summary>An object of an application the host does not know (a proxy): its exploded pieces are two crossing lines and three texts.</summary>
+    <Autodesk.AutoCAD.Runtime.DxfName("ACAD_PROXY_ENTITY")>
+    Public Class ProxyMarker
+        Inherits Entity
+        Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
+            EntitySet.Add(New Line(New Point3d(0, 0, 0), New Point3d(10, 10, 0)))
+            EntitySet.Add(New Line(New Point3d(0, 10, 0), New Point3d(10, 0, 0)))
+            EntitySet.Add(New MText() With {.Location = New Point3d(6, 6, 0), .Contents = "12"})
+            EntitySet.Add(New MText() With {.Location = New Point3d(6, 5, 0), .Contents = "3.5"})
+            EntitySet.Add(New MText() With {.Location = New Point3d(6, 4, 0), .Contents = "MH"})
+        End Sub
+    End Class
+
+    ' PntCnvExp: a proxy object exploding to two crossing lines and the texts 12, 3.5 and MH becomes point 12 at 5,5,3.5 described MH.
+    <Fact>
+    Public Sub ConvertExplodedProxies()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        AddEnts(Doc, New ProxyMarker())
+        PntCmdUtils.ConvertExplode()
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"5,5,3.5"}, XY(Pts))
+        Assert.Equal(12UI, Pts(0).PointNumber)
+        Assert.Equal("MH", Pts(0).RawDescription)
+    End Sub
+
+    ' PntGrpCmd: Numbers lists each group's point range; Purge deletes the groups matching the pattern.
+    <Fact>
+    Public Sub GroupNumbersAndPurge()
+        Dim Doc As Document = TestHost.NewDrawing("Numbers", "PG*")
+        AddCogos(Doc, {0, 0, 0, "A"}, {1, 0, 0, "B"}, {2, 0, 0, "C"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Points.GroupAdd("PGA") : Points.GroupPointsAdd("PGA", New List(Of String)({"1", "2"}))
+            T.Commit()
+        End Using
+        Try
+            PntCmdUtils.GroupCommands()
+            Assert.Contains("DS> PGA: 1-2", TestHost.Output.ToString())
+            HostIO.Feed({"Purge", "PG*"})
+            PntCmdUtils.GroupCommands()
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Assert.DoesNotContain("PGA", Points.GroupNames())
+            End Using
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntGrpCmd", "PriOpt", "Numbers")
+        End Try
+    End Sub
+
+    ' PntInqZom: the point ID 1 is echoed with its data; an unknown ID is reported not found; Enter ends.
+    <Fact>
+    Public Sub ZoomToPoint()
+        Dim Doc As Document = TestHost.NewDrawing("1", "99", "")
+        AddCogos(Doc, {10, 20, 30, "TREE"})
+        PntCmdUtils.ZoomTo()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("Point 1  N:20  E:10  Z:30  D:TREE", Out)
+        Assert.Contains("DS> Point (99) Not Found !!!", Out)
+    End Sub
+
+    ' PntRemSvy: a locked COGO point is unlocked.
+    <Fact>
+    Public Sub UnlockPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {1, 1, 1, "A"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CType(T.GetObject(Ids(0), OpenMode.ForWrite), CogoPoint).IsLocked = True
+            T.Commit()
+        End Using
+        PntCmdUtils.UnlockSurvey()
+        Assert.False(Cogos(Doc)(0).IsLocked)
+        Assert.Contains("DS> Converted 0, Unlocked 1 Points", TestHost.Output.ToString())
     End Sub
 
 End Class
