@@ -1,0 +1,138 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.Civil.ApplicationServices
+Imports Autodesk.Civil.DatabaseServices
+Imports Autodesk.StandIn
+Imports DotNetSupp
+Imports System.Windows.Forms
+Imports TorneTix
+
+''' <summary>The dialogs of the Points area, opened as their commands open them and driven through their controls.</summary>
+Public Class PointsDialogTests
+
+    ''' <summary>Shows the dialog the way the command does (Application.ShowModalDialog) with the handler run once it is up.</summary>
+    Private Shared Sub Drive(Of T As Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
+        FormDriver.OnNextDialog(Sub(F As Form) Handler(CType(F, T)))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg)
+    End Sub
+
+    ''' <summary>The drawing's COGO points, by number.</summary>
+    Private Shared Function Cogos(ByVal Doc As Document) As List(Of CogoPoint)
+        Dim Lst As New List(Of CogoPoint)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            For Each Oid As ObjectId In CivilApplication.ActiveDocument.CogoPoints
+                Lst.Add(CType(T.GetObject(Oid, OpenMode.ForRead), CogoPoint))
+            Next
+            T.Commit()
+        End Using
+        Return Lst.OrderBy(Function(P) P.PointNumber).ToList()
+    End Function
+
+    ''' <summary>Adds COGO points (x, y, z, description).</summary>
+    Private Shared Function AddCogos(ByVal Doc As Document, ParamArray Pts As Object()()) As List(Of ObjectId)
+        Dim Ids As New List(Of ObjectId)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            For Each P As Object() In Pts
+                Ids.Add(CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(CDbl(P(0)), CDbl(P(1)), CDbl(P(2))), CStr(P(3)), False))
+            Next
+            T.Commit()
+        End Using
+        Return Ids
+    End Function
+
+    ''' <summary>Appends entities to model space.</summary>
+    Private Shared Function AddEnts(ByVal Doc As Document, ParamArray Ents As Entity()) As List(Of ObjectId)
+        Dim Ids As New List(Of ObjectId)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            For Each E As Entity In Ents
+                Ids.Add(Ms.AppendEntity(E)) : T.AddNewlyCreatedDBObject(E, True)
+            Next
+            T.Commit()
+        End Using
+        Return Ids
+    End Function
+
+    Private Shared Function XY(ByVal Pts As List(Of CogoPoint)) As String()
+        Return Pts.Select(Function(P) String.Format("{0:0.###},{1:0.###},{2:0.###}", P.Easting, P.Northing, P.Elevation)).ToArray()
+    End Function
+
+    ' PntAddSng: number 25 at N 100 E 200 Z 10 described MH is placed; the number then moves on to 26 and the cleared fields stay empty.
+    <Fact>
+    Public Sub AddSinglePoint()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim NxtNum As String = "", NxtNor As String = "x"
+        Drive(New PntAddDialog(), Sub(F)
+                                      F.PntNum.Text = "25"
+                                      F.PntNor.Text = "100" : F.PntEas.Text = "200"
+                                      F.PntElv.Text = "10" : F.PntDes.Text = "MH"
+                                      F.Process.PerformClick()
+                                      NxtNum = F.PntNum.Text : NxtNor = F.PntNor.Text
+                                  End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"200,100,10"}, XY(Pts))
+        Assert.Equal(25UI, Pts(0).PointNumber)
+        Assert.Equal("MH", Pts(0).RawDescription)
+        Assert.Equal("26", NxtNum)
+        Assert.Equal("", NxtNor)
+    End Sub
+
+    ' PntAddGrd: northings 0 to 10 every 5 and eastings 0 to 10 every 10 at elevation 7 give six points.
+    <Fact>
+    Public Sub AddGridPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Drive(New PntAddGrid(), Sub(F)
+                                    F.LowNor.Text = "0" : F.HghNor.Text = "10" : F.IntVer.Text = "5"
+                                    F.LowEas.Text = "0" : F.HghEas.Text = "10" : F.IntHor.Text = "10"
+                                    F.PntElv.Text = "7" : F.PntDes.Text = "G"
+                                    F.Accept.PerformClick()
+                                End Sub)
+        Assert.Equal({"0,0,7", "0,10,7", "0,5,7", "10,0,7", "10,10,7", "10,5,7"}, XY(Cogos(Doc)).OrderBy(Function(S) S).ToArray())
+    End Sub
+
+    ' PntAddGrd: a blank corner is refused with a message and nothing is made.
+    <Fact>
+    Public Sub AddGridNeedsCorners()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Drive(New PntAddGrid(), Sub(F)
+                                    F.LowNor.Text = "" : F.HghNor.Text = "10"
+                                    F.Accept.PerformClick()
+                                End Sub)
+        Assert.Empty(Cogos(Doc))
+        Assert.Contains("One or more fields are blank", TestHost.Output.ToString())
+    End Sub
+
+    ' PntAddRad: about the hub 0,0 at 10, azimuths 0 to 90 every 90 give points due north and due east at elevation 5.
+    <Fact>
+    Public Sub AddRadialPoints()
+        Dim Doc As Document = TestHost.NewDrawing("0,0")
+        Try
+            Drive(New PntAddRadial(), Sub(F)
+                                          F.HubPik.PerformClick()
+                                          F.HorDis.Text = "10" : F.BegAzi.Text = "0" : F.EndAzi.Text = "90" : F.IncAng.Text = "90"
+                                          F.OptFix.Checked = True : F.PntElv.Text = "5"
+                                          F.Accept.PerformClick()
+                                      End Sub)
+            Assert.Equal({"0,10,5", "10,0,5"}, XY(Cogos(Doc)).OrderBy(Function(S) S).ToArray())
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntAddRad", "IncAng", "2.0")
+            GenRegistry.RegPutValue("C3DTools", "PntAddRad", "HorDis", "10.0")
+        End Try
+    End Sub
+
+    ' PntAddRad: without a hub point nothing is made and the user is told.
+    <Fact>
+    Public Sub AddRadialNeedsHub()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Try
+            Drive(New PntAddRadial(), Sub(F) F.Accept.PerformClick())
+            Assert.Empty(Cogos(Doc))
+            Assert.Contains("Hub Point Not Defined", TestHost.Output.ToString())
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntAddRad", "IncAng", "2.0")
+            GenRegistry.RegPutValue("C3DTools", "PntAddRad", "HorDis", "10.0")
+        End Try
+    End Sub
+
+End Class
