@@ -135,4 +135,140 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ''' <summary>A point file in the temporary folder with the given lines.</summary>
+    Private Shared Function TmpFile(ByVal Name As String, ParamArray Lines As String()) As String
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-" & Name)
+        IO.File.WriteAllLines(Fil, Lines)
+        Return Fil
+    End Function
+
+    ' PntFilCmb: two .auf files added through the file dialog combine in order; the later file's point 2 wins.
+    <Fact>
+    Public Sub CombinePointFiles()
+        TestHost.NewDrawing()
+        Dim FilA As String = TmpFile("cmb-a.auf", "1,10,20,5,A", "2,11,21,6,B")
+        Dim FilB As String = TmpFile("cmb-b.auf", "2,12,22,7,BB", "3,13,23,8,C")
+        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-cmb-out.auf")
+        If IO.File.Exists(OutFil) Then IO.File.Delete(OutFil)
+        Drive(New PntFileCombine(), Sub(F)
+                                        FormDriver.AnswerNextFileDialog(FilA, FilB)
+                                        F.PrcAdd.PerformClick()
+                                        F.OutFil.Text = OutFil
+                                        F.Accept.PerformClick()
+                                    End Sub)
+        Assert.Equal({"1,10,20,5,A", "2,12,22,7,BB", "3,13,23,8,C"}, IO.File.ReadAllLines(OutFil))
+    End Sub
+
+    ' PntFilCmp: against the primary file, point 2 has moved, point 1 is missing and point 3 was added.
+    <Fact>
+    Public Sub ComparePointFiles()
+        TestHost.NewDrawing()
+        Dim Pri As String = TmpFile("cmp-a.auf", "1,10,20,5,A", "2,11,21,6,B")
+        Dim Sec As String = TmpFile("cmp-b.auf", "2,14,25,6,B", "3,13,23,8,C")
+        Dim Sta As String = "", Rows As New List(Of String)
+        Drive(New PntFileCompare(), Sub(F)
+                                        F.PriFil.Text = Pri : F.SecFil.Text = Sec
+                                        F.GenRep.PerformClick()
+                                        Sta = F.StaLbl.Text
+                                        For Each R As DataGridViewRow In F.WrkGrd.Rows
+                                            If Not R.IsNewRow Then Rows.Add(CStr(R.Cells(0).Value) & ":" & CStr(R.Cells(1).Value) & ":" & CStr(R.Cells(5).Value))
+                                        Next
+                                    End Sub)
+        Assert.Equal("Matching: 0  Moved: 1  Missing: 1  Added: 1", Sta)
+        Assert.Equal({"1:Missing:", "2:Moved:5.000", "3:Added:"}, Rows.OrderBy(Function(R) R).ToArray())
+    End Sub
+
+    ' PntFilCmp: a primary file that gives no points stops the comparison and says so.
+    <Fact>
+    Public Sub ComparePointFilesNeedsPoints()
+        TestHost.NewDrawing()
+        Dim Pri As String = TmpFile("cmp-empty.auf")
+        Dim Sta As String = ""
+        Drive(New PntFileCompare(), Sub(F)
+                                        F.PriFil.Text = Pri : F.SecFil.Text = Pri
+                                        F.GenRep.PerformClick()
+                                        Sta = F.StaLbl.Text
+                                    End Sub)
+        Assert.Equal("No Points Read [" & Pri & "]", Sta)
+    End Sub
+
+    ' PntFilCnv: an .auf file read and written again as .csv keeps number, northing, easting, elevation and description.
+    <Fact>
+    Public Sub ConvertPointFile()
+        TestHost.NewDrawing()
+        Dim Inp As String = TmpFile("cnv-in.auf", "7,100,200,10,MH", "8,110,210,11,CB")
+        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-cnv-out.csv")
+        If IO.File.Exists(OutFil) Then IO.File.Delete(OutFil)
+        Dim Shown As Integer
+        Drive(New PntFileConvert(), Sub(F)
+                                        F.InpFil.Text = Inp
+                                        Shown = F.PntGrd.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow)
+                                        F.OutFil.Text = OutFil
+                                        F.Accept.PerformClick()
+                                    End Sub)
+        Assert.Equal(2, Shown)
+        Assert.Equal({"7,100,200,10,MH", "8,110,210,11,CB"}, IO.File.ReadAllLines(OutFil))
+        Assert.Contains("DS> Total of (2) Points Written to [" & OutFil & "]", TestHost.Output.ToString())
+    End Sub
+
+    ' PntFilTxt: the order P,E,N,Z,D read from the sample shows the sample's second column as easting, and is kept on Accept.
+    <Fact>
+    Public Sub TextFileColumnOrder()
+        TestHost.NewDrawing()
+        Dim Old As String = MapDefault.PntTxtFmt
+        Dim Sample As String = TmpFile("txt-sample.csv", "1,200,100,5,X")
+        Dim Enabled As Boolean
+        Try
+            Drive(New PntFileText(), Sub(F)
+                                         F.InpFil.Text = Sample
+                                         F.TxtFmt.Text = "P,E,N,Z,D"
+                                         Enabled = F.Accept.Enabled
+                                         F.Accept.PerformClick()
+                                     End Sub)
+            Assert.True(Enabled)
+            Assert.Equal("P,E,N,Z,D", MapDefault.PntTxtFmt)
+            Dim Pts As List(Of SurveyPoint) = PntFileRead(Sample)
+            Assert.Equal(200.0, Pts(0).Easting)
+            Assert.Equal(100.0, Pts(0).Northing)
+        Finally
+            MapDefault.PntTxtFmt = Old
+        End Try
+    End Sub
+
+    ' PntFilTxt: a column order without an easting is refused (Accept off), and closing without Accept keeps the old order.
+    <Fact>
+    Public Sub TextFileColumnOrderRules()
+        TestHost.NewDrawing()
+        Dim Old As String = MapDefault.PntTxtFmt
+        Dim Enabled As Boolean = True
+        Try
+            Assert.Equal("", PntFileText.ColumnOrder("P,N,Z,D"))
+            Assert.Equal("", PntFileText.ColumnOrder("P,N,N,E,Z"))
+            Assert.Equal("N,E,Z,P", PntFileText.ColumnOrder("n e z p"))
+            Drive(New PntFileText(), Sub(F)
+                                         F.TxtFmt.Text = "E,N,Z,D,P"
+                                         F.TxtFmt.Text = "P,N,Z,D"
+                                         Enabled = F.Accept.Enabled
+                                         F.Cancel.PerformClick()
+                                     End Sub)
+            Assert.False(Enabled)
+            Assert.Equal(Old, MapDefault.PntTxtFmt)
+        Finally
+            MapDefault.PntTxtFmt = Old
+        End Try
+    End Sub
+
+    ' PntFilVue: an .auf file is listed with its count and the ranges of northing, easting and elevation.
+    <Fact>
+    Public Sub ViewPointFile()
+        TestHost.NewDrawing()
+        Dim Inp As String = TmpFile("vue.auf", "7,100,200,10,MH", "8,110,210,11,CB")
+        Dim Sta As String = ""
+        Drive(New PntFileView(), Sub(F)
+                                     F.InpFil.Text = Inp
+                                     Sta = F.StaLbl.Text
+                                 End Sub)
+        Assert.Equal("Points: 2  Northing: 100.000 - 110.000  Easting: 200.000 - 210.000  Elevation: 10.000 - 11.000", Sta)
+    End Sub
+
 End Class
