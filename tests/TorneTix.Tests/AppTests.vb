@@ -126,7 +126,7 @@ Public Class AppTests
     End Sub
 
     ' The About box: version, MAC address, the module list; a wrong-length code is refused, a 24-character one is stored and licenses nothing.
-    <Fact(Skip:="AppAbout's designer names images of ImgLst (SetKeyName), which Mono refuses on an empty ImageList; its .resx has no ImageListStreamer yet")>
+    <Fact>
     Public Sub AboutBoxTakesTheLicenceCode()
         TestHost.NewDrawing()
         FormDriver.Clear()
@@ -135,8 +135,7 @@ Public Class AppTests
         AddHandler Answerer.Tick, Sub()
                                       For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
                                           If TypeOf F Is AppAbout OrElse F.GetType.Name.Contains("MessageBox") OrElse Not F.Visible Then Continue For
-                                          Dim Box As TextBox = F.Controls.Find("", True).OfType(Of TextBox)().FirstOrDefault()
-                                          If Box Is Nothing Then Box = AllControls(F).OfType(Of TextBox)().FirstOrDefault()
+                                          Dim Box As TextBox = AllControls(F).OfType(Of TextBox)().FirstOrDefault()
                                           If Box Is Nothing OrElse Codes.Count = 0 Then Continue For
                                           Box.Text = Codes.Dequeue()
                                           F.DialogResult = DialogResult.OK
@@ -175,6 +174,92 @@ Public Class AppTests
         Next
     End Function
 
+    ''' <summary>The TIN surfaces of the drawing by name, with their vertices.</summary>
+    Private Shared Function SurfaceVertices(ByVal Db As Database) As Dictionary(Of String, List(Of Point3d))
+        Dim Res As New Dictionary(Of String, List(Of Point3d))
+        Using T As Transaction = Db.TransactionManager.StartTransaction()
+            For Each Id As ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
+                Dim Sur As Autodesk.Civil.DatabaseServices.TinSurface = TryCast(T.GetObject(Id, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.TinSurface)
+                If Sur IsNot Nothing Then Res(Sur.Name) = Sur.Vertices.Select(Function(V) V.Location).ToList()
+            Next
+        End Using
+        Return Res
+    End Function
+
+    ' (dsmw_maketin '(file …) name min max) at the host prompt: an XYZ file of 6 points makes TIN "EG" of all six (no window,
+    ' nil corners) and "EGW" of the 3 inside the window (4,4)-(11,11); a missing file answers nil, a short call reports an error.
+    <Fact>
+    Public Sub LispMakeTinAnswersAtThePrompt()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-app2-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Fil As String = IO.Path.Combine(Dir, "pts.xyz")
+        IO.File.WriteAllLines(Fil, {"0 0 1", "10 0 2", "10 10 3", "0 10 4", "5 5 9", "6 8 7"})
+        Try
+            Assert.True(CommandRunner.Execute("(dsmw_maketin '(""" & Fil & """) ""EG"" nil nil)"))
+            Assert.True(CommandRunner.Execute("(dsmw_maketin (list """ & Fil & """ """ & Dir & "/none.xyz"") ""EGW"" '(4 4 0) '(11.0 11.0 0))"))
+            Assert.True(CommandRunner.Execute("(dsmw_maketin '(""" & Dir & "/none.xyz"") ""EGN"" '(0 0 0) '(1 1 0))"))
+            Assert.True(CommandRunner.Execute("(dsmw_maketin ""EG"")"))
+            Assert.True(CommandRunner.Execute("(dsmw_maketin '(""" & Fil & """"))
+        Finally
+            IO.Directory.Delete(Dir, True)
+        End Try
+        Dim Lines As String() = TestHost.Output.ToString().Split(ChrW(10)).Select(Function(L) L.Trim()).Where(Function(L) L <> "").ToArray()
+        Assert.Equal({"T", "T", "nil", "; error: Index was outside the bounds of the array.", "; error: malformed list on input"}, Lines)
+        Dim Surs As Dictionary(Of String, List(Of Point3d)) = SurfaceVertices(Doc.Database)
+        Assert.Equal({"EG", "EGW"}, Surs.Keys.OrderBy(Function(K) K).ToArray())
+        Assert.Equal(6, Surs("EG").Count)
+        Assert.Equal({3.0, 7.0, 9.0}, Surs("EGW").Select(Function(P) P.Z).OrderBy(Function(Z) Z).ToArray())
+    End Sub
+
+    ' A transparent command typed inside another command's prompt runs there (here UC, which the licence check refuses) and
+    ' the outer command resumes with the next answer; a command not marked transparent is refused inside a prompt.
+    <Fact>
+    Public Sub TransparentCommandRunsInsideAPrompt()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Hnd As String
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Lin As New Line(New Point3d(0, 0, 0), New Point3d(5, 5, 0))
+            Ms.AppendEntity(Lin) : T.AddNewlyCreatedDBObject(Lin, True)
+            Hnd = Lin.Handle.ToString
+            T.Commit()
+        End Using
+        HostIO.Feed({"'UC", "'AliCnvEnt", Hnd})
+        CommandRunner.Execute("PickTest")
+        Dim Out As String = TestHost.Output.ToString()
+        Dim Ran As Integer = Out.IndexOf("not licensed (module NumShot)")
+        Assert.True(Ran > 0, Out)
+        Assert.True(Out.IndexOf(">>") < Ran)
+        Assert.True(Out.IndexOf("Resuming PICKTEST command.") > Ran)
+        Assert.Contains("** That command may not be invoked transparently **", Out)
+        Assert.True(Out.IndexOf("""AcDbLine"",""LINE""") > Out.IndexOf("Resuming PICKTEST command."))
+        Assert.DoesNotContain("Error in", Out)
+    End Sub
+
+    ' SurCatRep at the host prompt in a drawing without catchments: the dialog opens, says so, writes its report (title,
+    ' drawing header, the Name column and no rows) into the browser's page and closes: the wait on the browser ends.
+    <Fact>
+    Public Sub CatchmentReportFinishes()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Dim HtmFil As String = IO.Path.GetTempPath + "tempfile.htm"
+        If IO.File.Exists(HtmFil) Then IO.File.Delete(HtmFil)
+        Dim Title As String = ""
+        FormDriver.OnNextDialog(Sub(F As Form) Title = F.Text)
+        CommandRunner.Execute("SurCatRep")
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("DS> No Catchment Objects Found !!!", Out)
+        Assert.DoesNotContain("Error in", Out)
+        Assert.Equal("C3DTools Catchment Report", Title)
+        Dim Htm As String = IO.File.ReadAllText(HtmFil)
+        Assert.Contains("<title>Catchment Detail Report</title>", Htm)
+        Assert.Contains("Drawing:", Htm)
+        Assert.Contains("&nbsp;Name&nbsp;", Htm)
+        Assert.DoesNotContain("<td>", Htm.Substring(Htm.IndexOf("&nbsp;Name&nbsp;")))
+        Assert.EndsWith("</body></html>", Htm)
+    End Sub
+
     ' The options dialog shows the C3DTools tab (CivOptions); its OK saves the settings through MapDefault.
     <Fact>
     Public Sub OptionsTabSavesThroughMapDefault()
@@ -204,7 +289,8 @@ Public Class AppTests
         TestHost.NewDrawing()
         FormDriver.Clear()
         Dim Failed As New List(Of String)
-        For Each Make As Func(Of Form) In New Func(Of Form)() {Function() New CrvCalcDia(), Function() New DisOrdByLayer(), Function() New ParObjData(), Function() New PntDwgImport()}
+        For Each Make As Func(Of Form) In New Func(Of Form)() {Function() New CrvCalcDia(), Function() New DisOrdByLayer(), Function() New ParObjData(), Function() New PntDwgImport(),
+                                                         Function() New AppAbout(), Function() New GeoBoreEditor(), Function() New PntEditTransform(), Function() New SurReview(), Function() New SurVolumeIncr()}
             Try
                 FormDriver.Drive(Make(), Sub(F As Form) F.Close())
             Catch Ex As Exception
@@ -214,10 +300,8 @@ Public Class AppTests
         Assert.Empty(Failed)
     End Sub
 
-    ''' <summary>Commands whose job waits on what the stand-in can't answer: SurCatRep's report waits for Mono's WebBrowser, which never stops being busy.</summary>
-    Private Shared ReadOnly Waits As String() = {"SurCatRep"}
-    ''' <summary>Commands whose form has an ImageList whose images are named in its designer: Mono needs the .resx's ImageListStreamer, not made yet.</summary>
-    Private Shared ReadOnly Known As String() = {"AboutTorneTix", "SurIncVol"}
+    ''' <summary>Commands whose job waits on what the stand-in can't answer: none now (the reports no longer wait on a browser that has no page engine).</summary>
+    Private Shared ReadOnly Waits As String() = {}
 
     ' Every registered command once at the host prompt with its first prompts cancelled: none throws out of the host.
     <Fact>
@@ -244,7 +328,7 @@ Public Class AppTests
             For Each F As Form In Seen.Keys.ToList() : If Not F.IsDisposed Then F.Dispose()
             Next : Seen.Clear()
             Dim Out As String = TestHost.Output.ToString()
-            If Out.Contains("Error in " & Nam) AndAlso Not Known.Contains(Nam) Then Thrown.Add(Nam & ": " & Out.Substring(Out.IndexOf("Error in ")).Split(ChrW(10))(0))
+            If Out.Contains("Error in " & Nam) Then Thrown.Add(Nam & ": " & Out.Substring(Out.IndexOf("Error in ")).Split(ChrW(10))(0))
         Next
         Closer.Stop()
         ' The forms the commands left undisposed are finalized now, while the display is up, the window thread answering their calls.

@@ -101,4 +101,90 @@ Public Class EntityDataDialogTests
         End Using
     End Sub
 
+    ' EntDatMan: the object's row in the grid editor, its Owner cell edited to Jones and OK: the object's data reads Jones.
+    <Fact>
+    Public Sub GridEditorWritesEditedCells()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        SetEntData(Doc, Oid, "Owner", "Smith")
+        Dim Seen As String = ""
+        Drive(New EntDataGrid(), Sub(F)
+                                     Dim Cel As DataGridViewCell = F.WrkGrd.Rows(0).Cells("Owner")
+                                     Seen = CStr(Cel.Value)
+                                     F.WrkGrd.CurrentCell = Cel
+                                     F.WrkGrd.BeginEdit(True)
+                                     F.WrkGrd.EditingControl.Text = "Jones"
+                                     F.WrkGrd.EndEdit()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal("Smith", Seen)
+        Assert.Equal("Jones", GetEntData(Doc, Oid)("Owner"))
+    End Sub
+
+    ' EntDatFlt: the palette as the command builds it follows the selection (the one selected object's Owner=Smith shows); edited to Jones and saved, the object's data reads Jones.
+    <Fact>
+    Public Sub FloatingEditorFollowsSelection()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        SetEntData(Doc, Oid, "Owner", "Smith")
+        Dim Pal As New Autodesk.AutoCAD.Windows.PaletteSet("EntDatFlt", "EntDatFlt", New Guid("196CBE4C-D1AE-4042-924A-693AC7542B5C"))
+        Pal.Visible = True
+        Dim Flt As New EntDataFloat()
+        Pal.Add("EntDatFlt", Flt)
+        Flt.Dock = DockStyle.Fill
+        Try
+            System.Windows.Forms.Application.DoEvents()
+            Doc.Editor.SetImpliedSelection({Oid})
+            Assert.Equal("(1) Objects Selected", Flt.StaLab.Text)
+            Dim Row As DataGridViewRow = Flt.WrkGrd.Rows.Cast(Of DataGridViewRow).Single(Function(Rw) CStr(Rw.Cells(0).Value) = "Owner")
+            Assert.Equal("Smith", CStr(Row.Cells(1).Value))
+            Row.Cells(1).Value = "Jones"
+            Flt.ObjSav.PerformClick()
+            Assert.Equal("Jones", GetEntData(Doc, Oid)("Owner"))
+        Finally
+            Pal.Visible = False
+            Flt.Dispose()
+        End Try
+    End Sub
+
+    ' EntDatDrw: the rule "CLASS = A" with MTEXT "Class [CLASS]" draws "Class A" inside the square whose CLASS is A, nothing for the one whose CLASS is B.
+    <Fact>
+    Public Sub DrawFromRules()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim A As ObjectId = AddPoly(Doc, True, 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim B As ObjectId = AddPoly(Doc, True, 20, 0, 30, 0, 30, 10, 20, 10)
+        SetEntData(Doc, A, "CLASS", "A")
+        SetEntData(Doc, B, "CLASS", "B")
+        HostIOFeed("ALL")
+        Drive(New EntDataDraw(), Sub(F)
+                                     F.DelOld.Checked = False
+                                     F.PrcGrd.Rows.Add(True, "CLASS = A", "MTEXT", "Class [CLASS]", "", "", "", "", "", "")
+                                     F.ObjSel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Dim Txt As MText = AllOf(Of MText)(Doc).Single()
+        Assert.Equal("Class A", Txt.Contents)
+        Assert.Equal(New Point3d(5, 5, 0), R(Txt.Location))
+    End Sub
+
+    ' CivCmdUtils.NoteCommands (no command calls it): a multileader "Hello" converted Forward becomes a general note label with that text, and Reverse (Template) gives a multileader "Hello" back.
+    <Fact>
+    Public Sub NoteLabelsToAndFromMultileaders()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            SupExtBlockRec.AddMleader(Spc, New Point3d(0, 0, 0), New Point3d(10, 5, 0), "Hello")
+            T.Commit()
+        End Using
+        HostIOFeed("Forward", "ALL")
+        CivCmdUtils.NoteCommands()
+        Assert.Empty(AllOf(Of MLeader)(Doc))
+        Dim Nte As Autodesk.Civil.DatabaseServices.NoteLabel = AllOf(Of Autodesk.Civil.DatabaseServices.NoteLabel)(Doc).Single()
+        Assert.Equal("Hello", Nte.GetTextComponentOverride(Nte.GetTextComponentIds()(0)))
+        HostIOFeed("Reverse", "ALL", "Template")
+        CivCmdUtils.NoteCommands()
+        Assert.Empty(AllOf(Of Autodesk.Civil.DatabaseServices.NoteLabel)(Doc))
+        Assert.Equal("Hello", AllOf(Of MLeader)(Doc).Single().MText.Text)
+    End Sub
+
 End Class

@@ -565,6 +565,89 @@ Public Class FiguresTests
         Assert.Equal(2, AllOf(Of Line)(Doc).Count)
     End Sub
 
+
+    ''' <summary>Input whose lines are worked out when asked for, as a user reads the screen before typing (e.g. picks a tag the command just drew).</summary>
+    Private Class LiveInput
+        Inherits IO.TextReader
+        Private ReadOnly Lines As Queue(Of Func(Of String))
+        Public Sub New(ParamArray Lines As Func(Of String)())
+            Me.Lines = New Queue(Of Func(Of String))(Lines)
+        End Sub
+        Public Overrides Function ReadLine() As String
+            Return If(Lines.Count > 0, Lines.Dequeue()(), Nothing)
+        End Function
+    End Class
+
+    ' FigVtxTag: the tag drawn at the second vertex (elevation 12) picked and set to 15: the vertex rises to 15 and the temporary tags are gone afterwards.
+    <Fact>
+    Public Sub TagEditSetsElevation()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 10, 0, 12)
+        Autodesk.StandIn.HostIO.Input = New LiveInput(Function() H(Oid),
+                                                      Function() AllOf(Of MText)(Doc).Single(Function(M) Math.Round(M.Location.X, 3) = 10).Handle.ToString(),
+                                                      Function() "15",
+                                                      Function() "eXit")
+        FigCmdUtils.TagEdit()
+        Assert.Equal({10.0, 15.0}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
+        Assert.Empty(AllOf(Of MText)(Doc))
+    End Sub
+
+
+    ' FigVtxFil polyline: the corner of 0,0 → 10,0 → 10,10 filleted with radius 2 becomes 8,0 → (quarter arc, bulge tan 22.5°) → 10,2.
+    <Fact>
+    Public Sub FilletPolylineCorner()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0, 10, 10)
+        HostIOFeed(H(Oid), "2", "0.1")
+        FigCmdUtils.Fillet()
+        Dim V As Point2d() = Verts(Doc, Oid).Select(Function(P) New Point2d(Math.Round(P.X, 6), Math.Round(P.Y, 6))).ToArray()
+        Assert.Equal({New Point2d(0, 0), New Point2d(8, 0), New Point2d(10, 2), New Point2d(10, 10)}, V)
+        Assert.Equal(Math.Round(Math.Tan(Math.PI / 8), 6), Math.Round(AllOf(Of Polyline)(Doc)(0).GetBulgeAt(1), 6))
+    End Sub
+
+    ' FigVtxFil 3D polyline: the corner of 0,0 → 10,0 → 10,10 at elevation 5 is replaced by points on a radius-2 arc (middle ordinate 0.1); no helper lines or arcs are left.
+    <Fact>
+    Public Sub Fillet3dPolylineCorner()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 5, 10, 0, 5, 10, 10, 5)
+        HostIOFeed(H(Oid), "2", "0.1")
+        FigCmdUtils.Fillet()
+        Dim V As Point3d() = Verts3d(Doc, Oid)
+        Assert.DoesNotContain(V, Function(P) R(P) = New Point3d(10, 0, 5))
+        Assert.Contains(V, Function(P) R(P) = New Point3d(8, 0, 5))
+        Assert.Contains(V, Function(P) R(P) = New Point3d(10, 2, 5))
+        Dim Ctr As New Point3d(8, 2, 5)
+        Assert.All(V.Where(Function(P) P.X > 8.0001 AndAlso P.Y < 1.9999), Sub(P) Assert.Equal(2.0, Math.Round(P.DistanceTo(Ctr), 6)))
+        Assert.Empty(AllOf(Of Line)(Doc))
+        Assert.Empty(AllOf(Of Arc)(Doc))
+    End Sub
+
+
+    ' FigDelLbl: of two general segment labels (from a drawing file, as the host's labelling made them), the one on the selected figure goes, the other stays.
+    <Fact>
+    Public Sub DeleteLabelsOfSelectedFigures()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim A As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        Dim B As ObjectId = AddPoly(Doc, False, 0, 5, 10, 5)
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".dwg")
+        Doc.Database.SaveAs(Fil, DwgVersion.Current)
+        ' Two labels written into model space of the file: handle 100 on A, 101 on B.
+        Dim Txt As String = IO.File.ReadAllText(Fil)
+        Txt = Txt.Replace("  Entities[] = " & B.Handle.ToString() & vbLf, "  Entities[] = " & B.Handle.ToString() & vbLf & "  Entities[] = 100" & vbLf & "  Entities[] = 101" & vbLf)
+        Dim Spc As String = SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database).Handle.ToString()
+        Txt &= "OBJECT 100 Autodesk.Civil.DatabaseServices.GeneralSegmentLabel " & Spc & vbLf & "  FeatureId = " & A.Handle.ToString() & vbLf
+        Txt &= "OBJECT 101 Autodesk.Civil.DatabaseServices.GeneralSegmentLabel " & Spc & vbLf & "  FeatureId = " & B.Handle.ToString() & vbLf
+        IO.File.WriteAllText(Fil, Txt)
+        Dim Db As New Database(False, True)
+        Db.ReadDwgFile(Fil, IO.FileShare.Read, True, "")
+        Dim Doc2 As Document = Application.DocumentManager.AddDocument(Db, "Labels.dwg")
+        Autodesk.StandIn.HostIO.Feed(A.Handle.ToString())
+        FigCmdUtils.DeleteLabels()
+        Dim Lbls = AllOf(Of Autodesk.Civil.DatabaseServices.GeneralSegmentLabel)(Doc2)
+        Assert.Equal({B.Handle.ToString()}, Lbls.Select(Function(L) L.FeatureId.Handle.ToString()).ToArray())
+        IO.File.Delete(Fil)
+    End Sub
+
     Friend Shared Sub HostIOFeed(ParamArray Lines As String())
         Autodesk.StandIn.HostIO.Feed(Lines)
     End Sub
