@@ -11,10 +11,12 @@ Imports TorneTix
 ''' <summary>The dialogs of the Points area, opened as their commands open them and driven through their controls.</summary>
 Public Class PointsDialogTests
 
-    ''' <summary>Shows the dialog the way the command does (Application.ShowModalDialog) with the handler run once it is up.</summary>
+    ''' <summary>Shows the dialog the way the command does (Application.ShowModalDialog) with the handler run once it is up, then disposes it.</summary>
     Private Shared Sub Drive(Of T As Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
         FormDriver.OnNextDialog(Sub(F As Form) Handler(CType(F, T)))
-        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg)
+        Using Dlg
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg)
+        End Using
     End Sub
 
     ''' <summary>The drawing's COGO points, by number.</summary>
@@ -52,6 +54,11 @@ Public Class PointsDialogTests
             T.Commit()
         End Using
         Return Ids
+    End Function
+
+    ''' <summary>A control of the form by name (for those the designer keeps private).</summary>
+    Private Shared Function Ctl(Of T As Control)(ByVal Frm As Form, ByVal Name As String) As T
+        Return CType(Frm.Controls.Find(Name, True).Single(), T)
     End Function
 
     Private Shared Function XY(ByVal Pts As List(Of CogoPoint)) As String()
@@ -269,6 +276,97 @@ Public Class PointsDialogTests
                                      Sta = F.StaLbl.Text
                                  End Sub)
         Assert.Equal("Points: 2  Northing: 100.000 - 110.000  Easting: 200.000 - 210.000  Elevation: 10.000 - 11.000", Sta)
+    End Sub
+
+    ' PntEdtTrn: translated by reference point 1 (0,0,0) onto target point 2 (10,5,2), every point moves by 10,5 and rises 2.
+    <Fact>
+    Public Sub TransformTranslate()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "A"}, {10, 5, 2, "B"}, {3, 4, 1, "C"})
+        Try
+            Drive(New PntEditTransform(), Sub(F)
+                                              F.TrnOpt.Checked = True
+                                              F.TrnRef.Text = "1" : F.TrnTar.Text = "2"
+                                              F.TrnPrc.PerformClick()
+                                              F.Accept.PerformClick()
+                                          End Sub)
+            Assert.Equal({"10,5,2", "20,10,4", "13,9,3"}, XY(Cogos(Doc)))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "MatOpt", True)
+            GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "TrnOpt", False)
+        End Try
+    End Sub
+
+    ' PntEdtTrn: scaled by 2 about point 1 at 1,1,0, the point at 3,2 goes to 5,3 (elevations kept).
+    <Fact>
+    Public Sub TransformScale()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {1, 1, 0, "A"}, {3, 2, 4, "B"})
+        Try
+            Drive(New PntEditTransform(), Sub(F)
+                                              F.SclOpt.Checked = True
+                                              F.SclPnt.Text = "1" : F.SclFac.Text = "2"
+                                              F.SclPrc.PerformClick()
+                                              F.Accept.PerformClick()
+                                          End Sub)
+            Assert.Equal({"1,1,0", "5,3,4"}, XY(Cogos(Doc)))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "MatOpt", True)
+            GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "SclOpt", False)
+        End Try
+    End Sub
+
+    ' PntEdtTrn: with no points in the drawing the dialog says so and closes.
+    <Fact>
+    Public Sub TransformNeedsPoints()
+        TestHost.NewDrawing()
+        Drive(New PntEditTransform(), Sub(F) F.Accept.PerformClick())
+        Assert.Contains("No Points Found", TestHost.Output.ToString())
+    End Sub
+
+    ' PntEdtClu: points 1 and 2 lie 0.5 apart (radius 1): by default a new point 4 is made at their average 0.25,0,2.
+    <Fact>
+    Public Sub ClusterToNewPoint()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 1, "A"}, {0.5, 0, 3, "A"}, {10, 10, 0, "B"})
+        Drive(New PntEditClusters(), Sub(F)
+                                         F.FndRad.Text = "1"
+                                         F.Accept.PerformClick()
+                                     End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({1UI, 2UI, 3UI, 4UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+        Assert.Equal("0.25,0,2", XY(Pts)(3))
+        Assert.Equal("A", Pts(3).RawDescription)
+    End Sub
+
+    ' PntEdtClu: keeping the lowest number, point 1 moves to the average and point 2 is erased; point 3 (alone) stays.
+    <Fact>
+    Public Sub ClusterKeepLowest()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 1, "A"}, {0.5, 0, 3, "A"}, {10, 10, 0, "B"})
+        Drive(New PntEditClusters(), Sub(F)
+                                         F.PntLow.Checked = True
+                                         Dim DesMat As CheckBox = Ctl(Of CheckBox)(F, "DesMat")
+                                         DesMat.Checked = Not DesMat.Checked
+                                         DesMat.Checked = Not DesMat.Checked
+                                         F.Accept.PerformClick()
+                                     End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({1UI, 3UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+        Assert.Equal({"0.25,0,2", "10,10,0"}, XY(Pts))
+    End Sub
+
+    ' PntEdtClu: with descriptions made to match, the points A and B 0.5 apart are no cluster.
+    <Fact>
+    Public Sub ClusterDescriptionsMustMatch()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 1, "A"}, {0.5, 0, 3, "B"})
+        Dim Rows As Integer = -1
+        Drive(New PntEditClusters(), Sub(F)
+                                         Ctl(Of CheckBox)(F, "DesMat").Checked = True
+                                         Rows = F.WrkGrd.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow)
+                                     End Sub)
+        Assert.Equal(0, Rows)
     End Sub
 
 End Class
