@@ -137,6 +137,38 @@ Public Class FigureDialogTests
         Assert.Equal(200.0, Math.Round(Math.Max(Ofs.StartPoint.X, Ofs.EndPoint.X), 6))
     End Sub
 
+    ' Update FU1: a text whose field shows the drawing's file name (set while it was First.dwg) shows Second.dwg once the
+    ' drawing is saved under that name and the text's update runs.
+    <Fact>
+    Public Sub FieldUpdateRefreshesTextFields()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig3_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Doc.Database.SaveAs(IO.Path.Combine(Dir, "First.dwg"), DwgVersion.Current)
+        Dim Oid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Txt As New MText() With {.Location = New Point3d(0, 0, 0)}
+            Oid = Spc.AppendEntity(Txt) : T.AddNewlyCreatedDBObject(Txt, True)
+            SupExtText.SetTextAsField(Txt, "%<\AcVar Filename>%")
+            Txt.XData = New ResultBuffer(New TypedValue(1001, AppSupport.AidUpdSig), New TypedValue(1000, "FU1"))
+            T.Commit()
+        End Using
+        Assert.Equal("First.dwg", TextOf(Doc, Oid))
+        Doc.Database.SaveAs(IO.Path.Combine(Dir, "Second.dwg"), DwgVersion.Current)
+        AppCommand.ObjectUpdate(New List(Of ObjectId) From {Oid})
+        Assert.Equal("Second.dwg", TextOf(Doc, Oid))
+        IO.Directory.Delete(Dir, True)
+    End Sub
+
+    Private Shared Function TextOf(ByVal Doc As Document, ByVal Oid As ObjectId) As String
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Res As String = CType(T.GetObject(Oid, OpenMode.ForRead), MText).Contents
+            T.Commit()
+            Return Res
+        End Using
+    End Function
+
     ' FigSubDiv: a 100 x 100 square divided in 4 against a line along X: three dividing lines, parts of 2500 each.
     <Fact>
     Public Sub SubdivideEqualAreas()

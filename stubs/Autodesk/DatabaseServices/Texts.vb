@@ -442,6 +442,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub SetField(ByVal Fld As Field)
             FieldObj = Fld
             Contents = Fld.Evaluated()
+            KeepField(Fld)
         End Sub
         Public Sub SetContentsRtf(ByVal Rtf As String)
             ' The plain text of the RTF: control words and groups dropped.
@@ -580,6 +581,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ''' <summary>Text without %&lt;...&gt;% codes stays as it is; a code is replaced by the value the stand-in knows for it, else by "####" as the host shows an unresolved field.</summary>
         Public Sub Evaluate()
             ValueText = Evaluated()
+            If Host IsNot Nothing AndAlso Host.FieldObj Is Me Then Host.Contents = ValueText
         End Sub
         Public Sub Evaluate(ByVal Options As Integer, ByVal Db As Database)
             Evaluate()
