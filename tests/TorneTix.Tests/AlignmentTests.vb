@@ -509,7 +509,8 @@ Public Class AlignmentTests
         Application.ShowModalDialog(New TorneTix.AliSample())
     End Sub
 
-    ' AliJoiMul: the other alignment's segments move onto the primary one, and the other is erased.
+    ' AliJoiMul: the other alignment's segments move onto the primary one, its linked points are relinked to it and
+    ' restationed, and the other is erased.
     <Fact>
     Public Sub AliJoiMulJoinsAlignments()
         Dim AliOid As ObjectId = NewAlignment()
@@ -520,14 +521,36 @@ Public Class AlignmentTests
             ExtObj.Entities.AddFixedLine(New Point3d(150, 50, 0), New Point3d(150, 150, 0))
             Tr.Commit()
         End Using
+        ' a point 2 left of "Ext" at its station 50, linked to it (AliPntUdp), and one linked to "Main" at station 30
+        Dim PntOid As ObjectId = NewPoint(148, 100)
+        Dim PriPnt As ObjectId = NewPoint(30, 2)
+        TorneTix.MapDefault.AliStaFmt = "0+00.00"
+        TorneTix.MapDefault.AliStaTpl = "[ST]"
+        TorneTix.MapDefault.AliOfsTpl = "[OF]L/R"
+        HostIO.Feed({ExtOid.Handle.ToString(), "Yes", "Yes", "Drawing", PntOid.Handle.ToString()})
+        TorneTix.AliCmdUtils.PointStaOfs()
+        HostIO.Feed({AliOid.Handle.ToString(), "Yes", "Yes", "Drawing", PriPnt.Handle.ToString()})
+        TorneTix.AliCmdUtils.PointStaOfs()
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Assert.Equal(50.0, CDbl(TorneTix.Points.Extended(Tr.GetObject(PntOid, OpenMode.ForRead))("C3DTools.Alignment|StaDbl")), 6)
+        End Using
         HostIO.Feed({AliOid.Handle.ToString(), ExtOid.Handle.ToString()})
         TorneTix.AliCmdUtils.JoinMulti()
-        Assert.Contains("1 Segments, 0 Labels, 0 Points Moved To Primary", TestHost.Output.ToString())
+        Assert.Contains("1 Segments, 0 Labels, 1 Points Moved To Primary", TestHost.Output.ToString())
         Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
         Assert.Single(AliLst)
         Assert.Equal("Main", AliLst(0).Name)
         Assert.Equal(3, AliLst(0).Entities.Count)
         Assert.Equal(278.54, AliLst(0).Length, 2)
+        ' the point of "Ext" is now linked to "Main" (its handle as text, as the host gives xdata 1005) and restationed on it
+        Using Tr As Transaction = PntOid.Database.TransactionManager.StartTransaction
+            Dim PntObj As CogoPoint = Tr.GetObject(PntOid, OpenMode.ForRead)
+            Assert.Equal(AliOid.Handle.ToString(), PntObj.GetXDataForApplication("DSCT_UPDATE").AsArray()(2).Value)
+            Dim ExtDic As Dictionary(Of String, String) = TorneTix.Points.Extended(PntObj)
+            Assert.Equal(228.54, CDbl(ExtDic("C3DTools.Alignment|StaDbl")), 2)
+            Assert.Equal(-2.0, CDbl(ExtDic("C3DTools.Alignment|OfsDbl")), 6)
+            Assert.Equal(30.0, CDbl(TorneTix.Points.Extended(Tr.GetObject(PriPnt, OpenMode.ForRead))("C3DTools.Alignment|StaDbl")), 6)
+        End Using
     End Sub
 
     Private Shared Function ToolItem(Of T As WF.ToolStripItem)(ByVal Frm As WF.Control, ByVal Name As String) As T
@@ -838,6 +861,71 @@ Public Class AlignmentTests
             VueLst.SelectedIndex = 0
             Assert.Equal("Offsets 20.00 > 20.00, Elevations 90.00 > 110.00", Ctl(Of WF.Label)(Pal, "VueDat").Text)
         End Using
+    End Sub
+
+    ' AliCnvEnt: a polyline on layer "Roads" becomes the alignment "RD-001" (through the LandXML file the program writes
+    ' and -LANDXMLIN reads), stationed from 10, of the same line and arc, on the polyline's layer; the polyline goes (DELOBJ).
+    <Fact>
+    Public Sub AliCnvEntConvertsAPolylineToAnAlignment()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim OldSta As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AliCnvEnt", "StaVal", 0.0)
+        Dim PlyOid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Lt As LayerTable = Tr.GetObject(Doc.Database.LayerTableId, OpenMode.ForWrite)
+            Dim LayRec As New LayerTableRecord() With {.Name = "Roads"}
+            Lt.Add(LayRec)
+            Tr.AddNewlyCreatedDBObject(LayRec, True)
+            Dim Ply As New Polyline()
+            Ply.AddVertexAt(0, New Point2d(0, 0), 0, 0, 0)
+            Ply.AddVertexAt(1, New Point2d(100, 0), Math.Tan(Math.PI / 8), 0, 0)
+            Ply.AddVertexAt(2, New Point2d(150, 50), 0, 0, 0)
+            Ply.Layer = "Roads"
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead)
+            Dim Ms As BlockTableRecord = Tr.GetObject(Bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            PlyOid = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            Tr.Commit()
+        End Using
+        Try
+            HostIO.Feed({"RD", "10", PlyOid.Handle.ToString()})
+            TorneTix.AliCmdUtils.ConvertEnts()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AliCnvEnt", "StaVal", OldSta)
+        End Try
+        Assert.Empty(AllOf(Of Polyline)())
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Single(AliLst)
+        Assert.Equal("RD-001", AliLst(0).Name)
+        Assert.Equal("Roads", AliLst(0).Layer)
+        Assert.Equal(10.0, AliLst(0).StartingStation, 6)
+        Assert.Equal(188.54, AliLst(0).EndingStation, 2)
+        Assert.Equal({AlignmentEntityType.Line, AlignmentEntityType.Arc}, AliLst(0).Entities.Select(Function(E) E.EntityType).ToArray())
+        Dim ArcEnt As AlignmentArc = CType(AliLst(0).Entities(1), AlignmentArc)
+        Assert.Equal(50.0, ArcEnt.Radius, 6)
+        Assert.False(ArcEnt.Clockwise)
+        Assert.Equal(150.0, ArcEnt.EndPoint.X, 6)
+        Assert.Equal(50.0, ArcEnt.EndPoint.Y, 6)
+    End Sub
+
+    ' ProGenCmd: the picked profile, as drawn in its profile view (stations east from x 0, elevations up from y -200 at
+    ' 100), becomes a polyline through its PVIs.
+    <Fact>
+    Public Sub ProGenCmdDrawsTheProfileAsAPolyline()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim PrfOid As ObjectId = NewProfile(AliOid)
+        HostIO.Feed({PrfOid.Handle.ToString()})
+        TorneTix.ProCmdUtils.GenCommands()
+        Dim PlyLst As List(Of Polyline) = AllOf(Of Polyline)()
+        Assert.Single(PlyLst)
+        Dim VtxLst As New List(Of Point2d)
+        For Idx As Integer = 0 To PlyLst(0).NumberOfVertices - 1
+            VtxLst.Add(PlyLst(0).GetPoint2dAt(Idx))
+        Next
+        Assert.Equal(3, VtxLst.Count)
+        Assert.Equal(New Point2d(0, -200), VtxLst(0))
+        Assert.Equal(New Point2d(60, -197), VtxLst(1))
+        Assert.Equal(178.54, VtxLst(2).X, 6)
+        Assert.Equal(-199.0, VtxLst(2).Y, 6)
     End Sub
 
 End Class

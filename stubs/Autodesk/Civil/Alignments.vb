@@ -546,19 +546,26 @@ Namespace Autodesk.Civil.DatabaseServices
             Return PviList(0).Y
         End Function
 
-        ''' <summary>The profile as a polyline in each of its alignment's profile views.</summary>
+        ''' <summary>The profile in each of its alignment's profile views: a reference to a new anonymous block of lines from PVI to PVI.</summary>
         Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
             If Db Is Nothing Then Return
+            Dim Bt As BlockTable = CType(Db.BlockTableId.Target, BlockTable)
             For Each V As ProfileView In Db.AllObjects().OfType(Of ProfileView)().Where(Function(Q) Q.AlignmentId = AlignmentId)
-                Dim Pl As New AcDb.Polyline()
-                Dim I As Integer = 0
+                Dim Num As Integer = 1
+                While Bt.Has("*U" & Num) : Num += 1 : End While
+                Dim Blk As New BlockTableRecord() With {.Name = "*U" & Num}
+                Bt.Add(Blk)
+                Dim X As Double = 0, Y As Double = 0, Pts As New List(Of Point3d)
                 For Each P As Point2d In PviList
-                    Dim X As Double = 0, Y As Double = 0
                     V.FindXYAtStationAndElevation(P.X, P.Y, X, Y)
-                    Pl.AddVertexAt(I, New Point2d(X, Y), 0, 0, 0) : I += 1
+                    Pts.Add(New Point3d(X, Y, 0))
                 Next
-                Pl.SetPropertiesFrom(Me)
-                EntitySet.Add(Pl)
+                For K As Integer = 1 To Pts.Count - 1
+                    Blk.AppendEntity(New AcDb.Line(Pts(K - 1), Pts(K)))
+                Next
+                Dim Ref As New BlockReference(Point3d.Origin, Blk.ObjectId)
+                Ref.SetPropertiesFrom(Me)
+                EntitySet.Add(Ref)
             Next
         End Sub
     End Class

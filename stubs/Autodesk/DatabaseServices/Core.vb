@@ -309,9 +309,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return If(XDataList.Count = 0, Nothing, New ResultBuffer(XDataList.ToArray()))
             End Get
             Set(ByVal Value As ResultBuffer)
-                ' As in the host: each application's group in Value replaces that application's group.
+                ' As in the host: each application's group in Value replaces that application's group; a handle (1005) is kept
+                ' and given back as its hex text.
                 If Value Is Nothing Then Return
-                Dim Groups As List(Of List(Of TypedValue)) = SplitXData(Value.AsArray())
+                Dim Groups As List(Of List(Of TypedValue)) = SplitXData(Value.AsArray().Select(Function(V) If(V.TypeCode = DxfCode.ExtendedDataHandle AndAlso TypeOf V.Value Is Handle, New TypedValue(V.TypeCode, V.Value.ToString()), V)).ToArray())
                 Dim Kept As List(Of List(Of TypedValue)) = SplitXData(XDataList.ToArray())
                 For Each G In Groups
                     Kept.RemoveAll(Function(K) String.Equals(CStr(K(0).Value), CStr(G(0).Value), StringComparison.OrdinalIgnoreCase))

@@ -1,4 +1,4 @@
-' Stand-in for the host's .NET API (Autodesk.AutoCAD.EditorInput): Editor.Command, the host's own commands run from code; of them the stand-in has FILLET.
+' Stand-in for the host's .NET API (Autodesk.AutoCAD.EditorInput): Editor.Command, the host's own commands run from code; of them the stand-in has FILLET (and -LANDXMLIN, EditorCommand.ali2.vb).
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
@@ -28,6 +28,8 @@ Namespace Autodesk.AutoCAD.EditorInput
                     Else
                         Throw New Runtime.Exception(Runtime.ErrorStatus.InvalidInput, "FILLET: answers the stand-in does not take")
                     End If
+                Case "-LANDXMLIN"
+                    LandXmlIn(Args)
                 Case Else
                     Throw New Runtime.Exception(Runtime.ErrorStatus.NotApplicable, "command " & Nam & " is not in the stand-in")
             End Select
