@@ -137,6 +137,38 @@ Public Class FigureDialogTests
         Assert.Equal(200.0, Math.Round(Math.Max(Ofs.StartPoint.X, Ofs.EndPoint.X), 6))
     End Sub
 
+    ' Update FU1: a text whose field shows the drawing's file name (set while it was First.dwg) shows Second.dwg once the
+    ' drawing is saved under that name and the text's update runs.
+    <Fact>
+    Public Sub FieldUpdateRefreshesTextFields()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig3_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Doc.Database.SaveAs(IO.Path.Combine(Dir, "First.dwg"), DwgVersion.Current)
+        Dim Oid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Txt As New MText() With {.Location = New Point3d(0, 0, 0)}
+            Oid = Spc.AppendEntity(Txt) : T.AddNewlyCreatedDBObject(Txt, True)
+            SupExtText.SetTextAsField(Txt, "%<\AcVar Filename>%")
+            Txt.XData = New ResultBuffer(New TypedValue(1001, AppSupport.AidUpdSig), New TypedValue(1000, "FU1"))
+            T.Commit()
+        End Using
+        Assert.Equal("First.dwg", TextOf(Doc, Oid))
+        Doc.Database.SaveAs(IO.Path.Combine(Dir, "Second.dwg"), DwgVersion.Current)
+        AppCommand.ObjectUpdate(New List(Of ObjectId) From {Oid})
+        Assert.Equal("Second.dwg", TextOf(Doc, Oid))
+        IO.Directory.Delete(Dir, True)
+    End Sub
+
+    Private Shared Function TextOf(ByVal Doc As Document, ByVal Oid As ObjectId) As String
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Res As String = CType(T.GetObject(Oid, OpenMode.ForRead), MText).Contents
+            T.Commit()
+            Return Res
+        End Using
+    End Function
+
     ' FigSubDiv: a 100 x 100 square divided in 4 against a line along X: three dividing lines, parts of 2500 each.
     <Fact>
     Public Sub SubdivideEqualAreas()
@@ -268,6 +300,39 @@ Public Class FigureDialogTests
         AppCommand.ObjectUpdate(New List(Of ObjectId) From {Lid})
         Dim L As Line = AllOf(Of Line)(Doc).Single()
         Assert.Equal(New Point3d(30, 0, 5), R(L.EndPoint))
+    End Sub
+
+    ' FigAcqPrp: parcel S1|A (10 x 10 square) with TREE blocks at (5,5), (2,8) and (20,5): the row "BlkInsCnt / TREE" added
+    ' through the dialog's own controls writes TREE-BlkInsCnt = 2 to the parcel's new property set PS¦FigureExtended. The
+    ' dialog is opened taller than its designed size: Mono lays its Parcels box out 4 px high at that size, and Mono's ListBox
+    ' then scrolls its top item past the end when Load selects every parcel (EnsureVisible with zero visible rows) and throws.
+    <Fact>
+    Public Sub AcquirePropsCountsBlocksInParcels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Par As ObjectId = ParcelsTests.AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = CType(Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            Dim BlkDef As New BlockTableRecord() With {.Name = "TREE"}
+            Dim BlkId As ObjectId = Bt.Add(BlkDef)
+            Tr.AddNewlyCreatedDBObject(BlkDef, True)
+            Tr.Commit()
+            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(5, 5, 0), BlkId))
+            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(2, 8, 0), BlkId))
+            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(20, 5, 0), BlkId))
+        End Using
+        Dim Dlg As New FigAcquireProps() With {.Height = 800}
+        Drive(Dlg, Sub(F)
+                       Assert.Equal({"A"}, F.ParLst.SelectedItems.Cast(Of String)().ToArray())
+                       F.ProLst.SelectedItem = "BlkInsCnt"
+                       F.ObjLst.SelectedItem = "TREE"
+                       F.OutAdd.PerformClick()
+                       F.Accept.PerformClick()
+                   End Sub)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Dic As Dictionary(Of String, String) = EntityData.GetDataDict(Par, "PS¦FigureExtended")
+            T.Commit()
+            Assert.Equal("2", Dic("TREE-BlkInsCnt"))
+        End Using
     End Sub
 
 End Class
