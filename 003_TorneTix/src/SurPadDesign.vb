@@ -127,6 +127,8 @@ Public Class SurPadDesign
             End If
 
             If AcpPad = True Then
+                ' The faces are made by CalcVolumes, which only the jig's drag has run so far.
+                If (DrwFac.Checked Or DrwSur.Checked) And BldObj.GetFinishTri.Count = 0 Then BldObj.CalcVolumes()
                 ' The two radio buttons exclude each other; if neither is checked, no pad geometry
                 ' is drawn.
                 If DrwLin.Checked = True Then
@@ -310,7 +312,7 @@ Public Class SurPadDesign
 
             'draw pad
             If PadLst IsNot Nothing Then
-                Dim NewPad As Polyline3d = SupExtPoint3d.ToPolyline(BldObj.GetPadBase)
+                Dim NewPad As Entity = SupExtPoint3d.ToPolyline(BldObj.GetPadBase)
                 NewPad.SetPropertiesFrom(SorPad)
                 ModSpc.AppendEntity(NewPad)
                 Trans.AddNewlyCreatedDBObject(NewPad, True)

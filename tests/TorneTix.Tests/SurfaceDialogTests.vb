@@ -573,6 +573,113 @@ Public Class SurfaceDialogTests
         End Try
     End Sub
 
+    ' SurPadDes (faces, no jig): a 50 x 50 pad outline at 105 over flat ground at 100, vectors 20 long, fill 100 %:
+    ' the pad's finish faces on the outline's layer, as many ground faces on G-FACES all at 100, and the volumes echoed.
+    <Fact>
+    Public Sub PadDesignDrawsFacesWithoutJig()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(-100, 200, -100, 200, 25, 100, 0, 0))
+        Dim PadId As ObjectId = AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 105), New Point3d(50, 0, 105), New Point3d(50, 50, 105), New Point3d(0, 50, 105)}), True) With {.Layer = "0"})
+        HostIO.Feed(PadId.Handle.ToString)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of ComboBox)(F, "SurNam").Text = "G"
+                                    Ctl(Of TextBox)(F, "VecLen").Text = "20"
+                                    Ctl(Of TextBox)(F, "LinSpc").Text = "10"
+                                    Ctl(Of TextBox)(F, "AngSpc").Text = "30"
+                                    Ctl(Of CheckBox)(F, "IntMod").Checked = False
+                                    Ctl(Of CheckBox)(F, "CalVol").Checked = True
+                                    Ctl(Of CheckBox)(F, "GrpRes").Checked = False
+                                    Ctl(Of RadioButton)(F, "DrwFac").Checked = True
+                                    Ctl(Of CheckBox)(F, "DrwSur").Checked = True
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurPadDesign())
+        Dim Fcs As List(Of Face) = ModelEntities(Of Face)(Doc.Database)
+        Dim Fin As List(Of Face) = Fcs.Where(Function(Fc) Fc.Layer = "0").ToList
+        Dim Grd As List(Of Face) = Fcs.Where(Function(Fc) Fc.Layer = "G-FACES").ToList
+        Assert.NotEmpty(Fin)
+        Assert.Equal(Fin.Count, Grd.Count)
+        Assert.All(Grd, Sub(Fc) Assert.Equal(100.0, Fc.GetVertexAt(0).Z, 6))
+        Assert.Contains(Fin, Function(Fc) Math.Abs(Fc.GetVertexAt(0).Z - 105) < 0.000001)
+        Assert.Contains("CutVol: 0.0", TestHost.Output.ToString)
+        Assert.Matches("FilVol: 1[2-9]\d{3}\.\d", TestHost.Output.ToString)
+    End Sub
+
+    ' SurShpRed: a point shapefile of 4 points with an ELEV field (10, 11, 12, 13), picked through the dialog's own file
+    ' button (which selects the first field): a TIN "spots" of 4 points from 10 to 13.
+    <Fact>
+    Public Sub ShapeReadMakesTin()
+        Dim Doc = TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Fil As String = IO.Path.Combine(Dir, "spots.shp")
+        Using Shp As New ShapeFile
+            Shp.Create(Fil, ShapeSupport.ShapeType.Point)
+            Shp.AddField("ELEV", "N", 10, 2)
+            Shp.AddField("NAME", "C", 10, 0)
+            Dim Pts As Point3d() = {New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0), New Point3d(0, 10, 0)}
+            For I As Integer = 0 To 3
+                Shp.WritePoint(Pts(I))
+                Shp.WriteData(New Dictionary(Of String, String) From {{"ELEV", (10 + I).ToString}, {"NAME", "P" & I}})
+            Next
+        End Using
+        Try
+            FormDriver.AnswerNextFileDialog(Fil)
+            FormDriver.OnNextDialog(Sub(F)
+                                        Click(F, "ShpSel")
+                                        Assert.Equal("ELEV", Ctl(Of ListBox)(F, "FldLst").Text)
+                                        Assert.Equal("Numeric", Ctl(Of Label)(F, "FldTyp").Text)
+                                        Assert.Equal("4", Ctl(Of Label)(F, "PntCnt").Text)
+                                        Assert.Equal("spots", Ctl(Of TextBox)(F, "SurNam").Text)
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurShapeRead())
+            Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+                Dim Sur As CivDbs.TinSurface = Tr.GetObject(Surfaces.GetObjectId("spots"), OpenMode.ForRead)
+                Dim Prp As CivDbs.GeneralSurfaceProperties = Sur.GetGeneralProperties
+                Assert.Equal(4, Prp.NumberOfPoints)
+                Assert.Equal(10.0, Prp.MinimumElevation, 6)
+                Assert.Equal(13.0, Prp.MaximumElevation, 6)
+                Tr.Commit()
+            End Using
+        Finally
+            IO.Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
+    ' SurPltAll (grid, points): a 3 x 3 grid file (z = 10 + row + col) opened through the file dialog, drawn as points:
+    ' its header listed, 9 points with the north-east one at (20, 20, 14).
+    <Fact>
+    Public Sub PlotAllGridAsPoints()
+        Dim Doc = TestHost.NewDrawing()
+        Dim Src As String = TempFile(".asc")
+        Dim Hed As New GridSupport.GridHeader With {.DesStr = "test", .EasMin = 0, .NorMin = 0, .EasMax = 20, .NorMax = 20, .ElvMin = 10, .ElvMax = 14,
+            .NumRow = 3, .NumCol = 3, .CelWid = 10, .CelHgt = 10, .NulVal = -32767}
+        Dim Dat(2, 2) As Double
+        For R As Integer = 0 To 2 : For C As Integer = 0 To 2 : Dat(R, C) = 10 + R + C : Next : Next
+        ComSurFileIO.WriteGridFile(Src, 0, Hed, Dat)
+        Try
+            FormDriver.AnswerNextFileDialog(Src)
+            FormDriver.OnNextDialog(Sub(F)
+                                        Click(F, "FilSel")
+                                        Assert.True(Ctl(Of RadioButton)(F, "TypGrd").Checked)
+                                        Dim Res As DataGridView = Ctl(Of DataGridView)(F, "ResGrd")
+                                        Assert.Equal("3", CStr(Res.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells(0).Value) = "Rows:").Cells(1).Value))
+                                        Ctl(Of RadioButton)(F, "DrwPts").Checked = True
+                                        Ctl(Of CheckBox)(F, "DrwInt").Checked = True
+                                        Ctl(Of CheckBox)(F, "DrwExt").Checked = False
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurPlotAll())
+            Dim Pts As List(Of DBPoint) = ModelEntities(Of DBPoint)(Doc.Database)
+            Assert.Equal(9, Pts.Count)
+            Assert.Contains(Pts, Function(P) P.Position.IsEqualTo(New Point3d(20, 20, 14)))
+            Assert.Contains(Pts, Function(P) P.Position.IsEqualTo(New Point3d(0, 0, 10)))
+        Finally
+            IO.File.Delete(Src)
+        End Try
+    End Sub
+
 #End Region
 
 #Region "Rules and error paths"
