@@ -861,6 +861,131 @@ Public Class SurfaceDialogTests
         Assert.Contains("Open a Source Grid!", TestHost.Output.ToString)
     End Sub
 
+    ''' <summary>A feature line named Name along a closed (or open) 2D polyline through the given corners.</summary>
+    Private Shared Function AddFeature(ByVal Db As Database, ByVal Name As String, ByVal Closed As Boolean, ParamArray Pts As Point2d()) As ObjectId
+        Dim Pln As New Polyline()
+        For I As Integer = 0 To Pts.Length - 1 : Pln.AddVertexAt(I, Pts(I), 0, 0, 0) : Next
+        Pln.Closed = Closed
+        Dim PlnId As ObjectId = AddEntity(Db, Pln)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Id As ObjectId = CivDbs.FeatureLine.Create(Name, PlnId)
+            Tr.Commit()
+            Return Id
+        End Using
+    End Function
+
+    ' SurPadDes (lines): the same flat pad drawn as lines: the new pad, 32 slope vectors and the daylight boundary
+    ' become 34 feature lines, and the picked outline is gone.
+    <Fact>
+    Public Sub PadDesignDrawsLines()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(-100, 200, -100, 200, 25, 100, 0, 0))
+        Dim PadId As ObjectId = AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 105), New Point3d(50, 0, 105), New Point3d(50, 50, 105), New Point3d(0, 50, 105)}), True))
+        HostIO.Feed(PadId.Handle.ToString)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of ComboBox)(F, "SurNam").Text = "G"
+                                    Ctl(Of TextBox)(F, "VecLen").Text = "20"
+                                    Ctl(Of TextBox)(F, "LinSpc").Text = "10"
+                                    Ctl(Of TextBox)(F, "AngSpc").Text = "30"
+                                    Ctl(Of CheckBox)(F, "IntMod").Checked = False
+                                    Ctl(Of CheckBox)(F, "CalVol").Checked = False
+                                    Ctl(Of CheckBox)(F, "GrpRes").Checked = False
+                                    Ctl(Of RadioButton)(F, "DrwLin").Checked = True
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurPadDesign())
+        Assert.Equal(34, ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count)
+        Assert.Empty(ModelEntities(Of Polyline3d)(Doc.Database))
+    End Sub
+
+    ' SurPadDes: an open outline is refused and nothing is drawn.
+    <Fact>
+    Public Sub PadDesignNeedsClosedOutline()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(0, 100, 0, 100, 25, 100, 0, 0))
+        Dim PadId As ObjectId = AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(10, 10, 105), New Point3d(50, 10, 105), New Point3d(50, 50, 105)}), False))
+        HostIO.Feed(PadId.Handle.ToString)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of ComboBox)(F, "SurNam").Text = "G"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurPadDesign())
+        Assert.Contains("Selected Pad Object Is Not Closed", TestHost.Output.ToString)
+        Assert.Single(ModelEntities(Of Polyline3d)(Doc.Database))
+        Assert.Empty(ModelEntities(Of CivDbs.FeatureLine)(Doc.Database))
+    End Sub
+
+    ' SurShpRed: a blank surface name is refused with a message and no surface is made.
+    <Fact>
+    Public Sub ShapeReadNeedsName()
+        Dim Doc = TestHost.NewDrawing()
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of TextBox)(F, "SurNam").Text = ""
+                                    Ctl(Of Button)(F, "Accept").Enabled = True
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurShapeRead())
+        Assert.Contains("Surface Name Cannot Be Blank", TestHost.Output.ToString)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Assert.Empty(Surfaces.GetNameDict())
+            Tr.Commit()
+        End Using
+    End Sub
+
+    ' SurPltAll: elevation limits 12–13 keep only the 5 nodes within them (z = 10 + row + col on 3 x 3).
+    <Fact>
+    Public Sub PlotAllElevationLimits()
+        Dim Doc = TestHost.NewDrawing()
+        Dim Src As String = TempFile(".asc")
+        Dim Hed As New GridSupport.GridHeader With {.DesStr = "test", .EasMin = 0, .NorMin = 0, .EasMax = 20, .NorMax = 20, .ElvMin = 10, .ElvMax = 14,
+            .NumRow = 3, .NumCol = 3, .CelWid = 10, .CelHgt = 10, .NulVal = -32767}
+        Dim Dat(2, 2) As Double
+        For R As Integer = 0 To 2 : For C As Integer = 0 To 2 : Dat(R, C) = 10 + R + C : Next : Next
+        ComSurFileIO.WriteGridFile(Src, 0, Hed, Dat)
+        Try
+            FormDriver.AnswerNextFileDialog(Src)
+            FormDriver.OnNextDialog(Sub(F)
+                                        Click(F, "FilSel")
+                                        Ctl(Of RadioButton)(F, "DrwPts").Checked = True
+                                        Ctl(Of CheckBox)(F, "DrwInt").Checked = True
+                                        Ctl(Of CheckBox)(F, "DrwExt").Checked = False
+                                        Ctl(Of TextBox)(F, "LimMin").Text = "12"
+                                        Ctl(Of TextBox)(F, "LimMax").Text = "13"
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurPlotAll())
+            Dim Zs As Double() = ModelEntities(Of DBPoint)(Doc.Database).Select(Function(P) P.Position.Z).OrderBy(Function(Z) Z).ToArray
+            Assert.Equal({12.0, 12.0, 12.0, 13.0, 13.0}, Zs)
+        Finally
+            IO.File.Delete(Src)
+        End Try
+    End Sub
+
+    ' SurPndDes (the pick, before the offset that needs the host's command line): an open feature line is refused;
+    ' a closed 20 x 10 one fills its area and a target of ten times it, and a target below the area is refused.
+    <Fact>
+    Public Sub PondDesignPickRules()
+        Dim Doc = TestHost.NewDrawing()
+        Dim OpnId As ObjectId = AddFeature(Doc.Database, "Open", False, New Point2d(0, 0), New Point2d(20, 0), New Point2d(20, 10))
+        Dim ClsId As ObjectId = AddFeature(Doc.Database, "Pond", True, New Point2d(0, 0), New Point2d(20, 0), New Point2d(20, 10), New Point2d(0, 10))
+        HostIO.Feed(OpnId.Handle.ToString, ClsId.Handle.ToString)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Click(F, "FeaPik")
+                                    Assert.False(Ctl(Of Button)(F, "Accept").Enabled)
+                                    Click(F, "FeaPik")
+                                    Assert.True(Ctl(Of Button)(F, "Accept").Enabled)
+                                    Assert.Equal("200.00", Ctl(Of TextBox)(F, "FeaAre").Text)
+                                    Assert.Equal("Pond", Ctl(Of TextBox)(F, "PndNam").Text)
+                                    Assert.Equal(2000D, Ctl(Of NumericUpDown)(F, "TarVol").Value)
+                                    Ctl(Of NumericUpDown)(F, "TarVol").Value = 100
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurPondDesign())
+        Dim Out As String = TestHost.Output.ToString
+        Assert.Contains("FeatureLine must be closed!", Out)
+        Assert.Contains("Target Volume Appears Too Small", Out)
+    End Sub
+
 #End Region
 
 End Class
