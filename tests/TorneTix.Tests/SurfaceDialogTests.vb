@@ -593,7 +593,7 @@ Public Class SurfaceDialogTests
                                     Ctl(Of CheckBox)(F, "DrwSur").Checked = True
                                     Click(F, "Accept")
                                 End Sub)
-        AcApp.ShowModalDialog(New SurPadDesign())
+        Using Dlg As New SurPadDesign() : AcApp.ShowModalDialog(Dlg) : End Using
         Dim Fcs As List(Of Face) = ModelEntities(Of Face)(Doc.Database)
         Dim Fin As List(Of Face) = Fcs.Where(Function(Fc) Fc.Layer = "0").ToList
         Dim Grd As List(Of Face) = Fcs.Where(Function(Fc) Fc.Layer = "G-FACES").ToList
@@ -633,7 +633,7 @@ Public Class SurfaceDialogTests
                                         Assert.Equal("spots", Ctl(Of TextBox)(F, "SurNam").Text)
                                         Click(F, "Accept")
                                     End Sub)
-            AcApp.ShowModalDialog(New SurShapeRead())
+            Using Dlg As New SurShapeRead() : AcApp.ShowModalDialog(Dlg) : End Using
             Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
                 Dim Sur As CivDbs.TinSurface = Tr.GetObject(Surfaces.GetObjectId("spots"), OpenMode.ForRead)
                 Dim Prp As CivDbs.GeneralSurfaceProperties = Sur.GetGeneralProperties
@@ -670,7 +670,7 @@ Public Class SurfaceDialogTests
                                         Ctl(Of CheckBox)(F, "DrwExt").Checked = False
                                         Click(F, "Accept")
                                     End Sub)
-            AcApp.ShowModalDialog(New SurPlotAll())
+            Using Dlg As New SurPlotAll() : AcApp.ShowModalDialog(Dlg) : End Using
             Dim Pts As List(Of DBPoint) = ModelEntities(Of DBPoint)(Doc.Database)
             Assert.Equal(9, Pts.Count)
             Assert.Contains(Pts, Function(P) P.Position.IsEqualTo(New Point3d(20, 20, 14)))
@@ -893,7 +893,7 @@ Public Class SurfaceDialogTests
                                     Ctl(Of RadioButton)(F, "DrwLin").Checked = True
                                     Click(F, "Accept")
                                 End Sub)
-        AcApp.ShowModalDialog(New SurPadDesign())
+        Using Dlg As New SurPadDesign() : AcApp.ShowModalDialog(Dlg) : End Using
         Assert.Equal(34, ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count)
         Assert.Empty(ModelEntities(Of Polyline3d)(Doc.Database))
     End Sub
@@ -909,7 +909,7 @@ Public Class SurfaceDialogTests
                                     Ctl(Of ComboBox)(F, "SurNam").Text = "G"
                                     Click(F, "Accept")
                                 End Sub)
-        AcApp.ShowModalDialog(New SurPadDesign())
+        Using Dlg As New SurPadDesign() : AcApp.ShowModalDialog(Dlg) : End Using
         Assert.Contains("Selected Pad Object Is Not Closed", TestHost.Output.ToString)
         Assert.Single(ModelEntities(Of Polyline3d)(Doc.Database))
         Assert.Empty(ModelEntities(Of CivDbs.FeatureLine)(Doc.Database))
@@ -924,7 +924,7 @@ Public Class SurfaceDialogTests
                                     Ctl(Of Button)(F, "Accept").Enabled = True
                                     Click(F, "Accept")
                                 End Sub)
-        AcApp.ShowModalDialog(New SurShapeRead())
+        Using Dlg As New SurShapeRead() : AcApp.ShowModalDialog(Dlg) : End Using
         Assert.Contains("Surface Name Cannot Be Blank", TestHost.Output.ToString)
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
             Assert.Empty(Surfaces.GetNameDict())
@@ -953,7 +953,7 @@ Public Class SurfaceDialogTests
                                         Ctl(Of TextBox)(F, "LimMax").Text = "13"
                                         Click(F, "Accept")
                                     End Sub)
-            AcApp.ShowModalDialog(New SurPlotAll())
+            Using Dlg As New SurPlotAll() : AcApp.ShowModalDialog(Dlg) : End Using
             Dim Zs As Double() = ModelEntities(Of DBPoint)(Doc.Database).Select(Function(P) P.Position.Z).OrderBy(Function(Z) Z).ToArray
             Assert.Equal({12.0, 12.0, 12.0, 13.0, 13.0}, Zs)
         Finally
@@ -980,7 +980,7 @@ Public Class SurfaceDialogTests
                                     Ctl(Of NumericUpDown)(F, "TarVol").Value = 100
                                     Click(F, "Accept")
                                 End Sub)
-        AcApp.ShowModalDialog(New SurPondDesign())
+        Using Dlg As New SurPondDesign() : AcApp.ShowModalDialog(Dlg) : End Using
         Dim Out As String = TestHost.Output.ToString
         Assert.Contains("FeatureLine must be closed!", Out)
         Assert.Contains("Target Volume Appears Too Small", Out)
