@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports System.Xml.Linq
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
@@ -130,6 +131,183 @@ Public Class MapFilesTests
         Dim Txt As String = String.Join("|", ModelEntities(Of MText)(Doc.Database).Select(Function(M) M.Contents))
         Assert.Contains("scan", Txt)
         Assert.Contains("(3) Points", Txt)
+    End Sub
+
+    ''' <summary>Makes the layer (if missing) and puts a polyline on it.</summary>
+    Private Shared Function AddPolylineOn(ByVal Db As Database, ByVal LayNam As String, ByVal Closed As Boolean, ParamArray Xy As Double()) As ObjectId
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Lt As LayerTable = Tr.GetObject(Db.LayerTableId, OpenMode.ForWrite)
+            If Not Lt.Has(LayNam) Then
+                Dim Ltr As New LayerTableRecord With {.Name = LayNam}
+                Lt.Add(Ltr)
+                Tr.AddNewlyCreatedDBObject(Ltr, True)
+            End If
+            Tr.Commit()
+        End Using
+        Dim Id As ObjectId = AddPolyline(Db, Closed, Xy)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            CType(Tr.GetObject(Id, OpenMode.ForWrite), Entity).Layer = LayNam
+            Tr.Commit()
+        End Using
+        Return Id
+    End Function
+
+    ''' <summary>A shapefile written through the program's own ShapeFile: each record its shape (one point or a line), NAME and TYPE.</summary>
+    Private Shared Sub WriteShapes(ByVal FilNam As String, ByVal ShpTyp As ShapeSupport.ShapeType, ByVal Recs As List(Of Tuple(Of Point3d(), String, String)))
+        Using Shp As New ShapeFile
+            Shp.Create(FilNam, ShpTyp)
+            Shp.AddField("NAME", "C", 20, 0)
+            Shp.AddField("TYPE", "C", 10, 0)
+            For Each Rec As Tuple(Of Point3d(), String, String) In Recs
+                If Rec.Item1.Length = 1 Then Shp.WritePoint(Rec.Item1(0)) Else Shp.WritePoints(New List(Of List(Of Point3d)) From {Rec.Item1.ToList()})
+                Shp.WriteData(New Dictionary(Of String, String) From {{"NAME", Rec.Item2}, {"TYPE", Rec.Item3}})
+            Next
+        End Using
+    End Sub
+
+    Private Shared Function Rec(ByVal Name As String, ByVal Typ As String, ParamArray Xy As Double()) As Tuple(Of Point3d(), String, String)
+        Dim Pts As New List(Of Point3d)
+        For I As Integer = 0 To Xy.Length - 1 Step 2
+            Pts.Add(New Point3d(Xy(I), Xy(I + 1), 0))
+        Next
+        Return Tuple.Create(Pts.ToArray(), Name, Typ)
+    End Function
+
+    ''' <summary>The shapefile manager keeps its import folder (listed on opening); a test puts the old one back.</summary>
+    Private Shared Sub RestoreShapeFolder(ByVal OldFol As Object)
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "MapShpMan", "ImpFol", OldFol)
+    End Sub
+
+    ' MapShpMan: a folder with roads.shp (two lines, TYPE Main/Lane) and wells.shp (one point) is listed: two checked rows (03 Polyline2d,
+    ' 01 Point) and the roads fields; the mapping Layer=Roads_[TYPE] is added and stored in the row; with groups on, the import gives two
+    ' polylines on Roads_Main/Roads_Lane carrying their record as data, a point on the current layer, and one group per file.
+    <Fact>
+    Public Sub ShapefileManagerImportsFolderWithMappings()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim OldFol As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "MapShpMan", "ImpFol", "")
+        Dim Dir As String = NewFolder()
+        WriteShapes(IO.Path.Combine(Dir, "roads.shp"), ShapeSupport.ShapeType.Polyline, New List(Of Tuple(Of Point3d(), String, String)) From {
+                    Rec("First", "Main", 0, 0, 10, 0, 10, 5), Rec("Second", "Lane", 20, 20, 30, 25)})
+        WriteShapes(IO.Path.Combine(Dir, "wells.shp"), ShapeSupport.ShapeType.Point, New List(Of Tuple(Of Point3d(), String, String)) From {
+                    Rec("W1", "Deep", 7, 8)})
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of TextBox)(F, "ImpFol").Text = Dir
+                                        Click(F, "ImpFil")
+                                        Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "ImpGrd")
+                                        Assert.Equal(2, Grd.RowCount)
+                                        Assert.Equal({"roads", "2", "03", "Polyline2d", "True"}, {1, 2, 3, 4, 0}.Select(Function(C) CStr(Grd.Item(C, 0).Value)).ToArray())
+                                        Assert.Equal({"wells", "1", "01", "Point", "True"}, {1, 2, 3, 4, 0}.Select(Function(C) CStr(Grd.Item(C, 1).Value)).ToArray())
+                                        ' the first row is current: its fields and the properties a polyline takes
+                                        Dim Fld As DataGridView = Ctl(Of DataGridView)(F, "FldGrd")
+                                        Assert.Equal({"NAME", "TYPE"}, Enumerable.Range(0, Fld.RowCount).Select(Function(R) CStr(Fld.Item(1, R).Value)).Where(Function(V) V IsNot Nothing).ToArray())
+                                        Dim PrpNam As ToolStripComboBox = Ctl(Of ToolStripComboBox)(F, "PrpNam")
+                                        Assert.Equal({"Elevation", "Layer", "Width"}, PrpNam.Items.Cast(Of String).OrderBy(Function(N) N).ToArray())
+                                        PrpNam.Text = "Layer"
+                                        Ctl(Of ToolStripComboBox)(F, "PrpVal").Text = "Roads_[TYPE]"
+                                        Click(F, "PrpAdd")
+                                        Click(F, "PrpUpd")
+                                        Assert.Equal("Layer=Roads_[TYPE]", CStr(Grd.Item(5, 0).Value))
+                                        Ctl(Of ToolStripButton)(F, "ImpGrp").Checked = True
+                                        Click(F, "ImpPrc")
+                                    End Sub)
+            AcApp.ShowModalDialog(New MapShapeMan())
+        Finally
+            RestoreShapeFolder(OldFol)
+        End Try
+        Dim Pls As List(Of Polyline) = ModelEntities(Of Polyline)(Doc.Database)
+        Assert.Equal({"0,0 10,0 10,5", "20,20 30,25"}, Pls.Select(Function(P) Vertices(P)).ToArray())
+        Assert.Equal({"Roads_Main", "Roads_Lane"}, Pls.Select(Function(P) P.Layer).ToArray())
+        Dim Pnt As DBPoint = Assert.Single(ModelEntities(Of DBPoint)(Doc.Database))
+        Assert.Equal(New Point3d(7, 8, 0), Pnt.Position)
+        Assert.Equal("0", Pnt.Layer)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Dat As Dictionary(Of String, String) = EntityData.GetDataDict(Pls(1).ObjectId, "PS¦roads")
+            Assert.Equal("Second", Dat("NAME"))
+            Assert.Equal("Lane", Dat("TYPE"))
+            Dim Grps As DBDictionary = Tr.GetObject(Doc.Database.GroupDictionaryId, OpenMode.ForRead)
+            Dim Roads As Group = Tr.GetObject(Grps.GetAt("roads (03)"), OpenMode.ForRead)
+            Assert.Equal(Pls.Select(Function(P) P.ObjectId).ToArray(), Roads.GetAllEntityIds())
+            Dim Wells As Group = Tr.GetObject(Grps.GetAt("wells (01)"), OpenMode.ForRead)
+            Assert.Equal({Pnt.ObjectId}, Wells.GetAllEntityIds())
+            Tr.Commit()
+        End Using
+    End Sub
+
+    Private Shared Function KmlCoordinates(ByVal Kml As XElement) As List(Of Double())
+        Return Kml.Descendants().Where(Function(E) E.Name.LocalName = "coordinates").
+            SelectMany(Function(E) E.Value.Split({vbLf, vbCr, vbTab, " "}, StringSplitOptions.RemoveEmptyEntries)).
+            Select(Function(T) T.Split(","c).Select(Function(V) Double.Parse(V, Globalization.CultureInfo.InvariantCulture)).ToArray()).ToList()
+    End Function
+
+    ''' <summary>Drives the publish wizard from its first page to Finish with one output kind and the layers given.</summary>
+    Private Shared Sub PublishWizard(ByVal F As Form, ByVal Output As String, ByVal OutFil As String, ParamArray Layers As String())
+        Ctl(Of RadioButton)(F, Output).Checked = True
+        Ctl(Of CheckBox)(F, "ShoNow").Checked = False
+        Ctl(Of TextBox)(F, "FilNam").Text = OutFil
+        Click(F, "PrgFor")
+        Assert.Equal("TabGeo", Ctl(Of TabControl)(F, "TabCon").SelectedTab.Name)
+        Ctl(Of RadioButton)(F, "GeoUsl").Checked = True
+        Dim Lay As ListBox = Ctl(Of ListBox)(F, "GeoLay")
+        Lay.ClearSelected()
+        For Each LayNam As String In Layers
+            Lay.SetSelected(Lay.Items.IndexOf(LayNam), True)
+        Next
+        Dim Pages As New List(Of String)
+        Do While Ctl(Of Button)(F, "PrgFor").Text <> "Finish" AndAlso Pages.Count < 5
+            Click(F, "PrgFor")
+            Pages.Add(Ctl(Of TabControl)(F, "TabCon").SelectedTab.Name)
+        Loop
+        Assert.Equal("TabFin", Pages.Last())
+        Click(F, "PrgFor")
+    End Sub
+
+    ' MapFilPub (KML): a UTM 11N drawing with an open polyline on Roads from the central meridian at 34 N and a square on layer 0;
+    ' KML output with only Roads chosen gives a file with one folder "Roads" whose line starts at -117, 34 (lon, lat).
+    <Fact>
+    Public Sub PublishLayersAsKml()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Project.DwgCodeSet("UTM84-11N")
+        AddPolylineOn(Doc.Database, "Roads", False, 500000, 3762155.978, 500000, 3763155.978, 501000, 3763155.978)
+        AddPolyline(Doc.Database, True, 499000, 3762000, 499100, 3762000, 499100, 3762100, 499000, 3762100)
+        Dim OutFil As String = IO.Path.Combine(NewFolder(), "web.kml")
+        FormDriver.OnNextDialog(Sub(F) PublishWizard(F, "OutKml", OutFil, "Roads"))
+        AcApp.ShowModalDialog(New MapPublish())
+        Assert.True(IO.File.Exists(OutFil), TestHost.Output.ToString())
+        Dim Kml As XElement = XElement.Load(OutFil)
+        Dim Folders As String() = Kml.Descendants().Where(Function(E) E.Name.LocalName = "Folder").Select(Function(E) E.Elements().First(Function(N) N.Name.LocalName = "name").Value).ToArray()
+        Assert.Equal({"Roads"}, Folders)
+        Dim Crd As List(Of Double()) = KmlCoordinates(Kml)
+        Assert.Equal(3, Crd.Count)
+        Assert.Equal(-117.0, Crd(0)(0), 6)
+        Assert.Equal(34.0, Crd(0)(1), 6)
+        ' 1 km north on the meridian: longitude stays, latitude grows by about 0.009 degrees
+        Assert.Equal(-117.0, Crd(1)(0), 6)
+        Assert.InRange(Crd(1)(1) - 34.0, 0.0089, 0.0091)
+        Assert.True(Crd(2)(0) > -117.0)
+    End Sub
+
+    ' MapFilPub (Leaflet): the same drawing published as a Leaflet page: an HTML file with the map, the Roads line as an L.polyline
+    ' whose first point is [34, -117] (lat, lng), and nothing of the square on layer 0.
+    <Fact>
+    Public Sub PublishLayersAsLeafletPage()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Project.DwgCodeSet("UTM84-11N")
+        AddPolylineOn(Doc.Database, "Roads", False, 500000, 3762155.978, 500000, 3763155.978)
+        AddPolyline(Doc.Database, True, 499000, 3762000, 499100, 3762000, 499100, 3762100, 499000, 3762100)
+        Dim OutFil As String = IO.Path.Combine(NewFolder(), "web.htm")
+        FormDriver.OnNextDialog(Sub(F) PublishWizard(F, "OutLea", OutFil, "Roads"))
+        AcApp.ShowModalDialog(New MapPublish())
+        Assert.True(IO.File.Exists(OutFil), TestHost.Output.ToString())
+        Dim Htm As String = IO.File.ReadAllText(OutFil)
+        Assert.Contains("L.map('map')", Htm)
+        Dim Lines As String() = Htm.Split({vbLf}, StringSplitOptions.None).Select(Function(L) L.Trim()).ToArray()
+        Dim At As Integer = Array.FindIndex(Lines, Function(L) L.StartsWith("L.polyline(["))
+        Assert.True(At >= 0, Htm)
+        Dim First As Double() = Lines(At + 1).Trim("["c, "]"c, ","c).Split(","c).Select(Function(V) Double.Parse(V, Globalization.CultureInfo.InvariantCulture)).ToArray()
+        Assert.Equal(34.0, First(0), 6)
+        Assert.Equal(-117.0, First(1), 6)
+        Assert.Equal(1, Lines.Count(Function(L) L.StartsWith("L.polyline([")))
     End Sub
 
 End Class
