@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports System.Xml.Linq
+Imports System.Data
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
@@ -308,6 +309,121 @@ Public Class MapFilesTests
         Assert.Equal(34.0, First(0), 6)
         Assert.Equal(-117.0, First(1), 6)
         Assert.Equal(1, Lines.Count(Function(L) L.StartsWith("L.polyline([")))
+    End Sub
+
+    ' MapFilGdb: its bundled Windows programs (FileGDBEXP/IMP.exe and the FileGDB API, unpacked from SupportExec.bin) write and read
+    ' the file-geodatabase format; no small replacement does that, so the export is checked up to the hand-over. A UTM 11N drawing with
+    ' an open polyline on Roads and a closed one on Lots, all selected: the grid lists LOTS_PG (Polygon) and ROADS_PL (Polyline) with
+    ' their counts, EPSG 32611 and the drawing system; Accept writes the hand-over data set (tempfile.xml: a table per layer, the
+    ' extents and the vertex list), then starting the missing program fails.
+    <Fact>
+    Public Sub GeodatabaseExportPreparesDataForBundledProgram()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Project.DwgCodeSet("UTM84-11N")
+        AddPolylineOn(Doc.Database, "Roads", False, 500000, 3762000, 500100, 3762000, 500100, 3762050)
+        AddPolylineOn(Doc.Database, "Lots", True, 500200, 3762200, 500300, 3762200, 500300, 3762300)
+        Dim XmlFil As String = IO.Path.GetTempPath() & "tempfile.xml"
+        IO.File.Delete(XmlFil)
+        Dim Failure As System.Exception = Nothing
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Tab As TabControl = Ctl(Of TabControl)(F, "TabCon")
+                                    Tab.SelectedTab = Tab.TabPages("ExpPag")
+                                    Click(F, "ExpSel")
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "ExpGrd")
+                                    Dim Rows As String() = Enumerable.Range(0, Grd.RowCount).Select(Function(R) String.Join("|", Enumerable.Range(1, 5).Select(Function(C) CStr(Grd.Item(C, R).Value)))).ToArray()
+                                    Assert.Equal({"LOTS_PG|1|Polygon|32611|UTM84-11N", "ROADS_PL|1|Polyline|32611|UTM84-11N"}, Rows)
+                                    Ctl(Of TextBox)(F, "FilFol").Text = IO.Path.Combine(NewFolder(), "out.gdb")
+                                    Failure = Xunit.Record.Exception(Sub() Click(F, "Accept"))
+                                End Sub)
+        AcApp.ShowModalDialog(New MapFileGdb())
+        Assert.IsAssignableFrom(Of System.ComponentModel.Win32Exception)(Failure)
+        Assert.True(IO.File.Exists(XmlFil))
+        Dim Dat As New DataSet
+        Dat.ReadXmlSchema(IO.Path.ChangeExtension(XmlFil, ".xsd"))
+        Dat.ReadXml(XmlFil)
+        IO.File.Delete(XmlFil) : IO.File.Delete(IO.Path.ChangeExtension(XmlFil, ".xsd"))
+        Dim Prj As DataTable = Dat.Tables("_ALLPRJ_")
+        Dim Roads As DataRow = Prj.Select("TblNam = 'ROADS_PL'").Single()
+        Assert.Equal("Polyline", CStr(Roads("ShpTyp")))
+        Assert.Equal(32611, CInt(Roads("EpsCod")))
+        Assert.Equal({500000.0, 500100.0, 3762000.0, 3762050.0}, {CDbl(Roads("EasMin")), CDbl(Roads("EasMax")), CDbl(Roads("NorMin")), CDbl(Roads("NorMax"))})
+        ' ROADS_PL's row points at its three vertices in the shared vertex list; the polygon stores its ring without the closing vertex
+        Dim Row As DataRow = Dat.Tables("ROADS_PL").Rows(0)
+        Dim Pts As DataTable = Dat.Tables("_ALLPTS_")
+        Dim Xy As String() = Enumerable.Range(CInt(Row("_CRDBEG_")), CInt(Row("_CRDEND_")) - CInt(Row("_CRDBEG_")) + 1).
+            Select(Function(I) Pts.Select("I = " & I).Single()).Select(Function(P) CDbl(P("X")) & "," & CDbl(P("Y"))).ToArray()
+        Assert.Equal({"500000,3762000", "500100,3762000", "500100,3762050"}, Xy)
+        Dim Lot As DataRow = Dat.Tables("LOTS_PG").Rows(0)
+        Assert.Equal(3, CInt(Lot("_CRDEND_")) - CInt(Lot("_CRDBEG_")) + 1)
+    End Sub
+
+    ' Rules and error paths of the Map/GIS dialogs, each answered by a message and nothing done:
+    ' the geodatabase dialog with nothing listed to import, or an export selection without an output folder; the shapefile manager
+    ' with a folder that doesn't exist, and its export with no folder chosen; the publish wizard's Google output without an API key
+    ' (stays on the first page), "selected objects" with none picked (stays on the geometry page), and Finish with no output file.
+    <Fact>
+    Public Sub MapDialogsRefuseIncompleteInput()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Project.DwgCodeSet("UTM84-11N")
+        AddPolylineOn(Doc.Database, "Roads", False, 500000, 3762000, 500100, 3762000)
+        Dim Before As Integer = ModelEntities(Of Entity)(Doc.Database).Count
+
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Tab As TabControl = Ctl(Of TabControl)(F, "TabCon")
+                                    Tab.SelectedTab = Tab.TabPages("ImpPag")
+                                    Click(F, "Accept")
+                                    Assert.Contains("Nothing To Do!", TestHost.Output.ToString())
+                                    Tab.SelectedTab = Tab.TabPages("ExpPag")
+                                    Click(F, "ExpSel")
+                                    Ctl(Of TextBox)(F, "FilFol").Text = ""
+                                    Click(F, "Accept")
+                                    Assert.Contains("No Output Folder Designated!", TestHost.Output.ToString())
+                                    Assert.True(F.Visible)
+                                End Sub)
+        AcApp.ShowModalDialog(New MapFileGdb())
+
+        Dim OldFol As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "MapShpMan", "ImpFol", "")
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of TextBox)(F, "ImpFol").Text = IO.Path.Combine(NewFolder(), "missing")
+                                        Click(F, "ImpFil")
+                                        Assert.Contains("Invalid Import Folder Selected", TestHost.Output.ToString())
+                                        Assert.Equal(0, Ctl(Of DataGridView)(F, "ImpGrd").RowCount)
+                                        Dim Tab As TabControl = Ctl(Of TabControl)(F, "TabCon")
+                                        Tab.SelectedTab = Tab.TabPages("TabExp")
+                                        Ctl(Of TextBox)(F, "ExpFol").Text = ""
+                                        Click(F, "ExpPrc")
+                                        Assert.Contains("Invalid Output Folder Selected", TestHost.Output.ToString())
+                                        Assert.True(F.Visible)
+                                    End Sub)
+            AcApp.ShowModalDialog(New MapShapeMan())
+        Finally
+            RestoreShapeFolder(OldFol)
+        End Try
+
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Tab As TabControl = Ctl(Of TabControl)(F, "TabCon")
+                                    Ctl(Of RadioButton)(F, "OutGmp").Checked = True
+                                    Ctl(Of TextBox)(F, "GmpKey").Text = ""
+                                    Click(F, "PrgFor")
+                                    Assert.Contains("Google API Key Blank", TestHost.Output.ToString())
+                                    Assert.Equal("TabBeg", Tab.SelectedTab.Name)
+                                    Ctl(Of RadioButton)(F, "OutKml").Checked = True
+                                    Click(F, "PrgFor")
+                                    Ctl(Of RadioButton)(F, "GeoUsd").Checked = True
+                                    Click(F, "PrgFor")
+                                    Assert.Contains("No Objects Selected", TestHost.Output.ToString())
+                                    Assert.Equal("TabGeo", Tab.SelectedTab.Name)
+                                    Ctl(Of RadioButton)(F, "GeoUsl").Checked = True
+                                    Click(F, "PrgFor")
+                                    Click(F, "PrgFor")
+                                    Assert.Equal("TabFin", Tab.SelectedTab.Name)
+                                    Ctl(Of TextBox)(F, "FilNam").Text = ""
+                                    Click(F, "PrgFor")
+                                    Assert.Contains("Output file is blank!", TestHost.Output.ToString())
+                                End Sub)
+        AcApp.ShowModalDialog(New MapPublish())
+        Assert.Equal(Before, ModelEntities(Of Entity)(Doc.Database).Count)
     End Sub
 
 End Class
