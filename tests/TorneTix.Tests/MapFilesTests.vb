@@ -426,4 +426,34 @@ Public Class MapFilesTests
         Assert.Equal(Before, ModelEntities(Of Entity)(Doc.Database).Count)
     End Sub
 
+    ' MapShpMan settings: a settings file (one "File¦Checked¦Draw¦Properties" line a row, "|" between mappings) opened with Import
+    ' Settings sets the listed row (matched without case) and leaves the others; a line for a file not listed is ignored.
+    <Fact>
+    Public Sub ShapefileManagerReadsSettingsFile()
+        TestHost.NewDrawing()
+        Dim OldFol As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "MapShpMan", "ImpFol", "")
+        Dim Dir As String = NewFolder()
+        WriteShapes(IO.Path.Combine(Dir, "roads.shp"), ShapeSupport.ShapeType.Polyline, New List(Of Tuple(Of Point3d(), String, String)) From {Rec("First", "Main", 0, 0, 10, 0)})
+        WriteShapes(IO.Path.Combine(Dir, "wells.shp"), ShapeSupport.ShapeType.Point, New List(Of Tuple(Of Point3d(), String, String)) From {Rec("W1", "Deep", 7, 8)})
+        Dim SmsFil As String = IO.Path.Combine(Dir, "setup.sms")
+        IO.File.WriteAllLines(SmsFil, {"ROADS¦False¦Polyline3d¦Layer=Roads_[TYPE]|Description=[NAME]", "lakes¦True¦Point¦Layer=Water"})
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of TextBox)(F, "ImpFol").Text = Dir
+                                        Click(F, "ImpFil")
+                                        FormDriver.AnswerNextFileDialog(SmsFil)
+                                        Click(F, "ImpImp")
+                                        Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "ImpGrd")
+                                        Assert.Equal({"roads", "False", "Polyline3d", "Layer=Roads_[TYPE]" & vbCrLf & "Description=[NAME]"}, {1, 0, 4, 5}.Select(Function(C) CStr(Grd.Item(C, 0).Value)).ToArray())
+                                        Assert.Equal({"wells", "True", "Point", ""}, {1, 0, 4, 5}.Select(Function(C) CStr(Grd.Item(C, 1).Value)).ToArray())
+                                        ' the current row's mappings are shown in the property grid
+                                        Dim Prp As DataGridView = Ctl(Of DataGridView)(F, "PrpGrd")
+                                        Assert.Equal({"Layer=Roads_[TYPE]", "Description=[NAME]"}, Prp.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).Select(Function(R) CStr(R.Cells(0).Value) & "=" & CStr(R.Cells(1).Value)).ToArray())
+                                    End Sub)
+            AcApp.ShowModalDialog(New MapShapeMan())
+        Finally
+            RestoreShapeFolder(OldFol)
+        End Try
+    End Sub
+
 End Class
