@@ -31,7 +31,7 @@ Public Class GeneralFileTests
     End Sub
 
     ' GenPntExp: a line 0,0,0 -> 3,4,5 selected (ALL), X,Y,Z file: its two points, one a line.
-    <Fact(Skip:="Mono's SaveFileDialog folder thread calls BeginInvoke after the answered dialog closed and kills the whole run (passes alone)")>
+    <Fact>
     Public Sub PointExportWritesPoints()
         Dim Doc As Document = TestHost.NewDrawing("ALL")
         CurvesTests.AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(3, 4, 5)))
