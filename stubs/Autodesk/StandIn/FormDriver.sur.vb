@@ -29,6 +29,9 @@ Namespace Autodesk.StandIn
                 If Own Is Nothing OrElse Not Own.DeclaringType.IsInstanceOfType(F) Then Continue For
                 Dim Dlg As FileDialog = TryCast(Own.GetValue(F), FileDialog)
                 If Dlg Is Nothing Then Continue For
+                ' Mono fills the file list on a thread that ends with BeginInvoke on the dialog: answering before that thread
+                ' is done lets it call into a closed dialog (an unhandled exception on that thread ends the process).
+                If FolderThreadRunning(Dlg) Then Continue For
                 Dim Names As String() = If(FileAnswers.Count > 0, FileAnswers.Dequeue(), New String() {})
                 If Names.Length = 0 Then
                     HostIO.Write("[FileDialog] " & Dlg.Title & " -> Cancel" & vbLf)
@@ -42,6 +45,22 @@ Namespace Autodesk.StandIn
                 End If
             Next
         End Sub
+
+        ''' <summary>True while a folder-reading thread of the dialog (its own or its file list's) is still running.</summary>
+        Private Shared Function FolderThreadRunning(ByVal Dlg As FileDialog) As Boolean
+            Const Flg As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+            Dim Vfs As New List(Of Object)
+            Dim Own As Object = GetType(FileDialog).GetField("vfs", Flg)?.GetValue(Dlg)
+            If Own IsNot Nothing Then Vfs.Add(Own)
+            Dim View As Object = GetType(FileDialog).GetField("mwfFileView", Flg)?.GetValue(Dlg)
+            Dim ViewVfs As Object = View?.GetType().GetField("vfs", Flg)?.GetValue(View)
+            If ViewVfs IsNot Nothing Then Vfs.Add(ViewVfs)
+            For Each V As Object In Vfs
+                Dim Wrk As Threading.Thread = TryCast(V.GetType().GetField("worker", Flg)?.GetValue(V), Threading.Thread)
+                If Wrk IsNot Nothing AndAlso Wrk.IsAlive Then Return True
+            Next
+            Return False
+        End Function
 
     End Class
 

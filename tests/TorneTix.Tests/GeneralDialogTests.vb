@@ -1,0 +1,117 @@
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.StandIn
+Imports TorneTix
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Application
+
+''' <summary>The General area, its linetype and symbol jobs (GenLtpMan, GenSymMan): one test a job, then the rules they rest on.</summary>
+Public Class GeneralDialogTests
+
+    Private Shared Function Linetype(ByVal Doc As Document, ByVal Name As String) As LinetypeTableRecord
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ltt As LinetypeTable = CType(T.GetObject(Doc.Database.LinetypeTableId, OpenMode.ForRead), LinetypeTable)
+            Dim Rec As LinetypeTableRecord = If(Ltt.Has(Name), CType(T.GetObject(Ltt(Name), OpenMode.ForRead), LinetypeTableRecord), Nothing)
+            T.Commit()
+            Return Rec
+        End Using
+    End Function
+
+    Private Shared Sub TextLinetype(ByVal Txt As String)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As GenLtpMan = CType(F, GenLtpMan)
+                                    Frm.UseTxt.Checked = True
+                                    Frm.TxtStr.Text = Txt
+                                    Frm.Accept.PerformClick()
+                                    Frm.Close()
+                                End Sub)
+        AcApp.ShowModalDialog(New GenLtpMan())
+    End Sub
+
+    ' GenLtpMan from typed text: "GAS" in style Standard gives linetype GAS, a 3.0 dash and a gap of 0.185 a letter
+    ' carrying the text.
+    <Fact>
+    Public Sub TextLinetypeCreated()
+        Dim Doc As Document = TestHost.NewDrawing()
+        TextLinetype("GAS")
+        Dim Rec As LinetypeTableRecord = Linetype(Doc, "GAS")
+        Assert.NotNull(Rec)
+        Assert.Equal(2, Rec.NumDashes)
+        Assert.Equal(3.0, Rec.DashLengthAt(0), 9)
+        Assert.Equal(-0.555, Rec.DashLengthAt(1), 9)
+        Assert.Equal("GAS", Rec.TextAt(0))
+        Assert.Equal(0.625, Rec.PatternLength, 9)
+    End Sub
+
+    ' GenLtpMan: the same text again says the linetype exists; a slash is stored as FS in the name.
+    <Fact>
+    Public Sub TextLinetypeRules()
+        Dim Doc As Document = TestHost.NewDrawing()
+        TextLinetype("W/S")
+        Assert.NotNull(Linetype(Doc, "WFSS"))
+        TextLinetype("GAS")
+        TextLinetype("GAS")
+        Assert.Contains("Text Linetype Exists", FiguresTests.Out())
+        TextLinetype("  ")
+        Assert.Contains("No Text Specified", FiguresTests.Out())
+    End Sub
+
+    ' GenLtpMan from the symbol catalogue: Bomb checked gives linetype Bomb, three dashes, its Wingdings character "M" on
+    ' the middle one, in a new WINGDINGS text style (the font file is missing here, which is said).
+    <Fact>
+    Public Sub SymbolLinetypeCreated()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As GenLtpMan = CType(F, GenLtpMan)
+                                    Frm.UseSym.Checked = True
+                                    Frm.SymLst.SetItemChecked(Frm.SymLst.Items.IndexOf("Bomb"), True)
+                                    Frm.Accept.PerformClick()
+                                End Sub)
+        AcApp.ShowModalDialog(New GenLtpMan())
+        Dim Rec As LinetypeTableRecord = Linetype(Doc, "Bomb")
+        Assert.NotNull(Rec)
+        Assert.Equal(3, Rec.NumDashes)
+        Assert.Equal("M", Rec.TextAt(1))
+        Assert.Equal({0.5, -0.1, -0.1}, {Rec.DashLengthAt(0), Rec.DashLengthAt(1), Rec.DashLengthAt(2)})
+        Assert.Equal(0.7, Rec.PatternLength, 9)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.True(CType(T.GetObject(Doc.Database.TextStyleTableId, OpenMode.ForRead), TextStyleTable).Has("WINGDINGS"))
+            T.Commit()
+        End Using
+        Assert.Contains("Font File [", FiguresTests.Out())
+    End Sub
+
+    ' GenSymMan: a library served through the symbol library stand-in (TORNETIX_SYMLIB) holding Trees/oak.dwg, downloaded
+    ' into an empty symbol folder: the folder gets Trees/oak.dwg, the list shows Trees and the grid oak.
+    <Fact>
+    Public Sub SymbolLibraryDownload()
+        TestHost.NewDrawing()
+        Dim Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw4-sym-" & Guid.NewGuid().ToString("N"))
+        Dim LibDir As String = IO.Path.Combine(Root, "lib")
+        Dim Sym As String = IO.Path.Combine(Root, "sym")
+        IO.Directory.CreateDirectory(IO.Path.Combine(LibDir, "Trees"))
+        IO.Directory.CreateDirectory(Sym)
+        Using Db As New Database(True, True)
+            Db.SaveAs(IO.Path.Combine(LibDir, "Trees", "oak.dwg"), DwgVersion.Current)
+        End Using
+        Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "GenSymMan", "SymFol", "")
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenSymMan", "SymFol", Sym)
+        Try
+            Using Srv As New SymbolLibrary.SymbolServer(LibDir), Frm As New Form, Pal As New GenSymMan
+                Srv.Start()
+                Frm.Controls.Add(Pal) : Frm.Show()
+                FormDriver.AnswerNextMessageBox(DialogResult.OK)
+                Pal.WebLod.PerformClick()
+                Assert.True(IO.File.Exists(IO.Path.Combine(Sym, "Trees", "oak.dwg")))
+                Assert.Equal({"Trees"}, Pal.FolLst.Items.Cast(Of String)().ToArray())
+                Assert.Equal("oak", CStr(Pal.FilGrd(1, 0).Value))
+                Assert.Contains("/patches/symbols.zip", Srv.Requests)
+                Frm.Close()
+            End Using
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenSymMan", "SymFol", Old)
+        End Try
+    End Sub
+
+End Class
