@@ -41,7 +41,9 @@ Public Class ContoursDialogTests
                                     Next
                                     Frm.Close()
                                 End Sub)
-        AcApp.ShowModalDialog(New PlcVolumes())
+        Using Dlg As New PlcVolumes()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
         Assert.Equal(2, Rows.Count)
         Assert.Equal({100.0, 100.0, 0, 0, 0, 0, 0}, Rows(0))
         Assert.Equal({102.0, 400.0, 250.0, 2.0, 2.0, 500.0, 500.0}, Rows(1))
@@ -60,7 +62,9 @@ Public Class ContoursDialogTests
                                     Cum = Frm.WrkGrd(Frm.WrkGrd.ColumnCount - 1, 1).Value
                                     Frm.Close()
                                 End Sub)
-        AcApp.ShowModalDialog(New PlcVolumes() With {.UseGrp = "BASIN"})
+        Using Dlg As New PlcVolumes() With {.UseGrp = "BASIN"}
+            AcApp.ShowModalDialog(Dlg)
+        End Using
         Assert.Equal(100.0, CDbl(Cum))
     End Sub
 
@@ -97,7 +101,9 @@ Public Class ContoursDialogTests
                                         Frm.MinLst.Text = "MIN"
                                         Frm.Accept.PerformClick()
                                     End Sub)
-            AcApp.ShowModalDialog(New PlcShapeRead())
+            Using Dlg As New PlcShapeRead()
+                AcApp.ShowModalDialog(Dlg)
+            End Using
         Finally
             DotNetSupp.GenRegistry.RegPutValue("C3DTools", "PlcShpRed", "LayTog", Tog)
             DotNetSupp.GenRegistry.RegPutValue("C3DTools", "PlcShpRed", "ConInt", Con)
@@ -126,7 +132,9 @@ Public Class ContoursDialogTests
                                     Frm.Accept.PerformClick()
                                     Frm.Close()
                                 End Sub)
-        AcApp.ShowModalDialog(New PlcShapeRead())
+        Using Dlg As New PlcShapeRead()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
         Assert.Contains("Shape File Does Not Contain Polylines", FiguresTests.Out())
         Assert.Empty(FiguresTests.AllOf(Of Polyline)(Doc))
     End Sub

@@ -26,7 +26,9 @@ Public Class GeneralDialogTests
                                     Frm.Accept.PerformClick()
                                     Frm.Close()
                                 End Sub)
-        AcApp.ShowModalDialog(New GenLtpMan())
+        Using Dlg As New GenLtpMan()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
     End Sub
 
     ' GenLtpMan from typed text: "GAS" in style Standard gives linetype GAS, a 3.0 dash and a gap of 0.185 a letter
@@ -68,7 +70,9 @@ Public Class GeneralDialogTests
                                     Frm.SymLst.SetItemChecked(Frm.SymLst.Items.IndexOf("Bomb"), True)
                                     Frm.Accept.PerformClick()
                                 End Sub)
-        AcApp.ShowModalDialog(New GenLtpMan())
+        Using Dlg As New GenLtpMan()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
         Dim Rec As LinetypeTableRecord = Linetype(Doc, "Bomb")
         Assert.NotNull(Rec)
         Assert.Equal(3, Rec.NumDashes)
@@ -112,6 +116,63 @@ Public Class GeneralDialogTests
         Finally
             DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenSymMan", "SymFol", Old)
         End Try
+    End Sub
+
+    ' GenDwgSearch (no command opens it): a folder with a drawing holding alignment "Main Street" and an empty one, searched
+    ' for alignment names containing "main" in *.dwg files: one result row, the first drawing, naming the match.
+    <Fact>
+    Public Sub DrawingSearchFindsAlignment()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw4-dwg-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Autodesk.Civil.DatabaseServices.Alignment.Create(Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument, "Main Street", "", "0", "Standard", "Standard")
+            T.Commit()
+        End Using
+        Doc.Database.SaveAs(IO.Path.Combine(Dir, "roads.dwg"), DwgVersion.Current)
+        Using Db As New Database(True, True)
+            Db.SaveAs(IO.Path.Combine(Dir, "empty.dwg"), DwgVersion.Current)
+        End Using
+        Dim Rows As New List(Of String)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As GenDwgSearch = CType(F, GenDwgSearch)
+                                    Frm.SrcTab.SelectedIndex = 0
+                                    Frm.TopFol.Text = Dir
+                                    For I As Integer = 0 To Frm.ExtLst.Items.Count - 1
+                                        Frm.ExtLst.SetItemChecked(I, CStr(Frm.ExtLst.Items(I)).EndsWith("(*.dwg)"))
+                                    Next
+                                    Frm.AliTxt.Text = "main"
+                                    Frm.AliNam.Checked = True
+                                    Frm.Accept.PerformClick()
+                                    For Each R As DataGridViewRow In Frm.ResGrd.Rows
+                                        If Not R.IsNewRow Then Rows.Add(CStr(R.Cells(0).Value) & ": " & CStr(R.Cells(1).Value))
+                                    Next
+                                    Frm.Close()
+                                End Sub)
+        Using Dlg As New GenDwgSearch()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
+        Assert.Equal({"roads: Alignment Name [Main Street] Match"}, Rows.ToArray())
+    End Sub
+
+    ' GenDwgSearch with no extension checked: "No File Extensions Checked" and no rows.
+    <Fact>
+    Public Sub DrawingSearchNeedsExtension()
+        TestHost.NewDrawing()
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As GenDwgSearch = CType(F, GenDwgSearch)
+                                    Frm.SrcTab.SelectedIndex = 0
+                                    For I As Integer = 0 To Frm.ExtLst.Items.Count - 1
+                                        Frm.ExtLst.SetItemChecked(I, False)
+                                    Next
+                                    Frm.Accept.PerformClick()
+                                    Assert.Equal(0, Frm.ResGrd.Rows.Cast(Of DataGridViewRow)().Count(Function(R) Not R.IsNewRow))
+                                    Frm.Close()
+                                End Sub)
+        Using Dlg As New GenDwgSearch()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
+        Assert.Contains("No File Extensions Checked", FiguresTests.Out())
     End Sub
 
 End Class

@@ -57,7 +57,9 @@ Public Class PipesDialogTests
                                     Frm.SurLst.SelectedIndex = Frm.SurLst.Items.IndexOf("EG")
                                     Frm.Accept.PerformClick()
                                 End Sub)
-        AcApp.ShowModalDialog(New PipSetReference())
+        Using Dlg As New PipSetReference()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
         Dim P As Pipe = Part(Of Pipe)(Doc, Ids(0))
         Dim S As [Structure] = Part(Of [Structure])(Doc, Ids(1))
         Assert.Equal(Refs(0), P.RefAlignmentId)
@@ -81,7 +83,9 @@ Public Class PipesDialogTests
                                         Frm.SurLst.SelectedIndex = Frm.SurLst.Items.IndexOf("EG")
                                         Frm.Accept.PerformClick()
                                     End Sub)
-            AcApp.ShowModalDialog(New PipSetReference())
+            Using Dlg As New PipSetReference()
+                AcApp.ShowModalDialog(Dlg)
+            End Using
             Assert.Contains("DS> Total of " & Expect & " changed.", FiguresTests.Out())
         Next
     End Sub
