@@ -483,6 +483,7 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     ''' <summary>A profile: its PVIs (station, elevation) with straight grades between them.</summary>
+    <Autodesk.AutoCAD.Runtime.ClassName("AeccDbVAlignment")>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_PROFILE")>
     Public Class Profile
         Inherits CivilEntity

@@ -460,6 +460,7 @@ Namespace Autodesk.Civil.DatabaseServices
         End Function
     End Class
 
+    <Autodesk.AutoCAD.Runtime.ClassName("AeccDbSurfaceTin")>
     <Autodesk.AutoCAD.Runtime.DxfName("AECC_TIN_SURFACE")>
     Public Class TinSurface
         Inherits Surface
