@@ -172,7 +172,7 @@ Public Class ComWebElev
   For RowInd = TilWin.RowMin To TilWin.RowMax
    For ColInd = TilWin.ColMin To TilWin.ColMax
     ' Tiles are cached by zoom, column and row, so a tile already on disk is not downloaded again.
-    Dim ImgPth As String = ExtPth & "\ZEN-" & ZomLev & "-" & ColInd & "-" & RowInd & ".png"
+    Dim ImgPth As String = IO.Path.Combine(ExtPth, "ZEN-" & ZomLev & "-" & ColInd & "-" & RowInd & ".png")
     If Not (IO.File.Exists(ImgPth)) Then
      Dim ComUrl As String = "http://s3.amazonaws.com/elevation-tiles-prod/terrarium/" & ZomLev & "/" & ColInd & "/" & RowInd & ".png"
      Dim HttReq As HttpWebRequest = WebRequest.Create(ComUrl)

@@ -98,6 +98,26 @@ Namespace WebElev
                     Dim Lon As Double = Num(Req.QueryString("x")), Lat As Double = Num(Req.QueryString("y"))
                     Body.Append("<?xml version=""1.0"" encoding=""utf-8""?><USGS_Elevation_Point_Query_Service><Elevation_Query x=""" & Txt(Lon) & """ y=""" & Txt(Lat) & """><Data_Source>local</Data_Source><Elevation>" &
                                 Txt(_Terrain(Lon, Lat)) & "</Elevation><Units>Meters</Units></Elevation_Query></USGS_Elevation_Point_Query_Service>")
+                Case Pth.Contains("/terrarium/") AndAlso Pth.EndsWith(".png")
+                    ' Terrain tiles: /terrarium/zoom/x/y.png, 256 x 256 pixels spread evenly between the tile's corners, each
+                    ' holding R*256 + G + B/256 - 32768 metres.
+                    Dim Prt() As String = Pth.Substring(Pth.IndexOf("/terrarium/") + 11).Replace(".png", "").Split("/"c)
+                    Dim Zom As Integer = CInt(Prt(0)), Col As Integer = CInt(Prt(1)), Row As Integer = CInt(Prt(2))
+                    Dim Lon = Function(X As Double) X / 2 ^ Zom * 360.0 - 180.0
+                    Dim Lat = Function(Y As Double) Math.Atan(Math.Sinh(Math.PI * (1 - 2 * Y / 2 ^ Zom))) * 180.0 / Math.PI
+                    Using Bmp As New Drawing.Bitmap(256, 256), Mem As New IO.MemoryStream
+                        For H As Integer = 0 To 255
+                            For W As Integer = 0 To 255
+                                Dim Val As Double = _Terrain(Lon(Col) + (Lon(Col + 1) - Lon(Col)) * W / 256, Lat(Row) - (Lat(Row) - Lat(Row + 1)) * H / 256) + 32768
+                                Bmp.SetPixel(W, H, Drawing.Color.FromArgb(CInt(Math.Floor(Val / 256)), CInt(Math.Floor(Val)) Mod 256, CInt(Math.Floor((Val - Math.Floor(Val)) * 256))))
+                            Next
+                        Next
+                        Bmp.Save(Mem, Drawing.Imaging.ImageFormat.Png)
+                        Ctx.Response.ContentType = "image/png"
+                        Ctx.Response.ContentLength64 = Mem.Length
+                        Ctx.Response.OutputStream.Write(Mem.ToArray, 0, CInt(Mem.Length))
+                    End Using
+                    Return
                 Case Else
                     Ctx.Response.StatusCode = 404
                     Return

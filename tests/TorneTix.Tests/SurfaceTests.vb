@@ -1069,4 +1069,128 @@ Public Class SurfaceTests
 
 #End Region
 
+#Region "Spill point, ground lidar, split solid"
+
+    ' SurPndSpl: a bowl (z = 10 + r²/1250 on a 25-unit grid, rim low point 12 at the edge midpoints), window round it,
+    ' Enter at the centre prompt: one group of red closed outlines, the centre marker round (50,50) and the spill
+    ' contour just under the rim, and the final elevation reported.
+    <Fact>
+    Public Sub SurPndSpl_DrawsSpillContourGroup()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Old As Object() = {"ConInt", "PrjDis", "DenVal", "ShoRep"}.Select(Function(K) DotNetSupp.GenRegistry.RegGetValue("C3DTools", "SurPndSpl", K, Nothing)).ToArray()
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "SurPndSpl", "ConInt", 0.5)
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "SurPndSpl", "ShoRep", False)
+        Dim Xyz As New List(Of Double)
+        For X As Integer = 0 To 100 Step 25
+            For Y As Integer = 0 To 100 Step 25
+                Xyz.AddRange({X, Y, 10 + ((X - 50) ^ 2 + (Y - 50) ^ 2) / 1250})
+            Next
+        Next
+        MakeTin(Doc.Database, "EG", Xyz.ToArray())
+        HostIO.Feed({"0,0", "100,100", ""})
+        Try
+            SurCmdUtils.SpillPoint()
+        Finally
+            For I As Integer = 0 To 3
+                If Old(I) IsNot Nothing Then DotNetSupp.GenRegistry.RegPutValue("C3DTools", "SurPndSpl", {"ConInt", "PrjDis", "DenVal", "ShoRep"}(I), Old(I))
+            Next
+        End Try
+        Dim Txt As String = TestHost.Output.ToString()
+        Dim FinElv As Double = CDbl(Text.RegularExpressions.Regex.Match(Txt, "Final Elevation: ([0-9.]+)").Groups(1).Value)
+        Assert.InRange(FinElv, 11.9, 12.0)
+        Dim Key As String = Text.RegularExpressions.Regex.Match(Txt, "PolyContour Group: (\S+)").Groups(1).Value
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Dic As DBDictionary = CType(Tr.GetObject(Doc.Database.GroupDictionaryId, OpenMode.ForRead), DBDictionary)
+            Dim Grp As Group = CType(Tr.GetObject(Dic.GetAt("DSCG_" & Key), OpenMode.ForRead), Group)
+            Dim Pls As List(Of Polyline) = SupExtGroup.ObjectIds(Grp).Select(Function(I) CType(Tr.GetObject(I, OpenMode.ForRead), Polyline)).ToList()
+            Assert.True(Pls.Count >= 3)
+            Assert.All(Pls, Sub(P) Assert.True(P.Closed AndAlso P.ColorIndex = 1))
+            Dim Mrk As Polyline = Pls(0)
+            Assert.Equal(4, Mrk.NumberOfVertices)
+            Assert.Equal(50.0, Mrk.GetPoint2dAt(0).X, 6)
+            Assert.Equal(50.01, Mrk.GetPoint2dAt(0).Y, 6)
+            Dim Spl As Polyline = Pls.Last()
+            Assert.Equal(FinElv, Spl.Elevation, 2)
+            ' the spill contour runs close to the rim: its extents nearly the whole window
+            Assert.True(Spl.GeometricExtents.MaxPoint.X - Spl.GeometricExtents.MinPoint.X > 90)
+        End Using
+    End Sub
+
+    ' SurLidGnd: drawing in UTM 11N, flat web terrain of 100.5 m (terrain tiles from the local responder), three lidar points
+    ' 0.2 above, 3.5 above and 1.5 below it, no buildings, tolerance 1: the grounded copy holds the first and the
+    ' last, as class 2.
+    <Fact>
+    Public Sub SurLidGnd_WritesGroundOnlyCopy()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Project.DwgCodeSet("UTM84-11N")
+        Const N As Double = 3762155.978
+        Dim OldFol As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "WebFol", Nothing)
+        Dim OldTol As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "SurLidGnd", "ElvTol", Nothing)
+        Dim WebFol As String = IO.Path.GetDirectoryName(TempName(".png"))
+        MapDefault.GenWebFol = WebFol
+        Dim FilNam As String = WriteLas(TempName(".las"), 500005, N + 5, 100.7, 1, 500010, N + 10, 104.0, 1, 500015, N + 15, 99.0, 5)
+        FormDriver.AnswerNextFileDialog(FilNam)
+        HostIO.Feed({"", "1"})
+        Dim Rsp As New WebElev.ElevResponder(Function(Lon As Double, Lat As Double) 100.5)
+        Try
+            Rsp.Start()
+            SurLidarUtils.ClassGround()
+            Assert.Contains(Rsp.Requests, Function(R) R.Contains("/terrarium/15/"))
+        Finally
+            Rsp.Dispose()
+            If OldFol IsNot Nothing Then DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AppGenSet", "WebFol", OldFol)
+            If OldTol IsNot Nothing Then DotNetSupp.GenRegistry.RegPutValue("C3DTools", "SurLidGnd", "ElvTol", OldTol)
+        End Try
+        Assert.Contains("Ground: 2, Other: 1", TestHost.Output.ToString())
+        Dim OutFil As String = IO.Path.Combine(IO.Path.GetDirectoryName(FilNam), "data (Grounded).laz")
+        Dim Pts As List(Of Point3d) = ReadLas(OutFil)
+        Assert.Equal(2, Pts.Count)
+        AssertNear(New Point3d(500005, N + 5, 100.7), Pts(0))
+        AssertNear(New Point3d(500015, N + 15, 99.0), Pts(1))
+        Using LidRdr As New LidarReader
+            LidRdr.Open(OutFil)
+            LidRdr.GetPoint()
+            Assert.Equal(2, CInt(LidRdr.Classification))
+        End Using
+        ' no temporary reference surface is left in the drawing
+        Assert.Empty(Surfaces(Doc.Database))
+    End Sub
+
+    ' SurSolSpl: a 10 × 10 × 10 box centred on the origin, split at the default (mid-height 0): its top and bottom
+    ' faces become two TIN surfaces through Civil 3D's LandXML import, at z 5 and -5, named by one key -TOP / -BOT.
+    <Fact>
+    Public Sub SurSolSpl_MakesTopAndBottomSurfaces()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Box As New Solid3d
+        Box.CreateBox(10, 10, 10)
+        Dim Id As ObjectId = AddEntity(Doc.Database, Box)
+        ' the installed Civil 3D: its release in the host's machine key, its ActiveX application by that version
+        Dim KeyNam As String = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.MachineRegistryProductRootKey
+        Dim ProgId As String = "AeccXUiLand.AeccApplication.13.6"
+        Using RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(KeyNam)
+            RegKey.SetValue("Release", "13.6.1234.0")
+        End Using
+        Autodesk.AutoCAD.Interop.AcadApplication.InterfaceObjects(ProgId) = Function() New Autodesk.AECC.Interop.UiLand.AeccApplication
+        HostIO.Feed({Hex(Id), ""})
+        Try
+            SurCmdUtils.SplitSolid()
+        Finally
+            Autodesk.AutoCAD.Interop.AcadApplication.InterfaceObjects.Remove(ProgId)
+            Using RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(KeyNam, True)
+                RegKey.DeleteValue("Release", False)
+            End Using
+        End Try
+        Dim Surs As List(Of CivDb.Surface) = Surfaces(Doc.Database)
+        Assert.Equal(2, Surs.Count)
+        Dim Top As CivDb.TinSurface = CType(Assert.Single(Surs.Where(Function(S) S.Name.EndsWith("-TOP"))), CivDb.TinSurface)
+        Dim Bot As CivDb.TinSurface = CType(Assert.Single(Surs.Where(Function(S) S.Name.EndsWith("-BOT"))), CivDb.TinSurface)
+        Assert.Equal(Top.Name.Replace("-TOP", ""), Bot.Name.Replace("-BOT", ""))
+        Assert.Equal(5, Top.Vertices.Count)
+        Assert.All(Top.Vertices.Cast(Of CivDb.TinSurfaceVertex), Sub(V) Assert.Equal(5.0, V.Location.Z, 4))
+        Assert.All(Bot.Vertices.Cast(Of CivDb.TinSurfaceVertex), Sub(V) Assert.Equal(-5.0, V.Location.Z, 4))
+        Assert.Equal(10.0, Top.GetGeneralProperties().MaximumCoordinateX - Top.GetGeneralProperties().MinimumCoordinateX, 4)
+    End Sub
+
+#End Region
+
 End Class

@@ -310,7 +310,7 @@ Namespace Autodesk.Civil.DatabaseServices
                     Pl.AddVertexAt(I, New Point2d(Chain(I).X, Chain(I).Y), 0, 0, 0)
                 Next
                 Pl.Elevation = Elevation
-                If Chain.Count > 2 AndAlso SameXY(Chain(0), Chain(Chain.Count - 1)) Then Pl.RemoveVertexAt(Chain.Count - 1) : Pl.Closed = True
+                If Chain.Count > 2 AndAlso SameXY(Chain(0), Chain(Chain.Count - 1)) Then Pl.Closed = True
                 Pl.Layer = Layer
                 Ids.Add(AddToModel(Db, Pl))
             Next

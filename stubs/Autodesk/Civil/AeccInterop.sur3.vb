@@ -1,0 +1,34 @@
+' Stand-in for Civil 3D's ActiveX application (AeccXUiLand.AeccApplication), reached late-bound through AcadApplication.GetInterfaceObject.
+Imports System.Xml.Linq
+Imports Autodesk.AutoCAD.Geometry
+
+Namespace Autodesk.AECC.Interop.UiLand
+
+    ''' <summary>The Civil 3D application object: its active document's surfaces.</summary>
+    Public Class AeccApplication
+        Public ReadOnly Property ActiveDocument As New AeccDocument
+    End Class
+
+    Public Class AeccDocument
+        Public ReadOnly Property Surfaces As New AeccSurfaces
+    End Class
+
+    Public Class AeccSurfaces
+        ''' <summary>Each LandXML surface becomes a TIN surface of its name in the active drawing, built on its points (P: northing easting elevation).</summary>
+        Public Sub ImportXML(ByVal FileName As String)
+            Dim Doc As XDocument = XDocument.Load(FileName)
+            For Each SurEl As XElement In Doc.Descendants().Where(Function(E) E.Name.LocalName = "Surface")
+                Dim Col As New Point3dCollection
+                For Each PEl As XElement In SurEl.Descendants().Where(Function(E) E.Name.LocalName = "P")
+                    Dim Nez As Double() = PEl.Value.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(S) Double.Parse(S, Globalization.CultureInfo.InvariantCulture)).ToArray()
+                    Col.Add(New Point3d(Nez(1), Nez(0), Nez(2)))
+                Next
+                Dim Id = Civil.DatabaseServices.TinSurface.Create(CStr(SurEl.Attribute("name")), AutoCAD.DatabaseServices.ObjectId.Null)
+                Dim Sur As Civil.DatabaseServices.TinSurface = CType(Id.Target, Civil.DatabaseServices.TinSurface)
+                Sur.Description = If(CStr(SurEl.Attribute("desc")), "")
+                Sur.AddVertices(Col)
+            Next
+        End Sub
+    End Class
+
+End Namespace
