@@ -90,4 +90,61 @@ Public Class PipesDialogTests
         Next
     End Sub
 
+    ''' <summary>Opens NetConvGeom as PipNetCnv does, taller than designed (Mono lays its sorted surface list out with no height at the
+    ''' designed size and throws on selecting the first entry), with the handler run once it is up.</summary>
+    Private Shared Sub DriveConvert(ByVal Handler As Action(Of NetConvGeom))
+        FormDriver.Clear()
+        FormDriver.OnNextDialog(Sub(F As Form) Handler(CType(F, NetConvGeom)))
+        Using Dlg As New NetConvGeom() With {.Height = 800}
+            AcApp.ShowModalDialog(Dlg)
+        End Using
+    End Sub
+
+    Private Shared Function PipesOf(ByVal Doc As Document, ByVal NetNam As String) As List(Of Pipe)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Lst As New List(Of Pipe)
+            For Each NetOid As ObjectId In CivilApplication.ActiveDocument.GetPipeNetworkIds()
+                Dim Net As Network = CType(T.GetObject(NetOid, OpenMode.ForRead), Network)
+                If Net.Name <> NetNam Then Continue For
+                For Each Pid As ObjectId In Net.GetPipeIds()
+                    Lst.Add(CType(T.GetObject(Pid, OpenMode.ForRead), Pipe))
+                Next
+            Next
+            T.Commit()
+            Return Lst.OrderBy(Function(P) P.StartPoint.X + P.StartPoint.Y).ToList()
+        End Using
+    End Function
+
+    ' PipNetCnv: a polyline 0,0 -> 100,0 -> 100,50 over a surface z = 100 + 0.01 x, selected (ALL), network "Sewer", the
+    ' pipe family of the standard parts list, defaults depth 3 ft and size 4 in: two pipes along the polyline, each end
+    ' at the surface less 3 and half of 4 in (100 - 3.1667, 101 - 3.1667), named by the polyline and
+    ' vertex; the source polyline is kept.
+    <Fact>
+    Public Sub ConvertPolylineToNetwork()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        FiguresTests.AddPlaneTin(Doc, 100, 0.01, 0)
+        Dim Pln As ObjectId = FiguresTests.AddPoly(Doc, False, 0, 0, 100, 0, 100, 50)
+        DriveConvert(Sub(F)
+                         F.SelObj.PerformClick()
+                         Assert.Equal("(1) Objects", F.ResStr.Text)
+                         Assert.Equal("ft", F.DepUni.Text)
+                         F.DepDef.Text = "3.00"
+                         F.SizDef.Text = "4.00"
+                         F.DelSrc.Checked = False
+                         F.NetLst.Text = "Sewer"
+                         F.StyLst.SelectedIndex = F.StyLst.Items.IndexOf("Standard:Circular Pipe")
+                         F.Accept.PerformClick()
+                     End Sub)
+        Dim Pps As List(Of Pipe) = PipesOf(Doc, "Sewer")
+        Assert.Equal(2, Pps.Count)
+        Dim Drop As Double = 3 + 4 / 12 * 0.5
+        Assert.Equal(FiguresTests.R(New Point3d(0, 0, 100 - Drop)), FiguresTests.R(Pps(0).StartPoint))
+        Assert.Equal(FiguresTests.R(New Point3d(100, 0, 101 - Drop)), FiguresTests.R(Pps(0).EndPoint))
+        Assert.Equal(FiguresTests.R(New Point3d(100, 0, 101 - Drop)), FiguresTests.R(Pps(1).StartPoint))
+        Assert.Equal(FiguresTests.R(New Point3d(100, 50, 101 - Drop)), FiguresTests.R(Pps(1).EndPoint))
+        ' Each pipe is named by its polyline's id and vertex index, "-" stripped.
+        Assert.Equal({Pln.ToString().Trim("("c, ")"c) & "0", Pln.ToString().Trim("("c, ")"c) & "1"}, Pps.Select(Function(P) P.Name).ToArray())
+        Assert.Single(FiguresTests.AllOf(Of Polyline)(Doc))
+    End Sub
+
 End Class

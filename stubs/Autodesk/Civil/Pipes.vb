@@ -27,8 +27,8 @@ Namespace Autodesk.Civil.DatabaseServices
     End Enum
     Public Enum PartDataContext
         Undefined = 0
-        OuterDiameter = 1
-        StructureRimOrTopDiameter = 2
+        OuterDiameter = 401
+        StructureRimOrTopDiameter = 508
     End Enum
 
     Public Class PartDataField
