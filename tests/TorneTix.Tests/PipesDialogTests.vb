@@ -147,4 +147,73 @@ Public Class PipesDialogTests
         Assert.Single(FiguresTests.AllOf(Of Polyline)(Doc))
     End Sub
 
+    ' PipNetCnv rules. No pipe style picked (the standard parts list has no family named "Standard", so none is preset):
+    ' Accept tells the user and makes no network; only the LW polyline is taken by the selection, not the line beside it.
+    <Fact>
+    Public Sub ConvertNeedsPipeStyle()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        FiguresTests.AddPlaneTin(Doc, 100, 0, 0)
+        FiguresTests.AddPoly(Doc, False, 0, 0, 100, 0)
+        ParcelsTests.AddEnt(Doc, New Line(New Point3d(0, 10, 0), New Point3d(50, 10, 0)))
+        DriveConvert(Sub(F)
+                         F.SelObj.PerformClick()
+                         Assert.Equal("(1) Objects", F.ResStr.Text)
+                         Assert.Equal(-1, F.StyLst.SelectedIndex)
+                         F.NetLst.Text = "Sewer"
+                         FormDriver.AnswerNextMessageBox(DialogResult.OK)
+                         F.Accept.PerformClick()
+                         Assert.True(F.Visible)
+                         F.Cancel.PerformClick()
+                     End Sub)
+        Assert.Contains("Pipe Style Not Set", FiguresTests.Out())
+        Assert.Empty(PipesOf(Doc, "Sewer"))
+        Assert.Empty(FiguresTests.AllOf(Of Network)(Doc).Where(Function(N) N.Name = "Sewer"))
+    End Sub
+
+    ' With no surface in the drawing there is nothing to take heights from: Accept starts disabled.
+    <Fact>
+    Public Sub ConvertWithoutSurfaceRefused()
+        TestHost.NewDrawing()
+        DriveConvert(Sub(F)
+                         Assert.Equal(0, F.SurLst.Items.Count)
+                         Assert.False(F.Accept.Enabled)
+                         F.Cancel.PerformClick()
+                     End Sub)
+    End Sub
+
+    ' Delete source checked, depth 2 and size 12 in: the pipe is 2.5 below the surface (2 + 12/12 * 0.5), the polyline is
+    ' erased, and the defaults typed are kept for the next opening.
+    <Fact>
+    Public Sub ConvertErasesSourceAndKeepsDefaults()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        FiguresTests.AddPlaneTin(Doc, 50, 0, 0)
+        FiguresTests.AddPoly(Doc, False, 0, 0, 40, 30)
+        Try
+            DriveConvert(Sub(F)
+                             F.SelObj.PerformClick()
+                             F.DepDef.Text = "2"
+                             F.SizDef.Text = "12"
+                             F.DelSrc.Checked = True
+                             F.NetLst.Text = "Drain"
+                             F.StyLst.SelectedIndex = F.StyLst.Items.IndexOf("Standard:Circular Pipe")
+                             F.Accept.PerformClick()
+                         End Sub)
+            Dim P As Pipe = PipesOf(Doc, "Drain").Single()
+            Assert.Equal(47.5, P.StartPoint.Z, 6)
+            Assert.Equal(47.5, P.EndPoint.Z, 6)
+            Assert.Equal(50.0, P.Length2DCenterToCenter, 6)
+            Assert.Empty(FiguresTests.AllOf(Of Polyline)(Doc))
+            DriveConvert(Sub(F)
+                             Assert.Equal("2", F.DepDef.Text)
+                             Assert.Equal("12", F.SizDef.Text)
+                             Assert.True(F.DelSrc.Checked)
+                             F.Cancel.PerformClick()
+                         End Sub)
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "NetCnvObj", "DepDef", "3.00")
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "NetCnvObj", "SizDef", "4.00")
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "NetCnvObj", "DelSrc", False)
+        End Try
+    End Sub
+
 End Class

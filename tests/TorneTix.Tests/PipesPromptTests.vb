@@ -82,4 +82,66 @@ Public Class PipesPromptTests
         Assert.Equal(0.01, Math.Abs(P.StartPoint.Z - P.EndPoint.Z) / 100, 6)
     End Sub
 
+    ' PipQuiEdt rules with structures: a pipe 0,0,100 -> 100,0,100 from a structure at 0,0 (rim 100, sump 100, floor 0.2).
+    ' Begin invert 95: the pipe bottom falls below the sump, so the sump goes to the bottom less the floor thickness.
+    ' Begin invert 101: the pipe top rises above the rim, a warning only (the sump is not raised).
+    <Fact>
+    Public Sub QuickEditLowersSumpAndWarnsOfRim()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = Pipes(Doc, {New Point3d(0, 0, 100), New Point3d(100, 0, 100)})(0)
+        Dim Sid As ObjectId = ObjectId.Null
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Pip As Pipe = CType(T.GetObject(Oid, OpenMode.ForWrite), Pipe)
+            Dim Net As Network = CType(T.GetObject(Pip.NetworkId, OpenMode.ForWrite), Network)
+            Net.AddStructure(ObjectId.Null, ObjectId.Null, New Point3d(0, 0, 100), 0, Sid, False)
+            CType(T.GetObject(Sid, OpenMode.ForWrite), [Structure]).FloorThickness = 0.2
+            Pip.StartStructureId = Sid
+            T.Commit()
+        End Using
+        Dim Hx As String = FiguresTests.H(Oid)
+        HostIO.Feed({Hx & " 5,0", "95"})
+        PipCmdUtils.QuickEdit()
+        Dim P As Pipe = PipeAt(Doc, Oid)
+        Assert.Contains("DS> Pipe start lower than begin structure, sump lowered !!!", FiguresTests.Out())
+        Assert.DoesNotContain("higher than starting structure rim", FiguresTests.Out())
+        Dim Sump As Double = ComPipes.StartBottom(P) - 0.2
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal(Sump, CType(T.GetObject(Sid, OpenMode.ForRead), [Structure]).SumpElevation, 9)
+            T.Commit()
+        End Using
+        TestHost.Output.GetStringBuilder().Clear()
+        HostIO.Feed({Hx & " 5,0", "101"})
+        PipCmdUtils.QuickEdit()
+        Assert.Contains("DS> Warning: Pipe start higher than starting structure rim !!!", FiguresTests.Out())
+        Assert.DoesNotContain("sump lowered", FiguresTests.Out())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal(Sump, CType(T.GetObject(Sid, OpenMode.ForRead), [Structure]).SumpElevation, 9)
+            T.Commit()
+        End Using
+    End Sub
+
+    ' PipQuiEdt: the pick position rounded to 0.1 percent picks the edit; 14.96 percent rounds to 15 and asks for the
+    ' grade (holding the start, being before the middle), not the begin invert.
+    <Fact>
+    Public Sub QuickEditPickBandEdges()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = Pipes(Doc, {New Point3d(0, 0, 100), New Point3d(100, 0, 100)})(0)
+        HostIO.Feed({FiguresTests.H(Oid) & " 14.96,0", "2"})
+        PipCmdUtils.QuickEdit()
+        Assert.Contains("Overall Grade (Hold Start)", FiguresTests.Out())
+        Assert.DoesNotContain("Begin Invert", FiguresTests.Out())
+        Dim P As Pipe = PipeAt(Doc, Oid)
+        Assert.Equal(100.0, P.StartPoint.Z, 9)
+        Assert.Equal(0.02, Math.Abs(P.EndPoint.Z - P.StartPoint.Z) / 100, 6)
+    End Sub
+
+    ' PipConFea with no pipes at all: refused like one pipe, no elevation basis asked.
+    <Fact>
+    Public Sub ConnectWithoutPipesRefused()
+        TestHost.NewDrawing("ALL")
+        PipCmdUtils.Connect()
+        Assert.Contains("DS> Insufficient number of pipes selected !!!", FiguresTests.Out())
+        Assert.DoesNotContain("Elevations", FiguresTests.Out())
+    End Sub
+
 End Class

@@ -95,4 +95,33 @@ Public Class PipesTests
         Assert.Contains("Insufficient number of structures selected !!!", FiguresTests.Out())
     End Sub
 
+    ' PipSegPrp with no pipe selected: nothing is counted and no option is asked.
+    <Fact>
+    Public Sub SegmentPropsWithoutPipesAsksNothing()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "Diameter", "1.5")
+        Dim Ids As List(Of ObjectId) = Network(Doc, {}, {New Point3d(0, 0, 100)})
+        PipCmdUtils.SegmentProps()
+        Assert.DoesNotContain("pipes found", FiguresTests.Out())
+        Assert.DoesNotContain("New Diameter", FiguresTests.Out())
+    End Sub
+
+    ' PipSegPrp Diameter: a pipe whose outer size is not larger than its inner one (no wall) is left as it was; the
+    ' other selected pipe is resized.
+    <Fact>
+    Public Sub SegmentDiameterSkipsPipeWithoutWall()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "Diameter", "1.5")
+        Dim Ids As List(Of ObjectId) = Network(Doc, {New Point3d() {New Point3d(0, 0, 100), New Point3d(100, 0, 100)},
+                                                     New Point3d() {New Point3d(100, 0, 100), New Point3d(200, 0, 99)}}, {})
+        Dim Before As Double
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim P As Pipe = CType(T.GetObject(Ids(1), OpenMode.ForWrite), Pipe)
+            P.WallThickness = 0
+            Before = P.InnerDiameterOrWidth
+            T.Commit()
+        End Using
+        PipCmdUtils.SegmentProps()
+        Assert.Equal(1.5, PipeAt(Doc, Ids(0)).InnerDiameterOrWidth)
+        Assert.Equal(Before, PipeAt(Doc, Ids(1)).InnerDiameterOrWidth)
+    End Sub
+
 End Class
