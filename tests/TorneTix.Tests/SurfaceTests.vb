@@ -1086,7 +1086,7 @@ Public Class SurfaceTests
                 Xyz.AddRange({X, Y, 10 + ((X - 50) ^ 2 + (Y - 50) ^ 2) / 1250})
             Next
         Next
-        MakeTin(Doc.Database, "EG", Xyz.ToArray())
+        MakeTin(Doc.Database, "POND", Xyz.ToArray())
         HostIO.Feed({"0,0", "100,100", ""})
         Try
             SurCmdUtils.SpillPoint()
