@@ -369,4 +369,63 @@ Public Class PointsDialogTests
         Assert.Equal(0, Rows)
     End Sub
 
+    ' PntCnvBlk: an insert at 5,6 with attributes PNT 17, ELEV 12.5 and DESC MH becomes point 17 at 5,6,12.5 described MH; the insert is erased.
+    <Fact>
+    Public Sub ConvertBlocksToPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Dim RefId As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            Dim Def As New BlockTableRecord() With {.Name = "SP"}
+            Dim DefId As ObjectId = Bt.Add(Def) : T.AddNewlyCreatedDBObject(Def, True)
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Ref As New BlockReference(New Point3d(5, 6, 0), DefId)
+            RefId = Ms.AppendEntity(Ref) : T.AddNewlyCreatedDBObject(Ref, True)
+            For Each Att As String() In {({"PNT", "17"}), ({"ELEV", "12.5"}), ({"DESC", "MH"})}
+                Dim Ar As New AttributeReference(New Point3d(5, 6, 0), Att(1), Att(0), ObjectId.Null)
+                Ref.AttributeCollection.AppendAttribute(Ar) : T.AddNewlyCreatedDBObject(Ar, True)
+            Next
+            T.Commit()
+        End Using
+        Try
+            Drive(New PntConvBlock(), Sub(F)
+                                          F.BlkPnt.Text = "PNT" : F.BlkElv.Text = "ELEV" : F.BlkDes.Text = "DESC"
+                                          F.BlkObt.Checked = True : F.BlkDel.Checked = True
+                                          F.BlkSel.PerformClick()
+                                          F.Accept.PerformClick()
+                                      End Sub)
+            Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+            Assert.Equal({"5,6,12.5"}, XY(Pts))
+            Assert.Equal(17UI, Pts(0).PointNumber)
+            Assert.Equal("MH", Pts(0).RawDescription)
+            Assert.True(RefId.IsErased)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "BlkPnt", MapDefault.PntAttNam)
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "BlkElv", MapDefault.PntAttElv)
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "DesTag", MapDefault.PntAttDes)
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "BlkObt", False)
+        End Try
+    End Sub
+
+    ' PntGrpMgr: in group TREES, Add Description Match TREE* takes points 1 and 3; Accept keeps the change.
+    <Fact>
+    Public Sub GroupManagerAddByDescription()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "TREE 1"}, {1, 0, 0, "POLE"}, {2, 0, 0, "TREE 2"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Points.GroupAdd("TREES")
+            T.Commit()
+        End Using
+        Drive(New PntGroupMgr(), Sub(F)
+                                     F.GrpLst.SelectedItem = "TREES"
+                                     F.CmdLst.Text = "Add Description Match"
+                                     F.FldOne.Text = "TREE*"
+                                     F.CmdBeg.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal("1,3", Points.GroupRange("TREES"))
+        End Using
+    End Sub
+
 End Class
