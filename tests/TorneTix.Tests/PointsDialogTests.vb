@@ -428,4 +428,35 @@ Public Class PointsDialogTests
         End Using
     End Sub
 
+    ' PntCnvTxt: with no other geometry, the text 105.25 read as elevation becomes a point at its insertion 3,4.
+    <Fact>
+    Public Sub ConvertTextElevation()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        AddEnts(Doc, New DBText() With {.Position = New Point3d(3, 4, 0), .TextString = "105.25", .Height = 1})
+        Drive(New PntConvText(), Sub(F)
+                                     F.OthNon.Checked = True : F.TxtEl1.Checked = True : F.TxtNot.Checked = True
+                                     F.GeoSel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal({"3,4,105.25"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntCnvTxt: a circle (node) at 10,10 takes the description MH of the text next to it; the text is erased.
+    <Fact>
+    Public Sub ConvertTextAtNodes()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Dim Ids As List(Of ObjectId) = AddEnts(Doc, New Circle(New Point3d(10, 10, 0), Vector3d.ZAxis, 0.2),
+                                               New DBText() With {.Position = New Point3d(10.5, 10, 0), .TextString = "MH", .Height = 0.5})
+        Drive(New PntConvText(), Sub(F)
+                                     F.OthNod.Checked = True : F.TxtDes.Checked = True : F.TxtDel.Checked = True
+                                     F.MaxDis.Text = "2"
+                                     F.GeoSel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"10,10,0"}, XY(Pts))
+        Assert.Equal("MH", Pts(0).RawDescription)
+        Assert.True(Ids(1).IsErased)
+    End Sub
+
 End Class
