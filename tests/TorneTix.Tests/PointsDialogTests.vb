@@ -459,4 +459,48 @@ Public Class PointsDialogTests
         Assert.True(Ids(1).IsErased)
     End Sub
 
+    ' PntShpWrt / PntShpRed: the points written from group _All Points to a shapefile are read back into a new drawing with number, elevation and description.
+    <Fact>
+    Public Sub ShapeWriteAndRead()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31, "POLE"})
+        Dim Shp As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-shape.shp")
+        Dim Cols As New List(Of String)
+        Drive(New PntShapeWrite(), Sub(F)
+                                       F.GrpLst.Text = "_All Points"
+                                       For Each R As DataGridViewRow In F.FldGrd.Rows
+                                           R.Cells("FldInc").Value = True
+                                           Cols.Add(CStr(R.Cells("FldNam").Value))
+                                       Next
+                                       F.OutFil.Text = Shp
+                                       F.Accept.PerformClick()
+                                   End Sub)
+        Assert.True(IO.File.Exists(Shp))
+        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(Shp, ".dbf")))
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        Drive(New PntShapeRead(), Sub(F)
+                                      FormDriver.AnswerNextFileDialog(Shp)
+                                      F.ShpSel.PerformClick()
+                                      F.PntFld.Text = "POINT" : F.ElvFld.Text = "ELEVATION"
+                                      F.DesFld.Text = Cols.First(Function(C) C.StartsWith("RAW"))
+                                      F.Accept.PerformClick()
+                                  End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc2)
+        Assert.Equal({"10,20,30", "11,21,31"}, XY(Pts))
+        Assert.Equal({1UI, 2UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+        Assert.Equal({"TREE", "POLE"}, Pts.Select(Function(P) P.RawDescription).ToArray())
+    End Sub
+
+    ' PntShpWrt: no output file named is refused with a message.
+    <Fact>
+    Public Sub ShapeWriteNeedsFile()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"})
+        Drive(New PntShapeWrite(), Sub(F)
+                                       F.OutFil.Text = ""
+                                       F.Accept.PerformClick()
+                                   End Sub)
+        Assert.Contains("No Output File Specified", TestHost.Output.ToString())
+    End Sub
+
 End Class
