@@ -503,4 +503,96 @@ Public Class PointsDialogTests
         Assert.Contains("No Output File Specified", TestHost.Output.ToString())
     End Sub
 
+    ''' <summary>The grid's rows as "cell|cell|..." over the given columns.</summary>
+    Private Shared Function GridRows(ByVal Grd As DataGridView, ParamArray Cols As Integer()) As List(Of String)
+        Return Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).Select(Function(R) String.Join("|", Cols.Select(Function(C) System.Convert.ToString(R.Cells(C).Value)))).ToList()
+    End Function
+
+    ' PntInqCmp: point 2 lies 0.5 from point 1 (within radius 1): the pair is reported with its deltas, and labelled with the north and east differences.
+    <Fact>
+    Public Sub ComparePointsWithinRadius()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 1, "A"}, {0.3, 0.4, 1.5, "B"}, {10, 10, 0, "C"})
+        Dim Rows As New List(Of String)
+        Drive(New PntInqCompare(), Sub(F)
+                                       F.FndRad.Text = "1"
+                                       F.GrpLst.Text = "_All Points"
+                                       F.GenRep.PerformClick()
+                                       Rows = GridRows(F.WrkGrd, 5, 6, 7, 9)
+                                       F.TbrLab.PerformClick()
+                                   End Sub)
+        Assert.Contains("0.300|0.400|0.500|0.500", Rows)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            Dim Ref As BlockReference = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of BlockReference).Single()
+            Dim Atts As List(Of String) = Ref.AttributeCollection.Cast(Of ObjectId).Select(Function(I) CType(T.GetObject(I, OpenMode.ForRead), AttributeReference)).Select(Function(A) A.Tag & "=" & A.TextString).ToList()
+            Assert.Equal({"HORZ=0.300 E", "VERT=0.400 N"}, Atts.OrderBy(Function(A) A).ToArray())
+            Assert.Equal(New Point3d(0.15, 0.2, 1.25).ToString(), New Point3d(Math.Round(Ref.Position.X, 6), Math.Round(Ref.Position.Y, 6), Math.Round(Ref.Position.Z, 6)).ToString())
+        End Using
+    End Sub
+
+    ' PntInqRep: the group's points are listed with their count, number range and elevation range.
+    <Fact>
+    Public Sub PointReport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31.5, "POLE"})
+        Dim Sta As String = "", Rows As Integer
+        Try
+            Drive(New PntInqReport(), Sub(F)
+                                          F.GrpLst.SelectedIndex = -1
+                                          F.GrpLst.SelectedItem = "_All Points"
+                                          Sta = F.StaLbl.Text
+                                          Rows = F.WrkGrd.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow)
+                                      End Sub)
+            Assert.Equal("Points: 2  Numbers: 1-2  Elevation: 30.000 - 31.500", Sta)
+            Assert.Equal(2, Rows)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntInqRep", "GrpLst", "")
+        End Try
+    End Sub
+
+    ' PntInqStk: set up on point 1 with backsight point 2 (due north), point 3 due east lies at 90 degrees right, 10 away and 2 higher.
+    <Fact>
+    Public Sub StakeoutReport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 10, "SETUP"}, {0, 10, 10, "BS"}, {10, 0, 12, "MH"})
+        Dim Sta As String = "", Rows As New List(Of String), AngRgt As String = "", Azi As String = ""
+        Try
+            Drive(New PntInqStakeout(), Sub(F)
+                                            F.OccPnt.Text = "1" : F.BakPnt.Text = "2"
+                                            F.GrpLst.Text = "_All Points"
+                                            F.GenRep.PerformClick()
+                                            Sta = F.StaLbl.Text
+                                            Rows = GridRows(F.WrkGrd, 0, 7, 8)
+                                            AngRgt = System.Convert.ToString(F.WrkGrd(6, 1).Value) : Azi = System.Convert.ToString(F.WrkGrd(5, 1).Value)
+                                        End Sub)
+            Assert.Equal("Points: 2  Setup: 1  Backsight: 2", Sta)
+            Assert.Equal({"2|10.000|0.000", "3|10.000|2.000"}, Rows.ToArray())
+            Assert.Equal(Azi, AngRgt)
+            Assert.StartsWith("90", AngRgt)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntInqStk", "OccPnt", "")
+            GenRegistry.RegPutValue("C3DTools", "PntInqStk", "BakPnt", "")
+        End Try
+    End Sub
+
+    ' PntInqStk: an occupied point that does not exist stops the report and says so.
+    <Fact>
+    Public Sub StakeoutNeedsSetupPoint()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 10, "SETUP"})
+        Dim Sta As String = ""
+        Try
+            Drive(New PntInqStakeout(), Sub(F)
+                                            F.OccPnt.Text = "99" : F.BakPnt.Text = ""
+                                            F.GenRep.PerformClick()
+                                            Sta = F.StaLbl.Text
+                                        End Sub)
+            Assert.Equal("Occupied Point Not Found [99]", Sta)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntInqStk", "OccPnt", "")
+            GenRegistry.RegPutValue("C3DTools", "PntInqStk", "BakPnt", "")
+        End Try
+    End Sub
+
 End Class
