@@ -174,7 +174,7 @@ Public Class PntFileHarvest
                                                 sVal = sPnt.Easting.ToString
                                             Case "Elevation"
                                                 sVal = sPnt.Elevation.ToString
-                                            Case "Description"
+                                            Case "Description", "RawDescription"
                                                 ' Double quotes become single quotes because values
                                                 ' are written without quoting. This also applies to
                                                 ' the quoted FILEPATH, FILENAME and FILECODE values.

@@ -595,4 +595,35 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntFilHar: the COGO points of a saved drawing and the points of an .auf file are harvested into one CSV with the file each came from.
+    <Fact>
+    Public Sub HarvestPointsToCsv()
+        Dim Src As Document = TestHost.NewDrawing()
+        AddCogos(Src, {10, 20, 30, "TREE"})
+        Dim Dwg As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-harvest.dwg")
+        If IO.File.Exists(Dwg) Then IO.File.Delete(Dwg)
+        Src.Database.SaveAs(Dwg, DwgVersion.Current)
+        Dim Auf As String = TmpFile("harvest.auf", "7,100,200,10,MH")
+        Dim Csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-harvest.csv")
+        If IO.File.Exists(Csv) Then IO.File.Delete(Csv)
+        TestHost.NewDrawing()
+        Try
+            Drive(New PntFileHarvest(), Sub(F)
+                                            F.SrcTab.SelectedIndex = 1 : F.TarRun.Checked = False
+                                            FormDriver.AnswerNextFileDialog(Dwg, Auf)
+                                            F.FilSel.PerformClick()
+                                            F.TarCsv.Checked = True
+                                            F.TarFil.Text = Csv
+                                            F.Accept.PerformClick()
+                                        End Sub)
+            Dim Lines As String() = IO.File.ReadAllLines(Csv)
+            Assert.StartsWith("Point,Northing,Easting,Elevation,RawDescription,", Lines(0))
+            Assert.Contains(Lines, Function(L) L.StartsWith("1,20,10,30,TREE,") AndAlso L.Contains("pts3-harvest.dwg"))
+            Assert.Contains(Lines, Function(L) L.StartsWith("7,100,200,10,MH,") AndAlso L.Contains("pts3-harvest.auf"))
+            Assert.Contains("DS> Total of (2) points written to file.", TestHost.Output.ToString())
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntFilHar", "SrcTab", 0)
+        End Try
+    End Sub
+
 End Class
