@@ -626,4 +626,24 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntEdtSpr: in the spreadsheet, point 1's elevation edited to 9.5 is applied and point 2 marked for deletion is erased.
+    <Fact>
+    Public Sub SpreadsheetEditAndDelete()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 5, "A"}, {1, 1, 6, "B"})
+        Drive(New PntEditSpread(), Sub(F)
+                                       Dim Grd As DataGridView = F.WrkGrd
+                                       Dim Rows As List(Of DataGridViewRow) = Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).ToList()
+                                       Dim Row1 As DataGridViewRow = Rows.Single(Function(R) System.Convert.ToString(R.Cells(0).Value) = "1")
+                                       Dim Row2 As DataGridViewRow = Rows.Single(Function(R) System.Convert.ToString(R.Cells(0).Value) = "2")
+                                       Row1.Cells(3).Value = 9.5
+                                       Grd.ClearSelection() : Row2.Selected = True
+                                       F.TbrDel.PerformClick()
+                                       F.Accept.PerformClick()
+                                   End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({1UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+        Assert.Equal({"0,0,9.5"}, XY(Pts))
+    End Sub
+
 End Class
