@@ -646,4 +646,43 @@ Public Class PointsDialogTests
         Assert.Equal({"0,0,9.5"}, XY(Pts))
     End Sub
 
+    ' PntAddDif: over surface EG (flat at 100), point 1 at 5,5,97 differs by 3 (surface minus point); Accept makes point 2 at 5,5 with elevation 3.
+    <Fact>
+    Public Sub VerticalDifferencePoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Id As ObjectId = TinSurface.Create(Doc.Database, "EG")
+            Dim Sur As TinSurface = CType(T.GetObject(Id, OpenMode.ForWrite), TinSurface)
+            Sur.AddVertices(New Point3dCollection({New Point3d(0, 0, 100), New Point3d(10, 0, 100), New Point3d(10, 10, 100), New Point3d(0, 10, 100)}))
+            T.Commit()
+        End Using
+        AddCogos(Doc, {5, 5, 97, "MH"})
+        Dim Dif As Double
+        Try
+            Drive(New PntAddDiff(), Sub(F)
+                                        F.SurNam.Text = "EG" : F.GrpLst.Text = "_All Points"
+                                        F.OutPts.Checked = True
+                                        F.CalGrd.PerformClick()
+                                        Dif = CDbl(F.WrkGrd.Item("ColDif", 0).Value)
+                                        F.Accept.PerformClick()
+                                    End Sub)
+            Assert.Equal(3.0, Dif, 6)
+            Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+            Assert.Equal({"5,5,97", "5,5,3"}, XY(Pts))
+            Assert.Equal("MH", Pts(1).RawDescription)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntAddDif", "OutPts", True)
+        End Try
+    End Sub
+
+    ' PntAddDif: with no surface in the drawing the user is told and OK is turned off.
+    <Fact>
+    Public Sub VerticalDifferenceNeedsSurface()
+        TestHost.NewDrawing()
+        Dim AccOn As Boolean = True
+        Drive(New PntAddDiff(), Sub(F) AccOn = F.Accept.Enabled)
+        Assert.False(AccOn)
+        Assert.Contains("No Surfaces Defined", TestHost.Output.ToString())
+    End Sub
+
 End Class
