@@ -685,4 +685,65 @@ Public Class PointsDialogTests
         Assert.Contains("No Surfaces Defined", TestHost.Output.ToString())
     End Sub
 
+    ''' <summary>Description key set "Survey" with the given codes.</summary>
+    Private Shared Sub AddKeys(ByVal Doc As Document, ParamArray Codes As String())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim SetId As ObjectId = PointDescriptionKeySetCollection.GetPointDescriptionKeySets(Doc.Database).Add("Survey")
+            Dim KeySet As PointDescriptionKeySet = CType(T.GetObject(SetId, OpenMode.ForWrite), PointDescriptionKeySet)
+            For Each Code As String In Codes
+                KeySet.Add(Code)
+            Next
+            T.Commit()
+        End Using
+    End Sub
+
+    ''' <summary>The codes of the drawing's description keys.</summary>
+    Private Shared Function KeyCodes(ByVal Doc As Document) As List(Of String)
+        Dim Lst As New List(Of String)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            For Each SetId As ObjectId In PointDescriptionKeySetCollection.GetPointDescriptionKeySets(Doc.Database)
+                Dim KeySet As PointDescriptionKeySet = CType(T.GetObject(SetId, OpenMode.ForRead), PointDescriptionKeySet)
+                For Each KeyId As ObjectId In KeySet.GetPointDescriptionKeyIds()
+                    If Not KeyId.IsErased Then Lst.Add(CType(T.GetObject(KeyId, OpenMode.ForRead), PointDescriptionKey).Code)
+                Next
+            Next
+        End Using
+        Lst.Sort()
+        Return Lst
+    End Function
+
+    ' PntDesKey: the keys MH* and TREE* are listed; TREE* deleted and the dialog accepted leaves MH* alone.
+    <Fact>
+    Public Sub DescriptionKeysDelete()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddKeys(Doc, "MH*", "TREE*")
+        Dim Listed As New List(Of String)
+        Drive(New PntDescKeys(), Sub(F)
+                                     Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                     Dim Rows As List(Of DataGridViewRow) = Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).ToList()
+                                     Listed = Rows.Select(Function(R) System.Convert.ToString(R.Cells(1).Value)).Where(Function(C) C <> "").OrderBy(Function(C) C).ToList()
+                                     Grd.ClearSelection()
+                                     Rows.Single(Function(R) System.Convert.ToString(R.Cells(1).Value) = "TREE*").Selected = True
+                                     F.TbrDel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal({"MH*", "TREE*"}, Listed.ToArray())
+        Assert.Equal({"MH*"}, KeyCodes(Doc).ToArray())
+    End Sub
+
+    ' PntDesKey: a deletion made and then cancelled leaves both keys.
+    <Fact>
+    Public Sub DescriptionKeysCancel()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddKeys(Doc, "MH*", "TREE*")
+        Drive(New PntDescKeys(), Sub(F)
+                                     Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                     Grd.ClearSelection()
+                                     Grd.Rows.Cast(Of DataGridViewRow).Single(Function(R) System.Convert.ToString(R.Cells(1).Value) = "TREE*").Selected = True
+                                     F.TbrDel.PerformClick()
+                                     F.Cancel.PerformClick()
+                                 End Sub)
+        Assert.Equal({"MH*", "TREE*"}, KeyCodes(Doc).ToArray())
+    End Sub
+
 End Class
