@@ -746,4 +746,33 @@ Public Class PointsDialogTests
         Assert.Equal({"MH*", "TREE*"}, KeyCodes(Doc).ToArray())
     End Sub
 
+    ' PntDrwAut: with Generic Connect, the control row EP (3DPoly, open) joins the points coded EP into one 3D polyline; the tree is left out.
+    <Fact>
+    Public Sub AutoDrawConnectsCodes()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 1, "EP"}, {10, 0, 2, "EP"}, {5, 5, 0, "TREE"}, {10, 10, 3, "EP"})
+        Try
+            Drive(New PntAutoDraw(), Sub(F)
+                                         F.OptGrp.Checked = True : F.GrpLst.Text = "_All Points"
+                                         F.PrcMth.Text = "Generic Connect"
+                                         F.WrkGrd.Rows.Clear()
+                                         F.WrkGrd.Rows.Add(True, "EP", "", "1", "3DPoly", "Open", False, "EDGE", "1", "Continuous", "edge of pavement")
+                                         F.Accept.PerformClick()
+                                     End Sub)
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+                Dim Pl As Polyline3d = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of Polyline3d).Single()
+                Dim Vts As New List(Of String)
+                For Each Vid As ObjectId In Pl
+                    Dim V As PolylineVertex3d = CType(T.GetObject(Vid, OpenMode.ForRead), PolylineVertex3d)
+                    Vts.Add(String.Format("{0:0},{1:0},{2:0}", V.Position.X, V.Position.Y, V.Position.Z))
+                Next
+                Assert.Equal({"0,0,1", "10,0,2", "10,10,3"}, Vts.ToArray())
+                Assert.False(Pl.Closed)
+            End Using
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntDrwAut", "PrcMth", "Generic Connect")
+        End Try
+    End Sub
+
 End Class
