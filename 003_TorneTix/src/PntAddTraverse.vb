@@ -25,7 +25,7 @@ Partial Public Class PntAddTraverse
     ''' This list is Nothing until one is created. Adding to it or counting it before then throws a
     ''' NullReferenceException.
     ''' </summary>
-    Private TrvPts As List(Of SurveyPoint)        'List of traverse points 
+    Private TrvPts As New List(Of SurveyPoint)        'List of traverse points 
 
     ''' <summary>
     ''' Declared As Object, so nothing checks at compile time that it holds text. Any conversion for

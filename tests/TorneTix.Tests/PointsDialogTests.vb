@@ -775,4 +775,26 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntAddTrv: from start point 1 at N 1000 E 2000 Z 100, a shot at azimuth 90 over 50 (level) gives point 2 at N 1000 E 2050 Z 100.
+    <Fact>
+    Public Sub TraverseCoordinates()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Raw As String = ""
+        Drive(New PntAddTraverse(), Sub(F)
+                                        Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                        Dim R0 As Integer = Grd.Rows.Add()
+                                        Grd("ShtCod", R0).Value = "SP" : Grd("StoPnt", R0).Value = "1"
+                                        Grd("RawNor", R0).Value = "1000" : Grd("RawEas", R0).Value = "2000" : Grd("RawElv", R0).Value = "100"
+                                        Grd("PntDes", R0).Value = "CP"
+                                        Dim R1 As Integer = Grd.Rows.Add()
+                                        Grd("ShtCod", R1).Value = "TR" : Grd("OccPnt", R1).Value = "1" : Grd("StoPnt", R1).Value = "2"
+                                        Grd("AngTyp", R1).Value = "AZ" : Grd("HorAng", R1).Value = "90" : Grd("VerAng", R1).Value = ""
+                                        Grd("SlpDis", R1).Value = "50" : Grd("InsHgt", R1).Value = "0" : Grd("RodHgt", R1).Value = "0"
+                                        Grd("PntDes", R1).Value = "IP"
+                                        F.CalCrd.PerformClick()
+                                        Raw = String.Format("{0:0.###},{1:0.###},{2:0.###}", CDbl(Grd("RawNor", R1).Value), CDbl(Grd("RawEas", R1).Value), CDbl(Grd("RawElv", R1).Value))
+                                    End Sub)
+        Assert.Equal("1000,2050,100", Raw)
+    End Sub
+
 End Class
