@@ -551,4 +551,154 @@ Public Class PointsTests
         Assert.Contains("DS> Converted 0, Unlocked 1 Points", TestHost.Output.ToString())
     End Sub
 
+    ' ---- Rules and error paths of the point commands ----
+
+    ' PntIntDis: circles of radius 1 about 0,0 and 10,0 do not meet: no point, and the user is told.
+    <Fact>
+    Public Sub IntersectDistanceDistanceNoIntersection()
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "1", "10,0", "1")
+        PntCmdUtils.IsectDisDis()
+        Assert.Empty(Cogos(Doc))
+        Assert.Contains("DS> No Intersection Found !!!", TestHost.Output.ToString())
+    End Sub
+
+    ' PntIntBrd: the ray east from 0,0 never reaches the circle of radius 1 about 5,5: no point, and the user is told.
+    <Fact>
+    Public Sub IntersectBearingDistanceNoIntersection()
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "0", "5,5", "1")
+        PntCmdUtils.IsectBrgDis()
+        Assert.Empty(Cogos(Doc))
+        Assert.Contains("DS> No Intersection Found !!!", TestHost.Output.ToString())
+    End Sub
+
+    ' PntIntBrg: point numbers typed at the base point prompts stand for those points (1 at 0,0 and 2 at 10,0).
+    <Fact>
+    Public Sub IntersectBearingBearingByNumbers()
+        MapDefault.PntPmtElv = False : MapDefault.PntPmtDes = False
+        Dim Doc As Document = TestHost.NewDrawing("1", "45", "2", "135")
+        AddCogos(Doc, {0, 0, 0, "A"}, {10, 0, 0, "B"})
+        Try
+            PntCmdUtils.IsectBrgBrg()
+            Assert.Equal({"0,0,0", "10,0,0", "5,5,0"}, XY(Cogos(Doc)))
+        Finally
+            MapDefault.PntPmtElv = True : MapDefault.PntPmtDes = True
+        End Try
+    End Sub
+
+    ' PntInqSel / PntInqZom: a drawing without points is reported as such.
+    <Fact>
+    Public Sub SelectAndZoomNeedPoints()
+        TestHost.NewDrawing("1")
+        PntCmdUtils.Selects()
+        PntCmdUtils.ZoomTo()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("DS> No Points Found !!!", Out)
+        Assert.Contains("DS> No Points Found in Drawing !!!", Out)
+    End Sub
+
+    ' PntInqSel: the number range is inclusive and a begin above the end selects nothing.
+    <Fact>
+    Public Sub SelectNumberRangeRules()
+        Dim Doc As Document = TestHost.NewDrawing("Number", "3", "2")
+        AddCogos(Doc, {0, 0, 0, "A"}, {1, 0, 0, "B"}, {2, 0, 0, "C"})
+        PntCmdUtils.Selects()
+        Assert.Contains("DS> Total of [0] Points Found/Selected.", TestHost.Output.ToString())
+    End Sub
+
+    ' PntEdtSnp: a picked object that is not a curve is refused and no point moves.
+    <Fact>
+    Public Sub SnapNeedsCurve()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Tid As ObjectId = AddEnts(Doc, New DBText() With {.Position = New Point3d(0, 0, 0), .TextString = "X", .Height = 1})(0)
+        AddCogos(Doc, {2, 3, 7, "A"})
+        HostIO.Feed({"All", "Line", Tid.Handle.ToString()})
+        Try
+            PntCmdUtils.Snap()
+            Assert.Equal({"2,3,7"}, XY(Cogos(Doc)))
+            Assert.Contains("DS> Linear Object > Curve Error !!!", TestHost.Output.ToString())
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntEdtSnp", "SnpMth", "Line")
+        End Try
+    End Sub
+
+    ' PntEdtRot: without snapping to geometry the markers keep their rotation.
+    <Fact>
+    Public Sub RotateWithoutSnapLeavesPoints()
+        Dim Doc As Document = TestHost.NewDrawing("All", "No", "30")
+        AddEnts(Doc, New Line(New Point3d(0, 0, 0), New Point3d(10, 10, 0)))
+        AddCogos(Doc, {3, 3, 0, "A"})
+        PntCmdUtils.Rotate()
+        Assert.Equal(0.0, Cogos(Doc)(0).MarkerRotation)
+    End Sub
+
+    ' PntLabNea: one point gives no dimension.
+    <Fact>
+    Public Sub LabelNearNeedsTwoPoints()
+        Dim Doc As Document = TestHost.NewDrawing("All", "0,0")
+        AddCogos(Doc, {5, 5, 0, "A"})
+        PntCmdUtils.LabelNear()
+        Assert.Empty(Ents(Of AlignedDimension)(Doc))
+    End Sub
+
+    ' PntLeaCmd: Alignment toggles the stored option and asks again; Radial then turns the label along its ray (53.13 degrees for 3,4).
+    <Fact>
+    Public Sub LeadersAlignmentToggle()
+        Dim Doc As Document = TestHost.NewDrawing("All", "Alignment", "Radial", "0,0", "10")
+        AddCogos(Doc, {3, 4, 0, "A"})
+        GenRegistry.RegPutValue("C3DTools", "PntLeaCmd", "AliOpt", False)
+        Try
+            PntCmdUtils.Leaders()
+            Assert.True(CBool(GenRegistry.RegGetValue("C3DTools", "PntLeaCmd", "AliOpt", False)))
+            Assert.Equal(53.130102, Math.Round(Cogos(Doc)(0).LabelRotation * 180 / Math.PI, 6))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntLeaCmd", "AliOpt", False)
+            GenRegistry.RegPutValue("C3DTools", "PntLeaCmd", "UseMth", "Radial")
+        End Try
+    End Sub
+
+    ' PntInqHyp: a description whose image file is missing is reported and gets no link.
+    <Fact>
+    Public Sub HyperLinkMissingImage()
+        Dim Doc As Document = TestHost.NewDrawing("Relative", "No", "", "All")
+        Dim Fol As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-images")
+        IO.Directory.CreateDirectory(Fol)
+        GenRegistry.RegPutValue("C3DTools", "PntHypDes", "ImgFol", Fol)
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {1, 1, 0, "PHOTO-999"})
+        Try
+            PntCmdUtils.HyperLink()
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Assert.Equal(0, CType(T.GetObject(Ids(0), OpenMode.ForRead), Entity).Hyperlinks.Count)
+            End Using
+            Assert.Contains("999.jpg] Not Found", TestHost.Output.ToString())
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntHypDes", "RelPth", "Yes")
+        End Try
+    End Sub
+
+    ' PntRemSvy: a point that is neither a survey point nor locked is left as it is.
+    <Fact>
+    Public Sub UnlockLeavesUnlockedPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        AddCogos(Doc, {1, 1, 1, "A"})
+        PntCmdUtils.UnlockSurvey()
+        Assert.Equal({"1,1,1"}, XY(Cogos(Doc)))
+        Assert.Contains("DS> Converted 0, Unlocked 0 Points", TestHost.Output.ToString())
+    End Sub
+
+    ' PntGrpCmd: a group without points is listed as (No Points).
+    <Fact>
+    Public Sub GroupNumbersEmptyGroup()
+        Dim Doc As Document = TestHost.NewDrawing("Numbers", "EMP*")
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Points.GroupAdd("EMPTY")
+            T.Commit()
+        End Using
+        Try
+            PntCmdUtils.GroupCommands()
+            Assert.Contains("DS> EMPTY: (No Points)", TestHost.Output.ToString())
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntGrpCmd", "PriOpt", "Numbers")
+        End Try
+    End Sub
+
 End Class
