@@ -369,4 +369,432 @@ Public Class PointsDialogTests
         Assert.Equal(0, Rows)
     End Sub
 
+    ' PntCnvBlk: an insert at 5,6 with attributes PNT 17, ELEV 12.5 and DESC MH becomes point 17 at 5,6,12.5 described MH; the insert is erased.
+    <Fact>
+    Public Sub ConvertBlocksToPoints()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Dim RefId As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            Dim Def As New BlockTableRecord() With {.Name = "SP"}
+            Dim DefId As ObjectId = Bt.Add(Def) : T.AddNewlyCreatedDBObject(Def, True)
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Ref As New BlockReference(New Point3d(5, 6, 0), DefId)
+            RefId = Ms.AppendEntity(Ref) : T.AddNewlyCreatedDBObject(Ref, True)
+            For Each Att As String() In {({"PNT", "17"}), ({"ELEV", "12.5"}), ({"DESC", "MH"})}
+                Dim Ar As New AttributeReference(New Point3d(5, 6, 0), Att(1), Att(0), ObjectId.Null)
+                Ref.AttributeCollection.AppendAttribute(Ar) : T.AddNewlyCreatedDBObject(Ar, True)
+            Next
+            T.Commit()
+        End Using
+        Try
+            Drive(New PntConvBlock(), Sub(F)
+                                          F.BlkPnt.Text = "PNT" : F.BlkElv.Text = "ELEV" : F.BlkDes.Text = "DESC"
+                                          F.BlkObt.Checked = True : F.BlkDel.Checked = True
+                                          F.BlkSel.PerformClick()
+                                          F.Accept.PerformClick()
+                                      End Sub)
+            Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+            Assert.Equal({"5,6,12.5"}, XY(Pts))
+            Assert.Equal(17UI, Pts(0).PointNumber)
+            Assert.Equal("MH", Pts(0).RawDescription)
+            Assert.True(RefId.IsErased)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "BlkPnt", MapDefault.PntAttNam)
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "BlkElv", MapDefault.PntAttElv)
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "DesTag", MapDefault.PntAttDes)
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "BlkObt", False)
+        End Try
+    End Sub
+
+    ' PntGrpMgr: in group TREES, Add Description Match TREE* takes points 1 and 3; Accept keeps the change.
+    <Fact>
+    Public Sub GroupManagerAddByDescription()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "TREE 1"}, {1, 0, 0, "POLE"}, {2, 0, 0, "TREE 2"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Points.GroupAdd("TREES")
+            T.Commit()
+        End Using
+        Drive(New PntGroupMgr(), Sub(F)
+                                     F.GrpLst.SelectedItem = "TREES"
+                                     F.CmdLst.Text = "Add Description Match"
+                                     F.FldOne.Text = "TREE*"
+                                     F.CmdBeg.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal("1,3", Points.GroupRange("TREES"))
+        End Using
+    End Sub
+
+    ' PntCnvTxt: with no other geometry, the text 105.25 read as elevation becomes a point at its insertion 3,4.
+    <Fact>
+    Public Sub ConvertTextElevation()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        AddEnts(Doc, New DBText() With {.Position = New Point3d(3, 4, 0), .TextString = "105.25", .Height = 1})
+        Drive(New PntConvText(), Sub(F)
+                                     F.OthNon.Checked = True : F.TxtEl1.Checked = True : F.TxtNot.Checked = True
+                                     F.GeoSel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal({"3,4,105.25"}, XY(Cogos(Doc)))
+    End Sub
+
+    ' PntCnvTxt: a circle (node) at 10,10 takes the description MH of the text next to it; the text is erased.
+    <Fact>
+    Public Sub ConvertTextAtNodes()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Dim Ids As List(Of ObjectId) = AddEnts(Doc, New Circle(New Point3d(10, 10, 0), Vector3d.ZAxis, 0.2),
+                                               New DBText() With {.Position = New Point3d(10.5, 10, 0), .TextString = "MH", .Height = 0.5})
+        Drive(New PntConvText(), Sub(F)
+                                     F.OthNod.Checked = True : F.TxtDes.Checked = True : F.TxtDel.Checked = True
+                                     F.MaxDis.Text = "2"
+                                     F.GeoSel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"10,10,0"}, XY(Pts))
+        Assert.Equal("MH", Pts(0).RawDescription)
+        Assert.True(Ids(1).IsErased)
+    End Sub
+
+    ' PntShpWrt / PntShpRed: the points written from group _All Points to a shapefile are read back into a new drawing with number, elevation and description.
+    <Fact>
+    Public Sub ShapeWriteAndRead()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31, "POLE"})
+        Dim Shp As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-shape.shp")
+        Dim Cols As New List(Of String)
+        Drive(New PntShapeWrite(), Sub(F)
+                                       F.GrpLst.Text = "_All Points"
+                                       For Each R As DataGridViewRow In F.FldGrd.Rows
+                                           R.Cells("FldInc").Value = True
+                                           Cols.Add(CStr(R.Cells("FldNam").Value))
+                                       Next
+                                       F.OutFil.Text = Shp
+                                       F.Accept.PerformClick()
+                                   End Sub)
+        Assert.True(IO.File.Exists(Shp))
+        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(Shp, ".dbf")))
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        Drive(New PntShapeRead(), Sub(F)
+                                      FormDriver.AnswerNextFileDialog(Shp)
+                                      F.ShpSel.PerformClick()
+                                      F.PntFld.Text = "POINT" : F.ElvFld.Text = "ELEVATION"
+                                      F.DesFld.Text = Cols.First(Function(C) C.StartsWith("RAW"))
+                                      F.Accept.PerformClick()
+                                  End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc2)
+        Assert.Equal({"10,20,30", "11,21,31"}, XY(Pts))
+        Assert.Equal({1UI, 2UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+        Assert.Equal({"TREE", "POLE"}, Pts.Select(Function(P) P.RawDescription).ToArray())
+    End Sub
+
+    ' PntShpWrt: no output file named is refused with a message.
+    <Fact>
+    Public Sub ShapeWriteNeedsFile()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"})
+        Drive(New PntShapeWrite(), Sub(F)
+                                       F.OutFil.Text = ""
+                                       F.Accept.PerformClick()
+                                   End Sub)
+        Assert.Contains("No Output File Specified", TestHost.Output.ToString())
+    End Sub
+
+    ''' <summary>The grid's rows as "cell|cell|..." over the given columns.</summary>
+    Private Shared Function GridRows(ByVal Grd As DataGridView, ParamArray Cols As Integer()) As List(Of String)
+        Return Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).Select(Function(R) String.Join("|", Cols.Select(Function(C) System.Convert.ToString(R.Cells(C).Value)))).ToList()
+    End Function
+
+    ' PntInqCmp: point 2 lies 0.5 from point 1 (within radius 1): the pair is reported with its deltas, and labelled with the north and east differences.
+    <Fact>
+    Public Sub ComparePointsWithinRadius()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 1, "A"}, {0.3, 0.4, 1.5, "B"}, {10, 10, 0, "C"})
+        Dim Rows As New List(Of String)
+        Drive(New PntInqCompare(), Sub(F)
+                                       F.FndRad.Text = "1"
+                                       F.GrpLst.Text = "_All Points"
+                                       F.GenRep.PerformClick()
+                                       Rows = GridRows(F.WrkGrd, 5, 6, 7, 9)
+                                       F.TbrLab.PerformClick()
+                                   End Sub)
+        Assert.Contains("0.300|0.400|0.500|0.500", Rows)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            Dim Ref As BlockReference = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of BlockReference).Single()
+            Dim Atts As List(Of String) = Ref.AttributeCollection.Cast(Of ObjectId).Select(Function(I) CType(T.GetObject(I, OpenMode.ForRead), AttributeReference)).Select(Function(A) A.Tag & "=" & A.TextString).ToList()
+            Assert.Equal({"HORZ=0.300 E", "VERT=0.400 N"}, Atts.OrderBy(Function(A) A).ToArray())
+            Assert.Equal(New Point3d(0.15, 0.2, 1.25).ToString(), New Point3d(Math.Round(Ref.Position.X, 6), Math.Round(Ref.Position.Y, 6), Math.Round(Ref.Position.Z, 6)).ToString())
+        End Using
+    End Sub
+
+    ' PntInqRep: the group's points are listed with their count, number range and elevation range.
+    <Fact>
+    Public Sub PointReport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31.5, "POLE"})
+        Dim Sta As String = "", Rows As Integer
+        Try
+            Drive(New PntInqReport(), Sub(F)
+                                          F.GrpLst.SelectedIndex = -1
+                                          F.GrpLst.SelectedItem = "_All Points"
+                                          Sta = F.StaLbl.Text
+                                          Rows = F.WrkGrd.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow)
+                                      End Sub)
+            Assert.Equal("Points: 2  Numbers: 1-2  Elevation: 30.000 - 31.500", Sta)
+            Assert.Equal(2, Rows)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntInqRep", "GrpLst", "")
+        End Try
+    End Sub
+
+    ' PntInqStk: set up on point 1 with backsight point 2 (due north), point 3 due east lies at 90 degrees right, 10 away and 2 higher.
+    <Fact>
+    Public Sub StakeoutReport()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 10, "SETUP"}, {0, 10, 10, "BS"}, {10, 0, 12, "MH"})
+        Dim Sta As String = "", Rows As New List(Of String), AngRgt As String = "", Azi As String = ""
+        Try
+            Drive(New PntInqStakeout(), Sub(F)
+                                            F.OccPnt.Text = "1" : F.BakPnt.Text = "2"
+                                            F.GrpLst.Text = "_All Points"
+                                            F.GenRep.PerformClick()
+                                            Sta = F.StaLbl.Text
+                                            Rows = GridRows(F.WrkGrd, 0, 7, 8)
+                                            AngRgt = System.Convert.ToString(F.WrkGrd(6, 1).Value) : Azi = System.Convert.ToString(F.WrkGrd(5, 1).Value)
+                                        End Sub)
+            Assert.Equal("Points: 2  Setup: 1  Backsight: 2", Sta)
+            Assert.Equal({"2|10.000|0.000", "3|10.000|2.000"}, Rows.ToArray())
+            Assert.Equal(Azi, AngRgt)
+            Assert.StartsWith("90", AngRgt)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntInqStk", "OccPnt", "")
+            GenRegistry.RegPutValue("C3DTools", "PntInqStk", "BakPnt", "")
+        End Try
+    End Sub
+
+    ' PntInqStk: an occupied point that does not exist stops the report and says so.
+    <Fact>
+    Public Sub StakeoutNeedsSetupPoint()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 10, "SETUP"})
+        Dim Sta As String = ""
+        Try
+            Drive(New PntInqStakeout(), Sub(F)
+                                            F.OccPnt.Text = "99" : F.BakPnt.Text = ""
+                                            F.GenRep.PerformClick()
+                                            Sta = F.StaLbl.Text
+                                        End Sub)
+            Assert.Equal("Occupied Point Not Found [99]", Sta)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntInqStk", "OccPnt", "")
+            GenRegistry.RegPutValue("C3DTools", "PntInqStk", "BakPnt", "")
+        End Try
+    End Sub
+
+    ' PntFilHar: the COGO points of a saved drawing and the points of an .auf file are harvested into one CSV with the file each came from.
+    <Fact>
+    Public Sub HarvestPointsToCsv()
+        Dim Src As Document = TestHost.NewDrawing()
+        AddCogos(Src, {10, 20, 30, "TREE"})
+        Dim Dwg As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-harvest.dwg")
+        If IO.File.Exists(Dwg) Then IO.File.Delete(Dwg)
+        Src.Database.SaveAs(Dwg, DwgVersion.Current)
+        Dim Auf As String = TmpFile("harvest.auf", "7,100,200,10,MH")
+        Dim Csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-harvest.csv")
+        If IO.File.Exists(Csv) Then IO.File.Delete(Csv)
+        TestHost.NewDrawing()
+        Try
+            Drive(New PntFileHarvest(), Sub(F)
+                                            F.SrcTab.SelectedIndex = 1 : F.TarRun.Checked = False
+                                            FormDriver.AnswerNextFileDialog(Dwg, Auf)
+                                            F.FilSel.PerformClick()
+                                            F.TarCsv.Checked = True
+                                            F.TarFil.Text = Csv
+                                            F.Accept.PerformClick()
+                                        End Sub)
+            Dim Lines As String() = IO.File.ReadAllLines(Csv)
+            Assert.StartsWith("Point,Northing,Easting,Elevation,RawDescription,", Lines(0))
+            Assert.Contains(Lines, Function(L) L.StartsWith("1,20,10,30,TREE,") AndAlso L.Contains("pts3-harvest.dwg"))
+            Assert.Contains(Lines, Function(L) L.StartsWith("7,100,200,10,MH,") AndAlso L.Contains("pts3-harvest.auf"))
+            Assert.Contains("DS> Total of (2) points written to file.", TestHost.Output.ToString())
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntFilHar", "SrcTab", 0)
+        End Try
+    End Sub
+
+    ' PntEdtSpr: in the spreadsheet, point 1's elevation edited to 9.5 is applied and point 2 marked for deletion is erased.
+    <Fact>
+    Public Sub SpreadsheetEditAndDelete()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 5, "A"}, {1, 1, 6, "B"})
+        Drive(New PntEditSpread(), Sub(F)
+                                       Dim Grd As DataGridView = F.WrkGrd
+                                       Dim Rows As List(Of DataGridViewRow) = Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).ToList()
+                                       Dim Row1 As DataGridViewRow = Rows.Single(Function(R) System.Convert.ToString(R.Cells(0).Value) = "1")
+                                       Dim Row2 As DataGridViewRow = Rows.Single(Function(R) System.Convert.ToString(R.Cells(0).Value) = "2")
+                                       Row1.Cells(3).Value = 9.5
+                                       Grd.ClearSelection() : Row2.Selected = True
+                                       F.TbrDel.PerformClick()
+                                       F.Accept.PerformClick()
+                                   End Sub)
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({1UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+        Assert.Equal({"0,0,9.5"}, XY(Pts))
+    End Sub
+
+    ' PntAddDif: over surface EG (flat at 100), point 1 at 5,5,97 differs by 3 (surface minus point); Accept makes point 2 at 5,5 with elevation 3.
+    <Fact>
+    Public Sub VerticalDifferencePoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Id As ObjectId = TinSurface.Create(Doc.Database, "EG")
+            Dim Sur As TinSurface = CType(T.GetObject(Id, OpenMode.ForWrite), TinSurface)
+            Sur.AddVertices(New Point3dCollection({New Point3d(0, 0, 100), New Point3d(10, 0, 100), New Point3d(10, 10, 100), New Point3d(0, 10, 100)}))
+            T.Commit()
+        End Using
+        AddCogos(Doc, {5, 5, 97, "MH"})
+        Dim Dif As Double
+        Try
+            Drive(New PntAddDiff(), Sub(F)
+                                        F.SurNam.Text = "EG" : F.GrpLst.Text = "_All Points"
+                                        F.OutPts.Checked = True
+                                        F.CalGrd.PerformClick()
+                                        Dif = CDbl(F.WrkGrd.Item("ColDif", 0).Value)
+                                        F.Accept.PerformClick()
+                                    End Sub)
+            Assert.Equal(3.0, Dif, 6)
+            Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+            Assert.Equal({"5,5,97", "5,5,3"}, XY(Pts))
+            Assert.Equal("MH", Pts(1).RawDescription)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntAddDif", "OutPts", True)
+        End Try
+    End Sub
+
+    ' PntAddDif: with no surface in the drawing the user is told and OK is turned off.
+    <Fact>
+    Public Sub VerticalDifferenceNeedsSurface()
+        TestHost.NewDrawing()
+        Dim AccOn As Boolean = True
+        Drive(New PntAddDiff(), Sub(F) AccOn = F.Accept.Enabled)
+        Assert.False(AccOn)
+        Assert.Contains("No Surfaces Defined", TestHost.Output.ToString())
+    End Sub
+
+    ''' <summary>Description key set "Survey" with the given codes.</summary>
+    Private Shared Sub AddKeys(ByVal Doc As Document, ParamArray Codes As String())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim SetId As ObjectId = PointDescriptionKeySetCollection.GetPointDescriptionKeySets(Doc.Database).Add("Survey")
+            Dim KeySet As PointDescriptionKeySet = CType(T.GetObject(SetId, OpenMode.ForWrite), PointDescriptionKeySet)
+            For Each Code As String In Codes
+                KeySet.Add(Code)
+            Next
+            T.Commit()
+        End Using
+    End Sub
+
+    ''' <summary>The codes of the drawing's description keys.</summary>
+    Private Shared Function KeyCodes(ByVal Doc As Document) As List(Of String)
+        Dim Lst As New List(Of String)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            For Each SetId As ObjectId In PointDescriptionKeySetCollection.GetPointDescriptionKeySets(Doc.Database)
+                Dim KeySet As PointDescriptionKeySet = CType(T.GetObject(SetId, OpenMode.ForRead), PointDescriptionKeySet)
+                For Each KeyId As ObjectId In KeySet.GetPointDescriptionKeyIds()
+                    If Not KeyId.IsErased Then Lst.Add(CType(T.GetObject(KeyId, OpenMode.ForRead), PointDescriptionKey).Code)
+                Next
+            Next
+        End Using
+        Lst.Sort()
+        Return Lst
+    End Function
+
+    ' PntDesKey: the keys MH* and TREE* are listed; TREE* deleted and the dialog accepted leaves MH* alone.
+    <Fact>
+    Public Sub DescriptionKeysDelete()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddKeys(Doc, "MH*", "TREE*")
+        Dim Listed As New List(Of String)
+        Drive(New PntDescKeys(), Sub(F)
+                                     Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                     Dim Rows As List(Of DataGridViewRow) = Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).ToList()
+                                     Listed = Rows.Select(Function(R) System.Convert.ToString(R.Cells(1).Value)).Where(Function(C) C <> "").OrderBy(Function(C) C).ToList()
+                                     Grd.ClearSelection()
+                                     Rows.Single(Function(R) System.Convert.ToString(R.Cells(1).Value) = "TREE*").Selected = True
+                                     F.TbrDel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal({"MH*", "TREE*"}, Listed.ToArray())
+        Assert.Equal({"MH*"}, KeyCodes(Doc).ToArray())
+    End Sub
+
+    ' PntDesKey: a deletion made and then cancelled leaves both keys.
+    <Fact>
+    Public Sub DescriptionKeysCancel()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddKeys(Doc, "MH*", "TREE*")
+        Drive(New PntDescKeys(), Sub(F)
+                                     Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                     Grd.ClearSelection()
+                                     Grd.Rows.Cast(Of DataGridViewRow).Single(Function(R) System.Convert.ToString(R.Cells(1).Value) = "TREE*").Selected = True
+                                     F.TbrDel.PerformClick()
+                                     F.Cancel.PerformClick()
+                                 End Sub)
+        Assert.Equal({"MH*", "TREE*"}, KeyCodes(Doc).ToArray())
+    End Sub
+
+    ' PntDrwAut: with Generic Connect, the control row EP (3DPoly, open) joins the points coded EP into one 3D polyline; the tree is left out.
+    <Fact>
+    Public Sub AutoDrawConnectsCodes()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 1, "EP"}, {10, 0, 2, "EP"}, {5, 5, 0, "TREE"}, {10, 10, 3, "EP"})
+        Try
+            Drive(New PntAutoDraw(), Sub(F)
+                                         F.OptGrp.Checked = True : F.GrpLst.Text = "_All Points"
+                                         F.PrcMth.Text = "Generic Connect"
+                                         F.WrkGrd.Rows.Clear()
+                                         F.WrkGrd.Rows.Add(True, "EP", "", "1", "3DPoly", "Open", False, "EDGE", "1", "Continuous", "edge of pavement")
+                                         F.Accept.PerformClick()
+                                     End Sub)
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+                Dim Pl As Polyline3d = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of Polyline3d).Single()
+                Dim Vts As New List(Of String)
+                For Each Vid As ObjectId In Pl
+                    Dim V As PolylineVertex3d = CType(T.GetObject(Vid, OpenMode.ForRead), PolylineVertex3d)
+                    Vts.Add(String.Format("{0:0},{1:0},{2:0}", V.Position.X, V.Position.Y, V.Position.Z))
+                Next
+                Assert.Equal({"0,0,1", "10,0,2", "10,10,3"}, Vts.ToArray())
+                Assert.False(Pl.Closed)
+            End Using
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntDrwAut", "PrcMth", "Generic Connect")
+        End Try
+    End Sub
+
+    ' PntAddTrv: from start point 1 at N 1000 E 2000 Z 100, a shot at azimuth 90 over 50 (level) gives point 2 at N 1000 E 2050 Z 100.
+    <Fact>
+    Public Sub TraverseCoordinates()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Raw As String = ""
+        Drive(New PntAddTraverse(), Sub(F)
+                                        Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                        Dim R0 As Integer = Grd.Rows.Add()
+                                        Grd("ShtCod", R0).Value = "SP" : Grd("StoPnt", R0).Value = "1"
+                                        Grd("RawNor", R0).Value = "1000" : Grd("RawEas", R0).Value = "2000" : Grd("RawElv", R0).Value = "100"
+                                        Grd("PntDes", R0).Value = "CP"
+                                        Dim R1 As Integer = Grd.Rows.Add()
+                                        Grd("ShtCod", R1).Value = "TR" : Grd("OccPnt", R1).Value = "1" : Grd("StoPnt", R1).Value = "2"
+                                        Grd("AngTyp", R1).Value = "AZ" : Grd("HorAng", R1).Value = "90" : Grd("VerAng", R1).Value = ""
+                                        Grd("SlpDis", R1).Value = "50" : Grd("InsHgt", R1).Value = "0" : Grd("RodHgt", R1).Value = "0"
+                                        Grd("PntDes", R1).Value = "IP"
+                                        F.CalCrd.PerformClick()
+                                        Raw = String.Format("{0:0.###},{1:0.###},{2:0.###}", CDbl(Grd("RawNor", R1).Value), CDbl(Grd("RawEas", R1).Value), CDbl(Grd("RawElv", R1).Value))
+                                    End Sub)
+        Assert.Equal("1000,2050,100", Raw)
+    End Sub
+
 End Class
