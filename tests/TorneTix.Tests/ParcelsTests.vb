@@ -186,4 +186,81 @@ Public Class ParcelsTests
         Assert.Equal({"ParDedInp", "LOT9", "0,0", "190", "100", "100", "100", "E"}, Scr.Take(8).ToArray())
     End Sub
 
+    ''' <summary>Shows a program dialog as its command does, with the handler run once it is up.</summary>
+    Private Shared Sub ShowDialog(Of T As System.Windows.Forms.Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
+        FormDriver.Clear()
+        FormDriver.OnNextDialog(Sub(F As System.Windows.Forms.Form) Handler(CType(F, T)))
+        Application.ShowModalDialog(Dlg)
+    End Sub
+
+    ' ParSumRep: parcels A (10 x 10) and B (20 x 20) all reported on opening; exported to CSV: one row each with area and perimeter, and the sums row.
+    <Fact>
+    Public Sub SummaryReportExported()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        Dim Csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N") & ".csv")
+        ShowDialog(New ParSumReport(), Sub(F As ParSumReport)
+                                           FormDriver.ClearFileDialogs()
+                                           FormDriver.AnswerNextFileDialog(Csv)
+                                           F.TbrExp.PerformClick()
+                                       End Sub)
+        Dim Lns As String() = IO.File.ReadAllLines(Csv)
+        IO.File.Delete(Csv)
+        Assert.Equal(4, Lns.Length)
+        Assert.Matches("Name.*Area.*Perimeter", Lns(0))
+        Assert.Matches("A.*100.*40", Lns(1))
+        Assert.Matches("B.*400.*80", Lns(2))
+        Assert.Matches("500.*120", Lns(3))
+    End Sub
+
+    ' ParDetRep: the first parcel is reported on opening: its vertices with northing/easting and each side's bearing and distance.
+    <Fact>
+    Public Sub DetailReportOfParcel()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 1000, 2000, 1030, 2000, 1030, 2040, 1000, 2040)
+        ShowDialog(New ParDetReport(), Sub(F As ParDetReport) Assert.Equal("S1 | A", F.ParLst.Text))
+        Dim Htm As String = IO.File.ReadAllText(IO.Path.GetTempPath() + "tempfile.htm")
+        Assert.Contains("S1 | A", Htm)
+        Assert.Contains("2040", Htm)
+        Assert.Contains("1030", Htm)
+        Assert.Contains("30.00", Htm)
+        Assert.Contains("40.00", Htm)
+    End Sub
+
+    ' ParDrwSet: a 100 x 100 parcel, front 10 / side 5 / rear 20, front picked from 100,0 to 0,0 and rear from 0,100 to 100,100: one closed setback outline 90 x 70.
+    <Fact>
+    Public Sub SetbackOutline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim P1 As ObjectId = AddParcel(Doc, "S1|A", 0, 0, 100, 0, 100, 100, 0, 100)
+        Dim Before As Integer = Ents(Of Polyline)(Doc).Count
+        HostIO.Feed("Front", "10", "Side", "5", "Rear", "20", H(P1), "100,0", "0,0", "0,100", "100,100")
+        ParCmdUtils.SetbackOffsets()
+        Dim Plns As List(Of Polyline) = Ents(Of Polyline)(Doc)
+        Assert.Equal(Before + 1, Plns.Count)
+        Dim Pln As Polyline = Plns.Last()
+        Assert.True(Pln.Closed)
+        Assert.Equal(6300.0, Math.Round(Pln.Area, 6))
+        Assert.Equal(New Extents3d(New Point3d(5, 10, 0), New Point3d(95, 80, 0)).ToString(), Pln.GeometricExtents.ToString())
+    End Sub
+
+    ' ParTagOpt: Mode switches Curve to Line; eXit ends the loop and the mode is kept for the next run.
+    <Fact>
+    Public Sub TagOptionsModeKept()
+        TestHost.NewDrawing("Mode", "eXit")
+        Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "ParTagOpt", "ActMod", "Curve")
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "ActMod", "Curve")
+        Try
+            ParCmdUtils.TagOptions()
+            Assert.Equal("Line", CStr(DotNetSupp.GenRegistry.RegGetValue("C3DTools", "ParTagOpt", "ActMod", "")))
+            TestHost.Output.GetStringBuilder().Clear()
+            HostIO.Feed("eXit")
+            ParCmdUtils.TagOptions()
+            Assert.Contains("(Line Mode) Option", TestHost.Output.ToString())
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "ActMod", Old)
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "PriOpt", "Set")
+        End Try
+    End Sub
+
 End Class
