@@ -123,4 +123,59 @@ Public Class LegendsTests
         Assert.Contains("WATER=Water main", Rows)
     End Sub
 
+    ''' <summary>The data rows of the symbol table of model space (those with a count): Name=Count=Description.</summary>
+    Private Shared Function SymbolRows(ByVal Doc As Document) As List(Of String)
+        Dim Rows As New List(Of String)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Tbl As Table = ParcelsTests.Ents(Of Table)(Doc).Single()
+            Dim Col As New Dictionary(Of String, Integer)
+            For C As Integer = 0 To Tbl.Columns.Count - 1
+                Col(Tbl.Columns(C).Name) = C
+            Next
+            For R As Integer = 1 To Tbl.Rows.Count - 1
+                If Not IsNumeric(Tbl.Cells(R, Col("Count")).Value) Then Continue For
+                Rows.Add(CStr(Tbl.Cells(R, Col("Name")).Value) & "=" & CStr(Tbl.Cells(R, Col("Count")).Value) & "=" & CStr(Tbl.Cells(R, Col("Description")).Value))
+            Next
+            T.Commit()
+        End Using
+        Return Rows
+    End Function
+
+    ' GenSymLeg: blocks TREE (comment "Oak tree", 3 inserts) and POLE (1 insert) in model space; points off, Add at 0,0:
+    ' one table tagged ST1 with a row per block: name, count, description.
+    <Fact>
+    Public Sub SymbolLegendPlaced()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            For Each NamCom As String() In {New String() {"TREE", "Oak tree"}, New String() {"POLE", "Power pole"}}
+                Dim Rec As New BlockTableRecord() With {.Name = NamCom(0), .Comments = NamCom(1)}
+                Dim Bid As ObjectId = Bt.Add(Rec)
+                T.AddNewlyCreatedDBObject(Rec, True)
+                Dim Cir As New Circle(Point3d.Origin, Vector3d.ZAxis, 1)
+                Rec.AppendEntity(Cir)
+                T.AddNewlyCreatedDBObject(Cir, True)
+                For I As Integer = 1 To If(NamCom(0) = "TREE", 3, 1)
+                    Dim Ref As New BlockReference(New Point3d(I * 10, 0, 0), Bid)
+                    Spc.AppendEntity(Ref)
+                    T.AddNewlyCreatedDBObject(Ref, True)
+                Next
+            Next
+            T.Commit()
+        End Using
+        Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "GenSymLeg", "IncPnt", "Yes")
+        HostIO.Feed("Points", "Add", "0,0")
+        Try
+            GenLegends.SymbolLegend()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenSymLeg", "IncPnt", Old)
+        End Try
+        Assert.Equal({"POLE=1=Power pole", "TREE=3=Oak tree"}, SymbolRows(Doc).ToArray())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal("ST1", CStr(ParcelsTests.Ents(Of Table)(Doc).Single().GetXDataForApplication("DSCT_UPDATE").AsArray()(1).Value))
+            T.Commit()
+        End Using
+    End Sub
+
 End Class

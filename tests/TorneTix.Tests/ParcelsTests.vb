@@ -263,4 +263,37 @@ Public Class ParcelsTests
         End Try
     End Sub
 
+    ' ParShpWrt then ParShpRed: parcels A (100) and B (400) written with the name and description fields (the Area field unticked:
+    ' see the report) to a polygon shapefile; read into a new drawing with the names from the "Parcel" field, they come back as
+    ' parcels A and B, same areas, in the site named after the file.
+    <Fact>
+    Public Sub ShapefileWriteThenRead()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Shp As String = IO.Path.Combine(Dir, "LOTS.shp")
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        ShowDialog(New ParShapeWrite(), Sub(F As ParShapeWrite)
+                                            FormDriver.ClearFileDialogs()
+                                            FormDriver.AnswerNextFileDialog(Shp)
+                                            F.ShpSel.PerformClick()
+                                            F.ParAll.PerformClick()
+                                            F.FldGrd.Item("FldInc", 2).Value = False
+                                            F.Accept.PerformClick()
+                                        End Sub)
+        Assert.True(IO.File.Exists(Shp))
+        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(Shp, ".dbf")))
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
+                                           FormDriver.ClearFileDialogs()
+                                           FormDriver.AnswerNextFileDialog(Shp)
+                                           F.ShpSel.PerformClick()
+                                           F.NamLst.Text = "Parcel"
+                                           F.Accept.PerformClick()
+                                       End Sub)
+        IO.Directory.Delete(Dir, True)
+        Assert.Equal(New Dictionary(Of String, Double) From {{"LOTS|A", 100.0}, {"LOTS|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
+    End Sub
+
 End Class
