@@ -296,4 +296,36 @@ Public Class ParcelsTests
         Assert.Equal(New Dictionary(Of String, Double) From {{"LOTS|A", 100.0}, {"LOTS|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
     End Sub
 
+    ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and fields but the extended "Site" (it would
+    ' repeat the column of Basics|Site: see the report), table PARCELS on layer PARPOL: one closed polyline of area 100 on PARPOL
+    ' carrying an object-data record with the site, name, area and perimeter.
+    <Fact>
+    Public Sub ParcelsToObjectData()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        ShowDialog(New ParObjData(), Sub(F As ParObjData)
+                                         F.TblNam.Text = "PARCELS"
+                                         F.LayLst.Text = "PARPOL"
+                                         F.ParAll.PerformClick()
+                                         F.FldLst.SetSelected(F.FldLst.Items.IndexOf("Site"), False)
+                                         F.Accept.PerformClick()
+                                     End Sub)
+        Dim Pln As Polyline = Ents(Of Polyline)(Doc).Single(Function(P) P.Layer = "PARPOL")
+        Assert.True(Pln.Closed)
+        Assert.Equal(100.0, Math.Round(Pln.Area, 6))
+        Dim Vals As New List(Of String)
+        Dim Tbl As Autodesk.Gis.Map.ObjectData.Table = Autodesk.Gis.Map.HostMapApplicationServices.Application.ActiveProject.ODTables("PARCELS")
+        Using Recs As Autodesk.Gis.Map.ObjectData.Records = Tbl.GetObjectTableRecords(0, Pln.ObjectId, Autodesk.Gis.Map.Constants.OpenMode.OpenForRead, False)
+            For Each Rec As Autodesk.Gis.Map.ObjectData.Record In Recs
+                For J As Integer = 0 To Rec.Count - 1
+                    Vals.Add(Rec.Item(J).StrValue)
+                Next
+            Next
+        End Using
+        Assert.Contains("S1", Vals)
+        Assert.Contains("A", Vals)
+        Assert.Contains("100", Vals)
+        Assert.Contains("40", Vals)
+    End Sub
+
 End Class
