@@ -328,4 +328,29 @@ Public Class ParcelsTests
         Assert.Contains("40", Vals)
     End Sub
 
+    ' ParManDia: parcels A and B of site S1 listed in the manager's grid; A's row made current: its properties (site, number) shown.
+    ' (Create, Rename, Delete and description edits call Parcels.AddByName/Rename/Delete/DescPut, empty in the first commit.)
+    <Fact>
+    Public Sub ManagerListsParcels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        Dim Listed As New List(Of String), Props As New Dictionary(Of String, String)
+        ShowDialog(New ParManager(), Sub(F As ParManager)
+                                         For Each Row As System.Windows.Forms.DataGridViewRow In F.ParGrd.Rows
+                                             Listed.Add(CStr(Row.Cells(0).Value))
+                                         Next
+                                         F.ParGrd.ClearSelection()
+                                         F.ParGrd.CurrentCell = F.ParGrd(0, 0)
+                                         F.ParGrd.Rows(0).Selected = True
+                                         F.ParGrd.CurrentCell = F.ParGrd(1, 0)
+                                         For Each Row As System.Windows.Forms.DataGridViewRow In F.PrpGrd.Rows
+                                             If Not Row.IsNewRow Then Props(CStr(Row.Cells(0).Value)) = CStr(Row.Cells(1).Value)
+                                         Next
+                                     End Sub)
+        Assert.Equal({"S1 | A", "S1 | B"}, Listed.ToArray())
+        Assert.Equal("S1", Props("Site"))
+        Assert.True(Props.ContainsKey("Number"))
+    End Sub
+
 End Class
