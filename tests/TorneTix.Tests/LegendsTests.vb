@@ -141,11 +141,8 @@ Public Class LegendsTests
         Return Rows
     End Function
 
-    ' GenSymLeg: blocks TREE (comment "Oak tree", 3 inserts) and POLE (1 insert) in model space; points off, Add at 0,0:
-    ' one table tagged ST1 with a row per block: name, count, description.
-    <Fact>
-    Public Sub SymbolLegendPlaced()
-        Dim Doc As Document = TestHost.NewDrawing()
+    ''' <summary>Blocks TREE (comment "Oak tree", a circle, 3 inserts) and POLE ("Power pole", 1 insert) in model space.</summary>
+    Private Shared Sub AddBlockInserts(ByVal Doc As Document)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
             Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
@@ -164,6 +161,14 @@ Public Class LegendsTests
             Next
             T.Commit()
         End Using
+    End Sub
+
+    ' GenSymLeg: blocks TREE (comment "Oak tree", 3 inserts) and POLE (1 insert) in model space; points off, Add at 0,0:
+    ' one table tagged ST1 with a row per block: name, count, description.
+    <Fact>
+    Public Sub SymbolLegendPlaced()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddBlockInserts(Doc)
         Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "GenSymLeg", "IncPnt", "Yes")
         HostIO.Feed("Points", "Add", "0,0")
         Try
@@ -176,6 +181,40 @@ Public Class LegendsTests
             Assert.Equal("ST1", CStr(ParcelsTests.Ents(Of Table)(Doc).Single().GetXDataForApplication("DSCT_UPDATE").AsArray()(1).Value))
             T.Commit()
         End Using
+    End Sub
+
+    ' Symbol legend rules: Edit of a block that does not exist says so; List with filter "T*" lists TREE and its description, not POLE;
+    ' Enter ends the command; and with the table placed, Update recounts the inserts (a fourth TREE) in the same table.
+    <Fact>
+    Public Sub SymbolLegendOptions()
+        Dim Doc As Document = TestHost.NewDrawing("Edit", "NOPE", "List", "T*", "")
+        AddBlockInserts(Doc)
+        GenLegends.SymbolLegend()
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("DS> Block Name [NOPE] Not Found !!!", Out)
+        Assert.Matches("TREE\s+Oak tree", Out)
+        Assert.DoesNotContain("Power pole", Out)
+        Assert.Empty(ParcelsTests.Ents(Of Table)(Doc))
+        Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "GenSymLeg", "IncPnt", "Yes")
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenSymLeg", "IncPnt", "No")
+        Try
+            HostIO.Feed("Add", "0,0")
+            GenLegends.SymbolLegend()
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
+                Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+                Dim Ref As New BlockReference(New Point3d(90, 0, 0), Bt("TREE"))
+                Spc.AppendEntity(Ref)
+                T.AddNewlyCreatedDBObject(Ref, True)
+                T.Commit()
+            End Using
+            HostIO.Feed("Update", "")
+            GenLegends.SymbolLegend()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenSymLeg", "IncPnt", Old)
+        End Try
+        Assert.Contains("DS> Updating Existing Symbol Table ... Done.", TestHost.Output.ToString())
+        Assert.Equal({"POLE=1=Power pole", "TREE=4=Oak tree"}, SymbolRows(Doc).ToArray())
     End Sub
 
 End Class

@@ -353,4 +353,67 @@ Public Class ParcelsTests
         Assert.True(Props.ContainsKey("Number"))
     End Sub
 
+    ' Setback rules: Front 12, Side 6, Rear 30 typed at the parcel prompt, then cancelled: nothing drawn, and the next run starts from
+    ' the distances kept (registry values put back afterwards).
+    <Fact>
+    Public Sub SetbackDistancesKept()
+        Dim Doc As Document = TestHost.NewDrawing("Front", "12", "Side", "6", "Rear", "30")
+        Dim Old As Object() = {"FrtOfs", "SidOfs", "BakOfs"}.Select(Function(K) DotNetSupp.GenRegistry.RegGetValue("C3DTools", "ParSetBak", K, Nothing)).ToArray()
+        Try
+            ParCmdUtils.SetbackOffsets()
+            Assert.Empty(Ents(Of Polyline)(Doc))
+            TestHost.Output.GetStringBuilder().Clear()
+            ParCmdUtils.SetbackOffsets()
+            Assert.Contains("DS> Front:12.0, Side:6.0, Rear:30.0", TestHost.Output.ToString())
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParSetBak", "FrtOfs", If(Old(0), 15.0))
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParSetBak", "SidOfs", If(Old(1), 5.0))
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParSetBak", "BakOfs", If(Old(2), 25.0))
+        End Try
+    End Sub
+
+    ' Dialog guards: shapefile write with no output file, or a name longer than 8 characters (OK turns off); shapefile read of a
+    ' point-type file (OK stays off); parcels to object data with no parcel selected: each says why and writes nothing.
+    <Fact>
+    Public Sub DialogGuards()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim Shp As String = IO.Path.Combine(IO.Path.GetTempPath(), "PARCELS01.shp")
+        Dim OkAfter As Boolean = True
+        ShowDialog(New ParShapeWrite(), Sub(F As ParShapeWrite)
+                                            F.ParAll.PerformClick()
+                                            F.Accept.PerformClick()
+                                            FormDriver.ClearFileDialogs()
+                                            FormDriver.AnswerNextFileDialog(Shp)
+                                            F.ShpSel.PerformClick()
+                                            OkAfter = F.Accept.Enabled
+                                        End Sub)
+        ' A shapefile header of point type (file code 9994 big-endian, shape type 1 at byte 32).
+        Dim Pnt As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3pnt.shp")
+        Dim Hdr(99) As Byte
+        Hdr(2) = &H27 : Hdr(3) = &HA : Hdr(32) = 1
+        IO.File.WriteAllBytes(Pnt, Hdr)
+        Dim ReadOk As Boolean = True
+        ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
+                                           FormDriver.ClearFileDialogs()
+                                           FormDriver.AnswerNextFileDialog(Pnt)
+                                           F.ShpSel.PerformClick()
+                                           ReadOk = F.Accept.Enabled
+                                       End Sub)
+        IO.File.Delete(Pnt)
+        ShowDialog(New ParObjData(), Sub(F As ParObjData)
+                                         F.ParNon.PerformClick()
+                                         F.Accept.PerformClick()
+                                     End Sub)
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("No Output File Specified", Out)
+        Assert.Contains("8.3 File Name Error !!!", Out)
+        Assert.False(OkAfter)
+        Assert.False(IO.File.Exists(Shp))
+        Assert.Contains("Selected File Not Polygon Type !!!", Out)
+        Assert.False(ReadOk)
+        Assert.Contains("No Parcels Selected", Out)
+        Assert.Empty(Ents(Of Polyline)(Doc).Where(Function(P) P.Layer <> "0"))
+    End Sub
+
 End Class
