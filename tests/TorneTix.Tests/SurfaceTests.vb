@@ -983,6 +983,49 @@ Public Class SurfaceTests
 
 #End Region
 
+#Region "Catchment report"
+
+    ' SurCatRep with one catchment (from a drawing file, as the host's catchment tools left it: "Basin A", described
+    ' "North lot", a 300 x 290.4 boundary at elevation 100 and a flow path from (60,80,120) down to (0,0,100)): the report
+    ' lists it with its area (87120 = 2 acres), boundary point count (the four corners and the closing point again), flow path
+    ' lengths (plan 100, 3D 101.980) and description, at the report's default three decimals.
+    <Fact>
+    Public Sub SurCatRep_ReportsOneCatchment()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil As String = TempName(".dwg")
+        Doc.Database.SaveAs(Fil, DwgVersion.Current)
+        Dim Spc As String = SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database).Handle.ToString()
+        Dim Lns As New List(Of String)(IO.File.ReadAllLines(Fil))
+        Lns.Insert(Lns.FindIndex(Function(L) L.StartsWith("OBJECT " & Spc & " ")) + 1, "  Entities[] = 100")
+        Lns.AddRange({"OBJECT 100 Autodesk.Civil.DatabaseServices.Catchment " & Spc, "  Name = ""Basin A""", "  Description = ""North lot""",
+                      "  Boundary[] = 0,0,100", "  Boundary[] = 300,0,100", "  Boundary[] = 300,290.4,100", "  Boundary[] = 0,290.4,100",
+                      "  FlowPath[] = 60,80,120", "  FlowPath[] = 0,0,100"})
+        IO.File.WriteAllLines(Fil, Lns)
+        Dim Db As New Database(False, True)
+        Db.ReadDwgFile(Fil, IO.FileShare.Read, True, "")
+        Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.AddDocument(Db, "Catchments.dwg")
+        FormDriver.Clear()
+        Dim HtmFil As String = IO.Path.GetTempPath + "tempfile.htm"
+        Dim Names As String() = {"CatAreAcr:", "CatBndCnt:", "CatFloFlt:", "CatFloSlp:"}
+        FormDriver.OnNextDialog(Sub(F As Form)
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "FldGrd")
+                                    Dim Rows As List(Of DataGridViewRow) = Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Names.Contains(CStr(R.Cells(0).Value))).ToList()
+                                    Rows.ForEach(Sub(R) R.Cells(1).Value = True)
+                                    CType(Ctl(Of ToolStrip)(F, "ParBar").Items("CatGen"), ToolStripButton).PerformClick()
+                                    Rows.ForEach(Sub(R) R.Cells(1).Value = False)
+                                End Sub)
+        CommandRunner.Execute("SurCatRep")
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("DS> Evaluating (1) Objects ... Done.", Out)
+        Assert.DoesNotContain("Error in", Out)
+        Dim Htm As String = IO.File.ReadAllText(HtmFil)
+        Dim Cells As List(Of String) = Htm.Split({"<td"}, StringSplitOptions.None).Skip(1).Select(Function(C) Text.RegularExpressions.Regex.Replace(C.Substring(C.IndexOf(">"c) + 1), "<[^>]*>|&nbsp;", "").Trim()).ToList()
+        Dim Row As List(Of String) = Cells.SkipWhile(Function(C) C <> "Basin A").ToList()
+        Assert.Equal({"Basin A", "87120.000", "2.000", "5", "100.000", "101.980", "North lot"}, Row.Take(7).ToArray())
+    End Sub
+
+#End Region
+
 #Region "Rules and error paths (2)"
 
     ' SurTrmBnd: a boundary of fewer than three points (a line) is refused with a message and no surface is made.

@@ -337,6 +337,7 @@ Namespace Autodesk.Civil.DatabaseServices
     Public Class Catchment
         Inherits CivilEntity
         Friend Boundary As New StateList(Of Point3d)
+        Friend FlowPath As New StateList(Of Point3d)
         Public Property DischargePoint As Point3d
         Public Property ImperviousArea As Double
         Public Property ManningsCoefficient As Double
@@ -390,10 +391,14 @@ Namespace Autodesk.Civil.DatabaseServices
         Public Function GetAvailableFlowSegmentLabelIds() As ObjectIdCollection
             Return IdsOf(Of FlowSegmentLabel)(Db, Function(L) L.FeatureId = ObjectId)
         End Function
+        ''' <summary>A reference to an anonymous block holding the boundary (closed) and the flow path (open) as 3D polylines.</summary>
         Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
-            Dim Pl As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(Boundary.ToArray()), True)
-            Pl.SetPropertiesFrom(Me)
-            EntitySet.Add(Pl)
+            Dim Blk As New BlockTableRecord() With {.Name = "*U"}
+            Blk.Entities.Add(New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(Boundary.ToArray()), True))
+            Blk.Entities.Add(New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(FlowPath.ToArray()), False))
+            Dim Ref As New BlockReference() With {.BlockRec = Blk}
+            Ref.SetPropertiesFrom(Me)
+            EntitySet.Add(Ref)
         End Sub
     End Class
 
