@@ -186,4 +186,234 @@ Public Class ParcelsTests
         Assert.Equal({"ParDedInp", "LOT9", "0,0", "190", "100", "100", "100", "E"}, Scr.Take(8).ToArray())
     End Sub
 
+    ''' <summary>Shows a program dialog as its command does, with the handler run once it is up.</summary>
+    Private Shared Sub ShowDialog(Of T As System.Windows.Forms.Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
+        FormDriver.Clear()
+        FormDriver.OnNextDialog(Sub(F As System.Windows.Forms.Form) Handler(CType(F, T)))
+        Application.ShowModalDialog(Dlg)
+    End Sub
+
+    ' ParSumRep: parcels A (10 x 10) and B (20 x 20) all reported on opening; exported to CSV: one row each with area and perimeter, and the sums row.
+    <Fact>
+    Public Sub SummaryReportExported()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        Dim Csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N") & ".csv")
+        ShowDialog(New ParSumReport(), Sub(F As ParSumReport)
+                                           FormDriver.ClearFileDialogs()
+                                           FormDriver.AnswerNextFileDialog(Csv)
+                                           F.TbrExp.PerformClick()
+                                       End Sub)
+        Dim Lns As String() = IO.File.ReadAllLines(Csv)
+        IO.File.Delete(Csv)
+        Assert.Equal(4, Lns.Length)
+        Assert.Matches("Name.*Area.*Perimeter", Lns(0))
+        Assert.Matches("A.*100.*40", Lns(1))
+        Assert.Matches("B.*400.*80", Lns(2))
+        Assert.Matches("500.*120", Lns(3))
+    End Sub
+
+    ' ParDetRep: the first parcel is reported on opening: its vertices with northing/easting and each side's bearing and distance.
+    <Fact>
+    Public Sub DetailReportOfParcel()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 1000, 2000, 1030, 2000, 1030, 2040, 1000, 2040)
+        ShowDialog(New ParDetReport(), Sub(F As ParDetReport) Assert.Equal("S1 | A", F.ParLst.Text))
+        Dim Htm As String = IO.File.ReadAllText(IO.Path.GetTempPath() + "tempfile.htm")
+        Assert.Contains("S1 | A", Htm)
+        Assert.Contains("2040", Htm)
+        Assert.Contains("1030", Htm)
+        Assert.Contains("30.00", Htm)
+        Assert.Contains("40.00", Htm)
+    End Sub
+
+    ' ParDrwSet: a 100 x 100 parcel, front 10 / side 5 / rear 20, front picked from 100,0 to 0,0 and rear from 0,100 to 100,100: one closed setback outline 90 x 70.
+    <Fact>
+    Public Sub SetbackOutline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim P1 As ObjectId = AddParcel(Doc, "S1|A", 0, 0, 100, 0, 100, 100, 0, 100)
+        Dim Before As Integer = Ents(Of Polyline)(Doc).Count
+        HostIO.Feed("Front", "10", "Side", "5", "Rear", "20", H(P1), "100,0", "0,0", "0,100", "100,100")
+        ParCmdUtils.SetbackOffsets()
+        Dim Plns As List(Of Polyline) = Ents(Of Polyline)(Doc)
+        Assert.Equal(Before + 1, Plns.Count)
+        Dim Pln As Polyline = Plns.Last()
+        Assert.True(Pln.Closed)
+        Assert.Equal(6300.0, Math.Round(Pln.Area, 6))
+        Assert.Equal(New Extents3d(New Point3d(5, 10, 0), New Point3d(95, 80, 0)).ToString(), Pln.GeometricExtents.ToString())
+    End Sub
+
+    ' ParTagOpt: Mode switches Curve to Line; eXit ends the loop and the mode is kept for the next run.
+    <Fact>
+    Public Sub TagOptionsModeKept()
+        TestHost.NewDrawing("Mode", "eXit")
+        Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "ParTagOpt", "ActMod", "Curve")
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "ActMod", "Curve")
+        Try
+            ParCmdUtils.TagOptions()
+            Assert.Equal("Line", CStr(DotNetSupp.GenRegistry.RegGetValue("C3DTools", "ParTagOpt", "ActMod", "")))
+            TestHost.Output.GetStringBuilder().Clear()
+            HostIO.Feed("eXit")
+            ParCmdUtils.TagOptions()
+            Assert.Contains("(Line Mode) Option", TestHost.Output.ToString())
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "ActMod", Old)
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "PriOpt", "Set")
+        End Try
+    End Sub
+
+    ' ParShpWrt then ParShpRed: parcels A (100) and B (400) written with the name and description fields (the Area field unticked:
+    ' see the report) to a polygon shapefile; read into a new drawing with the names from the "Parcel" field, they come back as
+    ' parcels A and B, same areas, in the site named after the file.
+    <Fact>
+    Public Sub ShapefileWriteThenRead()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Shp As String = IO.Path.Combine(Dir, "LOTS.shp")
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        ShowDialog(New ParShapeWrite(), Sub(F As ParShapeWrite)
+                                            FormDriver.ClearFileDialogs()
+                                            FormDriver.AnswerNextFileDialog(Shp)
+                                            F.ShpSel.PerformClick()
+                                            F.ParAll.PerformClick()
+                                            F.FldGrd.Item("FldInc", 2).Value = False
+                                            F.Accept.PerformClick()
+                                        End Sub)
+        Assert.True(IO.File.Exists(Shp))
+        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(Shp, ".dbf")))
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
+                                           FormDriver.ClearFileDialogs()
+                                           FormDriver.AnswerNextFileDialog(Shp)
+                                           F.ShpSel.PerformClick()
+                                           F.NamLst.Text = "Parcel"
+                                           F.Accept.PerformClick()
+                                       End Sub)
+        IO.Directory.Delete(Dir, True)
+        Assert.Equal(New Dictionary(Of String, Double) From {{"LOTS|A", 100.0}, {"LOTS|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
+    End Sub
+
+    ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and fields but the extended "Site" (it would
+    ' repeat the column of Basics|Site: see the report), table PARCELS on layer PARPOL: one closed polyline of area 100 on PARPOL
+    ' carrying an object-data record with the site, name, area and perimeter.
+    <Fact>
+    Public Sub ParcelsToObjectData()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        ShowDialog(New ParObjData(), Sub(F As ParObjData)
+                                         F.TblNam.Text = "PARCELS"
+                                         F.LayLst.Text = "PARPOL"
+                                         F.ParAll.PerformClick()
+                                         F.FldLst.SetSelected(F.FldLst.Items.IndexOf("Site"), False)
+                                         F.Accept.PerformClick()
+                                     End Sub)
+        Dim Pln As Polyline = Ents(Of Polyline)(Doc).Single(Function(P) P.Layer = "PARPOL")
+        Assert.True(Pln.Closed)
+        Assert.Equal(100.0, Math.Round(Pln.Area, 6))
+        Dim Vals As New List(Of String)
+        Dim Tbl As Autodesk.Gis.Map.ObjectData.Table = Autodesk.Gis.Map.HostMapApplicationServices.Application.ActiveProject.ODTables("PARCELS")
+        Using Recs As Autodesk.Gis.Map.ObjectData.Records = Tbl.GetObjectTableRecords(0, Pln.ObjectId, Autodesk.Gis.Map.Constants.OpenMode.OpenForRead, False)
+            For Each Rec As Autodesk.Gis.Map.ObjectData.Record In Recs
+                For J As Integer = 0 To Rec.Count - 1
+                    Vals.Add(Rec.Item(J).StrValue)
+                Next
+            Next
+        End Using
+        Assert.Contains("S1", Vals)
+        Assert.Contains("A", Vals)
+        Assert.Contains("100", Vals)
+        Assert.Contains("40", Vals)
+    End Sub
+
+    ' ParManDia: parcels A and B of site S1 listed in the manager's grid; A's row made current: its properties (site, number) shown.
+    ' (Create, Rename, Delete and description edits call Parcels.AddByName/Rename/Delete/DescPut, empty in the first commit.)
+    <Fact>
+    Public Sub ManagerListsParcels()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        Dim Listed As New List(Of String), Props As New Dictionary(Of String, String)
+        ShowDialog(New ParManager(), Sub(F As ParManager)
+                                         For Each Row As System.Windows.Forms.DataGridViewRow In F.ParGrd.Rows
+                                             Listed.Add(CStr(Row.Cells(0).Value))
+                                         Next
+                                         F.ParGrd.ClearSelection()
+                                         F.ParGrd.CurrentCell = F.ParGrd(0, 0)
+                                         F.ParGrd.Rows(0).Selected = True
+                                         F.ParGrd.CurrentCell = F.ParGrd(1, 0)
+                                         For Each Row As System.Windows.Forms.DataGridViewRow In F.PrpGrd.Rows
+                                             If Not Row.IsNewRow Then Props(CStr(Row.Cells(0).Value)) = CStr(Row.Cells(1).Value)
+                                         Next
+                                     End Sub)
+        Assert.Equal({"S1 | A", "S1 | B"}, Listed.ToArray())
+        Assert.Equal("S1", Props("Site"))
+        Assert.True(Props.ContainsKey("Number"))
+    End Sub
+
+    ' Setback rules: Front 12, Side 6, Rear 30 typed at the parcel prompt, then cancelled: nothing drawn, and the next run starts from
+    ' the distances kept (registry values put back afterwards).
+    <Fact>
+    Public Sub SetbackDistancesKept()
+        Dim Doc As Document = TestHost.NewDrawing("Front", "12", "Side", "6", "Rear", "30")
+        Dim Old As Object() = {"FrtOfs", "SidOfs", "BakOfs"}.Select(Function(K) DotNetSupp.GenRegistry.RegGetValue("C3DTools", "ParSetBak", K, Nothing)).ToArray()
+        Try
+            ParCmdUtils.SetbackOffsets()
+            Assert.Empty(Ents(Of Polyline)(Doc))
+            TestHost.Output.GetStringBuilder().Clear()
+            ParCmdUtils.SetbackOffsets()
+            Assert.Contains("DS> Front:12.0, Side:6.0, Rear:30.0", TestHost.Output.ToString())
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParSetBak", "FrtOfs", If(Old(0), 15.0))
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParSetBak", "SidOfs", If(Old(1), 5.0))
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParSetBak", "BakOfs", If(Old(2), 25.0))
+        End Try
+    End Sub
+
+    ' Dialog guards: shapefile write with no output file, or a name longer than 8 characters (OK turns off); shapefile read of a
+    ' point-type file (OK stays off); parcels to object data with no parcel selected: each says why and writes nothing.
+    <Fact>
+    Public Sub DialogGuards()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
+        Dim Shp As String = IO.Path.Combine(IO.Path.GetTempPath(), "PARCELS01.shp")
+        Dim OkAfter As Boolean = True
+        ShowDialog(New ParShapeWrite(), Sub(F As ParShapeWrite)
+                                            F.ParAll.PerformClick()
+                                            F.Accept.PerformClick()
+                                            FormDriver.ClearFileDialogs()
+                                            FormDriver.AnswerNextFileDialog(Shp)
+                                            F.ShpSel.PerformClick()
+                                            OkAfter = F.Accept.Enabled
+                                        End Sub)
+        ' A shapefile header of point type (file code 9994 big-endian, shape type 1 at byte 32).
+        Dim Pnt As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3pnt.shp")
+        Dim Hdr(99) As Byte
+        Hdr(2) = &H27 : Hdr(3) = &HA : Hdr(32) = 1
+        IO.File.WriteAllBytes(Pnt, Hdr)
+        Dim ReadOk As Boolean = True
+        ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
+                                           FormDriver.ClearFileDialogs()
+                                           FormDriver.AnswerNextFileDialog(Pnt)
+                                           F.ShpSel.PerformClick()
+                                           ReadOk = F.Accept.Enabled
+                                       End Sub)
+        IO.File.Delete(Pnt)
+        ShowDialog(New ParObjData(), Sub(F As ParObjData)
+                                         F.ParNon.PerformClick()
+                                         F.Accept.PerformClick()
+                                     End Sub)
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Contains("No Output File Specified", Out)
+        Assert.Contains("8.3 File Name Error !!!", Out)
+        Assert.False(OkAfter)
+        Assert.False(IO.File.Exists(Shp))
+        Assert.Contains("Selected File Not Polygon Type !!!", Out)
+        Assert.False(ReadOk)
+        Assert.Contains("No Parcels Selected", Out)
+        Assert.Empty(Ents(Of Polyline)(Doc).Where(Function(P) P.Layer <> "0"))
+    End Sub
+
 End Class
