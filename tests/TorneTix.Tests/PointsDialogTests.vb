@@ -316,6 +316,14 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntEdtTrn: with no points in the drawing the dialog says so and closes.
+    <Fact>
+    Public Sub TransformNeedsPoints()
+        TestHost.NewDrawing()
+        Drive(New PntEditTransform(), Sub(F) F.Accept.PerformClick())
+        Assert.Contains("No Points Found", TestHost.Output.ToString())
+    End Sub
+
     ' PntEdtClu: points 1 and 2 lie 0.5 apart (radius 1): by default a new point 4 is made at their average 0.25,0,2.
     <Fact>
     Public Sub ClusterToNewPoint()
