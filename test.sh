@@ -18,7 +18,7 @@ WAITED=0; DONE=0
 while kill -0 $PID 2>/dev/null; do
   sleep 2; WAITED=$((WAITED+2))
   if grep -q "^  Finished:    TorneTix.Tests" "$LOG"; then DONE=$((DONE+2)); fi
-  if [ $DONE -ge 60 ] || [ $WAITED -ge 2400 ]; then pkill -9 -P $PID 2>/dev/null; pkill -9 -f "xunit.console.exe tests/TorneTix.Tests" 2>/dev/null; kill -9 $PID 2>/dev/null; break; fi
+  if [ $DONE -ge 60 ] || [ $WAITED -ge 2400 ]; then pkill -9 -P $PID 2>/dev/null; kill -9 $PID 2>/dev/null; break; fi
 done
 wait $PID 2>/dev/null; CODE=$?
 sleep 1
