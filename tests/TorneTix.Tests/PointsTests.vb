@@ -537,6 +537,31 @@ Public Class PointsTests
         Assert.Contains("DS> Point (99) Not Found !!!", Out)
     End Sub
 
+    ' HPP: with hover point mode on (as HPP turns it on), the cursor over COGO point 10,20,5 while PLINE runs sends "10,20" to the command line.
+    <Fact>
+    Public Sub HoverPointPump()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {10, 20, 5, "TREE"})
+        Dim OldCmd As CommandRunner.CommandEntry = Nothing
+        CommandRunner.Commands.TryGetValue("PLINE", OldCmd)
+        CommandRunner.Commands("PLINE") = New CommandRunner.CommandEntry With {.Name = "PLINE", .Method = GetType(PointsTests).GetMethod("HoverDuringPline")}
+        ' The body of AppCommand.PointPump (HPP) past its licence check, switching on.
+        AppSupport.AppLstOid = Nothing : SupExtEditor.ActEdt.TurnForcedPickOn() : AppSupport.AppHovPnt = True
+        Try
+            CommandRunner.Execute("PLINE")
+            Assert.Equal(Ids(0), AppSupport.AppLstOid)
+        Finally
+            If OldCmd Is Nothing Then CommandRunner.Commands.Remove("PLINE") Else CommandRunner.Commands("PLINE") = OldCmd
+            AppSupport.AppLstOid = Nothing : SupExtEditor.ActEdt.TurnForcedPickOff() : AppSupport.AppHovPnt = False
+        End Try
+        Assert.Contains("Command: 10,20", TestHost.Output.ToString())
+    End Sub
+
+    ''' <summary>A stand-in PLINE for HoverPointPump: the cursor rests on the point.</summary>
+    Public Shared Sub HoverDuringPline()
+        Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor.MoveCursor(New Point3d(10, 20, 0))
+    End Sub
+
     ' PntRemSvy: a locked COGO point is unlocked.
     <Fact>
     Public Sub UnlockPoints()

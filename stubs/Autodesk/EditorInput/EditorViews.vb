@@ -47,17 +47,19 @@ Namespace Autodesk.AutoCAD.EditorInput
             For Each Ent As Entity In Candidates(Nothing)
                 Dim Hit As Boolean
                 Dim Crv As Curve = TryCast(Ent, Curve)
+                Dim ByBox As Boolean = Crv Is Nothing
                 Try
                     If Crv IsNot Nothing Then
                         Dim Q As Point3d = Crv.GetClosestPointTo(P, False)
                         Hit = New Point2d(Q.X, Q.Y).GetDistanceTo(New Point2d(P.X, P.Y)) <= Tol
-                    Else
-                        Dim Box As Point3d() = ExtentsOf(Ent)
-                        Hit = Box IsNot Nothing AndAlso P.X >= Box(0).X - Tol AndAlso P.X <= Box(1).X + Tol AndAlso P.Y >= Box(0).Y - Tol AndAlso P.Y <= Box(1).Y + Tol
                     End If
                 Catch Ex As System.Exception
-                    Hit = False
+                    ByBox = True ' a curve without curve geometry (Civil objects such as COGO points): by its extents
                 End Try
+                If ByBox Then
+                    Dim Box As Point3d() = ExtentsOf(Ent)
+                    Hit = Box IsNot Nothing AndAlso P.X >= Box(0).X - Tol AndAlso P.X <= Box(1).X + Tol AndAlso P.Y >= Box(0).Y - Tol AndAlso P.Y <= Box(1).Y + Tol
+                End If
                 If Hit Then Lst.Add(New FullSubentityPath(New ObjectId() {Ent.ObjectId}, New SubentityId(SubentityType.Null, IntPtr.Zero)))
             Next
             Return Lst.ToArray()
