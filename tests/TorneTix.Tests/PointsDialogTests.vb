@@ -110,6 +110,41 @@ Public Class PointsDialogTests
         Assert.Contains("One or more fields are blank", TestHost.Output.ToString())
     End Sub
 
+    ' PntAddObj: two crossing lines picked (ALL), end points and intersections, first number 1, description "MH 5+" with 6 excluded,
+    ' elevation 12: the four ends and the crossing 5,0 (found twice, kept once) become points 1..5 described MH 5, MH 7, MH 8, MH 9, MH 10.
+    <Fact>
+    Public Sub AddPointsFromObjects()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        AddEnts(Doc, New Line(New Point3d(0, 0, 0), New Point3d(10, 0, 0)), New Line(New Point3d(5, -5, 0), New Point3d(5, 5, 0)))
+        Dim SelTxt As String = ""
+        Try
+            Drive(New PntAddObjects(), Sub(F)
+                                           ' Under Mono the form's auto-size over its table layouts makes it some 2,500 pixels tall; with auto-size on, ObjSel's
+                                           ' re-showing it after the pick fails to paint (GDI+ GenericError) and the form is lost. Its size fixed, it comes back.
+                                           F.AutoSize = False
+                                           F.ObjSel.PerformClick()
+                                           SelTxt = F.ObjRes.Text
+                                           Ctl(Of CheckBox)(F, "PtsAlo").Checked = True
+                                           Ctl(Of RadioButton)(F, "PrcEnd").Checked = True
+                                           Ctl(Of CheckBox)(F, "PtsInt").Checked = True
+                                           F.BegNum.Text = "1" : F.IntNum.Text = "1"
+                                           F.PntDes.Text = "MH 5+" : F.DesExc.Text = "6"
+                                           F.PntElv.Text = "12"
+                                           F.Accept.PerformClick()
+                                       End Sub)
+            Assert.Equal("(2) Objects Selected", SelTxt)
+            Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+            Assert.Equal({"0,0,12", "10,0,12", "5,-5,12", "5,5,12", "5,0,12"}, XY(Pts))
+            Assert.Equal({1UI, 2UI, 3UI, 4UI, 5UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+            Assert.Equal({"MH 5", "MH 7", "MH 8", "MH 9", "MH 10"}, Pts.Select(Function(P) P.RawDescription).ToArray())
+        Finally
+            For Each Kv As KeyValuePair(Of String, Object) In New Dictionary(Of String, Object) From {{"PtsAlo", True}, {"PrcVtx", True}, {"PrcEnd", False}, {"PrcGeo", False}, {"PrcInt", False}, {"PtsInt", False},
+                                                                                                   {"PntDes", ""}, {"DesExc", ""}, {"IntDis", "10.0"}, {"DisDis", "1.0"}, {"IntNum", "1"}}
+                GenRegistry.RegPutValue("C3DTools", "PntAddObj", Kv.Key, Kv.Value)
+            Next
+        End Try
+    End Sub
+
     ' PntAddRad: about the hub 0,0 at 10, azimuths 0 to 90 every 90 give points due north and due east at elevation 5.
     <Fact>
     Public Sub AddRadialPoints()
