@@ -39,14 +39,34 @@ Namespace Host
             CommandRunner.Terminate()
         End Sub
 
+        ''' <summary>
+        ''' The CAD host is a native program: the host runs in a second domain, where the plug-in sees no managed entry
+        ''' assembly (My.Application.Info names the plug-in). Unloading the domain runs its finalizers, which write Mono's
+        ''' registry to disk; Mono can hang unloading it, so the unload gets a few seconds before the process ends.
+        ''' </summary>
         Public Function Main(ByVal Args As String()) As Integer
+            Dim Domain As AppDomain = AppDomain.CreateDomain("Host", Nothing, AppDomain.CurrentDomain.SetupInformation)
+            Domain.SetData("Args", Args)
+            Domain.DoCallBack(AddressOf Run)
+            Dim Unloading As New Threading.Thread(Sub()
+                                                      Try
+                                                          AppDomain.Unload(Domain)
+                                                      Catch
+                                                      End Try
+                                                  End Sub) With {.IsBackground = True}
+            Unloading.Start() : Unloading.Join(5000)
+            Environment.Exit(0)
+            Return 0
+        End Function
+
+        Public Sub Run()
+            Dim Args As String() = CType(AppDomain.CurrentDomain.GetData("Args"), String())
             HostIO.Input = Console.In
             HostIO.Output = Console.Out
             StartHost(If(Args.Length > 0, Args(0), Nothing))
             LoadPlugin(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorneTix.dll"))
             CommandLoop()
-            Return 0
-        End Function
+        End Sub
 
     End Module
 
