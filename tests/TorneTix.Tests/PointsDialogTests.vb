@@ -110,6 +110,41 @@ Public Class PointsDialogTests
         Assert.Contains("One or more fields are blank", TestHost.Output.ToString())
     End Sub
 
+    ' PntAddObj: two crossing lines picked (ALL), end points and intersections, first number 1, description "MH 5+" with 6 excluded,
+    ' elevation 12: the four ends and the crossing 5,0 (found twice, kept once) become points 1..5 described MH 5, MH 7, MH 8, MH 9, MH 10.
+    <Fact>
+    Public Sub AddPointsFromObjects()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        AddEnts(Doc, New Line(New Point3d(0, 0, 0), New Point3d(10, 0, 0)), New Line(New Point3d(5, -5, 0), New Point3d(5, 5, 0)))
+        Dim SelTxt As String = ""
+        Try
+            Drive(New PntAddObjects(), Sub(F)
+                                           ' Under Mono the form's auto-size over its table layouts makes it some 2,500 pixels tall; with auto-size on, ObjSel's
+                                           ' re-showing it after the pick fails to paint (GDI+ GenericError) and the form is lost. Its size fixed, it comes back.
+                                           F.AutoSize = False
+                                           F.ObjSel.PerformClick()
+                                           SelTxt = F.ObjRes.Text
+                                           Ctl(Of CheckBox)(F, "PtsAlo").Checked = True
+                                           Ctl(Of RadioButton)(F, "PrcEnd").Checked = True
+                                           Ctl(Of CheckBox)(F, "PtsInt").Checked = True
+                                           F.BegNum.Text = "1" : F.IntNum.Text = "1"
+                                           F.PntDes.Text = "MH 5+" : F.DesExc.Text = "6"
+                                           F.PntElv.Text = "12"
+                                           F.Accept.PerformClick()
+                                       End Sub)
+            Assert.Equal("(2) Objects Selected", SelTxt)
+            Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+            Assert.Equal({"0,0,12", "10,0,12", "5,-5,12", "5,5,12", "5,0,12"}, XY(Pts))
+            Assert.Equal({1UI, 2UI, 3UI, 4UI, 5UI}, Pts.Select(Function(P) P.PointNumber).ToArray())
+            Assert.Equal({"MH 5", "MH 7", "MH 8", "MH 9", "MH 10"}, Pts.Select(Function(P) P.RawDescription).ToArray())
+        Finally
+            For Each Kv As KeyValuePair(Of String, Object) In New Dictionary(Of String, Object) From {{"PtsAlo", True}, {"PrcVtx", True}, {"PrcEnd", False}, {"PrcGeo", False}, {"PrcInt", False}, {"PtsInt", False},
+                                                                                                   {"PntDes", ""}, {"DesExc", ""}, {"IntDis", "10.0"}, {"DisDis", "1.0"}, {"IntNum", "1"}}
+                GenRegistry.RegPutValue("C3DTools", "PntAddObj", Kv.Key, Kv.Value)
+            Next
+        End Try
+    End Sub
+
     ' PntAddRad: about the hub 0,0 at 10, azimuths 0 to 90 every 90 give points due north and due east at elevation 5.
     <Fact>
     Public Sub AddRadialPoints()
@@ -795,6 +830,44 @@ Public Class PointsDialogTests
                                         Raw = String.Format("{0:0.###},{1:0.###},{2:0.###}", CDbl(Grd("RawNor", R1).Value), CDbl(Grd("RawEas", R1).Value), CDbl(Grd("RawElv", R1).Value))
                                     End Sub)
         Assert.Equal("1000,2050,100", Raw)
+    End Sub
+
+    ' PntCogBlk: group _All Points into block PB (tags POINT, ELEVATION matched to the fields by name): one insert at each point, attributes filled.
+    <Fact>
+    Public Sub CogoPointsToBlocks()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31.5, "POLE"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            Dim BlkDef As New BlockTableRecord() With {.Name = "PB"}
+            Bt.Add(BlkDef) : T.AddNewlyCreatedDBObject(BlkDef, True)
+            For Each Tag As String In {"POINT", "ELEVATION"}
+                Dim Att As New AttributeDefinition(Point3d.Origin, "", Tag, Tag, ObjectId.Null)
+                BlkDef.AppendEntity(Att) : T.AddNewlyCreatedDBObject(Att, True)
+            Next
+            T.Commit()
+        End Using
+        Drive(New PntCogoBlock(), Sub(F)
+                                      F.GrpLst.SelectedItem = "_All Points"
+                                      F.BlkNam.SelectedItem = "PB"
+                                      F.Accept.PerformClick()
+                                  End Sub)
+        Dim Got As New List(Of String)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            For Each Oid As ObjectId In Ms
+                Dim Br As BlockReference = TryCast(T.GetObject(Oid, OpenMode.ForRead), BlockReference)
+                If Br Is Nothing Then Continue For
+                Dim Txt As New List(Of String)
+                For Each AttOid As ObjectId In Br.AttributeCollection
+                    Dim Ar As AttributeReference = CType(T.GetObject(AttOid, OpenMode.ForRead), AttributeReference)
+                    Txt.Add(Ar.Tag & "=" & If(Ar.Tag = "ELEVATION", CDbl(Ar.TextString).ToString("0.###"), Ar.TextString))
+                Next
+                Got.Add(String.Format("{0:0.###},{1:0.###} {2}", Br.Position.X, Br.Position.Y, String.Join(" ", Txt)))
+            Next
+            T.Commit()
+        End Using
+        Assert.Equal({"10,20 POINT=1 ELEVATION=30", "11,21 POINT=2 ELEVATION=31.5"}, Got.OrderBy(Function(S) S).ToArray())
     End Sub
 
 End Class
