@@ -65,6 +65,16 @@ Namespace Autodesk.AutoCAD.EditorInput
             Return Lst.ToArray()
         End Function
 
+        ''' <summary>Stand-in's own: a curve without curve geometry (Civil objects such as COGO points), which the pick takes by its extents and the object snap passes over.</summary>
+        Friend Shared Function ExtentsOnly(ByVal Crv As Curve) As Boolean
+            Try
+                Dim Par As Double = Crv.EndParam
+                Return False
+            Catch Ex As Autodesk.AutoCAD.Runtime.Exception
+                Return True
+            End Try
+        End Function
+
         ''' <summary>
         ''' The boundary around the seed point: of the closed curves in the current space that hold the point, the one of least
         ''' area, as a new (not database-resident) polyline. Boundaries made up of several open curves are not traced.
