@@ -341,4 +341,152 @@ Public Class AppTests
         Assert.True(Thrown.Count = 0, String.Join(vbLf, Thrown))
     End Sub
 
+    Private Shared HovAt As Point3d
+
+    ''' <summary>The test's own stand-in for the host's PLINE: the cursor hovers at HovAt twice while it runs.</summary>
+    Public Shared Sub HoverCommand()
+        Dim Edt As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Edt.MoveCursor(HovAt)
+        Edt.MoveCursor(HovAt)
+    End Sub
+
+    ''' <summary>The transient graphics the host shows now.</summary>
+    Private Shared Function Transients() As Integer
+        Return Autodesk.AutoCAD.GraphicsInterface.TransientManager.CurrentTransientManager.Transients.Count
+    End Function
+
+    ' Point pump on (what HPP sets): hovering twice over COGO point 5,6,7 during PLINE sends "5,6" to the command line once and remembers the point.
+    <Fact>
+    Public Sub HoverPumpsTheCogoPointIntoPline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim PntId As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            PntId = CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(5, 6, 7), "HOV", False)
+            T.Commit()
+        End Using
+        Dim OldHov As Boolean = AppSupport.AppHovPnt
+        AppSupport.AppHovPnt = True : AppSupport.AppLstOid = Nothing
+        HovAt = New Point3d(5, 6, 0)
+        CommandRunner.Commands("PLINE") = New CommandRunner.CommandEntry With {.Name = "PLINE", .Method = GetType(AppTests).GetMethod("HoverCommand")}
+        Try
+            CommandRunner.Execute("PLINE")
+        Finally
+            CommandRunner.Commands.Remove("PLINE")
+            AppSupport.AppHovPnt = OldHov
+        End Try
+        Dim Out As String = TestHost.Output.ToString()
+        Assert.Equal(1, Out.Split({vbLf}, StringSplitOptions.None).Count(Function(L) L.TrimEnd() = "Command: 5,6"))
+        Assert.Equal(PntId, AppSupport.AppLstOid)
+        AppSupport.AppLstOid = Nothing
+    End Sub
+
+    ' Hover triangle on (AppHovTri, surface HOVTIN z = 100 + y): at 2,2 the tip reads "SimpleTin: 102.00" and the triangle is drawn; off the surface the drawing is cleared.
+    <Fact>
+    Public Sub HoverShowsTheTinTriangle()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As TinSurface = CType(Tr.GetObject(TinSurface.Create(Doc.Database, "HOVTIN"), OpenMode.ForWrite), TinSurface)
+            Sur.AddVertices(New Point3dCollection({New Point3d(0, 0, 100), New Point3d(10, 0, 100), New Point3d(0, 10, 110)}))
+            Tr.Commit()
+        End Using
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Surfaces.Activate("HOVTIN")
+            Tr.Commit()
+        End Using
+        Dim Tips As New List(Of String)
+        Dim Tip As Autodesk.AutoCAD.EditorInput.PointMonitorEventHandler = Sub(S, E) Tips.Add(E.ToolTipText)
+        AddHandler Doc.Editor.PointMonitor, Tip
+        Dim Before As Integer = Transients()
+        AppSupport.AppHovTri = True : AppSupport.AppHovSur = "HOVTIN"
+        Try
+            Doc.Editor.MoveCursor(New Point3d(2, 2, 0))
+            Assert.True(Transients() >= Before + 4)
+            Doc.Editor.MoveCursor(New Point3d(50, 50, 0))
+        Finally
+            AppSupport.AppHovTri = False : AppSupport.AppHovSur = ""
+            RemoveHandler Doc.Editor.PointMonitor, Tip
+        End Try
+        Assert.Equal("SimpleTin: 102.00", Tips(0))
+        Assert.Equal(0, Transients())
+    End Sub
+
+    ''' <summary>The test's own command that does nothing (stands for REGENALL and other host commands).</summary>
+    Public Shared Sub NoCommand()
+    End Sub
+
+    ' CommandWillStart: REGENALL clears the transient line; another command with dynamic updates on empties the update list.
+    <Fact>
+    Public Sub CommandStartClearsGraphicsAndUpdates()
+        Dim Doc As Document = TestHost.NewDrawing()
+        SupExtEditor.DrawLine(SupExtEditor.ActEdt, New Point3d(0, 0, 0), New Point3d(1, 1, 0), 1)
+        Assert.True(Transients() > 0)
+        Dim OldDyn As Boolean = AppSupport.AppDynUpd
+        For Each Nam As String In {"REGENALL", "TTXNOCMD"}
+            CommandRunner.Commands(Nam) = New CommandRunner.CommandEntry With {.Name = Nam, .Method = GetType(AppTests).GetMethod("NoCommand")}
+        Next
+        Try
+            CommandRunner.Execute("REGENALL")
+            Assert.Equal(0, Transients())
+            AppSupport.AppDynUpd = True
+            AppSupport.AppUpdLst.Add(Doc.Database.BlockTableId)
+            CommandRunner.Execute("TTXNOCMD")
+            Assert.Empty(AppSupport.AppUpdLst)
+        Finally
+            CommandRunner.Commands.Remove("REGENALL") : CommandRunner.Commands.Remove("TTXNOCMD")
+            AppSupport.AppDynUpd = OldDyn : AppSupport.AppUpdLst.Clear()
+        End Try
+    End Sub
+
+    ' DocumentToBeDestroyed: closing the drawing clears the transient line, and edits of its tagged line are no longer queued.
+    <Fact>
+    Public Sub ClosingTheDrawingUnhooksIt()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Db As Database = Doc.Database
+        Dim LinId As ObjectId
+        Using T As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Rat As RegAppTable = CType(T.GetObject(Db.RegAppTableId, OpenMode.ForWrite), RegAppTable)
+            Dim Rec As New RegAppTableRecord() With {.Name = "DSCT_UPDATE"} : Rat.Add(Rec) : T.AddNewlyCreatedDBObject(Rec, True)
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForWrite), BlockTableRecord)
+            Dim Lin As New Line(New Point3d(0, 0, 0), New Point3d(10, 0, 0))
+            LinId = Ms.AppendEntity(Lin) : T.AddNewlyCreatedDBObject(Lin, True)
+            Lin.XData = New ResultBuffer(New TypedValue(1001, "DSCT_UPDATE"), New TypedValue(1000, "PLG"))
+            T.Commit()
+        End Using
+        Dim Touch As Action = Sub()
+                                  Using T As Transaction = Db.TransactionManager.StartTransaction()
+                                      T.GetObject(LinId, OpenMode.ForWrite)
+                                      T.Commit()
+                                  End Using
+                              End Sub
+        SupExtEditor.DrawLine(SupExtEditor.ActEdt, New Point3d(0, 0, 0), New Point3d(1, 1, 0), 1)
+        Dim OldDyn As Boolean = AppSupport.AppDynUpd
+        AppSupport.AppDynUpd = True
+        Try
+            Touch()
+            Assert.Equal({LinId}, AppSupport.AppUpdLst.ToArray())
+            AppSupport.AppUpdLst.Clear()
+            Doc.CloseAndDiscard()
+            Assert.Equal(0, Transients())
+            Touch()
+            Assert.Empty(AppSupport.AppUpdLst)
+        Finally
+            AppSupport.AppDynUpd = OldDyn : AppSupport.AppUpdLst.Clear()
+        End Try
+    End Sub
+
+    ' Terminate: the temporary files queued in AppDelLst are deleted at unload.
+    <Fact>
+    Public Sub TerminateDeletesTheQueuedFiles()
+        TestHost.NewDrawing()
+        Dim Tmp As String = IO.Path.GetTempFileName()
+        AppSupport.AppDelLst.Add(Tmp)
+        Try
+            Dim App As New AppStartup()
+            App.Terminate()
+        Finally
+            AppSupport.AppDelLst.Remove(Tmp)
+        End Try
+        Assert.False(IO.File.Exists(Tmp))
+    End Sub
+
 End Class

@@ -797,4 +797,42 @@ Public Class PointsDialogTests
         Assert.Equal("1000,2050,100", Raw)
     End Sub
 
+    ' PntCogBlk: group _All Points into block PB (tags POINT, ELEVATION matched to the fields by name): one insert at each point, attributes filled.
+    <Fact>
+    Public Sub CogoPointsToBlocks()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31.5, "POLE"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            Dim BlkDef As New BlockTableRecord() With {.Name = "PB"}
+            Bt.Add(BlkDef) : T.AddNewlyCreatedDBObject(BlkDef, True)
+            For Each Tag As String In {"POINT", "ELEVATION"}
+                Dim Att As New AttributeDefinition(Point3d.Origin, "", Tag, Tag, ObjectId.Null)
+                BlkDef.AppendEntity(Att) : T.AddNewlyCreatedDBObject(Att, True)
+            Next
+            T.Commit()
+        End Using
+        Drive(New PntCogoBlock(), Sub(F)
+                                      F.GrpLst.SelectedItem = "_All Points"
+                                      F.BlkNam.SelectedItem = "PB"
+                                      F.Accept.PerformClick()
+                                  End Sub)
+        Dim Got As New List(Of String)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            For Each Oid As ObjectId In Ms
+                Dim Br As BlockReference = TryCast(T.GetObject(Oid, OpenMode.ForRead), BlockReference)
+                If Br Is Nothing Then Continue For
+                Dim Txt As New List(Of String)
+                For Each AttOid As ObjectId In Br.AttributeCollection
+                    Dim Ar As AttributeReference = CType(T.GetObject(AttOid, OpenMode.ForRead), AttributeReference)
+                    Txt.Add(Ar.Tag & "=" & If(Ar.Tag = "ELEVATION", CDbl(Ar.TextString).ToString("0.###"), Ar.TextString))
+                Next
+                Got.Add(String.Format("{0:0.###},{1:0.###} {2}", Br.Position.X, Br.Position.Y, String.Join(" ", Txt)))
+            Next
+            T.Commit()
+        End Using
+        Assert.Equal({"10,20 POINT=1 ELEVATION=30", "11,21 POINT=2 ELEVATION=31.5"}, Got.OrderBy(Function(S) S).ToArray())
+    End Sub
+
 End Class

@@ -59,6 +59,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                     Dim Ent As Entity = CType(Tr.GetObject(Pth.GetObjectIds()(0), OpenMode.ForRead), Entity)
                     Dim Cands As New List(Of Point3d)
                     Dim Crv As Curve = TryCast(Ent, Curve)
+                    If Crv IsNot Nothing Then Try : Dim S As Point3d = Crv.StartPoint : Catch Ex As System.Exception : Crv = Nothing : End Try ' a Civil curve without a path (COGO point): no snap
                     If Crv IsNot Nothing Then
                         Dim Last As Integer = CInt(Math.Ceiling(Crv.EndParam - 0.000000001))
                         Dim Segs As Boolean = TypeOf Crv Is Polyline OrElse TypeOf Crv Is Polyline2d OrElse TypeOf Crv Is Polyline3d

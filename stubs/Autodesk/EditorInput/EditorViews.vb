@@ -48,9 +48,11 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Dim Hit As Boolean
                 Dim Crv As Curve = TryCast(Ent, Curve)
                 Try
-                    If Crv IsNot Nothing Then
-                        Dim Q As Point3d = Crv.GetClosestPointTo(P, False)
-                        Hit = New Point2d(Q.X, Q.Y).GetDistanceTo(New Point2d(P.X, P.Y)) <= Tol
+                    ' A curve without a path of its own (a COGO point is a Civil curve) is picked by its extents.
+                    Dim Q As Point3d? = Nothing
+                    If Crv IsNot Nothing Then Try : Q = Crv.GetClosestPointTo(P, False) : Catch Ex As System.Exception : End Try
+                    If Q.HasValue Then
+                        Hit = New Point2d(Q.Value.X, Q.Value.Y).GetDistanceTo(New Point2d(P.X, P.Y)) <= Tol
                     Else
                         Dim Box As Point3d() = ExtentsOf(Ent)
                         Hit = Box IsNot Nothing AndAlso P.X >= Box(0).X - Tol AndAlso P.X <= Box(1).X + Tol AndAlso P.Y >= Box(0).Y - Tol AndAlso P.Y <= Box(1).Y + Tol
