@@ -50,10 +50,33 @@ Public Class PntDwgImport
 			' On cancel the previous path in DwgFil is kept.
 			If AcDlg.ShowDialog = Windows.Forms.DialogResult.OK Then
 				DwgFil.Text = AcDlg.FileName
+				Call ListDwg(DwgFil.Text)
 			End If
 
 		End Using
 
+	End Sub
+
+	''' <summary>
+	''' Lists the chosen drawing's COGO points (all checked) in PntGrd and its point groups in
+	''' GrpLst; the form has no accept button, so nothing is imported.
+	''' </summary>
+	Private Sub ListDwg(ByVal sFilPat As String)
+		Call PntGrd.Rows.Clear()
+		Call GrpLst.Items.Clear()
+		Using dbSrc As New Autodesk.AutoCAD.DatabaseServices.Database(False, True)
+			dbSrc.ReadDwgFile(sFilPat, IO.FileShare.Read, False, Nothing)
+			Using oT1 As Autodesk.AutoCAD.DatabaseServices.Transaction = dbSrc.TransactionManager.StartTransaction()
+				Dim oCiv As Autodesk.Civil.ApplicationServices.CivilDocument = Autodesk.Civil.ApplicationServices.CivilDocument.GetCivilDocument(dbSrc)
+				For Each oId As Autodesk.AutoCAD.DatabaseServices.ObjectId In oCiv.CogoPoints
+					Dim oPnt As Autodesk.Civil.DatabaseServices.CogoPoint = oT1.GetObject(oId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+					PntGrd.Rows.Add(True, oPnt.PointNumber, oPnt.PointName)
+				Next
+				For Each oId As Autodesk.AutoCAD.DatabaseServices.ObjectId In oCiv.PointGroups
+					GrpLst.Items.Add(CType(oT1.GetObject(oId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.Civil.DatabaseServices.PointGroup).Name)
+				Next
+			End Using
+		End Using
 	End Sub
 
 	Private Sub ShoHlp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShoHlp.Click

@@ -870,4 +870,23 @@ Public Class PointsDialogTests
         Assert.Equal({"10,20 POINT=1 ELEVATION=30", "11,21 POINT=2 ELEVATION=31.5"}, Got.OrderBy(Function(S) S).ToArray())
     End Sub
 
+    ' PntDwgImp: a drawing saved with two COGO points, chosen through the file dialog, lists both points and its point groups (no accept button, so nothing imported).
+    <Fact>
+    Public Sub DwgImportListsPoints()
+        Dim Src As Document = TestHost.NewDrawing()
+        AddCogos(Src, New Object() {10.0, 20.0, 1.0, "MH"}, New Object() {30.0, 40.0, 2.0, "TR"})
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pdi-src.dwg")
+        Src.Database.SaveAs(Fil, DwgVersion.Current)
+        TestHost.NewDrawing()
+        Drive(New PntDwgImport(), Sub(F)
+                                      FormDriver.AnswerNextFileDialog(Fil)
+                                      F.DwgSel.PerformClick()
+                                      Assert.Equal(Fil, F.DwgFil.Text)
+                                      Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "PntGrd")
+                                      Assert.Equal(New String() {"1", "2"}, Grd.Rows.Cast(Of DataGridViewRow)().Where(Function(R) Not R.IsNewRow).Select(Function(R) CStr(R.Cells(1).Value)).ToArray())
+                                      Assert.Contains("_All Points", Ctl(Of ListBox)(F, "GrpLst").Items.Cast(Of String)())
+                                      F.Close()
+                                  End Sub)
+    End Sub
+
 End Class
