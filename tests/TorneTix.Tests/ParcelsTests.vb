@@ -416,4 +416,63 @@ Public Class ParcelsTests
         Assert.Empty(Ents(Of Polyline)(Doc).Where(Function(P) P.Layer <> "0"))
     End Sub
 
+    ''' <summary>Parcel A (0,0 to 100,50, drawn counter-clockwise) labelled by ParLabMul clockwise: its segment labels, in order made.</summary>
+    Private Shared Function LabelledParcel(ByRef Doc As Document) As List(Of CivDbs.GeneralSegmentLabel)
+        Doc = TestHost.NewDrawing()
+        Dim Pid As ObjectId = AddParcel(Doc, "S|A", 0, 0, 100, 0, 100, 50, 0, 50)
+        Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "ParMulCmd", "LblDir", "CLockwise")
+        HostIO.Feed("ALL", "CLockwise")
+        Try
+            ParCmdUtils.LabelMulti()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParMulCmd", "LblDir", Old)
+        End Try
+        Return Ents(Of CivDbs.GeneralSegmentLabel)(Doc)
+    End Function
+
+    ' ParLabMul: one segment label on each of the parcel's four sides, at their middles, going round clockwise.
+    <Fact>
+    Public Sub LabelMultiLabelsEachSegment()
+        Dim Doc As Document = Nothing
+        Dim Lbls As List(Of CivDbs.GeneralSegmentLabel) = LabelledParcel(Doc)
+        Dim Par As ObjectId = Ents(Of CivDbs.Parcel)(Doc).Single().ObjectId
+        Assert.Equal(4, Lbls.Count)
+        Assert.All(Lbls, Sub(L) Assert.Equal(Par, L.FeatureId))
+        Assert.Equal("(0,25,0) (50,50,0) (100,25,0) (50,0,0)", String.Join(" ", Lbls.Select(Function(L) L.AnchorInfo.Location.ToString())))
+    End Sub
+
+    ' ParTagOpt Set: the four labels of ParLabMul, shown as tags (style in tag mode, "Table Tag" overridden with "L"), are
+    ' renumbered L5 to L8 from the starting number typed.
+    <Fact>
+    Public Sub TagOptionsSetRenumbers()
+        Dim Doc As Document = Nothing
+        Dim Lbls As List(Of CivDbs.GeneralSegmentLabel) = LabelledParcel(Doc)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sid As ObjectId = CivilDocument.GetCivilDocument(Doc.Database).Styles.LabelStyles.GeneralNoteLabelStyles.Add("Tags")
+            Dim Sty As CivDbs.Styles.LabelStyle = CType(T.GetObject(Sid, OpenMode.ForWrite), CivDbs.Styles.LabelStyle)
+            Sty.Properties.Label.DisplayMode.Value = CivDbs.Styles.LabelDisplayModeType.Tag
+            Dim Cid As ObjectId = Sty.GetComponents(0)(0)
+            CType(T.GetObject(Cid, OpenMode.ForWrite), CivDbs.Styles.LabelStyleTextComponent).Name = "Table Tag"
+            For Each L As CivDbs.GeneralSegmentLabel In Lbls
+                Dim W As CivDbs.GeneralSegmentLabel = CType(T.GetObject(L.ObjectId, OpenMode.ForWrite), CivDbs.GeneralSegmentLabel)
+                W.StyleId = Sid : W.LineLabelStyleId = Sid
+                W.SetTextComponentOverride(Cid, "L")
+            Next
+            T.Commit()
+        End Using
+        Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "ParTagOpt", "ActMod", "Curve")
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "ActMod", "Line")
+        HostIO.Feed("Set", "ALL", "5", "eXit")
+        Try
+            ParCmdUtils.TagOptions()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "ActMod", Old)
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ParTagOpt", "PriOpt", "Set")
+        End Try
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal("L5 L6 L7 L8", String.Join(" ", Ents(Of CivDbs.GeneralSegmentLabel)(Doc).Select(Function(L) CivCommon.AeccLabelText(L))))
+            T.Commit()
+        End Using
+    End Sub
+
 End Class

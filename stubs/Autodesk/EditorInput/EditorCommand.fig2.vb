@@ -30,6 +30,8 @@ Namespace Autodesk.AutoCAD.EditorInput
                     End If
                 Case "-LANDXMLIN"
                     LandXmlIn(Args)
+                Case "ADDPARCELSEGMENTLABELS" : AddParcelSegmentLabels(Args)
+                Case "EDITTAGNUMBERS" : EditTagNumbers(Args)
                 Case Else
                     Throw New Runtime.Exception(Runtime.ErrorStatus.NotApplicable, "command " & Nam & " is not in the stand-in")
             End Select
