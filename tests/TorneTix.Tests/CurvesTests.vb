@@ -55,6 +55,21 @@ Public Class CurvesTests
         Assert.True(Near(A.StartPoint, 100, 0) OrElse Near(A.EndPoint, 100, 0))
     End Sub
 
+    ' CrvDrwTan: Arc, the line 10,10 -> 110,10 picked near 110,10, then the end point 210,110: the arc leaves 110,10 along the line
+    ' (centre 110,110, radius 100); the redrawn copy of the line is erased again, the picked line stays.
+    <Fact>
+    Public Sub TangentArcFromLine()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddEnt(Doc, New Line(New Point3d(10, 10, 0), New Point3d(110, 10, 0)))
+        HostIO.Feed("Arc", FiguresTests.H(Oid) & " 100,10", "210,110")
+        CrvCmdUtils.DrawTangent()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 110, 110), A.Center.ToString())
+        Assert.Equal(100.0, A.Radius, 6)
+        Assert.True(Near(A.StartPoint, 110, 10) AndAlso Near(A.EndPoint, 210, 110), A.StartPoint.ToString() & " " & A.EndPoint.ToString())
+        Assert.Equal(Oid, FiguresTests.AllOf(Of Line)(Doc).Single().ObjectId)
+    End Sub
+
     ' CrvQuiFit: four picked points on the circle of radius 10 round 0,0, then Enter: the best-fit arc has that centre and radius.
     <Fact>
     Public Sub QuickFitArc()

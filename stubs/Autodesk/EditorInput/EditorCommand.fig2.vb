@@ -30,6 +30,9 @@ Namespace Autodesk.AutoCAD.EditorInput
                     End If
                 Case "-LANDXMLIN"
                     LandXmlIn(Args)
+                Case "ARC" : CmdArc(Args)
+                Case "LINE" : CmdLine(Args)
+                Case "ERASE" : CmdErase(Args)
                 Case Else
                     Throw New Runtime.Exception(Runtime.ErrorStatus.NotApplicable, "command " & Nam & " is not in the stand-in")
             End Select
