@@ -32,6 +32,9 @@ Namespace Autodesk.AutoCAD.EditorInput
                     LandXmlIn(Args)
                 Case "ADDPARCELSEGMENTLABELS" : AddParcelSegmentLabels(Args)
                 Case "EDITTAGNUMBERS" : EditTagNumbers(Args)
+                Case "ARC" : CmdArc(Args)
+                Case "LINE" : CmdLine(Args)
+                Case "ERASE" : CmdErase(Args)
                 Case Else
                     Throw New Runtime.Exception(Runtime.ErrorStatus.NotApplicable, "command " & Nam & " is not in the stand-in")
             End Select
