@@ -1,4 +1,4 @@
-' Stand-in for the host's .NET API (Autodesk.AutoCAD.EditorInput): Editor.Command, the host's own commands run from code; of them the stand-in has FILLET (and -LANDXMLIN, EditorCommand.ali2.vb).
+' Stand-in for the host's .NET API (Autodesk.AutoCAD.EditorInput): Editor.Command, the host's own commands run from code; of them the stand-in has FILLET here, -LANDXMLIN (EditorCommand.ali2.vb), ARC/LINE/ERASE (EditorCommand.cmd13.vb) and the two parcel label commands (EditorCommand.cmd9.vb).
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
