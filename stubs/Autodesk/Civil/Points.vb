@@ -297,19 +297,19 @@ Namespace Autodesk.Civil.DatabaseServices
         End Property
     End Class
 
-    Public Class PointGroupCollection
+    ''' <summary>Stand-in's own: the drawing's named objects of one kind (point groups, description key sets), by name or index.</summary>
+    Public MustInherit Class NamedIdCollection(Of T As AcDb.DBObject)
         Implements IEnumerable(Of ObjectId)
-        Private ReadOnly Store As CivilStore
-        Friend Sub New(ByVal Db As Database)
-            Store = CivilStore.ForDb(Db)
-            If Not Store.PointGroups.Any(Function(G) G.AllPoints) Then
-                Dim All As New PointGroup() With {.Name = "_All Points", .AllPoints = True}
-                Store.PointGroups.Add(All)
-                Store.Adopt(All)
-            End If
+        Friend ReadOnly Store As CivilStore
+        Private ReadOnly Items As List(Of T)
+        Private ReadOnly NameGet As Func(Of T, String)
+        Private ReadOnly Make As Func(Of String, T)
+        Private ReadOnly What As String
+        Friend Sub New(ByVal Store As CivilStore, ByVal Items As List(Of T), ByVal NameGet As Func(Of T, String), ByVal Make As Func(Of String, T), ByVal What As String)
+            Me.Store = Store : Me.Items = Items : Me.NameGet = NameGet : Me.Make = Make : Me.What = What
         End Sub
-        Private Function Live() As List(Of PointGroup)
-            Return Store.PointGroups.Where(Function(G) Not G.IsErased).ToList()
+        Friend Function Live() As List(Of T)
+            Return Items.Where(Function(O) Not O.IsErased).ToList()
         End Function
         Public ReadOnly Property Count As Integer
             Get
@@ -317,13 +317,13 @@ Namespace Autodesk.Civil.DatabaseServices
             End Get
         End Property
         Public Function Contains(ByVal Name As String) As Boolean
-            Return Live().Any(Function(G) String.Equals(G.Name, Name, StringComparison.OrdinalIgnoreCase))
+            Return Live().Any(Function(O) String.Equals(NameGet(O), Name, StringComparison.OrdinalIgnoreCase))
         End Function
         Default Public ReadOnly Property Item(ByVal Name As String) As ObjectId
             Get
-                Dim G As PointGroup = Live().FirstOrDefault(Function(Q) String.Equals(Q.Name, Name, StringComparison.OrdinalIgnoreCase))
-                If G Is Nothing Then Throw New ArgumentException("no point group " & Name)
-                Return G.ObjectId
+                Dim O As T = Live().FirstOrDefault(Function(Q) String.Equals(NameGet(Q), Name, StringComparison.OrdinalIgnoreCase))
+                If O Is Nothing Then Throw New ArgumentException("no " & What & " " & Name)
+                Return O.ObjectId
             End Get
         End Property
         Default Public ReadOnly Property Item(ByVal Index As Integer) As ObjectId
@@ -332,11 +332,29 @@ Namespace Autodesk.Civil.DatabaseServices
             End Get
         End Property
         Public Function Add(ByVal Name As String) As ObjectId
-            If Contains(Name) Then Throw New ArgumentException("point group exists: " & Name)
-            Dim G As New PointGroup() With {.Name = Name}
-            Store.PointGroups.Add(G)
-            Return Store.Adopt(G)
+            If Contains(Name) Then Throw New ArgumentException(What & " exists: " & Name)
+            Dim O As T = Make(Name)
+            Items.Add(O)
+            Return Store.Adopt(O)
         End Function
+        Public Function GetEnumerator() As IEnumerator(Of ObjectId) Implements IEnumerable(Of ObjectId).GetEnumerator
+            Return Live().Select(Function(O) O.ObjectId).ToList().GetEnumerator()
+        End Function
+        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return GetEnumerator()
+        End Function
+    End Class
+
+    Public Class PointGroupCollection
+        Inherits NamedIdCollection(Of PointGroup)
+        Friend Sub New(ByVal Db As Database)
+            MyBase.New(CivilStore.ForDb(Db), CivilStore.ForDb(Db).PointGroups, Function(G) G.Name, Function(N) New PointGroup() With {.Name = N}, "point group")
+            If Not Store.PointGroups.Any(Function(G) G.AllPoints) Then
+                Dim All As New PointGroup() With {.Name = "_All Points", .AllPoints = True}
+                Store.PointGroups.Add(All)
+                Store.Adopt(All)
+            End If
+        End Sub
         Public Sub Remove(ByVal Name As String)
             Dim G As PointGroup = CType(Item(Name).Target, PointGroup)
             If G.AllPoints Then Throw New InvalidOperationException("the _All Points group stays")
@@ -345,12 +363,6 @@ Namespace Autodesk.Civil.DatabaseServices
         Public Sub Remove(ByVal Id As ObjectId)
             Remove(CType(Id.Target, PointGroup).Name)
         End Sub
-        Public Function GetEnumerator() As IEnumerator(Of ObjectId) Implements IEnumerable(Of ObjectId).GetEnumerator
-            Return Live().Select(Function(G) G.ObjectId).ToList().GetEnumerator()
-        End Function
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>A description key: a code pattern and what it applies to matching points.</summary>
@@ -430,54 +442,18 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 
     Public Class PointDescriptionKeySetCollection
-        Implements IEnumerable(Of ObjectId)
-        Private ReadOnly Store As CivilStore
+        Inherits NamedIdCollection(Of PointDescriptionKeySet)
         Private Sub New(ByVal Db As Database)
-            Store = CivilStore.ForDb(Db)
+            MyBase.New(CivilStore.ForDb(Db), CivilStore.ForDb(Db).KeySets, Function(S) S.Name, Function(N) New PointDescriptionKeySet() With {.Name = N}, "description key set")
         End Sub
         Public Shared Function GetPointDescriptionKeySets(ByVal Db As Database) As PointDescriptionKeySetCollection
             Return New PointDescriptionKeySetCollection(Db)
-        End Function
-        Private Function Live() As List(Of PointDescriptionKeySet)
-            Return Store.KeySets.Where(Function(S) Not S.IsErased).ToList()
-        End Function
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Live().Count
-            End Get
-        End Property
-        Public Function Contains(ByVal Name As String) As Boolean
-            Return Live().Any(Function(S) String.Equals(S.Name, Name, StringComparison.OrdinalIgnoreCase))
-        End Function
-        Default Public ReadOnly Property Item(ByVal Name As String) As ObjectId
-            Get
-                Dim S As PointDescriptionKeySet = Live().FirstOrDefault(Function(Q) String.Equals(Q.Name, Name, StringComparison.OrdinalIgnoreCase))
-                If S Is Nothing Then Throw New ArgumentException("no description key set " & Name)
-                Return S.ObjectId
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As ObjectId
-            Get
-                Return Live()(Index).ObjectId
-            End Get
-        End Property
-        Public Function Add(ByVal Name As String) As ObjectId
-            If Contains(Name) Then Throw New ArgumentException("description key set exists: " & Name)
-            Dim S As New PointDescriptionKeySet() With {.Name = Name}
-            Store.KeySets.Add(S)
-            Return Store.Adopt(S)
         End Function
         Public Sub Clear()
             For Each S As PointDescriptionKeySet In Live()
                 S.Erase()
             Next
         End Sub
-        Public Function GetEnumerator() As IEnumerator(Of ObjectId) Implements IEnumerable(Of ObjectId).GetEnumerator
-            Return Live().Select(Function(S) S.ObjectId).ToList().GetEnumerator()
-        End Function
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     ' ---- user-defined properties ----
