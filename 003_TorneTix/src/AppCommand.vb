@@ -748,6 +748,7 @@ Public Class AppCommand
         ' box.
         Dim MacAdd As String = GenSystem.GetMacAddress()
         If GenStrings.IsValid(MacAdd) Then
+            Clipboard.SetText(MacAdd)
             MsgBox("Key Copied To Clipboard ... Ready To Paste", MsgBoxStyle.Exclamation, MacAdd)
         Else
 

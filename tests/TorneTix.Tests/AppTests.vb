@@ -125,6 +125,18 @@ Public Class AppTests
         Assert.DoesNotContain("Error in", Out)
     End Sub
 
+    ' GMGETKEY at the host prompt: the key its message box names (the MAC address) is on the clipboard.
+    <Fact>
+    Public Sub GetKeyPutsTheKeyOnTheClipboard()
+        TestHost.NewDrawing()
+        Clipboard.SetText("before")
+        CommandRunner.Execute("GMGETKEY")
+        Dim Key As String = DotNetSupp.GenSystem.GetMacAddress()
+        Assert.Equal(12, Key.Length)
+        Assert.Contains("[MsgBox] " & Key & ": Key Copied To Clipboard", TestHost.Output.ToString())
+        Assert.Equal(Key, Clipboard.GetText())
+    End Sub
+
     ' The About box: version, MAC address, the module list; a wrong-length code is refused, a 24-character one is stored and licenses nothing.
     <Fact>
     Public Sub AboutBoxTakesTheLicenceCode()

@@ -116,6 +116,35 @@ Public Class DrawingTests
         Assert.Contains(Lns, Function(L) Math.Abs(L.StartPoint.X - 10) < 0.000001 AndAlso Math.Abs(L.EndPoint.X - 10) < 0.000001)
     End Sub
 
+    ' DrwThiPol with Polygons and Report on: five points (3,4) (9,1) (17,3) (15,8) (7,8) in the 20 x 10 boundary (three acute
+    ' triangles, their circumcentres inside) give five cells, traced from the cell lines and the boundary. The cells are the
+    ' boundary cut by the half-planes nearer each point: 2255/48, 30725/924, 35201/880, 126059/3080, 2175/56 (together 200).
+    <Fact>
+    Public Sub ThiessenPolygonsTraceOneCellAPoint()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Bnd As ObjectId = Poly(Doc, True, 0, 0, 20, 0, 20, 10, 0, 10)
+        Dim XY As Double() = {3, 4, 9, 1, 17, 3, 15, 8, 7, 8}
+        For I As Integer = 0 To XY.Length - 1 Step 2
+            FiguresTests.AddCogo(XY(I), XY(I + 1), 0, "P")
+        Next
+        HostIO.Feed("Polygons", "Report", H(Bnd), "All", "List")
+        Try
+            DrwCmdUtils.ThiessenPolygons()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "DrwThePol", "DrwPol", "No")
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "DrwThePol", "GenRep", "No")
+        End Try
+        Dim Cells As List(Of Polyline) = Model(Of Polyline)(Doc).Where(Function(P) P.ObjectId <> Bnd).ToList()
+        Dim Areas As Double() = {2255 / 48, 30725 / 924, 35201 / 880, 126059 / 3080, 2175 / 56}
+        Assert.Equal(5, Cells.Count)
+        For I As Integer = 0 To 4
+            Dim Own As Point3d = New Point3d(XY(2 * I), XY(2 * I + 1), 0)
+            Dim Cell As Polyline = Cells.Single(Function(P) SupExtEntity.GetExtended(P, "DSMW_XDATA")("Location") = SupExtPoint3d.ToStringXYZ(Own, "0.00"))
+            Assert.Equal(Areas(I), Cell.Area, 6)
+        Next
+        Assert.Contains("1  46.9791666666667  23.4895833333333  P", TestHost.Output.ToString())
+    End Sub
+
     ' DrwPrkGeo: an aisle edge 0,0 -> 26,0, stalls 90 degrees, 2.6 wide, 5.5 deep on the left: 11 stall lines and a back line on y = 5.5.
     <Fact>
     Public Sub ParkingRowAlongEdge()

@@ -67,16 +67,18 @@ Namespace Autodesk.AutoCAD.EditorInput
 
         ''' <summary>
         ''' The boundary around the seed point: of the closed curves in the current space that hold the point, the one of least
-        ''' area, as a new (not database-resident) polyline. Boundaries made up of several open curves are not traced.
-        ''' An empty collection where no closed curve holds the point.
+        ''' area, as a new (not database-resident) polyline; where the curves together (lines, open and closed curves, cut at
+        ''' their crossings) enclose a smaller area around the point, that area, with arcs as chords. Islands are not traced.
+        ''' An empty collection where nothing encloses the point.
         ''' </summary>
         Public Function TraceBoundary(ByVal SeedPoint As Point3d, ByVal DetectIslands As Boolean) As DBObjectCollection
             Dim Res As New DBObjectCollection()
             Dim Best As List(Of Seg) = Nothing
             Dim BestArea As Double = Double.MaxValue
+            Dim Chords As New List(Of Point3d())
             For Each Ent As Entity In Candidates(Nothing)
                 Dim Crv As Curve = TryCast(Ent, Curve)
-                If Crv Is Nothing OrElse Not Crv.Closed Then Continue For
+                If Crv Is Nothing Then Continue For
                 Dim Pieces As List(Of Seg)
                 Try
                     Pieces = Crv.Segs()
@@ -84,12 +86,122 @@ Namespace Autodesk.AutoCAD.EditorInput
                     Continue For
                 End Try
                 If Pieces Is Nothing OrElse Pieces.Count = 0 Then Continue For
-                If Not InPolygon(SeedPoint, Outline(Pieces)) Then Continue For
+                For Each S As Seg In Pieces
+                    Dim Pts As Point3d() = Outline(New List(Of Seg) From {S})
+                    For K As Integer = 0 To Pts.Length - 1
+                        Chords.Add({Pts(K), If(K < Pts.Length - 1, Pts(K + 1), S.P1)})
+                    Next
+                Next
+                If Not Crv.Closed OrElse Not InPolygon(SeedPoint, Outline(Pieces)) Then Continue For
                 Dim A As Double = Crv.Area
                 If A < BestArea Then BestArea = A : Best = Pieces
             Next
-            If Best IsNot Nothing Then Res.Add(ToPolyline(Best))
+            Dim Face As List(Of Point3d) = SmallestFace(SeedPoint, Chords)
+            If Face IsNot Nothing AndAlso PlanArea(Face) < BestArea - 0.000001 Then
+                Dim Pl As New Polyline()
+                For Each P As Point3d In Face
+                    Pl.AddVertexAt(Pl.NumberOfVertices, New Point2d(P.X, P.Y), 0, 0, 0)
+                Next
+                Pl.Elevation = Face(0).Z
+                Pl.Closed = True
+                Res.Add(Pl)
+            ElseIf Best IsNot Nothing Then
+                Res.Add(ToPolyline(Best))
+            End If
             Return Res
+        End Function
+
+        ''' <summary>
+        ''' The face of least area around the point in the plan arrangement of the chords: every chord cut where another crosses
+        ''' or touches it, loose ends dropped, each face walked with its inside on the left (at each corner the next edge is the
+        ''' first one clockwise from the edge come by). Nothing where no face holds the point.
+        ''' </summary>
+        Private Shared Function SmallestFace(ByVal Seed As Point3d, ByVal Chords As List(Of Point3d())) As List(Of Point3d)
+            Dim Tol As Double = 0.000001
+            Dim Nodes As New List(Of Point3d)
+            Dim NodeAt As New Dictionary(Of String, Integer)
+            Dim Links As New List(Of HashSet(Of Integer))
+            Dim NodeOf = Function(P As Point3d) As Integer
+                             Dim Key As String = Math.Round(P.X / Tol).ToString() & "," & Math.Round(P.Y / Tol).ToString()
+                             Dim N As Integer
+                             If Not NodeAt.TryGetValue(Key, N) Then N = Nodes.Count : NodeAt(Key) = N : Nodes.Add(P) : Links.Add(New HashSet(Of Integer))
+                             Return N
+                         End Function
+            For I As Integer = 0 To Chords.Count - 1
+                Dim A As Point3d = Chords(I)(0), B As Point3d = Chords(I)(1)
+                Dim D As New Vector2d(B.X - A.X, B.Y - A.Y)
+                If D.Length < Tol Then Continue For
+                Dim Cuts As New List(Of Double) From {0, 1}
+                For J As Integer = 0 To Chords.Count - 1
+                    If J = I Then Continue For
+                    Dim C As Point3d = Chords(J)(0)
+                    Dim E As New Vector2d(Chords(J)(1).X - C.X, Chords(J)(1).Y - C.Y)
+                    Dim W As New Vector2d(C.X - A.X, C.Y - A.Y)
+                    Dim Den As Double = D.X * E.Y - D.Y * E.X
+                    If Math.Abs(Den) < 0.000000000001 Then
+                        ' Overlapping pieces of one line cut each other at their ends.
+                        If Math.Abs(W.X * D.Y - W.Y * D.X) / D.Length > Tol Then Continue For
+                        For Each Q As Point3d In Chords(J)
+                            Dim T As Double = ((Q.X - A.X) * D.X + (Q.Y - A.Y) * D.Y) / D.DotProduct(D)
+                            If T > 0 AndAlso T < 1 Then Cuts.Add(T)
+                        Next
+                        Continue For
+                    End If
+                    Dim Ti As Double = (W.X * E.Y - W.Y * E.X) / Den
+                    Dim Tj As Double = (W.X * D.Y - W.Y * D.X) / Den
+                    Dim Ei As Double = Tol / D.Length, Ej As Double = Tol / Math.Max(E.Length, Tol)
+                    If Ti >= -Ei AndAlso Ti <= 1 + Ei AndAlso Tj >= -Ej AndAlso Tj <= 1 + Ej Then Cuts.Add(Math.Min(1, Math.Max(0, Ti)))
+                Next
+                Cuts.Sort()
+                For K As Integer = 1 To Cuts.Count - 1
+                    Dim N0 As Integer = NodeOf(A + (B - A) * Cuts(K - 1)), N1 As Integer = NodeOf(A + (B - A) * Cuts(K))
+                    If N0 <> N1 Then Links(N0).Add(N1) : Links(N1).Add(N0)
+                Next
+            Next
+            ' Loose ends enclose nothing.
+            Dim Loose As New Stack(Of Integer)(Enumerable.Range(0, Nodes.Count).Where(Function(N) Links(N).Count = 1))
+            While Loose.Count > 0
+                Dim N As Integer = Loose.Pop()
+                For Each M As Integer In Links(N).ToList()
+                    Links(N).Remove(M) : Links(M).Remove(N)
+                    If Links(M).Count = 1 Then Loose.Push(M)
+                Next
+            End While
+            Dim Around As New List(Of List(Of Integer))
+            For N As Integer = 0 To Nodes.Count - 1
+                Dim P As Point3d = Nodes(N)
+                Around.Add(Links(N).OrderBy(Function(M) Math.Atan2(Nodes(M).Y - P.Y, Nodes(M).X - P.X)).ToList())
+            Next
+            Dim Walked As New HashSet(Of Long)
+            Dim Best As List(Of Point3d) = Nothing
+            Dim BestArea As Double = Double.MaxValue
+            For U As Integer = 0 To Nodes.Count - 1
+                For Each V As Integer In Around(U)
+                    If Walked.Contains(CLng(U) * Nodes.Count + V) Then Continue For
+                    Dim Ring As New List(Of Point3d)
+                    Dim P0 As Integer = U, P1 As Integer = V
+                    Do
+                        Walked.Add(CLng(P0) * Nodes.Count + P1)
+                        Ring.Add(Nodes(P0))
+                        Dim Nb As List(Of Integer) = Around(P1)
+                        Dim Nxt As Integer = Nb((Nb.IndexOf(P0) + Nb.Count - 1) Mod Nb.Count)
+                        P0 = P1 : P1 = Nxt
+                    Loop Until (P0 = U AndAlso P1 = V) OrElse Ring.Count > Nodes.Count * 2
+                    Dim Area As Double = PlanArea(Ring)
+                    If Area > Tol AndAlso Area < BestArea AndAlso InPolygon(Seed, Ring.ToArray()) Then BestArea = Area : Best = Ring
+                Next
+            Next
+            Return Best
+        End Function
+
+        ''' <summary>The signed plan area of a polygon (positive counter-clockwise).</summary>
+        Private Shared Function PlanArea(ByVal Pts As List(Of Point3d)) As Double
+            Dim Sum As Double = 0
+            For I As Integer = 0 To Pts.Count - 1
+                Dim Q As Point3d = Pts((I + 1) Mod Pts.Count)
+                Sum += Pts(I).X * Q.Y - Q.X * Pts(I).Y
+            Next
+            Return Sum / 2
         End Function
 
         ''' <summary>The points along the pieces (arcs in steps of at most 5 degrees), as a polygon in XY.</summary>
