@@ -1,7 +1,7 @@
 ' Stand-in for the LASzip.Net library (not served): the members the program calls (laszip, laszip_header, laszip_point,
 ' laszip_vlr, laszip_evlr). It reads and writes uncompressed LAS 1.2, 1.3 and 1.4 files (point formats 0-10, VLRs, EVLRs).
-' Compression is not done: a compressed (.laz) file is refused by open_reader, and open_writer refuses to compress
-' (without compress it writes plain point records whatever the name, as the library does); both return a non-zero error code, as the library does on an error, and get_error tells why.
+' Compression is not done: a compressed (.laz) file is refused by open_reader (a non-zero error code, as the library does on
+' an error, and get_error tells why); open_writer asked to compress writes the plain point records under the name given.
 
 Imports System.IO
 Imports System.Text
@@ -332,11 +332,9 @@ Namespace LASzip.Net
             Return 0
         End Function
 
-        ''' <summary>Opens an uncompressed LAS file for writing and writes the header and VLRs as they are set now.</summary>
+        ''' <summary>Opens an uncompressed LAS file for writing and writes the header and VLRs as they are set now (compress is not done:
+        ''' the records are plain whatever it says).</summary>
         Public Function open_writer(ByVal file_name As String, ByVal compress As Boolean) As Integer
-            If compress Then
-                Return Fail("compression (LAZ) is not done by this stand-in: '" & file_name & "' not written")
-            End If
             If _Writer IsNot Nothing Then Return Fail("writer is already open")
             Dim Fmt As Integer = header.point_data_format
             If Fmt > 10 Then Return Fail("point data format " & Fmt & " is not valid")

@@ -46,7 +46,7 @@ Public Class ImagesTests
     End Function
 
     ''' <summary>A JPEG carrying an EXIF GPS block (latitude, longitude in degrees, south/west negative), as a camera writes it.</summary>
-    Private Shared Function GeoJpeg(ByVal FilNam As String, ByVal Lat As Double, ByVal Lon As Double) As String
+    Friend Shared Function GeoJpeg(ByVal FilNam As String, ByVal Lat As Double, ByVal Lon As Double) As String
         Using Bmp As New Bitmap(40, 30)
             Using G As Graphics = Graphics.FromImage(Bmp) : G.Clear(Color.Olive) : End Using
             Bmp.Save(FilNam, Imaging.ImageFormat.Jpeg)

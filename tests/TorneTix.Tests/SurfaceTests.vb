@@ -321,13 +321,12 @@ Public Class SurfaceTests
         Assert.Contains(New Point3d(0, 0, 10), Got)
     End Sub
 
-    ' SurLidMak: a target named, Objects, three points selected: the lidar file holds those points. The target is a .las:
-    ' CloudFile asks LASzip to compress a .laz, which the stand-in does not do.
+    ' SurLidMak: a target named, Objects, three points selected: the lidar file holds those points.
     <Fact>
     Public Sub SurLidMak_WritesDrawingPointsToLidar()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Ids As List(Of ObjectId) = AddPoints(Doc.Database, 100, 200, 5, 110, 205, 6, 120, 210, 7)
-        Dim Target As String = TempName(".las")
+        Dim Target As String = TempName(".laz")
         FormDriver.AnswerNextFileDialog(Target)
         HostIO.Feed({"Objects", String.Join(" ", Ids.Select(Function(I) Hex(I)))})
         SurLidarUtils.DrawingMake()

@@ -23,6 +23,7 @@ Namespace Autodesk.Civil.DatabaseServices
         Public Property ScaleZ As Double = 1
         Public Property IsLocked As Boolean
         Friend LabelAt As Point3d?
+        Friend SurveyPoint As Boolean
         Friend UdpKeys As New StateList(Of String)
         Friend UdpValues As New StateList(Of Object)
 
@@ -73,9 +74,10 @@ Namespace Autodesk.Civil.DatabaseServices
         Public Sub ResetLabel()
             LabelAt = Nothing : LabelRotation = 0
         End Sub
+        ''' <summary>True for a point the survey database put in the drawing (kept in the drawing file).</summary>
         Public ReadOnly Property IsSurveyPoint As Boolean
             Get
-                Return False
+                Return SurveyPoint
             End Get
         End Property
         ' No coordinate system is assigned in the stand-in: grid coordinates are the drawing's, scale 1, convergence 0.

@@ -109,9 +109,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Direction As Vector3d = Vector3d.XAxis
         Friend Suppressed As Boolean
 
-        ''' <summary>A new table has no rows and one column (the program's table set-up inserts the rest around it).</summary>
+        ''' <summary>A new table has one row and one column, 1 high and 1 wide, as the host's (the program inserts the rest around it).</summary>
         Public Sub New()
-            ColumnWidths.Add(60) : ColumnNames.Add("")
+            RowHeights.Add(1) : ColumnWidths.Add(1) : ColumnNames.Add("") : CellList.Add(New CellData())
         End Sub
 
         Friend ReadOnly Property NumRows As Integer

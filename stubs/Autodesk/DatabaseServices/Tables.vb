@@ -162,6 +162,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return AddRecord(Rec)
         End Function
         Friend Function AddRecord(ByVal Rec As SymbolTableRecord) As ObjectId
+            ' An anonymous block ("*U", "*D" ...: a star and a letter) gets its own name: the letter and the first free number.
+            If TypeOf Rec Is BlockTableRecord AndAlso Rec.Name.Length = 2 AndAlso Rec.Name.StartsWith("*") Then
+                Dim Num As Integer = 1
+                While Find(Rec.Name & Num) IsNot Nothing : Num += 1 : End While
+                Rec.Name &= Num
+            End If
             If Find(Rec.Name) IsNot Nothing Then Throw New Runtime.Exception(ErrorStatus.DuplicateRecordName, Rec.Name)
             Records.Add(Rec)
             If Db IsNot Nothing Then Db.AddObject(Rec, Me) Else Rec.Owner = Me
