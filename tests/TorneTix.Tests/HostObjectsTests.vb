@@ -89,7 +89,7 @@ Public Class HostObjectsTests
         Assert.Equal(2, Ldrs.Count)
         Assert.Equal({500000.0, 500000.0}, Ldrs.Select(Function(L) Math.Round(L.GetFirstVertex(0).X, 2)).ToArray())
         Assert.Equal(3762155.978, Ldrs(0).GetFirstVertex(0).Y, 1)
-        Assert.Equal(3763264.76, Ldrs(1).GetFirstVertex(0).Y, 0)
+        Assert.Equal(3763264.76, Ldrs(1).GetFirstVertex(0).Y, 1)
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Photos As String() = Ldrs.Select(Function(L) CType(Tr.GetObject(CType(Tr.GetObject(CType(Tr.GetObject(L.BlockContentId, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Single(), OpenMode.ForRead), RasterImage).ImageDefId, OpenMode.ForRead), RasterImageDef).SourceFileName).ToArray()
             Assert.Equal({Fil1, Fil2}, Photos)
