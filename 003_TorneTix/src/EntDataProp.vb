@@ -1,6 +1,7 @@
 Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
+Imports Autodesk.AutoCAD.Geometry
 Imports DotNetSupp
 
 Public Class EntDataProp
@@ -26,6 +27,53 @@ Public Class EntDataProp
                 For Each AcOid As ObjectId In OidLst
 
                     Dim AcEnt As Entity = AcOid.GetObject(OpenMode.ForWrite)
+
+                    ' The object's data is read once; each row moves one value between a data
+                    ' field and a property, in the direction of the Transfer choice.
+                    Dim DatDic As Dictionary(Of String, String) = EntityData.GetDataDict(AcOid, TblNam.Text)
+                    Dim DatChg As Boolean = False
+
+                    For Each AcRow As DataGridViewRow In WrkGrd.Rows
+
+                        Dim DatFld As String = AcRow.Cells("DatFld").Value
+                        Dim ObjPrp As String = AcRow.Cells("ObjPrp").Value
+
+                        ' A property the object does not have (a line's Radius) throws, and that
+                        ' pair is passed over for this object.
+                        Try
+                            ' The Z properties take the Z of a point: EndPoint, StartPoint or a
+                            ' node's Position.
+                            Dim PntPrp As String = IIf(ObjPrp = "NodeZ", "Position", ObjPrp.TrimEnd("Z"c))
+                            If PrpDat.Checked Then
+                                Dim PrpVal As Object
+                                Select Case ObjPrp
+                                    Case "Color" : PrpVal = AcEnt.ColorIndex
+                                    Case "Elevation" : PrpVal = SupExtEntity.GetElevation(AcEnt)
+                                    Case "EndPointZ", "NodeZ", "StartPointZ" : PrpVal = CallByName(AcEnt, PntPrp, CallType.Get).Z
+                                    Case "Length2D" : PrpVal = SupExtCurve.Length2D(AcEnt)
+                                    Case "Length3D" : Dim AcCrv As Curve = AcEnt : PrpVal = AcCrv.GetDistanceAtParameter(AcCrv.EndParam)
+                                    Case Else : PrpVal = CallByName(AcEnt, ObjPrp, CallType.Get)
+                                End Select
+                                DatDic.Item(DatFld) = PrpVal.ToString
+                                DatChg = True
+                            ElseIf DatDic.ContainsKey(DatFld) Then
+                                Dim DatVal As String = DatDic.Item(DatFld)
+                                Select Case ObjPrp
+                                    Case "Color" : AcEnt.ColorIndex = GenStrings.ToInteger(DatVal)
+                                    Case "Elevation" : SupExtEntity.SetElevation(AcEnt, GenStrings.ToDouble(DatVal))
+                                    Case "EndPointZ", "NodeZ", "StartPointZ"
+                                        Dim PrpPnt = CallByName(AcEnt, PntPrp, CallType.Get)
+                                        CallByName(AcEnt, PntPrp, CallType.Let, New Point3d(PrpPnt.X, PrpPnt.Y, GenStrings.ToDouble(DatVal)))
+                                    Case Else : CallByName(AcEnt, ObjPrp, CallType.Let, DatVal)
+                                End Select
+                                SucFlg = True
+                            End If
+                        Catch ex As Exception
+                        End Try
+
+                    Next
+
+                    If DatChg AndAlso EntityData.SetDataDict(AcOid, TblNam.Text, DatDic) Then SucFlg = True
 
                     ProgressBump(ActEdt)
 

@@ -1101,6 +1101,7 @@ Public Module EntityData
                         If OutRecPack.Count = 0 Then
                             Using Rec = ObjectData.Record.Create()             '| Create a record suitable for adding.
                                 OutTbl.InitRecord(Rec)              '| Initialize record with no-data
+                                OutTbl.AddRecord(Rec, EntOid)       '| Attach the record to the entity
                             End Using
                         End If
                     End Using

@@ -57,7 +57,7 @@ Public Class EntityDataDialogTests
         Assert.Equal("Main St", GetEntData(Doc, Oid)("ROAD"))
     End Sub
 
-    ' EntDatPrp: the dialog offers the table's fields and the object properties to map; its Accept (as written in the first commit) changes nothing.
+    ' EntDatPrp: the dialog offers the table's fields and the object properties to map; its Accept with an empty row changes nothing.
     <Fact>
     Public Sub PropertyMapOffersFields()
         Dim Doc As Document = TestHost.NewDrawing()
