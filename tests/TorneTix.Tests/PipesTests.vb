@@ -72,18 +72,36 @@ Public Class PipesTests
         Assert.Contains("Total of [2] pipes found.", FiguresTests.Out())
     End Sub
 
-    ' PipStrRen: two structures selected, method Station: the command counts them and leaves their names as they were
-    ' (its rename step holds no code).
+    ' PipStrRen: structures at X 60, 10 and 35 (made in that order) on alignment Main along X. Station, prefix MH-, from 1:
+    ' by station MH-1 (X 10), MH-2 (X 35), MH-3 (X 60). Then the X 35 and X 10 ones picked in that order, Picked, the
+    ' prefix kept (Enter), from 5: MH-5 (X 35), MH-6 (X 10). Then all, Enter at the method (Picked, the last chosen), X
+    ' from 1: in selection order X1 (X 60), X2 (X 10), X3 (X 35).
     <Fact>
     Public Sub RenameStructures()
-        Dim Doc As Document = TestHost.NewDrawing("ALL", "Station")
-        Dim Ids As List(Of ObjectId) = Network(Doc, {}, {New Point3d(0, 0, 100), New Point3d(50, 0, 99)})
-        StrCmdUtils.Rename()
-        Assert.Contains("Total of [2] structures selected.", FiguresTests.Out())
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "Station", "MH-", "")
+        Dim Ids As List(Of ObjectId) = Network(Doc, {}, {New Point3d(60, 0, 100), New Point3d(10, 0, 99), New Point3d(35, 0, 98)})
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Assert.Equal({"Structure - (1)", "Structure - (2)"}, Ids.Select(Function(I) CType(T.GetObject(I, OpenMode.ForRead), [Structure]).Name).ToArray())
+            Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(CivilApplication.ActiveDocument, "Main", "", "0", "Standard", "Standard")
+            CType(T.GetObject(AliOid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Alignment).Entities.AddFixedLine(New Point3d(0, 0, 0), New Point3d(100, 0, 0))
+            For Each Sid As ObjectId In Ids
+                CType(T.GetObject(Sid, OpenMode.ForWrite), [Structure]).RefAlignmentId = AliOid
+            Next
             T.Commit()
         End Using
+        Dim Names = Function() As String()
+                        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                            Return Ids.Select(Function(I) CType(T.GetObject(I, OpenMode.ForRead), [Structure]).Name).ToArray()
+                        End Using
+                    End Function
+        StrCmdUtils.Rename()
+        Assert.Contains("Total of [3] structures selected.", FiguresTests.Out())
+        Assert.Equal({"MH-3", "MH-1", "MH-2"}, Names())
+        HostIO.Feed(Ids(2).Handle.ToString() & " " & Ids(1).Handle.ToString(), "Picked", "", "5")
+        StrCmdUtils.Rename()
+        Assert.Equal({"MH-3", "MH-6", "MH-5"}, Names())
+        HostIO.Feed("ALL", "", "X", "")
+        StrCmdUtils.Rename()
+        Assert.Equal({"X1", "X2", "X3"}, Names())
     End Sub
 
     ' PipStrRen with one structure: not enough to rename, the user is told.
