@@ -243,6 +243,13 @@ Partial Public Class MapPublish
                                     Next
 
                                 Case "DBPoint"
+                                    ' As for a block, MapCen takes the point's own position.
+                                    MapCen = MapCod.ToLatLon(DirectCast(DwgEnt, DBPoint).Position)
+                                    MapTxt.AppendLine(StrDup(4, vbTab) & "var PntObj = new google.maps.Marker({")
+                                    MapTxt.AppendLine(StrDup(5, vbTab) & "position: new google.maps.LatLng(" & SupExtPoint3d.ToStringYX(MapCen) & "),")
+                                    MapTxt.AppendLine(StrDup(5, vbTab) & "title: '" & DwgEnt.Handle.ToString & "'")
+                                    MapTxt.AppendLine(StrDup(4, vbTab) & "});")
+                                    MapTxt.AppendLine(StrDup(4, vbTab) & "PntObj.setMap(map);")
                                 Case "Hatch"
                                     HatSid = DirectCast(DwgEnt, Hatch)
                                     ' Pattern names are compared case-insensitively. Non-solid

@@ -334,6 +334,12 @@ Private Sub GenerateLeaf()
                                 Next
 
                             Case "DBPoint"
+                                Dim dbp As DBPoint = CType(ent, DBPoint)
+                                Dim llPnt As Point3d = proj.ToLatLon(dbp.Position)
+
+                                ' A marker titled with the point's handle, kept in the markers
+                                ' array whose titles the menu's click handler looks up.
+                                strBld.AppendLine(StrDup(3, vbTab) + "markers.push(L.marker([" + SupExtPoint3d.ToStringYX(llPnt) + "], {title: '" + ent.Handle.ToString + "'}).addTo(map));")
 
                             Case "Hatch"
                                 Dim htc As Hatch = CType(ent, Hatch)

@@ -242,7 +242,7 @@ Public Class MapFilesTests
     End Function
 
     ''' <summary>Drives the publish wizard from its first page to Finish with one output kind and the layers given.</summary>
-    Private Shared Sub PublishWizard(ByVal F As Form, ByVal Output As String, ByVal OutFil As String, ParamArray Layers As String())
+    Friend Shared Sub PublishWizard(ByVal F As Form, ByVal Output As String, ByVal OutFil As String, ParamArray Layers As String())
         Ctl(Of RadioButton)(F, Output).Checked = True
         Ctl(Of CheckBox)(F, "ShoNow").Checked = False
         Ctl(Of TextBox)(F, "FilNam").Text = OutFil

@@ -92,4 +92,32 @@ Public Class MissingLogicTests
         Assert.Equal({"Jones", "C2"}, {OdData(Doc, S2, "OD¦PARCEL")("OWNER"), OdData(Doc, S2, "OD¦PARCEL")("ZONE")})
     End Sub
 
+    ' MapFilPub web pages: a UTM 11N drawing with two points on layer 0, on the central meridian at 34 N and 1 km east of it.
+    ' Leaflet: two markers, the first at [34, -117] (lat, lng), the second about 0.0108 degrees east (1000.4 m on the ground
+    ' at scale 0.9996, 92.3 km a degree at 34 N). Google: two markers at the same places.
+    <Fact>
+    Public Sub PublishPointsAsMarkers()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Project.DwgCodeSet("UTM84-11N")
+        CurvesTests.AddEnt(Doc, New DBPoint(New Point3d(500000, 3762155.978, 0)))
+        CurvesTests.AddEnt(Doc, New DBPoint(New Point3d(501000, 3762155.978, 0)))
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-pub-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        For Each Out As String In {"OutLea", "OutGmp"}
+            Dim OutFil As String = IO.Path.Combine(Dir, Out & ".htm")
+            FormDriver.OnNextDialog(Sub(F)
+                                        CType(F, MapPublish).GmpKey.Text = "KEY"
+                                        MapFilesTests.PublishWizard(F, Out, OutFil, "0")
+                                    End Sub)
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New MapPublish())
+            Dim Pat As String = If(Out = "OutLea", "markers\.push\(L\.marker\(\[([-\d.]+),([-\d.]+)\]", "position: new google\.maps\.LatLng\(([-\d.]+),([-\d.]+)\)")
+            Dim Pos As Double()() = Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(OutFil), Pat).Cast(Of Text.RegularExpressions.Match).
+                Select(Function(M) {Double.Parse(M.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), Double.Parse(M.Groups(2).Value, Globalization.CultureInfo.InvariantCulture)}).ToArray()
+            Assert.Equal(2, Pos.Length)
+            Assert.Equal({34.0, -117.0}, Pos(0).Select(Function(V) Math.Round(V, 6)).ToArray())
+            Assert.Equal(34.0, Pos(1)(0), 3)
+            Assert.InRange(Pos(1)(1) + 117.0, 0.0108, 0.0109)
+        Next
+    End Sub
+
 End Class
