@@ -14,7 +14,12 @@ Public Module Parcels
 
 
    Public Function AddByName(ByVal ParNam As String, Optional ByVal ParDes As String = "") As Boolean
-      Return False
+      ' A site's parcels have no Add: a parcel forms from a closed outline, which ObjectAdd gives
+      ' it. A name that is not yet a parcel returns False; an existing one takes the description.
+      If Not ParNam.Contains("|") Then ParNam = ParNam & "|" & ParNam
+      Dim ParOid As ObjectId = GetObjectId(ParNam)
+      If ParOid.IsValid AndAlso GenStrings.IsValid(ParDes) Then DescPut(ParNam, ParDes)
+      Return ParOid.IsValid
    End Function
 
    Public Function AddPolyline(ByVal ParNam As String, ByVal PlnOid As ObjectId, Optional ByVal ParDes As String = "") As ObjectId
@@ -269,6 +274,7 @@ Public Module Parcels
                   RtnVal.ParNum = ParObj.Number
                   RtnVal.SitNam = SitObj.Name
                   RtnVal.TaxIdv = CivCommon.TaxId(ParObj)
+                  RtnVal.ObjCnt = ObjectIds(ParObj).Count
                   Dim BasCrv As Autodesk.AutoCAD.DatabaseServices.Entity = ParObj.BaseCurve()
                   ' Only Polyline and Polyline3d base curves are handled. Any other curve type
                   ' leaves PlnObj as Nothing before Clockwise is called.
@@ -318,7 +324,18 @@ Public Module Parcels
    End Function
 
    Public Function Delete(ByVal ParNam As String, Optional ByVal DelObj As Boolean = False) As Boolean
-      Return False
+      Dim ParOid As ObjectId = GetObjectId(ParNam)
+      If ParOid.IsValid Then
+         Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForWrite), Parcel)
+         ' With DelObj the drawing objects tied to the parcel go with it.
+         If DelObj Then
+            For Each ObjOid As ObjectId In ObjectIds(ParObj)
+               ObjOid.GetObject(OpenMode.ForWrite).Erase()
+            Next
+         End If
+         ParObj.Erase()
+      End If
+      Return ParOid.IsValid
    End Function
 
    Public Function DescGet(ByVal ParNam As String) As String
@@ -344,7 +361,12 @@ Public Module Parcels
    End Function
 
    Public Function DescPut(ByVal ParNam As String, ByVal NewDes As String) As Boolean
-      Return False
+      Dim ParOid As ObjectId = GetObjectId(ParNam)
+      If ParOid.IsValid Then
+         Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForWrite), Parcel)
+         ParObj.Description = NewDes
+      End If
+      Return ParOid.IsValid
    End Function
 
    Public Function Details() As List(Of ParcelInfo)
@@ -564,10 +586,17 @@ Public Module Parcels
    End Sub
 
    Public Sub HighLight(ByVal ParNam As String, ByVal ShoLit As Boolean)
+      Dim ParOid As ObjectId = GetObjectId(ParNam)
+      If ParOid.IsValid Then
+         Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForRead), Parcel)
+         If ShoLit Then ParObj.Highlight() Else ParObj.Unhighlight()
+      End If
    End Sub
 
    Public Function Extents(ByVal ParNam As String) As Extents3d
       Dim RtnVal As New Extents3d
+      Dim ParOid As ObjectId = GetObjectId(ParNam)
+      If ParOid.IsValid Then RtnVal = CType(ParOid.GetObject(OpenMode.ForRead), Parcel).GeometricExtents
       Return RtnVal
    End Function
 
@@ -597,20 +626,85 @@ Public Module Parcels
    End Function
 
    Public Function ObjectAdd(ByVal ParNam As String, ByVal AddOid As ObjectId) As Boolean
-      Return False
+      If Not ParNam.Contains("|") Then ParNam = ParNam & "|" & ParNam
+      Dim ParOid As ObjectId = GetObjectId(ParNam)
+      ' A closed polyline added to a name that is not yet a parcel forms the parcel.
+      If Not ParOid.IsValid AndAlso TypeOf AddOid.GetObject(OpenMode.ForRead) Is Polyline Then ParOid = AddPolyline(ParNam, AddOid)
+      If ParOid.IsValid Then
+         Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForWrite), Parcel)
+         Dim ObjOids As List(Of ObjectId) = ObjectIds(ParObj)
+         If Not ObjOids.Contains(AddOid) Then ObjOids.Add(AddOid)
+         ObjectIds(ParObj, ObjOids)
+      End If
+      Return ParOid.IsValid
    End Function
 
+   ''' <summary>
+   ''' The type of each drawing object tied to the parcel (POLYLINE, LINE, ARC, MTEXT ...), a block
+   ''' reference by its block's name (LOTPOINT).
+   ''' </summary>
    Public Function ObjectList(ByVal ParNam As String) As List(Of String)
       Dim RtnVal As New List(Of String)
+      Dim ParOid As ObjectId = GetObjectId(ParNam)
+      If ParOid.IsValid Then
+         For Each ObjOid As ObjectId In ObjectIds(CType(ParOid.GetObject(OpenMode.ForRead), Parcel))
+            Dim ObjEnt As Entity = CType(ObjOid.GetObject(OpenMode.ForRead), Entity)
+            If TypeOf ObjEnt Is BlockReference Then
+               RtnVal.Add(CType(ObjEnt, BlockReference).Name)
+            Else
+               RtnVal.Add(ObjEnt.GetType.Name.ToUpper)
+            End If
+         Next
+      End If
       Return RtnVal
    End Function
 
    Public Function ObjectRemove(ByVal ParNam As String, ByVal AddOid As ObjectId) As Boolean
-      Return False
+      Dim RtnVal As Boolean = False
+      Dim ParOid As ObjectId = GetObjectId(ParNam)
+      If ParOid.IsValid Then
+         Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForWrite), Parcel)
+         Dim ObjOids As List(Of ObjectId) = ObjectIds(ParObj)
+         RtnVal = ObjOids.Remove(AddOid)
+         ObjectIds(ParObj, ObjOids)
+      End If
+      Return RtnVal
    End Function
 
+   ''' <summary>
+   ''' The drawing objects tied to a parcel, kept as handles (1005) in the parcel's DatAid xdata;
+   ''' erased ones are passed over.
+   ''' </summary>
+   Private Function ObjectIds(ByVal ParObj As Parcel) As List(Of ObjectId)
+      Dim RtnVal As New List(Of ObjectId)
+      Dim XType As Array = Nothing, XData As Array = Nothing
+      If SupExtEntity.XdataGet(ParObj, DatAid, XType, XData) Then
+         For XIdx As Integer = 1 To XData.Length - 1
+            Dim ObjOid As ObjectId = ParObj.Database.GetObjectId(False, New Handle(Long.Parse(XData(XIdx).ToString, Globalization.NumberStyles.HexNumber)), 0)
+            If ObjOid.IsValid AndAlso Not ObjOid.IsErased Then RtnVal.Add(ObjOid)
+         Next
+      End If
+      Return RtnVal
+   End Function
+
+   Private Sub ObjectIds(ByVal ParObj As Parcel, ByVal ObjOids As List(Of ObjectId))
+      Dim XType As New List(Of Integer) From {1001}
+      Dim XData As New List(Of Object) From {DatAid}
+      For Each ObjOid As ObjectId In ObjOids
+         XType.Add(1005) : XData.Add(ObjOid.Handle)
+      Next
+      SupExtEntity.XdataSet(ParObj, XType.ToArray, XData.ToArray)
+   End Sub
+
    Public Function Rename(ByVal OldNam As String, ByVal NewNam As String) As Boolean
-      Return False
+      Dim ParOid As ObjectId = GetObjectId(OldNam)
+      If ParOid.IsValid Then
+         ' The last part of the new name names the parcel; the parcel stays in its site.
+         Dim ParNams As New List(Of String)(NewNam.Replace(" | ", "|").Split(CChar("|")))
+         Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForWrite), Parcel)
+         ParObj.Name = ParNams(ParNams.Count - 1)
+      End If
+      Return ParOid.IsValid
    End Function
 
    Public Function GetObjectId(ByVal ParNam As String) As ObjectId
