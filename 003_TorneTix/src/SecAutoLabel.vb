@@ -17,11 +17,82 @@ Public Class SecAutoLabel
     Private Sub Accept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Accept.Click
 
         If SecGrd.RowCount > 0 Then
-            Using tr As Transaction = ActDbs.TransactionManager.StartTransaction
-                Dim Spc As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
+            Dim HgtVal As Double = ToDouble(TxtHgt.Text)
+            Dim HorVal As Double = ToDouble(HorInt.Text)
+            Dim VerVal As Double = ToDouble(VerInt.Text)
+            Dim SclVal As Double = ToDouble(VerScl.Text)
+            If HgtVal <= 0 Or HorVal <= 0 Or VerVal <= 0 Or SclVal <= 0 Then
+                MsgBox("Text Height, Intervals and Exaggeration Must Be Positive", MsgBoxStyle.Exclamation, Me.Text) : Exit Sub
+            End If
 
-                tr.Commit()
-            End Using
+            ' The widths typed in Grid Left / Grid Right, widened to the checked series' farthest
+            ' offsets on each side and rounded up to the horizontal interval, are every grid's limits.
+            MaxLft = ToDouble(GrdLft.Text)
+            MaxRgt = ToDouble(GrdRgt.Text)
+            Dim StaLst As New List(Of Double)
+            For Each Row As DataGridViewRow In SecGrd.Rows
+                If CBool(Row.Cells(0).Value) Then
+                    MaxLft = Math.Max(MaxLft, -CDbl(Row.Cells(3).Value))
+                    MaxRgt = Math.Max(MaxRgt, CDbl(Row.Cells(4).Value))
+                    If Not StaLst.Contains(CDbl(Row.Cells(1).Value)) Then StaLst.Add(CDbl(Row.Cells(1).Value))
+                End If
+            Next
+            MaxLft = Math.Ceiling(MaxLft / HorVal) * HorVal
+            MaxRgt = Math.Ceiling(MaxRgt / HorVal) * HorVal
+
+            ' Each station's sections go left to right from the picked point, one grid apart.
+            FormHide(ActEdt, Me)
+            Dim PntRes As PromptPointResult = ActEdt.GetPoint(New PromptPointOptions(vbCrLf & "DS> Pick Lower Left Point:"))
+            If PntRes.Status = PromptStatus.OK Then
+                Using tr As Transaction = ActDbs.TransactionManager.StartTransaction
+                    Dim Spc As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
+                    Dim GrdNam As String = CType(LayerAdd(ActDbs, GrdLay.Text).GetObject(OpenMode.ForRead), LayerTableRecord).Name
+                    Dim TxtNam As String = CType(LayerAdd(ActDbs, TxtLay.Text).GetObject(OpenMode.ForRead), LayerTableRecord).Name
+                    Dim SerLst As New List(Of String)
+
+                    For StaIdx As Integer = 0 To StaLst.Count - 1
+                        Dim Stat As Double = StaLst(StaIdx)
+                        Dim MinLvl As Double = Double.MaxValue
+                        Dim MaxLvl As Double = Double.MinValue
+                        For Each Row As DataGridViewRow In SecGrd.Rows
+                            If CBool(Row.Cells(0).Value) AndAlso CDbl(Row.Cells(1).Value) = Stat Then
+                                MinLvl = Math.Min(MinLvl, CDbl(Row.Cells(5).Value))
+                                MaxLvl = Math.Max(MaxLvl, CDbl(Row.Cells(6).Value))
+                            End If
+                        Next
+                        MinLvl = Math.Floor(MinLvl / VerVal) * VerVal
+                        MaxLvl = Math.Ceiling(MaxLvl / VerVal) * VerVal
+
+                        ' One block a station: its grid, each checked series as offset / elevation
+                        ' (source handle kept for ProLabSlp) and the station below.
+                        Dim BlkNam As String = ObjKey & " " & AliInf.AliNam & " " & Format(Stat, "0.00")
+                        ComDrawing.DrawInit(BlkNam, SclVal)
+                        ComDrawing.DrawSetParms(GrdNam, TxtNam, HgtVal)
+                        ComDrawing.DrawGrid(BlkNam, New Point3d(-MaxLft, MinLvl, 0), New Point3d(MaxRgt, MaxLvl, 0), New Point3d(HorVal, VerVal, 0))
+                        For Each Row As DataGridViewRow In SecGrd.Rows
+                            If CBool(Row.Cells(0).Value) AndAlso CDbl(Row.Cells(1).Value) = Stat Then
+                                Dim Oid As ObjectId = CType(Row.Cells(0).Tag, ObjectId)
+                                Dim PntLst As New List(Of Point2d)
+                                For Each Pt3D As Point3d In SupExtCurve.Points(CType(Oid.GetObject(OpenMode.ForRead), Curve))
+                                    Dim Sta, Off As Double
+                                    If Alignments.StationOffset(AliInf.HorOid, Pt3D.Y, Pt3D.X, Sta, Off) Then PntLst.Add(New Point2d(Off, Pt3D.Z))
+                                Next
+                                If Not SerLst.Contains(CStr(Row.Cells(2).Value)) Then SerLst.Add(CStr(Row.Cells(2).Value))
+                                ComDrawing.DrawView(BlkNam, PntLst, SerLst.IndexOf(CStr(Row.Cells(2).Value)) + 1, Oid)
+                            End If
+                        Next
+                        ComDrawing.DrawLabel(BlkNam, Format(Stat, MapDefault.AliStaFmt), New Point3d((MaxRgt - MaxLft) / 2, MinLvl - HgtVal * 3, 0), HgtVal, AttachmentPoint.TopCenter)
+
+                        Dim InsPnt As New Point3d(PntRes.Value.X + StaIdx * (MaxLft + MaxRgt + HorVal * 2), PntRes.Value.Y, 0)
+                        Dim BlkRef As New BlockReference(InsPnt, BlockRecByName(ActDbs, BlkNam, OpenMode.ForRead).ObjectId)
+                        BlkRef.SetDatabaseDefaults()
+                        Spc.AppendEntity(BlkRef)
+                        tr.AddNewlyCreatedDBObject(BlkRef, True)
+                    Next
+
+                    tr.Commit()
+                End Using
+            End If
             Me.Close()
         Else
             MsgBox("No Section Series Defined", MsgBoxStyle.Exclamation, Me.Text) : Exit Sub
@@ -62,7 +133,7 @@ Public Class SecAutoLabel
 
                                 If CType(Dat(2), TypedValue).TypeCode = 1000 Then      '// Alignment Name
                                     ' Alignment names are compared without regard to case.
-                                    If CType(Dat(2), TypedValue).Value.ToString.ToUpper = AliLst.Text.ToUpper Then
+                                    If CType(Dat(2), TypedValue).Value.ToString.ToUpper = AliInf.AliNam.ToUpper Then
                                         Rtn = True
                                     End If
                                 ElseIf CType(Dat(2), TypedValue).TypeCode = 1005 Then  '// Alignment Oid

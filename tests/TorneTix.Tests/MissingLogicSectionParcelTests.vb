@@ -96,4 +96,60 @@ Public Class MissingLogicSectionParcelTests
         Assert.Equal(New Point3d(30, 10, 0), CType(Application.GetSystemVariable("VIEWCTR"), Point3d))
     End Sub
 
+    ' SecAutLbl: alignment Main (east along X from 0,0); sections tagged DSMW_SECSRC: EG at 0+20.00 (by handle; offsets -10, 0, 12,
+    ' elevations 101, 100, 99), FG at 0+20.00 (by name; -5 and 5 at 100.5), EG at 0+40.00 (by name; -20, 0, 8 at 103, 102, 104).
+    ' Text height 1, intervals 10 / 2, exaggeration 5, Grid Left 15, point 100,0: limits 20 / 20 (farthest offsets 20 and 12
+    ' rounded up to 10), one block a station at 100,0 and 160,0. Station 20: grid 98 to 102 (5 vertical, 3 horizontal lines),
+    ' EG (colour 1) and FG (colour 2) at offset / 98 + (elevation - 98) x 5, the label 0+20.00.
+    <Fact>
+    Public Sub SectionLabelsDrawEachStation()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Db As Database = Doc.Database
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument, "Main", "", "0", "Standard", "Standard")
+            CType(Tr.GetObject(AliOid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Alignment).Entities.AddFixedLine(New Point3d(0, 0, 0), New Point3d(100, 0, 0))
+            Dim Rat As RegAppTable = Tr.GetObject(Db.RegAppTableId, OpenMode.ForWrite)
+            Dim Rar As New RegAppTableRecord() With {.Name = "DSMW_SECSRC"}
+            Rat.Add(Rar)
+            Tr.AddNewlyCreatedDBObject(Rar, True)
+            Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForWrite)
+            For Each Sec As Object() In {New Object() {New TypedValue(1005, AliOid.Handle), "EG", "0+20.00", New Point3d(20, 10, 101), New Point3d(20, 0, 100), New Point3d(20, -12, 99)},
+                                         New Object() {New TypedValue(1000, "Main"), "FG", "0+20.00", New Point3d(20, 5, 100.5), New Point3d(20, -5, 100.5)},
+                                         New Object() {New TypedValue(1000, "Main"), "EG", "0+40.00", New Point3d(40, 20, 103), New Point3d(40, 0, 102), New Point3d(40, -8, 104)}}
+                Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(Sec.Skip(3).Cast(Of Point3d)().ToArray()), False)
+                Ms.AppendEntity(Ply)
+                Tr.AddNewlyCreatedDBObject(Ply, True)
+                Ply.XData = New ResultBuffer(New TypedValue(1001, "DSMW_SECSRC"), New TypedValue(1000, "SEC"), CType(Sec(0), TypedValue),
+                                             New TypedValue(1000, Sec(1)), New TypedValue(1000, Sec(2)))
+            Next
+            Tr.Commit()
+        End Using
+        Dim Listed As Integer = 0
+        ' Mono's grid sort parses the station column's formatted text, which "0+00.00" breaks (issue 20): plain numbers here.
+        Dim Dlg As New SecAutoLabel()
+        Dlg.SecSta.DefaultCellStyle.Format = "0.00"
+        ShowDialog(Dlg, Sub(F As SecAutoLabel)
+                                           Listed = F.SecGrd.RowCount
+                                           F.TxtHgt.Text = "1"
+                                           F.HorInt.Text = "10"
+                                           F.VerInt.Text = "2"
+                                           F.VerScl.Text = "5"
+                                           F.GrdLft.Text = "15"
+                                           HostIO.Feed("100,0")
+                                           F.Accept.PerformClick()
+                                       End Sub)
+        Assert.Equal(3, Listed)
+        Dim Refs As List(Of BlockReference) = ParcelsTests.Ents(Of BlockReference)(Doc)
+        Assert.Equal({"SecAutLbl Main 20.00@100,0", "SecAutLbl Main 40.00@160,0"}, Refs.Select(Function(R) R.Name & "@" & R.Position.X & "," & R.Position.Y).ToArray())
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Blk As BlockTableRecord = Tr.GetObject(Refs(0).BlockTableRecord, OpenMode.ForRead)
+            Dim Ents As List(Of Entity) = Blk.Cast(Of ObjectId)().Select(Function(I) CType(Tr.GetObject(I, OpenMode.ForRead), Entity)).ToList()
+            Assert.Equal(8, Ents.OfType(Of Line)().Count())
+            Assert.Equal({"1: -10,113 0,108 12,103", "2: -5,110.5 5,110.5"}, Ents.OfType(Of Polyline)().Select(Function(P) P.ColorIndex & ":" &
+                         String.Concat(Enumerable.Range(0, P.NumberOfVertices).Select(Function(V) " " & Math.Round(P.GetPoint2dAt(V).X, 6) & "," & Math.Round(P.GetPoint2dAt(V).Y, 6)))).ToArray())
+            Assert.Contains("0+20.00", Ents.OfType(Of MText)().Select(Function(M) M.Contents))
+            Tr.Commit()
+        End Using
+    End Sub
+
 End Class
