@@ -29,12 +29,13 @@ Public Class SecAutoLabel
             ' offsets on each side and rounded up to the horizontal interval, are every grid's limits.
             MaxLft = ToDouble(GrdLft.Text)
             MaxRgt = ToDouble(GrdRgt.Text)
-            Dim StaLst As New List(Of Double)
+            Dim StaRow As New SortedDictionary(Of Double, List(Of DataGridViewRow))
             For Each Row As DataGridViewRow In SecGrd.Rows
                 If CBool(Row.Cells(0).Value) Then
                     MaxLft = Math.Max(MaxLft, -CDbl(Row.Cells(3).Value))
                     MaxRgt = Math.Max(MaxRgt, CDbl(Row.Cells(4).Value))
-                    If Not StaLst.Contains(CDbl(Row.Cells(1).Value)) Then StaLst.Add(CDbl(Row.Cells(1).Value))
+                    If Not StaRow.ContainsKey(CDbl(Row.Cells(1).Value)) Then StaRow.Add(CDbl(Row.Cells(1).Value), New List(Of DataGridViewRow))
+                    StaRow(CDbl(Row.Cells(1).Value)).Add(Row)
                 End If
             Next
             MaxLft = Math.Ceiling(MaxLft / HorVal) * HorVal
@@ -50,18 +51,10 @@ Public Class SecAutoLabel
                     Dim TxtNam As String = CType(LayerAdd(ActDbs, TxtLay.Text).GetObject(OpenMode.ForRead), LayerTableRecord).Name
                     Dim SerLst As New List(Of String)
 
-                    For StaIdx As Integer = 0 To StaLst.Count - 1
-                        Dim Stat As Double = StaLst(StaIdx)
-                        Dim MinLvl As Double = Double.MaxValue
-                        Dim MaxLvl As Double = Double.MinValue
-                        For Each Row As DataGridViewRow In SecGrd.Rows
-                            If CBool(Row.Cells(0).Value) AndAlso CDbl(Row.Cells(1).Value) = Stat Then
-                                MinLvl = Math.Min(MinLvl, CDbl(Row.Cells(5).Value))
-                                MaxLvl = Math.Max(MaxLvl, CDbl(Row.Cells(6).Value))
-                            End If
-                        Next
-                        MinLvl = Math.Floor(MinLvl / VerVal) * VerVal
-                        MaxLvl = Math.Ceiling(MaxLvl / VerVal) * VerVal
+                    For StaIdx As Integer = 0 To StaRow.Count - 1
+                        Dim Stat As Double = StaRow.Keys.ElementAt(StaIdx)
+                        Dim MinLvl As Double = Math.Floor(StaRow(Stat).Min(Function(Row) CDbl(Row.Cells(5).Value)) / VerVal) * VerVal
+                        Dim MaxLvl As Double = Math.Ceiling(StaRow(Stat).Max(Function(Row) CDbl(Row.Cells(6).Value)) / VerVal) * VerVal
 
                         ' One block a station: its grid, each checked series as offset / elevation
                         ' (source handle kept for ProLabSlp) and the station below.
@@ -69,17 +62,16 @@ Public Class SecAutoLabel
                         ComDrawing.DrawInit(BlkNam, SclVal)
                         ComDrawing.DrawSetParms(GrdNam, TxtNam, HgtVal)
                         ComDrawing.DrawGrid(BlkNam, New Point3d(-MaxLft, MinLvl, 0), New Point3d(MaxRgt, MaxLvl, 0), New Point3d(HorVal, VerVal, 0))
-                        For Each Row As DataGridViewRow In SecGrd.Rows
-                            If CBool(Row.Cells(0).Value) AndAlso CDbl(Row.Cells(1).Value) = Stat Then
-                                Dim Oid As ObjectId = CType(Row.Cells(0).Tag, ObjectId)
-                                Dim PntLst As New List(Of Point2d)
-                                For Each Pt3D As Point3d In SupExtCurve.Points(CType(Oid.GetObject(OpenMode.ForRead), Curve))
-                                    Dim Sta, Off As Double
-                                    If Alignments.StationOffset(AliInf.HorOid, Pt3D.Y, Pt3D.X, Sta, Off) Then PntLst.Add(New Point2d(Off, Pt3D.Z))
-                                Next
-                                If Not SerLst.Contains(CStr(Row.Cells(2).Value)) Then SerLst.Add(CStr(Row.Cells(2).Value))
-                                ComDrawing.DrawView(BlkNam, PntLst, SerLst.IndexOf(CStr(Row.Cells(2).Value)) + 1, Oid)
-                            End If
+                        For Each Row As DataGridViewRow In StaRow(Stat)
+                            Dim Oid As ObjectId = CType(Row.Cells(0).Tag, ObjectId)
+                            Dim PntLst As New List(Of Point2d)
+                            For Each Pt3D As Point3d In SupExtCurve.Points(CType(Oid.GetObject(OpenMode.ForRead), Curve))
+                                Dim Sta, Off As Double
+                                If Alignments.StationOffset(AliInf.HorOid, Pt3D.Y, Pt3D.X, Sta, Off) Then PntLst.Add(New Point2d(Off, Pt3D.Z))
+                            Next
+                            ' Each series keeps one colour (1, 2, 3 ...) through all stations.
+                            If Not SerLst.Contains(CStr(Row.Cells(2).Value)) Then SerLst.Add(CStr(Row.Cells(2).Value))
+                            ComDrawing.DrawView(BlkNam, PntLst, SerLst.IndexOf(CStr(Row.Cells(2).Value)) + 1, Oid)
                         Next
                         ComDrawing.DrawLabel(BlkNam, Format(Stat, MapDefault.AliStaFmt), New Point3d((MaxRgt - MaxLft) / 2, MinLvl - HgtVal * 3, 0), HgtVal, AttachmentPoint.TopCenter)
 
