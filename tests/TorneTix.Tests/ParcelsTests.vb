@@ -329,7 +329,6 @@ Public Class ParcelsTests
     End Sub
 
     ' ParManDia: parcels A and B of site S1 listed in the manager's grid; A's row made current: its properties (site, number) shown.
-    ' (Create, Rename, Delete and description edits call Parcels.AddByName/Rename/Delete/DescPut, empty in the first commit.)
     <Fact>
     Public Sub ManagerListsParcels()
         Dim Doc As Document = TestHost.NewDrawing()
