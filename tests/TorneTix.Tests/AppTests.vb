@@ -130,34 +130,25 @@ Public Class AppTests
     Public Sub AboutBoxTakesTheLicenceCode()
         TestHost.NewDrawing()
         FormDriver.Clear()
-        Dim Codes As New Queue(Of String)({"SHORT", "ABCDEFGHIJKLMNOPQRSTUVWX"})
-        Dim Answerer As New Timer With {.Interval = 50}
-        AddHandler Answerer.Tick, Sub()
-                                      For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
-                                          If TypeOf F Is AppAbout OrElse F.GetType.Name.Contains("MessageBox") OrElse Not F.Visible Then Continue For
-                                          Dim Box As TextBox = AllControls(F).OfType(Of TextBox)().FirstOrDefault()
-                                          If Box Is Nothing OrElse Codes.Count = 0 Then Continue For
-                                          Box.Text = Codes.Dequeue()
-                                          F.DialogResult = DialogResult.OK
-                                      Next
-                                  End Sub
+        ' The licence code's InputBox takes each code queued for it.
+        For Each Code As String In {"SHORT", "ABCDEFGHIJKLMNOPQRSTUVWX"}
+            FormDriver.OnNextDialog(Sub(Box As Form)
+                                        AllControls(Box).OfType(Of TextBox)().First().Text = Code
+                                        Box.DialogResult = DialogResult.OK
+                                    End Sub)
+        Next
         Dim Items As New List(Of String), Checked As Integer = -1, Mac As String = "", Ver As String = ""
-        Answerer.Start()
-        Try
-            FormDriver.Drive(New AppAbout(), Sub(F As AppAbout)
-                                                 Ver = F.Controls.Find("PrdVer", True)(0).Text
-                                                 Mac = F.Controls.Find("PriMac", True)(0).Text
-                                                 Dim Lic As Button = CType(F.Controls.Find("ModLic", True)(0), Button)
-                                                 Lic.PerformClick()
-                                                 Assert.Contains("not 24 characters", TestHost.Output.ToString())
-                                                 Lic.PerformClick()
-                                                 Dim Lst As CheckedListBox = CType(F.Controls.Find("ModLst", True)(0), CheckedListBox)
-                                                 For Each It As Object In Lst.Items : Items.Add(It.ToString) : Next
-                                                 Checked = Lst.CheckedItems.Count
-                                             End Sub)
-        Finally
-            Answerer.Stop()
-        End Try
+        FormDriver.Drive(New AppAbout(), Sub(F As AppAbout)
+                                             Ver = F.Controls.Find("PrdVer", True)(0).Text
+                                             Mac = F.Controls.Find("PriMac", True)(0).Text
+                                             Dim Lic As Button = CType(F.Controls.Find("ModLic", True)(0), Button)
+                                             Lic.PerformClick()
+                                             Assert.Contains("not 24 characters", TestHost.Output.ToString())
+                                             Lic.PerformClick()
+                                             Dim Lst As CheckedListBox = CType(F.Controls.Find("ModLst", True)(0), CheckedListBox)
+                                             For Each It As Object In Lst.Items : Items.Add(It.ToString) : Next
+                                             Checked = Lst.CheckedItems.Count
+                                         End Sub)
         Assert.StartsWith("Version ", Ver)
         Assert.Equal(DotNetSupp.GenSystem.GetMacAddress, Mac)
         Assert.Equal({"Alignments", "Base", "GeoTech", "Parcels", "Points", "Sections", "Surfaces"}, Items)

@@ -511,11 +511,12 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Function
 
         ''' <summary>
-        ''' The pick-first set where there is one; else one line: handles separated by spaces, or ALL. Objects the filter
+        ''' The pick-first set where there is one and the running command asks for it (CommandFlags.UsePickSet), as in the host;
+        ''' else one line: handles separated by spaces, or ALL. Objects the filter
         ''' rejects are left out, as the host does. An empty selection gives status Error, as in the host.
         ''' </summary>
         Public Function GetSelection(ByVal Options As PromptSelectionOptions, ByVal Filter As SelectionFilter) As PromptSelectionResult
-            If ImpliedIds.Length > 0 Then
+            If ImpliedIds.Length > 0 AndAlso CommandRunner.UsesPickSet() Then
                 Dim Pre As List(Of SelectedObject) = ImpliedIds.Where(Function(I) Not I.IsErased).Select(Function(I) CType(I.GetObject(OpenMode.ForRead), Entity)) _
                     .Where(Function(E) E IsNot Nothing AndAlso (Filter Is Nothing OrElse Filter.Passes(E))).Select(Function(E) New SelectedObject(E.ObjectId, SelectionMethod.NonGraphical)).ToList()
                 ImpliedIds = {}

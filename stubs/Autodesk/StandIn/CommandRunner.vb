@@ -57,7 +57,8 @@ Namespace Autodesk.StandIn
 
         ''' <summary>
         ''' Queues a string sent with SendStringToExecute: each space or line end is an Enter, ^C or Esc a cancel. It runs when the
-        ''' current command has ended (RunPending), its words answering the prompts of the commands it starts.
+        ''' command that sent it has ended: at the Command: prompt (RunPending), its words answering the prompts of the commands it
+        ''' starts; sent by a transparent command, at the prompt that command interrupted (RunTransparent), as in the host.
         ''' </summary>
         Friend Shared Sub Queue(ByVal Doc As Document, ByVal Text As String)
             Dim Cur As New Text.StringBuilder()
@@ -101,9 +102,19 @@ Namespace Autodesk.StandIn
             Else
                 HostIO.Write(">>" & vbLf)
                 RunCommand(Name)
+                ' What it sent answers the prompt it interrupted, ahead of the lines still to come.
+                Dim Rest As String() = HostIO.Queued.ToArray()
+                HostIO.Queued.Clear()
+                For Each L As String In Pending.Concat(Rest) : HostIO.Queued.Enqueue(L) : Next
+                Pending.Clear()
                 HostIO.Write("Resuming " & If(Running, "").ToUpperInvariant() & " command." & vbLf)
             End If
             Return True
+        End Function
+
+        ''' <summary>True while the command running was registered with CommandFlags.UsePickSet: its selections take the pick-first set.</summary>
+        Friend Shared Function UsesPickSet() As Boolean
+            Return Running IsNot Nothing AndAlso Commands.ContainsKey(Running) AndAlso (Commands(Running).Flags And CommandFlags.UsePickSet) <> 0
         End Function
 
         ''' <summary>Runs one line typed at the Command: prompt. False for QUIT.</summary>
@@ -135,6 +146,11 @@ Namespace Autodesk.StandIn
                 HostIO.Write("Saved " & Path & vbLf)
             ElseIf Commands.ContainsKey(Line) Then
                 RunCommand(Line)
+            ElseIf String.Equals(Line, "-INSERT", StringComparison.OrdinalIgnoreCase) Then
+                ' The host's own command the program sends to the command line (GenSymMan's insert).
+                Doc.RaiseCommandWillStart("-INSERT")
+                Doc.Editor.InsertCommand()
+                Doc.RaiseCommandEnded("-INSERT")
             Else
                 HostIO.Write("Unknown command """ & Line.ToUpperInvariant() & """.  Press F1 for help." & vbLf)
             End If

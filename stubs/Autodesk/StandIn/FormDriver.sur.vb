@@ -28,6 +28,7 @@ Namespace Autodesk.StandIn
                 Dim Own As FieldInfo = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)?.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
                 If Own Is Nothing OrElse Not Own.DeclaringType.IsInstanceOfType(F) Then Continue For
                 Dim Dlg As FileDialog = TryCast(Own.GetValue(F), FileDialog)
+                If TypeOf Own.GetValue(F) Is FolderBrowserDialog Then AnswerFolderBrowser(F, CType(Own.GetValue(F), FolderBrowserDialog))
                 If Dlg Is Nothing Then Continue For
                 ' Mono fills the file list on a thread that ends with BeginInvoke on the dialog: answering before that thread
                 ' is done lets it call into a closed dialog (an unhandled exception on that thread ends the process).
@@ -46,13 +47,14 @@ Namespace Autodesk.StandIn
             Next
         End Sub
 
-        ''' <summary>True while a folder-reading thread of the dialog (its own or its file list's) is still running.</summary>
-        Private Shared Function FolderThreadRunning(ByVal Dlg As FileDialog) As Boolean
+        ''' <summary>True while a folder-reading thread of the dialog (its own or its file list's or folder tree's) is still running.</summary>
+        Private Shared Function FolderThreadRunning(ByVal Dlg As CommonDialog) As Boolean
             Const Flg As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
             Dim Vfs As New List(Of Object)
-            Dim Own As Object = GetType(FileDialog).GetField("vfs", Flg)?.GetValue(Dlg)
+            Dim Typ As Type = If(TypeOf Dlg Is FileDialog, GetType(FileDialog), Dlg.GetType())
+            Dim Own As Object = Typ.GetField("vfs", Flg)?.GetValue(Dlg)
             If Own IsNot Nothing Then Vfs.Add(Own)
-            Dim View As Object = GetType(FileDialog).GetField("mwfFileView", Flg)?.GetValue(Dlg)
+            Dim View As Object = If(Typ.GetField("mwfFileView", Flg), Typ.GetField("folderBrowserTreeView", Flg))?.GetValue(Dlg)
             Dim ViewVfs As Object = View?.GetType().GetField("vfs", Flg)?.GetValue(View)
             If ViewVfs IsNot Nothing Then Vfs.Add(ViewVfs)
             For Each V As Object In Vfs

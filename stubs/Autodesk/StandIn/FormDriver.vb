@@ -7,8 +7,10 @@ Namespace Autodesk.StandIn
     ''' <summary>
     ''' Modal dialogs (Application.ShowModalDialog) take the next handler queued with OnNextDialog: it runs once the dialog is
     ''' shown, inside its modal loop, and may set controls and PerformClick; a dialog still open afterwards is closed (Cancel).
-    ''' A dialog with no handler queued is closed at once with Cancel. Message boxes (MsgBox, MessageBox.Show) are answered by
-    ''' a WinForms timer with the next answer queued by AnswerNextMessageBox, else with their first button; each is echoed.
+    ''' A dialog with no handler queued is closed at once with Cancel. A window the program shows modally itself (its own
+    ''' Form.ShowDialog, Visual Basic's InputBox) takes the next handler queued the same way, else Cancel (FormDriver.own.vb).
+    ''' Message boxes (MsgBox, MessageBox.Show) are answered by a WinForms timer with the next answer queued by
+    ''' AnswerNextMessageBox, else with their first button; each is echoed.
     ''' </summary>
     Partial Public NotInheritable Class FormDriver
 
@@ -82,9 +84,11 @@ Namespace Autodesk.StandIn
             Dim Res As DialogResult
             Form.DialogResult = DialogResult.None
             Starter.Start()
+            Driven.Add(Form)
             Try
                 Res = If(Owner Is Nothing, Form.ShowDialog(), Form.ShowDialog(Owner))
             Finally
+                Driven.Remove(Form)
                 Starter.Stop()
                 Starter.Dispose()
                 RemoveHandler Form.Shown, OnShown
@@ -96,6 +100,7 @@ Namespace Autodesk.StandIn
 
         Private Shared Sub AnswerMessageBoxes(ByVal Sender As Object, ByVal E As EventArgs)
             AnswerFileDialogs()
+            AnswerOwnDialogs()
             For Each F As Form In Application.OpenForms.Cast(Of Form)().ToList()
                 If Not F.GetType().Name.Contains("MessageBox") OrElse Not F.Visible OrElse F.DialogResult <> DialogResult.None Then Continue For
                 Dim Answer As DialogResult = If(Answers.Count > 0, Answers.Dequeue(), FirstButton(F))

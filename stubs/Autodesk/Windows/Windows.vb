@@ -175,6 +175,10 @@ Namespace Autodesk.AutoCAD.Windows
     Public Class Window
         Implements IWin32Window
         Private ReadOnly Frm As New Form With {.Text = "AutoCAD stand-in", .ShowInTaskbar = False, .Width = 1280, .Height = 800, .StartPosition = FormStartPosition.Manual}
+        ''' <summary>Opened once and hidden, so it is one of the open forms, where a search by title (AppActivate) finds the host.</summary>
+        Public Sub New()
+            Frm.Show() : Frm.Hide()
+        End Sub
         Public ReadOnly Property Handle As IntPtr Implements IWin32Window.Handle
             Get
                 Return Frm.Handle
