@@ -12,6 +12,7 @@ Namespace Host
         ''' <summary>Makes the application and one document: the drawing given, or a new one.</summary>
         Public Sub StartHost(ByVal Drawing As String)
             FormDriver.Install()
+            Installed.Setup()
             ' The host's roamable support folder holds its plotter configurations (the plot commands write theirs there).
             IO.Directory.CreateDirectory(IO.Path.Combine(CStr(Application.GetSystemVariable("ROAMABLEROOTPREFIX")), "Plotters", "PMP Files"))
             If String.IsNullOrEmpty(Drawing) Then

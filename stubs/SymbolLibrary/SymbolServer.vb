@@ -1,6 +1,6 @@
 ' Stand-in for the symbol library server the symbol manager (GenSymMan) downloads its sample library from:
-' a small HTTP responder on 127.0.0.1 that serves a zip of a local folder, and the redirect that sends the
-' library's address to the address in the setting.
+' a small HTTP responder program on 127.0.0.1 that serves a zip of a symbol folder; the host routes the library's
+' address to it (setting TORNETIX_SYMLIB).
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Net
@@ -11,35 +11,29 @@ Namespace SymbolLibrary
     Public Class SymbolServer
         Implements IDisposable
 
-        ' The setting that points the program's library download at this machine (an environment value).
-        Public Const SettingName As String = "TORNETIX_SYMLIB"
-
         Private ReadOnly _Listener As New HttpListener
         Private ReadOnly _Library As String
         Private _Running As Boolean
 
         Public ReadOnly Property BaseAddress As String
 
-        ' The paths asked for, in order.
-        Public ReadOnly Property Requests As New List(Of String)
-
-        Public Sub New(LibraryFolder As String)
+        ''' <summary>Listens on 127.0.0.1 at the port.</summary>
+        Public Sub New(LibraryFolder As String, Port As Integer)
             _Library = LibraryFolder
-            Dim Probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-            Probe.Start()
-            Dim Port As Integer = DirectCast(Probe.LocalEndpoint, IPEndPoint).Port
-            Probe.Stop()
             BaseAddress = "http://127.0.0.1:" & Port & "/"
             _Listener.Prefixes.Add(BaseAddress)
-        End Sub
-
-        ' Starts listening, writes the setting and routes the library's address through it.
-        Public Sub Start()
             _Listener.Start()
             _Running = True
-            Environment.SetEnvironmentVariable(SettingName, BaseAddress)
-            SymbolRedirect.Register()
             _Listener.BeginGetContext(AddressOf OnContext, Nothing)
+        End Sub
+
+        ''' <summary>SymbolLibrary.exe [symbol folder] [port]: serves until Enter (or the end of its input), printing each request.</summary>
+        Public Shared Sub Main(Args() As String)
+            Dim Folder As String = Path.GetFullPath(If(Args.Length > 0, Args(0), "."))
+            Using Srv As New SymbolServer(Folder, If(Args.Length > 1, CInt(Args(1)), 8768))
+                Console.WriteLine("Serving " & Folder & " at " & Srv.BaseAddress & " (Enter stops)")
+                Console.ReadLine()
+            End Using
         End Sub
 
         Private Sub OnContext(Res As IAsyncResult)
@@ -61,9 +55,7 @@ Namespace SymbolLibrary
 
         Private Sub Answer(Ctx As HttpListenerContext)
             Dim Pth As String = Ctx.Request.Url.AbsolutePath.ToLowerInvariant
-            SyncLock Requests
-                Requests.Add(Pth)
-            End SyncLock
+            Console.WriteLine(Ctx.Request.HttpMethod & " " & Ctx.Request.Url.PathAndQuery)
             If Not Pth.EndsWith("/patches/symbols.zip") OrElse Not Directory.Exists(_Library) Then
                 Ctx.Response.StatusCode = 404
                 Return
@@ -90,31 +82,7 @@ Namespace SymbolLibrary
                 _Listener.Close()
             Catch
             End Try
-            If Environment.GetEnvironmentVariable(SettingName) = BaseAddress Then Environment.SetEnvironmentVariable(SettingName, Nothing)
         End Sub
-    End Class
-
-    ' Sends requests for the library's address to the address in the setting; without the setting they go where they were addressed.
-    Public Class SymbolRedirect
-        Implements IWebRequestCreate
-
-        Private Shared ReadOnly Hosts() As String = {"https://www.symbol-library.example/", "http://www.symbol-library.example/"}
-        Private Shared _Done As Boolean
-
-        Public Shared Sub Register()
-            If _Done Then Return
-            _Done = True
-            For Each Hst As String In Hosts
-                WebRequest.RegisterPrefix(Hst, New SymbolRedirect)
-            Next
-        End Sub
-
-        Public Function Create(uri As Uri) As WebRequest Implements IWebRequestCreate.Create
-            Dim Bas As String = Environment.GetEnvironmentVariable(SymbolServer.SettingName)
-            Dim Target As Uri = uri
-            If Not String.IsNullOrEmpty(Bas) Then Target = New Uri(New Uri(Bas), uri.PathAndQuery)
-            Return WebRequest.CreateDefault(Target)
-        End Function
     End Class
 
 End Namespace

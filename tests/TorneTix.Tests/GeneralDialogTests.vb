@@ -86,7 +86,7 @@ Public Class GeneralDialogTests
         Assert.Contains("Font File [", FiguresTests.Out())
     End Sub
 
-    ' GenSymMan: a library served through the symbol library stand-in (TORNETIX_SYMLIB) holding Trees/oak.dwg, downloaded
+    ' GenSymMan: a library served by the symbol library responder started as the README says (TORNETIX_SYMLIB) holding Trees/oak.dwg, downloaded
     ' into an empty symbol folder: the folder gets Trees/oak.dwg, the list shows Trees and the grid oak.
     <Fact>
     Public Sub SymbolLibraryDownload()
@@ -102,16 +102,16 @@ Public Class GeneralDialogTests
         Dim Old As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "GenSymMan", "SymFol", "")
         DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenSymMan", "SymFol", Sym)
         Try
-            Using Srv As New SymbolLibrary.SymbolServer(LibDir), Frm As New Form, Pal As New GenSymMan
-                Srv.Start()
+            Using Srv As New Responder("SymbolLibrary", "TORNETIX_SYMLIB", LibDir), Frm As New Form, Pal As New GenSymMan
                 Frm.Controls.Add(Pal) : Frm.Show()
                 FormDriver.AnswerNextMessageBox(DialogResult.OK)
                 Pal.WebLod.PerformClick()
                 Assert.True(IO.File.Exists(IO.Path.Combine(Sym, "Trees", "oak.dwg")))
                 Assert.Equal({"Trees"}, Pal.FolLst.Items.Cast(Of String)().ToArray())
                 Assert.Equal("oak", CStr(Pal.FilGrd(1, 0).Value))
-                Assert.Contains("/patches/symbols.zip", Srv.Requests)
                 Frm.Close()
+                Srv.Dispose()
+                Assert.Contains("GET /patches/symbols.zip", Srv.Requests)
             End Using
         Finally
             DotNetSupp.GenRegistry.RegPutValue("C3DTools", "GenSymMan", "SymFol", Old)

@@ -14,6 +14,7 @@ Public NotInheritable Class TestHost
         SyncLock Output
             If Not Started Then
                 HostIO.Output = Output
+                Responder.Settings()
                 Host.Host.Program.StartHost(Nothing)
                 Host.Host.Program.LoadPlugin(GetType(TorneTix.AppLicense).Assembly.Location)
                 Started = True

@@ -151,13 +151,14 @@ Public Class SupportRuleTests
     End Sub
 
     ' ComWebElev: the Google, Bing and USGS answers are parsed into one elevation a point, in order; Bing's whole
-    ' metres stay whole; an unanswered provider gives an empty list, not a short one.
+    ' metres stay whole; an unanswered provider gives an empty list, not a short one. The elevation responder (started
+    ' as the README says) answers from a terrain file of nodes every 0.25 degrees over -106..-104, 39..41 at
+    ' 1000 + 2 lon + 10 lat; the points lie on nodes.
     <Fact>
     Public Sub WebElevationParse()
         TestHost.NewDrawing()
         Dim Pts As New List(Of Point3d) From {New Point3d(-105.5, 40.25, 0), New Point3d(-105.0, 40.0, 0), New Point3d(-104.75, 39.5, 0)}
-        Using Rsp As New WebElev.ElevResponder(Function(Lon As Double, Lat As Double) 1000.0 + Lon * 2.0 + Lat * 10.0)
-            Rsp.Start()
+        Using Rsp As New Responder("WebElev", "TORNETIX_WEBELEV", Responder.Terrain(-106, 39, 0.25, 9, 9, Function(Lon As Double, Lat As Double) 1000.0 + Lon * 2.0 + Lat * 10.0))
             Dim Ggl As List(Of Double) = New ComWebElev(ComWebElev.WebProvider.Google).ElevAtPoints(Pts)
             Assert.Equal(3, Ggl.Count)
             Assert.Equal(1000.0 - 211.0 + 402.5, Ggl(0), 9)

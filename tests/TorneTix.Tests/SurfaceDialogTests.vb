@@ -472,14 +472,13 @@ Public Class SurfaceDialogTests
         End Using
     End Sub
 
-    ' SurWebElv (grid method, USGS, points): a UTM drawing, a 60 x 60 window every 30 from the local elevation
-    ' service (elevation 1234.5 everywhere): 9 points at 1234.5 on layer WEB.
+    ' SurWebElv (grid method, USGS, points): a UTM drawing, a 60 x 60 window every 30 from the elevation responder
+    ' started as the README says (terrain file at 1234.5 over -118..-116, 33..35): 9 points at 1234.5 on layer WEB.
     <Fact>
     Public Sub WebElevationsToPoints()
         Dim Doc = TestHost.NewDrawing("500000,3762000", "500060,3762060")
         Project.DwgCodeSet("UTM84-11N")
-        Using Rsp As New WebElev.ElevResponder(Function(Lon As Double, Lat As Double) 1234.5)
-            Rsp.Start()
+        Using Rsp As New Responder("WebElev", "TORNETIX_WEBELEV", Responder.Terrain(-118, 33, 2, 2, 2, Function(Lon As Double, Lat As Double) 1234.5))
             FormDriver.OnNextDialog(Sub(F)
                                         Ctl(Of ComboBox)(F, "GrdSrv").SelectedIndex = 3
                                         Ctl(Of RadioButton)(F, "GrdMth").Checked = True

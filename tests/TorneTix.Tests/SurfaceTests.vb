@@ -447,7 +447,7 @@ Public Class SurfaceTests
 
 #Region "Surface commands (2)"
 
-    Private Shared Function Surfaces(ByVal Db As Database) As List(Of CivDb.Surface)
+    Friend Shared Function Surfaces(ByVal Db As Database) As List(Of CivDb.Surface)
         Dim Res As New List(Of CivDb.Surface)
         Using Tr As Transaction = Db.TransactionManager.StartTransaction()
             For Each Id As ObjectId In Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.GetSurfaceIds
@@ -1159,7 +1159,8 @@ Public Class SurfaceTests
         End Using
     End Sub
 
-    ' SurLidGnd: drawing in UTM 11N, flat web terrain of 100.5 m (terrain tiles from the local responder), three lidar points
+    ' SurLidGnd: drawing in UTM 11N, flat web terrain of 100.5 m (terrain tiles from the elevation responder started as the
+    ' README says, terrain file at 100.5 over -118..-116, 33..35), three lidar points
     ' 0.2 above, 3.5 above and 1.5 below it, no buildings, tolerance 1: the grounded copy holds the first and the
     ' last, as class 2.
     <Fact>
@@ -1174,16 +1175,15 @@ Public Class SurfaceTests
         Dim FilNam As String = WriteLas(TempName(".las"), 500005, N + 5, 100.7, 1, 500010, N + 10, 104.0, 1, 500015, N + 15, 99.0, 5)
         FormDriver.AnswerNextFileDialog(FilNam)
         HostIO.Feed({"", "1"})
-        Dim Rsp As New WebElev.ElevResponder(Function(Lon As Double, Lat As Double) 100.5)
+        Dim Rsp As New Responder("WebElev", "TORNETIX_WEBELEV", Responder.Terrain(-118, 33, 2, 2, 2, Function(Lon As Double, Lat As Double) 100.5))
         Try
-            Rsp.Start()
             SurLidarUtils.ClassGround()
-            Assert.Contains(Rsp.Requests, Function(R) R.Contains("/terrarium/15/"))
         Finally
             Rsp.Dispose()
             If OldFol IsNot Nothing Then DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AppGenSet", "WebFol", OldFol)
             If OldTol IsNot Nothing Then DotNetSupp.GenRegistry.RegPutValue("C3DTools", "SurLidGnd", "ElvTol", OldTol)
         End Try
+        Assert.Contains(Rsp.Requests, Function(R) R.Contains("/terrarium/15/"))
         Assert.Contains("Ground: 2, Other: 1", TestHost.Output.ToString())
         Dim OutFil As String = IO.Path.Combine(IO.Path.GetDirectoryName(FilNam), "data (Grounded).laz")
         Dim Pts As List(Of Point3d) = ReadLas(OutFil)
@@ -1200,29 +1200,16 @@ Public Class SurfaceTests
     End Sub
 
     ' SurSolSpl: a 10 × 10 × 10 box centred on the origin, split at the default (mid-height 0): its top and bottom
-    ' faces become two TIN surfaces through Civil 3D's LandXML import, at z 5 and -5, named by one key -TOP / -BOT.
+    ' faces become two TIN surfaces through Civil 3D's LandXML import (the ActiveX application and release the host
+    ' sets up at start), at z 5 and -5, named by one key -TOP / -BOT.
     <Fact>
     Public Sub SurSolSpl_MakesTopAndBottomSurfaces()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Box As New Solid3d
         Box.CreateBox(10, 10, 10)
         Dim Id As ObjectId = AddEntity(Doc.Database, Box)
-        ' the installed Civil 3D: its release in the host's machine key, its ActiveX application by that version
-        Dim KeyNam As String = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.MachineRegistryProductRootKey
-        Dim ProgId As String = "AeccXUiLand.AeccApplication.13.6"
-        Using RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(KeyNam)
-            RegKey.SetValue("Release", "13.6.1234.0")
-        End Using
-        Autodesk.AutoCAD.Interop.AcadApplication.InterfaceObjects(ProgId) = Function() New Autodesk.AECC.Interop.UiLand.AeccApplication
         HostIO.Feed({Hex(Id), ""})
-        Try
-            SurCmdUtils.SplitSolid()
-        Finally
-            Autodesk.AutoCAD.Interop.AcadApplication.InterfaceObjects.Remove(ProgId)
-            Using RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(KeyNam, True)
-                RegKey.DeleteValue("Release", False)
-            End Using
-        End Try
+        SurCmdUtils.SplitSolid()
         Dim Surs As List(Of CivDb.Surface) = Surfaces(Doc.Database)
         Assert.Equal(2, Surs.Count)
         Dim Top As CivDb.TinSurface = CType(Assert.Single(Surs.Where(Function(S) S.Name.EndsWith("-TOP"))), CivDb.TinSurface)

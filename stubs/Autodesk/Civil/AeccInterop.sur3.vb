@@ -14,8 +14,25 @@ Namespace Autodesk.AECC.Interop.UiLand
     End Class
 
     Public Class AeccSurfaces
-        ''' <summary>Each LandXML surface becomes a TIN surface of its name in the active drawing, built on its points (P: northing easting elevation).</summary>
-        Public Sub ImportXML(ByVal FileName As String)
+        ''' <summary>
+        ''' Each LandXML surface becomes a TIN surface of its name in the active drawing, built on its points (P: northing
+        ''' easting elevation); a binary TIN file (MST02: description, date, extents, points, triangles) becomes one named
+        ''' after the file. Returns the (last) surface made.
+        ''' </summary>
+        Public Function ImportXML(ByVal FileName As String) As Civil.DatabaseServices.TinSurface
+            Dim Sur As Civil.DatabaseServices.TinSurface = Nothing
+            Using Rdr As New IO.BinaryReader(IO.File.OpenRead(FileName), Text.Encoding.ASCII)
+                If New String(Rdr.ReadChars(5)) = "MST02" Then
+                    Dim Des As String = New String(Rdr.ReadChars(Rdr.ReadInt16()))
+                    Rdr.ReadChars(14) : Rdr.ReadBytes(6 * 8)
+                    Dim Col As New Point3dCollection
+                    For I As Integer = 1 To Rdr.ReadInt32()
+                        Col.Add(New Point3d(Rdr.ReadDouble(), Rdr.ReadDouble(), Rdr.ReadDouble()))
+                    Next
+                    Sur = MakeTin(IO.Path.GetFileNameWithoutExtension(FileName), Des, Col)
+                    Return Sur
+                End If
+            End Using
             Dim Doc As XDocument = XDocument.Load(FileName)
             For Each SurEl As XElement In Doc.Descendants().Where(Function(E) E.Name.LocalName = "Surface")
                 Dim Col As New Point3dCollection
@@ -23,12 +40,18 @@ Namespace Autodesk.AECC.Interop.UiLand
                     Dim Nez As Double() = PEl.Value.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(S) Double.Parse(S, Globalization.CultureInfo.InvariantCulture)).ToArray()
                     Col.Add(New Point3d(Nez(1), Nez(0), Nez(2)))
                 Next
-                Dim Id = Civil.DatabaseServices.TinSurface.Create(CStr(SurEl.Attribute("name")), AutoCAD.DatabaseServices.ObjectId.Null)
-                Dim Sur As Civil.DatabaseServices.TinSurface = CType(Id.Target, Civil.DatabaseServices.TinSurface)
-                Sur.Description = If(CStr(SurEl.Attribute("desc")), "")
-                Sur.AddVertices(Col)
+                Sur = MakeTin(CStr(SurEl.Attribute("name")), If(CStr(SurEl.Attribute("desc")), ""), Col)
             Next
-        End Sub
+            Return Sur
+        End Function
+
+        Private Shared Function MakeTin(ByVal Name As String, ByVal Description As String, ByVal Points As Point3dCollection) As Civil.DatabaseServices.TinSurface
+            Dim Id = Civil.DatabaseServices.TinSurface.Create(Name, AutoCAD.DatabaseServices.ObjectId.Null)
+            Dim Sur As Civil.DatabaseServices.TinSurface = CType(Id.Target, Civil.DatabaseServices.TinSurface)
+            Sur.Description = Description
+            Sur.AddVertices(Points)
+            Return Sur
+        End Function
     End Class
 
 End Namespace
