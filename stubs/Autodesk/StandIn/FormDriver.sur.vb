@@ -10,7 +10,8 @@ Namespace Autodesk.StandIn
 
         ''' <summary>
         ''' Queues the file names the next file dialog returns (OK); no names queues a Cancel. A file dialog with nothing
-        ''' queued is cancelled. Each answer is echoed.
+        ''' queued takes the next input line, as typed into its file name box (empty or end of input = Cancel). Each
+        ''' answer is echoed.
         ''' </summary>
         Public Shared Sub AnswerNextFileDialog(ParamArray ByVal FileNames As String())
             FileAnswers.Enqueue(FileNames)
@@ -32,7 +33,8 @@ Namespace Autodesk.StandIn
                 ' Mono fills the file list on a thread that ends with BeginInvoke on the dialog: answering before that thread
                 ' is done lets it call into a closed dialog (an unhandled exception on that thread ends the process).
                 If FolderThreadRunning(Dlg) Then Continue For
-                Dim Names As String() = If(FileAnswers.Count > 0, FileAnswers.Dequeue(), New String() {})
+                Dim Typed As String = If(FileAnswers.Count > 0, Nothing, HostIO.Ask("[FileDialog] " & Dlg.Title & ": "))
+                Dim Names As String() = If(FileAnswers.Count > 0, FileAnswers.Dequeue(), If(String.IsNullOrEmpty(Typed) OrElse Typed = "*Cancel*", New String() {}, {Typed}))
                 If Names.Length = 0 Then
                     HostIO.Write("[FileDialog] " & Dlg.Title & " -> Cancel" & vbLf)
                     F.DialogResult = DialogResult.Cancel
