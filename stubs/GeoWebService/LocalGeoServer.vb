@@ -27,7 +27,7 @@ Namespace GeoWebService
 
         Public Shared Sub Main(ByVal Args() As String)
             Using Srv As New LocalGeoServer(If(Args.Length > 0, Args(0), "."), If(Args.Length > 1, CInt(Args(1)), 8765))
-                Console.WriteLine("Serving " & Srv.DataFolder & " at " & Srv.BaseUrl & " (Enter stops)")
+                Console.WriteLine("Serving " & Srv.DataFolder & " at " & Srv.BaseUrl & " (Enter stops; each request is printed)")
                 Console.ReadLine()
             End Using
         End Sub
@@ -52,6 +52,7 @@ Namespace GeoWebService
         Private Sub Answer(ByVal Ctx As HttpListenerContext)
             Dim Req As String = Ctx.Request.Url.AbsolutePath.Trim("/"c)
             Dim Qry As Specialized.NameValueCollection = Web.HttpUtility.ParseQueryString(Ctx.Request.Url.Query)
+            Console.WriteLine(Ctx.Request.HttpMethod & " " & Ctx.Request.Url.PathAndQuery)
             Dim Body() As Byte = Nothing, Mime As String = "application/json"
             Select Case True
                 Case Req = "search"

@@ -19,8 +19,6 @@ Namespace MapServer
         Private ReadOnly Wld() As Double
         Private ReadOnly BmpLck As New Object
         Public ReadOnly Property BaseUrl As String
-        ''' <summary>Every request line served, in order (path and query).</summary>
-        Public ReadOnly Property Requests As New List(Of String)
 
         ''' <summary>Loads source.png/.pgw from the data folder and starts listening on this machine (a free port when Port is 0).</summary>
         Public Sub New(ByVal DataFolder As String, Optional ByVal Port As Integer = 0)
@@ -39,7 +37,7 @@ Namespace MapServer
 
         Public Shared Sub Main(ByVal Args() As String)
             Using Srv As New LocalMapServer(If(Args.Length > 0, Args(0), "."), If(Args.Length > 1, CInt(Args(1)), 8766))
-                Console.WriteLine("Serving " & Srv.DataFolder & " at " & Srv.BaseUrl & " (Enter stops)")
+                Console.WriteLine("Serving " & Srv.DataFolder & " at " & Srv.BaseUrl & " (Enter stops; each request is printed)")
                 Console.ReadLine()
             End Using
         End Sub
@@ -64,7 +62,7 @@ Namespace MapServer
         Private Sub Answer(ByVal Ctx As HttpListenerContext)
             Dim Req As String = Ctx.Request.Url.AbsolutePath.Trim("/"c)
             Dim Qry As Specialized.NameValueCollection = Web.HttpUtility.ParseQueryString(Ctx.Request.Url.Query)
-            SyncLock Requests : Requests.Add(Ctx.Request.Url.PathAndQuery) : End SyncLock
+            Console.WriteLine(Ctx.Request.HttpMethod & " " & Ctx.Request.Url.PathAndQuery)
             Dim Body() As Byte = Nothing
             Dim Mime As String = "image/png"
             If String.Equals(Qry("SERVICE"), "WMS", StringComparison.OrdinalIgnoreCase) Then

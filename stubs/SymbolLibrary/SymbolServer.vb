@@ -31,7 +31,7 @@ Namespace SymbolLibrary
         Public Shared Sub Main(Args() As String)
             Dim Folder As String = Path.GetFullPath(If(Args.Length > 0, Args(0), "."))
             Using Srv As New SymbolServer(Folder, If(Args.Length > 1, CInt(Args(1)), 8768))
-                Console.WriteLine("Serving " & Folder & " at " & Srv.BaseAddress & " (Enter stops)")
+                Console.WriteLine("Serving " & Folder & " at " & Srv.BaseAddress & " (Enter stops; each request is printed)")
                 Console.ReadLine()
             End Using
         End Sub

@@ -55,7 +55,7 @@ Namespace WebElev
         Public Shared Sub Main(Args() As String)
             Dim Folder As String = IO.Path.GetFullPath(If(Args.Length > 0, Args(0), "."))
             Using Rsp As New ElevResponder(Folder, If(Args.Length > 1, CInt(Args(1)), 8767))
-                Console.WriteLine("Serving " & Folder & " at " & Rsp.BaseAddress & " (Enter stops)")
+                Console.WriteLine("Serving " & Folder & " at " & Rsp.BaseAddress & " (Enter stops; each request is printed)")
                 Console.ReadLine()
             End Using
         End Sub

@@ -5,32 +5,43 @@ Imports TorneTix
 Imports CivDb = Autodesk.Civil.DatabaseServices
 
 ''' <summary>
-''' A responder program started as the README says: mono Program.exe (data folder) (port), on the port of the address in
-''' its setting, which is set before the host starts (as a user sets it before ./start.sh); the requests it prints are kept.
+''' A responder program started as the README says: mono Program.exe (data folder) (port). The port is that of the address
+''' in its setting, set before the host starts (as a user sets it before ./start.sh), or a free one for a responder the
+''' program reaches through its own settings (Address). The requests it prints are kept.
 ''' </summary>
 Public NotInheritable Class Responder
     Implements IDisposable
     Private ReadOnly Proc As Process
     Private ReadOnly Reader As Threading.Thread
     Public ReadOnly Requests As New List(Of String)
+    ''' <summary>The address the program says it serves at.</summary>
+    Public ReadOnly Address As String
+
+    Private Shared Function FreePort() As Integer
+        Dim Tcp As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Tcp.Start()
+        FreePort = CType(Tcp.LocalEndpoint, Net.IPEndPoint).Port
+        Tcp.Stop()
+    End Function
 
     ''' <summary>Where a run has not set them, points the settings at free ports of this machine (before the host starts).</summary>
     Public Shared Sub Settings()
         For Each Setting As String In {"TORNETIX_WEBELEV", "TORNETIX_SYMLIB"}
-            If Not String.IsNullOrEmpty(Environment.GetEnvironmentVariable(Setting)) Then Continue For
-            Dim Tcp As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-            Tcp.Start()
-            Environment.SetEnvironmentVariable(Setting, "http://127.0.0.1:" & CType(Tcp.LocalEndpoint, Net.IPEndPoint).Port & "/")
-            Tcp.Stop()
+            If String.IsNullOrEmpty(Environment.GetEnvironmentVariable(Setting)) Then Environment.SetEnvironmentVariable(Setting, "http://127.0.0.1:" & FreePort() & "/")
         Next
+    End Sub
+
+    Public Sub New(ByVal Program As String, ByVal DataFolder As String)
+        Me.New(Program, Nothing, DataFolder)
     End Sub
 
     Public Sub New(ByVal Program As String, ByVal Setting As String, ByVal DataFolder As String)
         Dim Exe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Responder).Assembly.Location), Program & ".exe")
-        Dim Port As Integer = New Uri(Environment.GetEnvironmentVariable(Setting)).Port
+        Dim Port As Integer = If(Setting Is Nothing, FreePort(), New Uri(Environment.GetEnvironmentVariable(Setting)).Port)
         Proc = Process.Start(New ProcessStartInfo("mono", """" & Exe & """ """ & DataFolder & """ " & Port) With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
         Dim First As String = Proc.StandardOutput.ReadLine()
         If First Is Nothing OrElse Not First.StartsWith("Serving") Then Throw New InvalidOperationException(Program & " did not start: " & First)
+        Address = Text.RegularExpressions.Regex.Match(First, " at (\S+) \(").Groups(1).Value
         Reader = New Threading.Thread(Sub()
                                           Dim Lin As String = Proc.StandardOutput.ReadLine()
                                           While Lin IsNot Nothing

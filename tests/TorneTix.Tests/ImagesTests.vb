@@ -319,14 +319,14 @@ Public Class ImagesTests
         Return Dir
     End Function
 
-    ' ImgTmsTil: a 20-unit window about 500000,3762155.978 at level 17 from the local tile server: each tile fetched is saved with its world file and inserted.
+    ' ImgTmsTil: a 20-unit window about 500000,3762155.978 at level 17 from the map server program (started as the README says): each tile fetched is saved with its world file and inserted.
     <Fact>
     Public Sub TmsTilesFetchedAndInserted()
         Dim Doc As Document = UtmDrawing()
         Dim OutDir As String = NewFolder()
-        Using Srv As New MapServer.LocalMapServer(MapData())
+        Using Srv As New Responder("MapServer", MapData())
             FormDriver.OnNextDialog(Sub(F)
-                                        Ctl(Of TextBox)(F, "TilSrv").Text = Srv.BaseUrl & "{z}/{x}/{y}.png"
+                                        Ctl(Of TextBox)(F, "TilSrv").Text = Srv.Address & "{z}/{x}/{y}.png"
                                         Ctl(Of NumericUpDown)(F, "TilLev").Value = 17
                                         Ctl(Of TextBox)(F, "WinMin").Text = "499990," & (NorthAt34 - 10).ToString(Inv.InvariantCulture)
                                         Ctl(Of TextBox)(F, "WinMax").Text = "500010," & (NorthAt34 + 10).ToString(Inv.InvariantCulture)
@@ -335,10 +335,11 @@ Public Class ImagesTests
                                         Click(F, "Accept")
                                     End Sub)
             AcApp.ShowModalDialog(New ImgTmsTiles())
+            Srv.Dispose()
             Dim Imgs As List(Of RasterImage) = ModelEntities(Of RasterImage)(Doc.Database)
             Assert.True(Imgs.Count >= 1, TestHost.Output.ToString())
             Assert.Equal(Srv.Requests.Count, Imgs.Count)
-            Assert.True(Srv.Requests.All(Function(R) R.StartsWith("/17/")))
+            Assert.True(Srv.Requests.All(Function(R) R.StartsWith("GET /17/")))
             Assert.True(Imgs.All(Function(I) I.Layer = "Tiles"))
             Assert.Equal(Imgs.Count, IO.Directory.GetFiles(OutDir, "Tile_17_*.pgw").Length)
             ' the tiles together cover the window
@@ -353,9 +354,9 @@ Public Class ImagesTests
     Public Sub WmsMapFetchedAndInserted()
         Dim Doc As Document = UtmDrawing()
         Dim ImgFil As String = IO.Path.Combine(NewFolder(), "wms.png")
-        Using Srv As New MapServer.LocalMapServer(MapData())
+        Using Srv As New Responder("MapServer", MapData())
             FormDriver.OnNextDialog(Sub(F)
-                                        Ctl(Of TextBox)(F, "WmsSrv").Text = Srv.BaseUrl
+                                        Ctl(Of TextBox)(F, "WmsSrv").Text = Srv.Address
                                         Ctl(Of TextBox)(F, "WmsLay").Text = "source"
                                         Ctl(Of ComboBox)(F, "WmsFmt").Text = "image/png"
                                         Ctl(Of NumericUpDown)(F, "WmsWid").Value = 64
@@ -366,6 +367,7 @@ Public Class ImagesTests
                                         Click(F, "Accept")
                                     End Sub)
             AcApp.ShowModalDialog(New ImgWmsBuild())
+            Srv.Dispose()
             Assert.Single(Srv.Requests)
             Assert.Contains("REQUEST=GetMap", Srv.Requests(0))
             Using Bmp As New Bitmap(ImgFil)

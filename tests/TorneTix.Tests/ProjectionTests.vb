@@ -258,7 +258,7 @@ Public Class ProjectionTests
         Assert.InRange(500000.0, TilPts.Min(Function(P) P.X), TilPts.Max(Function(P) P.X))
     End Sub
 
-    ' PrjOsmImp, PrjGeoCod, PrjSlpTil against the local map service (the address kept under PrjWebSrv).
+    ' PrjOsmImp, PrjGeoCod, PrjSlpTil against the geo web service program started as the README says (its address kept under PrjWebSrv).
     <Fact>
     Public Sub WebServicesFromLocalData()
         Dim DatFol As String = NewFolder()
@@ -266,9 +266,9 @@ Public Class ProjectionTests
         IO.File.WriteAllText(IO.Path.Combine(DatFol, "map.osm"),
             "<osm version=""0.6""><node id=""1"" lat=""34.0"" lon=""-117.0""/><node id=""2"" lat=""34.001"" lon=""-117.0""/><node id=""3"" lat=""35.0"" lon=""-118.0""/><node id=""4"" lat=""35.001"" lon=""-118.0""/>" &
             "<way id=""10""><nd ref=""1""/><nd ref=""2""/><tag k=""highway"" v=""residential""/></way><way id=""11""><nd ref=""3""/><nd ref=""4""/></way></osm>")
-        Using Srv As New GeoWebService.LocalGeoServer(DatFol)
+        Using Srv As New Responder("GeoWebService", DatFol)
             For Each SrvKey In {"GeoCod", "OsmMap", "SlpTil"}
-                GenRegistry.RegPutValue(AppSupport.AppKey, "PrjWebSrv", SrvKey, Srv.BaseUrl)
+                GenRegistry.RegPutValue(AppSupport.AppKey, "PrjWebSrv", SrvKey, Srv.Address)
             Next
             'OSM data in a box round the place: the way inside it, on a layer of its tag
             Dim Doc = UtmDrawing("499900," & (NorthAt34 - 100).ToString(Globalization.CultureInfo.InvariantCulture), "500100," & (NorthAt34 + 200).ToString(Globalization.CultureInfo.InvariantCulture))
@@ -511,13 +511,13 @@ Public Class ProjectionTests
         Assert.Equal("Well", Model(Of DBText)(Doc).Single.TextString)
     End Sub
 
-    ' PrjGnsQue: a place name looked up by the local place-name service, the chosen place marked.
+    ' PrjGnsQue: a place name looked up by the geo web service program (started as the README says), the chosen place marked.
     <Fact>
     Public Sub GnisQueryDialogMarksPlace()
         Dim DatFol As String = NewFolder()
         IO.File.WriteAllLines(IO.Path.Combine(DatFol, "places.csv"), {"name,class,state,lat,lon", "Cedar Spring,Spring,CA,34.0,-117.0", "Cedar Peak,Summit,CA,35.0,-118.0"})
-        Using Srv As New GeoWebService.LocalGeoServer(DatFol)
-            GenRegistry.RegPutValue(AppSupport.AppKey, "PrjWebSrv", "GnsQue", Srv.BaseUrl)
+        Using Srv As New Responder("GeoWebService", DatFol)
+            GenRegistry.RegPutValue(AppSupport.AppKey, "PrjWebSrv", "GnsQue", Srv.Address)
             Dim Doc = UtmDrawing()
             Autodesk.StandIn.FormDriver.Drive(New PrjGnisQuery, Sub(F)
                                                                     Ctl(Of WinForms.TextBox)(F, "QryNam").Text = "Cedar"
