@@ -6,7 +6,8 @@ dotnet build TorneTix.sln -nologo -v q -clp:ErrorsOnly || exit 1
 RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48 2>/dev/null || true)
 export MONO_IOMAP=all
 # The program keeps its settings in the user registry (a folder under $HOME with Mono): each run starts with none.
-export HOME=$(mktemp -d)
+# The machine registry (the host's own keys, written at its start) is the run's own too, as other runs share the machine's.
+export HOME=$(mktemp -d) MONO_REGISTRY_PATH=$(mktemp -d)
 RESULT=$(mktemp); LOG=$(mktemp)
 # The tests run in the runner's own AppDomain, where the plug-in sees no managed entry assembly, as in the CAD host.
 # Unloading that AppDomain under Mono can hang on threads the forms and local servers leave behind: once every test
