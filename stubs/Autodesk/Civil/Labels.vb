@@ -87,7 +87,8 @@ Namespace Autodesk.Civil.DatabaseServices
             Return ""
         End Function
 
-        ''' <summary>An MText a text component (its override, else its contents, else the label's own text) at the label's location.</summary>
+        ''' <summary>A block reference at the label's location whose (anonymous, not in the drawing) block holds an MText a text
+        ''' component (its override, else its contents, else the label's own text) at that location.</summary>
         Public Overrides Sub Explode(ByVal EntitySet As DBObjectCollection)
             Dim Ids As ObjectIdCollection = GetTextComponentIds()
             Dim Texts As New List(Of String)
@@ -97,11 +98,15 @@ Namespace Autodesk.Civil.DatabaseServices
                 Texts.Add(If(I >= 0, OverrideTexts(I), If(C.Contents <> "", C.Contents, DefaultText())))
             Next
             If Ids.Count = 0 Then Texts.Add(DefaultText())
+            Dim Blk As New BlockTableRecord() With {.Name = "*U", .Origin = LabelLocation}
             For Each T As String In Texts
                 Dim M As New MText() With {.Contents = T, .Location = LabelLocation, .Rotation = RotationAngle}
                 M.SetPropertiesFrom(Me)
-                EntitySet.Add(M)
+                Blk.Entities.Add(M)
             Next
+            Dim Ref As New BlockReference() With {.BlockRec = Blk, .Position = LabelLocation}
+            Ref.SetPropertiesFrom(Me)
+            EntitySet.Add(Ref)
         End Sub
 
         ''' <summary>Stand-in's own: a new label of the given style (the collection's first style where none).</summary>
