@@ -23,4 +23,37 @@ Public Class HostGeometryTests
         Assert.Contains("2 0.00 0.00 0.00 100.00 3.00%", Rows)
     End Sub
 
+    ' FigClsOpt Building on an open feature line 0,0 → 10,0 → 10,5: the squared corner is 0,5 (square to both end
+    ' segments), so the line runs on to 0,5 and back to 0,0 and is closed; the 3D polyline joined to it is gone.
+    <Fact>
+    Public Sub FigClsOpt_BuildingClosesFeatureLine()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Fid = CivDb.FeatureLine.Create("Bldg", FiguresTests.AddPoly(Doc, False, 0, 0, 10, 0, 10, 5))
+            Tr.Commit()
+        End Using
+        FiguresTests.HostIOFeed(FiguresTests.H(Fid), "Building")
+        FigCmdUtils.Close()
+        Dim Fl As CivDb.FeatureLine = FiguresTests.AllOf(Of CivDb.FeatureLine)(Doc).Single()
+        Assert.True(Fl.Closed)
+        Assert.Equal({"0,0", "10,0", "10,5", "0,5", "0,0"}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) String.Format("{0:0.###},{1:0.###}", P.X, P.Y)).ToArray())
+        Assert.Empty(FiguresTests.AllOf(Of Polyline3d)(Doc))
+    End Sub
+
+    ' SurPndDes, its offset step (Get3dOffsets, as Accept calls it: 12 out towards the origin, 12 up): the pond floor
+    ' 100 x 50 at elevation 100 (x 100-200, y 100-150) gets one new feature line 124 x 74 round it at elevation 112.
+    <Fact>
+    Public Sub SurPndDes_OffsetsPondFloor()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 100, 100, 100, 200, 100, 100, 200, 150, 100, 100, 150, 100))
+            Dim Off As List(Of ObjectId) = CivCommon.Get3dOffsets(Fid, Point3d.Origin, 12, 12)
+            Assert.Single(Off)
+            Dim Fl As CivDb.FeatureLine = CType(Tr.GetObject(Off(0), OpenMode.ForRead), CivDb.FeatureLine)
+            Assert.Equal({"88,88,112", "212,88,112", "212,162,112", "88,162,112", "88,88,112"}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) String.Format("{0:0.###},{1:0.###},{2:0.###}", P.X, P.Y, P.Z)).ToArray())
+        End Using
+    End Sub
+
 End Class
