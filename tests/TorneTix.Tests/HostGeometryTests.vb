@@ -56,4 +56,46 @@ Public Class HostGeometryTests
         End Using
     End Sub
 
+    ' DrwBufZon: a polyline 10,5 → 20,5 buffered by 1: a 10 x 2 band and a circle of radius 1 at each end, united into one
+    ' outline (back to its start) round a stadium of area 10 x 2 + pi = 23.1416 (the parts added up would be 20 + 2 pi).
+    <Fact>
+    Public Sub DrwBufZon_UnitesBandAndRings()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "1")
+        FiguresTests.AddPoly(Doc, False, 10, 5, 20, 5)
+        DrwCmdUtils.BufferZone()
+        Dim Outl As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Skip(1).Single()
+        Assert.True(Outl.StartPoint.IsEqualTo(Outl.EndPoint))
+        Assert.InRange(Outl.Area, 20 + Math.PI - 0.0001, 20 + Math.PI + 0.0001)
+        Assert.Equal(New Point3d(9, 4, 0), Outl.GeometricExtents.MinPoint)
+        Assert.Equal(New Point3d(21, 6, 0), Outl.GeometricExtents.MaxPoint)
+    End Sub
+
+    ' SurFacCmd Boundaries: two 10 x 10 faces side by side (x 0-10 and 10-20) dissolve into one outline 20 x 10, area 200.
+    <Fact>
+    Public Sub SurFacCmd_BoundariesDissolvesFaces()
+        Dim Doc As Document = TestHost.NewDrawing("Boundaries", "ALL")
+        CurvesTests.AddEnt(Doc, New Face(New Point3d(0, 0, 1), New Point3d(10, 0, 1), New Point3d(10, 10, 1), New Point3d(0, 10, 1), True, True, True, True))
+        CurvesTests.AddEnt(Doc, New Face(New Point3d(10, 0, 1), New Point3d(20, 0, 1), New Point3d(20, 10, 1), New Point3d(10, 10, 1), True, True, True, True))
+        SurCmdUtils.FaceCmds()
+        Dim Outl As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
+        Assert.Equal(200.0, Outl.Area, 6)
+        Assert.Equal({"0,0", "20,10"}, {Outl.GeometricExtents.MinPoint, Outl.GeometricExtents.MaxPoint}.Select(Function(P) String.Format("{0:0.###},{1:0.###}", P.X, P.Y)).ToArray())
+    End Sub
+
+    ' SurFacCmd Restore: the four sides of a square 0,0 - 10,10 (corners at elevations 1, 2, 3, 4 counter-clockwise from
+    ' 0,0) and its diagonal 0,0 - 10,10 as lines close two triangles: two faces, on corners 1 2 3 and 1 3 4.
+    <Fact>
+    Public Sub SurFacCmd_RestoreRebuildsFacesFromLines()
+        Dim Doc As Document = TestHost.NewDrawing("Restore", "ALL")
+        Dim C As Point3d() = {New Point3d(0, 0, 1), New Point3d(10, 0, 2), New Point3d(10, 10, 3), New Point3d(0, 10, 4)}
+        For I As Integer = 0 To 3
+            CurvesTests.AddEnt(Doc, New Line(C(I), C((I + 1) Mod 4)))
+        Next
+        CurvesTests.AddEnt(Doc, New Line(C(0), C(2)))
+        SurCmdUtils.FaceCmds()
+        Assert.Contains("DS> Restored (2) 3dFace Objects", FiguresTests.Out())
+        Dim Zs As String() = FiguresTests.AllOf(Of Face)(Doc).Select(Function(F) String.Join(" ", Enumerable.Range(0, 4).Select(Function(I) F.GetVertexAt(CShort(I)).Z).Distinct().OrderBy(Function(Z) Z))).OrderBy(Function(T) T).ToArray()
+        Assert.Equal({"1 2 3", "1 3 4"}, Zs)
+    End Sub
+
 End Class

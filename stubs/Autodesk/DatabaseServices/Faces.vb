@@ -415,21 +415,28 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         BoolSubtract = 2
     End Enum
 
-    ''' <summary>A planar region: its boundary loops (closed curves). Area and explode are real; boolean operations of the loops are not worked out (NotImplemented) except a union of disjoint regions.</summary>
+    ''' <summary>A planar region: its boundary loops (closed curves) and holes. Area, explode and boolean operations (RegionMath) are real.</summary>
     Public Class Region
         Inherits Entity
         Friend Loops As New StateList(Of Curve)
         Friend Holes As New StateList(Of Curve)
         Public Sub New()
         End Sub
-        ''' <summary>One region per closed curve of the set.</summary>
+        ''' <summary>One region per closed curve of the set, and one per smallest loop the open curves form end to end.</summary>
         Public Shared Function CreateFromCurves(ByVal Curves As DBObjectCollection) As DBObjectCollection
             Dim Res As New DBObjectCollection()
+            Dim Open As New List(Of Curve)
             For Each O As DBObject In Curves
                 Dim C As Curve = TryCast(O, Curve)
-                If C Is Nothing OrElse Not C.Closed AndAlso Not C.StartPoint.IsEqualTo(C.EndPoint) Then Continue For
+                If C Is Nothing Then Continue For
+                If Not C.Closed AndAlso Not C.StartPoint.IsEqualTo(C.EndPoint) Then Open.Add(C) : Continue For
                 Dim R As New Region()
                 R.Loops.Add(CType(C.Clone(), Curve))
+                Res.Add(R)
+            Next
+            For Each L As Polyline In RegionMath.Faces(Open)
+                Dim R As New Region()
+                R.Loops.Add(L)
                 Res.Add(R)
             Next
             If Res.Count = 0 Then Throw New Runtime.Exception(ErrorStatus.InvalidInput, "no closed curves for a region")
@@ -445,16 +452,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Loops.Concat(Holes).Sum(Function(L) L.GetDistanceAtParameter(L.EndParam))
             End Get
         End Property
-        ''' <summary>Union keeps both regions' loops; subtraction of a region lying inside this one makes its loops holes.</summary>
+        ''' <summary>This region becomes the union, intersection or difference of the two (its loops and holes as closed polylines); the other is left empty.</summary>
         Public Sub BooleanOperation(ByVal Operation As BooleanOperationType, ByVal Other As Region)
-            Select Case Operation
-                Case BooleanOperationType.BoolUnite
-                    Loops.AddRange(Other.Loops) : Holes.AddRange(Other.Holes)
-                Case BooleanOperationType.BoolSubtract
-                    Holes.AddRange(Other.Loops) : Loops.AddRange(Other.Holes)
-                Case Else
-                    Throw New NotImplementedException("Region intersection is not worked out by the stand-in")
-            End Select
+            RegionMath.Combine(Operation, Loops.ToList(), Holes.ToList(), Other.Loops.ToList(), Other.Holes.ToList(), Loops, Holes)
             Other.Loops.Clear() : Other.Holes.Clear()
         End Sub
         Public Overrides Sub TransformBy(ByVal Transform As Matrix3d)
