@@ -41,19 +41,35 @@ Public Class HostGeometryTests
         Assert.Empty(FiguresTests.AllOf(Of Polyline3d)(Doc))
     End Sub
 
-    ' SurPndDes, its offset step (Get3dOffsets, as Accept calls it: 12 out towards the origin, 12 up): the pond floor
-    ' 100 x 50 at elevation 100 (x 100-200, y 100-150) gets one new feature line 124 x 74 round it at elevation 112.
+    ' SurPndDes: a pond floor 100 x 50 at elevation 100 (x 100-200, y 100-150), offset 12 out (towards the program's pick
+    ' point, the origin) and 12 up (side slope 1). Water h deep holds (100 + 2h)(50 + 2h) integrated: 5000h + 150h² + 4h³/3.
+    ' The program takes the volume at 101 (5151.3), then rescales the depth by (target - 5151.3) / (volume - 5151.3) each
+    ' pass: for 30000 within 0.5 % that is 30060.8 at 105.17 (h 5.1726), the 10th pass; the shore there, 110.35 x 60.35,
+    ' stays (area 6658.8).
     <Fact>
-    Public Sub SurPndDes_OffsetsPondFloor()
+    Public Sub SurPndDes_SizesPondToTargetVolume()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Fid As ObjectId
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 100, 100, 100, 200, 100, 100, 200, 150, 100, 100, 150, 100))
-            Dim Off As List(Of ObjectId) = CivCommon.Get3dOffsets(Fid, Point3d.Origin, 12, 12)
-            Assert.Single(Off)
-            Dim Fl As CivDb.FeatureLine = CType(Tr.GetObject(Off(0), OpenMode.ForRead), CivDb.FeatureLine)
-            Assert.Equal({"88,88,112", "212,88,112", "212,162,112", "88,162,112", "88,88,112"}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) String.Format("{0:0.###},{1:0.###},{2:0.###}", P.X, P.Y, P.Z)).ToArray())
+            Tr.Commit()
         End Using
+        FiguresTests.HostIOFeed(FiguresTests.H(Fid))
+        Autodesk.StandIn.FormDriver.OnNextDialog(Sub(F)
+                                                     Dim C = Function(N As String) F.Controls.Find(N, True)(0)
+                                                     CType(C("FeaPik"), Windows.Forms.Button).PerformClick()
+                                                     CType(C("BegOfs"), Windows.Forms.NumericUpDown).Value = 12
+                                                     CType(C("SidSlp"), Windows.Forms.NumericUpDown).Value = 1
+                                                     CType(C("TolVal"), Windows.Forms.NumericUpDown).Value = 0.5D
+                                                     CType(C("MaxItr"), Windows.Forms.NumericUpDown).Value = 99
+                                                     CType(C("TarVol"), Windows.Forms.NumericUpDown).Value = 30000
+                                                     CType(C("Accept"), Windows.Forms.Button).PerformClick()
+                                                 End Sub)
+        Using Dlg As New SurPondDesign() : Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg) : End Using
+        Assert.Contains("Final Volume 30060.8 (0.2027% Variance), Elevation 105.17, in 10 Iterations", FiguresTests.Out())
+        Dim Shore As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
+        Assert.Equal(105.17, Shore.Elevation, 2)
+        Assert.InRange(Shore.Area, 6658.7, 6658.9)
     End Sub
 
     ' DrwBufZon: a polyline 10,5 → 20,5 buffered by 1: a 10 x 2 band and a circle of radius 1 at each end, united into one

@@ -62,6 +62,46 @@ Namespace Autodesk.Civil.DatabaseServices
             Return Res
         End Function
 
+        ''' <summary>
+        ''' Makes each breakline segment (consecutive points of each line, both among Pts) an edge of the triangles: an edge that
+        ''' crosses the segment is flipped to the other diagonal of its two triangles while any such edge can be flipped.
+        ''' </summary>
+        Friend Shared Function Constrain(ByVal Pts As IList(Of Point3d), ByVal Tris As List(Of Integer()), ByVal Lines As IEnumerable(Of Point3d())) As List(Of Integer())
+            Dim Idx As New Dictionary(Of String, Integer)
+            For I As Integer = Pts.Count - 1 To 0 Step -1
+                Idx(Math.Round(Pts(I).X, 6).ToString() & "," & Math.Round(Pts(I).Y, 6).ToString()) = I
+            Next
+            Dim Ori = Function(A As Integer, B As Integer, C As Integer) (Pts(B).X - Pts(A).X) * (Pts(C).Y - Pts(A).Y) - (Pts(B).Y - Pts(A).Y) * (Pts(C).X - Pts(A).X)
+            Dim Cross = Function(A As Integer, B As Integer, P As Integer, Q As Integer) Ori(A, B, P) * Ori(A, B, Q) < -1.0E-18 AndAlso Ori(P, Q, A) * Ori(P, Q, B) < -1.0E-18
+            For Each Ln As Point3d() In Lines
+                For K As Integer = 0 To Ln.Length - 2
+                    Dim A As Integer, B As Integer
+                    If Not Idx.TryGetValue(Math.Round(Ln(K).X, 6).ToString() & "," & Math.Round(Ln(K).Y, 6).ToString(), A) OrElse
+                       Not Idx.TryGetValue(Math.Round(Ln(K + 1).X, 6).ToString() & "," & Math.Round(Ln(K + 1).Y, 6).ToString(), B) OrElse A = B Then Continue For
+                    Dim Flipped As Boolean = True
+                    While Flipped
+                        Flipped = False
+                        For I As Integer = 0 To Tris.Count - 1
+                            For E As Integer = 0 To 2
+                                Dim P As Integer = Tris(I)(E), Q As Integer = Tris(I)((E + 1) Mod 3), R As Integer = Tris(I)((E + 2) Mod 3)
+                                If Not Cross(A, B, P, Q) Then Continue For
+                                Dim J As Integer = Tris.FindIndex(Function(T) T.Contains(P) AndAlso T.Contains(Q) AndAlso Not T.Contains(R))
+                                If J < 0 Then Continue For
+                                Dim S As Integer = Tris(J).First(Function(V) V <> P AndAlso V <> Q)
+                                If Not Cross(R, S, P, Q) Then Continue For
+                                ' The two triangles p q r and q p s become p s r and s q r (still counter-clockwise).
+                                Tris(I) = New Integer() {P, S, R} : Tris(J) = New Integer() {S, Q, R}
+                                Flipped = True
+                                Exit For
+                            Next
+                            If Flipped Then Exit For
+                        Next
+                    End While
+                Next
+            Next
+            Return Tris
+        End Function
+
         Private Shared Sub AddEdge(ByVal Edges As Dictionary(Of Long, Integer()), ByVal A As Integer, ByVal B As Integer)
             Dim K As Long = CLng(Math.Min(A, B)) * 4294967296L + Math.Max(A, B)
             Dim E As Integer() = Nothing

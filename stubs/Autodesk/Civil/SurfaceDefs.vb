@@ -610,7 +610,8 @@ Namespace Autodesk.Civil.DatabaseServices
             For Each P As Point3d In Bs.Pts.Concat(Cs.Pts)
                 If Bs.Locate(P.X, P.Y, W) >= 0 AndAlso Cs.Locate(P.X, P.Y, W) >= 0 Then AddPointData(New Point3d(P.X, P.Y, Cs.FindElevationAtXY(P.X, P.Y) - Bs.FindElevationAtXY(P.X, P.Y)))
             Next
-            Return Delaunay.Triangulate(Pts)
+            ' Both surfaces' breaklines stay edges, so the difference is linear on each triangle where theirs are.
+            Return Delaunay.Constrain(Pts, Delaunay.Triangulate(Pts), Bs.Breaklines.Concat(Cs.Breaklines).Select(AddressOf Flat.ToPoints))
         End Function
 
         ''' <summary>Cut and fill: the volume below and above zero of the difference surface, triangle by triangle.</summary>

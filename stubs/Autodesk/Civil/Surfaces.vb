@@ -56,7 +56,7 @@ Namespace Autodesk.Civil.DatabaseServices
 
         ''' <summary>Stand-in's own: makes the triangles from the points (each kind its own way).</summary>
         Friend Overridable Function MakeTriangles() As List(Of Integer())
-            Return Delaunay.Triangulate(Pts)
+            Return Delaunay.Constrain(Pts, Delaunay.Triangulate(Pts), Breaklines.Select(AddressOf Flat.ToPoints))
         End Function
 
         ''' <summary>Stand-in's own: triangulates and applies the boundaries and deleted lines.</summary>
@@ -356,7 +356,8 @@ Namespace Autodesk.Civil.DatabaseServices
                 Dim Cut As New List(Of Point3d)
                 For K As Integer = 0 To 2
                     Dim A As Point3d = Pts(T(K)), B As Point3d = Pts(T((K + 1) Mod 3))
-                    If (A.Z - Z) * (B.Z - Z) < 0 OrElse (A.Z = Z AndAlso B.Z <> Z) Then
+                    ' A point on the level counts as below it, so a flat at the level is outlined where the ground rises from it.
+                    If (A.Z > Z) <> (B.Z > Z) Then
                         Dim F As Double = (Z - A.Z) / (B.Z - A.Z)
                         Cut.Add(New Point3d(A.X + (B.X - A.X) * F, A.Y + (B.Y - A.Y) * F, Z))
                     End If
