@@ -1,0 +1,117 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports TorneTix
+Imports CivDb = Autodesk.Civil.DatabaseServices
+
+''' <summary>Jobs that rest on the host's own geometry work: region booleans, label explode, the feature line commands the
+''' program sends to the host's command line. One test a job, through what the command calls (behind the licence check).</summary>
+Public Class HostGeometryTests
+
+    ' SurSlpLab Report (List) on the plane z = 10 + 0.03x + 0.04y: a one-point label at 50,50 shows the plane's slope
+    ' sqrt(0.03² + 0.04²) = 5.00%, a two-point label from 0,0 to 100,0 rises 3 over 100 = 3.00%.
+    <Fact>
+    Public Sub SurSlpLab_ReportListsLabelSlopes()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Sid As ObjectId = FiguresTests.AddPlaneTin(Doc, 10, 0.03, 0.04)
+        Dim L1 As ObjectId = CivDb.SurfaceSlopeLabel.Create(Sid, New Point2d(50, 50))
+        Dim L2 As ObjectId = CivDb.SurfaceSlopeLabel.Create(Sid, New Point2d(0, 0), New Point2d(100, 0))
+        FiguresTests.HostIOFeed(FiguresTests.H(Sid), "Report", FiguresTests.H(L1) & " " & FiguresTests.H(L2), "List")
+        SurCmdUtils.SlopeLabels()
+        Dim Rows As String() = FiguresTests.Out().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(S) String.Join(" ", S.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray()
+        Assert.Contains("1 50.00 50.00 5.00%", Rows)
+        Assert.Contains("2 0.00 0.00 0.00 100.00 3.00%", Rows)
+    End Sub
+
+    ' FigClsOpt Building on an open feature line 0,0 → 10,0 → 10,5: the squared corner is 0,5 (square to both end
+    ' segments), so the line runs on to 0,5 and back to 0,0 and is closed; the 3D polyline joined to it is gone.
+    <Fact>
+    Public Sub FigClsOpt_BuildingClosesFeatureLine()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Fid = CivDb.FeatureLine.Create("Bldg", FiguresTests.AddPoly(Doc, False, 0, 0, 10, 0, 10, 5))
+            Tr.Commit()
+        End Using
+        FiguresTests.HostIOFeed(FiguresTests.H(Fid), "Building")
+        FigCmdUtils.Close()
+        Dim Fl As CivDb.FeatureLine = FiguresTests.AllOf(Of CivDb.FeatureLine)(Doc).Single()
+        Assert.True(Fl.Closed)
+        Assert.Equal({"0,0", "10,0", "10,5", "0,5", "0,0"}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) String.Format("{0:0.###},{1:0.###}", P.X, P.Y)).ToArray())
+        Assert.Empty(FiguresTests.AllOf(Of Polyline3d)(Doc))
+    End Sub
+
+    ' SurPndDes: a pond floor 100 x 50 at elevation 100 (x 100-200, y 100-150), offset 12 out (towards the program's pick
+    ' point, the origin) and 12 up (side slope 1). Water h deep holds (100 + 2h)(50 + 2h) integrated: 5000h + 150h² + 4h³/3.
+    ' The program takes the volume at 101 (5151.3), then rescales the depth by (target - 5151.3) / (volume - 5151.3) each
+    ' pass: for 30000 within 0.5 % that is 30060.8 at 105.17 (h 5.1726), the 10th pass; the shore there, 110.35 x 60.35,
+    ' stays (area 6658.8).
+    <Fact>
+    Public Sub SurPndDes_SizesPondToTargetVolume()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 100, 100, 100, 200, 100, 100, 200, 150, 100, 100, 150, 100))
+            Tr.Commit()
+        End Using
+        FiguresTests.HostIOFeed(FiguresTests.H(Fid))
+        Autodesk.StandIn.FormDriver.OnNextDialog(Sub(F)
+                                                     Dim C = Function(N As String) F.Controls.Find(N, True)(0)
+                                                     CType(C("FeaPik"), Windows.Forms.Button).PerformClick()
+                                                     CType(C("BegOfs"), Windows.Forms.NumericUpDown).Value = 12
+                                                     CType(C("SidSlp"), Windows.Forms.NumericUpDown).Value = 1
+                                                     CType(C("TolVal"), Windows.Forms.NumericUpDown).Value = 0.5D
+                                                     CType(C("MaxItr"), Windows.Forms.NumericUpDown).Value = 99
+                                                     CType(C("TarVol"), Windows.Forms.NumericUpDown).Value = 30000
+                                                     CType(C("Accept"), Windows.Forms.Button).PerformClick()
+                                                 End Sub)
+        Using Dlg As New SurPondDesign() : Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg) : End Using
+        Assert.Contains("Final Volume 30060.8 (0.2027% Variance), Elevation 105.17, in 10 Iterations", FiguresTests.Out())
+        Dim Shore As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
+        Assert.Equal(105.17, Shore.Elevation, 2)
+        Assert.InRange(Shore.Area, 6658.7, 6658.9)
+    End Sub
+
+    ' DrwBufZon: a polyline 10,5 → 20,5 buffered by 1: a 10 x 2 band and a circle of radius 1 at each end, united into one
+    ' outline (back to its start) round a stadium of area 10 x 2 + pi = 23.1416 (the parts added up would be 20 + 2 pi).
+    <Fact>
+    Public Sub DrwBufZon_UnitesBandAndRings()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "1")
+        FiguresTests.AddPoly(Doc, False, 10, 5, 20, 5)
+        DrwCmdUtils.BufferZone()
+        Dim Outl As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Skip(1).Single()
+        Assert.True(Outl.StartPoint.IsEqualTo(Outl.EndPoint))
+        Assert.InRange(Outl.Area, 20 + Math.PI - 0.0001, 20 + Math.PI + 0.0001)
+        Assert.Equal(New Point3d(9, 4, 0), Outl.GeometricExtents.MinPoint)
+        Assert.Equal(New Point3d(21, 6, 0), Outl.GeometricExtents.MaxPoint)
+    End Sub
+
+    ' SurFacCmd Boundaries: two 10 x 10 faces side by side (x 0-10 and 10-20) dissolve into one outline 20 x 10, area 200.
+    <Fact>
+    Public Sub SurFacCmd_BoundariesDissolvesFaces()
+        Dim Doc As Document = TestHost.NewDrawing("Boundaries", "ALL")
+        CurvesTests.AddEnt(Doc, New Face(New Point3d(0, 0, 1), New Point3d(10, 0, 1), New Point3d(10, 10, 1), New Point3d(0, 10, 1), True, True, True, True))
+        CurvesTests.AddEnt(Doc, New Face(New Point3d(10, 0, 1), New Point3d(20, 0, 1), New Point3d(20, 10, 1), New Point3d(10, 10, 1), True, True, True, True))
+        SurCmdUtils.FaceCmds()
+        Dim Outl As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
+        Assert.Equal(200.0, Outl.Area, 6)
+        Assert.Equal({"0,0", "20,10"}, {Outl.GeometricExtents.MinPoint, Outl.GeometricExtents.MaxPoint}.Select(Function(P) String.Format("{0:0.###},{1:0.###}", P.X, P.Y)).ToArray())
+    End Sub
+
+    ' SurFacCmd Restore: the four sides of a square 0,0 - 10,10 (corners at elevations 1, 2, 3, 4 counter-clockwise from
+    ' 0,0) and its diagonal 0,0 - 10,10 as lines close two triangles: two faces, on corners 1 2 3 and 1 3 4.
+    <Fact>
+    Public Sub SurFacCmd_RestoreRebuildsFacesFromLines()
+        Dim Doc As Document = TestHost.NewDrawing("Restore", "ALL")
+        Dim C As Point3d() = {New Point3d(0, 0, 1), New Point3d(10, 0, 2), New Point3d(10, 10, 3), New Point3d(0, 10, 4)}
+        For I As Integer = 0 To 3
+            CurvesTests.AddEnt(Doc, New Line(C(I), C((I + 1) Mod 4)))
+        Next
+        CurvesTests.AddEnt(Doc, New Line(C(0), C(2)))
+        SurCmdUtils.FaceCmds()
+        Assert.Contains("DS> Restored (2) 3dFace Objects", FiguresTests.Out())
+        Dim Zs As String() = FiguresTests.AllOf(Of Face)(Doc).Select(Function(F) String.Join(" ", Enumerable.Range(0, 4).Select(Function(I) F.GetVertexAt(CShort(I)).Z).Distinct().OrderBy(Function(Z) Z))).OrderBy(Function(T) T).ToArray()
+        Assert.Equal({"1 2 3", "1 3 4"}, Zs)
+    End Sub
+
+End Class
