@@ -270,7 +270,6 @@ Partial Class FigAcquireProps
         '
         'TblFrm
         '
-        Me.TblFrm.AutoSize = True
         Me.TblFrm.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.FrmLyo.SetColumnSpan(Me.TblFrm, 2)
         Me.TblFrm.Controls.Add(Me.TblLyo)

@@ -364,7 +364,6 @@ Partial Class NetConvGeom
     '
     'ObjFrm
     '
-    Me.ObjFrm.AutoSize = True
     Me.ObjFrm.Controls.Add(Me.ObjLyo)
     Me.ObjFrm.Dock = System.Windows.Forms.DockStyle.Fill
     Me.ObjFrm.Location = New System.Drawing.Point(3, 3)

@@ -361,7 +361,6 @@ Partial Class PntConvBlock
         '
         'OptFrm
         '
-        Me.OptFrm.AutoSize = True
         Me.OptFrm.Controls.Add(Me.OptLyo)
         Me.OptFrm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.OptFrm.Location = New System.Drawing.Point(3, 278)

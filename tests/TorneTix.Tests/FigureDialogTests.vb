@@ -303,9 +303,7 @@ Public Class FigureDialogTests
     End Sub
 
     ' FigAcqPrp: parcel S1|A (10 x 10 square) with TREE blocks at (5,5), (2,8) and (20,5): the row "BlkInsCnt / TREE" added
-    ' through the dialog's own controls writes TREE-BlkInsCnt = 2 to the parcel's new property set PS¦FigureExtended. The
-    ' dialog is opened taller than its designed size: Mono lays its Parcels box out 4 px high at that size, and Mono's ListBox
-    ' then scrolls its top item past the end when Load selects every parcel (EnsureVisible with zero visible rows) and throws.
+    ' through the dialog's own controls writes TREE-BlkInsCnt = 2 to the parcel's new property set PS¦FigureExtended.
     <Fact>
     Public Sub AcquirePropsCountsBlocksInParcels()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -320,7 +318,7 @@ Public Class FigureDialogTests
             ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(2, 8, 0), BlkId))
             ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(20, 5, 0), BlkId))
         End Using
-        Dim Dlg As New FigAcquireProps() With {.Height = 800}
+        Dim Dlg As New FigAcquireProps()
         Drive(Dlg, Sub(F)
                        Assert.Equal({"A"}, F.ParLst.SelectedItems.Cast(Of String)().ToArray())
                        F.ProLst.SelectedItem = "BlkInsCnt"

@@ -249,7 +249,8 @@ Public Class GeologyTests
         End Using
     End Sub
 
-    ' GeoStrEdt: a CorePro strata table loaded (its scale read at ten times), saved as a MapWorks table, and kept as the table in use.
+    ' GeoStrEdt: a CorePro strata table loaded (its scale read at ten times) and listed, Clay's name edited in the grid to
+    ' "Silty Clay", saved as a MapWorks table, and kept as the table in use.
     <Fact>
     Public Sub StrataEditorLoadsAndSavesATable()
         TestHost.NewDrawing()
@@ -262,19 +263,19 @@ Public Class GeologyTests
                                 FormDriver.AnswerNextFileDialog(Dst)
                                 FormDriver.OnNextDialog(Sub(F)
                                                             Click(F, "FilLod")
+                                                            Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "PrcGrd")
+                                                            Assert.Equal({"TS", "CL"}, Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).Select(Function(R) CStr(R.Cells("Code").Value)).ToArray())
+                                                            Grd.Rows(1).Cells("Strata").Value = "Silty Clay"
                                                             Click(F, "FilSav")
                                                         End Sub)
-                                Dim Frm As New GeoStrataEditor()
-                                ' Mono's DataGridView fails binding a table while it sizes columns to all cells (Windows does not).
-                                Ctl(Of DataGridView)(Frm, "PrcGrd").AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-                                AcApp.ShowModalDialog(Frm)
+                                AcApp.ShowModalDialog(New GeoStrataEditor())
                                 Assert.Equal(Dst, MapDefault.GeoCstFil)
                             End Sub)
         Dim Out As String() = IO.File.ReadAllLines(Dst, System.Text.Encoding.Default)
         Assert.Equal("MapWorks Strata Table 3.0", Out(0))
         Assert.Equal("2", Out(1))
         Assert.StartsWith("TS¦Topsoil¦SOLID¦3¦25¦0¦GEO-TS", Out(2))
-        Assert.StartsWith("CL¦Clay¦ANSI31¦5¦10¦45¦GEO-CL", Out(3))
+        Assert.StartsWith("CL¦Silty Clay¦ANSI31¦5¦10¦45¦GEO-CL", Out(3))
     End Sub
 
 #End Region

@@ -90,12 +90,11 @@ Public Class PipesDialogTests
         Next
     End Sub
 
-    ''' <summary>Opens NetConvGeom as PipNetCnv does, taller than designed (Mono lays its sorted surface list out with no height at the
-    ''' designed size and throws on selecting the first entry), with the handler run once it is up.</summary>
+    ''' <summary>Opens NetConvGeom as PipNetCnv does, with the handler run once it is up.</summary>
     Private Shared Sub DriveConvert(ByVal Handler As Action(Of NetConvGeom))
         FormDriver.Clear()
         FormDriver.OnNextDialog(Sub(F As Form) Handler(CType(F, NetConvGeom)))
-        Using Dlg As New NetConvGeom() With {.Height = 800}
+        Using Dlg As New NetConvGeom()
             AcApp.ShowModalDialog(Dlg)
         End Using
     End Sub
