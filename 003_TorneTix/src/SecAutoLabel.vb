@@ -119,7 +119,7 @@ Public Class SecAutoLabel
             End If
             tr.Commit()
 
-            SecGrd.Sort(SecGrd.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
+            SupExtDataGrid.Sort(SecGrd, 1, "A")
         End Using
 
     End Sub

@@ -1501,13 +1501,30 @@ Public Module SupExtDataGrid
 
         If ActualRows(WrkGrd) > 1 Then
             If SrtDir = "A" Then
-                WrkGrd.Sort(WrkGrd.Columns(ColInd), System.ComponentModel.ListSortDirection.Ascending)
+                WrkGrd.Sort(New ValueSorter(ColInd, 1))
             ElseIf SrtDir = "D" Then
-                WrkGrd.Sort(WrkGrd.Columns(ColInd), System.ComponentModel.ListSortDirection.Descending)
+                WrkGrd.Sort(New ValueSorter(ColInd, -1))
             End If
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Orders rows by the values of one column (empty cells last), as the grid's own column sort does on Windows; Mono's
+    ''' parses the formatted text of numbers instead and fails on formats such as stations ("0+00.00").
+    ''' </summary>
+    Private Class ValueSorter
+        Implements System.Collections.IComparer
+        Private ReadOnly ColInd As Integer, SrtSgn As Integer
+        Public Sub New(ByVal Ind As Integer, ByVal Sgn As Integer)
+            ColInd = Ind : SrtSgn = Sgn
+        End Sub
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
+            Dim One As Object = CType(x, DataGridViewRow).Cells(ColInd).Value, Two As Object = CType(y, DataGridViewRow).Cells(ColInd).Value
+            If One Is Nothing OrElse Two Is Nothing Then Return SrtSgn * ((One Is Nothing).CompareTo(Two Is Nothing))
+            Return SrtSgn * System.Collections.Comparer.Default.Compare(One, Two)
+        End Function
+    End Class
 
     Public Sub Sort(ByVal WrkGrd As DataGridView, ByVal ColNam As String, Optional ByVal SrtDir As String = "A")
 
