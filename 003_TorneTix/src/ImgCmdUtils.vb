@@ -125,6 +125,64 @@ Public Module ImgCmdUtils
     End Sub
 
     ''' <summary>
+    ''' Writes the bitmap's properties into the saved JPEG as its EXIF block (APP1 after the start
+    ''' marker) when the encoder wrote none, as Mono's writes none: IFD0 pointing to the Exif IFD
+    ''' (tags from 0x8000) and the GPS IFD (tags 0 to 31). Thumbnail properties (0x5000 to 0x7FFF)
+    ''' are left out.
+    ''' </summary>
+    Private Sub ExifWrite(ByVal ImgFil As String, ByVal PrpLst As Imaging.PropertyItem())
+        Dim JpgByt As Byte() = File.ReadAllBytes(ImgFil)
+        Dim SegPos As Integer = 2
+        Do While SegPos + 8 < JpgByt.Length AndAlso JpgByt(SegPos) = &HFF AndAlso JpgByt(SegPos + 1) <> &HDA
+            If JpgByt(SegPos + 1) = &HE1 AndAlso Text.Encoding.ASCII.GetString(JpgByt, SegPos + 4, 4) = "Exif" Then Return
+            SegPos += 2 + JpgByt(SegPos + 2) * 256 + JpgByt(SegPos + 3)
+        Loop
+        Dim TagOf = Function(P As Imaging.PropertyItem) Tuple.Create(P.Id, P.Type, P.Value)
+        Dim PtrTag = Function(TagId As Integer, TagOff As Integer) Tuple.Create(TagId, 4S, BitConverter.GetBytes(TagOff))
+        Dim GpsTag = PrpLst.Where(Function(P) P.Id <= &H1F).Select(TagOf).ToList
+        Dim ExfTag = PrpLst.Where(Function(P) P.Id >= &H8000 AndAlso P.Id <> &H8298 AndAlso P.Id <> &H8769 AndAlso P.Id <> &H8825).Select(TagOf).ToList
+        Dim IfdTag = PrpLst.Where(Function(P) (P.Id > &H1F AndAlso P.Id < &H5000) OrElse P.Id = &H8298).Select(TagOf).ToList
+        ' Pointers are 4-byte values wherever they point, so IFD0's length is known before the offsets.
+        IfdTag.Add(PtrTag(&H8769, 0)) : IfdTag.Add(PtrTag(&H8825, 0))
+        Dim ExfOff As Integer = 8 + ExifIfd(IfdTag, 8).Length
+        Dim GpsOff As Integer = ExfOff + ExifIfd(ExfTag, ExfOff).Length
+        IfdTag(IfdTag.Count - 2) = PtrTag(&H8769, ExfOff) : IfdTag(IfdTag.Count - 1) = PtrTag(&H8825, GpsOff)
+        Dim TifByt As New List(Of Byte)({&H49, &H49, &H2A, 0, 8, 0, 0, 0})
+        TifByt.AddRange(ExifIfd(IfdTag, 8)) : TifByt.AddRange(ExifIfd(ExfTag, ExfOff)) : TifByt.AddRange(ExifIfd(GpsTag, GpsOff))
+        Dim AppLen As Integer = 8 + TifByt.Count
+        Dim AppByt As New List(Of Byte)({&HFF, &HE1, CByte(AppLen >> 8), CByte(AppLen And &HFF), &H45, &H78, &H69, &H66, 0, 0})
+        AppByt.AddRange(TifByt)
+        File.WriteAllBytes(ImgFil, JpgByt.Take(2).Concat(AppByt).Concat(JpgByt.Skip(2)).ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' One little-endian TIFF IFD at IfdOff (tags in ascending order, no next IFD) followed by its
+    ''' values longer than 4 bytes.
+    ''' </summary>
+    Private Function ExifIfd(ByVal TagLst As List(Of Tuple(Of Integer, Short, Byte())), ByVal IfdOff As Integer) As Byte()
+        Dim TagSrt = TagLst.OrderBy(Function(T) T.Item1).ToList
+        Dim DatOff As Integer = IfdOff + 2 + 12 * TagSrt.Count + 4
+        Dim IfdByt As New List(Of Byte)(BitConverter.GetBytes(CShort(TagSrt.Count)))
+        Dim DatByt As New List(Of Byte)
+        For Each TagCur In TagSrt
+            ' Bytes per value of EXIF types 1 to 12 (byte, ASCII, short, long, rational, ...).
+            Dim TypLen As Integer = {1, 1, 1, 2, 4, 8, 1, 1, 2, 4, 8, 4, 8}(TagCur.Item2)
+            IfdByt.AddRange(BitConverter.GetBytes(CUShort(TagCur.Item1)))
+            IfdByt.AddRange(BitConverter.GetBytes(TagCur.Item2))
+            IfdByt.AddRange(BitConverter.GetBytes(TagCur.Item3.Length \ TypLen))
+            If TagCur.Item3.Length <= 4 Then
+                IfdByt.AddRange(TagCur.Item3) : IfdByt.AddRange(New Byte(3 - TagCur.Item3.Length) {})
+            Else
+                IfdByt.AddRange(BitConverter.GetBytes(DatOff + DatByt.Count))
+                DatByt.AddRange(TagCur.Item3) : If DatByt.Count Mod 2 = 1 Then DatByt.Add(0)
+            End If
+        Next
+        IfdByt.AddRange(BitConverter.GetBytes(0))
+        IfdByt.AddRange(DatByt)
+        Return IfdByt.ToArray
+    End Function
+
+    ''' <summary>
     ''' Returns the six world file values in file order: X scale, two rotation terms, Y scale, X
     ''' origin, Y origin. Returns an empty list when neither a world file nor the image tags supply
     ''' them, and callers test for a count of 6.
@@ -343,6 +401,7 @@ Public Module ImgCmdUtils
                             PropItemPost(BmpJpg, 24, 5, 8, HdgDeg.ToString, False)            '"GPS Destination Bearing"
                             BackupFile(ImgFpt, True)
                             BmpJpg.Save(ImgFpt)
+                            ExifWrite(ImgFpt, BmpJpg.PropertyItems)
                             BmpJpg.Dispose()
                             File.Delete(BmpTmp)
                             ImgCnt += 1

@@ -248,13 +248,17 @@ Public Class ImagesTests
         Assert.Contains("Total of (1) image symbols placed", TestHost.Output.ToString())
     End Sub
 
-    ' ImgGpsUpd: a camera block linked to a photo writes its position back into the photo, the original kept as a backup first.
+    ' ImgGpsUpd: a camera block linked to a photo (taken at 33 N 118 W) and moved to 100 m east, 200 m north of 34 N 117 W
+    ' (UTM 11N), 50 high, turned to azimuth 45, writes its position back into the photo, the original kept as a backup
+    ' first. By hand: 200 m north at 34 N is 200 / (0.9996 x 6355385 m a radian) = 6.4936 s, 100 m east is
+    ' 100 / (0.9996 x 6384823 m x cos 34.0018) = 3.8984 s; so 34 0' 6.49" N, 116 59' 56.10" W (seconds kept to 0.01),
+    ' altitude 50 above sea level, image direction 45, datum WGS-84, version 2.2.0.0; the photo read back carries them.
     <Fact>
     Public Sub GpsUpdateRewritesLinkedPhotos()
         Dim Doc As Document = UtmDrawing()
         Dim Dir As String = NewFolder()
         Dim FilNam As String = GeoJpeg(IO.Path.Combine(Dir, "site.jpg"), 33, -118)
-        Dim Ref As New BlockReference(New Point3d(500000, NorthAt34, 0), ObjectId.Null)
+        Dim Ref As New BlockReference(New Point3d(500100, NorthAt34 + 200, 50), ObjectId.Null) With {.Rotation = Math.PI / 4}
         Dim Id As ObjectId = AddEntity(Doc.Database, Ref)
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
             CType(Tr.GetObject(Id, OpenMode.ForWrite), Entity).Hyperlinks.Add(New HyperLink With {.Name = FilNam})
@@ -266,6 +270,17 @@ Public Class ImagesTests
         Assert.True(IO.Directory.GetFiles(Dir).Length >= 2, "a backup beside the photo")
         Using Bmp As New Bitmap(FilNam)
             Assert.Equal(New Size(40, 30), Bmp.Size)
+            Dim Tag As Func(Of Integer, Imaging.PropertyItem) = Function(TagId) Bmp.PropertyItems.Single(Function(P) P.Id = TagId)
+            Dim Longs As Func(Of Integer, Integer()) = Function(TagId) Enumerable.Range(0, Tag(TagId).Len \ 4).Select(Function(I) BitConverter.ToInt32(Tag(TagId).Value, I * 4)).ToArray()
+            Assert.Equal({2, 2, 0, 0}, Tag(0).Value.Select(Function(B) CInt(B)).ToArray())
+            Assert.Equal("N" & vbNullChar, System.Text.Encoding.ASCII.GetString(Tag(1).Value))
+            Assert.Equal({34, 1, 0, 1, 649, 100}, Longs(2))
+            Assert.Equal("W" & vbNullChar, System.Text.Encoding.ASCII.GetString(Tag(3).Value))
+            Assert.Equal({116, 1, 59, 1, 5610, 100}, Longs(4))
+            Assert.Equal({0}, Tag(5).Value.Select(Function(B) CInt(B)).ToArray())
+            Assert.Equal({50, 1}, Longs(6))
+            Assert.Equal({45, 1}, Longs(17))
+            Assert.Equal("WGS-84" & vbNullChar, System.Text.Encoding.ASCII.GetString(Tag(18).Value))
         End Using
     End Sub
 

@@ -83,4 +83,21 @@ Public Class MonoScreensTests
         Assert.Equal({"0+20.00 EG -10.00 12.00 99.00 101.00", "0+50.00 FG -5.00 5.00 90.00 91.00"}, Rows)
     End Sub
 
+    ' PntCnvBlk on a drawing with two COGO points and no block: the dialog lists only "*" (any block); Select (ALL) tells
+    ' that the 2 objects found were filtered out (no insert), OK stays off and no point is added.
+    <Fact>
+    Public Sub PntCnvBlkWithoutBlocksFindsNone()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(1, 2, 3), "A", False)
+        CivilApplication.ActiveDocument.CogoPoints.Add(New Point3d(4, 5, 6), "B", False)
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Assert.Equal({"*"}, Ctl(Of WF.ListBox)(F, "BlkLst").Items.Cast(Of String)().ToArray())
+                                    Ctl(Of WF.Button)(F, "BlkSel").PerformClick()
+                                    Assert.False(Ctl(Of WF.Button)(F, "Accept").Enabled)
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.PntConvBlock())
+        Assert.Contains("DS> Select Blocks to process..." & vbLf & "Select objects: ALL" & vbLf & "2 found, 2 were filtered out.", TestHost.Output.ToString())
+        Assert.Equal(2, CivilApplication.ActiveDocument.CogoPoints.Count)
+    End Sub
+
 End Class
