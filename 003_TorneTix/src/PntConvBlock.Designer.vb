@@ -406,7 +406,6 @@ Partial Class PntConvBlock
         'PntConvBlock
         '
         Me.AcceptButton = Me.Accept
-        Me.AutoSize = True
         Me.CancelButton = Me.Cancel
         Me.ClientSize = New System.Drawing.Size(259, 386)
         Me.Controls.Add(Me.FrmLyo)

@@ -114,18 +114,19 @@ Public Class PipesDialogTests
         End Using
     End Function
 
-    ' PipNetCnv: a polyline 0,0 -> 100,0 -> 100,50 over a surface z = 100 + 0.01 x, selected (ALL), network "Sewer", the
-    ' pipe family of the standard parts list, defaults depth 3 ft and size 4 in: two pipes along the polyline, each end
-    ' at the surface less 3 and half of 4 in (100 - 3.1667, 101 - 3.1667), named by the polyline and
-    ' vertex; the source polyline is kept.
+    ' PipNetCnv: two polylines, 0,0 -> 100,0 -> 100,50 and 200,0 -> 200,100, over a surface z = 100 + 0.01 x, selected (ALL),
+    ' network "Sewer", the pipe family of the standard parts list, defaults depth 3 ft and size 4 in: three pipes along the
+    ' polylines, each end at the surface less 3 and half of 4 in (100 - 3.1667, 101 - 3.1667, 102 - 3.1667), named by the
+    ' polyline and vertex; the source polylines are kept.
     <Fact>
     Public Sub ConvertPolylineToNetwork()
         Dim Doc As Document = TestHost.NewDrawing("ALL")
         FiguresTests.AddPlaneTin(Doc, 100, 0.01, 0)
         Dim Pln As ObjectId = FiguresTests.AddPoly(Doc, False, 0, 0, 100, 0, 100, 50)
+        Dim Pl2 As ObjectId = FiguresTests.AddPoly(Doc, False, 200, 0, 200, 100)
         DriveConvert(Sub(F)
                          F.SelObj.PerformClick()
-                         Assert.Equal("(1) Objects", F.ResStr.Text)
+                         Assert.Equal("(2) Objects", F.ResStr.Text)
                          Assert.Equal("ft", F.DepUni.Text)
                          F.DepDef.Text = "3.00"
                          F.SizDef.Text = "4.00"
@@ -135,15 +136,17 @@ Public Class PipesDialogTests
                          F.Accept.PerformClick()
                      End Sub)
         Dim Pps As List(Of Pipe) = PipesOf(Doc, "Sewer")
-        Assert.Equal(2, Pps.Count)
+        Assert.Equal(3, Pps.Count)
         Dim Drop As Double = 3 + 4 / 12 * 0.5
         Assert.Equal(FiguresTests.R(New Point3d(0, 0, 100 - Drop)), FiguresTests.R(Pps(0).StartPoint))
         Assert.Equal(FiguresTests.R(New Point3d(100, 0, 101 - Drop)), FiguresTests.R(Pps(0).EndPoint))
         Assert.Equal(FiguresTests.R(New Point3d(100, 0, 101 - Drop)), FiguresTests.R(Pps(1).StartPoint))
         Assert.Equal(FiguresTests.R(New Point3d(100, 50, 101 - Drop)), FiguresTests.R(Pps(1).EndPoint))
+        Assert.Equal(FiguresTests.R(New Point3d(200, 0, 102 - Drop)), FiguresTests.R(Pps(2).StartPoint))
+        Assert.Equal(FiguresTests.R(New Point3d(200, 100, 102 - Drop)), FiguresTests.R(Pps(2).EndPoint))
         ' Each pipe is named by its polyline's id and vertex index, "-" stripped.
-        Assert.Equal({Pln.ToString().Trim("("c, ")"c) & "0", Pln.ToString().Trim("("c, ")"c) & "1"}, Pps.Select(Function(P) P.Name).ToArray())
-        Assert.Single(FiguresTests.AllOf(Of Polyline)(Doc))
+        Assert.Equal({Pln.ToString().Trim("("c, ")"c) & "0", Pln.ToString().Trim("("c, ")"c) & "1", Pl2.ToString().Trim("("c, ")"c) & "0"}, Pps.Select(Function(P) P.Name).ToArray())
+        Assert.Equal(2, FiguresTests.AllOf(Of Polyline)(Doc).Count)
     End Sub
 
     ' PipNetCnv rules. No pipe style picked (the standard parts list has no family named "Standard", so none is preset):
