@@ -157,10 +157,11 @@ Public Module ImgCmdUtils
 
     ''' <summary>
     ''' One little-endian TIFF IFD at IfdOff (tags in ascending order, no next IFD) followed by its
-    ''' values longer than 4 bytes.
+    ''' values longer than 4 bytes. A tag listed twice is written once, the first: Mono lists the
+    ''' interoperability tags 1 and 2 beside the GPS tags of the same numbers.
     ''' </summary>
     Private Function ExifIfd(ByVal TagLst As List(Of Tuple(Of Integer, Short, Byte())), ByVal IfdOff As Integer) As Byte()
-        Dim TagSrt = TagLst.OrderBy(Function(T) T.Item1).ToList
+        Dim TagSrt = TagLst.GroupBy(Function(T) T.Item1).Select(Function(G) G.First).OrderBy(Function(T) T.Item1).ToList
         Dim DatOff As Integer = IfdOff + 2 + 12 * TagSrt.Count + 4
         Dim IfdByt As New List(Of Byte)(BitConverter.GetBytes(CShort(TagSrt.Count)))
         Dim DatByt As New List(Of Byte)
