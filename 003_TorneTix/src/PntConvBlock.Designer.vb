@@ -361,7 +361,6 @@ Partial Class PntConvBlock
         '
         'OptFrm
         '
-        Me.OptFrm.AutoSize = True
         Me.OptFrm.Controls.Add(Me.OptLyo)
         Me.OptFrm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.OptFrm.Location = New System.Drawing.Point(3, 278)
@@ -407,7 +406,6 @@ Partial Class PntConvBlock
         'PntConvBlock
         '
         Me.AcceptButton = Me.Accept
-        Me.AutoSize = True
         Me.CancelButton = Me.Cancel
         Me.ClientSize = New System.Drawing.Size(259, 386)
         Me.Controls.Add(Me.FrmLyo)
