@@ -125,9 +125,7 @@ Public Class MissingLogicSectionParcelTests
             Tr.Commit()
         End Using
         Dim Listed As Integer = 0
-        ' Mono's grid sort parses the station column's formatted text, which "0+00.00" breaks (issue 20): plain numbers here.
         Dim Dlg As New SecAutoLabel()
-        Dlg.SecSta.DefaultCellStyle.Format = "0.00"
         ShowDialog(Dlg, Sub(F As SecAutoLabel)
                                            Listed = F.SecGrd.RowCount
                                            F.TxtHgt.Text = "1"
