@@ -218,7 +218,7 @@ Public Class AliBlkPlace
                 ' stays.
                 If AliInf.HorOid.IsValid Then
                     ' Set the List
-                    AliLst.Text = AliInf.AliNam
+                    AliLst.Text = Alignments.GetDictionary.First(Function(Kvp) Kvp.Value = AliInf.HorOid).Key
                     ' Echo
                     EchoString(ActEdt, "DS> Alignment: " & AliInf.AliNam & " (" & AliInf.BegSta.ToString("0.00") & " > " & AliInf.EndSta.ToString("0.00") & ")", True)
                 End If

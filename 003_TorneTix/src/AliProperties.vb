@@ -30,7 +30,7 @@ Public Class AliProperties
                 ' *** Check Name ***
                 Dim TmpMsg As String = ""
 
-                Dim TmpAliNam As List(Of String) = Alignments.GetList()
+                Dim TmpAliNam As List(Of String) = Alignments.GetList().Select(Function(Itm) Itm.Substring(Itm.IndexOf(" | ") + 3)).ToList
 
                 If AliInf.ValAli = False And DotNetSupp.GenStrings.Contains(TmpAliNam, AliNam.Text, True) = True Then
                     TmpMsg = "Name Already Exists"

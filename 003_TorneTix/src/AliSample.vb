@@ -81,7 +81,7 @@ Public Class AliSample
                 If AliInf.HorOid.IsValid Then
                     ' Selecting the name in the list is what loads the grids, through
                     ' AliLst_SelectedIndexChanged.
-                    AliLst.Text = AliInf.AliNam
+                    AliLst.Text = Alignments.GetDictionary.First(Function(Kvp) Kvp.Value = AliInf.HorOid).Key
                     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Alignment: " & AliInf.AliNam & " (" & _
                                             AliInf.BegSta.ToString("0.00") & " > " & AliInf.EndSta.ToString("0.00") & ")", True)
                 End If

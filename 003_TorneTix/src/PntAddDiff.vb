@@ -192,14 +192,14 @@ Public Class PntAddDiff
         Dim tEntOpt As New PromptEntityOptions(vbLf & "DS> Select Alignment: ")
         tEntOpt.SetRejectMessage(vbLf & "DS> Selection Error !")
         Dim tEntRes As PromptEntityResult = ActEdt.GetEntity(tEntOpt)
-        ' Setting AliLst.Text to the picked name changes the selection, which runs the handler
+        ' Setting AliLst.Text to the picked alignment's item changes the selection, which runs the handler
         ' that shows the station columns.
         If tEntRes.Status = PromptStatus.OK Then
             Dim tAliOid As ObjectId = tEntRes.ObjectId
             Using T = ActDbs.TransactionManager.StartTransaction
                 AliInf = Alignments.GetInfo(tAliOid)
                 If AliInf.HorOid.IsValid Then
-                    AliLst.Text = AliInf.AliNam
+                    AliLst.Text = Alignments.GetDictionary.First(Function(Kvp) Kvp.Value = AliInf.HorOid).Key
                     EchoString(ActEdt, "DS> Alignment: " & _
                            AliInf.AliNam & _
                            " (" & AliInf.BegSta.ToString("0.00") & _

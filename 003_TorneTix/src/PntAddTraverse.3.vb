@@ -24,7 +24,7 @@ Partial Public Class PntAddTraverse
                 Dim Loc As Integer = PointList.IndexOf(MrgPts, StoPnt)
                 If Loc <> -1 Then
                     Dim OnePnt As SurveyPoint = MrgPts(Loc)
-                    OnePnt.Northing = Val(WrkGrd("RawNor", Row).FormattedValue)
+                    OnePnt.Northing = Val(WrkGrd("RawNor", Row).Value)
                     OnePnt.Easting = Val(WrkGrd("RawEas", Row).Value)
                     OnePnt.Elevation = Val(WrkGrd("RawElv", Row).Value)
                     OnePnt.RawDescription = WrkGrd("PntDes", Row).FormattedValue
@@ -33,7 +33,7 @@ Partial Public Class PntAddTraverse
                 Else
                     Dim OnePnt As New SurveyPoint
                     OnePnt.Point = WrkGrd("StoPnt", Row).Value.ToString
-                    OnePnt.Northing = Val(WrkGrd("RawNor", Row).FormattedValue)
+                    OnePnt.Northing = Val(WrkGrd("RawNor", Row).Value)
                     OnePnt.Easting = Val(WrkGrd("RawEas", Row).Value)
                     OnePnt.Elevation = Val(WrkGrd("RawElv", Row).Value)
                     OnePnt.RawDescription = WrkGrd("PntDes", Row).FormattedValue

@@ -53,7 +53,7 @@ Public Class PntInqCompare
 
                 If AliInf.HorOid.IsValid Then
 
-                    AliLst.Text = AliInf.AliNam
+                    AliLst.Text = Alignments.GetDictionary.First(Function(Kvp) Kvp.Value = AliInf.HorOid).Key
                     EchoString(ActEdt(), "DS> Alignment: " & AliInf.AliNam & " (" & AliInf.BegSta.ToString("0.00") & " > " & AliInf.EndSta.ToString("0.00") & ")", True)
 
                 End If

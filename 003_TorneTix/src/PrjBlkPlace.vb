@@ -235,6 +235,8 @@ Public Class PrjBlkPlace
                 BlkLay.Items.AddRange(LayerList(ActDbs(), False).ToArray)      ' Add Layer Names
                 TR.Commit()
             End Using
+            BlkNam.SelectedIndex = IIf(BlkNam.Items.Count > 0, 0, -1)
+            BlkLay.SelectedIndex = 0
             For Each Col As DataColumn In WrkDat.Columns
                 Dim ColNam As String = Col.ColumnName
                 BlkNam.Items.Add("[" & ColNam & "]")
@@ -254,8 +256,6 @@ Public Class PrjBlkPlace
                 BlkLay.Items.Add("[" & ColNam & "]")
                 If ColNam.ToUpper.Contains("LAYER") Then BlkLay.Text = "[" & ColNam & "]"
             Next
-            BlkNam.SelectedIndex = IIf(BlkNam.Items.Count > 0, 0, -1)
-            BlkLay.SelectedIndex = 0
             BlkBld.Enabled = True
         End If
     End Sub

@@ -154,9 +154,9 @@ Public Class ProStaElevData
                 Dim ElvTyp As Double
                 ' The curve is sampled at whole parameter values 0, 1, 2 up to EndParam, giving
                 ' one row per step. Example: EndParam 3 gives four rows. Station is the distance
-                ' along the curve and elevation is the point's Z.
+                ' along the curve in plan and elevation is the point's Z.
                 For PntPar As Double = 0 To PntEnd
-                    Offset = SelCrv.GetDistanceAtParameter(PntPar)
+                    Offset = SupExtCurve.Flattened(SelCrv).GetDistanceAtParameter(PntPar)
                     ElvTyp = SelCrv.GetPointAtParameter(PntPar).Z
                     LenEle.Add(New Point2d(Offset, ElvTyp))
                 Next

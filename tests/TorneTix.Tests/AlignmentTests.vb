@@ -410,19 +410,23 @@ Public Class AlignmentTests
         End Using
     End Sub
 
+    ''' <summary>An empty block definition of that name.</summary>
+    Friend Shared Sub AddBlockDef(ByVal Db As Database, ByVal Name As String)
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForWrite)
+            Dim BlkDef As New BlockTableRecord() With {.Name = Name}
+            Bt.Add(BlkDef)
+            Tr.AddNewlyCreatedDBObject(BlkDef, True)
+            Tr.Commit()
+        End Using
+    End Sub
+
     ' AliBlkPlc: a block from the table goes in at its station and offset, with its scale, rotation and layer, tagged
     ' with the alignment; placing again with "delete earlier" on replaces it.
     <Fact>
     Public Sub AliBlkPlcInsertsBlocksAlongTheAlignment()
         Dim AliOid As ObjectId = NewAlignment()
-        Dim Db As Database = AliOid.Database
-        Using Tr As Transaction = Db.TransactionManager.StartTransaction
-            Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForWrite)
-            Dim BlkDef As New BlockTableRecord() With {.Name = "MK"}
-            Bt.Add(BlkDef)
-            Tr.AddNewlyCreatedDBObject(BlkDef, True)
-            Tr.Commit()
-        End Using
+        AddBlockDef(AliOid.Database, "MK")
         For Run As Integer = 1 To 2
             FormDriver.OnNextDialog(Sub(F As WF.Form)
                                         Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "WrkGrd")
@@ -605,8 +609,8 @@ Public Class AlignmentTests
             Dim PrfObj As Profile = Tr.GetObject(PrfOid, OpenMode.ForRead)
             Assert.Equal("FG", PrfObj.Name)
             Assert.Equal({10.0, 11.0, 13.0}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Elevation, 3)).ToArray)
-            ' the stations are the distances along the 3D figure
-            Assert.Equal({0.0, Math.Round(Math.Sqrt(3601), 3), Math.Round(Math.Sqrt(3601) + Math.Sqrt(1604), 3)}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Station, 3)).ToArray)
+            ' the stations are the distances along the figure in plan, as the alignment is built from its plan
+            Assert.Equal({0.0, 60.0, 100.0}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Station, 3)).ToArray)
             Assert.Equal(1, AliLst(0).GetProfileViewIds().Count)
         End Using
     End Sub

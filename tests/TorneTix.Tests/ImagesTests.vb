@@ -29,7 +29,7 @@ Public Class ImagesTests
         If TypeOf Itm Is ToolStripItem Then CType(Itm, ToolStripItem).PerformClick() Else CType(Itm, Button).PerformClick()
     End Sub
 
-    Private Shared Function NewFolder() As String
+    Friend Shared Function NewFolder() As String
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-img-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Dir)
         Return Dir
@@ -45,8 +45,8 @@ Public Class ImagesTests
         Return FilNam
     End Function
 
-    ''' <summary>A JPEG carrying an EXIF GPS block (latitude, longitude in degrees, south/west negative), as a camera writes it.</summary>
-    Private Shared Function GeoJpeg(ByVal FilNam As String, ByVal Lat As Double, ByVal Lon As Double) As String
+    ''' <summary>A JPEG carrying an EXIF GPS block (latitude, longitude in degrees, south/west negative; image direction in whole degrees when given), as a camera writes it.</summary>
+    Friend Shared Function GeoJpeg(ByVal FilNam As String, ByVal Lat As Double, ByVal Lon As Double, Optional ByVal ImgDir As Integer = -1) As String
         Using Bmp As New Bitmap(40, 30)
             Using G As Graphics = Graphics.FromImage(Bmp) : G.Clear(Color.Olive) : End Using
             Bmp.Save(FilNam, Imaging.ImageFormat.Jpeg)
@@ -56,17 +56,20 @@ Public Class ImagesTests
         Dim W32 As Action(Of Long) = Sub(V) T.AddRange(BitConverter.GetBytes(CUInt(V)))
         T.AddRange({&H49, &H49, &H2A, 0}) : W32(8)
         W16(1) : W16(&H8825) : W16(4) : W32(1) : W32(26) : W32(0)
-        Dim DatOff As Integer = 26 + 2 + 4 * 12 + 4
-        W16(4)
+        Dim EntCnt As Integer = If(ImgDir < 0, 4, 5)
+        Dim DatOff As Integer = 26 + 2 + EntCnt * 12 + 4
+        W16(EntCnt)
         W16(1) : W16(2) : W32(2) : T.AddRange({CByte(AscW(If(Lat < 0, "S", "N"))), 0, 0, 0})
         W16(2) : W16(5) : W32(3) : W32(DatOff)
         W16(3) : W16(2) : W32(2) : T.AddRange({CByte(AscW(If(Lon < 0, "W", "E"))), 0, 0, 0})
         W16(4) : W16(5) : W32(3) : W32(DatOff + 24)
+        If ImgDir >= 0 Then W16(17) : W16(5) : W32(1) : W32(DatOff + 48)
         W32(0)
         For Each Deg As Double In {Math.Abs(Lat), Math.Abs(Lon)}
             Dim D As Integer = CInt(Math.Truncate(Deg)), M As Double = (Deg - D) * 60
             W32(D) : W32(1) : W32(CInt(Math.Truncate(M))) : W32(1) : W32(CLng(Math.Round((M - Math.Truncate(M)) * 60 * 10000))) : W32(10000)
         Next
+        If ImgDir >= 0 Then W32(ImgDir) : W32(1)
         Dim App1 As New List(Of Byte)({&HFF, &HE1})
         Dim Len As Integer = 2 + 6 + T.Count
         App1.AddRange({CByte(Len >> 8), CByte(Len And &HFF)})
@@ -84,7 +87,7 @@ Public Class ImagesTests
     End Function
     Private Const NorthAt34 As Double = 3762155.978
 
-    Private Shared Function ModelEntities(Of T As Entity)(ByVal Db As Database) As List(Of T)
+    Friend Shared Function ModelEntities(Of T As Entity)(ByVal Db As Database) As List(Of T)
         Dim Res As New List(Of T)
         Using Tr As Transaction = Db.TransactionManager.StartTransaction
             Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForRead)
@@ -97,7 +100,7 @@ Public Class ImagesTests
         Return Res
     End Function
 
-    Private Shared Function AddEntity(ByVal Db As Database, ByVal Ent As Entity) As ObjectId
+    Friend Shared Function AddEntity(ByVal Db As Database, ByVal Ent As Entity) As ObjectId
         Using Tr As Transaction = Db.TransactionManager.StartTransaction
             Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForWrite)
             Dim Id As ObjectId = Ms.AppendEntity(Ent)

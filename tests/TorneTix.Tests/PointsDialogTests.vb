@@ -810,7 +810,9 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
-    ' PntAddTrv: from start point 1 at N 1000 E 2000 Z 100, a shot at azimuth 90 over 50 (level) gives point 2 at N 1000 E 2050 Z 100.
+    ' PntAddTrv: from start point 1 at N 5000 E 1000 Z 100, a level shot at azimuth 45 over 100 gives point 2 at
+    ' N 5000 + 100·cos 45° = 5070.71068, E 1070.71068, Z 100; plotted, point 2 is stored with those values (not the 3-decimal
+    ' text 5070.711).
     <Fact>
     Public Sub TraverseCoordinates()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -819,17 +821,22 @@ Public Class PointsDialogTests
                                         Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
                                         Dim R0 As Integer = Grd.Rows.Add()
                                         Grd("ShtCod", R0).Value = "SP" : Grd("StoPnt", R0).Value = "1"
-                                        Grd("RawNor", R0).Value = "1000" : Grd("RawEas", R0).Value = "2000" : Grd("RawElv", R0).Value = "100"
+                                        Grd("RawNor", R0).Value = "5000" : Grd("RawEas", R0).Value = "1000" : Grd("RawElv", R0).Value = "100"
                                         Grd("PntDes", R0).Value = "CP"
                                         Dim R1 As Integer = Grd.Rows.Add()
                                         Grd("ShtCod", R1).Value = "TR" : Grd("OccPnt", R1).Value = "1" : Grd("StoPnt", R1).Value = "2"
-                                        Grd("AngTyp", R1).Value = "AZ" : Grd("HorAng", R1).Value = "90" : Grd("VerAng", R1).Value = ""
-                                        Grd("SlpDis", R1).Value = "50" : Grd("InsHgt", R1).Value = "0" : Grd("RodHgt", R1).Value = "0"
+                                        Grd("AngTyp", R1).Value = "AZ" : Grd("HorAng", R1).Value = "45" : Grd("VerAng", R1).Value = ""
+                                        Grd("SlpDis", R1).Value = "100" : Grd("InsHgt", R1).Value = "0" : Grd("RodHgt", R1).Value = "0"
                                         Grd("PntDes", R1).Value = "IP"
                                         F.CalCrd.PerformClick()
-                                        Raw = String.Format("{0:0.###},{1:0.###},{2:0.###}", CDbl(Grd("RawNor", R1).Value), CDbl(Grd("RawEas", R1).Value), CDbl(Grd("RawElv", R1).Value))
+                                        Raw = String.Format("{0:0.#####},{1:0.#####},{2:0.###}", CDbl(Grd("RawNor", R1).Value), CDbl(Grd("RawEas", R1).Value), CDbl(Grd("RawElv", R1).Value))
+                                        CType(F.PltBeg.Parent.Parent, TabControl).SelectedTab = CType(F.PltBeg.Parent, TabPage)
+                                        F.PltBeg.PerformClick()
                                     End Sub)
-        Assert.Equal("1000,2050,100", Raw)
+        Assert.Equal("5070.71068,1070.71068,100", Raw)
+        Dim Pnt2 As CogoPoint = Cogos(Doc).Single(Function(P) P.PointNumber = 2)
+        Assert.Equal(5070.71068, Pnt2.Northing, 5)
+        Assert.Equal(1070.71068, Pnt2.Easting, 5)
     End Sub
 
     ' PntCogBlk: group _All Points into block PB (tags POINT, ELEVATION matched to the fields by name): one insert at each point, attributes filled.

@@ -621,12 +621,13 @@ Public Class ProjectionTests
         Assert.Empty(Model(Of BlockReference)(Doc))
     End Sub
 
-    ' PrjBlkPlc: CSV rows (longitude, latitude, elevation, layer) placed as inserts of a block built from the columns, at their drawing places.
+    ' PrjBlkPlc: CSV rows (longitude, latitude, elevation, layer) placed as inserts of a block built from the columns, at their drawing places,
+    ' each on the layer its Layer column names (the column picked when the file is read).
     <Fact>
     Public Sub BlockPlaceFromCsv()
         Dim Doc = UtmDrawing()
         Dim CsvFil As String = IO.Path.Combine(NewFolder, "blocks.csv")
-        IO.File.WriteAllLines(CsvFil, {"Longitude,Latitude,Elevation,Layer", "-117.0,34.0,12.0,WELLS", "-117.0,34.001,13.0,WELLS"})
+        IO.File.WriteAllLines(CsvFil, {"Longitude,Latitude,Elevation,Layer", "-117.0,34.0,12.0,TREES-A", "-117.0,34.001,13.0,TREES-B"})
         Autodesk.StandIn.FormDriver.Drive(New PrjBlkPlace, Sub(F)
                                                                Autodesk.StandIn.FormDriver.AnswerNextFileDialog(CsvFil)
                                                                Click(F, "FilSel")
@@ -634,7 +635,6 @@ Public Class ProjectionTests
                                                                Assert.Equal("[Latitude]", Ctl(Of WinForms.ComboBox)(F, "BlkVer").Text)
                                                                Click(F, "BlkBld")
                                                                Ctl(Of WinForms.ComboBox)(F, "BlkScl").Text = "1.0"
-                                                               Ctl(Of WinForms.ComboBox)(F, "BlkLay").Text = "[Layer]"
                                                                Click(F, "Accept")
                                                            End Sub)
         Dim Ins As List(Of BlockReference) = Model(Of BlockReference)(Doc)
@@ -642,7 +642,7 @@ Public Class ProjectionTests
         Assert.Equal(500000.0, Ins(0).Position.X, 3)
         Assert.Equal(NorthAt34, Ins(0).Position.Y, 2)
         Assert.Equal(12.0, Ins(0).Position.Z, 6)
-        Assert.Equal("WELLS", Ins(1).Layer)
+        Assert.Equal({"TREES-A", "TREES-B"}, Ins.Select(Function(I) I.Layer).ToArray())
     End Sub
 
     ' PrjGooMap Link: a picked point as a map link holding its latitude and longitude.
