@@ -54,7 +54,7 @@ Partial Module FigCmdUtils
         If KeyRes.Status <> PromptStatus.OK And KeyRes.Status <> PromptStatus.Keyword Then Exit Sub
         GenRegistry.RegPutValue("C3DTools", "FigDrwMir", "DelSrc", KeyRes.StringResult)
 
-        Dim MirMat As Matrix3d = Matrix3d.Mirroring(New Line3d(BegPnt, EndPnt))
+        Dim MirMat As Matrix3d = Matrix3d.Mirroring(New Plane(BegPnt, BegPnt.GetVectorTo(EndPnt), Vector3d.ZAxis))
         Dim FigCnt As Integer = 0
         Using MyTrans As Transaction = ActDbs.TransactionManager.StartTransaction
             Dim MdlSpc As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)

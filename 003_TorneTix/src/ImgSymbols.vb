@@ -95,7 +95,7 @@ Public Class ImgSymbols
     ''' </summary>
     Private Function ImageDirection(ImgFil As String) As Double
         ImageDirection = Double.NaN
-        Using BmpImg As Drawing.Bitmap = GenImage.LoadByStream(ImgFil)
+        Using BmpImg As New Drawing.Bitmap(ImgFil)
             If BmpImg.PropertyIdList.Contains(17) Then
                 Dim PrpVal() As Byte = BmpImg.GetPropertyItem(17).Value
                 If PrpVal IsNot Nothing AndAlso PrpVal.Length >= 8 Then

@@ -101,13 +101,13 @@ Public Class LidarWriter
                 .min_y = _PntLst.Min(Function(P) P.Y) : .max_y = _PntLst.Max(Function(P) P.Y)
                 .min_z = _PntLst.Min(Function(P) P.Z) : .max_z = _PntLst.Max(Function(P) P.Z)
             End If
-            ' millimetres, unless the span would not fit the 32-bit records; offsets are the minimums rounded down
-            Dim MaxSpn As Double = Math.Max(.max_x - .min_x, Math.Max(.max_y - .min_y, .max_z - .min_z))
-            Dim SclVal As Double = If(MaxSpn < 2000000.0, 0.001, 0.01)
-            .x_scale_factor = SclVal : .y_scale_factor = SclVal : .z_scale_factor = SclVal
-            .x_offset = Math.Floor(.min_x / 1000.0) * 1000.0
-            .y_offset = Math.Floor(.min_y / 1000.0) * 1000.0
-            .z_offset = Math.Floor(.min_z / 100.0) * 100.0
+            ' each axis keeps ten significant digits of its largest coordinate (millimetres in the millions, 1e-7 for
+            ' degrees), coarser only where its span would not fit the 32-bit records; offsets are the minimums rounded down
+            Dim SclOf As Func(Of Double, Double, Double) = Function(MinVal, MaxVal) Math.Max(10 ^ (Math.Floor(Math.Log10(Math.Max(Math.Max(Math.Abs(MinVal), Math.Abs(MaxVal)), 1.0))) - 9), 10 ^ Math.Ceiling(Math.Log10(Math.Max(MaxVal - MinVal, 1.0) / 1000000000.0)))
+            .x_scale_factor = SclOf(.min_x, .max_x) : .y_scale_factor = SclOf(.min_y, .max_y) : .z_scale_factor = SclOf(.min_z, .max_z)
+            .x_offset = Math.Floor(.min_x / (.x_scale_factor * 1000000.0)) * .x_scale_factor * 1000000.0
+            .y_offset = Math.Floor(.min_y / (.y_scale_factor * 1000000.0)) * .y_scale_factor * 1000000.0
+            .z_offset = Math.Floor(.min_z / (.z_scale_factor * 1000000.0)) * .z_scale_factor * 1000000.0
         End With
         If LasWrt.open_writer(FilNam, False) <> 0 Then
             _ErrMsg = LasWrt.get_error()

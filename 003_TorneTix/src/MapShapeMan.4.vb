@@ -558,7 +558,7 @@ Partial Public Class MapShapeMan
             ' Table names are compared upper-case without their first three characters. Names
             ' shorter than three characters throw.
             Dim GrpTblSub As String = GrpObjTbl.TableName.ToUpper.Substring(3)
-            If GrpTblSub.Equals(GrpTblNam) Then
+            If GrpTblSub.Equals(GrpTblNam.ToUpper) Then
                 GroupToTable = GrpObjTbl.TableName.ToUpper
                 Exit For
             End If

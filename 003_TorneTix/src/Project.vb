@@ -661,9 +661,9 @@ Public Module Project
         ' scan the string for an EPSG code
         '
         Dim PrjSys As String = "" : EvaluatePrjString = ""
-        ' Any text containing WGS_1984 maps straight to GeoSys, including projected definitions on
-        ' that datum, and EPSG codes are not read.
-        If PrjStr.Contains("WGS_1984") Then
+        ' A geographic system on WGS_1984 maps straight to GeoSys; a projected one (PROJCS) goes on
+        ' to its EPSG codes.
+        If PrjStr.Contains("WGS_1984") And Not PrjStr.Contains("PROJCS") Then
             PrjSys = GeoSys
         Else
             '

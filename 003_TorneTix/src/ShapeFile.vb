@@ -312,7 +312,7 @@ Public Class ShapeFile
                 Dim FldLen As Integer = Math.Max(1, DatFld.FldLen)
                 Select Case DatFld.FldTyp
                     Case "N" : DbfLst.Add(New DbfNumericDoubleField(DatFld.FldNam, Math.Min(FldLen, 19), Math.Max(0, DatFld.FldDec)))
-                    Case "F" : DbfLst.Add(New DbfFloatField(DatFld.FldNam, Math.Min(FldLen, 19), Math.Max(0, DatFld.FldDec)))
+                    Case "F" : DbfLst.Add(New DbfFloatField(DatFld.FldNam, 19, Math.Max(0, DatFld.FldDec)))
                     Case "L" : DbfLst.Add(New DbfLogicalField(DatFld.FldNam, 1))
                     Case "D" : DbfLst.Add(New DbfDateField(DatFld.FldNam, 8))
                     Case Else : DbfLst.Add(New DbfCharacterField(DatFld.FldNam, Math.Min(FldLen, 254)))

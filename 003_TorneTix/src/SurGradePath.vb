@@ -200,9 +200,8 @@ Public Class SurGradePath
                                         SupExtEditor.GrArrow(ObjPnt, AngAzm, 1)
                                     Next
                                     Dim PtsPM As New Autodesk.AutoCAD.EditorInput.PromptPointOptions(vbCrLf & "DS> Pick Direction (Enter to End): ")
-                                    ' Enter returns None and ends the trace. Any other non-OK
-                                    ' status, such as Escape, leaves FulSwp and BrkOut unchanged,
-                                    ' so the sweep repeats at the same point and prompts again.
+                                    ' Enter (None), Escape (Cancel) or any other non-OK status
+                                    ' ends the trace.
                                     PtsPM.BasePoint = ObjPnt : PtsPM.UseBasePoint = True : PtsPM.AllowNone = True
                                     Dim PtsPP As Autodesk.AutoCAD.EditorInput.PromptPointResult = ActEdt.GetPoint(PtsPM)
                                     If PtsPP.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then
@@ -212,7 +211,7 @@ Public Class SurGradePath
                                         ' not the raw picked azimuth.
                                         OriAng = DotNetSupp.GenDouble.Closest(AngAry, PikBea, False)                                      'calculate closest value and assign to Pick Angle
                                         FulSwp = False
-                                    ElseIf PtsPP.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.None Then
+                                    Else
                                         BrkOut = True
                                     End If
                                 Else

@@ -263,9 +263,9 @@ Public Class ParcelsTests
         End Try
     End Sub
 
-    ' ParShpWrt then ParShpRed: parcels A (100) and B (400) written with the name and description fields (the Area field unticked:
-    ' see the report) to a polygon shapefile; read into a new drawing with the names from the "Parcel" field, they come back as
-    ' parcels A and B, same areas, in the site named after the file.
+    ' ParShpWrt then ParShpRed: parcels A (100) and B (400) written with the name, description and area fields to a polygon
+    ' shapefile (the .dbf's Area values read 100 and 400); read into a new drawing with the names from the "Parcel" field, they
+    ' come back as parcels A and B, same areas, in the site named after the file.
     <Fact>
     Public Sub ShapefileWriteThenRead()
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
@@ -279,11 +279,13 @@ Public Class ParcelsTests
                                             FormDriver.AnswerNextFileDialog(Shp)
                                             F.ShpSel.PerformClick()
                                             F.ParAll.PerformClick()
-                                            F.FldGrd.Item("FldInc", 2).Value = False
                                             F.Accept.PerformClick()
                                         End Sub)
         Assert.True(IO.File.Exists(Shp))
-        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(Shp, ".dbf")))
+        Using ShpFil As New ShapeFile
+            ShpFil.Open(Shp)
+            Assert.Equal({100.0, 400.0}, {0, 1}.Select(Function(I) Double.Parse(ShpFil.ReadData(I)("Area"), Globalization.CultureInfo.InvariantCulture)).ToArray())
+        End Using
         Dim Doc2 As Document = TestHost.NewDrawing()
         ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
                                            FormDriver.ClearFileDialogs()

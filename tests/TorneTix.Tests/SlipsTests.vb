@@ -150,4 +150,167 @@ Public Class SlipsTests
             Assert.Equal("Avenue", CType(Tr.GetObject(AveOid, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Alignment).Name)
         End Using
     End Sub
+
+    ' 5. MapFilExp then MapFilImp in a UTM84-11N drawing: a line from (500000, 3762155.978) to (500100, 3762155.978) written
+    ' with its .prj (WGS 84 / UTM zone 11N) is not read as LL84 and lands where it was.
+    <Fact>
+    Public Sub MapFilImpReadsAProjectedPrjAsItsSystem()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        TorneTix.Project.DwgCodeSet("UTM84-11N")
+        Dim Pl As New Polyline()
+        Pl.AddVertexAt(0, New Point2d(500000, 3762155.978), 0, 0, 0)
+        Pl.AddVertexAt(1, New Point2d(500100, 3762155.978), 0, 0, 0)
+        ImagesTests.AddEntity(Doc.Database, Pl)
+        Dim Dir As String = ImagesTests.NewFolder()
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Click(F, "ObjSel")
+                                    Ctl(Of WF.RadioButton)(F, "OptShp").Checked = True
+                                    Ctl(Of WF.TextBox)(F, "ShpPth").Text = Dir
+                                    Ctl(Of WF.TextBox)(F, "ShpBas").Text = "lines"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New TorneTix.MapExport())
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        TorneTix.Project.DwgCodeSet("UTM84-11N")
+        Dim SysNam As String = ""
+        FormDriver.AnswerNextFileDialog(IO.Path.Combine(Dir, "lines_L2.shp"))
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Click(F, "TbrOpn")
+                                    SysNam = CStr(Ctl(Of WF.DataGridView)(F, "PrcGrd").Item(2, 0).Value)
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New TorneTix.MapImport())
+        Assert.NotEqual("LL84", SysNam)
+        Dim Back As Polyline = Assert.Single(ImagesTests.ModelEntities(Of Polyline)(Doc2.Database))
+        Assert.Equal(New Point2d(500000, 3762155.978).ToString(), New Point2d(Math.Round(Back.GetPoint2dAt(0).X, 3), Math.Round(Back.GetPoint2dAt(0).Y, 3)).ToString())
+        Assert.Equal(New Point2d(500100, 3762155.978).ToString(), New Point2d(Math.Round(Back.GetPoint2dAt(1).X, 3), Math.Round(Back.GetPoint2dAt(1).Y, 3)).ToString())
+    End Sub
+
+    ' 6. MapShpMan: roads.shp (two lines, NAME) imported with groups gives collection "roads (03)" and table "PS¦roads"; Collections
+    ' on the export page matches them: "roads (03)" lists its Object Data (NAME), no mismatch is reported and nothing goes under
+    ' extra tables.
+    <Fact>
+    Public Sub MapShpManMatchesCollectionsToTheirTables()
+        TestHost.NewDrawing()
+        Dim Dir As String = ImagesTests.NewFolder()
+        Using Shp As New TorneTix.ShapeFile
+            Shp.Create(IO.Path.Combine(Dir, "roads.shp"), TorneTix.ShapeSupport.ShapeType.Polyline)
+            Shp.AddField("NAME", "C", 20, 0)
+            For Each Nam As String In {"First", "Second"}
+                Shp.WritePoints(New List(Of List(Of Point3d)) From {New List(Of Point3d) From {New Point3d(0, 0, 0), New Point3d(10, If(Nam = "First", 0, 5), 0)}})
+                Shp.WriteData(New Dictionary(Of String, String) From {{"NAME", Nam}})
+            Next
+        End Using
+        Dim OldFol As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "MapShpMan", "ImpFol", "")
+        Dim DatNod As New List(Of String), XtrNod As Integer = -1
+        Try
+            FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                        Ctl(Of WF.TextBox)(F, "ImpFol").Text = Dir
+                                        Click(F, "ImpFil")
+                                        Ctl(Of WF.ToolStripButton)(F, "ImpGrp").Checked = True
+                                        Click(F, "ImpPrc")
+                                        CType(Ctl(Of WF.TabPage)(F, "TabExp").Parent, WF.TabControl).SelectedTab = Ctl(Of WF.TabPage)(F, "TabExp")
+                                        Ctl(Of WF.ToolStripComboBox)(F, "ExpCbo").SelectedIndex = -1
+                                        Ctl(Of WF.ToolStripComboBox)(F, "ExpCbo").SelectedItem = "Group Name"
+                                        Click(F, "ExpCol")
+                                        Dim ColNod As WF.TreeNode = Ctl(Of WF.TreeView)(F, "ExpTre").Nodes(0).Nodes("roads (03)")
+                                        DatNod = ColNod.Nodes("roads (03)_DATA").Nodes.Cast(Of WF.TreeNode).Select(Function(N) N.Text).ToList()
+                                        XtrNod = ColNod.Nodes.Cast(Of WF.TreeNode).Count(Function(N) N.Name.EndsWith("_XTRA"))
+                                    End Sub)
+            AcApp.ShowModalDialog(New TorneTix.MapShapeMan())
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "MapShpMan", "ImpFol", OldFol)
+        End Try
+        Assert.DoesNotContain("Does Not Match Any Collection", TestHost.Output.ToString())
+        Assert.Contains("NAME", DatNod)
+        Assert.Equal(0, XtrNod)
+    End Sub
+
+    ' 7. SurGrdPth (polyline method): on a plane rising 10 % eastward a 5 % path from (55,55) can head about 30 or 150 degrees, so
+    ' "Pick Direction (Enter to End)" is asked; Esc there ends the path: the prompt comes once (the Enter typed next is not taken
+    ' by a second one).
+    <Fact>
+    Public Sub SurGrdPthEndsOnEscape()
+        Dim Doc As Document = TestHost.NewDrawing("55,55", "*Cancel*", "")
+        Dim Pts As New Point3dCollection()
+        For X As Double = 0 To 100 Step 10
+            For Y As Double = 0 To 100 Step 10
+                Pts.Add(New Point3d(X, Y, 100 + 0.1 * X))
+            Next
+        Next
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            CType(Tr.GetObject(TinSurface.Create(Doc.Database, "G"), OpenMode.ForWrite), TinSurface).AddVertices(Pts)
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.RadioButton)(F, "MthPol").Checked = True
+                                    Ctl(Of WF.ComboBox)(F, "SurNam").Text = "G"
+                                    Ctl(Of WF.NumericUpDown)(F, "PerGrd").Value = 5
+                                    Ctl(Of WF.NumericUpDown)(F, "HorVal").Value = 5
+                                    Ctl(Of WF.NumericUpDown)(F, "TolVal").Value = 0.99D
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New TorneTix.SurGradePath())
+        Assert.Equal(1, Text.RegularExpressions.Regex.Matches(TestHost.Output.ToString(), "Pick Direction \(Enter to End\)").Count)
+    End Sub
+
+    Private Shared Function LasPoints(ByVal FilNam As String) As List(Of Point3d)
+        Using LidRdr As New TorneTix.LidarReader
+            Assert.True(LidRdr.Open(FilNam), TestHost.Output.ToString())
+            Return LidRdr.AllPointCoords
+        End Using
+    End Function
+
+    ' 8. SurLidPrj: (500000, 4000000, 10) in UTM84-10N sent to LL84 lies on the zone's central meridian, longitude -123 (kept to 1e-7
+    ' degree), and sent back to UTM84-10N it is (500000, 4000000, 10) again to the centimetre.
+    <Fact>
+    Public Sub SurLidPrjKeepsDegreesPrecision()
+        TestHost.NewDrawing()
+        Dim Dir As String = ImagesTests.NewFolder()
+        Dim Fil1 As String = IO.Path.Combine(Dir, "scan.las")
+        Using LidWrt As New TorneTix.LidarWriter
+            LidWrt.SetPoint(500000, 4000000, 10) : LidWrt.SetClass(2) : LidWrt.AddPoint()
+            Assert.True(LidWrt.SaveAs(Fil1))
+        End Using
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({"UTM84-10N", "LL84"})
+        TorneTix.SurLidarUtils.ProjectTo()
+        Dim Fil2 As String = IO.Path.Combine(Dir, "scan (LL84).laz")
+        Assert.Equal(-123.0, Assert.Single(LasPoints(Fil2)).X, 7)
+        FormDriver.AnswerNextFileDialog(Fil2)
+        HostIO.Feed({"LL84", "UTM84-10N"})
+        TorneTix.SurLidarUtils.ProjectTo()
+        Dim Back As Point3d = Assert.Single(LasPoints(IO.Path.Combine(Dir, "scan (UTM84-10N).laz")))
+        Assert.True(Back.DistanceTo(New Point3d(500000, 4000000, 10)) < 0.01, Back.ToString())
+    End Sub
+
+    ' 10. FigDrwMir: a 3D polyline (0,0,1)-(10,10,1) mirrored about the line (0,0)-(0,10), source kept: the copy ends at (-10,10,1),
+    ' elevations kept.
+    <Fact>
+    Public Sub FigDrwMirKeepsElevations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = ImagesTests.AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 1), New Point3d(10, 10, 1)}), False))
+        HostIO.Feed({Oid.Handle.ToString(), "0,0", "0,10", "No"})
+        TorneTix.FigCmdUtils.Mirror()
+        Dim Cpy As Polyline3d = ImagesTests.ModelEntities(Of Polyline3d)(Doc.Database).Single(Function(P) P.ObjectId <> Oid)
+        Assert.Equal(New Point3d(0, 0, 1), Cpy.StartPoint)
+        Assert.Equal(New Point3d(-10, 10, 1), New Point3d(Math.Round(Cpy.EndPoint.X, 9), Math.Round(Cpy.EndPoint.Y, 9), Math.Round(Cpy.EndPoint.Z, 9)))
+    End Sub
+
+    ' 11. ImgSymPlc: a photo taken looking at azimuth 60 (EXIF image direction 60) gives its symbol the rotation 90 - 60 = 30 degrees
+    ' (azimuth clockwise from north to the drawing's angle counter-clockwise from east), pi/6.
+    <Fact>
+    Public Sub ImgSymPlcRotatesByTheImageDirection()
+        Dim Doc As Document = TestHost.NewDrawing()
+        TorneTix.Project.DwgCodeSet("UTM84-11N")
+        Dim FilNam As String = ImagesTests.GeoJpeg(IO.Path.Combine(ImagesTests.NewFolder(), "site.jpg"), 34, -117, 60)
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.ListBox)(F, "ImgLst").Items.Add(FilNam)
+                                    Ctl(Of WF.ComboBox)(F, "SymBlk").Text = "GpsCamera"
+                                    Ctl(Of WF.CheckBox)(F, "SymRot").Checked = True
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New TorneTix.ImgSymbols())
+        Assert.Equal(Math.PI / 6, Assert.Single(ImagesTests.ModelEntities(Of BlockReference)(Doc.Database)).Rotation, 9)
+    End Sub
 End Class
