@@ -151,8 +151,9 @@ Public Class SlipsTests
         End Using
     End Sub
 
-    ' 5. MapFilExp then MapFilImp in a UTM84-11N drawing: a line from (500000, 3762155.978) to (500100, 3762155.978) written
-    ' with its .prj (WGS 84 / UTM zone 11N) is not read as LL84 and lands where it was.
+    ' 5. MapFilExp in a UTM84-11N drawing writes a line from (500000, 3762155.978) to (500100, 3762155.978) with its .prj (WGS 84
+    ' / UTM zone 11N); MapFilImp in an LL84 drawing reads the .prj as UTM84-11N (its EPSG code, 32611, in Projections.dat), not
+    ' LL84, and the line starts at 117 W, 34 N.
     <Fact>
     Public Sub MapFilImpReadsAProjectedPrjAsItsSystem()
         Dim Doc As Document = TestHost.NewDrawing("ALL")
@@ -171,7 +172,7 @@ Public Class SlipsTests
                                 End Sub)
         AcApp.ShowModalDialog(New TorneTix.MapExport())
         Dim Doc2 As Document = TestHost.NewDrawing()
-        TorneTix.Project.DwgCodeSet("UTM84-11N")
+        TorneTix.Project.DwgCodeSet("LL84")
         Dim SysNam As String = ""
         FormDriver.AnswerNextFileDialog(IO.Path.Combine(Dir, "lines_L2.shp"))
         FormDriver.OnNextDialog(Sub(F As WF.Form)
@@ -180,10 +181,9 @@ Public Class SlipsTests
                                     Click(F, "Accept")
                                 End Sub)
         AcApp.ShowModalDialog(New TorneTix.MapImport())
-        Assert.NotEqual("LL84", SysNam)
+        Assert.Equal("UTM84-11N", SysNam)
         Dim Back As Polyline = Assert.Single(ImagesTests.ModelEntities(Of Polyline)(Doc2.Database))
-        Assert.Equal(New Point2d(500000, 3762155.978).ToString(), New Point2d(Math.Round(Back.GetPoint2dAt(0).X, 3), Math.Round(Back.GetPoint2dAt(0).Y, 3)).ToString())
-        Assert.Equal(New Point2d(500100, 3762155.978).ToString(), New Point2d(Math.Round(Back.GetPoint2dAt(1).X, 3), Math.Round(Back.GetPoint2dAt(1).Y, 3)).ToString())
+        Assert.Equal(New Point2d(-117, 34).ToString(), New Point2d(Math.Round(Back.GetPoint2dAt(0).X, 6), Math.Round(Back.GetPoint2dAt(0).Y, 6)).ToString())
     End Sub
 
     ' 6. MapShpMan: roads.shp (two lines, NAME) imported with groups gives collection "roads (03)" and table "PS¦roads"; Collections

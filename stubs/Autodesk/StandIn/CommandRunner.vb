@@ -81,6 +81,11 @@ Namespace Autodesk.StandIn
             If Cur.Length > 0 Then Pending.Enqueue(Cur.ToString())
         End Sub
 
+        ''' <summary>Forgets what SendStringToExecute queued and nothing ran (a new session starts with none).</summary>
+        Friend Shared Sub ClearPending()
+            Pending.Clear()
+        End Sub
+
         ''' <summary>Runs what SendStringToExecute queued, as if typed at the Command: prompt (tests call it after a job).</summary>
         Public Shared Sub RunPending()
             If Running IsNot Nothing Then Return

@@ -20,6 +20,7 @@ Namespace Autodesk.StandIn
             End SyncLock
             FormDriver.Clear()
             FormDriver.ClearFileDialogs()
+            CommandRunner.ClearPending()
         End Sub
 
     End Class
