@@ -74,7 +74,6 @@ Partial Class PntAddObjects
         '
         'PrcFrm
         '
-        Me.PrcFrm.AutoSize = True
         Me.PrcFrm.Controls.Add(Me.PrcLyo)
         Me.PrcFrm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PrcFrm.Location = New System.Drawing.Point(3, 3)
@@ -119,7 +118,6 @@ Partial Class PntAddObjects
         '
         'ProFrm
         '
-        Me.ProFrm.AutoSize = True
         Me.ProFrm.Controls.Add(Me.ProLyo)
         Me.ProFrm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ProFrm.Location = New System.Drawing.Point(3, -147)
@@ -281,13 +279,12 @@ Partial Class PntAddObjects
         '
         'PntFrm
         '
-        Me.PntFrm.AutoSize = True
         Me.PntFrm.Controls.Add(Me.PntLyo)
         Me.PntFrm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PntFrm.Location = New System.Drawing.Point(3, 57)
         Me.PntFrm.Name = "PntFrm"
         Me.PntFrm.Padding = New System.Windows.Forms.Padding(6, 3, 6, 6)
-        Me.PntFrm.Size = New System.Drawing.Size(140, 1)
+        Me.PntFrm.Size = New System.Drawing.Size(140, 141)
         Me.PntFrm.Text = "Point Information"
         '
         'PntLyo
@@ -490,7 +487,6 @@ Partial Class PntAddObjects
         '
         'OptFrm
         '
-        Me.OptFrm.AutoSize = True
         Me.OptFrm.Controls.Add(Me.OptLyo)
         Me.OptFrm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.OptFrm.Location = New System.Drawing.Point(3, -5)

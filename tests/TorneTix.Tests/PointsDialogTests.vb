@@ -119,9 +119,6 @@ Public Class PointsDialogTests
         Dim SelTxt As String = ""
         Try
             Drive(New PntAddObjects(), Sub(F)
-                                           ' Under Mono the form's auto-size over its table layouts makes it some 2,500 pixels tall; with auto-size on, ObjSel's
-                                           ' re-showing it after the pick fails to paint (GDI+ GenericError) and the form is lost. Its size fixed, it comes back.
-                                           F.AutoSize = False
                                            F.ObjSel.PerformClick()
                                            SelTxt = F.ObjRes.Text
                                            Ctl(Of CheckBox)(F, "PtsAlo").Checked = True
