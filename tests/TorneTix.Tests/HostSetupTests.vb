@@ -67,9 +67,9 @@ Public NotInheritable Class Responder
 
     ''' <summary>Ends the program as a user does (Enter) and waits for the last requests it printed.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' The program's output ends when it does: waiting for that reads no process state (Mono's can stall a while on it).
         Proc.StandardInput.Close()
-        If Not Proc.WaitForExit(10000) Then Proc.Kill()
-        Reader.Join(5000)
+        If Not Reader.Join(10000) Then Proc.Kill() : Reader.Join(5000)
     End Sub
 End Class
 
