@@ -66,7 +66,7 @@ Public Class MissingLogicSectionParcelTests
     End Sub
 
     ' ParManDia, parcels A (0,0 to 10,10) and B (20,0 to 40,20) of site S1: A's description typed in the grid; Show on B zooms
-    ' to its extents (view centre 30,10); B renamed C as Rename does it with the name its InputBox returns.
+    ' to its extents (view centre 30,10); Rename on B, its InputBox answered "S1 | C", renames it C.
     <Fact>
     Public Sub ManagerEditsParcels()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -82,10 +82,12 @@ Public Class MissingLogicSectionParcelTests
                                          HostIO.Feed("")
                                          SelectRow(F.ParGrd, 1)
                                          F.ParSho.PerformClick()
-                                         Using Tm As Transaction = Doc.Database.TransactionManager.StartTransaction()
-                                             Assert.True(Parcels.Rename("S1 | B", "S1 | C"))
-                                             Tm.Commit()
-                                         End Using
+                                         SelectRow(F.ParGrd, 1)
+                                         FormDriver.OnNextDialog(Sub(Box As WF.Form)
+                                                                     Box.Controls.OfType(Of WF.TextBox)().Single().Text = "S1 | C"
+                                                                     Box.DialogResult = WF.DialogResult.OK
+                                                                 End Sub)
+                                         F.ParRen.PerformClick()
                                      End Sub)
         ShowDialog(New ParManager(), Sub(F As ParManager)
                                          For Each Row As WF.DataGridViewRow In F.ParGrd.Rows
