@@ -96,15 +96,9 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Dim A As Double = Crv.Area
                 If A < BestArea Then BestArea = A : Best = Pieces
             Next
-            Dim Face As List(Of Point3d) = SmallestFace(SeedPoint, Chords)
-            If Face IsNot Nothing AndAlso PlanArea(Face) < BestArea - 0.000001 Then
-                Dim Pl As New Polyline()
-                For Each P As Point3d In Face
-                    Pl.AddVertexAt(Pl.NumberOfVertices, New Point2d(P.X, P.Y), 0, 0, 0)
-                Next
-                Pl.Elevation = Face(0).Z
-                Pl.Closed = True
-                Res.Add(Pl)
+            Dim Face As Polyline = SmallestFace(SeedPoint, Chords)
+            If Face IsNot Nothing AndAlso Face.Area < BestArea - 0.000001 Then
+                Res.Add(Face)
             ElseIf Best IsNot Nothing Then
                 Res.Add(ToPolyline(Best))
             End If
@@ -112,11 +106,11 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Function
 
         ''' <summary>
-        ''' The face of least area around the point in the plan arrangement of the chords: every chord cut where another crosses
-        ''' or touches it, loose ends dropped, each face walked with its inside on the left (at each corner the next edge is the
-        ''' first one clockwise from the edge come by). Nothing where no face holds the point.
+        ''' The face of least area around the point in the plan arrangement of the chords, as a closed polyline: every chord cut
+        ''' where another crosses or touches it, loose ends dropped, the faces walked as a region's loops are. Nothing where no
+        ''' face holds the point.
         ''' </summary>
-        Private Shared Function SmallestFace(ByVal Seed As Point3d, ByVal Chords As List(Of Point3d())) As List(Of Point3d)
+        Private Shared Function SmallestFace(ByVal Seed As Point3d, ByVal Chords As List(Of Point3d())) As Polyline
             Dim Tol As Double = 0.000001
             Dim Nodes As New List(Of Point3d)
             Dim NodeAt As New Dictionary(Of String, Integer)
@@ -167,41 +161,19 @@ Namespace Autodesk.AutoCAD.EditorInput
                     If Links(M).Count = 1 Then Loose.Push(M)
                 Next
             End While
-            Dim Around As New List(Of List(Of Integer))
+            ' The pieces left, as lines; of the faces they enclose (RegionMath.Faces), the least that holds the point.
+            Dim Pieces As New List(Of Curve)
             For N As Integer = 0 To Nodes.Count - 1
-                Dim P As Point3d = Nodes(N)
-                Around.Add(Links(N).OrderBy(Function(M) Math.Atan2(Nodes(M).Y - P.Y, Nodes(M).X - P.X)).ToList())
-            Next
-            Dim Walked As New HashSet(Of Long)
-            Dim Best As List(Of Point3d) = Nothing
-            Dim BestArea As Double = Double.MaxValue
-            For U As Integer = 0 To Nodes.Count - 1
-                For Each V As Integer In Around(U)
-                    If Walked.Contains(CLng(U) * Nodes.Count + V) Then Continue For
-                    Dim Ring As New List(Of Point3d)
-                    Dim P0 As Integer = U, P1 As Integer = V
-                    Do
-                        Walked.Add(CLng(P0) * Nodes.Count + P1)
-                        Ring.Add(Nodes(P0))
-                        Dim Nb As List(Of Integer) = Around(P1)
-                        Dim Nxt As Integer = Nb((Nb.IndexOf(P0) + Nb.Count - 1) Mod Nb.Count)
-                        P0 = P1 : P1 = Nxt
-                    Loop Until (P0 = U AndAlso P1 = V) OrElse Ring.Count > Nodes.Count * 2
-                    Dim Area As Double = PlanArea(Ring)
-                    If Area > Tol AndAlso Area < BestArea AndAlso InPolygon(Seed, Ring.ToArray()) Then BestArea = Area : Best = Ring
+                For Each M As Integer In Links(N).Where(Function(L) L > N)
+                    Pieces.Add(New Line(Nodes(N), Nodes(M)))
                 Next
             Next
-            Return Best
-        End Function
-
-        ''' <summary>The signed plan area of a polygon (positive counter-clockwise).</summary>
-        Private Shared Function PlanArea(ByVal Pts As List(Of Point3d)) As Double
-            Dim Sum As Double = 0
-            For I As Integer = 0 To Pts.Count - 1
-                Dim Q As Point3d = Pts((I + 1) Mod Pts.Count)
-                Sum += Pts(I).X * Q.Y - Q.X * Pts(I).Y
+            Dim Best As Polyline = Nothing
+            For Each Pl As Polyline In RegionMath.Faces(Pieces)
+                Dim Ring As Point3d() = Enumerable.Range(0, Pl.NumberOfVertices).Select(Function(K) Pl.GetPoint3dAt(K)).ToArray()
+                If InPolygon(Seed, Ring) AndAlso (Best Is Nothing OrElse Pl.Area < Best.Area) Then Best = Pl
             Next
-            Return Sum / 2
+            Return Best
         End Function
 
         ''' <summary>The points along the pieces (arcs in steps of at most 5 degrees), as a polygon in XY.</summary>
