@@ -44,9 +44,8 @@ Namespace Autodesk.StandIn
 
         ''' <summary>True for the window of a file or folder dialog (answered by AnswerFileDialogs).</summary>
         Private Shared Function IsFileDialog(ByVal F As Form) As Boolean
-            Dim Own As Reflection.FieldInfo = GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic)?.GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-            If Own Is Nothing OrElse Not Own.DeclaringType.IsInstanceOfType(F) Then Return False
-            Return TypeOf Own.GetValue(F) Is FileDialog OrElse TypeOf Own.GetValue(F) Is FolderBrowserDialog
+            Dim Common As CommonDialog = CommonDialogOf(F)
+            Return TypeOf Common Is FileDialog OrElse TypeOf Common Is FolderBrowserDialog
         End Function
 
         ''' <summary>A folder browser takes the next file answer queued (its first name is the folder chosen: OK), else Cancel; echoed.</summary>

@@ -22,14 +22,19 @@ Namespace Autodesk.StandIn
             FileAnswers.Clear()
         End Sub
 
-        ''' <summary>The form of a common dialog is Mono's CommonDialog+DialogForm; its owner field is the dialog.</summary>
+        ''' <summary>The common dialog whose window the form is (Mono's CommonDialog+DialogForm: its owner field), else Nothing.</summary>
+        Private Shared Function CommonDialogOf(ByVal F As Form) As CommonDialog
+            Dim Own As FieldInfo = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)?.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
+            If Own Is Nothing OrElse Not Own.DeclaringType.IsInstanceOfType(F) Then Return Nothing
+            Return TryCast(Own.GetValue(F), CommonDialog)
+        End Function
+
         Private Shared Sub AnswerFileDialogs()
             For Each F As Form In Application.OpenForms.Cast(Of Form)().ToList()
                 If Not F.Visible OrElse F.DialogResult <> DialogResult.None Then Continue For
-                Dim Own As FieldInfo = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)?.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
-                If Own Is Nothing OrElse Not Own.DeclaringType.IsInstanceOfType(F) Then Continue For
-                Dim Dlg As FileDialog = TryCast(Own.GetValue(F), FileDialog)
-                If TypeOf Own.GetValue(F) Is FolderBrowserDialog Then AnswerFolderBrowser(F, CType(Own.GetValue(F), FolderBrowserDialog))
+                Dim Common As CommonDialog = CommonDialogOf(F)
+                If TypeOf Common Is FolderBrowserDialog Then AnswerFolderBrowser(F, CType(Common, FolderBrowserDialog))
+                Dim Dlg As FileDialog = TryCast(Common, FileDialog)
                 If Dlg Is Nothing Then Continue For
                 ' Mono fills the file list on a thread that ends with BeginInvoke on the dialog: answering before that thread
                 ' is done lets it call into a closed dialog (an unhandled exception on that thread ends the process).
