@@ -145,10 +145,11 @@ Public Module ImgCmdUtils
         ' Pointers are 4-byte values wherever they point, so IFD0's length is known before the offsets.
         IfdTag.Add(PtrTag(&H8769, 0)) : IfdTag.Add(PtrTag(&H8825, 0))
         Dim ExfOff As Integer = 8 + ExifIfd(IfdTag, 8).Length
-        Dim GpsOff As Integer = ExfOff + ExifIfd(ExfTag, ExfOff).Length
+        Dim ExfByt As Byte() = ExifIfd(ExfTag, ExfOff)
+        Dim GpsOff As Integer = ExfOff + ExfByt.Length
         IfdTag(IfdTag.Count - 2) = PtrTag(&H8769, ExfOff) : IfdTag(IfdTag.Count - 1) = PtrTag(&H8825, GpsOff)
         Dim TifByt As New List(Of Byte)({&H49, &H49, &H2A, 0, 8, 0, 0, 0})
-        TifByt.AddRange(ExifIfd(IfdTag, 8)) : TifByt.AddRange(ExifIfd(ExfTag, ExfOff)) : TifByt.AddRange(ExifIfd(GpsTag, GpsOff))
+        TifByt.AddRange(ExifIfd(IfdTag, 8)) : TifByt.AddRange(ExfByt) : TifByt.AddRange(ExifIfd(GpsTag, GpsOff))
         Dim AppLen As Integer = 8 + TifByt.Count
         Dim AppByt As New List(Of Byte)({&HFF, &HE1, CByte(AppLen >> 8), CByte(AppLen And &HFF), &H45, &H78, &H69, &H66, 0, 0})
         AppByt.AddRange(TifByt)
