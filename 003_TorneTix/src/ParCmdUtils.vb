@@ -363,6 +363,12 @@ Module ParCmdUtils
                                 Dim segNum As Integer = oidLst.Count
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> Removing Segment " & segNum & " ... ", False)
                                 SupExtEditor.DrawClear(SupExtEditor.ActEdt())
+                                Using tr As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction()
+                                    Dim segObj As Curve = DirectCast(tr.GetObject(oidLst(oidLst.Count - 1), OpenMode.ForWrite), Curve)
+                                    totDis -= segObj.GetDistanceAtParameter(segObj.EndParam)
+                                    segObj.Erase()
+                                    tr.Commit()
+                                End Using
                                 oidLst.RemoveAt(oidLst.Count - 1)
                                 Dim remCnt As Integer = segCnt(segCnt.Count - 1)
                                 ' Drops the script lines recorded for the last segment, then its

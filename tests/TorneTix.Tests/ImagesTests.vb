@@ -287,6 +287,29 @@ Public Class ImagesTests
         End Using
     End Sub
 
+    ' ImgGpsUpd: a photo written at 10 m above sea level, its block then moved to elevation 0 and written again: the
+    ' altitude 0 is not written, so the photo keeps 10 m (10/1), and its reference stays 0 (above sea level).
+    <Fact>
+    Public Sub GpsUpdateAtZeroKeepsAboveSeaLevel()
+        Dim Doc As Document = UtmDrawing()
+        Dim FilNam As String = GeoJpeg(IO.Path.Combine(NewFolder(), "pole.jpg"), 34, -117)
+        Dim Id As ObjectId = AddEntity(Doc.Database, New BlockReference(New Point3d(500000, NorthAt34, 10), ObjectId.Null))
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            CType(Tr.GetObject(Id, OpenMode.ForWrite), Entity).Hyperlinks.Add(New HyperLink With {.Name = FilNam})
+            Tr.Commit()
+        End Using
+        HostIO.Feed({"ALL"}) : ImgCmdUtils.GpsUpdate()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            CType(Tr.GetObject(Id, OpenMode.ForWrite), BlockReference).Position = New Point3d(500050, NorthAt34, 0)
+            Tr.Commit()
+        End Using
+        HostIO.Feed({"ALL"}) : ImgCmdUtils.GpsUpdate()
+        Using Bmp As New Bitmap(FilNam)
+            Assert.Equal(New Byte() {0}, Bmp.GetPropertyItem(5).Value)
+            Assert.Equal({10, 1}, {BitConverter.ToInt32(Bmp.GetPropertyItem(6).Value, 0), BitConverter.ToInt32(Bmp.GetPropertyItem(6).Value, 4)})
+        End Using
+    End Sub
+
     ' ImgLnkIns: with the palette up, the cursor over a circle linked to a PNG shows that picture and its name.
     <Fact>
     Public Sub LinkInspectPreviewsTheHoveredLink()

@@ -186,6 +186,16 @@ Public Class ParcelsTests
         Assert.Equal({"ParDedInp", "LOT9", "0,0", "190", "100", "100", "100", "E"}, Scr.Take(8).ToArray())
     End Sub
 
+    ' ParDedInp Undo: from 1000,1000 N45E 100, S45E 100, S60W 50, Undo, End: the third line erased, total 200.
+    <Fact>
+    Public Sub DeedEntryUndoRemovesSegment()
+        Dim Doc As Document = TestHost.NewDrawing("LOT8", "1000,1000", "145", "100", "245", "100", "360", "50", "Undo", "End")
+        Application.SetSystemVariable("DWGPREFIX", IO.Path.GetTempPath())
+        ParCmdUtils.DeedEntry()
+        Assert.Equal(2, Ents(Of Line)(Doc).Count)
+        Assert.Contains("TotDis: 200.0000", TestHost.Output.ToString())
+    End Sub
+
     ''' <summary>Shows a program dialog as its command does, with the handler run once it is up.</summary>
     Private Shared Sub ShowDialog(Of T As System.Windows.Forms.Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
         FormDriver.Clear()
