@@ -79,7 +79,7 @@ Public Class EntDataCont
                       TxtRec.FldVal = KvpStr.Value
                       TxtRecLst.Add(TxtRec)
                     Next KvpStr
-                  Case "AcDbMtext"
+                  Case "AcDbMText"
                     Dim TxtObj As MText = ObjId.GetObject(OpenMode.ForRead)
                     TxtRec.VerPos = TxtObj.Location.Y
                     If OptLay.Checked Then TxtRec.FldNam = TxtObj.Layer

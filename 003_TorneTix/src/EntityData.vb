@@ -1184,6 +1184,7 @@ Public Module EntityData
                     End If
                 Next
                 SupExtEntity.SetExtended(OutEnt, OutDic, XdaNam)
+                SetDataDict = True
             Case "OD"   '| Set Object Data Area (Record)
                 Dim App = HostMapApplicationServices.Application
                 Using OutTbl = App.ActiveProject.ODTables.Item(TblNam)

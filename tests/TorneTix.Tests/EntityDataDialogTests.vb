@@ -33,12 +33,14 @@ Public Class EntityDataDialogTests
         Assert.Equal(New Point3d(5, 5, 0), R(Lab.Location))
     End Sub
 
-    ' EntDatCon Layers: a text on layer ROAD inside a square whose table has a ROAD field fills that field with the text.
+    ' EntDatCon Layers: a text on layer ROAD and an MText "Housing" on layer USE inside a square whose table has ROAD and USE
+    ' fields fill those fields with their texts.
     <Fact>
     Public Sub ContainedTextToData()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly(Doc, True, 0, 0, 100, 0, 100, 100, 0, 100)
-        SetEntData(Doc, Oid, "ROAD", "")
+        SetEntData(Doc, Oid, "ROAD", "", "USE", "")
+        CurvesTests.AddEnt(Doc, New MText() With {.Location = New Point3d(40, 60, 0), .TextHeight = 1, .Contents = "Housing", .Layer = "USE"})
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
             Dim Txt As New DBText() With {.Position = New Point3d(20, 20, 0), .Height = 1, .TextString = "Main St", .Layer = "ROAD"}
@@ -55,6 +57,7 @@ Public Class EntityDataDialogTests
                                  End Sub)
         Console.WriteLine("CONT>> " & Out())
         Assert.Equal("Main St", GetEntData(Doc, Oid)("ROAD"))
+        Assert.Equal("Housing", GetEntData(Doc, Oid)("USE"))
     End Sub
 
     ' EntDatPrp: the dialog offers the table's fields and the object properties to map; its Accept with an empty row changes nothing.
@@ -75,6 +78,23 @@ Public Class EntityDataDialogTests
         Assert.Contains("ELEV", Flds)
         Assert.Contains("Elevation", Prps)
         Assert.Equal(0.0, AllOf(Of Polyline)(Doc)(0).Elevation)
+    End Sub
+
+    ' EntDatPrp on the extended-data table: a line on layer ROADS with an empty LAY field, row LAY<->Layer, properties to data: LAY reads ROADS.
+    <Fact>
+    Public Sub PropertyToExtendedData()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(10, 0, 0)) With {.Layer = "ROADS"})
+        SetEntData(Doc, Oid, "LAY", "")
+        HostIOFeed(H(Oid))
+        Drive(New EntDataProp(), Sub(F)
+                                     F.TblNam.SelectedItem = "XD¦DSMW_XDATA"
+                                     F.WrkGrd.Rows.Add("LAY", "Layer")
+                                     F.PrpDat.Checked = True
+                                     F.SelObj.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal("ROADS", GetEntData(Doc, Oid)("LAY"))
     End Sub
 
     ' CivNamRep: "Pile" replaced by "Stockpile" in names renames the surface "Pile Ground" once Accept commits.
