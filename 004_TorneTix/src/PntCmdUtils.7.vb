@@ -115,8 +115,8 @@ Partial Public Module PntCmdUtils
                     GenRegistry.RegPutValue("C3DTools", "PntMulCmd", "RenDis", pkr2.StringResult)
                     Dim disChg As Boolean = IIf(pkr2.StringResult = "Yes", True, False)
 
-                    ' The highest number in the whole drawing, not just the selection, sets where
-                    ' the temporary numbers start, so they never collide with an existing point.
+                    ' The highest number in the whole drawing or among the targets sets where the
+                    ' temporary numbers start, so they never collide with a point or a target.
                     Dim maxNum As Integer = 0
                     For Each pId In aeccPs
                         Dim pnt As CogoPoint = pId.GetObject(OpenMode.ForRead)
@@ -124,7 +124,7 @@ Partial Public Module PntCmdUtils
                     Next
                     ' For example, with a highest number of 250 and three points to change, they
                     ' are parked at 251, 252 and 253.
-                    Dim idx1 As UInteger = maxNum + 1
+                    Dim idx1 As UInteger = Math.Max(maxNum, normPnts.Values.Max) + 1
 
                     Dim chgdPnts As New Dictionary(Of ObjectId, Tuple(Of UInteger, UInteger))
                     For Each kpv In normPnts
@@ -196,6 +196,8 @@ Partial Public Module PntCmdUtils
                                 ' conversion to radians.
                                 ang += pdr.Value
                                 Points.SetRotation(surPnt, DotNetSupp.GenDouble.ToRadians(ang))
+                            Else
+                                Points.SetRotation(surPnt, DotNetSupp.GenDouble.ToRadians(pdr.Value))
                             End If
                         Next
                     End If

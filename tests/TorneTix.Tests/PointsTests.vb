@@ -164,6 +164,16 @@ Public Class PointsTests
         Assert.Equal({100UI, 101UI, 102UI}, Cogos(Doc).Select(Function(P) P.PointNumber).ToArray())
     End Sub
 
+    ' PntEdtRen: Increment +5 on 200, 201, 202 gives 205, 206, 207, none refused.
+    <Fact>
+    Public Sub RenumberIncrement()
+        Dim Doc As Document = TestHost.NewDrawing("All", "200", "No", "Increment", "All", "5", "No")
+        AddCogos(Doc, {0, 0, 0, "A"}, {1, 0, 0, "B"}, {2, 0, 0, "C"})
+        PntCmdUtils.Renumber() : PntCmdUtils.Renumber()
+        Assert.Equal({205UI, 206UI, 207UI}, Cogos(Doc).Select(Function(P) P.PointNumber).ToArray())
+        Assert.DoesNotContain("Cannot Renumber", TestHost.Output.ToString())
+    End Sub
+
     ' PntEdtScl: scaled by 2 about 0,0 with elevations, 1,2,3 goes to 2,4,6.
     <Fact>
     Public Sub ScalePoints()
@@ -646,14 +656,13 @@ Public Class PointsTests
         End Try
     End Sub
 
-    ' PntEdtRot: without snapping to geometry the markers keep their rotation.
+    ' PntEdtRot: without snapping to geometry the markers at 5,5 and 7,1 take the relative 45 degrees.
     <Fact>
-    Public Sub RotateWithoutSnapLeavesPoints()
-        Dim Doc As Document = TestHost.NewDrawing("All", "No", "30")
-        AddEnts(Doc, New Line(New Point3d(0, 0, 0), New Point3d(10, 10, 0)))
-        AddCogos(Doc, {3, 3, 0, "A"})
+    Public Sub RotateWithoutSnap()
+        Dim Doc As Document = TestHost.NewDrawing("All", "No", "45")
+        AddCogos(Doc, {5, 5, 0, "A"}, {7, 1, 0, "B"})
         PntCmdUtils.Rotate()
-        Assert.Equal(0.0, Cogos(Doc)(0).MarkerRotation)
+        Assert.Equal({45.0, 45.0}, Cogos(Doc).Select(Function(P) Math.Round(P.MarkerRotation * 180 / Math.PI, 6)).ToArray())
     End Sub
 
     ' PntLabNea: one point gives no dimension.
