@@ -266,6 +266,7 @@ Public Module Parcels
                If ParObj.Name.ToUpper = ParNams(1).ToUpper Then
                   RtnVal.AddVal = CivCommon.Address(ParObj)
                   RtnVal.AreVal = ParObj.Area
+                  RtnVal.PerVal = SupExtCurve.Length2D(ParObj)
                   RtnVal.CenPnt = ParObj.Centroid
                   RtnVal.DesVal = ParObj.Description
                   RtnVal.LabPnt = ParObj.AreaSelectionLabelLocation

@@ -214,18 +214,20 @@ Public Class ParcelsTests
         Assert.Matches("500.*120", Lns(3))
     End Sub
 
-    ' ParDetRep: the first parcel is reported on opening: its vertices with northing/easting and each side's bearing and distance.
+    ' ParDetRep: the first parcel is reported on opening: its vertices with northing/easting, each side's bearing and distance,
+    ' and the perimeter 40 + 25 + 47.170 = 112.170 in the footer.
     <Fact>
     Public Sub DetailReportOfParcel()
         Dim Doc As Document = TestHost.NewDrawing()
-        AddParcel(Doc, "S1|A", 1000, 2000, 1030, 2000, 1030, 2040, 1000, 2040)
+        AddParcel(Doc, "S1|A", 1000, 2000, 1040, 2000, 1040, 2025)
         ShowDialog(New ParDetReport(), Sub(F As ParDetReport) Assert.Equal("S1 | A", F.ParLst.Text))
         Dim Htm As String = IO.File.ReadAllText(IO.Path.GetTempPath() + "tempfile.htm")
         Assert.Contains("S1 | A", Htm)
-        Assert.Contains("2040", Htm)
-        Assert.Contains("1030", Htm)
-        Assert.Contains("30.00", Htm)
+        Assert.Contains("2025", Htm)
+        Assert.Contains("1040", Htm)
+        Assert.Contains("25.00", Htm)
         Assert.Contains("40.00", Htm)
+        Assert.Matches("Perimeter:.*112\.1699", Htm)
     End Sub
 
     ' ParDrwSet: a 100 x 100 parcel, front 10 / side 5 / rear 20, front picked from 100,0 to 0,0 and rear from 0,100 to 100,100: one closed setback outline 90 x 70.
@@ -263,8 +265,8 @@ Public Class ParcelsTests
         End Try
     End Sub
 
-    ' ParShpWrt then ParShpRed: parcels A (100) and B (400) written with the name, description and area fields to a polygon
-    ' shapefile (the .dbf's Area values read 100 and 400); read into a new drawing with the names from the "Parcel" field, they
+    ' ParShpWrt then ParShpRed: parcels A (100) and B (400) written with the name, description, area and perimeter fields to a polygon
+    ' shapefile (the .dbf's Area values read 100 and 400, Perim 40 and 80); read into a new drawing with the names from the "Parcel" field, they
     ' come back as parcels A and B, same areas, in the site named after the file.
     <Fact>
     Public Sub ShapefileWriteThenRead()
@@ -279,12 +281,14 @@ Public Class ParcelsTests
                                             FormDriver.AnswerNextFileDialog(Shp)
                                             F.ShpSel.PerformClick()
                                             F.ParAll.PerformClick()
+                                            F.FldGrd.Item("FldInc", 4).Value = True
                                             F.Accept.PerformClick()
                                         End Sub)
         Assert.True(IO.File.Exists(Shp))
         Using ShpFil As New ShapeFile
             ShpFil.Open(Shp)
             Assert.Equal({100.0, 400.0}, {0, 1}.Select(Function(I) Double.Parse(ShpFil.ReadData(I)("Area"), Globalization.CultureInfo.InvariantCulture)).ToArray())
+            Assert.Equal({40.0, 80.0}, {0, 1}.Select(Function(I) Double.Parse(ShpFil.ReadData(I)("Perim"), Globalization.CultureInfo.InvariantCulture)).ToArray())
         End Using
         Dim Doc2 As Document = TestHost.NewDrawing()
         ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
