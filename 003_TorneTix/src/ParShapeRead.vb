@@ -69,8 +69,6 @@ Public Class ParShapeRead
                             ' parcels.
                             If Not GenDataTable.Contains(Shp.FieldList, SitLst.Text) Then
                                 StaId = AddSite(CivDoc, SitLst.Text)
-                            Else
-                                StaId = SitDic(SitLst.Text)
                             End If
                             ' Counters
                             Dim ParCnt As Integer = 0
@@ -84,7 +82,7 @@ Public Class ParShapeRead
                                 ' Read Data From Shape File
                                 Dim DatDic As Dictionary(Of String, String) = Shp.ReadData(Index)
                                 ' Get Site Id
-                                If StaId.IsNull Then
+                                If GenDataTable.Contains(Shp.FieldList, SitLst.Text) Then
                                     ' A site created from a field value is cached in SitDic, so
                                     ' the same value maps to the same site.
                                     If DatDic.ContainsKey(SitLst.Text) Then
@@ -129,7 +127,7 @@ Public Class ParShapeRead
                                         PolObj.SetDatabaseDefaults()
                                         MdlSpc.AppendEntity(PolObj)
                                         Tx.AddNewlyCreatedDBObject(PolObj, True)
-                                        Dim PolId As ObjectId = Parcels.AddPolyline(SitLst.Text & "|" & ParNam, PolObj.ObjectId, ParTxt)
+                                        Dim PolId As ObjectId = Parcels.AddPolyline(ParSit.Name & "|" & ParNam, PolObj.ObjectId, ParTxt)
                                         If PolId.IsValid Then
                                             Dim ParEnt As Autodesk.Civil.DatabaseServices.Parcel = PolId.GetObject(OpenMode.ForWrite)
                                             Dim ExtSet As Dictionary(Of String, String) = New Dictionary(Of String, String)

@@ -265,9 +265,9 @@ Public Class ParcelsTests
         End Try
     End Sub
 
-    ' ParShpWrt then ParShpRed: parcels A (100) and B (400) written with the name, description, area and perimeter fields to a polygon
-    ' shapefile (the .dbf's Area values read 100 and 400, Perim 40 and 80); read into a new drawing with the names from the "Parcel" field, they
-    ' come back as parcels A and B, same areas, in the site named after the file.
+    ' ParShpWrt then ParShpRed: parcels S1|A (100) and S2|B (400) written with the name, description, area, site and perimeter fields
+    ' to a polygon shapefile (the .dbf's Area values read 100 and 400, Perim 40 and 80); read into a new drawing with the names from
+    ' the "Parcel" field and the sites from the "Site" field, they come back as S1|A and S2|B, same areas.
     <Fact>
     Public Sub ShapefileWriteThenRead()
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
@@ -275,12 +275,13 @@ Public Class ParcelsTests
         Dim Shp As String = IO.Path.Combine(Dir, "LOTS.shp")
         Dim Doc As Document = TestHost.NewDrawing()
         AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
-        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        AddParcel(Doc, "S2|B", 20, 0, 40, 0, 40, 20, 20, 20)
         ShowDialog(New ParShapeWrite(), Sub(F As ParShapeWrite)
                                             FormDriver.ClearFileDialogs()
                                             FormDriver.AnswerNextFileDialog(Shp)
                                             F.ShpSel.PerformClick()
                                             F.ParAll.PerformClick()
+                                            F.FldGrd.Item("FldInc", 3).Value = True
                                             F.FldGrd.Item("FldInc", 4).Value = True
                                             F.Accept.PerformClick()
                                         End Sub)
@@ -296,10 +297,11 @@ Public Class ParcelsTests
                                            FormDriver.AnswerNextFileDialog(Shp)
                                            F.ShpSel.PerformClick()
                                            F.NamLst.Text = "Parcel"
+                                           F.SitLst.Text = "Site"
                                            F.Accept.PerformClick()
                                        End Sub)
         IO.Directory.Delete(Dir, True)
-        Assert.Equal(New Dictionary(Of String, Double) From {{"LOTS|A", 100.0}, {"LOTS|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
+        Assert.Equal(New Dictionary(Of String, Double) From {{"S1|A", 100.0}, {"S2|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
     End Sub
 
     ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and fields but the extended "Site" (it would
