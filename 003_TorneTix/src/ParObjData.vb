@@ -81,7 +81,7 @@ Public Class ParObjData
                             Call odFdfs.AddColumn(
                                 Autodesk.Gis.Map.ObjectData.FieldDefinition.Create(
                                     "Centroid", "Parcel Centroid", Autodesk.Gis.Map.Constants.DataType.Point), Idx) : Idx += 1
-                        ElseIf hedDic.Count > 0 Then
+                        ElseIf hedDic.Count > 0 AndAlso Not FldLst.SelectedItems.Contains("Basics|" & fldNam) Then
                             For Each fldObj As GenDataTable.DataField In extFld
                                 If fldObj.FldNam = fldNam Then
                                     Select Case fldObj.FldTyp

@@ -304,9 +304,9 @@ Public Class ParcelsTests
         Assert.Equal(New Dictionary(Of String, Double) From {{"S1|A", 100.0}, {"S2|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
     End Sub
 
-    ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and fields but the extended "Site" (it would
-    ' repeat the column of Basics|Site: see the report), table PARCELS on layer PARPOL: one closed polyline of area 100 on PARPOL
-    ' carrying an object-data record with the site, name, area and perimeter.
+    ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and every field as offered, table PARCELS on
+    ' layer PARPOL: one closed polyline of area 100 on PARPOL carrying an object-data record of 8 columns (the 5 basics, then
+    ' Address, Number and TaxId; the extended Site is the basic Site's column) with the site, name, area and perimeter.
     <Fact>
     Public Sub ParcelsToObjectData()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -315,7 +315,6 @@ Public Class ParcelsTests
                                          F.TblNam.Text = "PARCELS"
                                          F.LayLst.Text = "PARPOL"
                                          F.ParAll.PerformClick()
-                                         F.FldLst.SetSelected(F.FldLst.Items.IndexOf("Site"), False)
                                          F.Accept.PerformClick()
                                      End Sub)
         Dim Pln As Polyline = Ents(Of Polyline)(Doc).Single(Function(P) P.Layer = "PARPOL")
@@ -330,6 +329,7 @@ Public Class ParcelsTests
                 Next
             Next
         End Using
+        Assert.Equal(8, Vals.Count)
         Assert.Contains("S1", Vals)
         Assert.Contains("A", Vals)
         Assert.Contains("100", Vals)
