@@ -224,18 +224,20 @@ Public Class ParcelsTests
         Assert.Matches("500.*120", Lns(3))
     End Sub
 
-    ' ParDetRep: the first parcel is reported on opening: its vertices with northing/easting and each side's bearing and distance.
+    ' ParDetRep: the first parcel is reported on opening: its vertices with northing/easting, each side's bearing and distance,
+    ' and the perimeter 40 + 25 + 47.170 = 112.170 in the footer.
     <Fact>
     Public Sub DetailReportOfParcel()
         Dim Doc As Document = TestHost.NewDrawing()
-        AddParcel(Doc, "S1|A", 1000, 2000, 1030, 2000, 1030, 2040, 1000, 2040)
+        AddParcel(Doc, "S1|A", 1000, 2000, 1040, 2000, 1040, 2025)
         ShowDialog(New ParDetReport(), Sub(F As ParDetReport) Assert.Equal("S1 | A", F.ParLst.Text))
         Dim Htm As String = IO.File.ReadAllText(IO.Path.GetTempPath() + "tempfile.htm")
         Assert.Contains("S1 | A", Htm)
-        Assert.Contains("2040", Htm)
-        Assert.Contains("1030", Htm)
-        Assert.Contains("30.00", Htm)
+        Assert.Contains("2025", Htm)
+        Assert.Contains("1040", Htm)
+        Assert.Contains("25.00", Htm)
         Assert.Contains("40.00", Htm)
+        Assert.Matches("Perimeter:.*112\.1699", Htm)
     End Sub
 
     ' ParDrwSet: a 100 x 100 parcel, front 10 / side 5 / rear 20, front picked from 100,0 to 0,0 and rear from 0,100 to 100,100: one closed setback outline 90 x 70.
@@ -273,9 +275,9 @@ Public Class ParcelsTests
         End Try
     End Sub
 
-    ' ParShpWrt then ParShpRed: parcels A (100) and B (400) written with the name, description and area fields to a polygon
-    ' shapefile (the .dbf's Area values read 100 and 400); read into a new drawing with the names from the "Parcel" field, they
-    ' come back as parcels A and B, same areas, in the site named after the file.
+    ' ParShpWrt then ParShpRed: parcels S1|A (100) and S2|B (400) written with the name, description, area, site and perimeter fields
+    ' to a polygon shapefile (the .dbf's Area values read 100 and 400, Perim 40 and 80); read into a new drawing with the names from
+    ' the "Parcel" field and the sites from the "Site" field, they come back as S1|A and S2|B, same areas.
     <Fact>
     Public Sub ShapefileWriteThenRead()
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
@@ -283,18 +285,21 @@ Public Class ParcelsTests
         Dim Shp As String = IO.Path.Combine(Dir, "LOTS.shp")
         Dim Doc As Document = TestHost.NewDrawing()
         AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
-        AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
+        AddParcel(Doc, "S2|B", 20, 0, 40, 0, 40, 20, 20, 20)
         ShowDialog(New ParShapeWrite(), Sub(F As ParShapeWrite)
                                             FormDriver.ClearFileDialogs()
                                             FormDriver.AnswerNextFileDialog(Shp)
                                             F.ShpSel.PerformClick()
                                             F.ParAll.PerformClick()
+                                            F.FldGrd.Item("FldInc", 3).Value = True
+                                            F.FldGrd.Item("FldInc", 4).Value = True
                                             F.Accept.PerformClick()
                                         End Sub)
         Assert.True(IO.File.Exists(Shp))
         Using ShpFil As New ShapeFile
             ShpFil.Open(Shp)
             Assert.Equal({100.0, 400.0}, {0, 1}.Select(Function(I) Double.Parse(ShpFil.ReadData(I)("Area"), Globalization.CultureInfo.InvariantCulture)).ToArray())
+            Assert.Equal({40.0, 80.0}, {0, 1}.Select(Function(I) Double.Parse(ShpFil.ReadData(I)("Perim"), Globalization.CultureInfo.InvariantCulture)).ToArray())
         End Using
         Dim Doc2 As Document = TestHost.NewDrawing()
         ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
@@ -302,15 +307,16 @@ Public Class ParcelsTests
                                            FormDriver.AnswerNextFileDialog(Shp)
                                            F.ShpSel.PerformClick()
                                            F.NamLst.Text = "Parcel"
+                                           F.SitLst.Text = "Site"
                                            F.Accept.PerformClick()
                                        End Sub)
         IO.Directory.Delete(Dir, True)
-        Assert.Equal(New Dictionary(Of String, Double) From {{"LOTS|A", 100.0}, {"LOTS|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
+        Assert.Equal(New Dictionary(Of String, Double) From {{"S1|A", 100.0}, {"S2|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
     End Sub
 
-    ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and fields but the extended "Site" (it would
-    ' repeat the column of Basics|Site: see the report), table PARCELS on layer PARPOL: one closed polyline of area 100 on PARPOL
-    ' carrying an object-data record with the site, name, area and perimeter.
+    ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and every field as offered, table PARCELS on
+    ' layer PARPOL: one closed polyline of area 100 on PARPOL carrying an object-data record of 8 columns (the 5 basics, then
+    ' Address, Number and TaxId; the extended Site is the basic Site's column) with the site, name, area and perimeter.
     <Fact>
     Public Sub ParcelsToObjectData()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -319,7 +325,6 @@ Public Class ParcelsTests
                                          F.TblNam.Text = "PARCELS"
                                          F.LayLst.Text = "PARPOL"
                                          F.ParAll.PerformClick()
-                                         F.FldLst.SetSelected(F.FldLst.Items.IndexOf("Site"), False)
                                          F.Accept.PerformClick()
                                      End Sub)
         Dim Pln As Polyline = Ents(Of Polyline)(Doc).Single(Function(P) P.Layer = "PARPOL")
@@ -334,6 +339,7 @@ Public Class ParcelsTests
                 Next
             Next
         End Using
+        Assert.Equal(8, Vals.Count)
         Assert.Contains("S1", Vals)
         Assert.Contains("A", Vals)
         Assert.Contains("100", Vals)
