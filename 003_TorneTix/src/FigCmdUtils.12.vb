@@ -235,6 +235,7 @@ Partial Friend Module FigCmdUtils
                 Dim SurPtsLst As List(Of SurveyPoint) = Points.GetCrossing(FigExt)
                 '*** Get the list of vertices ***
                 Dim VtxLst As List(Of Vertex3d) = GenFigures.GetData(Figure)
+                Dim SnpIdx As New List(Of Integer)
                 For Each FigPt In VtxLst
                     Dim SurPnt As Point3d = Nothing
                     ' If no survey point lies in the box, this stays at MaxValue and the vertex is
@@ -255,11 +256,23 @@ Partial Friend Module FigCmdUtils
                     If SurDst <= PrmDstRes.Value Then
                         FigPt.Point = SurPnt
                         VtxChg = True
+                        SnpIdx.Add(VtxLst.IndexOf(FigPt))
                     End If
                 Next
                 '*********************************
-                '*** User wants to grade all ...
-                If PrmKeyRes.StringResult = "Yes" Then Call GenFigures.SetData(Figure, VtxLst)
+                '*** User wants to grade all: the vertices between two snapped ones by distance along the figure ...
+                If PrmKeyRes.StringResult = "Yes" Then
+                    For Idx = 1 To SnpIdx.Count - 1
+                        Dim BegPnt As Point3d = VtxLst(SnpIdx(Idx - 1)).Point, EndPnt As Point3d = VtxLst(SnpIdx(Idx)).Point
+                        Dim ChnLen As New List(Of Double)({0})
+                        For Indx = SnpIdx(Idx - 1) To SnpIdx(Idx) - 1
+                            ChnLen.Add(ChnLen.Last + SupExtMath.Distance(VtxLst(Indx).Point, VtxLst(Indx + 1).Point, VtxLst(Indx).Bulge))
+                        Next
+                        For Indx = SnpIdx(Idx - 1) + 1 To SnpIdx(Idx) - 1
+                            VtxLst(Indx).Point.SetElevAbsolute(BegPnt.Z + (EndPnt.Z - BegPnt.Z) * ChnLen(Indx - SnpIdx(Idx - 1)) / ChnLen.Last)
+                        Next
+                    Next
+                End If
                 '*********************************
                 '*** Rewrite the figure if anything was fixed ...
                 If VtxChg Then Call GenFigures.SetData(Figure, VtxLst)

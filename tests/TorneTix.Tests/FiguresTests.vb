@@ -437,15 +437,16 @@ Public Class FiguresTests
         Assert.Equal({Lng}, Doc.Editor.SelectImplied().Value.GetObjectIds())
     End Sub
 
-    ' FigSnpPts: a vertex 0.05 from a COGO point snaps onto it with tolerance 0.1.
+    ' FigSnpPts Grade Yes: 0,0 20,0 40,0 60,0 at z 0, points 0.2,0.1,10 and 59.9,-0.2,16, tolerance 0.5: the ends snap onto
+    ' them, the middles are graded by distance along the figure (19.8003 and 39.8003 of 59.7013): z 11.9899 and 13.9999.
     <Fact>
     Public Sub SnapToPoints()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 10.05, 0, 0)
-        AddCogo(10, 0, 12, "P")
-        HostIOFeed(H(Oid), "0.1", "No")
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 20, 0, 0, 40, 0, 0, 60, 0, 0)
+        AddCogo(0.2, 0.1, 10, "P") : AddCogo(59.9, -0.2, 16, "P")
+        HostIOFeed(H(Oid), "0.5", "Yes")
         FigCmdUtils.Snap()
-        Assert.Equal(New Point3d(10, 0, 12), Verts3d(Doc, Oid).Last)
+        Assert.Equal({New Point3d(0.2, 0.1, 10), New Point3d(20, 0, 11.9899), New Point3d(40, 0, 13.9999), New Point3d(59.9, -0.2, 16)}, Verts3d(Doc, Oid).Select(Function(P) R(P)))
     End Sub
 
     ' FigExtInf Report: the longest segment of a 3-4-5 polyline is reported.
