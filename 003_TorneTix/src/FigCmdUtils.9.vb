@@ -236,7 +236,7 @@ Partial Friend Module FigCmdUtils
                                         Dim CurEnt As Autodesk.AutoCAD.DatabaseServices.Entity = ObjId.GetObject(OpenMode.ForRead)
                                         ' The extents are computed once per figure and reused for
                                         ' every point.
-                                        Dim EntExt As Extents3d = CurEnt.GeometricExtents.ExpandBy(1.1)
+                                        Dim EntExt As Extents3d = CurEnt.GeometricExtents.ExpandBy(MaxRes.Value)
                                         Dim FigTup As (Name As String, Desc As String) = GetNameDesc(CurEnt)
                                         Dim FigNam As String = FigTup.Name
                                         ' Figures whose name fails the check get no header row and

@@ -358,17 +358,16 @@ Public Class FiguresTests
         Assert.Contains("50.0056", Out())
     End Sub
 
-    ' FigPntRep: of two points 3 and 30 off a figure, the one between 1 and 5 is reported and joined to the figure by a line.
+    ' FigPntRep: L 0,0 80,0 80,60, offsets 0..5: 40,2 and 40,-2.5 and 83,30 (the last two outside the figure's extents) are
+    ' reported and joined to 40,0 / 40,0 / 80,30; 40,30 (40 off) is not.
     <Fact>
     Public Sub PointReportNearFigure()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 100, 0, 100, 20)
-        AddCogo(50, 3, 0, "X")
-        AddCogo(50, 30, 0, "Y")
-        HostIOFeed(H(Oid), "All", "1", "5", "Yes")
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 80, 0, 80, 60)
+        AddCogo(40, 2, 0, "X") : AddCogo(40, -2.5, 0, "X") : AddCogo(83, 30, 0, "X") : AddCogo(40, 30, 0, "Y")
+        HostIOFeed(H(Oid), "All", "0", "5", "Yes")
         FigCmdUtils.PointReport()
-        Dim Ln As Line = Assert.Single(AllOf(Of Line)(Doc))
-        Assert.Equal(New Point3d(50, 0, 0), R(Ln.EndPoint))
+        Assert.Equal({New Point3d(40, 0, 0), New Point3d(40, 0, 0), New Point3d(80, 30, 0)}, AllOf(Of Line)(Doc).Select(Function(L) R(L.EndPoint)))
     End Sub
 
     ' FigRemArc: a polyline with a half-circle bulge loses its arc (no bulges left, more vertices).
