@@ -431,7 +431,7 @@ Public Module SupExtCurve
 
         Length2D = 0
 
-        If CrvObj.IsPlanar Then
+        If CrvObj.GeometricExtents.MinPoint.Z = CrvObj.GeometricExtents.MaxPoint.Z Then
             Length2D = CrvObj.GetDistanceAtParameter(CrvObj.EndParam)
         Else
             Dim VecVal As New Vector3d(0, 0, 1)

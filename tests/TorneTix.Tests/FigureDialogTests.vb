@@ -20,16 +20,17 @@ Public Class FigureDialogTests
         Return IO.File.ReadAllText(IO.Path.GetTempPath + "tempfile.htm")
     End Function
 
-    ' FigSumRep: the one figure of the drawing picked in the list gives a report row with its vertex count and 2D length.
+    ' FigSumRep: the one figure of the drawing, a 3D polyline 0,0,0 → 30,0,40 picked in the list, gives a report row with its
+    ' 2D length 30 (the 3D length is 50).
     <Fact>
     Public Sub SummaryReport()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 30, 40, 30, 50)
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 30, 0, 40)
         Drive(New FigSumReport(), Sub(F) F.FigLst.SetSelected(0, True))
         Dim Htm As String = Report()
         Assert.Contains("Figure Summary", Htm)
         Assert.Contains(Oid.Handle.ToString(), Htm)
-        Assert.Contains("60.0", Htm)
+        Assert.Matches("Total Length:&nbsp;</font></td><td[^>]*><font[^>]*>&nbsp;30\.000&nbsp;", Htm)
     End Sub
 
     ' FigDetRep: the picked figure's report lists its vertices.
