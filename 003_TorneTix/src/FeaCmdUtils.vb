@@ -369,10 +369,9 @@ Module FeaCmdUtils
 
                                 For Each pnt In Isects
 
-                                  Dim dDist As Double = fl.GetDistAtPoint(pnt)
-                                  ' The plan crossing is snapped onto the 3D feature line before
-                                  ' insertion.
-                                  Dim pntLoc As Point3d = fl.GetClosestPointTo(pnt, False)
+                                  ' The plan crossing is snapped onto the 3D feature line, seen
+                                  ' from above, before insertion.
+                                  Dim pntLoc As Point3d = fl.GetClosestPointTo(pnt, Vector3d.ZAxis, False)
 
                                   Try
 
@@ -598,18 +597,14 @@ Module FeaCmdUtils
                                   For dblDist As Double = pDistRes.Value To SupExtCurve.Length2D(crbase) Step pDistRes.Value
 
                                     Dim pntBase As Point3d = crbase.GetPointAtDist(dblDist)
-                                    Dim pntLoIn As Point3d = objFtLin.GetClosestPointTo(pntBase, False)
 
-                                    ' The surface is sampled at the plan position of the point
-                                    ' already snapped to the feature line.
-                                    Dim pntELev As New Point3d(pntLoIn.X,
-                                                               pntLoIn.Y,
-                                                               surf.FindElevationAtXY(pntLoIn.X,
-                                                                                      pntLoIn.Y))
-
-                                    ' The sampled point is snapped back onto the feature line, so
-                                    ' the inserted point always lies on the line.
-                                    Dim pntCLP As Point3d = objFtLin.GetClosestPointTo(pntELev, False)
+                                    ' The surface is sampled at the station's plan position on the
+                                    ' flattened line, and that point is inserted at the surface's
+                                    ' elevation.
+                                    Dim pntCLP As New Point3d(pntBase.X,
+                                                              pntBase.Y,
+                                                              surf.FindElevationAtXY(pntBase.X,
+                                                                                     pntBase.Y))
 
                                     Try
 

@@ -21,11 +21,12 @@ Imports Autodesk.Civil.Runtime
 Public Module SupExtCurve
 
     ''' <summary>
-    ''' CurveSelect differs only in LwPolyline, the selection-filter name for what the .NET type
-    ''' calls Polyline.
+    ''' CurveSelect holds the selection-filter (DXF) names of the same types: AECC_FEATURE_LINE for
+    ''' FeatureLine, LwPolyline for what the .NET type calls Polyline, and Polyline for both
+    ''' Polyline2d and Polyline3d.
     ''' </summary>
     Public CurveTypes As String = "Arc,Circle,Ellipse,FeatureLine,Line,Mline,Polyline,Polyline2d,Polyline3d,Ray,Spline,Xline"
-    Public CurveSelect As String = "Arc,Circle,Ellipse,FeatureLine,Line,Mline,LwPolyline,Polyline2d,Polyline3d,Ray,Spline,Xline"
+    Public CurveSelect As String = "Arc,Circle,Ellipse,AECC_FEATURE_LINE,Line,Mline,LwPolyline,Polyline,Ray,Spline,Xline"
 
     Public Function Area2D(CrvObj As Curve) As Double
 

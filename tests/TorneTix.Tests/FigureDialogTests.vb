@@ -243,6 +243,39 @@ Public Class FigureDialogTests
         IO.File.Delete(Fil)
     End Sub
 
+    ' FeaEdtCmd Elevation Add Surface: feature line 0,0,50 → 0,80,58, surface z = 100 + 0.1y, interval 20: elevation points
+    ' 0,20,102 / 0,40,104 / 0,60,106 (the surface's elevations at the stations' plan positions).
+    <Fact>
+    Public Sub FeatureLineSurfacePoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 50, 0, 80, 58)
+        Dim Sur As ObjectId = AddPlaneTin(Doc, 100, 0, 0.1)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivFeature.FeatureAdd(Pln, "", "Standard", Nothing)
+            T.Commit()
+        End Using
+        Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single()
+        HostIOFeed("Elevation", "Add", "Surface", H(Fl.ObjectId), "20", H(Sur))
+        FeaCmdUtils.EditCommands()
+        Assert.Equal({New Point3d(0, 20, 102), New Point3d(0, 40, 104), New Point3d(0, 60, 106)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.ElevationPoint).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
+    End Sub
+
+    ' FeaEdtCmd Elevation Add Crossing: feature lines 0,0,10 → 40,0,30 and 20,-20,0 → 20,20,8 cross at 20,0: each gets an
+    ' elevation point there at its own elevation, 20 and 4.
+    <Fact>
+    Public Sub FeatureLineCrossingPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pls As ObjectId() = {AddPoly3d(Doc, False, 0, 0, 10, 40, 0, 30), AddPoly3d(Doc, False, 20, -20, 0, 20, 20, 8)}
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            For Each Pln As ObjectId In Pls : CivFeature.FeatureAdd(Pln, "", "Standard", Nothing) : Next
+            T.Commit()
+        End Using
+        Dim Fls As List(Of Autodesk.Civil.DatabaseServices.FeatureLine) = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc)
+        HostIOFeed("Elevation", "Add", "Crossing", String.Join(" ", Fls.Select(Function(F) H(F.ObjectId))))
+        FeaCmdUtils.EditCommands()
+        Assert.Equal({New Point3d(20, 0, 20), New Point3d(20, 0, 4)}, Fls.Select(Function(F) R(F.GetPoints(Autodesk.Civil.FeatureLinePointType.ElevationPoint).Cast(Of Point3d).Single())))
+    End Sub
+
     ' FigSitCmd: a feature line in site A is backed up, moved to site B (picked in the list), then restored to A.
     <Fact>
     Public Sub SiteBackupMoveRestore()
