@@ -131,7 +131,7 @@ Public Class FigAcquireProps
                                                             End If
                                                         End If
                                                     Next ObjId2
-                                                    OutDic.Add(ObjKey & "BlkInsCnt", BlkCnt.ToString)
+                                                    OutDic.Add(ObjKey & "BlkInsCnt" & ObjSta, BlkCnt.ToString)
                                                     BlkIds.Add(ObjSta)
                                                 End If
                                             End If
@@ -245,7 +245,7 @@ Public Class FigAcquireProps
                                     ' This matches the key format used while computing. A row
                                     ' whose value was never produced, such as a volume code on a
                                     ' plain TIN surface, is skipped.
-                                    Dim DatKey As String = ObjKey & ProVal
+                                    Dim DatKey As String = ObjKey & ProVal & If(ProVal.StartsWith("Blk"), ObjSta, "")
                                     If OutDic.ContainsKey(DatKey) Then
                                         ' Fields missing from the table are added as Double before
                                         ' writing. Adding the name to FldNams means a field shared

@@ -336,34 +336,40 @@ Public Class FigureDialogTests
         Assert.Equal(New Point3d(30, 0, 5), R(L.EndPoint))
     End Sub
 
-    ' FigAcqPrp: parcel S1|A (10 x 10 square) with TREE blocks at (5,5), (2,8) and (20,5): the row "BlkInsCnt / TREE" added
-    ' through the dialog's own controls writes TREE-BlkInsCnt = 2 to the parcel's new property set PS¦FigureExtended.
+    ' FigAcqPrp: parcels P1 (0..10), P2 (20..30), P3 (40..50) square, TREE blocks at (5,5), (2,8), (25,5), (22,2), POLE blocks
+    ' at (5,2), (25,8), (45,5), (42,8): the rows "BlkInsCnt / TREE" and "BlkInsCnt / POLE" added through the dialog's own
+    ' controls write TREE-BlkInsCnt 2/2/0 and POLE-BlkInsCnt 1/1/2 to the parcels' new property set PS¦FigureExtended.
     <Fact>
     Public Sub AcquirePropsCountsBlocksInParcels()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Par As ObjectId = ParcelsTests.AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
-        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
-            Dim Bt As BlockTable = CType(Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
-            Dim BlkDef As New BlockTableRecord() With {.Name = "TREE"}
-            Dim BlkId As ObjectId = Bt.Add(BlkDef)
-            Tr.AddNewlyCreatedDBObject(BlkDef, True)
-            Tr.Commit()
-            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(5, 5, 0), BlkId))
-            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(2, 8, 0), BlkId))
-            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(20, 5, 0), BlkId))
-        End Using
+        Dim Pars As ObjectId() = Enumerable.Range(0, 3).Select(Function(I) ParcelsTests.AddParcel(Doc, "S1|P" & (I + 1), 20 * I, 0, 20 * I + 10, 0, 20 * I + 10, 10, 20 * I, 10)).ToArray()
+        For Each Blk In {New With {.Nam = "TREE", .XY = {5, 5, 2, 8, 25, 5, 22, 2}}, New With {.Nam = "POLE", .XY = {5, 2, 25, 8, 45, 5, 42, 8}}}
+            Dim BlkId As ObjectId
+            Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+                Dim Bt As BlockTable = CType(Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+                Dim BlkDef As New BlockTableRecord() With {.Name = Blk.Nam}
+                BlkId = Bt.Add(BlkDef)
+                Tr.AddNewlyCreatedDBObject(BlkDef, True)
+                Tr.Commit()
+            End Using
+            For I As Integer = 0 To 6 Step 2
+                ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(Blk.XY(I), Blk.XY(I + 1), 0), BlkId))
+            Next
+        Next
         Dim Dlg As New FigAcquireProps()
         Drive(Dlg, Sub(F)
-                       Assert.Equal({"A"}, F.ParLst.SelectedItems.Cast(Of String)().ToArray())
-                       F.ProLst.SelectedItem = "BlkInsCnt"
-                       F.ObjLst.SelectedItem = "TREE"
-                       F.OutAdd.PerformClick()
+                       Assert.Equal({"P1", "P2", "P3"}, F.ParLst.SelectedItems.Cast(Of String)().ToArray())
+                       For Each Nam As String In {"TREE", "POLE"}
+                           F.ProLst.SelectedItem = "BlkInsCnt"
+                           F.ObjLst.SelectedItem = Nam
+                           F.OutAdd.PerformClick()
+                       Next
                        F.Accept.PerformClick()
                    End Sub)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Dic As Dictionary(Of String, String) = EntityData.GetDataDict(Par, "PS¦FigureExtended")
+            Dim Dics = Pars.Select(Function(P) EntityData.GetDataDict(P, "PS¦FigureExtended")).ToArray()
             T.Commit()
-            Assert.Equal("2", Dic("TREE-BlkInsCnt"))
+            Assert.Equal({"2/1", "2/1", "0/2"}, Dics.Select(Function(D) D("TREE-BlkInsCnt") & "/" & D("POLE-BlkInsCnt")))
         End Using
     End Sub
 
