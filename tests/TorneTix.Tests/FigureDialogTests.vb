@@ -20,16 +20,17 @@ Public Class FigureDialogTests
         Return IO.File.ReadAllText(IO.Path.GetTempPath + "tempfile.htm")
     End Function
 
-    ' FigSumRep: the one figure of the drawing picked in the list gives a report row with its vertex count and 2D length.
+    ' FigSumRep: the one figure of the drawing, a 3D polyline 0,0,0 → 30,0,40 picked in the list, gives a report row with its
+    ' 2D length 30 (the 3D length is 50).
     <Fact>
     Public Sub SummaryReport()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 30, 40, 30, 50)
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 30, 0, 40)
         Drive(New FigSumReport(), Sub(F) F.FigLst.SetSelected(0, True))
         Dim Htm As String = Report()
         Assert.Contains("Figure Summary", Htm)
         Assert.Contains(Oid.Handle.ToString(), Htm)
-        Assert.Contains("60.0", Htm)
+        Assert.Matches("Total Length:&nbsp;</font></td><td[^>]*><font[^>]*>&nbsp;30\.000&nbsp;", Htm)
     End Sub
 
     ' FigDetRep: the picked figure's report lists its vertices.
@@ -242,6 +243,39 @@ Public Class FigureDialogTests
         IO.File.Delete(Fil)
     End Sub
 
+    ' FeaEdtCmd Elevation Add Surface: feature line 0,0,50 → 0,80,58, surface z = 100 + 0.1y, interval 20: elevation points
+    ' 0,20,102 / 0,40,104 / 0,60,106 (the surface's elevations at the stations' plan positions).
+    <Fact>
+    Public Sub FeatureLineSurfacePoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 50, 0, 80, 58)
+        Dim Sur As ObjectId = AddPlaneTin(Doc, 100, 0, 0.1)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivFeature.FeatureAdd(Pln, "", "Standard", Nothing)
+            T.Commit()
+        End Using
+        Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single()
+        HostIOFeed("Elevation", "Add", "Surface", H(Fl.ObjectId), "20", H(Sur))
+        FeaCmdUtils.EditCommands()
+        Assert.Equal({New Point3d(0, 20, 102), New Point3d(0, 40, 104), New Point3d(0, 60, 106)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.ElevationPoint).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
+    End Sub
+
+    ' FeaEdtCmd Elevation Add Crossing: feature lines 0,0,10 → 40,0,30 and 20,-20,0 → 20,20,8 cross at 20,0: each gets an
+    ' elevation point there at its own elevation, 20 and 4.
+    <Fact>
+    Public Sub FeatureLineCrossingPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pls As ObjectId() = {AddPoly3d(Doc, False, 0, 0, 10, 40, 0, 30), AddPoly3d(Doc, False, 20, -20, 0, 20, 20, 8)}
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            For Each Pln As ObjectId In Pls : CivFeature.FeatureAdd(Pln, "", "Standard", Nothing) : Next
+            T.Commit()
+        End Using
+        Dim Fls As List(Of Autodesk.Civil.DatabaseServices.FeatureLine) = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc)
+        HostIOFeed("Elevation", "Add", "Crossing", String.Join(" ", Fls.Select(Function(F) H(F.ObjectId))))
+        FeaCmdUtils.EditCommands()
+        Assert.Equal({New Point3d(20, 0, 20), New Point3d(20, 0, 4)}, Fls.Select(Function(F) R(F.GetPoints(Autodesk.Civil.FeatureLinePointType.ElevationPoint).Cast(Of Point3d).Single())))
+    End Sub
+
     ' FigSitCmd: a feature line in site A is backed up, moved to site B (picked in the list), then restored to A.
     <Fact>
     Public Sub SiteBackupMoveRestore()
@@ -302,34 +336,40 @@ Public Class FigureDialogTests
         Assert.Equal(New Point3d(30, 0, 5), R(L.EndPoint))
     End Sub
 
-    ' FigAcqPrp: parcel S1|A (10 x 10 square) with TREE blocks at (5,5), (2,8) and (20,5): the row "BlkInsCnt / TREE" added
-    ' through the dialog's own controls writes TREE-BlkInsCnt = 2 to the parcel's new property set PS¦FigureExtended.
+    ' FigAcqPrp: parcels P1 (0..10), P2 (20..30), P3 (40..50) square, TREE blocks at (5,5), (2,8), (25,5), (22,2), POLE blocks
+    ' at (5,2), (25,8), (45,5), (42,8): the rows "BlkInsCnt / TREE" and "BlkInsCnt / POLE" added through the dialog's own
+    ' controls write TREE-BlkInsCnt 2/2/0 and POLE-BlkInsCnt 1/1/2 to the parcels' new property set PS¦FigureExtended.
     <Fact>
     Public Sub AcquirePropsCountsBlocksInParcels()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Par As ObjectId = ParcelsTests.AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
-        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
-            Dim Bt As BlockTable = CType(Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
-            Dim BlkDef As New BlockTableRecord() With {.Name = "TREE"}
-            Dim BlkId As ObjectId = Bt.Add(BlkDef)
-            Tr.AddNewlyCreatedDBObject(BlkDef, True)
-            Tr.Commit()
-            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(5, 5, 0), BlkId))
-            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(2, 8, 0), BlkId))
-            ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(20, 5, 0), BlkId))
-        End Using
+        Dim Pars As ObjectId() = Enumerable.Range(0, 3).Select(Function(I) ParcelsTests.AddParcel(Doc, "S1|P" & (I + 1), 20 * I, 0, 20 * I + 10, 0, 20 * I + 10, 10, 20 * I, 10)).ToArray()
+        For Each Blk In {New With {.Nam = "TREE", .XY = {5, 5, 2, 8, 25, 5, 22, 2}}, New With {.Nam = "POLE", .XY = {5, 2, 25, 8, 45, 5, 42, 8}}}
+            Dim BlkId As ObjectId
+            Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+                Dim Bt As BlockTable = CType(Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+                Dim BlkDef As New BlockTableRecord() With {.Name = Blk.Nam}
+                BlkId = Bt.Add(BlkDef)
+                Tr.AddNewlyCreatedDBObject(BlkDef, True)
+                Tr.Commit()
+            End Using
+            For I As Integer = 0 To 6 Step 2
+                ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(Blk.XY(I), Blk.XY(I + 1), 0), BlkId))
+            Next
+        Next
         Dim Dlg As New FigAcquireProps()
         Drive(Dlg, Sub(F)
-                       Assert.Equal({"A"}, F.ParLst.SelectedItems.Cast(Of String)().ToArray())
-                       F.ProLst.SelectedItem = "BlkInsCnt"
-                       F.ObjLst.SelectedItem = "TREE"
-                       F.OutAdd.PerformClick()
+                       Assert.Equal({"P1", "P2", "P3"}, F.ParLst.SelectedItems.Cast(Of String)().ToArray())
+                       For Each Nam As String In {"TREE", "POLE"}
+                           F.ProLst.SelectedItem = "BlkInsCnt"
+                           F.ObjLst.SelectedItem = Nam
+                           F.OutAdd.PerformClick()
+                       Next
                        F.Accept.PerformClick()
                    End Sub)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Dic As Dictionary(Of String, String) = EntityData.GetDataDict(Par, "PS¦FigureExtended")
+            Dim Dics = Pars.Select(Function(P) EntityData.GetDataDict(P, "PS¦FigureExtended")).ToArray()
             T.Commit()
-            Assert.Equal("2", Dic("TREE-BlkInsCnt"))
+            Assert.Equal({"2/1", "2/1", "0/2"}, Dics.Select(Function(D) D("TREE-BlkInsCnt") & "/" & D("POLE-BlkInsCnt")))
         End Using
     End Sub
 
