@@ -262,15 +262,12 @@ Partial Friend Module FigCmdUtils
                 '*********************************
                 '*** User wants to grade all: the vertices between two snapped ones by distance along the figure ...
                 If PrmKeyRes.StringResult = "Yes" Then
+                    Dim PntLst As List(Of Point3d) = VtxLst.Select(Function(Vtx) Vtx.Point).ToList()
                     For Idx = 1 To SnpIdx.Count - 1
-                        Dim BegPnt As Point3d = VtxLst(SnpIdx(Idx - 1)).Point, EndPnt As Point3d = VtxLst(SnpIdx(Idx)).Point
-                        Dim ChnLen As New List(Of Double)({0})
-                        For Indx = SnpIdx(Idx - 1) To SnpIdx(Idx) - 1
-                            ChnLen.Add(ChnLen.Last + SupExtMath.Distance(VtxLst(Indx).Point, VtxLst(Indx + 1).Point, VtxLst(Indx).Bulge))
-                        Next
-                        For Indx = SnpIdx(Idx - 1) + 1 To SnpIdx(Idx) - 1
-                            VtxLst(Indx).Point.SetElevAbsolute(BegPnt.Z + (EndPnt.Z - BegPnt.Z) * ChnLen(Indx - SnpIdx(Idx - 1)) / ChnLen.Last)
-                        Next
+                        PntLst.GradeAll(SnpIdx(Idx - 1), SnpIdx(Idx))
+                    Next
+                    For Idx = 0 To VtxLst.Count - 1
+                        VtxLst(Idx).Point = PntLst(Idx)
                     Next
                 End If
                 '*********************************

@@ -55,7 +55,6 @@ Public Class EntityDataDialogTests
                                      F.ObjSel.PerformClick()
                                      F.Accept.PerformClick()
                                  End Sub)
-        Console.WriteLine("CONT>> " & Out())
         Assert.Equal("Main St", GetEntData(Doc, Oid)("ROAD"))
         Assert.Equal("Housing", GetEntData(Doc, Oid)("USE"))
     End Sub
