@@ -69,7 +69,6 @@ Partial Class PntConvText
     Me.PrcFrm.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                 Or System.Windows.Forms.AnchorStyles.Left) _
                 Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-    Me.PrcFrm.AutoSize = True
     Me.PrcFrm.Controls.Add(Me.ProLyo)
     Me.PrcFrm.Location = New System.Drawing.Point(3, 281)
     Me.PrcFrm.Name = "PrcFrm"
@@ -129,7 +128,6 @@ Partial Class PntConvText
     Me.PrmFrm.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                 Or System.Windows.Forms.AnchorStyles.Left) _
                 Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-    Me.PrmFrm.AutoSize = True
     Me.PrmFrm.Controls.Add(Me.PrmLyo)
     Me.PrmFrm.Location = New System.Drawing.Point(3, 3)
     Me.PrmFrm.Name = "PrmFrm"

@@ -185,7 +185,6 @@ Partial Class PntEditTransform
         '
         'PrmFrm
         '
-        Me.PrmFrm.AutoSize = True
         Me.PrmFrm.Controls.Add(Me.PrmLyo)
         Me.PrmFrm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PrmFrm.Location = New System.Drawing.Point(3, 3)

@@ -310,19 +310,23 @@ Public Class PointsDialogTests
         Assert.Equal("Points: 2  Northing: 100.000 - 110.000  Easting: 200.000 - 210.000  Elevation: 10.000 - 11.000", Sta)
     End Sub
 
-    ' PntEdtTrn: translated by reference point 1 (0,0,0) onto target point 2 (10,5,2), every point moves by 10,5 and rises 2.
+    ' PntEdtTrn: translated by reference point 1 (0,0,0) onto target point 2 (10,5,2), every point moves by 10,5 and rises 2. The
+    ' dialog opens 533 high, its rows at their designed heights (Parameters 269, Results 209, buttons 31, each +6 margin, +6 padding).
     <Fact>
     Public Sub TransformTranslate()
         Dim Doc As Document = TestHost.NewDrawing()
         AddCogos(Doc, {0, 0, 0, "A"}, {10, 5, 2, "B"}, {3, 4, 1, "C"})
+        Dim Hgt As Integer = 0
         Try
             Drive(New PntEditTransform(), Sub(F)
+                                              Hgt = F.ClientSize.Height
                                               F.TrnOpt.Checked = True
                                               F.TrnRef.Text = "1" : F.TrnTar.Text = "2"
                                               F.TrnPrc.PerformClick()
                                               F.Accept.PerformClick()
                                           End Sub)
             Assert.Equal({"10,5,2", "20,10,4", "13,9,3"}, XY(Cogos(Doc)))
+            Assert.Equal(533, Hgt)
         Finally
             GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "MatOpt", True)
             GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "TrnOpt", False)
@@ -460,17 +464,21 @@ Public Class PointsDialogTests
         End Using
     End Sub
 
-    ' PntCnvTxt: with no other geometry, the text 105.25 read as elevation becomes a point at its insertion 3,4.
+    ' PntCnvTxt: with no other geometry, the text 105.25 read as elevation becomes a point at its insertion 3,4. The dialog opens
+    ' 403 high, its rows at their designed heights (Parameters 243, Select 24, After Processing 76, buttons 30, each +6 margin, +6 padding).
     <Fact>
     Public Sub ConvertTextElevation()
         Dim Doc As Document = TestHost.NewDrawing("ALL")
         AddEnts(Doc, New DBText() With {.Position = New Point3d(3, 4, 0), .TextString = "105.25", .Height = 1})
+        Dim Hgt As Integer = 0
         Drive(New PntConvText(), Sub(F)
+                                     Hgt = F.ClientSize.Height
                                      F.OthNon.Checked = True : F.TxtEl1.Checked = True : F.TxtNot.Checked = True
                                      F.GeoSel.PerformClick()
                                      F.Accept.PerformClick()
                                  End Sub)
         Assert.Equal({"3,4,105.25"}, XY(Cogos(Doc)))
+        Assert.Equal(403, Hgt)
     End Sub
 
     ' PntCnvTxt: a circle (node) at 10,10 takes the description MH of the text next to it; the text is erased.
