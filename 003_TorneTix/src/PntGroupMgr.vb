@@ -379,14 +379,14 @@ Public Class PntGroupMgr
 
       Dim LstPnt As List(Of String) = Points.RangeList(GrpPts.Text)
 
+      WrkGrd.CurrentCell() = Nothing
+
       For I As Integer = 0 To WrkGrd.RowCount - 1
         Dim PntStr As String = WrkGrd.Item(0, I).Value
         WrkGrd.Rows(I).Selected = LstPnt.Contains(PntStr)
         ' With RowHid checked, only the group's points stay visible.
         If RowHid.Checked Then WrkGrd.Rows(I).Visible = WrkGrd.Rows(I).Selected
       Next
-
-      WrkGrd.CurrentCell() = Nothing
 
     End If
 

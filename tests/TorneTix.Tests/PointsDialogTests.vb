@@ -443,24 +443,29 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
-    ' PntGrpMgr: in group TREES, Add Description Match TREE* takes points 1 and 3; Accept keeps the change.
+    ' PntGrpMgr: group FIRE holds points 1 and 3 (HYD); chosen, its two rows are selected; Add Description Match MH* adds point 2
+    ' to them; Accept keeps FIRE as 1-3.
     <Fact>
     Public Sub GroupManagerAddByDescription()
         Dim Doc As Document = TestHost.NewDrawing()
-        AddCogos(Doc, {0, 0, 0, "TREE 1"}, {1, 0, 0, "POLE"}, {2, 0, 0, "TREE 2"})
+        AddCogos(Doc, {0, 0, 0, "HYD"}, {1, 0, 0, "MH 1"}, {2, 0, 0, "HYD"})
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Points.GroupAdd("TREES")
+            Points.GroupAdd("FIRE")
+            Points.GroupPointsSet("FIRE", New List(Of String) From {"1", "3"})
             T.Commit()
         End Using
+        Dim Sel As Integer = -1
         Drive(New PntGroupMgr(), Sub(F)
-                                     F.GrpLst.SelectedItem = "TREES"
+                                     F.GrpLst.SelectedItem = "FIRE"
+                                     Sel = F.WrkGrd.SelectedRows.Count
                                      F.CmdLst.Text = "Add Description Match"
-                                     F.FldOne.Text = "TREE*"
+                                     F.FldOne.Text = "MH*"
                                      F.CmdBeg.PerformClick()
                                      F.Accept.PerformClick()
                                  End Sub)
+        Assert.Equal(2, Sel)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Assert.Equal("1,3", Points.GroupRange("TREES"))
+            Assert.Equal("1-3", Points.GroupRange("FIRE"))
         End Using
     End Sub
 
