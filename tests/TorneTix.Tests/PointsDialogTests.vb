@@ -469,6 +469,26 @@ Public Class PointsDialogTests
         End Using
     End Sub
 
+    ' PntGrpMgr: New TEMP (its name answered in the InputBox), Add All into it, then Cancel: the drawing keeps only _All Points.
+    <Fact>
+    Public Sub GroupManagerCancelDropsNewGroup()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "HYD"}, {1, 0, 0, "MH 1"})
+        Drive(New PntGroupMgr(), Sub(F)
+                                     FormDriver.OnNextDialog(Sub(Box As Form)
+                                                                 Box.Controls.OfType(Of TextBox)().Single().Text = "TEMP"
+                                                                 Box.DialogResult = DialogResult.OK
+                                                             End Sub)
+                                     F.GrpNew.PerformClick()
+                                     F.CmdLst.Text = "Add All"
+                                     F.CmdBeg.PerformClick()
+                                     F.Cancel.PerformClick()
+                                 End Sub)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal({"_All Points"}, Points.GroupNames().ToArray())
+        End Using
+    End Sub
+
     ' PntCnvTxt: with no other geometry, the text 105.25 read as elevation becomes a point at its insertion 3,4. The dialog opens
     ' 403 high, its rows at their designed heights (Parameters 243, Select 24, After Processing 76, buttons 30, each +6 margin, +6 padding).
     <Fact>

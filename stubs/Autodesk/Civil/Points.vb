@@ -337,7 +337,10 @@ Namespace Autodesk.Civil.DatabaseServices
             If Contains(Name) Then Throw New ArgumentException(What & " exists: " & Name)
             Dim O As T = Make(Name)
             Items.Add(O)
-            Return Store.Adopt(O)
+            Dim Id As ObjectId = Store.Adopt(O)
+            Dim Tr As Transaction = Store.Db?.TransactionManager.TopTransaction
+            If Tr IsNot Nothing Then Tr.AddNewlyCreatedDBObject(O, True)
+            Return Id
         End Function
         Public Function GetEnumerator() As IEnumerator(Of ObjectId) Implements IEnumerable(Of ObjectId).GetEnumerator
             Return Live().Select(Function(O) O.ObjectId).ToList().GetEnumerator()
