@@ -183,8 +183,9 @@ Public Class PipesDialogTests
                      End Sub)
     End Sub
 
-    ' Delete source checked, depth 2 and size 12 in: the pipe is 2.5 below the surface (2 + 12/12 * 0.5), the polyline is
-    ' erased, and the defaults typed are kept for the next opening.
+    ' Delete source checked, depth 2 and size 18 in: the pipe is 2.75 below the surface (2 + 18/12 * 0.5), of the family's
+    ' nearest size, 0.45 (18 in is 0.457 m; 0.3 and 0.6 lie farther), the polyline is erased, and the defaults typed are
+    ' kept for the next opening.
     <Fact>
     Public Sub ConvertErasesSourceAndKeepsDefaults()
         Dim Doc As Document = TestHost.NewDrawing("ALL")
@@ -194,20 +195,21 @@ Public Class PipesDialogTests
             DriveConvert(Sub(F)
                              F.SelObj.PerformClick()
                              F.DepDef.Text = "2"
-                             F.SizDef.Text = "12"
+                             F.SizDef.Text = "18"
                              F.DelSrc.Checked = True
                              F.NetLst.Text = "Drain"
                              F.StyLst.SelectedIndex = F.StyLst.Items.IndexOf("Standard:Circular Pipe")
                              F.Accept.PerformClick()
                          End Sub)
             Dim P As Pipe = PipesOf(Doc, "Drain").Single()
-            Assert.Equal(47.5, P.StartPoint.Z, 6)
-            Assert.Equal(47.5, P.EndPoint.Z, 6)
+            Assert.Equal(47.25, P.StartPoint.Z, 6)
+            Assert.Equal(47.25, P.EndPoint.Z, 6)
+            Assert.Equal(0.45, P.InnerDiameterOrWidth, 6)
             Assert.Equal(50.0, P.Length2DCenterToCenter, 6)
             Assert.Empty(FiguresTests.AllOf(Of Polyline)(Doc))
             DriveConvert(Sub(F)
                              Assert.Equal("2", F.DepDef.Text)
-                             Assert.Equal("12", F.SizDef.Text)
+                             Assert.Equal("18", F.SizDef.Text)
                              Assert.True(F.DelSrc.Checked)
                              F.Cancel.PerformClick()
                          End Sub)

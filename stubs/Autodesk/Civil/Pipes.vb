@@ -27,8 +27,8 @@ Namespace Autodesk.Civil.DatabaseServices
     End Enum
     Public Enum PartDataContext
         Undefined = 0
-        OuterDiameter = 401
-        StructureRimOrTopDiameter = 508
+        PipeInnerDiameter = 401
+        StructInnerDiameter = 508
     End Enum
 
     Public Class PartDataField

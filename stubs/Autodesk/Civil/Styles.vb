@@ -165,7 +165,8 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Inherits StyleBase
     End Class
 
-    ''' <summary>A part size: its data fields (diameter, wall).</summary>
+    ''' <summary>A part size (metres): its data fields (inner diameter, wall, outer diameter) in the catalog's unit, millimetres in a
+    ''' metric drawing (INSUNITS 6), inches otherwise; the inner diameter is the field of the size's context.</summary>
     Public Class PartSize
         Inherits AcDb.DBObject
         Public Property Name As String = ""
@@ -173,9 +174,10 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Public ReadOnly Property SizeDataRecord As PartDataRecord
             Get
                 Dim R As New PartDataRecord()
-                R.Fields.Add(New PartDataField("InnerDiameter", PartDataContext.Undefined, Diameter))
-                R.Fields.Add(New PartDataField("WallThickness", PartDataContext.Undefined, Wall))
-                R.Fields.Add(New PartDataField("OuterDiameter", Context, Diameter + 2 * Wall))
+                Dim Fac As Double = If(CInt(Autodesk.AutoCAD.ApplicationServices.Application.GetSystemVariable("INSUNITS")) = 6, 1000, 1 / 0.0254)
+                R.Fields.Add(New PartDataField("InnerDiameter", Context, Diameter * Fac))
+                R.Fields.Add(New PartDataField("WallThickness", PartDataContext.Undefined, Wall * Fac))
+                R.Fields.Add(New PartDataField("OuterDiameter", PartDataContext.Undefined, (Diameter + 2 * Wall) * Fac))
                 Return R
             End Get
         End Property
@@ -200,14 +202,16 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Public Function GetPartFamilyIdsByDomain(ByVal Domain As DomainType) As ObjectIdCollection
             Return New ObjectIdCollection(Families.Where(Function(F) Not F.IsErased AndAlso F.Domain = Domain).Select(Function(F) F.ObjectId).ToArray())
         End Function
-        ''' <summary>Stand-in's own: a family with one size, owned by this list.</summary>
-        Friend Sub AddFamily(ByVal Name As String, ByVal Domain As DomainType, ByVal Diameter As Double, ByVal Wall As Double, ByVal Context As PartDataContext)
+        ''' <summary>Stand-in's own: a family with its sizes, owned by this list.</summary>
+        Friend Sub AddFamily(ByVal Name As String, ByVal Domain As DomainType, ByVal Diameters As Double(), ByVal Wall As Double, ByVal Context As PartDataContext)
             Dim F As New PartFamily() With {.Name = Name, .Domain = Domain}
             Families.Add(F)
             Db.AddObject(F, Me)
-            Dim S As New PartSize() With {.Name = Name & " " & Diameter, .Diameter = Diameter, .Wall = Wall, .Context = Context}
-            F.Sizes.Add(S)
-            Db.AddObject(S, F)
+            For Each Diameter As Double In Diameters
+                Dim S As New PartSize() With {.Name = Name & " " & Diameter, .Diameter = Diameter, .Wall = Wall, .Context = Context}
+                F.Sizes.Add(S)
+                Db.AddObject(S, F)
+            Next
         End Sub
     End Class
 
@@ -364,8 +368,8 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
             ProfileViewBandSetStyles = Make(Of ProfileViewBandSetStyleCollection)(Store)
             PartsListSet = Make(Of PartsListCollection)(Store)
             Dim Std As PartsList = CType(PartsListSet(0).Target, PartsList)
-            Std.AddFamily("Circular Pipe", DomainType.Pipe, 0.3, 0.05, PartDataContext.OuterDiameter)
-            Std.AddFamily("Circular Structure", DomainType.Structure, 1.2, 0.1, PartDataContext.StructureRimOrTopDiameter)
+            Std.AddFamily("Circular Pipe", DomainType.Pipe, {0.3, 0.45, 0.6, 0.75, 0.9, 1.05, 1.2}, 0.05, PartDataContext.PipeInnerDiameter)
+            Std.AddFamily("Circular Structure", DomainType.Structure, {1.2}, 0.1, PartDataContext.StructInnerDiameter)
             LabelStyles = New LabelStylesRoot(Store)
             LabelSetStyles = New LabelSetStylesRoot(Store)
         End Sub
