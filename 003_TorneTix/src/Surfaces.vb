@@ -751,6 +751,13 @@ Public Module Surfaces
         If SurNam = "" Then
             SurNam = IO.Path.GetFileNameWithoutExtension(FilNam).ToUpper
         End If
+        ' The host's XML import reads LandXML only: the program's own TIN formats are read here.
+        If IO.Path.GetExtension(FilNam).ToUpper <> ".XML" Then
+            Dim TinFil As New TinFile
+            TinFil.Import(FilNam)
+            Dim Pts As List(Of Point3d) = TinFil.Points
+            Return QuickMakeTin(TinFil.Triangles.Select(Function(T) New Triangle(Pts(T.Id1), Pts(T.Id2), Pts(T.Id3), 0)).ToList(), SurNam)
+        End If
         Dim ActDoc As CivilDocument = CivilApplication.ActiveDocument
         If Not ActDoc.Styles.SurfaceStyles.Contains("Border Only") Then
             ActDoc.Styles.SurfaceStyles.Add("Border Only")

@@ -103,6 +103,17 @@ Public Class HostSetupTests
         Assert.Equal(104.0, Tin.FindElevationAtXY(20, 10), 6)
     End Sub
 
+    ''' <summary>SurFilImp of the file: one TIN surface site, 4 points, 12 at (10, 5) and 14.5 at (15, 15).</summary>
+    Private Shared Sub ImportsSite(ByVal Doc As Document, ByVal FilNam As String)
+        FormDriver.AnswerNextFileDialog(FilNam)
+        SurCmdUtils.Import()
+        Dim Tin As CivDb.TinSurface = CType(Assert.Single(SurfaceTests.Surfaces(Doc.Database)), CivDb.TinSurface)
+        Assert.Equal("site", Tin.Name)
+        Assert.Equal(4, Tin.Vertices.Count)
+        Assert.Equal(12.0, Tin.FindElevationAtXY(10, 5), 6)
+        Assert.Equal(14.5, Tin.FindElevationAtXY(15, 15), 6)
+    End Sub
+
     ' SurFilImp: a LandXML file site.xml with one surface (points E,N,Z (0,0,10) (20,0,12) (20,20,16) (0,20,14), the
     ' plane 10 + 0.1 x + 0.2 y, two faces): a TIN surface named after the file, 4 points, 12 at (10, 5) and 14.5 at (15, 15).
     <Fact>
@@ -115,13 +126,26 @@ Public Class HostSetupTests
                              "<Surface name=""Ground""><Definition surfType=""TIN""><Pnts><P id=""1"">0 0 10</P><P id=""2"">0 20 12</P>" &
                              "<P id=""3"">20 20 16</P><P id=""4"">20 0 14</P></Pnts><Faces><F>1 2 3</F><F>1 3 4</F></Faces></Definition></Surface>" &
                              "</Surfaces></LandXML>")
-        FormDriver.AnswerNextFileDialog(FilNam)
-        SurCmdUtils.Import()
-        Dim Tin As CivDb.TinSurface = CType(Assert.Single(SurfaceTests.Surfaces(Doc.Database)), CivDb.TinSurface)
-        Assert.Equal("site", Tin.Name)
-        Assert.Equal(4, Tin.Vertices.Count)
-        Assert.Equal(12.0, Tin.FindElevationAtXY(10, 5), 6)
-        Assert.Equal(14.5, Tin.FindElevationAtXY(15, 15), 6)
+        ImportsSite(Doc, FilNam)
+    End Sub
+
+    ' SurFilImp: a VTP TIN file site.itf (TIN01: the same four points and two faces as site.xml above) is read by the
+    ' program: a TIN surface site, 4 points, 12 at (10, 5) and 14.5 at (15, 15).
+    <Fact>
+    Public Sub SurFilImp_ImportsItfAsTin()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-itf-" & Guid.NewGuid().ToString("N"), "site.itf")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(FilNam))
+        Using Wrt As New IO.BinaryWriter(IO.File.Create(FilNam), Text.Encoding.ASCII)
+            Wrt.Write("TIN01".ToCharArray()) : Wrt.Write(4) : Wrt.Write(2) : Wrt.Write(21) : Wrt.Write(0)
+            For Each P As Double() In {({0.0, 0, 10}), ({20.0, 0, 12}), ({20.0, 20, 16}), ({0.0, 20, 14})}
+                Wrt.Write(P(0)) : Wrt.Write(P(1)) : Wrt.Write(CSng(P(2)))
+            Next
+            For Each Id As UInteger In {0UI, 1UI, 2UI, 0UI, 2UI, 3UI}
+                Wrt.Write(Id)
+            Next
+        End Using
+        ImportsSite(Doc, FilNam)
     End Sub
 
 End Class

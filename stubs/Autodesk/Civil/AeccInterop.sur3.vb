@@ -16,23 +16,10 @@ Namespace Autodesk.AECC.Interop.UiLand
     Public Class AeccSurfaces
         ''' <summary>
         ''' Each LandXML surface becomes a TIN surface of its name in the active drawing, built on its points (P: northing
-        ''' easting elevation); a binary TIN file (MST02: description, date, extents, points, triangles) becomes one named
-        ''' after the file. Returns the (last) surface made.
+        ''' easting elevation). Returns the (last) surface made.
         ''' </summary>
         Public Function ImportXML(ByVal FileName As String) As Civil.DatabaseServices.TinSurface
             Dim Sur As Civil.DatabaseServices.TinSurface = Nothing
-            Using Rdr As New IO.BinaryReader(IO.File.OpenRead(FileName), Text.Encoding.ASCII)
-                If New String(Rdr.ReadChars(5)) = "MST02" Then
-                    Dim Des As String = New String(Rdr.ReadChars(Rdr.ReadInt16()))
-                    Rdr.ReadChars(14) : Rdr.ReadBytes(6 * 8)
-                    Dim Col As New Point3dCollection
-                    For I As Integer = 1 To Rdr.ReadInt32()
-                        Col.Add(New Point3d(Rdr.ReadDouble(), Rdr.ReadDouble(), Rdr.ReadDouble()))
-                    Next
-                    Sur = MakeTin(IO.Path.GetFileNameWithoutExtension(FileName), Des, Col)
-                    Return Sur
-                End If
-            End Using
             Dim Doc As XDocument = XDocument.Load(FileName)
             For Each SurEl As XElement In Doc.Descendants().Where(Function(E) E.Name.LocalName = "Surface")
                 Dim Col As New Point3dCollection
