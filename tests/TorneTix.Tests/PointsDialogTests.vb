@@ -310,19 +310,23 @@ Public Class PointsDialogTests
         Assert.Equal("Points: 2  Northing: 100.000 - 110.000  Easting: 200.000 - 210.000  Elevation: 10.000 - 11.000", Sta)
     End Sub
 
-    ' PntEdtTrn: translated by reference point 1 (0,0,0) onto target point 2 (10,5,2), every point moves by 10,5 and rises 2.
+    ' PntEdtTrn: translated by reference point 1 (0,0,0) onto target point 2 (10,5,2), every point moves by 10,5 and rises 2. The
+    ' dialog opens 533 high, its rows at their designed heights (Parameters 269, Results 209, buttons 31, each +6 margin, +6 padding).
     <Fact>
     Public Sub TransformTranslate()
         Dim Doc As Document = TestHost.NewDrawing()
         AddCogos(Doc, {0, 0, 0, "A"}, {10, 5, 2, "B"}, {3, 4, 1, "C"})
+        Dim Hgt As Integer = 0
         Try
             Drive(New PntEditTransform(), Sub(F)
+                                              Hgt = F.ClientSize.Height
                                               F.TrnOpt.Checked = True
                                               F.TrnRef.Text = "1" : F.TrnTar.Text = "2"
                                               F.TrnPrc.PerformClick()
                                               F.Accept.PerformClick()
                                           End Sub)
             Assert.Equal({"10,5,2", "20,10,4", "13,9,3"}, XY(Cogos(Doc)))
+            Assert.Equal(533, Hgt)
         Finally
             GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "MatOpt", True)
             GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "TrnOpt", False)
@@ -439,38 +443,67 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
-    ' PntGrpMgr: in group TREES, Add Description Match TREE* takes points 1 and 3; Accept keeps the change.
+    ' PntGrpMgr: group FIRE holds points 1 and 3 (HYD); chosen, its two rows are selected; Add Description Match MH* adds point 2
+    ' to them; Accept keeps FIRE as 1-3.
     <Fact>
     Public Sub GroupManagerAddByDescription()
         Dim Doc As Document = TestHost.NewDrawing()
-        AddCogos(Doc, {0, 0, 0, "TREE 1"}, {1, 0, 0, "POLE"}, {2, 0, 0, "TREE 2"})
+        AddCogos(Doc, {0, 0, 0, "HYD"}, {1, 0, 0, "MH 1"}, {2, 0, 0, "HYD"})
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Points.GroupAdd("TREES")
+            Points.GroupAdd("FIRE")
+            Points.GroupPointsSet("FIRE", New List(Of String) From {"1", "3"})
             T.Commit()
         End Using
+        Dim Sel As Integer = -1
         Drive(New PntGroupMgr(), Sub(F)
-                                     F.GrpLst.SelectedItem = "TREES"
+                                     F.GrpLst.SelectedItem = "FIRE"
+                                     Sel = F.WrkGrd.SelectedRows.Count
                                      F.CmdLst.Text = "Add Description Match"
-                                     F.FldOne.Text = "TREE*"
+                                     F.FldOne.Text = "MH*"
                                      F.CmdBeg.PerformClick()
                                      F.Accept.PerformClick()
                                  End Sub)
+        Assert.Equal(2, Sel)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Assert.Equal("1,3", Points.GroupRange("TREES"))
+            Assert.Equal("1-3", Points.GroupRange("FIRE"))
         End Using
     End Sub
 
-    ' PntCnvTxt: with no other geometry, the text 105.25 read as elevation becomes a point at its insertion 3,4.
+    ' PntGrpMgr: New TEMP (its name answered in the InputBox), Add All into it, then Cancel: the drawing keeps only _All Points.
+    <Fact>
+    Public Sub GroupManagerCancelDropsNewGroup()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "HYD"}, {1, 0, 0, "MH 1"})
+        Drive(New PntGroupMgr(), Sub(F)
+                                     FormDriver.OnNextDialog(Sub(Box As Form)
+                                                                 Box.Controls.OfType(Of TextBox)().Single().Text = "TEMP"
+                                                                 Box.DialogResult = DialogResult.OK
+                                                             End Sub)
+                                     F.GrpNew.PerformClick()
+                                     F.CmdLst.Text = "Add All"
+                                     F.CmdBeg.PerformClick()
+                                     F.Cancel.PerformClick()
+                                 End Sub)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal({"_All Points"}, Points.GroupNames().ToArray())
+        End Using
+    End Sub
+
+    ' PntCnvTxt: with no other geometry, the text 105.25 read as elevation becomes a point at its insertion 3,4. The dialog opens
+    ' 403 high, its rows at their designed heights (Parameters 243, Select 24, After Processing 76, buttons 30, each +6 margin, +6 padding).
     <Fact>
     Public Sub ConvertTextElevation()
         Dim Doc As Document = TestHost.NewDrawing("ALL")
         AddEnts(Doc, New DBText() With {.Position = New Point3d(3, 4, 0), .TextString = "105.25", .Height = 1})
+        Dim Hgt As Integer = 0
         Drive(New PntConvText(), Sub(F)
+                                     Hgt = F.ClientSize.Height
                                      F.OthNon.Checked = True : F.TxtEl1.Checked = True : F.TxtNot.Checked = True
                                      F.GeoSel.PerformClick()
                                      F.Accept.PerformClick()
                                  End Sub)
         Assert.Equal({"3,4,105.25"}, XY(Cogos(Doc)))
+        Assert.Equal(403, Hgt)
     End Sub
 
     ' PntCnvTxt: a circle (node) at 10,10 takes the description MH of the text next to it; the text is erased.
