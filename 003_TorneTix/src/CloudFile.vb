@@ -1023,6 +1023,8 @@ Implements IDisposable 'DO NOT CHANGE
                 Dim _LazWrt As New LASzip.Net.laszip
                 Dim _ErrCod As Integer = _LazWrt.clean()
                 If _ErrCod = 0 Then
+                    _LazWrt.header.point_data_format = 2
+                    _LazWrt.header.point_data_record_length = 26
                     _LazWrt.header.number_of_point_records = CUInt(_DatLst.Count)
                     _LazWrt.header.extended_number_of_point_records = CULng(_DatLst.Count)
                     _LazWrt.header.min_x = _MinEas
@@ -1044,9 +1046,9 @@ Implements IDisposable 'DO NOT CHANGE
                             _CrdArr(2) = _OutRec.Z
                             _LazWrt.set_coordinates(_CrdArr)
                             _LazWrt.point.classification = CByte(_OutRec.C)
-                            _LazWrt.point.rgb(0) = _OutRec.R
-                            _LazWrt.point.rgb(1) = _OutRec.G
-                            _LazWrt.point.rgb(2) = _OutRec.B
+                            _LazWrt.point.rgb(0) = CUShort(_OutRec.R * 257)
+                            _LazWrt.point.rgb(1) = CUShort(_OutRec.G * 257)
+                            _LazWrt.point.rgb(2) = CUShort(_OutRec.B * 257)
                             _LazWrt.point.rgb(3) = 255
                             _ErrCod = _LazWrt.write_point()
                             If _ErrCod <> 0 Then Exit For

@@ -2780,11 +2780,12 @@ Public Module SurLidarUtils
 
                                                 If Not prsScale.Value.Equals(1.0#) Then
 
-                                                    ' X and Y are scaled about the base point. For
-                                                    ' example, base X 1000, point X 1100 and factor 2
+                                                    ' X and Y are scaled about the base point for All and
+                                                    ' XY. For example, base X 1000, point X 1100 and factor 2
                                                     ' give 1200.
-                                                    Dim dblSclN As Double = prsBase.Value.Y + (lazLidar.Northing - prsBase.Value.Y) * prsScale.Value
-                                                    Dim dblSclE As Double = prsBase.Value.X + (lazLidar.Easting - prsBase.Value.X) * prsScale.Value
+                                                    Dim dblSclF As Double = If(strGotype = "All" Or strGotype = "XY", prsScale.Value, 1.0#)
+                                                    Dim dblSclN As Double = prsBase.Value.Y + (lazLidar.Northing - prsBase.Value.Y) * dblSclF
+                                                    Dim dblSclE As Double = prsBase.Value.X + (lazLidar.Easting - prsBase.Value.X) * dblSclF
 
                                                     lazOnly.SetPoint(dblSclE, dblSclN, lazLidar.Elevation)
 

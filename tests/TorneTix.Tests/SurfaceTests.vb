@@ -230,6 +230,22 @@ Public Class SurfaceTests
         AssertNear(New Point3d(140, 210, 6), Pts(1))
     End Sub
 
+    ' SurLidScl, dimension Z: a 3x3 cloud X 500..520, Y 700..720, Z 10..16, base 510,710, factor 3: plan positions kept,
+    ' Z 30..48.
+    <Fact>
+    Public Sub SurLidScl_DimensionZScalesOnlyElevations()
+        TestHost.NewDrawing()
+        Dim XyzC As New List(Of Double)
+        For I As Integer = 0 To 8 : XyzC.AddRange({500 + 10 * (I Mod 3), 700 + 10 * (I \ 3), 10 + 0.75 * I, 2}) : Next
+        Dim Fil1 As String = WriteLas(TempName(".las"), XyzC.ToArray)
+        HostIO.Feed({"510,710", "3", "Z"})
+        FormDriver.AnswerNextFileDialog(Fil1)
+        SurLidarUtils.Scale()
+        Dim Pts As List(Of Point3d) = ReadLas(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Scaled)", ".laz"))
+        Assert.Equal(9, Pts.Count)
+        For I As Integer = 0 To 8 : AssertNear(New Point3d(500 + 10 * (I Mod 3), 700 + 10 * (I \ 3), 30 + 2.25 * I), Pts(I)) : Next
+    End Sub
+
     ' SurLidCom: two files picked and a target named: the target holds the points of both.
     <Fact>
     Public Sub SurLidCom_CombinesFiles()
@@ -766,6 +782,25 @@ Public Class SurfaceTests
         Using LidRdr As New LidarReader
             LidRdr.Open(Laz)
             Assert.Equal({2, 6}, LidRdr.AllPointClass.ToArray)
+        End Using
+    End Sub
+
+    ' SurLidCnv: a coloured .pts scan picked: the .laz beside it keeps classes 2 and 6 and colours 200/100/50 and 10/20/30.
+    <Fact>
+    Public Sub SurLidCnv_KeepsColoursOfPtsScan()
+        TestHost.NewDrawing()
+        Dim Pts As String = TempName(".pts")
+        IO.File.WriteAllLines(Pts, {"2", "1 2 3 2 200 100 50", "4 5 6 6 10 20 30"})
+        FormDriver.AnswerNextFileDialog(Pts)
+        SurLidarUtils.ConvertFiles()
+        Using LidRdr As New LidarReader
+            Assert.True(LidRdr.Open(IO.Path.ChangeExtension(Pts, ".laz")), TestHost.Output.ToString())
+            Dim Got As New List(Of String)
+            For I As Integer = 1 To 2
+                LidRdr.GetPoint()
+                Got.Add(LidRdr.Classification & " " & LidRdr.Color.R & "/" & LidRdr.Color.G & "/" & LidRdr.Color.B)
+            Next
+            Assert.Equal({"2 200/100/50", "6 10/20/30"}, Got.ToArray)
         End Using
     End Sub
 
