@@ -336,7 +336,7 @@ Partial Public Module SurCmdUtils
                                                                     If ((Method = -1) And (DisZ > 0.0#)) Then
                                                                         PtsRaw.Add(Points(Step0))
                                                                     ElseIf ((Method = 1) And (DisZ < 0.0#)) Then
-                                                                        PtsRaw.Add(Points(Step2))
+                                                                        PtsRaw.Add(Points(Step0))
                                                                     End If
                                                                 End If
                                                             End If

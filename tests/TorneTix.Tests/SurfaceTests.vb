@@ -539,6 +539,20 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    ' SurDelPts: Relative rule, tolerances 1 and 0.1, High: of the close pairs 12/12.05 and 13/13.02 the lower ones go; the
+    ' higher ones and the far points 20 and 30 stay.
+    <Fact>
+    Public Sub SurDelPts_RelativeHighKeepsTheHigherPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 12, 0.5, 0, 12.05, 10, 10, 13, 10.5, 10, 13.02, 0, 10, 20, 10, 0, 30)
+        HostIO.Feed({Hex(Id), "", "Relative", "1", "0.1", "High"})
+        SurCmdUtils.DeletePoints()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal({12.05, 13.02, 20, 30}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
+        End Using
+    End Sub
+
     ' SurDrwMes: interval 50 over a 100 × 100 window of the plane z = 10 + x/10, Average labels: a 3 × 3 mesh of 4
     ' faces with the sampled elevations, and one label per cell holding the mean of its corners.
     <Fact>
