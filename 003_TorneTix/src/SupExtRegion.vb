@@ -106,6 +106,8 @@ Public Module SupExtRegion
                             End If
                         Next
                     End While
+                    ' A chain back at its start is closed instead of repeating its first vertex.
+                    If Pol.NumberOfVertices > 2 AndAlso PolPnt.Convert2d(RegPln) = Pol.GetPoint2dAt(0) Then Pol.RemoveVertexAt(Pol.NumberOfVertices - 1) : Pol.Closed = True
 
                     Pol.TransformBy(Matrix3d.PlaneToWorld(RegPln))
                     PlyLst.Add(Pol)

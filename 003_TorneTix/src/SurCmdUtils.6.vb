@@ -468,7 +468,10 @@ Partial Public Module SurCmdUtils
                                         ' ignored.
                                         If SupExtPoint3d.Encloses(FaceP3Ds, LocRes.Value) Then
 
-                                            Dim Tin As New Triangle(FaceP3Ds)
+                                            ' A 4-corner face is sampled on whichever of its two
+                                            ' triangles (0 1 2 or 0 2 3) holds the point.
+                                            Dim Tin As New Triangle(FaceP3Ds(0), FaceP3Ds(1), FaceP3Ds(2))
+                                            If FaceP3Ds.Count = 4 AndAlso Not Tin.Encloses(LocRes.Value) Then Tin = New Triangle(FaceP3Ds(0), FaceP3Ds(2), FaceP3Ds(3))
 
                                             '##CODE## Get the Elevation and Set Point
                                             Dim Z As Double = Tin.ElevationAt(LocRes.Value)

@@ -98,20 +98,29 @@ Public Class HostGeometryTests
         Assert.Equal({"0,0", "20,10"}, {Outl.GeometricExtents.MinPoint, Outl.GeometricExtents.MaxPoint}.Select(Function(P) String.Format("{0:0.###},{1:0.###}", P.X, P.Y)).ToArray())
     End Sub
 
-    ' SurFacCmd Restore: the four sides of a square 0,0 - 10,10 (corners at elevations 1, 2, 3, 4 counter-clockwise from
-    ' 0,0) and its diagonal 0,0 - 10,10 as lines close two triangles: two faces, on corners 1 2 3 and 1 3 4.
+    ' SurFacCmd Restore: two 10 x 10 squares side by side and a triangle to their right, exploded to lines (corner elevations
+    ' 1 2 3 4, 2 5 6 3 and 5 7 6): three faces back, two on four corners and the triangle.
     <Fact>
     Public Sub SurFacCmd_RestoreRebuildsFacesFromLines()
         Dim Doc As Document = TestHost.NewDrawing("Restore", "ALL")
-        Dim C As Point3d() = {New Point3d(0, 0, 1), New Point3d(10, 0, 2), New Point3d(10, 10, 3), New Point3d(0, 10, 4)}
-        For I As Integer = 0 To 3
-            CurvesTests.AddEnt(Doc, New Line(C(I), C((I + 1) Mod 4)))
+        Dim C As Point3d() = {New Point3d(0, 0, 1), New Point3d(10, 0, 2), New Point3d(10, 10, 3), New Point3d(0, 10, 4), New Point3d(20, 0, 5), New Point3d(20, 10, 6), New Point3d(30, 0, 7)}
+        For Each E As Integer() In {({0, 1}), ({1, 2}), ({2, 3}), ({3, 0}), ({1, 4}), ({4, 5}), ({5, 2}), ({4, 6}), ({6, 5})}
+            CurvesTests.AddEnt(Doc, New Line(C(E(0)), C(E(1))))
         Next
-        CurvesTests.AddEnt(Doc, New Line(C(0), C(2)))
         SurCmdUtils.FaceCmds()
-        Assert.Contains("DS> Restored (2) 3dFace Objects", FiguresTests.Out())
+        Assert.Contains("DS> Restored (3) 3dFace Objects", FiguresTests.Out())
         Dim Zs As String() = FiguresTests.AllOf(Of Face)(Doc).Select(Function(F) String.Join(" ", Enumerable.Range(0, 4).Select(Function(I) F.GetVertexAt(CShort(I)).Z).Distinct().OrderBy(Function(Z) Z))).OrderBy(Function(T) T).ToArray()
-        Assert.Equal({"1 2 3", "1 3 4"}, Zs)
+        Assert.Equal({"1 2 3 4", "2 3 5 6", "5 6 7"}, Zs)
+    End Sub
+
+    ' SurFacCmd Location: a 4-corner face on the plane z = 1 + 0.1x + 0.1y over 0,0 - 10,10, picked at 5,2: a point at 1.7.
+    <Fact>
+    Public Sub SurFacCmd_LocationSamplesFourCornerFace()
+        Dim Doc As Document = TestHost.NewDrawing("Location", "ALL", "5,2", "")
+        CurvesTests.AddEnt(Doc, New Face(New Point3d(0, 0, 1), New Point3d(10, 0, 2), New Point3d(10, 10, 3), New Point3d(0, 10, 2), True, True, True, True))
+        SurCmdUtils.FaceCmds()
+        Dim Pnt As SurveyPoint = Points.GetAll().Single()
+        Assert.Equal({5, 2, 1.7}, {Pnt.Easting, Pnt.Northing, Math.Round(Pnt.Elevation, 6)})
     End Sub
 
 End Class
