@@ -897,6 +897,7 @@ Public Module Surfaces
                 Dim TinSur As Civil.DatabaseServices.Surface = NewOid(0).GetObject(OpenMode.ForWrite)
                 TinSur.Name = SurNam
                 TinSur.Description = "Split Solid " & GenDateTime.DateTimeKey(Nothing)
+                Stat = True
             End If
         End If
         IO.File.Delete(XmlFil)

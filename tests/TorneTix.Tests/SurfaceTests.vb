@@ -1249,7 +1249,7 @@ Public Class SurfaceTests
 
     ' SurSolSpl: a 10 × 10 × 10 box centred on the origin, split at the default (mid-height 0): its top and bottom
     ' faces become two TIN surfaces through Civil 3D's LandXML import (the ActiveX application and release the host
-    ' sets up at start), at z 5 and -5, named by one key -TOP / -BOT.
+    ' sets up at start), at z 5 and -5, named by one key -TOP / -BOT, each reported Created.
     <Fact>
     Public Sub SurSolSpl_MakesTopAndBottomSurfaces()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -1263,6 +1263,8 @@ Public Class SurfaceTests
         Dim Top As CivDb.TinSurface = CType(Assert.Single(Surs.Where(Function(S) S.Name.EndsWith("-TOP"))), CivDb.TinSurface)
         Dim Bot As CivDb.TinSurface = CType(Assert.Single(Surs.Where(Function(S) S.Name.EndsWith("-BOT"))), CivDb.TinSurface)
         Assert.Equal(Top.Name.Replace("-TOP", ""), Bot.Name.Replace("-BOT", ""))
+        Assert.Contains("DS> Top Surface [" & Top.Name & "] Created", TestHost.Output.ToString())
+        Assert.Contains("DS> Bottom Surface [" & Bot.Name & "] Created", TestHost.Output.ToString())
         Assert.Equal(5, Top.Vertices.Count)
         Assert.All(Top.Vertices.Cast(Of CivDb.TinSurfaceVertex), Sub(V) Assert.Equal(5.0, V.Location.Z, 4))
         Assert.All(Bot.Vertices.Cast(Of CivDb.TinSurfaceVertex), Sub(V) Assert.Equal(-5.0, V.Location.Z, 4))
