@@ -126,20 +126,19 @@ Public Class CurvesTests
         Assert.Equal(10 * Math.PI, A.Length, 6)
     End Sub
 
-    ' CrvGenPtt: through 40,20, tangent to the X axis line (picked near 80,0) and the Y axis line (picked near 0,80):
-    ' the arc's centre is as far from both lines as from the point (radius 20 or 100).
+    ' CrvGenPtt: through 58,54, tangent to two lines meeting at their end 50,50 ((50,50)-(150,50) picked near 70,50 and
+    ' (50,50)-(50,150) picked near 50,70): of the circles (54,54) r 4 and (70,70) r 20 the one touching nearer the first
+    ' pick, centre 70,70 r 20, from 180 to 270 degrees (tangent at 50,70 and 70,50).
     <Fact>
     Public Sub ArcThroughPointTangentToTwo()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(100, 0, 0)))
-        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(0, 100, 0)))
-        HostIO.Feed("40,20", FiguresTests.H(L1) & " 80,0", FiguresTests.H(L2) & " 0,80")
+        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(50, 50, 0), New Point3d(150, 50, 0)))
+        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(50, 50, 0), New Point3d(50, 150, 0)))
+        HostIO.Feed("58,54", FiguresTests.H(L1) & " 70,50", FiguresTests.H(L2) & " 50,70")
         CrvCmdUtils.PntTanTan()
         Dim A As Arc = Arcs(Doc).Single()
-        Assert.Equal(A.Radius, A.Center.X, 4)
-        Assert.Equal(A.Radius, A.Center.Y, 4)
-        Assert.Equal(A.Radius, A.Center.DistanceTo(New Point3d(40, 20, 0)), 4)
-        Assert.True(Math.Abs(A.Radius - 20) < 0.0001 OrElse Math.Abs(A.Radius - 100) < 0.0001, A.Radius.ToString())
+        Assert.True(Near(A.Center, 70, 70), A.Center.ToString())
+        Assert.Equal({20, 180, 270}, {Math.Round(A.Radius, 6), Math.Round(A.StartAngle * 180 / Math.PI, 6), Math.Round(A.EndAngle * 180 / Math.PI, 6)})
     End Sub
 
     ' CrvCalDia: "Radius, Length" with R 100 and L 50 gives delta 28.64788976 degrees and chord 2R sin(delta/2).
