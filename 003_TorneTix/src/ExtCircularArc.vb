@@ -376,8 +376,8 @@ Public Module ExtCircularArc
 				' Of the two candidate centers, the one nearer the weighted origin is kept.
 				Dim TmpPnt As Geometry.Point3d = IIf(InsDis1 < InsDis2, InsPnt1, InsPnt2)
 
-				' Get Chord Mid Point
-				Dim MidPnt As Geometry.Point3d = SupExtPoint3d.HalfWayTo(ArcSta, ArcEnd)
+				' Get a Picked Point between the Ends
+				Dim MidPnt As Geometry.Point3d = PntLst(PntLst.Count \ 2)
 				Dim OriAzm As Double = SupExtMath.Azimuth(TmpPnt, MidPnt)
 
 				' Get Point on the Arc

@@ -70,15 +70,16 @@ Public Class CurvesTests
         Assert.Equal(Oid, FiguresTests.AllOf(Of Line)(Doc).Single().ObjectId)
     End Sub
 
-    ' CrvQuiFit: four picked points on the circle of radius 10 round 0,0, then Enter: the best-fit arc has that centre and radius.
+    ' CrvQuiFit: five picked points at 0, 60, 120, 180 and 240 degrees on the circle of radius 15 round -20,30, then Enter:
+    ' the best-fit arc has that centre and radius and runs through the picks, from 0 to 240 degrees.
     <Fact>
     Public Sub QuickFitArc()
-        Dim S As Double = 10 / Math.Sqrt(2)
-        Dim Doc As Document = TestHost.NewDrawing("10,0", S & "," & S, "0,10", "-10,0", "")
+        Dim Picks As String() = {0, 60, 120, 180, 240}.Select(Function(D) (-20 + 15 * Math.Cos(D * Math.PI / 180)) & "," & (30 + 15 * Math.Sin(D * Math.PI / 180))).ToArray()
+        Dim Doc As Document = TestHost.NewDrawing(Picks.Concat({""}).ToArray())
         CrvCmdUtils.QuickFit()
         Dim A As Arc = Arcs(Doc).Single()
-        Assert.True(Near(A.Center, 0, 0), A.Center.ToString())
-        Assert.Equal(10.0, A.Radius, 6)
+        Assert.True(Near(A.Center, -20, 30), A.Center.ToString())
+        Assert.Equal({15, 0, 240}, {Math.Round(A.Radius, 6), Math.Round(A.StartAngle * 180 / Math.PI, 6), Math.Round(A.EndAngle * 180 / Math.PI, 6)})
     End Sub
 
     ' CrvQuiFit with only two points: nothing is drawn and the user is told.
