@@ -230,6 +230,22 @@ Public Class SurfaceTests
         AssertNear(New Point3d(140, 210, 6), Pts(1))
     End Sub
 
+    ' SurLidScl, dimension Z: a 3x3 cloud X 500..520, Y 700..720, Z 10..16, base 510,710, factor 3: plan positions kept,
+    ' Z 30..48.
+    <Fact>
+    Public Sub SurLidScl_DimensionZScalesOnlyElevations()
+        TestHost.NewDrawing()
+        Dim XyzC As New List(Of Double)
+        For I As Integer = 0 To 8 : XyzC.AddRange({500 + 10 * (I Mod 3), 700 + 10 * (I \ 3), 10 + 0.75 * I, 2}) : Next
+        Dim Fil1 As String = WriteLas(TempName(".las"), XyzC.ToArray)
+        HostIO.Feed({"510,710", "3", "Z"})
+        FormDriver.AnswerNextFileDialog(Fil1)
+        SurLidarUtils.Scale()
+        Dim Pts As List(Of Point3d) = ReadLas(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Scaled)", ".laz"))
+        Assert.Equal(9, Pts.Count)
+        For I As Integer = 0 To 8 : AssertNear(New Point3d(500 + 10 * (I Mod 3), 700 + 10 * (I \ 3), 30 + 2.25 * I), Pts(I)) : Next
+    End Sub
+
     ' SurLidCom: two files picked and a target named: the target holds the points of both.
     <Fact>
     Public Sub SurLidCom_CombinesFiles()
@@ -523,6 +539,20 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    ' SurDelPts: Relative rule, tolerances 1 and 0.1, High: of the close pairs 12/12.05 and 13/13.02 the lower ones go; the
+    ' higher ones and the far points 20 and 30 stay.
+    <Fact>
+    Public Sub SurDelPts_RelativeHighKeepsTheHigherPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 12, 0.5, 0, 12.05, 10, 10, 13, 10.5, 10, 13.02, 0, 10, 20, 10, 0, 30)
+        HostIO.Feed({Hex(Id), "", "Relative", "1", "0.1", "High"})
+        SurCmdUtils.DeletePoints()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal({12.05, 13.02, 20, 30}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
+        End Using
+    End Sub
+
     ' SurDrwMes: interval 50 over a 100 × 100 window of the plane z = 10 + x/10, Average labels: a 3 × 3 mesh of 4
     ' faces with the sampled elevations, and one label per cell holding the mean of its corners.
     <Fact>
@@ -766,6 +796,25 @@ Public Class SurfaceTests
         Using LidRdr As New LidarReader
             LidRdr.Open(Laz)
             Assert.Equal({2, 6}, LidRdr.AllPointClass.ToArray)
+        End Using
+    End Sub
+
+    ' SurLidCnv: a coloured .pts scan picked: the .laz beside it keeps classes 2 and 6 and colours 200/100/50 and 10/20/30.
+    <Fact>
+    Public Sub SurLidCnv_KeepsColoursOfPtsScan()
+        TestHost.NewDrawing()
+        Dim Pts As String = TempName(".pts")
+        IO.File.WriteAllLines(Pts, {"2", "1 2 3 2 200 100 50", "4 5 6 6 10 20 30"})
+        FormDriver.AnswerNextFileDialog(Pts)
+        SurLidarUtils.ConvertFiles()
+        Using LidRdr As New LidarReader
+            Assert.True(LidRdr.Open(IO.Path.ChangeExtension(Pts, ".laz")), TestHost.Output.ToString())
+            Dim Got As New List(Of String)
+            For I As Integer = 1 To 2
+                LidRdr.GetPoint()
+                Got.Add(LidRdr.Classification & " " & LidRdr.Color.R & "/" & LidRdr.Color.G & "/" & LidRdr.Color.B)
+            Next
+            Assert.Equal({"2 200/100/50", "6 10/20/30"}, Got.ToArray)
         End Using
     End Sub
 
@@ -1200,7 +1249,7 @@ Public Class SurfaceTests
 
     ' SurSolSpl: a 10 × 10 × 10 box centred on the origin, split at the default (mid-height 0): its top and bottom
     ' faces become two TIN surfaces through Civil 3D's LandXML import (the ActiveX application and release the host
-    ' sets up at start), at z 5 and -5, named by one key -TOP / -BOT.
+    ' sets up at start), at z 5 and -5, named by one key -TOP / -BOT, each reported Created.
     <Fact>
     Public Sub SurSolSpl_MakesTopAndBottomSurfaces()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -1214,6 +1263,8 @@ Public Class SurfaceTests
         Dim Top As CivDb.TinSurface = CType(Assert.Single(Surs.Where(Function(S) S.Name.EndsWith("-TOP"))), CivDb.TinSurface)
         Dim Bot As CivDb.TinSurface = CType(Assert.Single(Surs.Where(Function(S) S.Name.EndsWith("-BOT"))), CivDb.TinSurface)
         Assert.Equal(Top.Name.Replace("-TOP", ""), Bot.Name.Replace("-BOT", ""))
+        Assert.Contains("DS> Top Surface [" & Top.Name & "] Created", TestHost.Output.ToString())
+        Assert.Contains("DS> Bottom Surface [" & Bot.Name & "] Created", TestHost.Output.ToString())
         Assert.Equal(5, Top.Vertices.Count)
         Assert.All(Top.Vertices.Cast(Of CivDb.TinSurfaceVertex), Sub(V) Assert.Equal(5.0, V.Location.Z, 4))
         Assert.All(Bot.Vertices.Cast(Of CivDb.TinSurfaceVertex), Sub(V) Assert.Equal(-5.0, V.Location.Z, 4))
