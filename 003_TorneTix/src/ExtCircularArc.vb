@@ -149,7 +149,7 @@ Public Module ExtCircularArc
 	' Get the Arc length of the 3D CircularArc.
 	<Runtime.CompilerServices.Extension()>
 	Public Function ArcLength3D(ByVal CirArc As Geometry.CircularArc3d) As Double
-		Return CirArc.GetLength(0, 1, 0.00000001)
+		Return CirArc.GetLength(CirArc.StartAngle, CirArc.EndAngle, 0.00000001)
 	End Function
 
 	' Get the Mid Point of the 3D CircularArc.
@@ -267,9 +267,9 @@ Public Module ExtCircularArc
 		' gives the arc length of one step. For example, R 100 and MidOrd 0.1 give 8.944, so an
 		' arc 89.44 long is split into 10 steps.
 		Dim AngInv As Double = CirArc.Radius * 2 * GenMath.ArcCosine((CirArc.Radius - MidOrd) / CirArc.Radius)
-		' If the arc is shorter than one step, Fix gives 0 and the step becomes infinite, so the
-		' loop never runs and an empty list is returned.
-		Dim StpDis As Double = CirArc.EndAngle / Fix(CirArc.ArcLength3D / AngInv)
+		' The step count is rounded up, so no chord's middle ordinate exceeds MidOrd. An arc shorter
+		' than one step takes one step, so the loop never runs and an empty list is returned.
+		Dim StpDis As Double = CirArc.EndAngle / Ceiling(CirArc.ArcLength3D / AngInv)
 
 		' Iterate through the start and end angle at regular intervals
 		For ArcAngle As Double = StpDis To CirArc.EndAngle - 0.0000001 Step StpDis

@@ -246,8 +246,8 @@ Public Module Vertex3dList
                 If Not PntLst.Contains(VtxLst(LopNdx).Point) Then PntLst.Add(VtxLst(LopNdx).Point)
             End If
         Next LopNdx
-        ' Appended unconditionally, which keeps the closing point of a closed list.
-        PntLst.Add(VtxLst.Item(VtxLst.Count - 1).Point)
+        ' Appended unless a last arc already ended there, which keeps the closing point of a closed list.
+        If Not SupExtPoint3d.Last(PntLst).Equals(VtxLst.Item(VtxLst.Count - 1).Point) Then PntLst.Add(VtxLst.Item(VtxLst.Count - 1).Point)
         ' Rebuilt from points alone, so no bulge is carried over.
         VtxLst = New List(Of Vertex3d)
         For Each CurPnt As Point3d In PntLst

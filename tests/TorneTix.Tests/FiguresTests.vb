@@ -371,7 +371,7 @@ Public Class FiguresTests
         Assert.Equal(New Point3d(50, 0, 0), R(Ln.EndPoint))
     End Sub
 
-    ' FigRemArc: a polyline with a half-circle bulge loses its arc (no bulges left, more vertices).
+    ' FigRemArc: the quarter arc 0,0 (bulge 0.4142) → 20,20 (centre 0,20, R 20) at middle ordinate 0.2 becomes 6 chords of 15° (middle ordinate 20·(1 − cos 7.5°) = 0.17; 5 would give 0.25): 7 vertices, the second at 20·sin 15°, 20 − 20·cos 15°.
     <Fact>
     Public Sub RemoveArcsToChords()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -379,15 +379,16 @@ Public Class FiguresTests
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
             Dim Pln As New Polyline()
-            Pln.AddVertexAt(0, New Point2d(0, 0), 1, 0, 0)
-            Pln.AddVertexAt(1, New Point2d(20, 0), 0, 0, 0)
+            Pln.AddVertexAt(0, New Point2d(0, 0), 0.4142, 0, 0)
+            Pln.AddVertexAt(1, New Point2d(20, 20), 0, 0, 0)
             Oid = Spc.AppendEntity(Pln) : T.AddNewlyCreatedDBObject(Pln, True) : T.Commit()
         End Using
-        HostIOFeed(H(Oid), "0.1")
+        HostIOFeed(H(Oid), "0.2")
         FigCmdUtils.RemoveArcs()
-        Dim Pl As Polyline = AllOf(Of Polyline)(Doc)(0)
-        Assert.True(Pl.NumberOfVertices > 4)
-        Assert.All(Enumerable.Range(0, Pl.NumberOfVertices), Sub(I) Assert.Equal(0.0, Pl.GetBulgeAt(I)))
+        Dim V As Point2d() = Verts(Doc, Oid)
+        Assert.Equal(7, V.Length)
+        Assert.Equal(New Point2d(5.18, 0.68), New Point2d(Math.Round(V(1).X, 2), Math.Round(V(1).Y, 2)))
+        Assert.All(Enumerable.Range(0, V.Length), Sub(I) Assert.Equal(0.0, AllOf(Of Polyline)(Doc)(0).GetBulgeAt(I)))
     End Sub
 
     ' FigSclOpt Length: a 10 long polyline scaled from 0,0 to length 25 ends at 25,0.
@@ -605,19 +606,20 @@ Public Class FiguresTests
         Assert.Equal(Math.Round(Math.Tan(Math.PI / 8), 6), Math.Round(AllOf(Of Polyline)(Doc)(0).GetBulgeAt(1), 6))
     End Sub
 
-    ' FigVtxFil 3D polyline: the corner of 0,0 → 10,0 → 10,10 at elevation 5 is replaced by points on a radius-2 arc (middle ordinate 0.1); no helper lines or arcs are left.
+    ' FigVtxFil 3D polyline: the corner of 0,0 → 10,0 → 10,10 at elevation 5 is replaced by points on a radius-5 arc, middle ordinate 0.05: 6 chords of 15° (0.02; 5 of 18° would give 0.06), so 9 vertices; no helper lines or arcs are left.
     <Fact>
     Public Sub Fillet3dPolylineCorner()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 5, 10, 0, 5, 10, 10, 5)
-        HostIOFeed(H(Oid), "2", "0.1")
+        HostIOFeed(H(Oid), "5", "0.05")
         FigCmdUtils.Fillet()
         Dim V As Point3d() = Verts3d(Doc, Oid)
+        Assert.Equal(9, V.Length)
         Assert.DoesNotContain(V, Function(P) R(P) = New Point3d(10, 0, 5))
-        Assert.Contains(V, Function(P) R(P) = New Point3d(8, 0, 5))
-        Assert.Contains(V, Function(P) R(P) = New Point3d(10, 2, 5))
-        Dim Ctr As New Point3d(8, 2, 5)
-        Assert.All(V.Where(Function(P) P.X > 8.0001 AndAlso P.Y < 1.9999), Sub(P) Assert.Equal(2.0, Math.Round(P.DistanceTo(Ctr), 6)))
+        Assert.Contains(V, Function(P) R(P) = New Point3d(5, 0, 5))
+        Assert.Contains(V, Function(P) R(P) = New Point3d(10, 5, 5))
+        Dim Ctr As New Point3d(5, 5, 5)
+        Assert.All(V.Where(Function(P) P.X > 5.0001 AndAlso P.Y < 4.9999), Sub(P) Assert.Equal(5.0, Math.Round(P.DistanceTo(Ctr), 6)))
         Assert.Empty(AllOf(Of Line)(Doc))
         Assert.Empty(AllOf(Of Arc)(Doc))
     End Sub
