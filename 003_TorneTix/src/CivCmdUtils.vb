@@ -343,7 +343,7 @@ Module CivCmdUtils
                                 Next
                                 SupExtDataGrid.PromptOutput(PmoDgd)
                             End Using
-                        Case "Figure"
+                        Case "Follow"
                             Dim EntOptLin As PromptEntityOptions
                             EntOptLin = New PromptEntityOptions(vbLf & "DS> Select Linear Object:")
                             Dim LinRes As PromptEntityResult

@@ -67,7 +67,7 @@ Partial Module FigCmdUtils
         KeyPrpts.Keywords.Add("Picked")
         KeyPrpts.Keywords.Add("Relative")
         ' The Surfaces keyword is offered only when FigType matches these names exactly.
-        If FigType = "Polyline3D" Or FigType = "FeatureLine" Then
+        If FigType = "Polyline3d" Or FigType = "FeatureLine" Then
             KeyPrpts.Keywords.Add("Surfaces")
         End If
         KeyRslts = ActEdt.GetKeywords(KeyPrpts)
@@ -199,10 +199,10 @@ Partial Module FigCmdUtils
                                     ' anchor; an anchor at 25.0 with 10 entered gives 35.0, and a
                                     ' negative value lands before the anchor.
                                     Dim NewDst As Double = CtpDst + DstRslts.Value
-                                    ' The point comes from the flattened curve, not the original,
-                                    ' so unlike the Distance option it carries the flattened
-                                    ' elevation rather than an interpolated one.
-                                    Dim NewPnt As Point3d = MyFlattened.GetPointAtDist(NewDst)
+                                    ' As with the Distance option, the parameter found on the
+                                    ' flattened curve is evaluated on the original, so the new
+                                    ' vertex takes the figure's elevation at that plan distance.
+                                    Dim NewPnt As Point3d = MyCurve.GetPointAtParameter(MyFlattened.GetParameterAtDistance(NewDst))
                                     SupExtEditor.DrawDot(ActEdt, NewPnt, 8)
                                     DistByPoint.Add(NewDst, New Vertex3d(NewPnt))
                                     '

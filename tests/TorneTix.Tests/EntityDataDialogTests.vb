@@ -189,7 +189,8 @@ Public Class EntityDataDialogTests
 
     ' LabTagCon Details: three general segment labels in tag mode (L3 on A, L1 on B, C2 on C, from a drawing file as the host's
     ' tag numbering left them) and one in label mode (on D): the line tags report as 1 and 3, the curve tag as 2, and the
-    ' listed report rows name the three tags only.
+    ' listed report rows name the three tags only. Then Follow asks for the linear object and takes the line picked (no
+    ' "Invalid option keyword").
     <Fact>
     Public Sub TagControlDetails()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -221,7 +222,7 @@ Public Class EntityDataDialogTests
             T.Commit()
         End Using
         Dim OutOpt As String = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "TblOut", "List")
-        HostIOFeed("Details", "List", "eXit")
+        HostIOFeed("Details", "List", "Follow", Ids(0).Handle.ToString())
         Try
             CivCmdUtils.TagControl()
         Finally
@@ -233,6 +234,8 @@ Public Class EntityDataDialogTests
         Assert.Contains("DS> Curve Tags: 2", Out)
         Assert.DoesNotContain("L9", Out)
         Assert.Matches("C2[^\n]*5\.00,10\.00", Out)
+        Assert.Contains("DS> Select Linear Object:", Out)
+        Assert.DoesNotContain("Invalid", Out)
     End Sub
 
 End Class

@@ -312,6 +312,21 @@ Public Class FiguresTests
         Assert.Equal({New Point2d(0, 0), New Point2d(5, 0), New Point2d(10, 0), New Point2d(10, 10)}, Verts(Doc, Oid))
     End Sub
 
+    ' FigVtxIns on 3D polylines: Relative 20 after the start of 0,0,0 → 80,0,40 inserts 20,0,10 (the slope's z, as Distance gives);
+    ' Surfaces on 0,10,0 → 80,10,40 over a surface at z 30 inserts where the leg meets it, 60,10,30.
+    <Fact>
+    Public Sub Insert3dPolylineRelativeAndSurfaces()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Sur As ObjectId = AddPlaneTin(Doc, 30, 0, 0)
+        Dim A As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 80, 0, 40), B As ObjectId = AddPoly3d(Doc, False, 0, 10, 0, 80, 10, 40)
+        HostIOFeed(H(A), "Relative", "0,0,0", "20", "")
+        FigCmdUtils.Insert()
+        HostIOFeed(H(B), "Surfaces", H(Sur))
+        FigCmdUtils.Insert()
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(20, 0, 10), New Point3d(80, 0, 40)}, Verts3d(Doc, A).Select(Function(P) R(P)))
+        Assert.Equal({New Point3d(0, 10, 0), New Point3d(60, 10, 30), New Point3d(80, 10, 40)}, Verts3d(Doc, B).Select(Function(P) R(P)))
+    End Sub
+
     ' FigVtxLin: the collinear middle vertex of 0,0 → 5,0 → 10,0 → 10,10 is removed.
     <Fact>
     Public Sub LinearRemovesCollinear()
