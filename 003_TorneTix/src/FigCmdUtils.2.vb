@@ -86,7 +86,7 @@ Partial Module FigCmdUtils
                         If oFeatureLine.ElevationPointsCount > 0 Then
                             ' The points are gathered into a collection before any edit, so the
                             ' deletes and inserts below do not change the set being walked.
-                            Dim aPntCol As Point3dCollection = oFeatureLine.GetPoints(FeatureLinePointType.PIPoint)
+                            Dim aPntCol As Point3dCollection = oFeatureLine.GetPoints(FeatureLinePointType.ElevationPoint)
                             For Each oPoint3d As Point3d In aPntCol
                                 oFeatureLine.DeleteElevationPoint(oPoint3d)
                                 oFeatureLine.InsertPIPoint(oPoint3d)

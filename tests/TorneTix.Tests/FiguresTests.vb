@@ -188,6 +188,23 @@ Public Class FiguresTests
         Assert.Equal({New Point3d(0, 0, 1), New Point3d(10, 5, 2), New Point3d(20, 0, 3)}, Verts3d(Doc, Oid))
     End Sub
 
+    ' FigVtxCom on a feature line 0,0,10 → 100,0,20 with elevation points 30,0,14 and 60,0,16: both become PI points.
+    <Fact>
+    Public Sub CommitFeatureLineElevationPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Fid = Autodesk.Civil.DatabaseServices.FeatureLine.Create("Edge", AddPoly3d(Doc, False, 0, 0, 10, 100, 0, 20))
+            Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = CType(T.GetObject(Fid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine)
+            Fl.InsertElevationPoint(New Point3d(30, 0, 14)) : Fl.InsertElevationPoint(New Point3d(60, 0, 16))
+            T.Commit()
+        End Using
+        HostIOFeed(H(Fid))
+        FigCmdUtils.Commit()
+        Dim Pis As Point3dCollection = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.PIPoint)
+        Assert.Equal({New Point3d(0, 0, 10), New Point3d(30, 0, 14), New Point3d(60, 0, 16), New Point3d(100, 0, 20)}, Pis.Cast(Of Point3d)().Select(Function(P) R(P)))
+    End Sub
+
     ' FigAutCon: COGO points EP at 0,0 / 20,0 / 10,0 and a TC point, picked near 0,0 with match EP: one feature line 0 → 10 → 20.
     <Fact>
     Public Sub ConnectPointsByDescription()
