@@ -115,12 +115,10 @@ Public Function GetData(ByVal PrcEnt As Autodesk.AutoCAD.DatabaseServices.Entity
             End If
             If PlnEnt.PolyType = Autodesk.AutoCAD.DatabaseServices.Poly3dType.SimplePoly And NoBulges = False Then
                 For ChkDbl As Double = 0 To PlnEnt.EndParam Step 1
-                    Dim CalDbl As Double = ChkDbl
-                    ' The first and last parameters are moved 1e-8 inward, so both end points are
-                    ' read strictly inside the parameter range.
-                    If CalDbl.Equals(0) Then CalDbl += 0.00000001 Else If CalDbl.Equals(PlnEnt.EndParam) Then CalDbl -= 0.00000001
-                    VtxLst.Add(New Vertex3d(PlnEnt.GetPointAtParameter(CalDbl)))
+                    VtxLst.Add(New Vertex3d(PlnEnt.GetPointAtParameter(ChkDbl)))
                 Next
+                ' On a closed polyline EndParam lands back on the start, so that repeated point is dropped.
+                If PlnEnt.Closed Then VtxLst.RemoveAt(VtxLst.Count - 1)
             Else
                 Dim IsTop As Boolean = False
                 ' Vertices are opened through the running top transaction when there is one.

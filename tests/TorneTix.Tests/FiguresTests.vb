@@ -269,6 +269,17 @@ Public Class FiguresTests
         Assert.Equal({12.5, 14.5}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
     End Sub
 
+    ' FigElvOpt Points: COGO points on all 4 vertices of a 3D polyline 0,0 → 50,0 → 50,50 → 100,50 at z 0 set them to 12, 15, 18, 21 (the ends too).
+    <Fact>
+    Public Sub ElevationsFromPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 50, 0, 0, 50, 50, 0, 100, 50, 0)
+        AddCogo(0, 0, 12, "A") : AddCogo(50, 0, 15, "A") : AddCogo(50, 50, 18, "A") : AddCogo(100, 50, 21, "A")
+        HostIOFeed(H(Oid), "Points")
+        FigCmdUtils.Elevations()
+        Assert.Equal({12.0, 15.0, 18.0, 21.0}, Verts3d(Doc, Oid).Select(Function(P) P.Z))
+    End Sub
+
     ' FigElvOpt Surface/Vertices: the figure is levelled at the mean of the surface elevations below its vertices (z = 100 + 0.1x: 100, 105, 105).
     <Fact>
     Public Sub ElevationsFromSurface()
@@ -309,11 +320,11 @@ Public Class FiguresTests
         Assert.Contains("Object (3) Total Points.", Out())
     End Sub
 
-    ' FigGrdElv Elevations: a 3D polyline graded from 100 at its start to 110 at its end gets 105 at its midpoint vertex.
+    ' FigGrdElv Elevations: a 3D polyline graded from 100 at its start to 110 at its end gets 105 at its midpoint vertex (off the origin, which the picks take for no point).
     <Fact>
     Public Sub GradeByElevations()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 50, 0, 0, 100, 0, 0)
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 10, 0, 0, 60, 0, 0, 110, 0, 0)
         HostIOFeed(H(Oid), "Elevations", "", "", "100", "110")
         FigCmdUtils.Grade()
         Assert.Equal({100.0, 105.0, 110.0}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
@@ -378,16 +389,24 @@ Public Class FiguresTests
         Assert.Equal(4, Verts(Doc, Oid).Length)
     End Sub
 
-    ' FigDatOut List: the vertex rows (station, northing, easting, elevation) of a 3D polyline are listed; its vertices are read 1e-8 of a parameter inside the ends, its station is the 3D length (50.0056).
+    ' FigChgOrg on a closed 3D polyline 0,0,2 → 20,0,4 → 20,10,6 → 0,10,8, origin at 20,10,6: the same 4 vertices from there.
+    <Fact>
+    Public Sub OriginMoved3dPolyline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, True, 0, 0, 2, 20, 0, 4, 20, 10, 6, 0, 10, 8)
+        HostIOFeed(H(Oid) & " 10,0", "20,10,6")
+        FigCmdUtils.Origin()
+        Assert.Equal({New Point3d(20, 10, 6), New Point3d(0, 10, 8), New Point3d(0, 0, 2), New Point3d(20, 0, 4)}, Verts3d(Doc, Oid))
+    End Sub
+
+    ' FigDatOut List: the vertex rows (station, northing, easting, elevation) of a 3D polyline are listed; the end vertex is read as it is (z 8.25), its station is the 3D length (50.0056).
     <Fact>
     Public Sub OutputListsVertices()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 7.5, 30, 40, 8.25)
         HostIOFeed(H(Oid), "List")
         FigCmdUtils.Output()
-        Assert.Contains("Northing", Out())
-        Assert.Contains("8.24999", Out())
-        Assert.Contains("50.0056", Out())
+        Assert.Matches("\s50\.0056\d* +40 +30 +8\.25 ", Out())
     End Sub
 
     ' FigPntRep: of two points 3 and 30 off a figure, the one between 1 and 5 is reported and joined to the figure by a line.
