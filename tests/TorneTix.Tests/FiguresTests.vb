@@ -573,21 +573,22 @@ Public Class FiguresTests
     End Sub
 
 
-    ' FigResArc: 19 points 5 degrees apart on a radius-50 arc, then a long straight: the dense run is rebuilt as an arc (a bulge appears, fewer vertices).
+    ' FigResArc: 30,-30, then 11 points 9° apart on the arc centre 50,0 R 20 from 180° to 90°, then 90,20: the run becomes one
+    ' clockwise quarter arc, 30,-30 → 30,0 (bulge -tan 22.5°) → 50,20 → 90,20.
     <Fact>
     Public Sub RestoreArcsFromDenseVertices()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim XY As New List(Of Double)
-        For A As Integer = 0 To 90 Step 5
-            XY.Add(50 * Math.Cos(A * Math.PI / 180)) : XY.Add(50 * Math.Sin(A * Math.PI / 180))
+        Dim XY As New List(Of Double)({30, -30})
+        For A As Integer = 180 To 90 Step -9
+            XY.Add(50 + 20 * Math.Cos(A * Math.PI / 180)) : XY.Add(20 * Math.Sin(A * Math.PI / 180))
         Next
-        XY.Add(-100) : XY.Add(50)
+        XY.Add(90) : XY.Add(20)
         Dim Oid As ObjectId = AddPoly(Doc, False, XY.ToArray())
         HostIOFeed(H(Oid))
         FigCmdUtils.RestoreArcs()
         Dim Pl As Polyline = AllOf(Of Polyline)(Doc)(0)
-        Assert.True(Pl.NumberOfVertices < 20)
-        Assert.Contains(Enumerable.Range(0, Pl.NumberOfVertices), Function(I) Pl.GetBulgeAt(I) <> 0)
+        Assert.Equal({New Point2d(30, -30), New Point2d(30, 0), New Point2d(50, 20), New Point2d(90, 20)}, Verts(Doc, Oid).Select(Function(P) New Point2d(Math.Round(P.X, 6), Math.Round(P.Y, 6))))
+        Assert.Equal({0, -0.4142, 0, 0}, Enumerable.Range(0, 4).Select(Function(I) Math.Round(Pl.GetBulgeAt(I), 4)))
     End Sub
 
     ' FigPrjSur: from a base at elevation 100 along X over a flat surface at 90, the side picked at 50,20 with 10% slope projects down to the surface 100 away: 50,0,100 → 50,100,90.
