@@ -188,6 +188,23 @@ Public Class FiguresTests
         Assert.Equal({New Point3d(0, 0, 1), New Point3d(10, 5, 2), New Point3d(20, 0, 3)}, Verts3d(Doc, Oid))
     End Sub
 
+    ' FigVtxCom on a feature line 0,0,10 → 100,0,20 with elevation points 30,0,14 and 60,0,16: both become PI points.
+    <Fact>
+    Public Sub CommitFeatureLineElevationPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Fid = Autodesk.Civil.DatabaseServices.FeatureLine.Create("Edge", AddPoly3d(Doc, False, 0, 0, 10, 100, 0, 20))
+            Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = CType(T.GetObject(Fid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine)
+            Fl.InsertElevationPoint(New Point3d(30, 0, 14)) : Fl.InsertElevationPoint(New Point3d(60, 0, 16))
+            T.Commit()
+        End Using
+        HostIOFeed(H(Fid))
+        FigCmdUtils.Commit()
+        Dim Pis As Point3dCollection = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.PIPoint)
+        Assert.Equal({New Point3d(0, 0, 10), New Point3d(30, 0, 14), New Point3d(60, 0, 16), New Point3d(100, 0, 20)}, Pis.Cast(Of Point3d)().Select(Function(P) R(P)))
+    End Sub
+
     ' FigAutCon: COGO points EP at 0,0 / 20,0 / 10,0 and a TC point, picked near 0,0 with match EP: one feature line 0 → 10 → 20.
     <Fact>
     Public Sub ConnectPointsByDescription()
@@ -252,6 +269,17 @@ Public Class FiguresTests
         Assert.Equal({12.5, 14.5}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
     End Sub
 
+    ' FigElvOpt Points: COGO points on all 4 vertices of a 3D polyline 0,0 → 50,0 → 50,50 → 100,50 at z 0 set them to 12, 15, 18, 21 (the ends too).
+    <Fact>
+    Public Sub ElevationsFromPoints()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 50, 0, 0, 50, 50, 0, 100, 50, 0)
+        AddCogo(0, 0, 12, "A") : AddCogo(50, 0, 15, "A") : AddCogo(50, 50, 18, "A") : AddCogo(100, 50, 21, "A")
+        HostIOFeed(H(Oid), "Points")
+        FigCmdUtils.Elevations()
+        Assert.Equal({12.0, 15.0, 18.0, 21.0}, Verts3d(Doc, Oid).Select(Function(P) P.Z))
+    End Sub
+
     ' FigElvOpt Surface/Vertices: the figure is levelled at the mean of the surface elevations below its vertices (z = 100 + 0.1x: 100, 105, 105).
     <Fact>
     Public Sub ElevationsFromSurface()
@@ -292,11 +320,11 @@ Public Class FiguresTests
         Assert.Contains("Object (3) Total Points.", Out())
     End Sub
 
-    ' FigGrdElv Elevations: a 3D polyline graded from 100 at its start to 110 at its end gets 105 at its midpoint vertex.
+    ' FigGrdElv Elevations: a 3D polyline graded from 100 at its start to 110 at its end gets 105 at its midpoint vertex (off the origin, which the picks take for no point).
     <Fact>
     Public Sub GradeByElevations()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 50, 0, 0, 100, 0, 0)
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 10, 0, 0, 60, 0, 0, 110, 0, 0)
         HostIOFeed(H(Oid), "Elevations", "", "", "100", "110")
         FigCmdUtils.Grade()
         Assert.Equal({100.0, 105.0, 110.0}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
@@ -310,6 +338,21 @@ Public Class FiguresTests
         HostIOFeed(H(Oid), "Picked", "5,0", "0,0", "")
         FigCmdUtils.Insert()
         Assert.Equal({New Point2d(0, 0), New Point2d(5, 0), New Point2d(10, 0), New Point2d(10, 10)}, Verts(Doc, Oid))
+    End Sub
+
+    ' FigVtxIns on 3D polylines: Relative 20 after the start of 0,0,0 → 80,0,40 inserts 20,0,10 (the slope's z, as Distance gives);
+    ' Surfaces on 0,10,0 → 80,10,40 over a surface at z 30 inserts where the leg meets it, 60,10,30.
+    <Fact>
+    Public Sub Insert3dPolylineRelativeAndSurfaces()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Sur As ObjectId = AddPlaneTin(Doc, 30, 0, 0)
+        Dim A As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 80, 0, 40), B As ObjectId = AddPoly3d(Doc, False, 0, 10, 0, 80, 10, 40)
+        HostIOFeed(H(A), "Relative", "0,0,0", "20", "")
+        FigCmdUtils.Insert()
+        HostIOFeed(H(B), "Surfaces", H(Sur))
+        FigCmdUtils.Insert()
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(20, 0, 10), New Point3d(80, 0, 40)}, Verts3d(Doc, A).Select(Function(P) R(P)))
+        Assert.Equal({New Point3d(0, 10, 0), New Point3d(60, 10, 30), New Point3d(80, 10, 40)}, Verts3d(Doc, B).Select(Function(P) R(P)))
     End Sub
 
     ' FigVtxLin: the collinear middle vertex of 0,0 → 5,0 → 10,0 → 10,10 is removed.
@@ -346,16 +389,24 @@ Public Class FiguresTests
         Assert.Equal(4, Verts(Doc, Oid).Length)
     End Sub
 
-    ' FigDatOut List: the vertex rows (station, northing, easting, elevation) of a 3D polyline are listed; its vertices are read 1e-8 of a parameter inside the ends, its station is the 3D length (50.0056).
+    ' FigChgOrg on a closed 3D polyline 0,0,2 → 20,0,4 → 20,10,6 → 0,10,8, origin at 20,10,6: the same 4 vertices from there.
+    <Fact>
+    Public Sub OriginMoved3dPolyline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, True, 0, 0, 2, 20, 0, 4, 20, 10, 6, 0, 10, 8)
+        HostIOFeed(H(Oid) & " 10,0", "20,10,6")
+        FigCmdUtils.Origin()
+        Assert.Equal({New Point3d(20, 10, 6), New Point3d(0, 10, 8), New Point3d(0, 0, 2), New Point3d(20, 0, 4)}, Verts3d(Doc, Oid))
+    End Sub
+
+    ' FigDatOut List: the vertex rows (station, northing, easting, elevation) of a 3D polyline are listed; the end vertex is read as it is (z 8.25), its station is the 3D length (50.0056).
     <Fact>
     Public Sub OutputListsVertices()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 7.5, 30, 40, 8.25)
         HostIOFeed(H(Oid), "List")
         FigCmdUtils.Output()
-        Assert.Contains("Northing", Out())
-        Assert.Contains("8.24999", Out())
-        Assert.Contains("50.0056", Out())
+        Assert.Matches("\s50\.0056\d* +40 +30 +8\.25 ", Out())
     End Sub
 
     ' FigPntRep: L 0,0 80,0 80,60, offsets 0..5: 40,2 and 40,-2.5 and 83,30 (the last two outside the figure's extents) are
@@ -370,7 +421,7 @@ Public Class FiguresTests
         Assert.Equal({New Point3d(40, 0, 0), New Point3d(40, 0, 0), New Point3d(80, 30, 0)}, AllOf(Of Line)(Doc).Select(Function(L) R(L.EndPoint)))
     End Sub
 
-    ' FigRemArc: a polyline with a half-circle bulge loses its arc (no bulges left, more vertices).
+    ' FigRemArc: the quarter arc 0,0 (bulge 0.4142) → 20,20 (centre 0,20, R 20) at middle ordinate 0.2 becomes 6 chords of 15° (middle ordinate 20·(1 − cos 7.5°) = 0.17; 5 would give 0.25): 7 vertices, the second at 20·sin 15°, 20 − 20·cos 15°.
     <Fact>
     Public Sub RemoveArcsToChords()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -378,15 +429,16 @@ Public Class FiguresTests
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
             Dim Pln As New Polyline()
-            Pln.AddVertexAt(0, New Point2d(0, 0), 1, 0, 0)
-            Pln.AddVertexAt(1, New Point2d(20, 0), 0, 0, 0)
+            Pln.AddVertexAt(0, New Point2d(0, 0), 0.4142, 0, 0)
+            Pln.AddVertexAt(1, New Point2d(20, 20), 0, 0, 0)
             Oid = Spc.AppendEntity(Pln) : T.AddNewlyCreatedDBObject(Pln, True) : T.Commit()
         End Using
-        HostIOFeed(H(Oid), "0.1")
+        HostIOFeed(H(Oid), "0.2")
         FigCmdUtils.RemoveArcs()
-        Dim Pl As Polyline = AllOf(Of Polyline)(Doc)(0)
-        Assert.True(Pl.NumberOfVertices > 4)
-        Assert.All(Enumerable.Range(0, Pl.NumberOfVertices), Sub(I) Assert.Equal(0.0, Pl.GetBulgeAt(I)))
+        Dim V As Point2d() = Verts(Doc, Oid)
+        Assert.Equal(7, V.Length)
+        Assert.Equal(New Point2d(5.18, 0.68), New Point2d(Math.Round(V(1).X, 2), Math.Round(V(1).Y, 2)))
+        Assert.All(Enumerable.Range(0, V.Length), Sub(I) Assert.Equal(0.0, AllOf(Of Polyline)(Doc)(0).GetBulgeAt(I)))
     End Sub
 
     ' FigSclOpt Length: a 10 long polyline scaled from 0,0 to length 25 ends at 25,0.
@@ -521,21 +573,22 @@ Public Class FiguresTests
     End Sub
 
 
-    ' FigResArc: 19 points 5 degrees apart on a radius-50 arc, then a long straight: the dense run is rebuilt as an arc (a bulge appears, fewer vertices).
+    ' FigResArc: 30,-30, then 11 points 9° apart on the arc centre 50,0 R 20 from 180° to 90°, then 90,20: the run becomes one
+    ' clockwise quarter arc, 30,-30 → 30,0 (bulge -tan 22.5°) → 50,20 → 90,20.
     <Fact>
     Public Sub RestoreArcsFromDenseVertices()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim XY As New List(Of Double)
-        For A As Integer = 0 To 90 Step 5
-            XY.Add(50 * Math.Cos(A * Math.PI / 180)) : XY.Add(50 * Math.Sin(A * Math.PI / 180))
+        Dim XY As New List(Of Double)({30, -30})
+        For A As Integer = 180 To 90 Step -9
+            XY.Add(50 + 20 * Math.Cos(A * Math.PI / 180)) : XY.Add(20 * Math.Sin(A * Math.PI / 180))
         Next
-        XY.Add(-100) : XY.Add(50)
+        XY.Add(90) : XY.Add(20)
         Dim Oid As ObjectId = AddPoly(Doc, False, XY.ToArray())
         HostIOFeed(H(Oid))
         FigCmdUtils.RestoreArcs()
         Dim Pl As Polyline = AllOf(Of Polyline)(Doc)(0)
-        Assert.True(Pl.NumberOfVertices < 20)
-        Assert.Contains(Enumerable.Range(0, Pl.NumberOfVertices), Function(I) Pl.GetBulgeAt(I) <> 0)
+        Assert.Equal({New Point2d(30, -30), New Point2d(30, 0), New Point2d(50, 20), New Point2d(90, 20)}, Verts(Doc, Oid).Select(Function(P) New Point2d(Math.Round(P.X, 6), Math.Round(P.Y, 6))))
+        Assert.Equal({0, -0.4142, 0, 0}, Enumerable.Range(0, 4).Select(Function(I) Math.Round(Pl.GetBulgeAt(I), 4)))
     End Sub
 
     ' FigPrjSur: from a base at elevation 100 along X over a flat surface at 90, the side picked at 50,20 with 10% slope projects down to the surface 100 away: 50,0,100 → 50,100,90.
@@ -605,19 +658,20 @@ Public Class FiguresTests
         Assert.Equal(Math.Round(Math.Tan(Math.PI / 8), 6), Math.Round(AllOf(Of Polyline)(Doc)(0).GetBulgeAt(1), 6))
     End Sub
 
-    ' FigVtxFil 3D polyline: the corner of 0,0 → 10,0 → 10,10 at elevation 5 is replaced by points on a radius-2 arc (middle ordinate 0.1); no helper lines or arcs are left.
+    ' FigVtxFil 3D polyline: the corner of 0,0 → 10,0 → 10,10 at elevation 5 is replaced by points on a radius-5 arc, middle ordinate 0.05: 6 chords of 15° (0.02; 5 of 18° would give 0.06), so 9 vertices; no helper lines or arcs are left.
     <Fact>
     Public Sub Fillet3dPolylineCorner()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 5, 10, 0, 5, 10, 10, 5)
-        HostIOFeed(H(Oid), "2", "0.1")
+        HostIOFeed(H(Oid), "5", "0.05")
         FigCmdUtils.Fillet()
         Dim V As Point3d() = Verts3d(Doc, Oid)
+        Assert.Equal(9, V.Length)
         Assert.DoesNotContain(V, Function(P) R(P) = New Point3d(10, 0, 5))
-        Assert.Contains(V, Function(P) R(P) = New Point3d(8, 0, 5))
-        Assert.Contains(V, Function(P) R(P) = New Point3d(10, 2, 5))
-        Dim Ctr As New Point3d(8, 2, 5)
-        Assert.All(V.Where(Function(P) P.X > 8.0001 AndAlso P.Y < 1.9999), Sub(P) Assert.Equal(2.0, Math.Round(P.DistanceTo(Ctr), 6)))
+        Assert.Contains(V, Function(P) R(P) = New Point3d(5, 0, 5))
+        Assert.Contains(V, Function(P) R(P) = New Point3d(10, 5, 5))
+        Dim Ctr As New Point3d(5, 5, 5)
+        Assert.All(V.Where(Function(P) P.X > 5.0001 AndAlso P.Y < 4.9999), Sub(P) Assert.Equal(5.0, Math.Round(P.DistanceTo(Ctr), 6)))
         Assert.Empty(AllOf(Of Line)(Doc))
         Assert.Empty(AllOf(Of Arc)(Doc))
     End Sub
