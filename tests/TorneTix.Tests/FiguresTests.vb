@@ -658,7 +658,7 @@ Public Class FiguresTests
         Assert.Equal(Math.Round(Math.Tan(Math.PI / 8), 6), Math.Round(AllOf(Of Polyline)(Doc)(0).GetBulgeAt(1), 6))
     End Sub
 
-    ' FigVtxFil 3D polyline: the corner of 0,0 → 10,0 → 10,10 at elevation 5 is replaced by points on a radius-5 arc, middle ordinate 0.05: 6 chords of 15° (0.02; 5 of 18° would give 0.06), so 9 vertices; no helper lines or arcs are left.
+    ' FigVtxFil 3D polyline: the corner of 0,0 → 10,0 → 10,10 at elevation 5 is replaced by points on a radius-5 arc, middle ordinate 0.05: 6 chords of 15° (0.04; 5 of 18° would give 0.06), so 9 vertices; no helper lines or arcs are left.
     <Fact>
     Public Sub Fillet3dPolylineCorner()
         Dim Doc As Document = TestHost.NewDrawing()
