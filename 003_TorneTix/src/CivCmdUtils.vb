@@ -359,6 +359,13 @@ Module CivCmdUtils
                                     LinCur = LinEnt
                                     Dim PtsLst As List(Of Point3d)
                                     PtsLst = SupExtEntity.Points(LinEnt, -1)
+                                    ' The collected tags whose anchors lie on the line, in their order along it.
+                                    For Each Oid As ObjectId In OIDs2Dlt
+                                        If LinCur.GetClosestPointTo(TagLoca(Oid), False).DistanceTo(TagLoca(Oid)) < 0.001 Then
+                                            LocLst.Add(Oid)
+                                        End If
+                                    Next
+                                    LocLst = LocLst.OrderBy(Function(Oid) LinCur.GetDistAtPoint(LinCur.GetClosestPointTo(TagLoca(Oid), False))).ToList
                                     TR.Commit()
                                 End Using
                                 If RevSel = "Yes" Then

@@ -206,55 +206,64 @@ Public Class EntityDataDialogTests
         Assert.Equal("Hello", AllOf(Of MLeader)(Doc).Single().MText.Text)
     End Sub
 
-    ' LabTagCon Details: three general segment labels in tag mode (L3 on A, L1 on B, C2 on C, from a drawing file as the host's
-    ' tag numbering left them) and one in label mode (on D): the line tags report as 1 and 3, the curve tag as 2, and the
-    ' listed report rows name the three tags only. Then Follow asks for the linear object and takes the line picked (no
-    ' "Invalid option keyword").
+    ' LabTagCon Details: four general segment labels in tag mode (L7 at (60,0), L3 at (20,0), C2 at (80,0) on the guide
+    ' (0,0)-(100,0), L9 off it at (50,40), from a drawing file as the host's tag numbering left them) and one in label mode
+    ' (L5): the line tags report as 3, 7 and 9, the curve tag as 2, and the listed rows name the four tags only. Then, with
+    ' Parameters 1/1/No, Follow on the guide numbers the tags on it in their order along it (L3 to L1, L7 to L2, C2 to C1)
+    ' and lifts L9 above the old highest line tag 9 (L10), as a second Details lists.
     <Fact>
     Public Sub TagControlDetails()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Ids As ObjectId() = {AddPoly(Doc, False, 0, 0, 10, 0), AddPoly(Doc, False, 0, 5, 10, 5), AddPoly(Doc, False, 0, 10, 10, 10), AddPoly(Doc, False, 0, 15, 10, 15)}
+        Dim Ids As ObjectId() = {AddPoly(Doc, False, 0, 0, 100, 0), AddPoly(Doc, False, 0, 15, 10, 15)}
         Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig3_" & Guid.NewGuid().ToString("N") & ".dwg")
         Doc.Database.SaveAs(Fil, DwgVersion.Current)
         Dim Txt As String = IO.File.ReadAllText(Fil)
         Dim Spc As String = SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database).Handle.ToString()
-        Dim Last As String = Ids(3).Handle.ToString()
-        Txt = Txt.Replace("  Entities[] = " & Last & vbLf, "  Entities[] = " & Last & vbLf & "  Entities[] = 100" & vbLf & "  Entities[] = 101" & vbLf & "  Entities[] = 102" & vbLf & "  Entities[] = 103" & vbLf)
-        Dim Tags As String() = {"L3", "L1", "C2", "L9"}
-        For I As Integer = 0 To 3
-            Txt &= "OBJECT " & (100 + I).ToString() & " Autodesk.Civil.DatabaseServices.GeneralSegmentLabel " & Spc & vbLf & "  FeatureId = " & Ids(I).Handle.ToString() & vbLf &
-                   "  Anchor = 5," & (5 * I).ToString() & ",0" & vbLf & "  TagText = """ & Tags(I) & """" & vbLf
+        Dim Last As String = Ids(1).Handle.ToString()
+        Txt = Txt.Replace("  Entities[] = " & Last & vbLf, "  Entities[] = " & Last & vbLf & "  Entities[] = 100" & vbLf & "  Entities[] = 101" & vbLf & "  Entities[] = 102" & vbLf & "  Entities[] = 103" & vbLf & "  Entities[] = 104" & vbLf)
+        Dim Tags As String() = {"L7", "L3", "C2", "L9", "L5"}, Anchors As String() = {"60,0", "20,0", "80,0", "50,40", "5,15"}
+        For I As Integer = 0 To 4
+            Txt &= "OBJECT " & (100 + I).ToString() & " Autodesk.Civil.DatabaseServices.GeneralSegmentLabel " & Spc & vbLf & "  FeatureId = " & Ids(I \ 4).Handle.ToString() & vbLf &
+                   "  Anchor = " & Anchors(I) & ",0" & vbLf & "  TagText = """ & Tags(I) & """" & vbLf
         Next
         IO.File.WriteAllText(Fil, Txt)
         Dim Db As New Database(False, True)
         Db.ReadDwgFile(Fil, IO.FileShare.Read, True, "")
         Dim Doc2 As Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.AddDocument(Db, "Tags.dwg")
-        ' The tag-mode line label style on the first three labels; the fourth keeps a style in label mode.
+        ' The tag-mode line label style on the labels of the guide and L9; L5 keeps a style in label mode.
         Using T As Transaction = Db.TransactionManager.StartTransaction()
             Dim Sty As Autodesk.Civil.DatabaseServices.Styles.LabelStyleCollection = Autodesk.Civil.ApplicationServices.CivilDocument.GetCivilDocument(Db).Styles.LabelStyles.GeneralNoteLabelStyles
             Dim TagSty As ObjectId = Sty.Add("Tags"), LabSty As ObjectId = Sty.Add("Labels")
             CType(T.GetObject(TagSty, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Styles.LabelStyle).Properties.Label.DisplayMode.Value = Autodesk.Civil.DatabaseServices.Styles.LabelDisplayModeType.Tag
             Dim Lbls = AllOf(Of Autodesk.Civil.DatabaseServices.GeneralSegmentLabel)(Doc2)
             For Each L In Lbls
-                CType(T.GetObject(L.ObjectId, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.GeneralSegmentLabel).LineLabelStyleId = If(L.FeatureId.Handle = Ids(3).Handle, LabSty, TagSty)
+                CType(T.GetObject(L.ObjectId, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.GeneralSegmentLabel).LineLabelStyleId = If(L.FeatureId.Handle = Ids(1).Handle, LabSty, TagSty)
             Next
             T.Commit()
         End Using
         Dim OutOpt As String = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "TblOut", "List")
-        HostIOFeed("Details", "List", "Follow", Ids(0).Handle.ToString())
+        HostIOFeed("Details", "List", "Parameters", "1", "1", "No", "Follow", Ids(0).Handle.ToString())
+        Dim Out As String
         Try
+            CivCmdUtils.TagControl()
+            Out = TestHost.Output.ToString()
+            HostIOFeed("Details", "List", "eXit")
             CivCmdUtils.TagControl()
         Finally
             DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AppGenSet", "TblOut", OutOpt)
             IO.File.Delete(Fil)
         End Try
-        Dim Out As String = TestHost.Output.ToString()
-        Assert.Contains("DS> Line Tags: 1,3", Out)
+        Assert.Contains("DS> Line Tags: 3,7,9", Out)
         Assert.Contains("DS> Curve Tags: 2", Out)
-        Assert.DoesNotContain("L9", Out)
-        Assert.Matches("C2[^\n]*5\.00,10\.00", Out)
+        Assert.DoesNotContain("L5", Out)
+        Assert.Matches("C2[^\n]*80\.00,0\.00", Out)
         Assert.Contains("DS> Select Linear Object:", Out)
         Assert.DoesNotContain("Invalid", Out)
+        Dim Aft As String = TestHost.Output.ToString().Substring(Out.Length)
+        Assert.Matches("C1 [^\n]*80\.00,0\.00", Aft)
+        Assert.Matches("L1 [^\n]*20\.00,0\.00", Aft)
+        Assert.Matches("L2 [^\n]*60\.00,0\.00", Aft)
+        Assert.Matches("L10 [^\n]*50\.00,40\.00", Aft)
     End Sub
 
 End Class
