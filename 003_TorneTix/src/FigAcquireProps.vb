@@ -54,8 +54,8 @@ Public Class FigAcquireProps
                         For Each ObjId As ObjectId In ObjIds
                             Dim ObjNam As String = "" : Dim RefPts As New List(Of Vertex3d)
                             ' This local shadows the class field of the same name. Keys are the
-                            ' object id, a dash and the process code, e.g. "<id>-SurSlpAvg". They
-                            ' do not include the block or surface name.
+                            ' object id, a dash, the process code and the block or surface name,
+                            ' e.g. "<id>-SurSlpAvgRAMP".
                             Dim ObjKey As String = ObjId.AsString & "-"
                             Select Case ObjId.ObjectClass.DxfName
                                 Case "AECC_CATCHMENT"
@@ -161,23 +161,23 @@ Public Class FigAcquireProps
                                                     If Not SurObj.IsVolumeSurface Then
                                                         Dim TinSur As TinSurface = SurObj
                                                         Dim SurPrp As TerrainSurfaceProperties = TinSur.GetTerrainProperties
-                                                        OutDic.Add(ObjKey & "SurFltAre", SurPrp.SurfaceArea2D.ToString)
-                                                        OutDic.Add(ObjKey & "SurSlpAre", SurPrp.SurfaceArea3D.ToString)
+                                                        OutDic.Add(ObjKey & "SurFltAre" & ObjSta, SurPrp.SurfaceArea2D.ToString)
+                                                        OutDic.Add(ObjKey & "SurSlpAre" & ObjSta, SurPrp.SurfaceArea3D.ToString)
                                                         ' Slopes are scaled by 100, so a grade of 0.025 is
                                                         ' written as 2.5.
-                                                        OutDic.Add(ObjKey & "SurSlpMin", SurPrp.MinimumGradeOrSlope.MultiplyBy(100).ToString)
-                                                        OutDic.Add(ObjKey & "SurSlpMax", SurPrp.MaximumGradeOrSlope.MultiplyBy(100).ToString)
-                                                        OutDic.Add(ObjKey & "SurSlpAvg", SurPrp.MeanGradeOrSlope.MultiplyBy(100).ToString)
+                                                        OutDic.Add(ObjKey & "SurSlpMin" & ObjSta, SurPrp.MinimumGradeOrSlope.MultiplyBy(100).ToString)
+                                                        OutDic.Add(ObjKey & "SurSlpMax" & ObjSta, SurPrp.MaximumGradeOrSlope.MultiplyBy(100).ToString)
+                                                        OutDic.Add(ObjKey & "SurSlpAvg" & ObjSta, SurPrp.MeanGradeOrSlope.MultiplyBy(100).ToString)
                                                         SurIds.Add(ObjSta)
                                                     Else
                                                         Dim TinVol As TinVolumeSurface = SurObj
                                                         Dim SurPrp As VolumeSurfaceProperties = TinVol.GetVolumeProperties
-                                                        OutDic.Add(ObjKey & "SurAdjCut", SurPrp.AdjustedCutVolume.ToString)
-                                                        OutDic.Add(ObjKey & "SurAdjFil", SurPrp.AdjustedFillVolume.ToString)
-                                                        OutDic.Add(ObjKey & "SurAdjNet", SurPrp.AdjustedNetVolume.ToString)
-                                                        OutDic.Add(ObjKey & "SurStdCut", SurPrp.UnadjustedCutVolume.ToString)
-                                                        OutDic.Add(ObjKey & "SurStdFil", SurPrp.UnadjustedFillVolume.ToString)
-                                                        OutDic.Add(ObjKey & "SurStdNet", SurPrp.UnadjustedNetVolume.ToString)
+                                                        OutDic.Add(ObjKey & "SurAdjCut" & ObjSta, SurPrp.AdjustedCutVolume.ToString)
+                                                        OutDic.Add(ObjKey & "SurAdjFil" & ObjSta, SurPrp.AdjustedFillVolume.ToString)
+                                                        OutDic.Add(ObjKey & "SurAdjNet" & ObjSta, SurPrp.AdjustedNetVolume.ToString)
+                                                        OutDic.Add(ObjKey & "SurStdCut" & ObjSta, SurPrp.UnadjustedCutVolume.ToString)
+                                                        OutDic.Add(ObjKey & "SurStdFil" & ObjSta, SurPrp.UnadjustedFillVolume.ToString)
+                                                        OutDic.Add(ObjKey & "SurStdNet" & ObjSta, SurPrp.UnadjustedNetVolume.ToString)
                                                         SurIds.Add(ObjSta)
                                                     End If
                                                 End If
@@ -245,7 +245,7 @@ Public Class FigAcquireProps
                                     ' This matches the key format used while computing. A row
                                     ' whose value was never produced, such as a volume code on a
                                     ' plain TIN surface, is skipped.
-                                    Dim DatKey As String = ObjKey & ProVal & If(ProVal.StartsWith("Blk"), ObjSta, "")
+                                    Dim DatKey As String = ObjKey & ProVal & ObjSta
                                     If OutDic.ContainsKey(DatKey) Then
                                         ' Fields missing from the table are added as Double before
                                         ' writing. Adding the name to FldNams means a field shared

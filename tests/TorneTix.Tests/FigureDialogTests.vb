@@ -337,10 +337,12 @@ Public Class FigureDialogTests
     End Sub
 
     ' FigAcqPrp: parcels P1 (0..10), P2 (20..30), P3 (40..50) square, TREE blocks at (5,5), (2,8), (25,5), (22,2), POLE blocks
-    ' at (5,2), (25,8), (45,5), (42,8): the rows "BlkInsCnt / TREE" and "BlkInsCnt / POLE" added through the dialog's own
-    ' controls write TREE-BlkInsCnt 2/2/0 and POLE-BlkInsCnt 1/1/2 to the parcels' new property set PS¦FigureExtended.
+    ' at (5,2), (25,8), (45,5), (42,8), and two TIN surfaces on x 0..50 step 10: FLAT at z 5 on y 0 and 5, RAMP at z 5 + x/4 on
+    ' y 0 and 10: the rows "BlkInsCnt / TREE", "BlkInsCnt / POLE", "SurFltAre / FLAT" and "SurSlpAvg / RAMP" added through the
+    ' dialog's own controls write TREE-BlkInsCnt 2/2/0, POLE-BlkInsCnt 1/1/2, FLAT-SurFltAre 50 (10 x 5) and RAMP-SurSlpAvg 25
+    ' (a grade of 1 in 4, in percent) to each parcel's new property set PS¦FigureExtended.
     <Fact>
-    Public Sub AcquirePropsCountsBlocksInParcels()
+    Public Sub AcquirePropsBlocksAndSurfacesInParcels()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Pars As ObjectId() = Enumerable.Range(0, 3).Select(Function(I) ParcelsTests.AddParcel(Doc, "S1|P" & (I + 1), 20 * I, 0, 20 * I + 10, 0, 20 * I + 10, 10, 20 * I, 10)).ToArray()
         For Each Blk In {New With {.Nam = "TREE", .XY = {5, 5, 2, 8, 25, 5, 22, 2}}, New With {.Nam = "POLE", .XY = {5, 2, 25, 8, 45, 5, 42, 8}}}
@@ -356,12 +358,19 @@ Public Class FigureDialogTests
                 ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(Blk.XY(I), Blk.XY(I + 1), 0), BlkId))
             Next
         Next
+        For Each Sur In {New With {.Nam = "FLAT", .Y = 5.0, .G = 0.0}, New With {.Nam = "RAMP", .Y = 10.0, .G = 0.25}}
+            Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+                Dim Tin As Autodesk.Civil.DatabaseServices.TinSurface = CType(Tr.GetObject(Autodesk.Civil.DatabaseServices.TinSurface.Create(Doc.Database, Sur.Nam), OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.TinSurface)
+                Tin.AddVertices(New Point3dCollection(Enumerable.Range(0, 12).Select(Function(K) New Point3d(10 * (K \ 2), Sur.Y * (K Mod 2), 5 + Sur.G * 10 * (K \ 2))).ToArray()))
+                Tr.Commit()
+            End Using
+        Next
         Dim Dlg As New FigAcquireProps()
         Drive(Dlg, Sub(F)
                        Assert.Equal({"P1", "P2", "P3"}, F.ParLst.SelectedItems.Cast(Of String)().ToArray())
-                       For Each Nam As String In {"TREE", "POLE"}
-                           F.ProLst.SelectedItem = "BlkInsCnt"
-                           F.ObjLst.SelectedItem = Nam
+                       For Each Row As String() In {({"BlkInsCnt", "TREE"}), ({"BlkInsCnt", "POLE"}), ({"SurFltAre", "FLAT"}), ({"SurSlpAvg", "RAMP"})}
+                           F.ProLst.SelectedItem = Row(0)
+                           F.ObjLst.SelectedItem = Row(1)
                            F.OutAdd.PerformClick()
                        Next
                        F.Accept.PerformClick()
@@ -369,7 +378,7 @@ Public Class FigureDialogTests
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Dics = Pars.Select(Function(P) EntityData.GetDataDict(P, "PS¦FigureExtended")).ToArray()
             T.Commit()
-            Assert.Equal({"2/1", "2/1", "0/2"}, Dics.Select(Function(D) D("TREE-BlkInsCnt") & "/" & D("POLE-BlkInsCnt")))
+            Assert.Equal({"2/1 50/25", "2/1 50/25", "0/2 50/25"}, Dics.Select(Function(D) D("TREE-BlkInsCnt") & "/" & D("POLE-BlkInsCnt") & " " & D("FLAT-SurFltAre") & "/" & D("RAMP-SurSlpAvg")))
         End Using
     End Sub
 
