@@ -191,8 +191,8 @@ Partial Module FigCmdUtils
             Dim UsedRanInds As New List(Of Integer)
             Dim NewV3ds As New List(Of Vertex3d)
             Dim PntInd As Integer = 0
-            ' Open figures run to the last point; closed ones stop short of the repeated second point.
-            While PntInd <> Pnts.Count - If(SupExtEntity.IsClosed(Ent), 1, 0)
+            ' Open figures run to the last point; closed ones stop short of the repeated start and second point.
+            While PntInd < Pnts.Count - If(SupExtEntity.IsClosed(Ent), 2, 0)
               Dim DidAdd As Boolean = True
               Dim RanInd As Integer = GenInteger.RangeOf(Ranges, PntInd)
               If RanInd > -1 Then

@@ -591,6 +591,29 @@ Public Class FiguresTests
         Assert.Equal({0, -0.4142, 0, 0}, Enumerable.Range(0, 4).Select(Function(I) Math.Round(Pl.GetBulgeAt(I), 4)))
     End Sub
 
+    ' FigResArc on a closed 3D polyline: 0,0 → 40,0, then 9 points 10° apart on the arc centre 40,10 R 10 from -80° to 0°
+    ' (ending at 50,10), then 50,40 → 0,40: the run becomes one counter-clockwise quarter arc (bulge tan 22.5°), and the figure
+    ' stays closed on five vertices, 0,0 → 40,0 → 50,10 → 50,40 → 0,40, with no repeated start.
+    <Fact>
+    Public Sub RestoreArcsOnClosedFigure()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim XYZ As New List(Of Double)({0, 0, 0, 40, 0, 0})
+        For A As Integer = -80 To 0 Step 10
+            XYZ.AddRange({40 + 10 * Math.Cos(A * Math.PI / 180), 10 + 10 * Math.Sin(A * Math.PI / 180), 0})
+        Next
+        XYZ.AddRange({50, 40, 0, 0, 40, 0})
+        Dim Oid As ObjectId = AddPoly3d(Doc, True, XYZ.ToArray())
+        HostIOFeed(H(Oid))
+        FigCmdUtils.RestoreArcs()
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(40, 0, 0), New Point3d(50, 10, 0), New Point3d(50, 40, 0), New Point3d(0, 40, 0)}, Verts3d(Doc, Oid).Select(Function(P) R(P)))
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Pl As Polyline3d = CType(T.GetObject(Oid, OpenMode.ForRead), Polyline3d)
+            Assert.True(Pl.Closed)
+            Assert.Equal(0.4142, Math.Round(GenFigures.GetData(Pl)(1).Bulge, 4))
+            T.Commit()
+        End Using
+    End Sub
+
     ' FigPrjSur: from a base at elevation 100 along X over a flat surface at 90, the side picked at 50,20 with 10% slope projects down to the surface 100 away: 50,0,100 → 50,100,90.
     <Fact>
     Public Sub ProjectSlopeToSurface()
