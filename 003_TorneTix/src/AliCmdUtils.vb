@@ -57,6 +57,8 @@ Friend Module AliCmdUtils
                     Dim OidId As ObjectId = CType(AliObj(I), ObjectId)
                     Using CrvObj As Entity = OidId.GetObject(OpenMode.ForRead)
                         Dim SegVal As List(Of Vertex3d) = GenFigures.GetData(CrvObj)
+                        ' A closed curve ends on its start again, so its closing side is kept.
+                        If CType(CrvObj, Curve).Closed Then SegVal.Add(New Vertex3d(SegVal(0).Point))
                         ' The name is the key for both the geometry and the layer, so each
                         ' curve's layer can be found again after the alignments are created.
                         SegDat.Add(HorNam, SegVal)
@@ -218,6 +220,7 @@ Friend Module AliCmdUtils
 
                         Dim CrvCrv As Curve = CType(EntOid.GetObject(OpenMode.ForRead), Curve)
                         Dim AliVer As List(Of Vertex3d) = GenFigures.GetData(CrvCrv)
+                        If CrvCrv.Closed Then AliVer.Add(New Vertex3d(AliVer(0).Point))
                         Dim PntLst As List(Of Point3d) = SupExtCurve.MidPoints(CrvCrv)
                         For I As Integer = 0 To AliVer.Count - 2
                             Dim VerBeg As Vertex3d = AliVer(I + 0)

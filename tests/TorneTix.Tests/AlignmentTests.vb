@@ -911,6 +911,37 @@ Public Class AlignmentTests
         Assert.Equal(50.0, ArcEnt.EndPoint.Y, 6)
     End Sub
 
+    ' AliCnvEnt and AliGenCmd on closed sources keep the closing side: the rectangle (100,0)(140,0)(140,30)(100,30), as a
+    ' 3D and as a LW polyline, gives 4 lines, 40+30+40+30 = 140; the triangle (0,0)(50,0)(50,20) gives 3 sides,
+    ' 50+20+√(50²+20²) = 123.8516.
+    <Fact>
+    Public Sub AliCnvEntAndAliGenCmdKeepTheClosingSideOfClosedSources()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Box As Point3d() = {New Point3d(100, 0, 0), New Point3d(140, 0, 0), New Point3d(140, 30, 0), New Point3d(100, 30, 0)}
+        Dim Lwp As New Polyline() With {.Closed = True}
+        For Idx As Integer = 0 To 3
+            Lwp.AddVertexAt(Idx, New Point2d(Box(Idx).X, Box(Idx).Y), 0, 0, 0)
+        Next
+        Dim P3dOid As ObjectId = ImagesTests.AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(Box), True))
+        Dim LwpOid As ObjectId = ImagesTests.AddEntity(Doc.Database, Lwp)
+        Dim OldSta As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AliCnvEnt", "StaVal", 0.0)
+        Try
+            HostIO.Feed({"RD", "0", P3dOid.Handle.ToString() & " " & LwpOid.Handle.ToString()})
+            TorneTix.AliCmdUtils.ConvertEnts()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AliCnvEnt", "StaVal", OldSta)
+        End Try
+        Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
+        Assert.Equal(2, AliLst.Count)
+        Assert.All(AliLst, Sub(A) Assert.Equal({4, 140.0}, {A.Entities.Count, Math.Round(A.Length, 4)}))
+        Dim TriOid As ObjectId = ImagesTests.AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 0), New Point3d(50, 0, 0), New Point3d(50, 20, 0)}), True))
+        HostIO.Feed({TriOid.Handle.ToString(), "1", "1"})
+        TorneTix.AliCmdUtils.GenCommand()
+        Dim TriAli As Alignment = AllOf(Of Alignment)().Single(Function(A) A.Name = "ALI" & TriOid.Handle.ToString())
+        Assert.Equal(3, TriAli.Entities.Count)
+        Assert.Equal(123.8516, TriAli.Length, 4)
+    End Sub
+
     ' ProGenCmd: the picked profile, as drawn in its profile view (stations east from x 0, elevations up from y -200 at
     ' 100), becomes a polyline through its PVIs.
     <Fact>
