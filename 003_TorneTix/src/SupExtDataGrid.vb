@@ -1125,14 +1125,14 @@ Public Module SupExtDataGrid
             WrkGrd.Tag = IIf(WrkGrd.Tag Is Nothing, "", WrkGrd.Tag)
             Dim ColLen As New List(Of Integer)
             For Col As Integer = 0 To WrkGrd.ColumnCount - 1
-                Dim MxColLen As Integer = 0
+                Dim MxColLen As Integer = WrkGrd.Columns(Col).HeaderText.Length
                 For Row As Integer = 0 To WrkGrd.RowCount - 1
                     If Not WrkGrd(Col, Row).Value Is Nothing Then
                         MxColLen = Math.Max(MxColLen, WrkGrd(Col, Row).Value.ToString.Length)
                     End If
                 Next
-                ' Each column is as wide as its longest value plus 2 spaces. Headers are not
-                ' measured, and LSet cuts a longer header to that width.
+                ' Each column is as wide as its header or its longest value, whichever is
+                ' longer, plus 2 spaces.
                 ColLen.Add(MxColLen + 2)
             Next
             EchoString(ActEdt, Nothing, True)

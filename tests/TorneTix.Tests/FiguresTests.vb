@@ -400,6 +400,7 @@ Public Class FiguresTests
     End Sub
 
     ' FigDatOut List: the vertex rows (station, northing, easting, elevation) of a 3D polyline are listed; the end vertex is read as it is (z 8.25), its station is the 3D length (50.0056).
+    ' Each column is its header or its longest value (station 50.0056246836293, 16), whichever is longer, plus 2: no header is cut.
     <Fact>
     Public Sub OutputListsVertices()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -407,6 +408,7 @@ Public Class FiguresTests
         HostIOFeed(H(Oid), "List")
         FigCmdUtils.Output()
         Assert.Matches("\s50\.0056\d* +40 +30 +8\.25 ", Out())
+        Assert.Contains("Name  Station           Northing  Easting  Elevation  Radius  " & vbLf, Out())
     End Sub
 
     ' FigPntRep: L 0,0 80,0 80,60, offsets 0..5: 40,2 and 40,-2.5 and 83,30 (the last two outside the figure's extents) are

@@ -109,7 +109,8 @@ Public Class GeneralFileTests
         Assert.Equal("0,0,0", R(FiguresTests.AllOf(Of Line)(Doc)(0).StartPoint))
     End Sub
 
-    ' GenTblOut: a table (title, header A/B, one row 1/2) picked, List output: 2 columns, 1 row, listed under the title.
+    ' GenTblOut: a table (title, header A/B, one row 1/2) picked, List output: 2 columns, 1 row, listed under the title;
+    ' the first column is as wide as its header "Name" (4 + 2).
     <Fact>
     Public Sub TableOutputLists()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -130,7 +131,7 @@ Public Class GeneralFileTests
         Dim O As String = FiguresTests.Out()
         Assert.Contains("DS> Found (2) Columns, (1) Rows.", O)
         Assert.Contains("Stakes", O)
-        Assert.Contains("P1  12.5", O)
+        Assert.Contains("P1    12.5", O)
     End Sub
 
     ' GenVueFrm: Ucs toggles the UCS setting (echoed in the status line), World resets the snap angle, eXit ends.
