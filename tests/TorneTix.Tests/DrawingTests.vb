@@ -119,6 +119,7 @@ Public Class DrawingTests
     ' DrwThiPol with Polygons and Report on: five points (3,4) (9,1) (17,3) (15,8) (7,8) in the 20 x 10 boundary (three acute
     ' triangles, their circumcentres inside) give five cells, traced from the cell lines and the boundary. The cells are the
     ' boundary cut by the half-planes nearer each point: 2255/48, 30725/924, 35201/880, 126059/3080, 2175/56 (together 200).
+    ' The report lists them under the headers, the Point column as wide as its header (5 + 2).
     <Fact>
     Public Sub ThiessenPolygonsTraceOneCellAPoint()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -142,7 +143,7 @@ Public Class DrawingTests
             Dim Cell As Polyline = Cells.Single(Function(P) SupExtEntity.GetExtended(P, "DSMW_XDATA")("Location") = SupExtPoint3d.ToStringXYZ(Own, "0.00"))
             Assert.Equal(Areas(I), Cell.Area, 6)
         Next
-        Assert.Contains("1  46.9791666666667  23.4895833333333  P", TestHost.Output.ToString())
+        Assert.Contains("1      46.9791666666667  23.4895833333333  P", TestHost.Output.ToString())
     End Sub
 
     ' DrwPrkGeo: an aisle edge 0,0 -> 26,0, stalls 90 degrees, 2.6 wide, 5.5 deep on the left: 11 stall lines and a back line on y = 5.5.
