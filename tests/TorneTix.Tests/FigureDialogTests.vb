@@ -260,20 +260,28 @@ Public Class FigureDialogTests
         Assert.Equal({New Point3d(0, 20, 102), New Point3d(0, 40, 104), New Point3d(0, 60, 106)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.ElevationPoint).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
     End Sub
 
-    ' FeaEdtCmd Elevation Add Crossing: feature lines 0,0,10 → 40,0,30 and 20,-20,0 → 20,20,8 cross at 20,0: each gets an
-    ' elevation point there at its own elevation, 20 and 4.
+    ' FeaEdtCmd Elevation Add Crossing: feature lines 45,-10,5 → 45,40,5 and 0,30,0 → 60,0,60 (y = 30 − x/2) cross at 45,7.5,
+    ' and a line at y 5 crosses the first at 45,5: each gets an elevation point at each crossing at its own elevation,
+    ' 5 and 0.75·60 = 45. Feature line 0,0,0 → 100,0,50 crossed by lines at x 10 and 90 gets 10,0,5 and 90,0,45.
     <Fact>
     Public Sub FeatureLineCrossingPoints()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim Pls As ObjectId() = {AddPoly3d(Doc, False, 0, 0, 10, 40, 0, 30), AddPoly3d(Doc, False, 20, -20, 0, 20, 20, 8)}
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            For Each Pln As ObjectId In Pls : CivFeature.FeatureAdd(Pln, "", "Standard", Nothing) : Next
-            T.Commit()
-        End Using
-        Dim Fls As List(Of Autodesk.Civil.DatabaseServices.FeatureLine) = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc)
-        HostIOFeed("Elevation", "Add", "Crossing", String.Join(" ", Fls.Select(Function(F) H(F.ObjectId))))
-        FeaCmdUtils.EditCommands()
-        Assert.Equal({New Point3d(20, 0, 20), New Point3d(20, 0, 4)}, Fls.Select(Function(F) R(F.GetPoints(Autodesk.Civil.FeatureLinePointType.ElevationPoint).Cast(Of Point3d).Single())))
+        Dim ElvPts = Function(Doc As Document, Pls As ObjectId()) As Point3d()()
+                         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                             For Each Pln As ObjectId In Pls : CivFeature.FeatureAdd(Pln, "", "Standard", Nothing) : Next
+                             T.Commit()
+                         End Using
+                         Dim Fls As List(Of Autodesk.Civil.DatabaseServices.FeatureLine) = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc)
+                         HostIOFeed("Elevation", "Add", "Crossing", String.Join(" ", Fls.Select(Function(F) H(F.ObjectId))))
+                         FeaCmdUtils.EditCommands()
+                         Return Fls.Select(Function(F) F.GetPoints(Autodesk.Civil.FeatureLinePointType.ElevationPoint).Cast(Of Point3d).Select(Function(P) R(P)).ToArray()).ToArray()
+                     End Function
+        Dim Doc1 As Document = TestHost.NewDrawing()
+        CurvesTests.AddEnt(Doc1, New Line(New Point3d(40, 5, 0), New Point3d(48, 5, 0)))
+        Assert.Equal({({New Point3d(45, 5, 5), New Point3d(45, 7.5, 5)}), ({New Point3d(45, 7.5, 45)})}, ElvPts(Doc1, {AddPoly3d(Doc1, False, 45, -10, 5, 45, 40, 5), AddPoly3d(Doc1, False, 0, 30, 0, 60, 0, 60)}))
+        Dim Doc2 As Document = TestHost.NewDrawing()
+        CurvesTests.AddEnt(Doc2, New Line(New Point3d(10, -10, 0), New Point3d(10, 10, 0)))
+        CurvesTests.AddEnt(Doc2, New Line(New Point3d(90, -10, 0), New Point3d(90, 10, 0)))
+        Assert.Equal({({New Point3d(10, 0, 5), New Point3d(90, 0, 45)})}, ElvPts(Doc2, {AddPoly3d(Doc2, False, 0, 0, 0, 100, 0, 50)}))
     End Sub
 
     ' FigSitCmd: a feature line in site A is backed up, moved to site B (picked in the list), then restored to A.

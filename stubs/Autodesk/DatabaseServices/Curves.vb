@@ -190,15 +190,23 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             ' Nearest as seen along Direction: project the curve and the point on the plane normal to Direction.
             If Direction.Length = 0 Then Return GetClosestPointTo(Pt, Extend)
             Dim Dn As Vector3d = Direction.GetNormal()
-            Dim Best As Point3d = StartPoint, BestD As Double = Double.MaxValue
-            Dim N As Integer = 2000
+            Dim ViewD As Func(Of Double, Double) = Function(Par As Double)
+                                                       Dim W As Vector3d = Pt.GetVectorTo(GetPointAtParameter(Par))
+                                                       Return (W - Dn * W.DotProduct(Dn)).Length
+                                                   End Function
+            Dim BestK As Integer = 0, BestD As Double = Double.MaxValue
+            Dim N As Integer = 2000, Stp As Double = (EndParam - StartParam) / N
             For K As Integer = 0 To N
-                Dim P As Point3d = GetPointAtParameter(StartParam + (EndParam - StartParam) * K / N)
-                Dim W As Vector3d = Pt.GetVectorTo(P)
-                Dim D As Double = (W - Dn * W.DotProduct(Dn)).Length
-                If D < BestD Then BestD = D : Best = P
+                Dim D As Double = ViewD(StartParam + Stp * K)
+                If D < BestD Then BestD = D : BestK = K
             Next
-            Return Best
+            ' The best sample is refined between its neighbours (ternary search) to the exact nearest point.
+            Dim Lo As Double = StartParam + Stp * Math.Max(0, BestK - 1), Hi As Double = StartParam + Stp * Math.Min(N, BestK + 1)
+            For It As Integer = 1 To 100
+                Dim M1 As Double = Lo + (Hi - Lo) / 3, M2 As Double = Hi - (Hi - Lo) / 3
+                If ViewD(M1) <= ViewD(M2) Then Hi = M2 Else Lo = M1
+            Next
+            Return GetPointAtParameter((Lo + Hi) / 2)
         End Function
 
         Public Overridable ReadOnly Property Area As Double
