@@ -154,7 +154,7 @@ Public Class SurPondDesign
                     Dim ItrIdx As Integer = 0
                     Dim PrvVol As Double = 0.0
                     ' Both elevations start at the line's highest Z. NewEle moves each pass, while
-                    ' TarEle stays as the fixed base for interpolation.
+                    ' TarEle keeps the elevation where PrvVol was measured, the base for interpolation.
                     Dim NewEle As Double = CurFea.GeometricExtents.MaxPoint.Z
 
                     Dim TarEle As Double = CurFea.GeometricExtents.MaxPoint.Z
@@ -255,6 +255,7 @@ Public Class SurPondDesign
                                     End If
                                 Else
                                     PrvVol = VolCur
+                                    TarEle = NewEle
                                     NewEle += 1.0
                                     OldOid.Add(PriOid)
                                     NewNxt = True

@@ -41,17 +41,17 @@ Public Class HostGeometryTests
         Assert.Empty(FiguresTests.AllOf(Of Polyline3d)(Doc))
     End Sub
 
-    ' SurPndDes: a pond floor 100 x 50 at elevation 100 (x 100-200, y 100-150), offset 12 out (towards the program's pick
-    ' point, the origin) and 12 up (side slope 1). Water h deep holds (100 + 2h)(50 + 2h) integrated: 5000h + 150h² + 4h³/3.
-    ' The program takes the volume at 101 (5151.3), then rescales the depth by (target - 5151.3) / (volume - 5151.3) each
-    ' pass: for 30000 within 0.5 % that is 30060.8 at 105.17 (h 5.1726), the 10th pass; the shore there, 110.35 x 60.35,
-    ' stays (area 6658.8).
+    ' SurPndDes: a pond floor 50 x 30 at elevation 20 (x 100-150, y 100-130), offset 12 out (towards the program's pick
+    ' point, the origin) at side slope 3 (ring top 24). Water h deep holds (50 + 6h)(30 + 6h) integrated: 1500h + 240h² + 12h³.
+    ' The program takes the volume at 21 (1752), then interpolates from there: 22 (4056) gives 21 + 6248 / 2304 = 23.7118,
+    ' then 23.1902, 23.3330 and, for 8000 within 0.5 %, 7969.3 at 23.29 (h 3.2926), the 7th pass; the shore there,
+    ' 69.76 x 49.76, stays (area 3470.8).
     <Fact>
     Public Sub SurPndDes_SizesPondToTargetVolume()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Fid As ObjectId
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 100, 100, 100, 200, 100, 100, 200, 150, 100, 100, 150, 100))
+            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 100, 100, 20, 150, 100, 20, 150, 130, 20, 100, 130, 20))
             Tr.Commit()
         End Using
         FiguresTests.HostIOFeed(FiguresTests.H(Fid))
@@ -59,17 +59,17 @@ Public Class HostGeometryTests
                                                      Dim C = Function(N As String) F.Controls.Find(N, True)(0)
                                                      CType(C("FeaPik"), Windows.Forms.Button).PerformClick()
                                                      CType(C("BegOfs"), Windows.Forms.NumericUpDown).Value = 12
-                                                     CType(C("SidSlp"), Windows.Forms.NumericUpDown).Value = 1
+                                                     CType(C("SidSlp"), Windows.Forms.NumericUpDown).Value = 3
                                                      CType(C("TolVal"), Windows.Forms.NumericUpDown).Value = 0.5D
                                                      CType(C("MaxItr"), Windows.Forms.NumericUpDown).Value = 99
-                                                     CType(C("TarVol"), Windows.Forms.NumericUpDown).Value = 30000
+                                                     CType(C("TarVol"), Windows.Forms.NumericUpDown).Value = 8000
                                                      CType(C("Accept"), Windows.Forms.Button).PerformClick()
                                                  End Sub)
         Using Dlg As New SurPondDesign() : Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg) : End Using
-        Assert.Contains("Final Volume 30060.8 (0.2027% Variance), Elevation 105.17, in 10 Iterations", FiguresTests.Out())
+        Assert.Contains("Final Volume 7969.3 (-0.3837% Variance), Elevation 23.29, in 7 Iterations", FiguresTests.Out())
         Dim Shore As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
-        Assert.Equal(105.17, Shore.Elevation, 2)
-        Assert.InRange(Shore.Area, 6658.7, 6658.9)
+        Assert.Equal(23.29, Shore.Elevation, 2)
+        Assert.InRange(Shore.Area, 3470.7, 3470.9)
     End Sub
 
     ' DrwBufZon: a polyline 10,5 → 20,5 buffered by 1: a 10 x 2 band and a circle of radius 1 at each end, united into one
