@@ -291,6 +291,7 @@ Public Module ComSurFileIO
         Dim TinMin As Point3d = New Point3d(TinHed.EasMin, TinHed.NorMin, TinHed.ElvMin)
         Dim TinMax As Point3d = New Point3d(TinHed.EasMax, TinHed.NorMax, TinHed.ElvMax)
         TinFil.Extents = New Extents3d(TinMin, TinMax)
+        TinFil.Description = TinHed.DesStr
 
         '*** Assign the Points, Edges, and Triangles
         TinFil.Points = New List(Of Point3d)(TinPts)

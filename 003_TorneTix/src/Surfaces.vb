@@ -756,7 +756,10 @@ Public Module Surfaces
             Dim TinFil As New TinFile
             TinFil.Import(FilNam)
             Dim Pts As List(Of Point3d) = TinFil.Points
-            Return QuickMakeTin(TinFil.Triangles.Select(Function(T) New Triangle(Pts(T.Id1), Pts(T.Id2), Pts(T.Id3), 0)).ToList(), SurNam)
+            Stat = QuickMakeTin(TinFil.Triangles.Select(Function(T) New Triangle(Pts(T.Id1), Pts(T.Id2), Pts(T.Id3), 0)).ToList(), SurNam)
+            ' QuickMakeTin stamps its own description: the surface takes SurDes, or else the file's own.
+            If Stat Then CType(GetObjectId(SurNam).GetObject(OpenMode.ForWrite), Civil.DatabaseServices.Surface).Description = If(GenStrings.IsValid(SurDes), SurDes, TinFil.Description)
+            Return Stat
         End If
         Dim ActDoc As CivilDocument = CivilApplication.ActiveDocument
         If Not ActDoc.Styles.SurfaceStyles.Contains("Border Only") Then

@@ -78,7 +78,7 @@ Public Class HostSetupTests
 
     ' SurCnvTyp Grid -> TIN: a 3 x 3 grid surface G, spacing 10 from the origin, elevation 100 + column + 2 * row (the
     ' plane 100 + 0.1 x + 0.2 y), picked and named GTIN: a TIN surface GTIN on the 9 nodes, 102.5 at (15, 5) and 104 at
-    ' (20, 10); G stays.
+    ' (20, 10), described "Converted to TIN" (the grid's own description, none, and the conversion's words); G stays.
     <Fact>
     Public Sub SurCnvTyp_ConvertsGridToTin()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -101,9 +101,10 @@ Public Class HostSetupTests
         Assert.Equal(9, Tin.Vertices.Count)
         Assert.Equal(102.5, Tin.FindElevationAtXY(15, 5), 6)
         Assert.Equal(104.0, Tin.FindElevationAtXY(20, 10), 6)
+        Assert.Equal("Converted to TIN", Tin.Description)
     End Sub
 
-    ''' <summary>SurFilImp of the file: one TIN surface site, 4 points, 12 at (10, 5) and 14.5 at (15, 15).</summary>
+    ''' <summary>SurFilImp of the file: one TIN surface site, 4 points, 12 at (10, 5) and 14.5 at (15, 15), no description (the file has none).</summary>
     Private Shared Sub ImportsSite(ByVal Doc As Document, ByVal FilNam As String)
         FormDriver.AnswerNextFileDialog(FilNam)
         SurCmdUtils.Import()
@@ -112,6 +113,7 @@ Public Class HostSetupTests
         Assert.Equal(4, Tin.Vertices.Count)
         Assert.Equal(12.0, Tin.FindElevationAtXY(10, 5), 6)
         Assert.Equal(14.5, Tin.FindElevationAtXY(15, 15), 6)
+        Assert.Equal("", Tin.Description)
     End Sub
 
     ' SurFilImp: a LandXML file site.xml with one surface (points E,N,Z (0,0,10) (20,0,12) (20,20,16) (0,20,14), the
@@ -146,6 +148,23 @@ Public Class HostSetupTests
             Next
         End Using
         ImportsSite(Doc, FilNam)
+    End Sub
+
+    ' SurFilImp: a ridge as an ESRI UnGenTin file ridge.net, nodes (0,10,10) (20,5,0) (40,10,10) (20,15,0) and two faces
+    ' that share the long diagonal (0,10)-(40,10) (a fresh triangulation takes the short one, giving 5 and 0 below): a
+    ' TIN surface on the file's faces, 10 at (10, 10) and at (20, 10), described as the file is ("Imported .NET file ...").
+    <Fact>
+    Public Sub SurFilImp_ImportsNetOnItsFaces()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-net-" & Guid.NewGuid().ToString("N"), "ridge.net")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(FilNam))
+        IO.File.WriteAllLines(FilNam, {"NODES", "1 0 10 10", "2 20 5 0", "3 40 10 10", "4 20 15 0", "EDGES", "1 1 2 1", "2 2 3 1", "3 3 1 2", "4 3 4 1", "5 4 1 1", "TRIANGLES", "1 1 2 3", "2 3 4 5"})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        SurCmdUtils.Import()
+        Dim Tin As CivDb.TinSurface = CType(Assert.Single(SurfaceTests.Surfaces(Doc.Database)), CivDb.TinSurface)
+        Assert.Equal(10.0, Tin.FindElevationAtXY(10, 10), 6)
+        Assert.Equal(10.0, Tin.FindElevationAtXY(20, 10), 6)
+        Assert.Equal("Imported .NET file " & FilNam, Tin.Description)
     End Sub
 
 End Class
