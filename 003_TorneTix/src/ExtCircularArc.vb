@@ -324,7 +324,7 @@ Public Module ExtCircularArc
 		Dim SucVal As Boolean = False
 
 		' Check PointsList
-		If PntLst.Count > 3 Then
+		If PntLst.Count > 2 Then
 			' Declare Variables
 			Dim ArcSta As Geometry.Point3d = PntLst(0)
 			Dim ArcEnd As Geometry.Point3d = PntLst(PntLst.Count - 1)

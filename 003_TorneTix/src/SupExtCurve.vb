@@ -161,9 +161,7 @@ Public Module SupExtCurve
                                 ' points.
                                 If Not GenDouble.FuzzEqual(SupExtMath.Angle3P(MidPnt, BegPnt, EndPnt, True), 180.0, 0.0001) Then
                                     Using GeArc As CircularArc3d = New CircularArc3d(BegPnt, MidPnt, EndPnt)
-                                        If Not GenDouble.FuzzEqual(ExtCircularArc.BulgeFactor(GeArc), 1.0, 0.00000001) Then
-                                            DeCurved.AddRange(ExtCircularArc.Points(GeArc, AppSupport.AppMidOrd).ToArray)
-                                        End If
+                                        DeCurved.AddRange(ExtCircularArc.Points(GeArc, AppSupport.AppMidOrd).ToArray)
                                     End Using
                                 End If
                                 DeCurved.Add(EndPnt)

@@ -307,9 +307,9 @@ Public Module SupExtMath
             IntPtr = 1
         ElseIf mua < 0 OrElse mua > 1 OrElse mub < 0 OrElse mub > 1 Then
             IntPtr = 2
-        ElseIf RetPnt.X = BasPt2.X AndAlso RetPnt.Y = BasPt2.Y Then
+        ElseIf PntEqual(RetPnt, BasPt2, False) Then
             IntPtr = 3
-        ElseIf RetPnt.X = PrjPt2.X AndAlso RetPnt.Y = PrjPt2.Y Then
+        ElseIf PntEqual(RetPnt, PrjPt2, False) Then
             IntPtr = 4
         End If
 

@@ -82,6 +82,19 @@ Public Class CurvesTests
         Assert.Equal({15, 0, 240}, {Math.Round(A.Radius, 6), Math.Round(A.StartAngle * 180 / Math.PI, 6), Math.Round(A.EndAngle * 180 / Math.PI, 6)})
     End Sub
 
+    ' CrvQuiFit with three picks at 0, 120 and 240 degrees on the circle of radius 10 round 50,50, then Enter: the arc
+    ' through the three picks, centre 50,50 r 10, from 60,50 (0 degrees) to 45,41.34 (240 degrees), 240 degrees long.
+    <Fact>
+    Public Sub QuickFitThreePicks()
+        Dim Doc As Document = TestHost.NewDrawing("60,50", (50 - 5) & "," & (50 + 5 * Math.Sqrt(3)), (50 - 5) & "," & (50 - 5 * Math.Sqrt(3)), "")
+        CrvCmdUtils.QuickFit()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 50, 50), A.Center.ToString())
+        Assert.Equal(10.0, A.Radius, 6)
+        Assert.Equal(40 * Math.PI / 3, A.Length, 6)
+        Assert.True(Near(A.StartPoint, 60, 50) AndAlso Near(A.EndPoint, 45, 50 - 5 * Math.Sqrt(3)), A.StartPoint.ToString() & " " & A.EndPoint.ToString())
+    End Sub
+
     ' CrvQuiFit with only two points: nothing is drawn and the user is told.
     <Fact>
     Public Sub QuickFitNeedsThreePoints()
@@ -140,6 +153,21 @@ Public Class CurvesTests
         Dim A As Arc = Arcs(Doc).Single()
         Assert.True(Near(A.Center, 70, 70), A.Center.ToString())
         Assert.Equal({20, 180, 270}, {Math.Round(A.Radius, 6), Math.Round(A.StartAngle * 180 / Math.PI, 6), Math.Round(A.EndAngle * 180 / Math.PI, 6)})
+    End Sub
+
+    ' CrvGenPtt with the picks near the far ends of (0,0)-(100,0) and (0,0)-(60,80), through 30,10: centres on the bisector
+    ' (2t,t) r t with (30-2t)^2+(10-t)^2=t^2, t 25 or 10; the one nearer the first pick, centre 50,25 r 25, tangent at 30,40
+    ' (180-atan(3/4) = 143.130102 degrees) and 50,0 (270 degrees).
+    <Fact>
+    Public Sub ArcThroughPointTangentToTwoPickedAtFarEnds()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(100, 0, 0)))
+        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(60, 80, 0)))
+        HostIO.Feed("30,10", FiguresTests.H(L1) & " 95,0", FiguresTests.H(L2) & " 57,76")
+        CrvCmdUtils.PntTanTan()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 50, 25), A.Center.ToString())
+        Assert.Equal({25, 143.130102, 270}, {Math.Round(A.Radius, 6), Math.Round(A.StartAngle * 180 / Math.PI, 6), Math.Round(A.EndAngle * 180 / Math.PI, 6)})
     End Sub
 
     ' CrvCalDia: "Radius, Length" with R 100 and L 50 gives delta 28.64788976 degrees and chord 2R sin(delta/2).

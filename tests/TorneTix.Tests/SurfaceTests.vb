@@ -833,6 +833,26 @@ Public Class SurfaceTests
         AssertNear(New Point3d(8, 9, 3), Pts(1))
     End Sub
 
+    ' SurLidCrp: the circle r 10 round 0,0 drawn as two half circles of bulge +1 (10,0 to -10,0 and back): the points 0,9
+    ' and 0,-9 inside are kept, 20,0 outside is dropped.
+    <Fact>
+    Public Sub SurLidCrp_CropsToHalfCirclesOfBulgeOne()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil1 As String = WriteLas(TempName(".las"), 0, 9, 1, 2, 20, 0, 2, 2, 0, -9, 3, 2)
+        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 10, 0, -10, 0)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Pl As Polyline = CType(Tr.GetObject(Bnd, OpenMode.ForWrite), Polyline)
+            Pl.SetBulgeAt(0, 1) : Pl.SetBulgeAt(1, 1) : Tr.Commit()
+        End Using
+        FormDriver.AnswerNextFileDialog(Fil1)
+        HostIO.Feed({Hex(Bnd)})
+        SurLidarUtils.CropBoundary()
+        Dim Pts As List(Of Point3d) = ReadLas(DotNetSupp.GenSystem.FileNameAppended(Fil1, " (Cropped)", ".laz"))
+        Assert.Equal(2, Pts.Count)
+        AssertNear(New Point3d(0, 9, 1), Pts(0))
+        AssertNear(New Point3d(0, -9, 3), Pts(1))
+    End Sub
+
     ' SurLidCol: a file and a red image over 0–10 picked: the " (Colored)" copy has the point over the image red,
     ' the point off it keeps its colour.
     <Fact>
