@@ -212,9 +212,11 @@ Public Class PntCogoBlock
                   ' ELEV is accepted as a short form of ELEVATION.
                   Case "ELEVATION", "ELEV"  '' Before Custom 
                     AttExt.Add(PntDes, PntItm.Elevation.ToString(LenOut))
-                  Case "DESCRIPTION", "DESC"
+                  Case "DESCRIPTION", "DESC", "FULLDESCRIPTION"
                     '' Always Use Layout Data Before Custom
                     AttExt.Add(PntDes, PntItm.FullDescription)
+                  Case "RAWDESCRIPTION"
+                    AttExt.Add(PntDes, PntItm.RawDescription)
                   Case Else
 
                     '' Test All Extended Properties For Custom Field

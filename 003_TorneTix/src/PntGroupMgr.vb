@@ -52,6 +52,8 @@ Public Class PntGroupMgr
 
   Private Sub Cancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cancel.Click
 
+    ' Closing validates the points box again, which must not write the group after the abort.
+    TxtRea = False
     TrnAct.Abort()
     Me.Close()
 
@@ -100,7 +102,7 @@ Public Class PntGroupMgr
             Dim DouTwo As Double = FldTwo.Text.ToDouble
 
             For R As Integer = 0 To WrkGrd.RowCount - 1
-              If WrkGrd(3, R).Value.Between(DouOne, DouTwo) Then
+              If CDbl(WrkGrd(3, R).Value).Between(DouOne, DouTwo) Then
                 WrkGrd.Rows(R).Selected = CmdSel
               End If
             Next
@@ -214,7 +216,7 @@ Public Class PntGroupMgr
                         For R As Integer = 0 To WrkGrd.RowCount - 1
                             ' Column 0 is converted to an integer here. The defaults of 1 to 32000
                             ' come from CmdLst_SelectedIndexChanged.
-                            If WrkGrd(0, R).Value.ToInteger.Between(IntOne, IntTwo) Then
+                            If WrkGrd(0, R).Value.ToString.ToInteger.Between(IntOne, IntTwo) Then
                                 WrkGrd.Rows(R).Selected = CmdSel
                             End If
                         Next

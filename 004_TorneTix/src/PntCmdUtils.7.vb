@@ -143,7 +143,8 @@ Partial Public Module PntCmdUtils
                     For Each chgPntKVP As KeyValuePair(Of ObjectId, Tuple(Of UInteger, UInteger)) In chgdPnts
                         Dim oldNum As UInteger = chgPntKVP.Value.Item1, newNum As UInteger = chgPntKVP.Value.Item2
                         ' A target still held by a point outside the set is reported, and that
-                        ' point keeps its temporary number from the first pass.
+                        ' point goes back to its old number (it keeps its temporary one only when
+                        ' another point of the set has taken the old number meanwhile).
                         If aeccPs.Contains(newNum) = False Then
                             aeccPs.SetPointNumber(chgPntKVP.Key, newNum)
                             ' The name is kept equal to the new number.
@@ -153,6 +154,7 @@ Partial Public Module PntCmdUtils
                             End If
                         Else
                             EchoString(ActEdt, "DS> Cannot Renumber (" & oldNum & ") To (" & newNum & ")", True)
+                            If aeccPs.Contains(oldNum) = False Then aeccPs.SetPointNumber(chgPntKVP.Key, oldNum)
                         End If
                     Next
                 End If

@@ -489,6 +489,50 @@ Public Class PointsDialogTests
         End Using
     End Sub
 
+    ' PntGrpMgr: empty group G over points 1-4 at elevations 10-40: Add Number Range 2-3, Add Elevation Range 35-45 (point 4),
+    ' Remove Number Range 3-3; Accept keeps G as 2,4.
+    <Fact>
+    Public Sub GroupManagerRanges()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 10, "A"}, {1, 0, 20, "A"}, {2, 0, 30, "A"}, {3, 0, 40, "A"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Points.GroupAdd("G") : T.Commit()
+        End Using
+        Drive(New PntGroupMgr(), Sub(F)
+                                     F.GrpLst.SelectedItem = "G"
+                                     For Each Cmd As String() In {({"Add Number Range", "2", "3"}), ({"Add Elevation Range", "35", "45"}), ({"Remove Number Range", "3", "3"})}
+                                         F.CmdLst.Text = Cmd(0) : F.FldOne.Text = Cmd(1) : F.FldTwo.Text = Cmd(2)
+                                         F.CmdBeg.PerformClick()
+                                     Next
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal("2,4", Points.GroupRange("G"))
+        End Using
+    End Sub
+
+    ' PntGrpMgr: group POLES holds 2 and 4; Add Description Match LP* (points 1 and 5), then Cancel: POLES stays 2,4.
+    <Fact>
+    Public Sub GroupManagerCancelKeepsMembers()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "LP 1"}, {1, 0, 0, "POLE"}, {2, 0, 0, "MH"}, {3, 0, 0, "POLE"}, {4, 0, 0, "LP 2"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Points.GroupAdd("POLES")
+            Points.GroupPointsSet("POLES", New List(Of String) From {"2", "4"})
+            T.Commit()
+        End Using
+        Drive(New PntGroupMgr(), Sub(F)
+                                     F.GrpLst.SelectedItem = "POLES"
+                                     F.CmdLst.Text = "Add Description Match"
+                                     F.FldOne.Text = "LP*"
+                                     F.CmdBeg.PerformClick()
+                                     F.Cancel.PerformClick()
+                                 End Sub)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal("2,4", Points.GroupRange("POLES"))
+        End Using
+    End Sub
+
     ' PntCnvTxt: with no other geometry, the text 105.25 read as elevation becomes a point at its insertion 3,4. The dialog opens
     ' 403 high, its rows at their designed heights (Parameters 243, Select 24, After Processing 76, buttons 30, each +6 margin, +6 padding).
     <Fact>
@@ -869,16 +913,21 @@ Public Class PointsDialogTests
         Assert.Equal(1070.71068, Pnt2.Easting, 5)
     End Sub
 
-    ' PntCogBlk: group _All Points into block PB (tags POINT, ELEVATION matched to the fields by name): one insert at each point, attributes filled.
-    <Fact>
-    Public Sub CogoPointsToBlocks()
+    ' PntCogBlk: group _All Points into block PB (its tags matched to the fields by name): one insert at each point, attributes filled;
+    ' RAWDESCRIPTION and FULLDESCRIPTION take the point's raw and full description (no description keys: both the raw one),
+    ' and the field FullDescription falls to the tag DESCRIPTION by name containment.
+    <Theory>
+    <InlineData("POINT ELEVATION", "TREE", "POLE", "10,20 POINT=1 ELEVATION=30", "11,21 POINT=2 ELEVATION=31.5")>
+    <InlineData("POINT FULLDESCRIPTION RAWDESCRIPTION", "MH 3", "CB 9", "10,20 POINT=1 FULLDESCRIPTION=MH 3 RAWDESCRIPTION=MH 3", "11,21 POINT=2 FULLDESCRIPTION=CB 9 RAWDESCRIPTION=CB 9")>
+    <InlineData("POINT ELEVATION RAWDESCRIPTION DESCRIPTION", "FH 12", "VLV", "10,20 POINT=1 ELEVATION=30 RAWDESCRIPTION=FH 12 DESCRIPTION=FH 12", "11,21 POINT=2 ELEVATION=31.5 RAWDESCRIPTION=VLV DESCRIPTION=VLV")>
+    Public Sub CogoPointsToBlocks(ByVal Tags As String, ByVal Des1 As String, ByVal Des2 As String, ByVal Exp1 As String, ByVal Exp2 As String)
         Dim Doc As Document = TestHost.NewDrawing()
-        AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31.5, "POLE"})
+        AddCogos(Doc, {10, 20, 30, Des1}, {11, 21, 31.5, Des2})
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
             Dim BlkDef As New BlockTableRecord() With {.Name = "PB"}
             Bt.Add(BlkDef) : T.AddNewlyCreatedDBObject(BlkDef, True)
-            For Each Tag As String In {"POINT", "ELEVATION"}
+            For Each Tag As String In Tags.Split(" "c)
                 Dim Att As New AttributeDefinition(Point3d.Origin, "", Tag, Tag, ObjectId.Null)
                 BlkDef.AppendEntity(Att) : T.AddNewlyCreatedDBObject(Att, True)
             Next
@@ -904,7 +953,7 @@ Public Class PointsDialogTests
             Next
             T.Commit()
         End Using
-        Assert.Equal({"10,20 POINT=1 ELEVATION=30", "11,21 POINT=2 ELEVATION=31.5"}, Got.OrderBy(Function(S) S).ToArray())
+        Assert.Equal({Exp1, Exp2}, Got.OrderBy(Function(S) S).ToArray())
     End Sub
 
     ' PntDwgImp: a drawing saved with two COGO points, chosen through the file dialog, lists both points and its point groups (no accept button, so nothing imported).

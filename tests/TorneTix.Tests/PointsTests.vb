@@ -174,6 +174,18 @@ Public Class PointsTests
         Assert.DoesNotContain("Cannot Renumber", TestHost.Output.ToString())
     End Sub
 
+    ' PntEdtRen: Increment +2 on #1 and #2 of 1-4 is refused (3 and 4 are held by others); both go back to 1 and 2, not 5 and 6.
+    <Fact>
+    Public Sub RenumberRefused()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As List(Of ObjectId) = AddCogos(Doc, {0, 0, 0, "A"}, {1, 0, 0, "B"}, {2, 0, 0, "C"}, {3, 0, 0, "D"})
+        HostIO.Feed({"Increment", Ids(0).Handle.ToString() & " " & Ids(1).Handle.ToString(), "2", "No"})
+        PntCmdUtils.Renumber()
+        Assert.Equal({1UI, 2UI, 3UI, 4UI}, Cogos(Doc).Select(Function(P) P.PointNumber).ToArray())
+        Assert.Contains("Cannot Renumber (1) To (3)", TestHost.Output.ToString())
+        Assert.Contains("Cannot Renumber (2) To (4)", TestHost.Output.ToString())
+    End Sub
+
     ' PntEdtScl: scaled by 2 about 0,0 with elevations, 1,2,3 goes to 2,4,6.
     <Fact>
     Public Sub ScalePoints()
