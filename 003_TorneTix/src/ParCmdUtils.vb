@@ -289,10 +289,11 @@ Module ParCmdUtils
                                                     Dim btr As BlockTableRecord = SupExtDatabase.ModelSpace(SupExtDatabase.ActDbs(), OpenMode.ForWrite)
                                                     Dim arcObj As Arc = SupExtBlockRec.AddArc(btr, arcGeo)
                                                     oidLst.Add(arcObj.ObjectId)
-                                                    ' The arc's end becomes the next start point, and
-                                                    ' its length adds to the total used for the closure
-                                                    ' ratio.
-                                                    pntLst.Add(arcObj.EndPoint)
+                                                    ' The arc's end becomes the next start point (taken
+                                                    ' from arcGeo, as the host draws a right turn's arc
+                                                    ' the other way round), and its length adds to the
+                                                    ' total used for the closure ratio.
+                                                    pntLst.Add(arcGeo.EndPoint)
                                                     totDis += arcObj.Length
                                                     arcObj.Dispose()
                                                     tr.Commit()

@@ -196,6 +196,19 @@ Public Class ParcelsTests
         Assert.Contains("TotDis: 200.0000", TestHost.Output.ToString())
     End Sub
 
+    ' ParDedInp right curve: from 0,0 N 30, E 40, curve right L 15.708 R 10 (90 degrees, centre 40,20) ends at 50,20; S 20 to 50,0; closure 50 due west.
+    <Fact>
+    Public Sub DeedEntryRightCurveContinuesFromArcEnd()
+        Dim Doc As Document = TestHost.NewDrawing("LOT7", "0,0", "100", "30", "190", "40", "Curve", "Right", "LR", "15.708", "10", "200", "20", "End")
+        Application.SetSystemVariable("DWGPREFIX", IO.Path.GetTempPath())
+        ParCmdUtils.DeedEntry()
+        Dim Lin As Line = Ents(Of Line)(Doc)(2)
+        Dim Tol As New Tolerance(0.001, 0.001)
+        Assert.True(Lin.StartPoint.IsEqualTo(New Point3d(50, 20, 0), Tol) AndAlso Lin.EndPoint.IsEqualTo(New Point3d(50, 0, 0), Tol), Lin.StartPoint.ToString() & Lin.EndPoint.ToString())
+        Assert.Contains("CloAzi: 270", TestHost.Output.ToString())
+        Assert.Contains("CloDis: 50.0000", TestHost.Output.ToString())
+    End Sub
+
     ''' <summary>Shows a program dialog as its command does, with the handler run once it is up.</summary>
     Private Shared Sub ShowDialog(Of T As System.Windows.Forms.Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
         FormDriver.Clear()
