@@ -327,6 +327,34 @@ Public Class ParcelsTests
         Assert.Equal(New Dictionary(Of String, Double) From {{"S1|A", 100.0}, {"S2|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
     End Sub
 
+    ' ParShpRed with the extra field OWNER ticked (one 10 x 10 polygon, NAME A, OWNER SMITH, site S1), then ParDetRep: parcel
+    ' S1 | A reports its extended field Unclassified|OWNER as SMITH.
+    <Fact>
+    Public Sub ShapefileFieldInDetailReport()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
+        Dim Shp As String = IO.Path.Combine(IO.Directory.CreateDirectory(Dir).FullName, "LOTS.shp")
+        Using ShpFil As New ShapeFile
+            ShpFil.Create(Shp, ShapeSupport.ShapeType.Polygon)
+            ShpFil.AddField("NAME", "C", 10, 0)
+            ShpFil.AddField("OWNER", "C", 10, 0)
+            ShpFil.WritePoints(New List(Of List(Of Point3d)) From {New List(Of Point3d) From {New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0), New Point3d(0, 10, 0), New Point3d(0, 0, 0)}})
+            ShpFil.WriteData(New Dictionary(Of String, String) From {{"NAME", "A"}, {"OWNER", "SMITH"}})
+        End Using
+        TestHost.NewDrawing()
+        ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
+                                           FormDriver.ClearFileDialogs()
+                                           FormDriver.AnswerNextFileDialog(Shp)
+                                           F.ShpSel.PerformClick()
+                                           F.NamLst.Text = "NAME"
+                                           F.SitLst.Text = "S1"
+                                           F.FldGrd(0, 0).Value = False
+                                           F.Accept.PerformClick()
+                                       End Sub)
+        IO.Directory.Delete(Dir, True)
+        ShowDialog(New ParDetReport(), Sub(F As ParDetReport) Assert.Equal("S1 | A", F.ParLst.Text))
+        Assert.Matches("Unclassified\|OWNER:.*SMITH", IO.File.ReadAllText(IO.Path.GetTempPath() + "tempfile.htm"))
+    End Sub
+
     ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and every field as offered, table PARCELS on
     ' layer PARPOL: one closed polyline of area 100 on PARPOL carrying an object-data record of 8 columns (the 5 basics, then
     ' Address, Number and TaxId; the extended Site is the basic Site's column) with the site, name, area and perimeter.

@@ -53,7 +53,8 @@ Namespace Autodesk.Aec.PropertyData.DatabaseServices
         Public Property DefaultData As Object
         Public Property IsReadOnly As Boolean
         Public Property IsVisible As Boolean = True
-        Friend Id As Integer
+        Public Property Automatic As Boolean
+        Public Property Id As Integer
         Public Sub New()
         End Sub
         Public Sub SetToStandard(ByVal Db As Database)
