@@ -390,13 +390,15 @@ Public Module ImgCmdUtils
                             PropItemPost(BmpJpg, 0, 1, 4, "2200", True)                       '"GPS Tag Version"
                             PropItemPost(BmpJpg, 18, 2, 7, "WGS-84", True)                    '"GPS Reference Datum"
                             PropItemPost(BmpJpg, 2, 5, 24, LatLng.Y.ToString, True)           '"GPS Storage Latitude"
-                            ' A value of exactly zero gets S or W, an altitude of zero above sea level. The magnitude
-                            ' is written without sign, so this only changes the reference letter.
+                            ' A value of exactly zero gets S or W. The magnitude is written without sign, so this only
+                            ' changes the reference letter.
                             PropItemPost(BmpJpg, 1, 2, 2, IIf(LatLng.Y > 0, "N", "S"), True)  '"GPS Storage Latitude Reference"
                             PropItemPost(BmpJpg, 4, 5, 24, LatLng.X.ToString, True)           '"GPS Storage Longitude"
                             PropItemPost(BmpJpg, 3, 2, 2, IIf(LatLng.X > 0, "E", "W"), True)  '"GPS Storage Longitude Reference"
-                            PropItemPost(BmpJpg, 6, 5, 8, LatLng.Z.ToString, True)            '"GPS Altitude"
-                            PropItemPost(BmpJpg, 5, 1, 1, IIf(LatLng.Z >= 0, "0", "1"), True)  '"GPS Altitude Reference"
+                            ' The altitude is written as its magnitude, and its reference (1 below sea level) only
+                            ' with it: an altitude of 0 is not written, and the photo keeps both as they were.
+                            PropItemPost(BmpJpg, 6, 5, 8, Math.Abs(LatLng.Z).ToString, True)  '"GPS Altitude"
+                            If Math.Abs(LatLng.Z) > 0 Then PropItemPost(BmpJpg, 5, 1, 1, IIf(LatLng.Z >= 0, "0", "1"), True)  '"GPS Altitude Reference"
                             PropItemPost(BmpJpg, 17, 5, 8, HdgDeg.ToString, True)             '"GPS Img Direction"
                             ' Destination bearing is only updated when the photo already has it,
                             ' whereas image direction is added if absent.

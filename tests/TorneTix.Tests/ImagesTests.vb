@@ -287,13 +287,13 @@ Public Class ImagesTests
         End Using
     End Sub
 
-    ' ImgGpsUpd: a photo written at 10 m above sea level, its block then moved to elevation 0 and written again: the
-    ' altitude 0 is not written, so the photo keeps 10 m (10/1), and its reference stays 0 (above sea level).
+    ' ImgGpsUpd: a photo written at 15 m below sea level (magnitude 15/1, reference 1), its block then moved to elevation 0
+    ' and written again: the altitude 0 is not written, so the photo keeps 15/1 and its reference stays 1 (below sea level).
     <Fact>
-    Public Sub GpsUpdateAtZeroKeepsAboveSeaLevel()
+    Public Sub GpsUpdateAtZeroKeepsBelowSeaLevel()
         Dim Doc As Document = UtmDrawing()
         Dim FilNam As String = GeoJpeg(IO.Path.Combine(NewFolder(), "pole.jpg"), 34, -117)
-        Dim Id As ObjectId = AddEntity(Doc.Database, New BlockReference(New Point3d(500000, NorthAt34, 10), ObjectId.Null))
+        Dim Id As ObjectId = AddEntity(Doc.Database, New BlockReference(New Point3d(500000, NorthAt34, -15), ObjectId.Null))
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
             CType(Tr.GetObject(Id, OpenMode.ForWrite), Entity).Hyperlinks.Add(New HyperLink With {.Name = FilNam})
             Tr.Commit()
@@ -305,8 +305,8 @@ Public Class ImagesTests
         End Using
         HostIO.Feed({"ALL"}) : ImgCmdUtils.GpsUpdate()
         Using Bmp As New Bitmap(FilNam)
-            Assert.Equal(New Byte() {0}, Bmp.GetPropertyItem(5).Value)
-            Assert.Equal({10, 1}, {BitConverter.ToInt32(Bmp.GetPropertyItem(6).Value, 0), BitConverter.ToInt32(Bmp.GetPropertyItem(6).Value, 4)})
+            Assert.Equal(New Byte() {1}, Bmp.GetPropertyItem(5).Value)
+            Assert.Equal({15, 1}, {BitConverter.ToInt32(Bmp.GetPropertyItem(6).Value, 0), BitConverter.ToInt32(Bmp.GetPropertyItem(6).Value, 4)})
         End Using
     End Sub
 
