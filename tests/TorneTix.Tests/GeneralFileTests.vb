@@ -81,6 +81,18 @@ Public Class GeneralFileTests
         End Using
     End Sub
 
+    ' TrmFxlCmd, a file name that does not exist given to the file dialog: echoed as not found, the dialog cancelled, and the
+    ' command takes its Cancel path (nothing imported).
+    <Fact>
+    Public Sub TrimbleFxlMissingFileCancels()
+        TestHost.NewDrawing()
+        Dim Fil As String = TempFile(Guid.NewGuid().ToString("N") & ".fxl")
+        FormDriver.AnswerNextFileDialog(Fil)
+        GenCmdUtils.TrimbleFXL()
+        Assert.Contains("[FileDialog] Select Definition File: " & Fil & " not found -> Cancel", FiguresTests.Out())
+        Assert.DoesNotContain("DS> Imported", FiguresTests.Out())
+    End Sub
+
     ' ObjCrdTrn, Helmert by three point pairs moved by (100,50): the selected line moves by (100,50); report listed.
     <Fact>
     Public Sub TransformByPointPairs()

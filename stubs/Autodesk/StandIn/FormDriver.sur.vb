@@ -10,8 +10,9 @@ Namespace Autodesk.StandIn
 
         ''' <summary>
         ''' Queues the file names the next file dialog returns (OK); no names queues a Cancel. A file dialog with nothing
-        ''' queued takes the next input line, as typed into its file name box (empty or end of input = Cancel). Each
-        ''' answer is echoed.
+        ''' queued takes the next input line, as typed into its file name box (empty or end of input = Cancel). A name
+        ''' the dialog must find (CheckFileExists) and can't is echoed as not found and cancels the dialog. Each answer
+        ''' is echoed.
         ''' </summary>
         Public Shared Sub AnswerNextFileDialog(ParamArray ByVal FileNames As String())
             FileAnswers.Enqueue(FileNames)
@@ -41,8 +42,13 @@ Namespace Autodesk.StandIn
                 If FolderThreadRunning(Dlg) Then Continue For
                 Dim Typed As String = If(FileAnswers.Count > 0, Nothing, HostIO.Ask("[FileDialog] " & Dlg.Title & ": "))
                 Dim Names As String() = If(FileAnswers.Count > 0, FileAnswers.Dequeue(), If(String.IsNullOrEmpty(Typed) OrElse Typed = "*Cancel*", New String() {}, {Typed}))
+                Dim Gone As String = If(Names.Length = 0, Nothing, Missing(Dlg, Names))
                 If Names.Length = 0 Then
                     HostIO.Write("[FileDialog] " & Dlg.Title & " -> Cancel" & vbLf)
+                    F.DialogResult = DialogResult.Cancel
+                ElseIf Gone IsNot Nothing Then
+                    ' Mono's dialog would open its own "does not exist" box inside this tick, which nothing answers.
+                    HostIO.Write("[FileDialog] " & Dlg.Title & ": " & Gone & " not found -> Cancel" & vbLf)
                     F.DialogResult = DialogResult.Cancel
                 Else
                     ' typed into the file name box (quoted when several) and the Open/Save button pressed, as a user would
@@ -53,6 +59,23 @@ Namespace Autodesk.StandIn
                 End If
             Next
         End Sub
+
+        ''' <summary>
+        ''' The first name the dialog's Open refuses as not found, else Nothing: as Mono's dialog takes it, a name not rooted
+        ''' lies in the folder shown, and one with no extension gets the filter's extension of an existing file.
+        ''' </summary>
+        Private Shared Function Missing(ByVal Dlg As FileDialog, ByVal Names As String()) As String
+            Const Flg As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+            If Not Dlg.CheckFileExists Then Return Nothing
+            Dim View As Object = GetType(FileDialog).GetField("mwfFileView", Flg).GetValue(Dlg)
+            Dim Folder As String = If(CStr(View.GetType().GetProperty("CurrentRealFolder", Flg).GetValue(View)), "")
+            For Each N As String In Names
+                Dim Full As String = IO.Path.Combine(Folder, N)
+                If Dlg.AddExtension AndAlso IO.Path.GetExtension(Full).Length = 0 Then Full &= CStr(GetType(FileDialog).GetMethod("GetExtension", Flg).Invoke(Dlg, {Full}))
+                If Not IO.File.Exists(Full) Then Return Full
+            Next
+            Return Nothing
+        End Function
 
         ''' <summary>True while a folder-reading thread of the dialog (its own or its file list's or folder tree's) is still running.</summary>
         Private Shared Function FolderThreadRunning(ByVal Dlg As CommonDialog) As Boolean
