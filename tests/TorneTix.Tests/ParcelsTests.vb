@@ -196,6 +196,19 @@ Public Class ParcelsTests
         Assert.Contains("TotDis: 200.0000", TestHost.Output.ToString())
     End Sub
 
+    ' ParDedInp right curve: from 0,0 N 30, E 40, curve right L 15.708 R 10 (90 degrees, centre 40,20) ends at 50,20; S 20 to 50,0; closure 50 due west.
+    <Fact>
+    Public Sub DeedEntryRightCurveContinuesFromArcEnd()
+        Dim Doc As Document = TestHost.NewDrawing("LOT7", "0,0", "100", "30", "190", "40", "Curve", "Right", "LR", "15.708", "10", "200", "20", "End")
+        Application.SetSystemVariable("DWGPREFIX", IO.Path.GetTempPath())
+        ParCmdUtils.DeedEntry()
+        Dim Lin As Line = Ents(Of Line)(Doc)(2)
+        Dim Tol As New Tolerance(0.001, 0.001)
+        Assert.True(Lin.StartPoint.IsEqualTo(New Point3d(50, 20, 0), Tol) AndAlso Lin.EndPoint.IsEqualTo(New Point3d(50, 0, 0), Tol), Lin.StartPoint.ToString() & Lin.EndPoint.ToString())
+        Assert.Contains("CloAzi: 270", TestHost.Output.ToString())
+        Assert.Contains("CloDis: 50.0000", TestHost.Output.ToString())
+    End Sub
+
     ''' <summary>Shows a program dialog as its command does, with the handler run once it is up.</summary>
     Private Shared Sub ShowDialog(Of T As System.Windows.Forms.Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
         FormDriver.Clear()
@@ -312,6 +325,34 @@ Public Class ParcelsTests
                                        End Sub)
         IO.Directory.Delete(Dir, True)
         Assert.Equal(New Dictionary(Of String, Double) From {{"S1|A", 100.0}, {"S2|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
+    End Sub
+
+    ' ParShpRed with the extra field OWNER ticked (one 10 x 10 polygon, NAME A, OWNER SMITH, site S1), then ParDetRep: parcel
+    ' S1 | A reports its extended field Unclassified|OWNER as SMITH.
+    <Fact>
+    Public Sub ShapefileFieldInDetailReport()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
+        Dim Shp As String = IO.Path.Combine(IO.Directory.CreateDirectory(Dir).FullName, "LOTS.shp")
+        Using ShpFil As New ShapeFile
+            ShpFil.Create(Shp, ShapeSupport.ShapeType.Polygon)
+            ShpFil.AddField("NAME", "C", 10, 0)
+            ShpFil.AddField("OWNER", "C", 10, 0)
+            ShpFil.WritePoints(New List(Of List(Of Point3d)) From {New List(Of Point3d) From {New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0), New Point3d(0, 10, 0), New Point3d(0, 0, 0)}})
+            ShpFil.WriteData(New Dictionary(Of String, String) From {{"NAME", "A"}, {"OWNER", "SMITH"}})
+        End Using
+        TestHost.NewDrawing()
+        ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
+                                           FormDriver.ClearFileDialogs()
+                                           FormDriver.AnswerNextFileDialog(Shp)
+                                           F.ShpSel.PerformClick()
+                                           F.NamLst.Text = "NAME"
+                                           F.SitLst.Text = "S1"
+                                           F.FldGrd(0, 0).Value = False
+                                           F.Accept.PerformClick()
+                                       End Sub)
+        IO.Directory.Delete(Dir, True)
+        ShowDialog(New ParDetReport(), Sub(F As ParDetReport) Assert.Equal("S1 | A", F.ParLst.Text))
+        Assert.Matches("Unclassified\|OWNER:.*SMITH", IO.File.ReadAllText(IO.Path.GetTempPath() + "tempfile.htm"))
     End Sub
 
     ' ParObjDat (parcels to polylines): site S1 with parcel A (10 x 10); all parcels and every field as offered, table PARCELS on
