@@ -327,8 +327,8 @@ Public Class ParcelsTests
         Assert.Equal(New Dictionary(Of String, Double) From {{"S1|A", 100.0}, {"S2|B", 400.0}}, ParcelAreas(Doc2).ToDictionary(Function(K) K.Key, Function(K) K.Value))
     End Sub
 
-    ' ParShpRed with the extra field OWNER ticked (one 10 x 10 polygon, NAME A, OWNER SMITH, site S1), then ParDetRep: parcel
-    ' S1 | A reports its extended field Unclassified|OWNER as SMITH.
+    ' ParShpRed with the extra field OWNER ticked (two 10 x 10 polygons, NAME A / OWNER SMITH and B / JONES, site S1), then
+    ' ParDetRep: parcel S1 | A reports its extended field Unclassified|OWNER as SMITH (each field defined once).
     <Fact>
     Public Sub ShapefileFieldInDetailReport()
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
@@ -339,6 +339,8 @@ Public Class ParcelsTests
             ShpFil.AddField("OWNER", "C", 10, 0)
             ShpFil.WritePoints(New List(Of List(Of Point3d)) From {New List(Of Point3d) From {New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0), New Point3d(0, 10, 0), New Point3d(0, 0, 0)}})
             ShpFil.WriteData(New Dictionary(Of String, String) From {{"NAME", "A"}, {"OWNER", "SMITH"}})
+            ShpFil.WritePoints(New List(Of List(Of Point3d)) From {New List(Of Point3d) From {New Point3d(20, 0, 0), New Point3d(30, 0, 0), New Point3d(30, 10, 0), New Point3d(20, 10, 0), New Point3d(20, 0, 0)}})
+            ShpFil.WriteData(New Dictionary(Of String, String) From {{"NAME", "B"}, {"OWNER", "JONES"}})
         End Using
         TestHost.NewDrawing()
         ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)

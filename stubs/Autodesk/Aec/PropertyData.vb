@@ -95,8 +95,9 @@ Namespace Autodesk.Aec.PropertyData.DatabaseServices
         Public Function Contains(ByVal Name As String) As Boolean
             Return IndexOf(Name) >= 0
         End Function
+        ' A property is known in its set by its name: a new definition of a name the set holds is contained.
         Public Function Contains(ByVal Def As PropertyDefinition) As Boolean
-            Return Owner.Defs.Contains(Def)
+            Return Owner.Defs.Contains(Def) OrElse Contains(Def.Name)
         End Function
         Public Sub RemoveAt(ByVal Index As Integer)
             Owner.Defs.RemoveAt(Index)
