@@ -60,9 +60,10 @@ Partial Public Module CrvCmdUtils
                Pnt1D = HalfWayTo(onP1E, onP2E)
             Else
                ' Each segment is turned to point toward the vertex, within a 1 degree tolerance; a
-               ' segment whose picked end is the vertex itself is turned to start at its far end.
-               If onP1E.IsEqualTo(Cen1C) OrElse Math.Abs(Azimuth(onP1E, onP1A) - Azimuth(onP1E, Cen1C)) > 1.0# Then SwapWith(onP1E, onP1A)
-               If onP2E.IsEqualTo(Cen1C) OrElse Math.Abs(Azimuth(onP2E, onP2A) - Azimuth(onP2E, Cen1C)) > 1.0# Then SwapWith(onP2E, onP2A)
+               ' segment whose picked end is the vertex itself, or lies across the vertex from the pick,
+               ' is turned to start at its far end.
+               If onP1E.IsEqualTo(Cen1C) OrElse Math.Abs(Azimuth(onP1E, onP1A) - Azimuth(onP1E, Cen1C)) > 1.0# OrElse Distance(onP1E, onP1N, False) > Distance(onP1E, Cen1C, False) Then SwapWith(onP1E, onP1A)
+               If onP2E.IsEqualTo(Cen1C) OrElse Math.Abs(Azimuth(onP2E, onP2A) - Azimuth(onP2E, Cen1C)) > 1.0# OrElse Distance(onP2E, onP2N, False) > Distance(onP2E, Cen1C, False) Then SwapWith(onP2E, onP2A)
                Dim Ang1T As Double = AngleInt(Cen1C, onP1E, onP2E)
                Dim cenLst As New List(Of Point3d) From {Cen1C, onP1E, onP2E}
                ' Puts the segments in clockwise order about the vertex. End, far and pick points

@@ -143,7 +143,7 @@ Public Class FigAcquireProps
                                             If Not SurIds.Contains(ObjSta) Then
                                                 If SurDic.ContainsKey(ObjSta) Then
                                                     Dim SurId As ObjectId = SurDic.Item(ObjSta)
-                                                    Dim SurObj As Autodesk.Civil.DatabaseServices.Surface = SurId.GetObject(OpenMode.ForRead)
+                                                    Dim SurObj As Autodesk.Civil.DatabaseServices.Surface = SurId.GetObject(OpenMode.ForWrite)
                                                     ' All existing boundaries are removed so the outline
                                                     ' becomes the only outer boundary and the properties
                                                     ' cover just the area inside this object. The loop

@@ -284,7 +284,7 @@ Public Module SupExtMath
         Dim myx As Double
         Dim myy As Double
         Dim IntPtr As Integer = 0
-        '1-Lines cross, 2-Lines don't cross, 3-Line2 start cross Line1, 4-Line2 end cross Line1
+        '1-Lines cross, 2-Lines don't cross, 3-Line2 start cross Line1, 4-Line2 end cross Line1, 5-Line1 start or end cross Line2
 
         numera = (y1 - y3) * (x4 - x3) - (x1 - x3) * (y4 - y3)
         numerb = (y1 - y3) * (x2 - x1) - (x1 - x3) * (y2 - y1)
@@ -311,6 +311,8 @@ Public Module SupExtMath
             IntPtr = 3
         ElseIf PntEqual(RetPnt, PrjPt2, False) Then
             IntPtr = 4
+        Else
+            IntPtr = 5
         End If
 
         Return IntPtr

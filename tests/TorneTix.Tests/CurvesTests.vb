@@ -170,6 +170,21 @@ Public Class CurvesTests
         Assert.Equal({25, 143.130102, 270}, {Math.Round(A.Radius, 6), Math.Round(A.StartAngle * 180 / Math.PI, 6), Math.Round(A.EndAngle * 180 / Math.PI, 6)})
     End Sub
 
+    ' CrvGenPtt on a T, (0,0)-(100,0) ending on the middle of (0,-50)-(0,100), picked near 10,0 and 0,12, through 30,10:
+    ' centres (t,t) r t with (30-t)^2+(10-t)^2=t^2, t = 40 -/+ sqrt(600); the one nearer the first pick, t 15.505103,
+    ' tangent at (t,0) (270 degrees) and (0,t) (180 degrees).
+    <Fact>
+    Public Sub ArcThroughPointTangentToATee()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 0, 0), New Point3d(100, 0, 0)))
+        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, -50, 0), New Point3d(0, 100, 0)))
+        HostIO.Feed("30,10", FiguresTests.H(L1) & " 10,0", FiguresTests.H(L2) & " 0,12")
+        CrvCmdUtils.PntTanTan()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 15.505103, 15.505103), A.Center.ToString())
+        Assert.Equal({15.505103, 270, 180}, {Math.Round(A.Radius, 6), Math.Round(A.StartAngle * 180 / Math.PI, 6), Math.Round(A.EndAngle * 180 / Math.PI, 6)})
+    End Sub
+
     ' CrvCalDia: "Radius, Length" with R 100 and L 50 gives delta 28.64788976 degrees and chord 2R sin(delta/2).
     <Fact>
     Public Sub CurveCalculatorRadiusLength()

@@ -348,7 +348,8 @@ Public Class FigureDialogTests
     ' at (5,2), (25,8), (45,5), (42,8), and two TIN surfaces on x 0..50 step 10: FLAT at z 5 on y 0 and 5, RAMP at z 5 + x/4 on
     ' y 0 and 10: the rows "BlkInsCnt / TREE", "BlkInsCnt / POLE", "SurFltAre / FLAT" and "SurSlpAvg / RAMP" added through the
     ' dialog's own controls write TREE-BlkInsCnt 2/2/0, POLE-BlkInsCnt 1/1/2, FLAT-SurFltAre 50 (10 x 5) and RAMP-SurSlpAvg 25
-    ' (a grade of 1 in 4, in percent) to each parcel's new property set PS¦FigureExtended.
+    ' (a grade of 1 in 4, in percent) to each parcel's new property set PS¦FigureExtended; both surfaces keep their whole 2D
+    ' area afterwards (FLAT 50 x 5 = 250, RAMP 50 x 10 = 500).
     <Fact>
     Public Sub AcquirePropsBlocksAndSurfacesInParcels()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -366,10 +367,12 @@ Public Class FigureDialogTests
                 ParcelsTests.AddEnt(Doc, New BlockReference(New Point3d(Blk.XY(I), Blk.XY(I + 1), 0), BlkId))
             Next
         Next
+        Dim Surs As New List(Of ObjectId)
         For Each Sur In {New With {.Nam = "FLAT", .Y = 5.0, .G = 0.0}, New With {.Nam = "RAMP", .Y = 10.0, .G = 0.25}}
             Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
                 Dim Tin As Autodesk.Civil.DatabaseServices.TinSurface = CType(Tr.GetObject(Autodesk.Civil.DatabaseServices.TinSurface.Create(Doc.Database, Sur.Nam), OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.TinSurface)
                 Tin.AddVertices(New Point3dCollection(Enumerable.Range(0, 12).Select(Function(K) New Point3d(10 * (K \ 2), Sur.Y * (K Mod 2), 5 + Sur.G * 10 * (K \ 2))).ToArray()))
+                Surs.Add(Tin.ObjectId)
                 Tr.Commit()
             End Using
         Next
@@ -385,6 +388,7 @@ Public Class FigureDialogTests
                    End Sub)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Dics = Pars.Select(Function(P) EntityData.GetDataDict(P, "PS¦FigureExtended")).ToArray()
+            Assert.Equal({250.0, 500.0}, Surs.Select(Function(S) CType(T.GetObject(S, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.TinSurface).GetTerrainProperties().SurfaceArea2D))
             T.Commit()
             Assert.Equal({"2/1 50/25", "2/1 50/25", "0/2 50/25"}, Dics.Select(Function(D) D("TREE-BlkInsCnt") & "/" & D("POLE-BlkInsCnt") & " " & D("FLAT-SurFltAre") & "/" & D("RAMP-SurSlpAvg")))
         End Using

@@ -135,14 +135,15 @@ Public Class PointsTests
         Assert.Equal({"1", "2"}, Cogos(Doc).Select(Function(P) P.PointName).ToArray())
     End Sub
 
-    ' PntIntPts: the lines 0,0-10,10 and 0,10-10,0 cross at 5,5; elevation 12 and description IP are asked for.
+    ' PntIntPts: the lines 0,0-10,10 and 0,10-10,0 cross at 5,5; elevation 12 and description IP are asked for. Then
+    ' 0,0-4,0 ends on the middle of 4,-5-4,5: they meet at 4,0 (elevation 3).
     <Fact>
     Public Sub IntersectFourPoints()
         MapDefault.PntPmtElv = True : MapDefault.PntPmtDes = True
-        Dim Doc As Document = TestHost.NewDrawing("0,0", "10,10", "0,10", "10,0", "12", "IP")
-        PntCmdUtils.Isect4Points()
+        Dim Doc As Document = TestHost.NewDrawing("0,0", "10,10", "0,10", "10,0", "12", "IP", "0,0", "4,0", "4,-5", "4,5", "3", "T")
+        PntCmdUtils.Isect4Points() : PntCmdUtils.Isect4Points()
         Dim Pts As List(Of CogoPoint) = Cogos(Doc)
-        Assert.Equal({"5,5,12"}, XY(Pts))
+        Assert.Equal({"5,5,12", "4,0,3"}, XY(Pts))
         Assert.Equal("IP", Pts(0).RawDescription)
     End Sub
 
