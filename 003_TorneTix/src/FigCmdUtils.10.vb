@@ -161,6 +161,12 @@ Partial Module FigCmdUtils
           ' shortest spacing of 0.4 gives a threshold of 0.7.
           ' Distances starts with 0 (no leg ends at the first point); the shortest spacing is taken over the legs.
           Dim MinDist As Double = GenDouble.Minimum(Dists.GetRange(1, Dists.Count - 1)) * 1.75
+          ' A closed figure whose start lies inside a dense run is read from the end of its first longer side, so no run passes the start.
+          Dim RotInd As Integer = Dists.FindIndex(Function(D) D > MinDist)
+          If SupExtEntity.IsClosed(Ent) AndAlso RotInd > 1 AndAlso Dists(Pnts.Count - 2) <= MinDist Then
+            Pnts = Pnts.GetRange(RotInd, Pnts.Count - 2 - RotInd).Concat(Pnts.GetRange(0, RotInd + 2)).ToList
+            Dists = SupExtPoint3d.Distances(Pnts)
+          End If
           Dim Ranges As New List(Of GenInteger.IntegerPair)
           ' Arc rebuilding is tried only when the figure is longer than ten thresholds. With a
           ' threshold of 0.7, the length must exceed 7.
@@ -185,6 +191,8 @@ Partial Module FigCmdUtils
                 Ranges.Add(New GenInteger.IntegerPair(BegInd, EndInd))
               End If
             Next
+            ' A closed ring of dense sides is read as two halves, the second listed first so it is found at the middle vertex.
+            If SupExtEntity.IsClosed(Ent) AndAlso RotInd = -1 Then Ranges = New List(Of GenInteger.IntegerPair)({New GenInteger.IntegerPair((Pnts.Count - 2) \ 2, Pnts.Count - 2), New GenInteger.IntegerPair(0, (Pnts.Count - 2) \ 2)})
           End If
           If Ranges.Count > 0 Then
             Dim DidCon As Boolean = False

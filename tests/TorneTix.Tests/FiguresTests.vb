@@ -616,6 +616,34 @@ Public Class FiguresTests
         End Using
     End Sub
 
+    ' FigResArc on closed polylines whose start lies inside a dense run. (a) 0,0 → 60,0, 9 points 11.25° apart on the arc centre
+    ' 50,30 R 10 from 60,30 to 50,40, then 0,40, begun at the arc's 45° point: the run becomes one quarter arc (bulge tan 22.5°)
+    ' on five vertices, area 60·40 − 50 (corner) + 50(π/2 − 1) (segment) = 2378.540. (b) 24 points R 10 about 100,100: two
+    ' half circles (bulge 1), closed, area 100π = 314.159.
+    <Fact>
+    Public Sub RestoreArcsThroughStartOfClosedFigure()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Arc As New List(Of Double), Cir As New List(Of Double)
+        For A As Integer = 0 To 8
+            Arc.AddRange({50 + 10 * Math.Cos(A * Math.PI / 16), 30 + 10 * Math.Sin(A * Math.PI / 16)})
+        Next
+        For A As Integer = 0 To 23
+            Cir.AddRange({100 + 10 * Math.Cos(A * Math.PI / 12), 100 + 10 * Math.Sin(A * Math.PI / 12)})
+        Next
+        Dim Oid As ObjectId = AddPoly(Doc, True, Arc.Skip(8).Concat({0, 40, 0, 0, 60, 0}).Concat(Arc.Take(8)).ToArray())
+        Dim CirId As ObjectId = AddPoly(Doc, True, Cir.ToArray())
+        HostIOFeed(H(Oid) & "," & H(CirId))
+        FigCmdUtils.RestoreArcs()
+        Dim Pl As Polyline = AllOf(Of Polyline)(Doc)(0), Ci As Polyline = AllOf(Of Polyline)(Doc)(1)
+        Assert.Equal({New Point2d(0, 40), New Point2d(0, 0), New Point2d(60, 0), New Point2d(60, 30), New Point2d(50, 40)}, Verts(Doc, Oid).Select(Function(P) New Point2d(Math.Round(P.X, 6), Math.Round(P.Y, 6))))
+        Assert.Equal({0, 0, 0, 0.4142, 0}, Enumerable.Range(0, 5).Select(Function(I) Math.Round(Pl.GetBulgeAt(I), 4)))
+        Assert.Equal(2378.54, Math.Round(Pl.Area, 3))
+        Assert.Equal({New Point2d(110, 100), New Point2d(90, 100)}, Verts(Doc, CirId).Select(Function(P) New Point2d(Math.Round(P.X, 6), Math.Round(P.Y, 6))))
+        Assert.Equal({1.0, 1.0}, {Ci.GetBulgeAt(0), Ci.GetBulgeAt(1)}.Select(Function(B) Math.Round(B, 4)))
+        Assert.True(Ci.Closed)
+        Assert.Equal(314.159, Math.Round(Ci.Area, 3))
+    End Sub
+
     ' FigPrjSur: from a base at elevation 100 along X over a flat surface at 90, the side picked at 50,20 with 10% slope projects down to the surface 100 away: 50,0,100 → 50,100,90.
     <Fact>
     Public Sub ProjectSlopeToSurface()
