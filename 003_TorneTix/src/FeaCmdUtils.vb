@@ -135,6 +135,7 @@ Module FeaCmdUtils
                     Dim flNew As FeatureLine = oID.GetObject(OpenMode.ForWrite)
 
                     With flNew
+                      .Name = strName
                       .LayerId = LayerAdd(ActDbs, strLayerName, -1)
                       flNew.Color = String2Color(strColor)
                       flNew.StyleId = bFtLinStyle

@@ -182,6 +182,9 @@ Module ParCmdUtils
         Dim segCnt As New List(Of Integer)
         Dim pntLst As New List(Of Point3d)
         Dim oidLst As New List(Of ObjectId)
+        ' One point a segment, behind its end along its outgoing direction (a line's start, or
+        ' back along an arc's end tangent), so a curve that follows turns from that direction.
+        Dim bakLst As New List(Of Point3d)
         Dim scrLst As New List(Of String)(New String() {"ParDedInp"})
         Dim parNam As String = GenDateTime.DateTimeKey(Nothing)
         Dim scrFil As String = SupExtEditor.DwgPath(SupExtEditor.ActEdt()) & parNam & ".scr"
@@ -255,10 +258,10 @@ Module ParCmdUtils
                                                 Dim mthNam As String = mkr.StringResult
                                                 Dim parOne As Double = p1r.Value
                                                 Dim parTwo As Double = p2r.Value
-                                                ' The arc starts at endPnt, and prvPnt is the point
-                                                ' before it.
+                                                ' The arc starts at endPnt, and prvPnt lies behind it
+                                                ' along the last segment's outgoing direction.
                                                 Dim endPnt As Point3d = pntLst(pntLst.Count - 1)
-                                                Dim prvPnt As Point3d = pntLst(pntLst.Count - 2)
+                                                Dim prvPnt As Point3d = bakLst(bakLst.Count - 1)
                                                 Dim arcGeo As New CircularArc3d()
                                                 Select Case mthNam
                                                     Case "BC"
@@ -294,6 +297,7 @@ Module ParCmdUtils
                                                     ' the other way round), and its length adds to the
                                                     ' total used for the closure ratio.
                                                     pntLst.Add(arcGeo.EndPoint)
+                                                    bakLst.Add(SupExtMath.PntPolar(arcGeo.EndPoint, SupExtMath.Azimuth(arcGeo.Center, arcGeo.EndPoint) + CDbl(IIf(ExtCircularArc.TurnFromString(trnDir) = ExtCircularArc.TurnDirection.Right, 270, 90)), 1))
                                                     totDis += arcObj.Length
                                                     arcObj.Dispose()
                                                     tr.Commit()
@@ -373,10 +377,11 @@ Module ParCmdUtils
                                 oidLst.RemoveAt(oidLst.Count - 1)
                                 Dim remCnt As Integer = segCnt(segCnt.Count - 1)
                                 ' Drops the script lines recorded for the last segment, then its
-                                ' end point, so the next call starts from the previous point.
+                                ' end and back points, so the next call starts from the previous point.
                                 scrLst.RemoveRange(scrLst.Count - remCnt, remCnt)
                                 segCnt.RemoveAt(segCnt.Count - 1)
                                 pntLst.RemoveAt(pntLst.Count - 1)
+                                bakLst.RemoveAt(bakLst.Count - 1)
                                 SupExtEditor.DrawDot(SupExtEditor.ActEdt(), pntLst(pntLst.Count - 1), 8)
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> Removing Segment " & segNum & " ... Done.", True)
                             End If
@@ -446,6 +451,7 @@ Module ParCmdUtils
                                     tr.AddNewlyCreatedDBObject(linObj, True)
                                     oidLst.Add(linObj.ObjectId)
                                     pntLst.Add(linObj.EndPoint)
+                                    bakLst.Add(linObj.StartPoint)
                                     linObj.Dispose()
                                     tr.Commit()
                                 End Using

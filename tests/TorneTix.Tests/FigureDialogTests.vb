@@ -217,13 +217,13 @@ Public Class FigureDialogTests
         Assert.Contains("Overrule Labels Turned Off", FiguresTests.Out())
     End Sub
 
-    ' FeaEdtCmd eXport then Import: a feature line through 0,0,10 / 30,40,12 written to a .fef file comes back in a new drawing with the same points.
+    ' FeaEdtCmd eXport then Import: feature line RD-P through 0,0,0 / 80,60,20 written to a .fef file comes back in a new drawing with the same name and points.
     <Fact>
     Public Sub FeatureLinesExportImport()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 10, 30, 40, 12)
+        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 80, 60, 20)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            CivFeature.FeatureAdd(Pln, "", "Standard", Nothing)
+            CType(T.GetObject(CivFeature.FeatureAdd(Pln, "", "Standard", Nothing), OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine).Name = "RD-P"
             T.Commit()
         End Using
         Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".fef")
@@ -233,13 +233,14 @@ Public Class FigureDialogTests
         FeaCmdUtils.EditCommands()
         Dim Lns As String() = IO.File.ReadAllLines(Fil)
         Assert.Equal("1.0", Lns(0))
-        Assert.Contains("30,40,12,0", Lns)
+        Assert.Contains("80,60,20,0", Lns)
         Dim Doc2 As Document = TestHost.NewDrawing()
         FormDriver.AnswerNextFileDialog(Fil)
         HostIOFeed("Import")
         FeaCmdUtils.EditCommands()
         Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc2).Single()
-        Assert.Equal({New Point3d(0, 0, 10), New Point3d(30, 40, 12)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
+        Assert.Equal("RD-P", Fl.Name)
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(80, 60, 20)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
         IO.File.Delete(Fil)
     End Sub
 

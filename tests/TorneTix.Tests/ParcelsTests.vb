@@ -209,6 +209,20 @@ Public Class ParcelsTests
         Assert.Contains("CloDis: 50.0000", TestHost.Output.ToString())
     End Sub
 
+    ' ParDedInp reverse curve: from 0,0 N 30, E 40, curve right L 15.7079633 R 10 (centre 40,20, ends 50,20 heading south),
+    ' a second curve right then Undo, curve left L 15.7079633 R 10 (centre 60,20, ends 60,10 heading east), E 10 to 70,10:
+    ' closure from 70,10 to 0,0 azimuth 270 - atan(10/70) = 261°52'12", distance sqrt(5000) = 70.7107.
+    <Fact>
+    Public Sub DeedEntryCurveAfterCurveTurnsFromArcEnd()
+        Dim Doc As Document = TestHost.NewDrawing("LOT6", "0,0", "100", "30", "190", "40", "Curve", "Right", "LR", "15.7079633", "10",
+                                                  "Curve", "Right", "LR", "15.7079633", "10", "Undo", "Curve", "Left", "LR", "15.7079633", "10", "190", "10", "End")
+        Application.SetSystemVariable("DWGPREFIX", IO.Path.GetTempPath())
+        ParCmdUtils.DeedEntry()
+        Dim Arc As Arc = Ents(Of Arc)(Doc)(1)
+        Assert.True(Arc.Center.IsEqualTo(New Point3d(60, 20, 0), New Tolerance(0.001, 0.001)), Arc.Center.ToString())
+        Assert.Contains("CloAzi: 261°52'12"" CloDis: 70.7107", TestHost.Output.ToString())
+    End Sub
+
     ''' <summary>Shows a program dialog as its command does, with the handler run once it is up.</summary>
     Private Shared Sub ShowDialog(Of T As System.Windows.Forms.Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
         FormDriver.Clear()
