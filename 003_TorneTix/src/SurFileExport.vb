@@ -261,9 +261,9 @@ Public Class SurFileExport
     End Sub
     Private Function FilterExt(FltStr As String) As String
         Dim ExtPos As Integer = FltStr.IndexOf("(")
-        ' Expects filter text shaped like "Name (*.ext)" and takes the three characters after
-        ' "(*.": for "LandXML (*.xml)" the "(" is at 8, so Substring(11, 3) gives "xml".
-        Dim FltExt As String = FltStr.Substring(ExtPos + 3, 3)
+        ' Expects filter text shaped like "Name (*.ext)" and takes the characters after "(*." up to
+        ' the ")": "LandXML (*.xml)" gives "xml" and "GoCAD Tsurf Format (*.ts)" gives "ts".
+        Dim FltExt As String = FltStr.Substring(ExtPos + 3, FltStr.IndexOf(")", ExtPos) - ExtPos - 3)
         Return FltExt
     End Function
 End Class

@@ -787,7 +787,7 @@ Public Class TinFile
                     Dim UpzLvl As Byte = InpBin.ReadByte
                     Dim Chksum As Byte = InpBin.ReadByte
                     Dim FilTyp As String = New String(InpBin.ReadChars(20))
-                    Dim FilDsc As String = New String(InpBin.ReadChars(32))
+                    _DesStr = New String(InpBin.ReadChars(32)).TrimEnd(" "c, ControlChars.NullChar)
                     Dim FilSta As Byte = InpBin.ReadByte
                     Dim FilLvl As Byte = InpBin.ReadByte
                     Dim FilFlg As Byte = InpBin.ReadByte
@@ -1112,7 +1112,7 @@ Public Class TinFile
                     Next
                     OutTxt.WriteLine("EDGES")
                     For LopI As Integer = 0 To _EdgLst.Count - 1
-                        OutTxt.WriteLine(String.Format("{0} {1} {2} {3}", LopI + 1, _EdgLst(LopI).Id1, _EdgLst(LopI).Id2, GenBoolean.ToByte(_EdgLst(LopI).Int)))
+                        OutTxt.WriteLine(String.Format("{0} {1} {2} {3}", LopI + 1, _EdgLst(LopI).Id1 + 1, _EdgLst(LopI).Id2 + 1, GenBoolean.ToByte(_EdgLst(LopI).Int)))
                     Next
                     OutTxt.WriteLine("TRIANGLES")
                     For LopI As Integer = 0 To _TriLst.Count - 1
@@ -1129,10 +1129,10 @@ Public Class TinFile
                         If Pt5 > Pt6 Then Pt5.SwapWith(Pt6)
                         'Get the edges
                         For LopJ As Integer = 0 To _EdgLst.Count - 1
-                            If _EdgLst(LopJ).Id1 = Pt1 AndAlso _EdgLst(LopJ).Id2 = Pt2 Then Ed1 = LopJ
-                            If _EdgLst(LopJ).Id1 = Pt3 AndAlso _EdgLst(LopJ).Id2 = Pt4 Then Ed2 = LopJ
+                            If _EdgLst(LopJ).Id1 = Pt1 AndAlso _EdgLst(LopJ).Id2 = Pt2 Then Ed1 = LopJ + 1
+                            If _EdgLst(LopJ).Id1 = Pt3 AndAlso _EdgLst(LopJ).Id2 = Pt4 Then Ed2 = LopJ + 1
                             If _EdgLst(LopJ).Id1 = Pt5 AndAlso _EdgLst(LopJ).Id2 = Pt6 Then
-                                Ed3 = LopJ
+                                Ed3 = LopJ + 1
                             End If
                         Next
                         OutTxt.WriteLine(String.Format("{0} {1} {2} {3}", LopI + 1, Ed1, Ed2, Ed3))

@@ -318,28 +318,66 @@ Public Class SurfaceDialogTests
         Assert.All(Pts, Sub(P) Assert.Equal(50.0, P.Position.Z, 6))
     End Sub
 
+    ''' <summary>SurFilExp: the drawing's first TIN exported in the format Fmt into a new folder (returned).</summary>
+    Private Shared Function ExportTin(ByVal Fmt As String) As String
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of ListBox)(F, "TinLst").SetSelected(0, True)
+                                    Dim Lst As ComboBox = Ctl(Of ComboBox)(F, "TinFmt")
+                                    Lst.SelectedIndex = Lst.Items.IndexOf(Fmt)
+                                    Ctl(Of TextBox)(F, "FolNam").Text = Dir
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurFileExport())
+        Return Dir
+    End Function
+
     ' SurFilExp: TIN "G" exported as LandXML into a folder: the folder holds G.xml naming the surface.
     <Fact>
     Public Sub ExportSurfaceToFolder()
         Dim Doc = TestHost.NewDrawing()
         AddTin(Doc.Database, "G", Plane(0, 20, 0, 20, 10, 50, 0.1, 0))
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(Dir)
+        Dim Dir As String = ExportTin("LandXML Single Surface (*.xml)")
         Try
-            FormDriver.OnNextDialog(Sub(F)
-                                        Ctl(Of ListBox)(F, "TinLst").SetSelected(0, True)
-                                        Dim Fmt As ComboBox = Ctl(Of ComboBox)(F, "TinFmt")
-                                        Fmt.SelectedIndex = Fmt.Items.IndexOf("LandXML Single Surface (*.xml)")
-                                        Ctl(Of TextBox)(F, "FolNam").Text = Dir
-                                        Click(F, "Accept")
-                                    End Sub)
-            AcApp.ShowModalDialog(New SurFileExport())
             Dim Fil As String = IO.Path.Combine(Dir, "G.xml")
             Assert.True(IO.File.Exists(Fil), TestHost.Output.ToString)
             Assert.Contains("G", IO.File.ReadAllText(Fil))
         Finally
             IO.Directory.Delete(Dir, True)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' SurFilExp of the valley A(200,100,30) B(230,92,50) C(260,100,30) D(230,108,50), faces ABC and ACD, in the format Fmt,
+    ''' then SurFilImp of the file written (valley.Ext) in a new drawing: z(230,95) = 50 - 20 * 3/8 = 42.5 (B to the middle
+    ''' of AC, 3 of 8 along) and z(230,100) = 30 on AC.
+    ''' </summary>
+    Private Shared Sub ReadsValleyBack(ByVal Fmt As String, ByVal Ext As String)
+        TestHost.NewDrawing()
+        Dim A As New Point3d(200, 100, 30), B As New Point3d(230, 92, 50), C As New Point3d(260, 100, 30), D As New Point3d(230, 108, 50)
+        Surfaces.QuickMakeTin(New List(Of Triangle) From {New Triangle(A, B, C, 0), New Triangle(A, C, D, 0)}, "valley")
+        Dim Fil As String = IO.Path.Combine(ExportTin(Fmt), "valley" & Ext)
+        Assert.True(IO.File.Exists(Fil), TestHost.Output.ToString)
+        Dim Doc = TestHost.NewDrawing()
+        FormDriver.AnswerNextFileDialog(Fil)
+        SurCmdUtils.Import()
+        Dim Sur As CivDbs.Surface = Assert.Single(SurfaceTests.Surfaces(Doc.Database))
+        Assert.Equal(42.5, Sur.FindElevationAtXY(230, 95), 6)
+        Assert.Equal(30.0, Sur.FindElevationAtXY(230, 100), 6)
+    End Sub
+
+    ' SurFilExp GoCAD: the valley written as valley.ts (the extension up to the ")"), which SurFilImp reads back.
+    <Fact>
+    Public Sub SurFilExp_WritesGoCadTs()
+        ReadsValleyBack("GoCAD Tsurf Format (*.ts)", ".ts")
+    End Sub
+
+    ' SurFilExp ESRI: the valley written as valley.net with 1-based ids (as the reader and a hand-written file take them),
+    ' which SurFilImp reads back.
+    <Fact>
+    Public Sub SurFilExp_WritesNetItsImportReads()
+        ReadsValleyBack("ESRI ArcInfo UnGenTin (*.net)", ".net")
     End Sub
 
     ' SurFilCvt: a 3 x 3 ASCII grid converted to CSV points: 9 lines, the north-east node 10 + 4.

@@ -609,6 +609,23 @@ Public Class SurfaceTests
         Assert.Equal(15.0, Sur.FindElevationAtXY(1012.5, 2007.5), 6)
     End Sub
 
+    ' SurFilImp: a Trimble TIN file written by TinFile.Export, described "ttm by hand" (the valley A(200,100,30)
+    ' B(230,92,50) C(260,100,30) D(230,108,50), faces ABC and ACD): a TIN surface described "ttm by hand", 42.5 at (230, 95).
+    <Fact>
+    Public Sub SurFilImp_KeepsTtmDescription()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = TempName(".ttm")
+        Dim Tin As New TinFile With {.Description = "ttm by hand", .Extents = New Extents3d(New Point3d(200, 92, 30), New Point3d(260, 108, 50))}
+        Tin.Points = New List(Of Point3d) From {New Point3d(200, 100, 30), New Point3d(230, 92, 50), New Point3d(260, 100, 30), New Point3d(230, 108, 50)}
+        Tin.Triangles = New List(Of TinSupport.TinTriangle) From {New TinSupport.TinTriangle With {.Id1 = 0, .Id2 = 1, .Id3 = 2}, New TinSupport.TinTriangle With {.Id1 = 0, .Id2 = 2, .Id3 = 3}}
+        Assert.True(Tin.Export(FilNam))
+        FormDriver.AnswerNextFileDialog(FilNam)
+        SurCmdUtils.Import()
+        Dim Sur As CivDb.Surface = Assert.Single(Surfaces(Doc.Database))
+        Assert.Equal("ttm by hand", Sur.Description)
+        Assert.Equal(42.5, Sur.FindElevationAtXY(230, 95), 6)
+    End Sub
+
     ' SurMulDem: two DEM files, Separate: one grid surface per file; Combined: one TIN holding the file's nodes.
     <Fact>
     Public Sub SurMulDem_ImportsDemsSeparateAndCombined()
