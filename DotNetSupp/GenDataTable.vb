@@ -307,7 +307,7 @@ Namespace DotNetSupp
 
         Public Sub SaveCSV(ByVal Tbl As DataTable, ByVal CsvFil As String)
             Dim Sb As New StringBuilder
-            Sb.AppendLine(String.Join(",", Tbl.Columns.Cast(Of DataColumn).Select(Function(c) CsvField(c.ColumnName))))
+            Sb.AppendLine(String.Join(",", Tbl.Columns.Cast(Of DataColumn).Select(Function(c) CsvField(c.Caption))))
             For Each Row As DataRow In Tbl.Rows
                 Sb.AppendLine(String.Join(",", Row.ItemArray.Select(Function(v) CsvField(v))))
             Next
@@ -317,7 +317,7 @@ Namespace DotNetSupp
         ''' <summary>The table as tab-separated text (header line first) on the clipboard.</summary>
         Public Sub SaveClip(ByVal Tbl As DataTable)
             Dim Sb As New StringBuilder
-            Sb.AppendLine(String.Join(vbTab, Tbl.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName)))
+            Sb.AppendLine(String.Join(vbTab, Tbl.Columns.Cast(Of DataColumn).Select(Function(c) c.Caption)))
             For Each Row As DataRow In Tbl.Rows
                 Sb.AppendLine(String.Join(vbTab, Row.ItemArray.Select(Function(v) If(v Is DBNull.Value, "", Convert.ToString(v, CultureInfo.InvariantCulture)))))
             Next
@@ -329,7 +329,7 @@ Namespace DotNetSupp
             Dim Sb As New StringBuilder
             Sb.AppendLine("<html><head><meta charset='utf-8'><title>" & Enc(Tbl.TableName) & "</title></head><body>")
             Sb.AppendLine("<table border='1'>")
-            Sb.AppendLine("<tr>" & String.Concat(Tbl.Columns.Cast(Of DataColumn).Select(Function(c) "<th>" & Enc(c.ColumnName) & "</th>")) & "</tr>")
+            Sb.AppendLine("<tr>" & String.Concat(Tbl.Columns.Cast(Of DataColumn).Select(Function(c) "<th>" & Enc(c.Caption) & "</th>")) & "</tr>")
             For Each Row As DataRow In Tbl.Rows
                 Sb.AppendLine("<tr>" & String.Concat(Row.ItemArray.Select(Function(v) "<td>" & Enc(v) & "</td>")) & "</tr>")
             Next
@@ -366,11 +366,12 @@ Namespace DotNetSupp
         ''' <summary>
         ''' Loads the grid's rows into the table (both callers hand a new table and then save it): a column per grid
         ''' column by its name, made when the table lacks it (typed as the grid column's value type, else text); the
-        ''' new-row placeholder is left out; empty cells stay DBNull.
+        ''' new-row placeholder is left out; empty cells stay DBNull. Each new column is captioned with the grid
+        ''' column's header text, which the Save routines write as the header line.
         ''' </summary>
         Public Sub LoadGrid(ByVal Tbl As DataTable, ByVal Grd As DataGridView)
             For Each GrdCol As DataGridViewColumn In Grd.Columns
-                If Not Tbl.Columns.Contains(GrdCol.Name) Then Tbl.Columns.Add(GrdCol.Name, If(GrdCol.ValueType, GetType(String)))
+                If Not Tbl.Columns.Contains(GrdCol.Name) Then Tbl.Columns.Add(GrdCol.Name, If(GrdCol.ValueType, GetType(String))).Caption = GrdCol.HeaderText
             Next
             For Each GrdRow As DataGridViewRow In Grd.Rows
                 If GrdRow.IsNewRow Then Continue For

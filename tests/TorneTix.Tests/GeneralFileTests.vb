@@ -146,6 +146,35 @@ Public Class GeneralFileTests
         Assert.Contains("P1    12.5", O)
     End Sub
 
+    ' GenTblOut: a table (title, headers Lot / Area (sq m) / Owner name, rows A 12.5 Li and B 300 Ng) picked, Save as
+    ' lots.csv: the header line is the headers shown, then the rows.
+    <Fact>
+    Public Sub TableOutputSavesHeaders()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Tbl As New Table()
+        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, Tbl)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Tbl = CType(T.GetObject(Oid, OpenMode.ForWrite), Table)
+            Tbl.SetSize(4, 3)
+            Tbl.Cells(0, 0).TextString = "Lots"
+            For Each C In {Tuple.Create(1, "Lot", "Area (sq m)", "Owner name"), Tuple.Create(2, "A", "12.5", "Li"), Tuple.Create(3, "B", "300", "Ng")}
+                Tbl.Cells(C.Item1, 0).TextString = C.Item2 : Tbl.Cells(C.Item1, 1).TextString = C.Item3 : Tbl.Cells(C.Item1, 2).TextString = C.Item4
+            Next
+            T.Commit()
+        End Using
+        Dim Fil As String = TempFile("lots.csv")
+        IO.File.Delete(Fil)
+        Dim OutOpt As String = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "TblOut", "List")
+        HostIO.Feed({FiguresTests.H(Oid), "Save"})
+        FormDriver.AnswerNextFileDialog(Fil)
+        Try
+            GenCmdUtils.TableOutput()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AppGenSet", "TblOut", OutOpt)
+        End Try
+        Assert.Equal({"Lot,Area (sq m),Owner name", "A,12.5,Li", "B,300,Ng"}, IO.File.ReadAllLines(Fil))
+    End Sub
+
     ' GenVueFrm: Ucs toggles the UCS setting (echoed in the status line), World resets the snap angle, eXit ends.
     <Fact>
     Public Sub ViewFrameViewsUcsAndWorld()
