@@ -121,23 +121,25 @@ Public Class GeneralFileTests
         Assert.Equal("0,0,0", R(FiguresTests.AllOf(Of Line)(Doc)(0).StartPoint))
     End Sub
 
+    ' A table in a new drawing: the title in row 0, then the given rows (header first).
+    Private Shared Function AddTable(ByVal Title As String, ByVal ParamArray Rows()() As String) As ObjectId
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, New Table())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Tbl As Table = CType(T.GetObject(Oid, OpenMode.ForWrite), Table)
+            Tbl.SetSize(Rows.Length + 1, Rows(0).Length)
+            Tbl.Cells(0, 0).TextString = Title
+            For Rw As Integer = 0 To Rows.Length - 1 : For Cl As Integer = 0 To Rows(Rw).Length - 1 : Tbl.Cells(Rw + 1, Cl).TextString = Rows(Rw)(Cl) : Next : Next
+            T.Commit()
+        End Using
+        Return Oid
+    End Function
+
     ' GenTblOut: a table (title, header A/B, one row 1/2) picked, List output: 2 columns, 1 row, listed under the title;
     ' the first column is as wide as its header "Name" (4 + 2).
     <Fact>
     Public Sub TableOutputLists()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim Tbl As New Table()
-        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, Tbl)
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Tbl = CType(T.GetObject(Oid, OpenMode.ForWrite), Table)
-            Tbl.SetSize(3, 2)
-            Tbl.Cells(0, 0).TextString = "Stakes"
-            Tbl.Cells(1, 0).TextString = "Name"
-            Tbl.Cells(1, 1).TextString = "Value"
-            Tbl.Cells(2, 0).TextString = "P1"
-            Tbl.Cells(2, 1).TextString = "12.5"
-            T.Commit()
-        End Using
+        Dim Oid As ObjectId = AddTable("Stakes", {"Name", "Value"}, {"P1", "12.5"})
         HostIO.Feed({FiguresTests.H(Oid), "List"})
         GenCmdUtils.TableOutput()
         Dim O As String = FiguresTests.Out()
@@ -150,18 +152,7 @@ Public Class GeneralFileTests
     ' lots.csv: the header line is the headers shown, then the rows.
     <Fact>
     Public Sub TableOutputSavesHeaders()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim Tbl As New Table()
-        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, Tbl)
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Tbl = CType(T.GetObject(Oid, OpenMode.ForWrite), Table)
-            Tbl.SetSize(4, 3)
-            Tbl.Cells(0, 0).TextString = "Lots"
-            For Each C In {Tuple.Create(1, "Lot", "Area (sq m)", "Owner name"), Tuple.Create(2, "A", "12.5", "Li"), Tuple.Create(3, "B", "300", "Ng")}
-                Tbl.Cells(C.Item1, 0).TextString = C.Item2 : Tbl.Cells(C.Item1, 1).TextString = C.Item3 : Tbl.Cells(C.Item1, 2).TextString = C.Item4
-            Next
-            T.Commit()
-        End Using
+        Dim Oid As ObjectId = AddTable("Lots", {"Lot", "Area (sq m)", "Owner name"}, {"A", "12.5", "Li"}, {"B", "300", "Ng"})
         Dim Fil As String = TempFile("lots.csv")
         IO.File.Delete(Fil)
         Dim OutOpt As String = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "TblOut", "List")
