@@ -121,29 +121,49 @@ Public Class GeneralFileTests
         Assert.Equal("0,0,0", R(FiguresTests.AllOf(Of Line)(Doc)(0).StartPoint))
     End Sub
 
+    ' A table in a new drawing: the title in row 0, then the given rows (header first).
+    Private Shared Function AddTable(ByVal Title As String, ByVal ParamArray Rows()() As String) As ObjectId
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, New Table())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Tbl As Table = CType(T.GetObject(Oid, OpenMode.ForWrite), Table)
+            Tbl.SetSize(Rows.Length + 1, Rows(0).Length)
+            Tbl.Cells(0, 0).TextString = Title
+            For Rw As Integer = 0 To Rows.Length - 1 : For Cl As Integer = 0 To Rows(Rw).Length - 1 : Tbl.Cells(Rw + 1, Cl).TextString = Rows(Rw)(Cl) : Next : Next
+            T.Commit()
+        End Using
+        Return Oid
+    End Function
+
     ' GenTblOut: a table (title, header A/B, one row 1/2) picked, List output: 2 columns, 1 row, listed under the title;
     ' the first column is as wide as its header "Name" (4 + 2).
     <Fact>
     Public Sub TableOutputLists()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim Tbl As New Table()
-        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, Tbl)
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Tbl = CType(T.GetObject(Oid, OpenMode.ForWrite), Table)
-            Tbl.SetSize(3, 2)
-            Tbl.Cells(0, 0).TextString = "Stakes"
-            Tbl.Cells(1, 0).TextString = "Name"
-            Tbl.Cells(1, 1).TextString = "Value"
-            Tbl.Cells(2, 0).TextString = "P1"
-            Tbl.Cells(2, 1).TextString = "12.5"
-            T.Commit()
-        End Using
+        Dim Oid As ObjectId = AddTable("Stakes", {"Name", "Value"}, {"P1", "12.5"})
         HostIO.Feed({FiguresTests.H(Oid), "List"})
         GenCmdUtils.TableOutput()
         Dim O As String = FiguresTests.Out()
         Assert.Contains("DS> Found (2) Columns, (1) Rows.", O)
         Assert.Contains("Stakes", O)
         Assert.Contains("P1    12.5", O)
+    End Sub
+
+    ' GenTblOut: a table (title, headers Lot / Area (sq m) / Owner name, rows A 12.5 Li and B 300 Ng) picked, Save as
+    ' lots.csv: the header line is the headers shown, then the rows.
+    <Fact>
+    Public Sub TableOutputSavesHeaders()
+        Dim Oid As ObjectId = AddTable("Lots", {"Lot", "Area (sq m)", "Owner name"}, {"A", "12.5", "Li"}, {"B", "300", "Ng"})
+        Dim Fil As String = TempFile("lots.csv")
+        IO.File.Delete(Fil)
+        Dim OutOpt As String = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "TblOut", "List")
+        HostIO.Feed({FiguresTests.H(Oid), "Save"})
+        FormDriver.AnswerNextFileDialog(Fil)
+        Try
+            GenCmdUtils.TableOutput()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AppGenSet", "TblOut", OutOpt)
+        End Try
+        Assert.Equal({"Lot,Area (sq m),Owner name", "A,12.5,Li", "B,300,Ng"}, IO.File.ReadAllLines(Fil))
     End Sub
 
     ' GenVueFrm: Ucs toggles the UCS setting (echoed in the status line), World resets the snap angle, eXit ends.
