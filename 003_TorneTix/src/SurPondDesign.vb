@@ -158,6 +158,9 @@ Public Class SurPondDesign
                     Dim NewEle As Double = CurFea.GeometricExtents.MaxPoint.Z
 
                     Dim TarEle As Double = CurFea.GeometricExtents.MaxPoint.Z
+                    ' The ring's top is the offset's highest Z; no contour is taken at or above it.
+                    Dim TopFea As FeatureLine = ActTrn.GetObject(PriOid, OpenMode.ForRead)
+                    Dim TopEle As Double = TopFea.GeometricExtents.MaxPoint.Z
 
                     Dim NewLop As Boolean = False
                     Do While Not NewLop
@@ -250,7 +253,10 @@ Public Class SurPondDesign
                                         Dim VolRat As Double = (VolNew / VolRng)
                                         Dim EleDif As Double = (NewEle - TarEle)
                                         Dim EleNew As Double = (EleDif * VolRat)
-                                        NewEle = (TarEle + EleNew)
+                                        ' A next elevation at or above the ring's top is taken 0.001
+                                        ' below it; only when that still holds too little does the
+                                        ' search go above the top and stop.
+                                        NewEle = If(NewEle < TopEle - 0.001, Math.Min(TarEle + EleNew, TopEle - 0.001), TarEle + EleNew)
                                         NewNxt = True
                                     End If
                                 Else

@@ -48,29 +48,45 @@ Public Class HostGeometryTests
     ' 69.76 x 49.76, stays (area 3470.8).
     <Fact>
     Public Sub SurPndDes_SizesPondToTargetVolume()
+        Dim Doc As Document = SizePond(50, 30, 20, 12, 3, 8000)
+        Assert.Contains("Final Volume 7969.3 (-0.3837% Variance), Elevation 23.29, in 7 Iterations", FiguresTests.Out())
+        Dim Shore As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
+        Assert.Equal(23.29, Shore.Elevation, 2)
+        Assert.InRange(Shore.Area, 3470.7, 3470.9)
+    End Sub
+
+    ' SurPndDes near the ring's top: floor 40 x 20 at 50, offset 10 at side slope 2 (ring top 55), V(h) = 800h + 120h² +
+    ' 16h³/3 (capacity 7666.7), target 7000: 51 (925.3) and 52 (2122.7) point to 56.07, above the top, so the next pass is
+    ' 54.999 (7664.3); then 54.6048, 54.7601, 54.6978 and 7016.2 at 54.72 (h 4.7226), the 8th pass; shore 58.89 x 38.89.
+    <Fact>
+    Public Sub SurPndDes_SizesPondNearRingTop()
+        Dim Doc As Document = SizePond(40, 20, 50, 10, 2, 7000)
+        Assert.Contains("Final Volume 7016.2 (0.2317% Variance), Elevation 54.72, in 8 Iterations", FiguresTests.Out())
+        Assert.InRange(FiguresTests.AllOf(Of Polyline)(Doc).Single().Area, 2290.2, 2290.4)
+    End Sub
+
+    ' SurPndDes on a closed feature line W x D at elevation Z (from 100,100), offset Ofs at side slope Slp, target Tar, 0.5 %.
+    Private Shared Function SizePond(W As Double, D As Double, Z As Double, Ofs As Decimal, Slp As Decimal, Tar As Decimal) As Document
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Fid As ObjectId
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 100, 100, 20, 150, 100, 20, 150, 130, 20, 100, 130, 20))
+            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 100, 100, Z, 100 + W, 100, Z, 100 + W, 100 + D, Z, 100, 100 + D, Z))
             Tr.Commit()
         End Using
         FiguresTests.HostIOFeed(FiguresTests.H(Fid))
         Autodesk.StandIn.FormDriver.OnNextDialog(Sub(F)
                                                      Dim C = Function(N As String) F.Controls.Find(N, True)(0)
                                                      CType(C("FeaPik"), Windows.Forms.Button).PerformClick()
-                                                     CType(C("BegOfs"), Windows.Forms.NumericUpDown).Value = 12
-                                                     CType(C("SidSlp"), Windows.Forms.NumericUpDown).Value = 3
+                                                     CType(C("BegOfs"), Windows.Forms.NumericUpDown).Value = Ofs
+                                                     CType(C("SidSlp"), Windows.Forms.NumericUpDown).Value = Slp
                                                      CType(C("TolVal"), Windows.Forms.NumericUpDown).Value = 0.5D
                                                      CType(C("MaxItr"), Windows.Forms.NumericUpDown).Value = 99
-                                                     CType(C("TarVol"), Windows.Forms.NumericUpDown).Value = 8000
+                                                     CType(C("TarVol"), Windows.Forms.NumericUpDown).Value = Tar
                                                      CType(C("Accept"), Windows.Forms.Button).PerformClick()
                                                  End Sub)
         Using Dlg As New SurPondDesign() : Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Dlg) : End Using
-        Assert.Contains("Final Volume 7969.3 (-0.3837% Variance), Elevation 23.29, in 7 Iterations", FiguresTests.Out())
-        Dim Shore As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
-        Assert.Equal(23.29, Shore.Elevation, 2)
-        Assert.InRange(Shore.Area, 3470.7, 3470.9)
-    End Sub
+        Return Doc
+    End Function
 
     ' DrwBufZon: a polyline 10,5 → 20,5 buffered by 1: a 10 x 2 band and a circle of radius 1 at each end, united into one
     ' outline (back to its start) round a stadium of area 10 x 2 + pi = 23.1416 (the parts added up would be 20 + 2 pi).

@@ -150,6 +150,25 @@ Public Class HostSetupTests
         ImportsSite(Doc, FilNam)
     End Sub
 
+    ' SurFilImp: a LandXML file ell.xml, an L of six points P1 (0,200,1) P2 (20,200,2) P3 (20,210,3) P4 (10,210,4)
+    ' P5 (10,220,5) P6 (0,220,6) and the faces P1P2P3, P1P3P4, P1P4P6, P4P5P6: the surface is those 4 faces, nothing in
+    ' the notch P3-P5-P4 (14,213), and at (15,202) in P1P2P3 (z = 1 + 0.05x + 0.1(y - 200)) 1.95.
+    <Fact>
+    Public Sub SurFilImp_ImportsLandXmlOnItsFacesOnly()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-xml-" & Guid.NewGuid().ToString("N"), "ell.xml")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(FilNam))
+        IO.File.WriteAllText(FilNam, "<LandXML><Surfaces><Surface name=""Ell""><Definition surfType=""TIN""><Pnts><P id=""1"">200 0 1</P><P id=""2"">200 20 2</P>" &
+                             "<P id=""3"">210 20 3</P><P id=""4"">210 10 4</P><P id=""5"">220 10 5</P><P id=""6"">220 0 6</P></Pnts>" &
+                             "<Faces><F>1 2 3</F><F>1 3 4</F><F>1 4 6</F><F>4 5 6</F></Faces></Definition></Surface></Surfaces></LandXML>")
+        FormDriver.AnswerNextFileDialog(FilNam)
+        SurCmdUtils.Import()
+        Dim Tin As CivDb.TinSurface = CType(Assert.Single(SurfaceTests.Surfaces(Doc.Database)), CivDb.TinSurface)
+        Assert.Equal(4, Tin.Triangles.Count)
+        Assert.Throws(Of Autodesk.Civil.PointNotOnEntityException)(Function() Tin.FindElevationAtXY(14, 213))
+        Assert.Equal(1.95, Tin.FindElevationAtXY(15, 202), 6)
+    End Sub
+
     ' SurFilImp: a ridge as an ESRI UnGenTin file ridge.net, nodes (0,10,10) (20,5,0) (40,10,10) (20,15,0) and two faces
     ' that share the long diagonal (0,10)-(40,10) (a fresh triangulation takes the short one, giving 5 and 0 below): a
     ' TIN surface on the file's faces, 10 at (10, 10) and at (20, 10), described as the file is ("Imported .NET file ...").

@@ -16,7 +16,8 @@ Namespace Autodesk.AECC.Interop.UiLand
     Public Class AeccSurfaces
         ''' <summary>
         ''' Each LandXML surface becomes a TIN surface of its name in the active drawing, built on its points (P: northing
-        ''' easting elevation) and faces (F: three point ids), each face's sides kept as breaklines. Returns the (last) surface made.
+        ''' easting elevation) and faces (F: three point ids), each face's sides kept as breaklines, no triangle where the file
+        ''' has no face. Returns the (last) surface made.
         ''' </summary>
         Public Function ImportXML(ByVal FileName As String) As Civil.DatabaseServices.TinSurface
             Dim Sur As Civil.DatabaseServices.TinSurface = Nothing
@@ -47,6 +48,14 @@ Namespace Autodesk.AECC.Interop.UiLand
                 Sur.Breaklines.Add(Civil.DatabaseServices.Flat.FromPoints(F))
             Next
             Sur.AddVertices(Points)
+            ' The surface is the file's faces only: a triangle that fills the hull where the file has no face is hidden.
+            Dim Key As Func(Of IEnumerable(Of Point3d), String) = Function(Ps) String.Join(";", Ps.Take(3).Select(Function(P) Math.Round(P.X, 6) & "," & Math.Round(P.Y, 6)).OrderBy(Function(S) S))
+            Dim Own As New HashSet(Of String)(Faces.Select(Key))
+            For Each T As Integer() In Sur.Tris.ToList()
+                Dim Tri As Point3d() = T.Select(Function(I) Sur.Pts(I)).ToArray()
+                If Not Own.Contains(Key(Tri)) Then Sur.Boundaries.Add(New Civil.DatabaseServices.SurfaceBoundaryData() With {.Kind = Civil.SurfaceBoundaryType.Hide, .Points = Tri})
+            Next
+            Sur.Build()
             Return Sur
         End Function
     End Class
