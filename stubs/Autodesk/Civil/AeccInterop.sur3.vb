@@ -17,7 +17,7 @@ Namespace Autodesk.AECC.Interop.UiLand
         ''' <summary>
         ''' Each LandXML surface becomes a TIN surface of its name in the active drawing, built on its points (P: northing
         ''' easting elevation) and faces (F: three point ids), each face's sides kept as breaklines, no triangle where the file
-        ''' has no face. Returns the (last) surface made.
+        ''' has no face (a file of points alone is triangulated whole). Returns the (last) surface made.
         ''' </summary>
         Public Function ImportXML(ByVal FileName As String) As Civil.DatabaseServices.TinSurface
             Dim Sur As Civil.DatabaseServices.TinSurface = Nothing
@@ -51,7 +51,7 @@ Namespace Autodesk.AECC.Interop.UiLand
             ' The surface is the file's faces only: a triangle that fills the hull where the file has no face is hidden.
             Dim Key As Func(Of IEnumerable(Of Point3d), String) = Function(Ps) String.Join(";", Ps.Take(3).Select(Function(P) Math.Round(P.X, 6) & "," & Math.Round(P.Y, 6)).OrderBy(Function(S) S))
             Dim Own As New HashSet(Of String)(Faces.Select(Key))
-            For Each T As Integer() In Sur.Tris.ToList()
+            For Each T As Integer() In If(Faces.Count > 0, Sur.Tris.ToList(), New List(Of Integer()))
                 Dim Tri As Point3d() = T.Select(Function(I) Sur.Pts(I)).ToArray()
                 If Not Own.Contains(Key(Tri)) Then Sur.Boundaries.Add(New Civil.DatabaseServices.SurfaceBoundaryData() With {.Kind = Civil.SurfaceBoundaryType.Hide, .Points = Tri})
             Next
