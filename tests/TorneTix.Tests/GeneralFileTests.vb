@@ -42,6 +42,21 @@ Public Class GeneralFileTests
         Assert.Equal({"0,0,0", "3,4,5"}, IO.File.ReadAllLines(Fil))
     End Sub
 
+    ' GenPntExp onto an existing file: DBPoints (-1.5,2.25,0) and (30,40,50); the dialog's overwrite box takes its first
+    ' button (OK), so the file holds the two points, one a line, and nothing of its old text.
+    <Fact>
+    Public Sub PointExportOverwritesFile()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        CurvesTests.AddEnt(Doc, New DBPoint(New Point3d(-1.5, 2.25, 0)))
+        CurvesTests.AddEnt(Doc, New DBPoint(New Point3d(30, 40, 50)))
+        Dim Fil As String = TempFile("old.csv")
+        IO.File.WriteAllText(Fil, "old" & vbLf & "text" & vbLf & "kept")
+        FormDriver.AnswerNextFileDialog(Fil)
+        GenCmdUtils.PointExport()
+        Assert.Contains("""" & Fil & """ already exists. Do you want to overwrite it? -> OK", FiguresTests.Out())
+        Assert.Equal({"-1.5,2.25,0", "30,40,50"}, IO.File.ReadAllLines(Fil))
+    End Sub
+
     ' TrmFxlCmd: a feature file with one layer (red), one symbol (circle + line) and one point code: the layer, the block
     ' and the description key exist, and the counts are echoed.
     <Fact>

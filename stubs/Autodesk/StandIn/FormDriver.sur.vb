@@ -7,6 +7,8 @@ Namespace Autodesk.StandIn
     Partial Public NotInheritable Class FormDriver
 
         Private Shared ReadOnly FileAnswers As New Queue(Of String())
+        ''' <summary>The file dialog whose Open/Save button is being pressed (a box the press opened may be up), else Nothing.</summary>
+        Private Shared Pressing As Form
 
         ''' <summary>
         ''' Queues the file names the next file dialog returns (OK); no names queues a Cancel. A file dialog with nothing
@@ -32,7 +34,7 @@ Namespace Autodesk.StandIn
 
         Private Shared Sub AnswerFileDialogs()
             For Each F As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                If Not F.Visible OrElse F.DialogResult <> DialogResult.None Then Continue For
+                If Not F.Visible OrElse F.DialogResult <> DialogResult.None OrElse F Is Pressing Then Continue For
                 Dim Common As CommonDialog = CommonDialogOf(F)
                 If TypeOf Common Is FolderBrowserDialog Then AnswerFolderBrowser(F, CType(Common, FolderBrowserDialog))
                 Dim Dlg As FileDialog = TryCast(Common, FileDialog)
@@ -47,7 +49,7 @@ Namespace Autodesk.StandIn
                     HostIO.Write("[FileDialog] " & Dlg.Title & " -> Cancel" & vbLf)
                     F.DialogResult = DialogResult.Cancel
                 ElseIf Gone IsNot Nothing Then
-                    ' Mono's dialog would open its own "does not exist" box inside this tick, which nothing answers.
+                    ' Mono's dialog would open its own "does not exist" box and stay open for another name: cancelled instead.
                     HostIO.Write("[FileDialog] " & Dlg.Title & ": " & Gone & " not found -> Cancel" & vbLf)
                     F.DialogResult = DialogResult.Cancel
                 Else
@@ -55,7 +57,17 @@ Namespace Autodesk.StandIn
                     Dim Box As ComboBox = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Dlg), ComboBox)
                     Box.Text = If(Names.Length = 1, Names(0), String.Join(" ", Names.Select(Function(N) """" & N & """")))
                     HostIO.Write("[FileDialog] " & Dlg.Title & " -> " & String.Join("; ", Names) & vbLf)
-                    CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Dlg), Button).PerformClick()
+                    ' pressed from the dialog's own loop, not inside this tick: a box the press opens (Mono's "… already exists.
+                    ' Do you want to overwrite it?" on a Save) is answered by this timer in turn, as any message box
+                    Dim Btn As Button = CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Dlg), Button)
+                    Pressing = F
+                    F.BeginInvoke(New MethodInvoker(Sub()
+                                                        Try
+                                                            Btn.PerformClick()
+                                                        Finally
+                                                            Pressing = Nothing
+                                                        End Try
+                                                    End Sub))
                 End If
             Next
         End Sub
@@ -77,7 +89,7 @@ Namespace Autodesk.StandIn
             Return Nothing
         End Function
 
-        ''' <summary>True while a folder-reading thread of the dialog (its own or its file list's or folder tree's) is still running.</summary>
+        ''' <summary>True while a folder-reading thread of the dialog (its own or its file list's or folder tree's) or the file list's thumbnail thread is still running.</summary>
         Private Shared Function FolderThreadRunning(ByVal Dlg As CommonDialog) As Boolean
             Const Flg As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
             Dim Vfs As New List(Of Object)
@@ -91,7 +103,21 @@ Namespace Autodesk.StandIn
                 Dim Wrk As Threading.Thread = TryCast(V.GetType().GetField("worker", Flg)?.GetValue(V), Threading.Thread)
                 If Wrk IsNot Nothing AndAlso Wrk.IsAlive Then Return True
             Next
-            Return False
+            ' The file list makes its images' thumbnails on a thread it doesn't keep (MWFFileView.ThumbnailCreator), which holds
+            ' the creator's lock while it waits in Invoke on this thread; the Open/Save press stops the creator under that lock.
+            ' Busy while the creator is there: it is stopped here, as the press would, only when its lock is free (busy one more
+            ' tick, for an Invoke it had begun).
+            Dim Thumbs As Object = View?.GetType().GetField("thumbCreator", Flg)?.GetValue(View)
+            If Thumbs Is Nothing Then Return False
+            Dim Lck As Object = Thumbs.GetType().GetField("lockobject", Flg).GetValue(Thumbs)
+            If Threading.Monitor.TryEnter(Lck) Then
+                Try
+                    View.GetType().GetMethod("StopThumbnailCreation", Flg).Invoke(View, Nothing)
+                Finally
+                    Threading.Monitor.Exit(Lck)
+                End Try
+            End If
+            Return True
         End Function
 
     End Class
