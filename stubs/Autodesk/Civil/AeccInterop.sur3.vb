@@ -48,10 +48,11 @@ Namespace Autodesk.AECC.Interop.UiLand
                 Sur.Breaklines.Add(Civil.DatabaseServices.Flat.FromPoints(F))
             Next
             Sur.AddVertices(Points)
+            If Faces.Count = 0 Then Return Sur
             ' The surface is the file's faces only: a triangle that fills the hull where the file has no face is hidden.
             Dim Key As Func(Of IEnumerable(Of Point3d), String) = Function(Ps) String.Join(";", Ps.Take(3).Select(Function(P) Math.Round(P.X, 6) & "," & Math.Round(P.Y, 6)).OrderBy(Function(S) S))
             Dim Own As New HashSet(Of String)(Faces.Select(Key))
-            For Each T As Integer() In If(Faces.Count > 0, Sur.Tris.ToList(), New List(Of Integer()))
+            For Each T As Integer() In Sur.Tris.ToList()
                 Dim Tri As Point3d() = T.Select(Function(I) Sur.Pts(I)).ToArray()
                 If Not Own.Contains(Key(Tri)) Then Sur.Boundaries.Add(New Civil.DatabaseServices.SurfaceBoundaryData() With {.Kind = Civil.SurfaceBoundaryType.Hide, .Points = Tri})
             Next
