@@ -288,14 +288,9 @@ Public Class PntEditTransform
             ' The scale is the target pair's span over the source pair's span. For example, 100.05
             ' / 100.00 gives 1.0005.
             UseScl = SupExtMath.Distance(NewBas, Tsec, False) / SupExtMath.Distance(OldBas, Ssec, False)
-            Dim Intrsz As Point3d = Nothing
-            ' The rotation is measured at the point where the source and target lines cross. When
-            ' no crossing is found, no rotation is applied.
-            If SupExtMath.PntIntDirDir(Ssec, OldBas, Tsec, NewBas, Intrsz) > 0 Then
-                UseAng = SupExtMath.Angle3P(Intrsz, OldBas, NewBas, True)
-            Else
-                UseAng = 0.0
-            End If
+            ' The rotation is the clockwise turn from the source direction (primary to secondary) to
+            ' the target direction, both laid off from the source primary, as on the Rotate tab.
+            UseAng = SupExtMath.Angle3P(OldBas, Ssec, OldBas + (Tsec - NewBas), True)
             ShowFactors()
             CalcGrid()
         End If

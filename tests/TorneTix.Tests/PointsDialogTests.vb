@@ -352,6 +352,21 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntEdtTrn: Match 1 (0,0), 2 (-10,0) onto 3 (0,5), 4 (0,-5): azimuth 270 to 180 is a clockwise turn of 270, scale 10/10, so
+    ' each point's azimuth from 1 gains 270 about 3: 2 goes to 4 (0,-5), 3 (az 0, 5) to -5,5, 4 (az 180, 5) to 5,5, 5 (0,10) to -10,5.
+    <Fact>
+    Public Sub TransformMatch()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "A"}, {-10, 0, 0, "B"}, {0, 5, 0, "C"}, {0, -5, 0, "D"}, {0, 10, 0, "E"})
+        Drive(New PntEditTransform(), Sub(F)
+                                          F.MatOpt.Checked = True
+                                          F.SrcPri.Text = "1" : F.SrcSec.Text = "2" : F.TarPri.Text = "3" : F.TarSec.Text = "4"
+                                          F.MatPrc.PerformClick()
+                                          F.Accept.PerformClick()
+                                      End Sub)
+        Assert.Equal({"0,5,0", "0,-5,0", "-5,5,0", "5,5,0", "-10,5,0"}, XY(Cogos(Doc)))
+    End Sub
+
     ' PntEdtTrn: with no points in the drawing the dialog says so and closes.
     <Fact>
     Public Sub TransformNeedsPoints()
