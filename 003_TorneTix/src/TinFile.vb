@@ -1112,7 +1112,7 @@ Public Class TinFile
                     Next
                     OutTxt.WriteLine("EDGES")
                     For LopI As Integer = 0 To _EdgLst.Count - 1
-                        OutTxt.WriteLine(String.Format("{0} {1} {2} {3}", LopI + 1, _EdgLst(LopI).Id1 + 1, _EdgLst(LopI).Id2 + 1, GenBoolean.ToByte(_EdgLst(LopI).Int)))
+                        OutTxt.WriteLine(String.Format("{0} {1} {2} {3}", LopI + 1, _EdgLst(LopI).Id1 + 1, _EdgLst(LopI).Id2 + 1, GenBoolean.ToByte(Not _EdgLst(LopI).Int)))
                     Next
                     OutTxt.WriteLine("TRIANGLES")
                     For LopI As Integer = 0 To _TriLst.Count - 1

@@ -351,9 +351,9 @@ Public Class SurfaceDialogTests
     ''' <summary>
     ''' SurFilExp of the valley A(200,100,30) B(230,92,50) C(260,100,30) D(230,108,50), faces ABC and ACD, in the format Fmt,
     ''' then SurFilImp of the file written (valley.Ext) in a new drawing: z(230,95) = 50 - 20 * 3/8 = 42.5 (B to the middle
-    ''' of AC, 3 of 8 along) and z(230,100) = 30 on AC.
+    ''' of AC, 3 of 8 along) and z(230,100) = 30 on AC. Returns the file written.
     ''' </summary>
-    Private Shared Sub ReadsValleyBack(ByVal Fmt As String, ByVal Ext As String)
+    Private Shared Function ReadsValleyBack(ByVal Fmt As String, ByVal Ext As String) As String
         TestHost.NewDrawing()
         Dim A As New Point3d(200, 100, 30), B As New Point3d(230, 92, 50), C As New Point3d(260, 100, 30), D As New Point3d(230, 108, 50)
         Surfaces.QuickMakeTin(New List(Of Triangle) From {New Triangle(A, B, C, 0), New Triangle(A, C, D, 0)}, "valley")
@@ -365,7 +365,8 @@ Public Class SurfaceDialogTests
         Dim Sur As CivDbs.Surface = Assert.Single(SurfaceTests.Surfaces(Doc.Database))
         Assert.Equal(42.5, Sur.FindElevationAtXY(230, 95), 6)
         Assert.Equal(30.0, Sur.FindElevationAtXY(230, 100), 6)
-    End Sub
+        Return Fil
+    End Function
 
     ' SurFilExp GoCAD: the valley written as valley.ts (the extension up to the ")"), which SurFilImp reads back.
     <Fact>
@@ -374,10 +375,18 @@ Public Class SurfaceDialogTests
     End Sub
 
     ' SurFilExp ESRI: the valley written as valley.net with 1-based ids (as the reader and a hand-written file take them),
-    ' which SurFilImp reads back.
+    ' which SurFilImp reads back; SurPltAll of valley.net draws the border ABCD: area AC 60 x BD 16 / 2 = 480.
     <Fact>
     Public Sub SurFilExp_WritesNetItsImportReads()
-        ReadsValleyBack("ESRI ArcInfo UnGenTin (*.net)", ".net")
+        FormDriver.AnswerNextFileDialog(ReadsValleyBack("ESRI ArcInfo UnGenTin (*.net)", ".net"))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Click(F, "FilSel")
+                                    Ctl(Of CheckBox)(F, "DrwInt").Checked = False
+                                    Ctl(Of CheckBox)(F, "DrwExt").Checked = True
+                                    Click(F, "Accept")
+                                End Sub)
+        Using Dlg As New SurPlotAll() : AcApp.ShowModalDialog(Dlg) : End Using
+        Assert.Equal(480.0, Assert.Single(ModelEntities(Of Polyline)(AcApp.DocumentManager.MdiActiveDocument.Database)).Area, 6)
     End Sub
 
     ' SurFilCvt: a 3 x 3 ASCII grid converted to CSV points: 9 lines, the north-east node 10 + 4.
