@@ -217,8 +217,8 @@ Public Class SurPondDesign
                                 ' depends on base/comparison order, does not matter.
                                 Dim VolCur As Double = Math.Abs(VolTin.GetVolumeProperties.UnadjustedNetVolume)
                                 ' The first pass only records a volume and raises the elevation by
-                                ' 1. While the measured volume is still 0, this repeats, one unit
-                                ' higher each time.
+                                ' 1, no higher than 0.001 below the ring's top. While the measured
+                                ' volume is still 0, this repeats, one unit higher each time.
                                 If PrvVol > 0.0 Then
                                     Dim VolDif As Double = (CDbl(TarVol.Value) / VolCur)
                                     ' Example: target 1000 and current 995 give 1000 / 995 =
@@ -262,7 +262,7 @@ Public Class SurPondDesign
                                 Else
                                     PrvVol = VolCur
                                     TarEle = NewEle
-                                    NewEle += 1.0
+                                    NewEle = If(NewEle < TopEle - 0.001, Math.Min(NewEle + 1.0, TopEle - 0.001), NewEle + 1.0)
                                     OldOid.Add(PriOid)
                                     NewNxt = True
                                 End If

@@ -65,12 +65,22 @@ Public Class HostGeometryTests
         Assert.InRange(FiguresTests.AllOf(Of Polyline)(Doc).Single().Area, 2290.2, 2290.4)
     End Sub
 
-    ' SurPndDes on a closed feature line W x D at elevation Z (from 100,100), offset Ofs at side slope Slp, target Tar, 0.5 %.
-    Private Shared Function SizePond(W As Double, D As Double, Z As Double, Ofs As Decimal, Slp As Decimal, Tar As Decimal) As Document
+    ' SurPndDes in a shallow ring: floor 40 x 20 at 300 (10,10 to 50,30), offset 6 at side slope 4 (ring top 301.5),
+    ' V(h) = 800h + 240h² + 64h³/3 (1812 at 1.5), target 1500: 301 (1061.33), then 301.499 (1810.34), not 302 above the top;
+    ' 301 + 0.499 x 438.67 / 749.00 = 301.2922 (1480.61), 301.3058 and 1501.3 at 301.31 (h 1.3058), the 5th pass; shore 50.45 x 30.45.
+    <Fact>
+    Public Sub SurPndDes_SizesPondInShallowRing()
+        Dim Doc As Document = SizePond(40, 20, 300, 6, 4, 1500, 10)
+        Assert.Contains("Final Volume 1501.3 (0.0873% Variance), Elevation 301.31, in 5 Iterations", FiguresTests.Out())
+        Assert.InRange(FiguresTests.AllOf(Of Polyline)(Doc).Single().Area, 1535.8, 1536.0)
+    End Sub
+
+    ' SurPndDes on a closed feature line W x D at elevation Z (from X0,X0), offset Ofs at side slope Slp, target Tar, 0.5 %.
+    Private Shared Function SizePond(W As Double, D As Double, Z As Double, Ofs As Decimal, Slp As Decimal, Tar As Decimal, Optional X0 As Double = 100) As Document
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Fid As ObjectId
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 100, 100, Z, 100 + W, 100, Z, 100 + W, 100 + D, Z, 100, 100 + D, Z))
+            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, X0, X0, Z, X0 + W, X0, Z, X0 + W, X0 + D, Z, X0, X0 + D, Z))
             Tr.Commit()
         End Using
         FiguresTests.HostIOFeed(FiguresTests.H(Fid))
