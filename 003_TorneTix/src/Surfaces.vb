@@ -324,10 +324,9 @@ Public Module Surfaces
                     GrdHed.NumCol = ((GrdHed.EasMax - GrdHed.EasMin) / GrdHed.CelWid) + 1
                     GrdHed.NulVal = -32767.0
                     GrdHed.Rotate = GrdInf.Orientation
-                    ' VB array bounds are upper indices, so this array has NumRow+1 rows and
-                    ' NumCol+1 columns. The fill loop presets indices 0 to NumRow-1 and 0 to
-                    ' NumCol-1.
-                    Dim GrdVal(GrdHed.NumRow, GrdHed.NumCol) As Double
+                    ' VB array bounds are upper indices, so this array has NumRow rows and NumCol
+                    ' columns. The fill loop presets indices 0 to NumRow-1 and 0 to NumCol-1.
+                    Dim GrdVal(GrdHed.NumRow - 1, GrdHed.NumCol - 1) As Double
                     For RowIdx As Integer = 0 To GrdHed.NumRow - 1
                         For ColIdx As Integer = 0 To GrdHed.NumCol - 1
                             ' Every cell starts as NulVal, so cells that get no vertex below are

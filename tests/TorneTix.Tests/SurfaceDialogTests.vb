@@ -318,13 +318,13 @@ Public Class SurfaceDialogTests
         Assert.All(Pts, Sub(P) Assert.Equal(50.0, P.Position.Z, 6))
     End Sub
 
-    ''' <summary>SurFilExp: the drawing's first TIN exported in the format Fmt into a new folder (returned).</summary>
-    Private Shared Function ExportTin(ByVal Fmt As String) As String
+    ''' <summary>SurFilExp: the drawing's first TIN (Kind "Grd": grid) exported in the format Fmt into a new folder (returned).</summary>
+    Private Shared Function ExportTin(ByVal Fmt As String, Optional ByVal Kind As String = "Tin") As String
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(Dir)
         FormDriver.OnNextDialog(Sub(F)
-                                    Ctl(Of ListBox)(F, "TinLst").SetSelected(0, True)
-                                    Dim Lst As ComboBox = Ctl(Of ComboBox)(F, "TinFmt")
+                                    Ctl(Of ListBox)(F, Kind & "Lst").SetSelected(0, True)
+                                    Dim Lst As ComboBox = Ctl(Of ComboBox)(F, Kind & "Fmt")
                                     Lst.SelectedIndex = Lst.Items.IndexOf(Fmt)
                                     Ctl(Of TextBox)(F, "FolNam").Text = Dir
                                     Click(F, "Accept")
@@ -378,6 +378,50 @@ Public Class SurfaceDialogTests
     <Fact>
     Public Sub SurFilExp_WritesNetItsImportReads()
         ReadsValleyBack("ESRI ArcInfo UnGenTin (*.net)", ".net")
+    End Sub
+
+    ''' <summary>
+    ''' SurFilExp of the grid G, 3 x 4 nodes every 5 from (600,900) (a hand-written DEM), z = 20 + 0.4(x - 600) - 0.2(y - 900):
+    ''' rows from the south 20 22 24 / 19 21 23 / 18 20 22 / 17 19 21, in the format Fmt into a new folder: G's file (G.Ext).
+    ''' </summary>
+    Private Shared Function ExportGrid(ByVal Fmt As String, ByVal Ext As String) As String
+        Dim Dem As String = TempFile(".asc")
+        IO.File.WriteAllText(Dem, "ncols 3" & vbLf & "nrows 4" & vbLf & "xllcenter 600" & vbLf & "yllcenter 900" & vbLf & "cellsize 5" & vbLf & "17 19 21" & vbLf & "18 20 22" & vbLf & "19 21 23" & vbLf & "20 22 24")
+        Dim Doc = TestHost.NewDrawing()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CType(Tr.GetObject(CivDbs.GridSurface.CreateFromDEM(Doc.Database, Dem), OpenMode.ForWrite), CivDbs.GridSurface).Name = "G"
+            Tr.Commit()
+        End Using
+        Return IO.Path.Combine(ExportTin(Fmt, "Grd"), "G" & Ext)
+    End Function
+
+    ' SurFilExp MapWorks: the grid G written as G.msg holds its 12 nodes, read back z 17 to 24, mean
+    ' 20 + (0 + 2 + 4) / 3 - (0 + 1 + 2 + 3) / 4 = 20.5.
+    <Fact>
+    Public Sub SurFilExp_WritesMsgOfTheGridsNodes()
+        Dim Got As New GridFile
+        Got.Import(ExportGrid("MapWorks Surface Grid (*.msg)", ".msg"))
+        Dim Zs As Double() = Got.Elevations.Cast(Of Double).ToArray
+        Assert.Equal(12, Zs.Length)
+        Assert.Equal(17.0, Zs.Min, 6) : Assert.Equal(24.0, Zs.Max, 6) : Assert.Equal(20.5, Zs.Average, 6)
+    End Sub
+
+    ' SurFilImp of the grid G written by SurFilExp, in a new drawing: the grid lies where G lay, 600..610 x 900..915,
+    ' and z(605,910) = 20 + 0.4 * 5 - 0.2 * 10 = 20.
+    <Theory>
+    <InlineData("ESRI ArcView Grid Float (*.flt)", ".flt")>
+    <InlineData("MapWorks Surface Grid (*.msg)", ".msg")>
+    <InlineData("Surfer Ascii/Binary Grid (*.grd)", ".grd")>
+    Public Sub SurFilImp_PutsExportedGridInPlace(ByVal Fmt As String, ByVal Ext As String)
+        Dim Fil As String = ExportGrid(Fmt, Ext)
+        Assert.True(IO.File.Exists(Fil), TestHost.Output.ToString)
+        Dim Doc = TestHost.NewDrawing()
+        FormDriver.AnswerNextFileDialog(Fil)
+        SurCmdUtils.Import()
+        Dim Sur As CivDbs.Surface = Assert.Single(SurfaceTests.Surfaces(Doc.Database))
+        Dim Box As Extents3d = Sur.GeometricExtents
+        Assert.Equal({600.0, 900.0, 610.0, 915.0}, {Box.MinPoint.X, Box.MinPoint.Y, Box.MaxPoint.X, Box.MaxPoint.Y})
+        Assert.Equal(20.0, Sur.FindElevationAtXY(605, 910), 6)
     End Sub
 
     ' SurFilCvt: a 3 x 3 ASCII grid converted to CSV points: 9 lines, the north-east node 10 + 4.

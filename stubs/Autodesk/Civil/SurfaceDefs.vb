@@ -432,6 +432,13 @@ Namespace Autodesk.Civil.DatabaseServices
             Build()
         End Sub
 
+        ''' <summary>Moves the grid's origin (its points are made from it) as the transform moves that point.</summary>
+        Public Overrides Sub TransformBy(ByVal Transform As Matrix3d)
+            Dim P As Point3d = New Point3d(Origin.X, Origin.Y, 0).TransformBy(Transform)
+            Origin = New Point2d(P.X, P.Y)
+            MyBase.TransformBy(Transform)
+        End Sub
+
         ''' <summary>The grid's points and two triangles a full cell.</summary>
         Friend Overrides Function MakeTriangles() As List(Of Integer())
             Pts.Clear()
