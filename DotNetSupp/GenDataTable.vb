@@ -367,19 +367,24 @@ Namespace DotNetSupp
         ''' Loads the grid's rows into the table (both callers hand a new table and then save it): a column per grid
         ''' column by its name, made when the table lacks it (typed as the grid column's value type, else text); the
         ''' new-row placeholder is left out; empty cells stay DBNull. Each new column is captioned with the grid
-        ''' column's header text, which the Save routines write as the header line.
+        ''' column's header text, which the Save routines write as the header line. Every grid column is kept: a name
+        ''' an earlier grid column took gets "_" added.
         ''' </summary>
         Public Sub LoadGrid(ByVal Tbl As DataTable, ByVal Grd As DataGridView)
+            Dim Cols As New List(Of DataColumn)
             For Each GrdCol As DataGridViewColumn In Grd.Columns
-                If Not Tbl.Columns.Contains(GrdCol.Name) Then Tbl.Columns.Add(GrdCol.Name, If(GrdCol.ValueType, GetType(String))).Caption = GrdCol.HeaderText
+                Dim Nam As String = GrdCol.Name
+                Do While Tbl.Columns.Contains(Nam) AndAlso Cols.Contains(Tbl.Columns(Nam)) : Nam &= "_" : Loop
+                If Not Tbl.Columns.Contains(Nam) Then Tbl.Columns.Add(Nam, If(GrdCol.ValueType, GetType(String))).Caption = GrdCol.HeaderText
+                Cols.Add(Tbl.Columns(Nam))
             Next
             For Each GrdRow As DataGridViewRow In Grd.Rows
                 If GrdRow.IsNewRow Then Continue For
                 Dim Row As DataRow = Tbl.NewRow()
                 For Each GrdCol As DataGridViewColumn In Grd.Columns
                     Dim Val As Object = GrdRow.Cells(GrdCol.Index).Value
-                    If Val IsNot Nothing AndAlso Not IsDBNull(Val) AndAlso Not (TypeOf Val Is String AndAlso CStr(Val) = "" AndAlso Tbl.Columns(GrdCol.Name).DataType IsNot GetType(String)) Then
-                        Row(GrdCol.Name) = Val
+                    If Val IsNot Nothing AndAlso Not IsDBNull(Val) AndAlso Not (TypeOf Val Is String AndAlso CStr(Val) = "" AndAlso Cols(GrdCol.Index).DataType IsNot GetType(String)) Then
+                        Row(Cols(GrdCol.Index)) = Val
                     End If
                 Next
                 Tbl.Rows.Add(Row)
@@ -427,11 +432,12 @@ Namespace DotNetSupp
         End Sub
 
         ''' <summary>
-        ''' Writes one worksheet per table (header row, then values; numbers and dates keep their type). An existing
-        ''' file is replaced only when Overwrite is set. Returns False when nothing was written.
+        ''' Writes one worksheet per table (header row of the column names, or of the captions when Captions is set,
+        ''' then values; numbers and dates keep their type). An existing file is replaced only when Overwrite is set.
+        ''' Returns False when nothing was written.
         ''' </summary>
         <Extension>
-        Public Function SaveXLSx(ByVal DatSet As DataSet, ByVal XlsFil As String, ByVal Overwrite As Boolean) As Boolean
+        Public Function SaveXLSx(ByVal DatSet As DataSet, ByVal XlsFil As String, ByVal Overwrite As Boolean, Optional ByVal Captions As Boolean = False) As Boolean
             If DatSet Is Nothing OrElse String.IsNullOrEmpty(XlsFil) Then Return False
             If File.Exists(XlsFil) AndAlso Not Overwrite Then Return False
             Try
@@ -444,7 +450,7 @@ Namespace DotNetSupp
                         If Nam.Length = 0 OrElse Wbk.Worksheets.Contains(Nam) Then Nam = "Sheet" & Num
                         Dim Wks As IXLWorksheet = Wbk.Worksheets.Add(Nam)
                         For Col As Integer = 0 To Tbl.Columns.Count - 1
-                            Wks.Cell(1, Col + 1).Value = Tbl.Columns(Col).ColumnName
+                            Wks.Cell(1, Col + 1).Value = If(Captions, Tbl.Columns(Col).Caption, Tbl.Columns(Col).ColumnName)
                         Next
                         For RowIdx As Integer = 0 To Tbl.Rows.Count - 1
                             For Col As Integer = 0 To Tbl.Columns.Count - 1

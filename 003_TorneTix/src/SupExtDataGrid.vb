@@ -1109,7 +1109,7 @@ Public Module SupExtDataGrid
                         Dim TmpDst As New System.Data.DataSet
                         TmpDst.DataSetName = DwgName(ActEdt)
                         TmpDst.Tables.Add(TmpTbl)
-                        GenDataTable.SaveXLSx(TmpDst, SvfDlg.FileName, True)
+                        GenDataTable.SaveXLSx(TmpDst, SvfDlg.FileName, True, True)
                         TmpDst.Clear() : TmpDst.Dispose()
                 End Select
                 TmpTbl.Clear() : TmpTbl.Dispose()

@@ -164,21 +164,27 @@ Public Class GeneralFileTests
     End Sub
 
     ' GenTblOut: a table (title, headers Lot / Area (sq m) / Owner name, rows A 12.5 Li and B 300 Ng) picked, Save as
-    ' lots.csv: the header line is the headers shown, then the rows.
+    ' lots.csv and as lots.xlsx: the header line (row) is the headers shown, then the rows.
     <Fact>
     Public Sub TableOutputSavesHeaders()
         Dim Oid As ObjectId = AddTable("Lots", {"Lot", "Area (sq m)", "Owner name"}, {"A", "12.5", "Li"}, {"B", "300", "Ng"})
-        Dim Fil As String = TempFile("lots.csv")
-        IO.File.Delete(Fil)
+        Dim Fil As String = TempFile("lots.csv"), Xls As String = TempFile("lots.xlsx")
+        IO.File.Delete(Fil) : IO.File.Delete(Xls)
         Dim OutOpt As String = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "TblOut", "List")
-        HostIO.Feed({FiguresTests.H(Oid), "Save"})
-        FormDriver.AnswerNextFileDialog(Fil)
         Try
-            GenCmdUtils.TableOutput()
+            For Each F As String In {Fil, Xls}
+                HostIO.Feed({FiguresTests.H(Oid), "Save"})
+                FormDriver.AnswerNextFileDialog(F)
+                GenCmdUtils.TableOutput()
+            Next
         Finally
             DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AppGenSet", "TblOut", OutOpt)
         End Try
         Assert.Equal({"Lot,Area (sq m),Owner name", "A,12.5,Li", "B,300,Ng"}, IO.File.ReadAllLines(Fil))
+        Dim Wbk As New System.Data.DataSet : DotNetSupp.GenDataTable.LoadXLSx(Wbk, Xls)
+        Dim Tbl As System.Data.DataTable = Wbk.Tables(0)
+        Assert.Equal({"Lot", "Area (sq m)", "Owner name"}, Tbl.Columns.Cast(Of System.Data.DataColumn).Select(Function(C) C.ColumnName))
+        Assert.Equal({"A,12.5,Li", "B,300,Ng"}, Tbl.Rows.Cast(Of System.Data.DataRow).Select(Function(Rw) String.Join(",", Rw.ItemArray)))
     End Sub
 
     ' GenVueFrm: Ucs toggles the UCS setting (echoed in the status line), World resets the snap angle, eXit ends.

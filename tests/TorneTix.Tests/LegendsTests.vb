@@ -217,4 +217,30 @@ Public Class LegendsTests
         Assert.Equal({"POLE=1=Power pole", "TREE=4=Oak tree"}, SymbolRows(Doc).ToArray())
     End Sub
 
+    ' GenSymLeg List "*" then Save onto an existing legend.csv: blocks HYDRANT "Fire hydrant", BENCH "Park bench" and LAMP
+    ' (no description) give both grid columns, sorted by name.
+    <Fact>
+    Public Sub SymbolLegendListSaves()
+        Dim Doc As Document = TestHost.NewDrawing("List", "*", "Save")
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            For Each NamCom As String() In {New String() {"HYDRANT", "Fire hydrant"}, New String() {"BENCH", "Park bench"}, New String() {"LAMP", ""}}
+                Dim Rec As New BlockTableRecord() With {.Name = NamCom(0), .Comments = NamCom(1)}
+                Bt.Add(Rec)
+                T.AddNewlyCreatedDBObject(Rec, True)
+            Next
+            T.Commit()
+        End Using
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "legend.csv")
+        IO.File.WriteAllText(Fil, "old")
+        FormDriver.AnswerNextFileDialog(Fil)
+        Dim OutOpt As String = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "TblOut", "List")
+        Try
+            GenLegends.SymbolLegend()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "AppGenSet", "TblOut", OutOpt)
+        End Try
+        Assert.Equal({"Name,Description", "BENCH,Park bench", "HYDRANT,Fire hydrant", "LAMP,"}, IO.File.ReadAllLines(Fil))
+    End Sub
+
 End Class
