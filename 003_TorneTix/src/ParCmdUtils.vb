@@ -279,7 +279,7 @@ Module ParCmdUtils
                                                         arcGeo = CircularArcBy.DeltaRadius(endPnt, prvPnt, parOne, parTwo, ExtCircularArc.TurnFromString(trnDir))
                                                     Case "DT"
                                                         parOne = GenConvert.Dms2DD(parOne.ToString())
-                                                        arcGeo = CircularArcBy.DeltaLength(endPnt, prvPnt, parOne, parTwo, ExtCircularArc.TurnFromString(trnDir))
+                                                        arcGeo = CircularArcBy.DeltaTangent(endPnt, prvPnt, parOne, parTwo, ExtCircularArc.TurnFromString(trnDir))
                                                     Case "LR"
                                                         arcGeo = CircularArcBy.LengthRadius(endPnt, prvPnt, parOne, parTwo, ExtCircularArc.TurnFromString(trnDir))
                                                     Case "RT"

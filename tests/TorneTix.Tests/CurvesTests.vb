@@ -185,6 +185,23 @@ Public Class CurvesTests
         Assert.Equal({15.505103, 270, 180}, {Math.Round(A.Radius, 6), Math.Round(A.StartAngle * 180 / Math.PI, 6), Math.Round(A.EndAngle * 180 / Math.PI, 6)})
     End Sub
 
+    ' CrvGenPtt beside a north-south line: vertex (0.1,50), (0.1,50)-(69.3820323,90) (angle 30 degrees, 80 long) picked 75 out,
+    ' (0.1,50)-(0.1,-30) picked at 0.1,-25, through 30 from the vertex at -45 degrees (21.3132034,28.7867966). The lines meet at
+    ' 120 degrees, so the centre is d out on the bisector (60 degrees off each) with r = d sin 60; through the pass point
+    ' d^2 - 240 cos15 d + 3600 = 0, d = 120 cos15 + 60 sqrt(1 + sqrt3) = 215.084598 (the far one, nearer the pick):
+    ' r 186.268726, centre (0.1 + r, 50 - d/2) = (186.368726,-57.542299), tangent at 120 and 180 degrees.
+    <Fact>
+    Public Sub ArcThroughPointTangentBesideANorthSouthLine()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(0.1, 50, 0), New Point3d(69.3820323, 90, 0)))
+        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(0.1, 50, 0), New Point3d(0.1, -30, 0)))
+        HostIO.Feed("21.3132034,28.7867966", FiguresTests.H(L1) & " 65.0519053,87.5", FiguresTests.H(L2) & " 0.1,-25")
+        CrvCmdUtils.PntTanTan()
+        Dim A As Arc = Arcs(Doc).Single()
+        Assert.True(Near(A.Center, 186.368726, -57.542299), A.Center.ToString())
+        Assert.Equal({186.2687, 120, 180}, {Math.Round(A.Radius, 4), Math.Round(A.StartAngle * 180 / Math.PI, 4), Math.Round(A.EndAngle * 180 / Math.PI, 4)})
+    End Sub
+
     ' CrvCalDia: "Radius, Length" with R 100 and L 50 gives delta 28.64788976 degrees and chord 2R sin(delta/2).
     <Fact>
     Public Sub CurveCalculatorRadiusLength()

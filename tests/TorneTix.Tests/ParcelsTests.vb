@@ -209,6 +209,19 @@ Public Class ParcelsTests
         Assert.Contains("CloDis: 50.0000", TestHost.Output.ToString())
     End Sub
 
+    ' ParDedInp curve by delta and tangent: from 0,0 N 30, curve right DT delta 90 tangent 10: R = T / tan(45) = 10, centre 10,30,
+    ' L = 10 pi/2 = 15.7080, ends at 10,40; total 30 + 15.7080 = 45.7080.
+    <Fact>
+    Public Sub DeedEntryCurveByDeltaTangent()
+        Dim Doc As Document = TestHost.NewDrawing("LOT5", "0,0", "100", "30", "Curve", "Right", "DT", "90", "10", "End")
+        Application.SetSystemVariable("DWGPREFIX", IO.Path.GetTempPath())
+        ParCmdUtils.DeedEntry()
+        Dim Arc As Arc = Ents(Of Arc)(Doc).Single()
+        Assert.True(Arc.Center.IsEqualTo(New Point3d(10, 30, 0), New Tolerance(0.0001, 0.0001)), Arc.Center.ToString())
+        Assert.Equal(10, Arc.Radius, 4)
+        Assert.Contains("TotDis: 45.7080", TestHost.Output.ToString())
+    End Sub
+
     ' ParDedInp reverse curve: from 0,0 N 30, E 40, curve right L 15.7079633 R 10 (centre 40,20, ends 50,20 heading south),
     ' a second curve right then Undo, curve left L 15.7079633 R 10 (centre 60,20, ends 60,10 heading east), E 10 to 70,10:
     ' closure from 70,10 to 0,0 azimuth 270 - atan(10/70) = 261°52'12", distance sqrt(5000) = 70.7107.
