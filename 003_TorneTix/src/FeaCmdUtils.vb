@@ -136,6 +136,7 @@ Module FeaCmdUtils
 
                     With flNew
                       .Name = strName
+                      .Description = strDesc
                       .LayerId = LayerAdd(ActDbs, strLayerName, -1)
                       flNew.Color = String2Color(strColor)
                       flNew.StyleId = bFtLinStyle

@@ -1728,7 +1728,7 @@ Public Module SupExtPoint3d
 
         Dim UsePnt As New AGp.Point3d
         Dim ReqLst As New List(Of AGp.Point3d)
-        Dim RtnVal As New List(Of Integer)({1, 3, 4})
+        Dim RtnVal As New List(Of Integer)({1, 3, 4, 5})
 
         For i As Integer = 0 To ChkLst.Count - 2
 

@@ -33,6 +33,22 @@ Public Class EntityDataDialogTests
         Assert.Equal(New Point3d(5, 5, 0), R(Lab.Location))
     End Sub
 
+    ' EntDatLab on an L lot (0,0)(30,0)(30,10)(10,10)(10,30)(0,30): its box centre (15,15) is outside, the ray west to (0,15)
+    ' crosses x = 10 and ends on the x = 0 side, so the label is halfway, at (5,15). A dart (100,15)(130,0)(112,15)(130,30):
+    ' centre (115,15) outside, the ray west meets the vertices (112,15) and (100,15), label at (106,15).
+    <Fact>
+    Public Sub LabelInsideLShapedLot()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Ids As ObjectId() = {AddPoly(Doc, True, 0, 0, 30, 0, 30, 10, 10, 10, 10, 30, 0, 30), AddPoly(Doc, True, 100, 15, 130, 0, 112, 15, 130, 30)}
+        SetEntData(Doc, Ids(0), "Owner", "Lot")
+        SetEntData(Doc, Ids(1), "Owner", "Dart")
+        HostIOFeed(H(Ids(0)) & " " & H(Ids(1)))
+        Drive(New EntDataLabel(), Sub(F)
+                                      F.DelOld.Checked = False : F.DatTpl.Text = "[Owner]" : F.Accept.PerformClick()
+                                  End Sub)
+        Assert.Equal({New Point3d(5, 15, 0), New Point3d(106, 15, 0)}, {"Lot", "Dart"}.Select(Function(C) R(AllOf(Of MText)(Doc).Single(Function(M) M.Contents = C).Location)).ToArray())
+    End Sub
+
     ' EntDatCon Layers: a text on layer ROAD and an MText "Housing" on layer USE inside a square whose table has ROAD and USE
     ' fields fill those fields with their texts.
     <Fact>

@@ -217,13 +217,18 @@ Public Class FigureDialogTests
         Assert.Contains("Overrule Labels Turned Off", FiguresTests.Out())
     End Sub
 
-    ' FeaEdtCmd eXport then Import: feature line RD-P through 0,0,0 / 80,60,20 written to a .fef file comes back in a new drawing with the same name and points.
+    ' FeaEdtCmd eXport then Import: feature lines CURB-N "north curb" through 0,0,0 / 80,60,20 and DITCH 2 "ditch at toe"
+    ' through 0,10,5 / 50,10,5, written to a .fef file, come back in a new drawing with the same names, descriptions and points.
     <Fact>
     Public Sub FeatureLinesExportImport()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 80, 60, 20)
+        Dim Plns As ObjectId() = {AddPoly3d(Doc, False, 0, 0, 0, 80, 60, 20), AddPoly3d(Doc, False, 0, 10, 5, 50, 10, 5)}
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            CType(T.GetObject(CivFeature.FeatureAdd(Pln, "", "Standard", Nothing), OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine).Name = "RD-P"
+            For I As Integer = 0 To 1
+                With CType(T.GetObject(CivFeature.FeatureAdd(Plns(I), "", "Standard", Nothing), OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine)
+                    .Name = {"CURB-N", "DITCH 2"}(I) : .Description = {"north curb", "ditch at toe"}(I)
+                End With
+            Next
             T.Commit()
         End Using
         Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".fef")
@@ -238,9 +243,10 @@ Public Class FigureDialogTests
         FormDriver.AnswerNextFileDialog(Fil)
         HostIOFeed("Import")
         FeaCmdUtils.EditCommands()
-        Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc2).Single()
-        Assert.Equal("RD-P", Fl.Name)
-        Assert.Equal({New Point3d(0, 0, 0), New Point3d(80, 60, 20)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
+        Dim Fls As Autodesk.Civil.DatabaseServices.FeatureLine() = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc2).ToArray()
+        Assert.Equal({"CURB-N north curb", "DITCH 2 ditch at toe"}, Fls.Select(Function(F) F.Name & " " & F.Description).ToArray())
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(80, 60, 20)}, Fls(0).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
+        Assert.Equal({New Point3d(0, 10, 5), New Point3d(50, 10, 5)}, Fls(1).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
         IO.File.Delete(Fil)
     End Sub
 
