@@ -54,7 +54,7 @@ Partial Public Module CrvCmdUtils
                ' On a zero return, the second segment is reversed if its direction differs from
                ' the first by more than 1 degree. Halfway points then stand in for the vertex and
                ' the trial center.
-               If Math.Abs((Azimuth(onP1E, onP1A) - Azimuth(onP2E, onP2A) + 540.0#) Mod 360.0# - 180.0#) > 1.0# Then SwapWith(onP2E, onP2A)
+               If AngleInt(onP1E, onP1A, onP1E + (onP2A - onP2E)) > 1.0# Then SwapWith(onP2E, onP2A)
                Cen1C = HalfWayTo(onP1A, onP2A)
                '  test for tangent case or pnt exteded out of range
                Pnt1D = HalfWayTo(onP1E, onP2E)
@@ -62,8 +62,8 @@ Partial Public Module CrvCmdUtils
                ' Each segment is turned to point toward the vertex, within a 1 degree tolerance; a
                ' segment whose picked end is the vertex itself, or lies across the vertex from the pick,
                ' is turned to start at its far end.
-               If onP1E.IsEqualTo(Cen1C) OrElse Math.Abs((Azimuth(onP1E, onP1A) - Azimuth(onP1E, Cen1C) + 540.0#) Mod 360.0# - 180.0#) > 1.0# OrElse Distance(onP1E, onP1N, False) > Distance(onP1E, Cen1C, False) Then SwapWith(onP1E, onP1A)
-               If onP2E.IsEqualTo(Cen1C) OrElse Math.Abs((Azimuth(onP2E, onP2A) - Azimuth(onP2E, Cen1C) + 540.0#) Mod 360.0# - 180.0#) > 1.0# OrElse Distance(onP2E, onP2N, False) > Distance(onP2E, Cen1C, False) Then SwapWith(onP2E, onP2A)
+               If onP1E.IsEqualTo(Cen1C) OrElse AngleInt(onP1E, onP1A, Cen1C) > 1.0# OrElse Distance(onP1E, onP1N, False) > Distance(onP1E, Cen1C, False) Then SwapWith(onP1E, onP1A)
+               If onP2E.IsEqualTo(Cen1C) OrElse AngleInt(onP2E, onP2A, Cen1C) > 1.0# OrElse Distance(onP2E, onP2N, False) > Distance(onP2E, Cen1C, False) Then SwapWith(onP2E, onP2A)
                Dim Ang1T As Double = AngleInt(Cen1C, onP1E, onP2E)
                Dim cenLst As New List(Of Point3d) From {Cen1C, onP1E, onP2E}
                ' Puts the segments in clockwise order about the vertex. End, far and pick points
