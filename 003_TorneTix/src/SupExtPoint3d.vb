@@ -967,23 +967,24 @@ Public Module SupExtPoint3d
                     Case CentroidMethod.AlwaysInside
                         Dim TmpCen As AGp.Point3d = OrgExt.Center
                         ' If the extents centre falls outside the outline, horizontal rays are
-                        ' cast west, then east, from the centre. The first ray that crosses the
-                        ' closed outline exactly twice supplies the new point, halfway between the
-                        ' two crossings.
+                        ' cast west, then east, from the centre to half a width past the box. The
+                        ' first ray that crosses the closed outline at least twice supplies the new
+                        ' point, halfway between the two crossings nearest the centre.
                         If Not PntInPoly(TmpCen, OrgExt, ChkLst, True) Then
                             WrkLst = Closed(WrkLst, True)
-                            '         xMin             Y           Z
-                            Dim TmpBeg As New AGp.Point3d(TmpCen.X - (SupExtExtents3d.Width(OrgExt) * 0.5), TmpCen.Y, TmpCen.Z)
-                            '           xMax             Y           Z
-                            Dim TmpEnd As New AGp.Point3d(TmpCen.X + (SupExtExtents3d.Width(OrgExt) * 0.5), TmpCen.Y, TmpCen.Z)
+                            '    past xMin             Y           Z
+                            Dim TmpBeg As New AGp.Point3d(TmpCen.X - SupExtExtents3d.Width(OrgExt), TmpCen.Y, TmpCen.Z)
+                            '      past xMax             Y           Z
+                            Dim TmpEnd As New AGp.Point3d(TmpCen.X + SupExtExtents3d.Width(OrgExt), TmpCen.Y, TmpCen.Z)
                             ' WrkLst was closed just above because Intersects walks only
                             ' consecutive pairs; without the closing edge a crossing would be
                             ' missed.
                             Dim UseLst As List(Of AGp.Point3d) = Intersects(WrkLst, TmpCen, TmpBeg)
-                            If UseLst.Count <> 2 Then
+                            If UseLst.Count < 2 Then
                                 UseLst = Intersects(WrkLst, TmpCen, TmpEnd)
                             End If
-                            If UseLst.Count = 2 Then
+                            If UseLst.Count >= 2 Then
+                                UseLst = UseLst.OrderBy(Function(UsePt) UsePt.DistanceTo(TmpCen)).ToList
                                 TmpCen = HalfWayTo(UseLst(0), UseLst(1))
                             End If
                         End If

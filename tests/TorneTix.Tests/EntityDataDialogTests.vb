@@ -35,18 +35,26 @@ Public Class EntityDataDialogTests
 
     ' EntDatLab on an L lot (0,0)(30,0)(30,10)(10,10)(10,30)(0,30): its box centre (15,15) is outside, the ray west to (0,15)
     ' crosses x = 10 and ends on the x = 0 side, so the label is halfway, at (5,15). A dart (100,15)(130,0)(112,15)(130,30):
-    ' centre (115,15) outside, the ray west meets the vertices (112,15) and (100,15), label at (106,15).
+    ' centre (115,15) outside, the ray west meets the vertices (112,15) and (100,15), label at (106,15). At survey coordinates
+    ' the L (503479.935,4180148.715)(503487.747,4180148.715)(503487.747,4180151.319)(503482.539,4180151.319)(503482.539,4180156.527)
+    ' (503479.935,4180156.527): centre (503483.841,4180152.621) outside, west crossings x = 503482.539 and 503479.935, label at
+    ' (503481.237,4180152.621); the L (557949.753,4185989.215)(558020.468,4185989.215)(558020.468,4186059.93)(557996.896,4186059.93)
+    ' (557996.896,4186012.787)(557949.753,4186012.787): centre (557985.1105,4186024.5725) outside, nothing west, east crossings
+    ' x = 557996.896 and 558020.468, label at (558008.682,4186024.5725).
     <Fact>
     Public Sub LabelInsideLShapedLot()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Ids As ObjectId() = {AddPoly(Doc, True, 0, 0, 30, 0, 30, 10, 10, 10, 10, 30, 0, 30), AddPoly(Doc, True, 100, 15, 130, 0, 112, 15, 130, 30)}
-        SetEntData(Doc, Ids(0), "Owner", "Lot")
-        SetEntData(Doc, Ids(1), "Owner", "Dart")
-        HostIOFeed(H(Ids(0)) & " " & H(Ids(1)))
+        Dim Ids As ObjectId() = {AddPoly(Doc, True, 0, 0, 30, 0, 30, 10, 10, 10, 10, 30, 0, 30), AddPoly(Doc, True, 100, 15, 130, 0, 112, 15, 130, 30),
+                                 AddPoly(Doc, True, 503479.935, 4180148.715, 503487.747, 4180148.715, 503487.747, 4180151.319, 503482.539, 4180151.319, 503482.539, 4180156.527, 503479.935, 4180156.527),
+                                 AddPoly(Doc, True, 557949.753, 4185989.215, 558020.468, 4185989.215, 558020.468, 4186059.93, 557996.896, 4186059.93, 557996.896, 4186012.787, 557949.753, 4186012.787)}
+        Dim Nam As String() = {"Lot", "Dart", "Survey1", "Survey2"}
+        For I As Integer = 0 To 3 : SetEntData(Doc, Ids(I), "Owner", Nam(I)) : Next
+        HostIOFeed(String.Join(" ", Ids.Select(Function(I) H(I))))
         Drive(New EntDataLabel(), Sub(F)
                                       F.DelOld.Checked = False : F.DatTpl.Text = "[Owner]" : F.Accept.PerformClick()
                                   End Sub)
-        Assert.Equal({New Point3d(5, 15, 0), New Point3d(106, 15, 0)}, {"Lot", "Dart"}.Select(Function(C) R(AllOf(Of MText)(Doc).Single(Function(M) M.Contents = C).Location)).ToArray())
+        Assert.Equal({New Point3d(5, 15, 0), New Point3d(106, 15, 0), New Point3d(503481.237, 4180152.621, 0), New Point3d(558008.682, 4186024.5725, 0)},
+                     Nam.Select(Function(C) R(AllOf(Of MText)(Doc).Single(Function(M) M.Contents = C).Location)).ToArray())
     End Sub
 
     ' EntDatCon Layers: a text on layer ROAD and an MText "Housing" on layer USE inside a square whose table has ROAD and USE

@@ -100,6 +100,19 @@ Public Class PointsTests
         Assert.Equal({"2,2,0"}, XY(Cogos(Doc)))
     End Sub
 
+    ' PntAddCen Inside on a comb (0,0)(50,0)(50,30)(45,30)(45,5)(40,5)(40,30)(35,30)(35,5)(15,5)(15,30)(10,30)(10,5)(5,5)(5,30)(0,30):
+    ' its box centre (25,15) is in the middle gap; the ray west crosses x = 15, 10, 5 and 0, and the point is halfway between the
+    ' first two (into and out of the tooth 10..15), (12.5,15). A U (300,0)(330,0)(330,30)(320,30)(320,10)(310,10)(310,30)(300,30)
+    ' keeps (305,15).
+    <Fact>
+    Public Sub AddInsideCentroidOfComb()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "Inside")
+        FiguresTests.AddPoly(Doc, True, 0, 0, 50, 0, 50, 30, 45, 30, 45, 5, 40, 5, 40, 30, 35, 30, 35, 5, 15, 5, 15, 30, 10, 30, 10, 5, 5, 5, 5, 30, 0, 30)
+        FiguresTests.AddPoly(Doc, True, 300, 0, 330, 0, 330, 30, 320, 30, 320, 10, 310, 10, 310, 30, 300, 30)
+        PntCmdUtils.Centroids()
+        Assert.Equal({"12.5,15,0", "305,15,0"}, XY(Cogos(Doc)))
+    End Sub
+
     ' PntEdtDup: of two points at the same place with the same description, the second is erased; the third stays.
     <Fact>
     Public Sub RemoveDuplicatePoints()
