@@ -309,10 +309,10 @@ Module ParCmdUtils
                                                 scrLst.Add("C")
                                                 scrLst.Add(trnDir.Substring(0, 1))
                                                 scrLst.Add(mthNam)
-                                                ' Parameters are written after the DMS conversion
-                                                ' above, so angles appear in decimal degrees.
-                                                scrLst.Add(CStr(parOne))
-                                                scrLst.Add(CStr(parTwo))
+                                                ' Parameters are written as typed, angles in DDD.MMSS,
+                                                ' since a replay converts them again.
+                                                scrLst.Add(CStr(p1r.Value))
+                                                scrLst.Add(CStr(p2r.Value))
                                                 segCnt.Add(5)
                                             End If
                                         End If

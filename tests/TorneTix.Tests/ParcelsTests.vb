@@ -222,6 +222,24 @@ Public Class ParcelsTests
         Assert.Contains("TotDis: 45.7080", TestHost.Output.ToString())
     End Sub
 
+    ' ParDedInp script replay: LOT21 from 500,500 N 40, curve left DT 45.3 (45°30') tangent 25, N45°30'W 30, End: R = 25 / tan(22.75°) = 59.6182,
+    ' closure 159°15'05" 110.7317; the .scr holds the delta as typed, and its lines fed back draw the same deed.
+    <Fact>
+    Public Sub DeedEntryScriptReplaysSameDeed()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i45b" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Lines As String() = {"LOT21", "500,500", "100", "40", "Curve", "Left", "DT", "45.3", "25", "445.3", "30", "End"}
+        For Run As Integer = 1 To 2
+            Dim Doc As Document = TestHost.NewDrawing(Lines)
+            Application.SetSystemVariable("DWGPREFIX", Dir & IO.Path.DirectorySeparatorChar)
+            ParCmdUtils.DeedEntry()
+            Assert.Equal(59.6182, Ents(Of Arc)(Doc).Single().Radius, 4)
+            Assert.Contains("CloAzi: 159°15'05"" CloDis: 110.7317", TestHost.Output.ToString())
+            Lines = IO.File.ReadAllLines(IO.Path.Combine(Dir, "LOT21.scr")).Skip(1).ToArray()
+            Assert.Contains("45.3", Lines)
+        Next
+    End Sub
+
     ' ParDedInp reverse curve: from 0,0 N 30, E 40, curve right L 15.7079633 R 10 (centre 40,20, ends 50,20 heading south),
     ' a second curve right then Undo, curve left L 15.7079633 R 10 (centre 60,20, ends 60,10 heading east), E 10 to 70,10:
     ' closure from 70,10 to 0,0 azimuth 270 - atan(10/70) = 261°52'12", distance sqrt(5000) = 70.7107.
