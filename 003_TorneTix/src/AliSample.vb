@@ -333,11 +333,11 @@ Public Class AliSample
     End Sub
 
     Private Sub StaExl_Click(sender As Object, e As EventArgs) Handles StaExl.Click
-        SupExtDataGrid.SendToExcel(AliGrd, False)
+        SupExtDataGrid.SendToExcel(StaGrd, False)
     End Sub
 
     Private Sub StaExp_Click(sender As Object, e As EventArgs) Handles StaExp.Click
-        SupExtDataGrid.SendToFile(AliGrd)
+        SupExtDataGrid.SendToFile(StaGrd)
     End Sub
 
     Private Sub StaLod_Click(sender As Object, e As EventArgs) Handles StaLod.Click
@@ -513,7 +513,7 @@ Public Class AliSample
     End Sub
 
     Private Sub StaPrt_Click(sender As Object, e As EventArgs) Handles StaPrt.Click
-        SupExtDataGrid.SendToBrowser(AliGrd)
+        SupExtDataGrid.SendToBrowser(StaGrd)
     End Sub
 
     Private Sub StaSav_Click(sender As Object, e As EventArgs) Handles StaSav.Click
@@ -521,7 +521,7 @@ Public Class AliSample
     End Sub
 
     Private Sub StaWrd_Click(sender As Object, e As EventArgs) Handles StaWrd.Click
-        SupExtDataGrid.SendToWord(AliGrd, False)
+        SupExtDataGrid.SendToWord(StaGrd, False)
     End Sub
 
     ''' <summary>

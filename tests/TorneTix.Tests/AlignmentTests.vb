@@ -513,6 +513,36 @@ Public Class AlignmentTests
         Application.ShowModalDialog(New TorneTix.AliSample())
     End Sub
 
+    ' AliSmpFig, Export Data to File on the Station Sample Data bar: alignment Spur2 (0,0)-(80,0), figure EDGE at y = -6
+    ' with z = 50 + 0.05x, stations 20 and 60: the .csv holds the sample grid (offset 6, elevations 51 and 53).
+    <Fact>
+    Public Sub AliSmpFigExportsTheSampleGrid()
+        Dim Doc As Document = TestHost.NewDrawing()
+        FormDriver.Clear()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim SitOid As ObjectId = Autodesk.Civil.DatabaseServices.Site.Create(CivilApplication.ActiveDocument, "S1")
+            Dim AliOid As ObjectId = Autodesk.Civil.DatabaseServices.Alignment.Create(CivilApplication.ActiveDocument, "Spur2", "S1", "0", "Standard", "Standard")
+            CType(Tr.GetObject(AliOid, OpenMode.ForWrite), Alignment).Entities.AddFixedLine(New Point3d(0, 0, 0), New Point3d(80, 0, 0))
+            Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite)
+            Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, -6, 50), New Point3d(80, -6, 54)}), False)
+            FeatureLine.Create("EDGE", Ms.AppendEntity(Ply), SitOid)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            Tr.Commit()
+        End Using
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "i45c-" & Guid.NewGuid().ToString("N") & ".csv")
+        Dim Boxes As New Dictionary(Of String, String) From {{"SrcDis", "50"}, {"AddBeg", "20"}, {"AddEnd", "60"}, {"AddInc", "40"}}
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    For Each Box As KeyValuePair(Of String, String) In Boxes : ToolItem(Of WF.ToolStripTextBox)(F, Box.Key).Text = Box.Value : Next
+                                    ToolItem(Of WF.ToolStripButton)(F, "AddPrc").PerformClick()
+                                    ToolItem(Of WF.ToolStripButton)(F, "StaPrc").PerformClick()
+                                    FormDriver.AnswerNextFileDialog(Fil)
+                                    ToolItem(Of WF.ToolStripButton)(F, "StaExp").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliSample())
+        Assert.Equal({"Station,EDGE Offset,EDGE Elevation", "20,6.000,51.000", "60,6.000,53.000"}, IO.File.ReadAllLines(Fil))
+        IO.File.Delete(Fil)
+    End Sub
+
     ' AliJoiMul: the other alignment's segments move onto the primary one, its linked points are relinked to it and
     ' restationed, and the other is erased.
     <Fact>
