@@ -218,8 +218,9 @@ Public Class SurPondDesign
                                 Dim VolCur As Double = Math.Abs(VolTin.GetVolumeProperties.UnadjustedNetVolume)
                                 ' The first pass only records a volume and raises the elevation by
                                 ' 1, no higher than 0.001 below the ring's top. While the measured
-                                ' volume is still 0, this repeats, one unit higher each time.
-                                If PrvVol > 0.0 Then
+                                ' volume is still 0, this repeats, one unit higher each time; once a
+                                ' pass held below the top finds volume, sizing goes on from TarEle.
+                                If PrvVol > 0.0 OrElse (VolCur > 0.0 AndAlso NewEle > TarEle AndAlso TarEle + 1.0 >= TopEle - 0.001) Then
                                     Dim VolDif As Double = (CDbl(TarVol.Value) / VolCur)
                                     ' Example: target 1000 and current 995 give 1000 / 995 =
                                     ' 1.00503, i.e. 0.503%, which is just outside the default 0.5%

@@ -68,11 +68,17 @@ Public Class HostGeometryTests
     ' SurPndDes in a shallow ring: floor 40 x 20 at 300 (10,10 to 50,30), offset 6 at side slope 4 (ring top 301.5),
     ' V(h) = 800h + 240h² + 64h³/3 (1812 at 1.5), target 1500: 301 (1061.33), then 301.499 (1810.34), not 302 above the top;
     ' 301 + 0.499 x 438.67 / 749.00 = 301.2922 (1480.61), 301.3058 and 1501.3 at 301.31 (h 1.3058), the 5th pass; shore 50.45 x 30.45.
-    <Fact>
-    Public Sub SurPndDes_SizesPondInShallowRing()
-        Dim Doc As Document = SizePond(40, 20, 300, 6, 4, 1500, 10)
-        Assert.Contains("Final Volume 1501.3 (0.0873% Variance), Elevation 301.31, in 5 Iterations", FiguresTests.Out())
-        Assert.InRange(FiguresTests.AllOf(Of Polyline)(Doc).Single().Area, 1535.8, 1536.0)
+    ' Under 1 deep: floor 30 x 12 at 10, offset 6 at side slope 8 (ring top 10.75), V(h) = 360h + 336h² + 256h³/3 (495 at
+    ' 0.75), target 420 (h 0.6725): 10 (0), then 10.749 (493.99) already holds volume, so sizing goes on from 10:
+    ' 10 + 0.749 x 420 / 493.99 = 10.6368 (387.55), 10.6901, 10.6640, 10.6766 and 418.1 at 10.67 (h 0.6705), the 7th pass;
+    ' shore 40.73 x 22.73.
+    <Theory>
+    <InlineData(40, 20, 300, 6, 4, 1500, 10, "Final Volume 1501.3 (0.0873% Variance), Elevation 301.31, in 5 Iterations", 1535.8, 1536.0)>
+    <InlineData(30, 12, 10, 6, 8, 420, 100, "Final Volume 418.1 (-0.4422% Variance), Elevation 10.67, in 7 Iterations", 925.6, 925.7)>
+    Public Sub SurPndDes_SizesPondInShallowRing(W As Integer, D As Integer, Z As Integer, Ofs As Integer, Slp As Integer, Tar As Integer, X0 As Integer, Msg As String, AreaLo As Double, AreaHi As Double)
+        Dim Doc As Document = SizePond(W, D, Z, Ofs, Slp, Tar, X0)
+        Assert.Contains(Msg, FiguresTests.Out())
+        Assert.InRange(FiguresTests.AllOf(Of Polyline)(Doc).Single().Area, AreaLo, AreaHi)
     End Sub
 
     ' SurPndDes on a closed feature line W x D at elevation Z (from X0,X0), offset Ofs at side slope Slp, target Tar, 0.5 %.
