@@ -235,10 +235,10 @@ Public Module SupExtMath
             TsdPnt = New Point3d(BndExt.MaxPoint.X + 10, ChkPnt.Y, 0)
             For IntChk As UInt32 = 0 To NewPnt.Count - 2
                 IntVal = TorneTix.PntIntDirDir(ChkPnt, TsdPnt, NewPnt.Item(IntChk), NewPnt.Item(IntChk + 1), TstPnt)
-                ' Code 4 (edge end on the ray) counts but code 3 (edge start) does not, so a
-                ' vertex shared by consecutive edges is counted once. An odd count means ChkPnt is
-                ' inside.
-                If IntVal = 1 Or IntVal = 4 Then IntCnt += 1
+                ' A vertex on the ray (code 3 at the edge's start, 4 at its end) counts only for an
+                ' edge whose other end is above it: once where the outline crosses there, twice or not
+                ' at all where it only touches. An odd count means ChkPnt is inside.
+                If IntVal = 1 Or (IntVal = 3 And NewPnt.Item(IntChk + 1).Y > NewPnt.Item(IntChk).Y) Or (IntVal = 4 And NewPnt.Item(IntChk).Y > NewPnt.Item(IntChk + 1).Y) Then IntCnt += 1
             Next
             If (IntCnt Mod 2) = 1 Then
                 RetBol = True

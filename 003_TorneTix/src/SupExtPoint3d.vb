@@ -1718,8 +1718,10 @@ Public Module SupExtPoint3d
     End Function
 
     ''' <summary>
-    ''' Walks consecutive pairs only, so a closing edge counts only if the list is closed. An
-    ''' exactly equal intersection is kept once.
+    ''' Walks consecutive pairs only, so a closing edge counts only if the list is closed. A vertex
+    ''' on a horizontal line counts for an edge only when the edge's other end is above it, and an
+    ''' exactly equal intersection met again is dropped, so a vertex the outline crosses at is kept
+    ''' once and one it only touches is not kept.
     ''' </summary>
     <System.Runtime.CompilerServices.Extension()>
     Public Function Intersects(ByVal ChkLst As List(Of AGp.Point3d), ByVal PriPnt As AGp.Point3d, ByVal SecPnt As AGp.Point3d) As List(Of AGp.Point3d)
@@ -1735,8 +1737,8 @@ Public Module SupExtPoint3d
 
             Dim RtnInt As Integer = PntIntDirDir(PriPnt, SecPnt, ChkLst(i), ChkLst(i + 1), UsePnt)
 
-            If RtnVal.Contains(RtnInt) Then
-                If Not ReqLst.Contains(UsePnt) Then ReqLst.Add(UsePnt)
+            If RtnVal.Contains(RtnInt) AndAlso Not (RtnInt = 3 AndAlso ChkLst(i + 1).Y <= ChkLst(i).Y) AndAlso Not (RtnInt = 4 AndAlso ChkLst(i).Y <= ChkLst(i + 1).Y) Then
+                If ReqLst.Contains(UsePnt) Then ReqLst.Remove(UsePnt) Else ReqLst.Add(UsePnt)
             End If
 
         Next

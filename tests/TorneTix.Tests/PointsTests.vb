@@ -103,14 +103,22 @@ Public Class PointsTests
     ' PntAddCen Inside on a comb (0,0)(50,0)(50,30)(45,30)(45,5)(40,5)(40,30)(35,30)(35,5)(15,5)(15,30)(10,30)(10,5)(5,5)(5,30)(0,30):
     ' its box centre (25,15) is in the middle gap; the ray west crosses x = 15, 10, 5 and 0, and the point is halfway between the
     ' first two (into and out of the tooth 10..15), (12.5,15). A U (300,0)(330,0)(330,30)(320,30)(320,10)(310,10)(310,30)(300,30)
-    ' keeps (305,15).
+    ' keeps (305,15). A vertex the outline only touches on the ray is no crossing: in (1600,2000)(1640,2000)(1640,2020)(1630,2020)
+    ' (1630,2005)(1617,2005)(1615,2010)(1613,2005)(1610,2005)(1610,2020)(1600,2020) the centre (1620,2010) is in the gap, the ray
+    ' west passes the tip (1615,2010) and crosses x = 1610 and 1600: (1605,2010). In (1800,2000)(1840,2000)(1840,2020)(1830,2020)
+    ' (1830,2005)(1810,2005)(1810,2010)(1806,2010)(1806,2020)(1800,2020) the ray west runs along the step 1810..1806, entering at
+    ' 1806, and leaves at 1800: (1803,2010). In the same gap shape at 2000 with the tip (2025,2010) east of the centre (2020,2010),
+    ' the ray east crosses only x = 2030 and 2040, so the centre is outside, and the ray west gives (2005,2010).
     <Fact>
     Public Sub AddInsideCentroidOfComb()
         Dim Doc As Document = TestHost.NewDrawing("ALL", "Inside")
         FiguresTests.AddPoly(Doc, True, 0, 0, 50, 0, 50, 30, 45, 30, 45, 5, 40, 5, 40, 30, 35, 30, 35, 5, 15, 5, 15, 30, 10, 30, 10, 5, 5, 5, 5, 30, 0, 30)
         FiguresTests.AddPoly(Doc, True, 300, 0, 330, 0, 330, 30, 320, 30, 320, 10, 310, 10, 310, 30, 300, 30)
+        FiguresTests.AddPoly(Doc, True, 1600, 2000, 1640, 2000, 1640, 2020, 1630, 2020, 1630, 2005, 1617, 2005, 1615, 2010, 1613, 2005, 1610, 2005, 1610, 2020, 1600, 2020)
+        FiguresTests.AddPoly(Doc, True, 1800, 2000, 1840, 2000, 1840, 2020, 1830, 2020, 1830, 2005, 1810, 2005, 1810, 2010, 1806, 2010, 1806, 2020, 1800, 2020)
+        FiguresTests.AddPoly(Doc, True, 2000, 2000, 2040, 2000, 2040, 2020, 2030, 2020, 2030, 2005, 2027, 2005, 2025, 2010, 2023, 2005, 2010, 2005, 2010, 2020, 2000, 2020)
         PntCmdUtils.Centroids()
-        Assert.Equal({"12.5,15,0", "305,15,0"}, XY(Cogos(Doc)))
+        Assert.Equal({"12.5,15,0", "305,15,0", "1605,2010,0", "1803,2010,0", "2005,2010,0"}, XY(Cogos(Doc)))
     End Sub
 
     ' PntEdtDup: of two points at the same place with the same description, the second is erased; the third stays.
