@@ -330,6 +330,21 @@ Public Class FiguresTests
         Assert.Equal({100.0, 105.0, 110.0}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
     End Sub
 
+    ' FigGrdElv Elevations on a feature line 100,100 → 130,100 → 130,140 → 180,140 at 0, from its beginning at 100 to its end at 112: legs 30, 40, 50 of 120 give 100, 103, 107, 112.
+    <Fact>
+    Public Sub GradeFeatureLineByElevations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Fid = Autodesk.Civil.DatabaseServices.FeatureLine.Create("Edge", AddPoly3d(Doc, False, 100, 100, 0, 130, 100, 0, 130, 140, 0, 180, 140, 0))
+            T.Commit()
+        End Using
+        HostIOFeed(H(Fid), "Elevations", "", "", "100", "112")
+        FigCmdUtils.Grade()
+        Dim Pts As Point3dCollection = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints)
+        Assert.Equal({100.0, 103.0, 107.0, 112.0}, Pts.Cast(Of Point3d)().Select(Function(P) Math.Round(P.Z, 6)))
+    End Sub
+
     ' FigVtxIns Picked: a vertex is inserted at 5,0 after the first vertex.
     <Fact>
     Public Sub InsertPickedVertex()

@@ -171,6 +171,21 @@ Namespace Autodesk.Civil.DatabaseServices
         Public Sub SetPointElevation(ByVal Index As Integer, ByVal Elevation As Double)
             Pts(Index) = New Point3d(Pts(Index).X, Pts(Index).Y, Elevation)
         End Sub
+        ''' <summary>Automation: every point (all types, a closed line's start repeated at its end) as one flat X, Y, Z array.</summary>
+        Public Function GetPoints() As Double()
+            Return Pts.SelectMany(Function(P) {P.X, P.Y, P.Z}).ToArray()
+        End Function
+        ''' <summary>Automation: for each X, Y, Z of the flat array, the points at that plan location take that Z.</summary>
+        Public Sub SetPointsElevation(ByVal Points As Double())
+            For I As Integer = 0 To Points.Length - 3 Step 3
+                Dim Px As Double = Points(I), Py As Double = Points(I + 1)
+                Dim Hit As Boolean = False
+                For K As Integer = 0 To Pts.Count - 1
+                    If Math.Abs(Pts(K).X - Px) <= 0.0001 AndAlso Math.Abs(Pts(K).Y - Py) <= 0.0001 Then Pts(K) = New Point3d(Pts(K).X, Pts(K).Y, Points(I + 2)) : Hit = True
+                Next
+                If Not Hit Then Throw New ArgumentException("no feature line point at that location")
+            Next
+        End Sub
 
         Public Overrides ReadOnly Property BaseCurve As AcDb.Curve
             Get
