@@ -245,8 +245,8 @@ Public Class SurPondDesign
                                         NewLop = True
                                     Else
                                         OldOid.Add(PriOid)
-                                        ' Linear interpolation runs from the first sample, since
-                                        ' PrvVol is never updated after it. Example: base 100 with
+                                        ' Linear interpolation runs from the first sample with volume,
+                                        ' as PrvVol is never updated after it. Example: base 100 with
                                         ' 400, then 101 with 1600, for a target of 1000 gives 600
                                         ' / 1200 = 0.5, so the next elevation is 100.5.
                                         Dim VolNew As Double = CDbl(TarVol.Value) - PrvVol
@@ -254,6 +254,13 @@ Public Class SurPondDesign
                                         Dim VolRat As Double = (VolNew / VolRng)
                                         Dim EleDif As Double = (NewEle - TarEle)
                                         Dim EleNew As Double = (EleDif * VolRat)
+                                        ' In a ring under 1 deep the first pass interpolates from the
+                                        ' last 0; the pass held below the top then becomes that sample.
+                                        If PrvVol = 0.0 Then
+                                            PrvVol = VolCur
+                                            TarEle = NewEle
+                                            EleNew -= EleDif
+                                        End If
                                         ' A next elevation at or above the ring's top is taken 0.001
                                         ' below it; only when that still holds too little does the
                                         ' search go above the top and stop.

@@ -70,23 +70,32 @@ Public Class HostGeometryTests
     ' 301 + 0.499 x 438.67 / 749.00 = 301.2922 (1480.61), 301.3058 and 1501.3 at 301.31 (h 1.3058), the 5th pass; shore 50.45 x 30.45.
     ' Under 1 deep: floor 30 x 12 at 10, offset 6 at side slope 8 (ring top 10.75), V(h) = 360h + 336h² + 256h³/3 (495 at
     ' 0.75), target 420 (h 0.6725): 10 (0), then 10.749 (493.99) already holds volume, so sizing goes on from 10:
-    ' 10 + 0.749 x 420 / 493.99 = 10.6368 (387.55), 10.6901, 10.6640, 10.6766 and 418.1 at 10.67 (h 0.6705), the 7th pass;
-    ' shore 40.73 x 22.73.
+    ' 10 + 0.749 x 420 / 493.99 = 10.6368 (387.55); from there on from 10.749, the first pass with volume:
+    ' 10.749 - 0.1122 x 73.99 / 106.45 = 10.6710 and 418.6 (h 0.6710), the 4th pass; shore 40.74 x 22.74.
+    ' Small floors, side slope 10, the same way (h·V'/V near 2 at the answer: passes from 0 alone swing, late or for good):
+    ' 6 x 6 at 30, offset 6 (ring 0.6), V(h) = 36h + 120h² + 400h³/3, target 60 (h 0.4813): 30.599 (93.28), 30.3853
+    ' (39.31), 30.599 - 0.2137 x 33.28 / 53.96 = 30.4672 (56.62), 30.4794 (59.53), 59.9 at 30.48 (h 0.4811), the 6th pass;
+    ' 10 x 4 at 88.2, offset 9 (ring 0.9), V(h) = 40h + 140h² + 400h³/3, target 200 (h 0.8191): 89.099 (245.98), 88.9309
+    ' (156.11), 89.0130 (196.71), 199.8 at 89.02 (h 0.8188), the 5th; 20 x 6 at 37.85, offset 8 (ring 0.8), V(h) = 120h +
+    ' 260h² + 400h³/3, target 250 (h 0.6894): 38.649 (329.88), 38.4555 (197.60), 38.5322 (245.18), 249.6 at 38.54, the 5th.
     <Theory>
-    <InlineData(40, 20, 300, 6, 4, 1500, 10, "Final Volume 1501.3 (0.0873% Variance), Elevation 301.31, in 5 Iterations", 1535.8, 1536.0)>
-    <InlineData(30, 12, 10, 6, 8, 420, 100, "Final Volume 418.1 (-0.4422% Variance), Elevation 10.67, in 7 Iterations", 925.6, 925.7)>
-    Public Sub SurPndDes_SizesPondInShallowRing(W As Integer, D As Integer, Z As Integer, Ofs As Integer, Slp As Integer, Tar As Integer, X0 As Integer, Msg As String, AreaLo As Double, AreaHi As Double)
-        Dim Doc As Document = SizePond(W, D, Z, Ofs, Slp, Tar, X0)
+    <InlineData(40, 20, 300, 6, 4, 1500, 10, 10, "Final Volume 1501.3 (0.0873% Variance), Elevation 301.31, in 5 Iterations", 1535.8, 1536.0)>
+    <InlineData(30, 12, 10, 6, 8, 420, 100, 100, "Final Volume 418.6 (-0.3249% Variance), Elevation 10.67, in 4 Iterations", 926.1, 926.3)>
+    <InlineData(6, 6, 30, 6, 10, 60, 9000, 9000, "Final Volume 59.9 (-0.1084% Variance), Elevation 30.48, in 6 Iterations", 243.9, 244.1)>
+    <InlineData(10, 4, 88.2, 9, 10, 200, 600, 40, "Final Volume 199.8 (-0.1099% Variance), Elevation 89.02, in 5 Iterations", 537.3, 537.5)>
+    <InlineData(20, 6, 37.85, 8, 10, 250, 140, -75, "Final Volume 249.6 (-0.1609% Variance), Elevation 38.54, in 5 Iterations", 667.9, 668.1)>
+    Public Sub SurPndDes_SizesPondInShallowRing(W As Integer, D As Integer, Z As Double, Ofs As Integer, Slp As Integer, Tar As Integer, X0 As Integer, Y0 As Integer, Msg As String, AreaLo As Double, AreaHi As Double)
+        Dim Doc As Document = SizePond(W, D, Z, Ofs, Slp, Tar, X0, Y0)
         Assert.Contains(Msg, FiguresTests.Out())
         Assert.InRange(FiguresTests.AllOf(Of Polyline)(Doc).Single().Area, AreaLo, AreaHi)
     End Sub
 
-    ' SurPndDes on a closed feature line W x D at elevation Z (from X0,X0), offset Ofs at side slope Slp, target Tar, 0.5 %.
-    Private Shared Function SizePond(W As Double, D As Double, Z As Double, Ofs As Decimal, Slp As Decimal, Tar As Decimal, Optional X0 As Double = 100) As Document
+    ' SurPndDes on a closed feature line W x D at elevation Z (from X0,Y0), offset Ofs at side slope Slp, target Tar, 0.5 %.
+    Private Shared Function SizePond(W As Double, D As Double, Z As Double, Ofs As Decimal, Slp As Decimal, Tar As Decimal, Optional X0 As Double = 100, Optional Y0 As Double = 100) As Document
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Fid As ObjectId
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, X0, X0, Z, X0 + W, X0, Z, X0 + W, X0 + D, Z, X0, X0 + D, Z))
+            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, X0, Y0, Z, X0 + W, Y0, Z, X0 + W, Y0 + D, Z, X0, Y0 + D, Z))
             Tr.Commit()
         End Using
         FiguresTests.HostIOFeed(FiguresTests.H(Fid))
