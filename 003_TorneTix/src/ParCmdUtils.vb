@@ -327,8 +327,8 @@ Module ParCmdUtils
                             Dim cloAzi As Double = SupExtMath.Azimuth(pntLst(pntLst.Count - 1), pntLst(0))
                             Dim cloDis As Double = SupExtMath.Distance(pntLst(pntLst.Count - 1), pntLst(0), False)
                             ' Ratio of traverse length to misclosure. A 1000 total with a 0.05
-                            ' misclosure gives 1/20000.
-                            Dim cloRat As Integer = CInt(totDis / cloDis)
+                            ' misclosure gives 1/20000; one that shows as 0.0000 closes, 1/Infinity.
+                            Dim cloRat As String = If(cloDis < 0.00005, "Infinity", CInt(totDis / cloDis).ToString())
                             Dim cloTxt As String = "CloAzi: " & GenFormat.FmtDmsAng(cloAzi, 0) & " CloDis: " & cloDis.ToString("n4")
                             Dim totTxt As String = "TotDis: " & totDis.ToString("n4") & " CloRat: 1/" & cloRat.ToString()
                             SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> " & cloTxt, True)

@@ -240,6 +240,24 @@ Public Class ParcelsTests
         Next
     End Sub
 
+    ' ParDedInp deed that closes: LOT34 from 0,0 N 50, curve right DR delta 90 R 20 (centre 20,50, L = 10 pi = 31.4159, ends 20,70),
+    ' E 30, S 70, W 50 back to 0,0: misclosure 0, total 50 + 31.4159 + 30 + 70 + 50 = 231.4159; the .scr is written and replays the same.
+    <Fact>
+    Public Sub DeedEntryClosedDeedEchoesClosure()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i48b" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Lines As String() = {"LOT34", "0,0", "100", "50", "Curve", "Right", "DR", "90", "20", "190", "30", "200", "70", "390", "50", "End"}
+        For Run As Integer = 1 To 2
+            Dim Doc As Document = TestHost.NewDrawing(Lines)
+            Application.SetSystemVariable("DWGPREFIX", Dir & IO.Path.DirectorySeparatorChar)
+            ParCmdUtils.DeedEntry()
+            Assert.True(Ents(Of Arc)(Doc).Single().Center.IsEqualTo(New Point3d(20, 50, 0), New Tolerance(0.0001, 0.0001)))
+            Assert.Contains("CloDis: 0.0000", TestHost.Output.ToString())
+            Assert.Contains("TotDis: 231.4159 CloRat: 1/Infinity", TestHost.Output.ToString())
+            Lines = IO.File.ReadAllLines(IO.Path.Combine(Dir, "LOT34.scr")).Skip(1).ToArray()
+        Next
+    End Sub
+
     ' ParDedInp reverse curve: from 0,0 N 30, E 40, curve right L 15.7079633 R 10 (centre 40,20, ends 50,20 heading south),
     ' a second curve right then Undo, curve left L 15.7079633 R 10 (centre 60,20, ends 60,10 heading east), E 10 to 70,10:
     ' closure from 70,10 to 0,0 azimuth 270 - atan(10/70) = 261°52'12", distance sqrt(5000) = 70.7107.
