@@ -393,6 +393,41 @@ Public Class FiguresTests
         Assert.Equal(9.0, Math.Round(News(0).StartPoint.Z, 6))
     End Sub
 
+    ' FigDrwOfs on feature lines, 5 across and 1 up. (a) 0,0,10 → 100,0,12 → 100,60,15, Normal (right side): 0,-5 → 105,-5 →
+    ' 105,60; each vertex takes the source vertex whose plan distance is nearest 5, plus 1: 0,0 (5) 11, 100,0 (√50) 13, 100,60 (5)
+    ' 16. (b) From a polyline at 10, 0,0 → 20,0, arc bulge tan 22.5° (centre 20,20 R 20) → 40,20 → 40,50, Both: R 25 gives
+    ' 0,-5 → 20,-5 → 45,20 → 45,50, R 15 gives 0,5 → 20,5 → 35,20 → 35,50, both keeping the quarter arc (0.4142), all at 11,
+    ' the tangent joins exact.
+    <Fact>
+    Public Sub OffsetsDrawnFromFeatureLines()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId = AddFeature(AddPoly3d(Doc, False, 0, 0, 10, 100, 0, 12, 100, 60, 15))
+        HostIOFeed(H(Fid), "5", "1", "Normal")
+        FigCmdUtils.Offsets()
+        Dim Fl = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single(Function(F) F.ObjectId <> Fid)
+        Assert.Equal({New Point3d(0, -5, 11), New Point3d(105, -5, 13), New Point3d(105, 60, 16)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P)))
+        Dim Pid As ObjectId = AddPoly(Doc, False, 0, 0, 20, 0, 40, 20, 40, 50)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Pl As Polyline = CType(T.GetObject(Pid, OpenMode.ForWrite), Polyline)
+            Pl.SetBulgeAt(1, Math.Tan(Math.PI / 8)) : Pl.Elevation = 10 : T.Commit()
+        End Using
+        Fid = AddFeature(Pid)
+        Dim Old = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Select(Function(F) F.ObjectId).ToList()
+        HostIOFeed(H(Fid), "5", "1", "Both")
+        FigCmdUtils.Offsets()
+        Dim News = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Where(Function(F) Not Old.Contains(F.ObjectId)).ToList()
+        Assert.Equal({New Point3d(0, -5, 11), New Point3d(20, -5, 11), New Point3d(45, 20, 11), New Point3d(45, 50, 11)}, News(0).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P, 9)))
+        Assert.Equal({New Point3d(0, 5, 11), New Point3d(20, 5, 11), New Point3d(35, 20, 11), New Point3d(35, 50, 11)}, News(1).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P, 9)))
+        Assert.All(News, Sub(F) Assert.Equal({0, Math.Round(Math.Tan(Math.PI / 8), 9), 0}, {0, 1, 2}.Select(Function(I) Math.Round(F.GetBulge(I), 9))))
+    End Sub
+
+    Private Shared Function AddFeature(ByVal Oid As ObjectId) As ObjectId
+        Using T As Transaction = Oid.Database.TransactionManager.StartTransaction()
+            AddFeature = Autodesk.Civil.DatabaseServices.FeatureLine.Create("Edge", Oid)
+            T.Commit()
+        End Using
+    End Function
+
     ' FigChgOrg: a closed square re-origined at 10,10 starts there.
     <Fact>
     Public Sub OriginMoved()

@@ -175,6 +175,10 @@ Namespace Autodesk.Civil.DatabaseServices
         Public Function GetPoints() As Double()
             Return Pts.SelectMany(Function(P) {P.X, P.Y, P.Z}).ToArray()
         End Function
+        ''' <summary>Automation: the bulge of the segment that starts at the point at the plan location of the X, Y(, Z) array.</summary>
+        Public Function GetBulgeAtPoint(ByVal Point As Double()) As Double
+            Return Bulges(IndexAt(New Point3d(Point(0), Point(1), 0)))
+        End Function
         ''' <summary>Automation: for each X, Y, Z of the flat array, the points at that plan location take that Z.</summary>
         Public Sub SetPointsElevation(ByVal Points As Double())
             For I As Integer = 0 To Points.Length - 3 Step 3

@@ -541,6 +541,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim N As Integer = Off.Count
             For K As Integer = 0 To If(Closed, N - 1, N - 2)
                 Dim A As Seg = Off(K), B As Seg = Off((K + 1) Mod N)
+                If A.P1.DistanceTo(B.P0) < 0.00000001 Then Continue For ' pieces that already meet (a tangent join) keep their ends
                 Dim Corner As Point3d = A.P1
                 Dim Best As Point3d = Corner, BestD As Double = Double.MaxValue, Found As Boolean
                 For Each Tt In A.CrossXY(B, {True, True}, {True, True})
