@@ -343,6 +343,22 @@ Public Class FiguresTests
         FigCmdUtils.Grade()
         Dim Pts As Point3dCollection = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints)
         Assert.Equal({100.0, 103.0, 107.0, 112.0}, Pts.Cast(Of Point3d)().Select(Function(P) Math.Round(P.Z, 6)))
+        ' An arc whose ends differ in elevation counts its plan length: 0,0 → 20,0 → (quarter arc of radius 20, bulge tan(pi/8), 10pi long) → 40,20 → 40,50
+        ' at 10, 10, 14, 16, from 100 to 120: of 20 + 10pi + 30 = 81.4159, 20 give 100 + 20 * 20 / 81.4159 = 104.9130 and 51.4159 give 112.6304.
+        Doc = TestHost.NewDrawing()
+        Dim Pl As ObjectId = AddPoly(Doc, False, 0, 0, 20, 0, 40, 20, 40, 50)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Pln As Polyline = CType(T.GetObject(Pl, OpenMode.ForWrite), Polyline)
+            Pln.SetBulgeAt(1, Math.Tan(Math.PI / 8)) : Pln.Elevation = 10
+            Fid = Autodesk.Civil.DatabaseServices.FeatureLine.Create("Arc", Pl)
+            Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = CType(T.GetObject(Fid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine)
+            Fl.SetPointElevation(2, 14) : Fl.SetPointElevation(3, 16)
+            T.Commit()
+        End Using
+        HostIOFeed(H(Fid), "Elevations", "", "", "100", "120")
+        FigCmdUtils.Grade()
+        Pts = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints)
+        Assert.Equal({100.0, 104.913, 112.6304, 120.0}, Pts.Cast(Of Point3d)().Select(Function(P) Math.Round(P.Z, 4)))
     End Sub
 
     ' FigVtxIns Picked: a vertex is inserted at 5,0 after the first vertex.

@@ -43,7 +43,7 @@ Namespace Autodesk.Civil.DatabaseServices
             Dim Lst As New List(Of Seg)
             If Pts.Count = 1 Then Lst.Add(Seg.Line(Pts(0), Pts(0))) : Return Lst
             For I As Integer = 0 To Pts.Count - 2
-                Lst.Add(If(Bulges(I) = 0, Seg.Line(Pts(I), Pts(I + 1)), Seg.FromBulge(Pts(I), Pts(I + 1), Bulges(I))))
+                Lst.Add(If(Bulges(I) = 0, Seg.Line(Pts(I), Pts(I + 1)), Seg.Graded(Pts(I), Pts(I + 1), Bulges(I))))
             Next
             Return Lst
         End Function

@@ -8,6 +8,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend IsArc As Boolean
         Friend P0 As Point3d, P1 As Point3d
         Friend C As Point3d, R As Double, U As Vector3d, V As Vector3d, Sweep As Double
+        ''' <summary>An arc's rise in Z from its start to its end, run evenly along it (a graded feature line arc).</summary>
+        Friend Rise As Double
 
         Friend Shared Function Line(ByVal A As Point3d, ByVal B As Point3d) As Seg
             Return New Seg With {.P0 = A, .P1 = B}
@@ -40,6 +42,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return S
         End Function
 
+        ''' <summary>A feature line's segment from A to B with the given bulge: the plan arc, its elevation running evenly from A's to B's.</summary>
+        Friend Shared Function Graded(ByVal A As Point3d, ByVal B As Point3d, ByVal Bulge As Double) As Seg
+            Dim S As Seg = FromBulge(A, New Point3d(B.X, B.Y, A.Z), Bulge)
+            S.Rise = B.Z - A.Z : S.P1 = B
+            Return S
+        End Function
+
         Friend ReadOnly Property Length As Double
             Get
                 Return If(IsArc, R * Sweep, P0.DistanceTo(P1))
@@ -55,14 +64,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Function PointAt(ByVal T As Double) As Point3d
             If Not IsArc Then Return P0 + P0.GetVectorTo(P1) * T
             Dim A As Double = T * Sweep
-            Return C + U * (R * Math.Cos(A)) + V * (R * Math.Sin(A))
+            Return C + U * (R * Math.Cos(A)) + V * (R * Math.Sin(A)) + Vector3d.ZAxis * (Rise * T)
         End Function
 
         ''' <summary>The derivative of the point by t.</summary>
         Friend Function DerivAt(ByVal T As Double) As Vector3d
             If Not IsArc Then Return P0.GetVectorTo(P1)
             Dim A As Double = T * Sweep
-            Return (U * (-R * Math.Sin(A)) + V * (R * Math.Cos(A))) * Sweep
+            Return (U * (-R * Math.Sin(A)) + V * (R * Math.Cos(A))) * Sweep + Vector3d.ZAxis * Rise
         End Function
 
         ''' <summary>The t of the point nearest to P; beyond 0..1 only where the piece may be extended.</summary>
