@@ -1720,7 +1720,7 @@ Public Module SupExtPoint3d
     ''' <summary>
     ''' Walks consecutive pairs only, so a closing edge counts only if the list is closed. A vertex
     ''' on a horizontal line counts for an edge only when the edge's other end is above it, and an
-    ''' exactly equal intersection met again is dropped, so a vertex the outline crosses at is kept
+    ''' intersection met again (within PntEqual's tolerance) is dropped, so a vertex the outline crosses at is kept
     ''' once and one it only touches is not kept.
     ''' </summary>
     <System.Runtime.CompilerServices.Extension()>
@@ -1738,7 +1738,7 @@ Public Module SupExtPoint3d
             Dim RtnInt As Integer = PntIntDirDir(PriPnt, SecPnt, ChkLst(i), ChkLst(i + 1), UsePnt)
 
             If RtnVal.Contains(RtnInt) AndAlso Not (RtnInt = 3 AndAlso ChkLst(i + 1).Y <= ChkLst(i).Y) AndAlso Not (RtnInt = 4 AndAlso ChkLst(i).Y <= ChkLst(i + 1).Y) Then
-                If ReqLst.Contains(UsePnt) Then ReqLst.Remove(UsePnt) Else ReqLst.Add(UsePnt)
+                If ReqLst.RemoveAll(Function(ReqPnt) PntEqual(ReqPnt, UsePnt, False)) = 0 Then ReqLst.Add(UsePnt)
             End If
 
         Next

@@ -108,7 +108,12 @@ Public Class PointsTests
     ' west passes the tip (1615,2010) and crosses x = 1610 and 1600: (1605,2010). In (1800,2000)(1840,2000)(1840,2020)(1830,2020)
     ' (1830,2005)(1810,2005)(1810,2010)(1806,2010)(1806,2020)(1800,2020) the ray west runs along the step 1810..1806, entering at
     ' 1806, and leaves at 1800: (1803,2010). In the same gap shape at 2000 with the tip (2025,2010) east of the centre (2020,2010),
-    ' the ray east crosses only x = 2030 and 2040, so the centre is outside, and the ray west gives (2005,2010).
+    ' the ray east crosses only x = 2030 and 2040, so the centre is outside, and the ray west gives (2005,2010). At survey
+    ' coordinates the gap shape (503111.222,4023456.791)(503119.347,4023456.791)(503119.347,4023479.041)(503123.347,4023479.041)
+    ' (503125.472,4023472.042)(503127.597,4023479.041)(503143.597,4023479.041)(503143.597,4023456.791)(503151.722,4023456.791)
+    ' (503151.722,4023487.293)(503111.222,4023487.293) has its tip on the centre's line, y (4023456.791 + 4023487.293) / 2 =
+    ' 4023472.042 up to rounding; the ray west from (503131.472,4023472.042) only touches the tip and crosses x = 503119.347 and
+    ' 503111.222: (503115.2845,4023472.042).
     <Fact>
     Public Sub AddInsideCentroidOfComb()
         Dim Doc As Document = TestHost.NewDrawing("ALL", "Inside")
@@ -117,8 +122,12 @@ Public Class PointsTests
         FiguresTests.AddPoly(Doc, True, 1600, 2000, 1640, 2000, 1640, 2020, 1630, 2020, 1630, 2005, 1617, 2005, 1615, 2010, 1613, 2005, 1610, 2005, 1610, 2020, 1600, 2020)
         FiguresTests.AddPoly(Doc, True, 1800, 2000, 1840, 2000, 1840, 2020, 1830, 2020, 1830, 2005, 1810, 2005, 1810, 2010, 1806, 2010, 1806, 2020, 1800, 2020)
         FiguresTests.AddPoly(Doc, True, 2000, 2000, 2040, 2000, 2040, 2020, 2030, 2020, 2030, 2005, 2027, 2005, 2025, 2010, 2023, 2005, 2010, 2005, 2010, 2020, 2000, 2020)
+        FiguresTests.AddPoly(Doc, True, 503111.222, 4023456.791, 503119.347, 4023456.791, 503119.347, 4023479.041, 503123.347, 4023479.041, 503125.472, 4023472.042,
+                             503127.597, 4023479.041, 503143.597, 4023479.041, 503143.597, 4023456.791, 503151.722, 4023456.791, 503151.722, 4023487.293, 503111.222, 4023487.293)
         PntCmdUtils.Centroids()
-        Assert.Equal({"12.5,15,0", "305,15,0", "1605,2010,0", "1803,2010,0", "2005,2010,0"}, XY(Cogos(Doc)))
+        Dim Pts As List(Of CogoPoint) = Cogos(Doc)
+        Assert.Equal({"12.5,15,0", "305,15,0", "1605,2010,0", "1803,2010,0", "2005,2010,0"}, XY(Pts.Take(5).ToList()))
+        Assert.Equal({503115.2845, 4023472.042}, {Math.Round(Pts(5).Easting, 4), Math.Round(Pts(5).Northing, 4)})
     End Sub
 
     ' PntEdtDup: of two points at the same place with the same description, the second is erased; the third stays.
