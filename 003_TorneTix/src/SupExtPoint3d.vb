@@ -1722,6 +1722,10 @@ Public Module SupExtPoint3d
     ''' on a horizontal line counts for an edge only when the edge's other end is above it, and an
     ''' exactly equal intersection met again is dropped, so a vertex the outline crosses at is kept
     ''' once and one it only touches is not kept.
+    ''' At an end of a flat edge along the line with the outline's inside above it, the edge met
+    ''' there counts when its other end is below instead, so a flat run counts at both ends where
+    ''' the inside lies on both sides of it, at neither where on neither, and once at a step, and
+    ''' no halfway point between two kept crossings falls on it.
     ''' </summary>
     <System.Runtime.CompilerServices.Extension()>
     Public Function Intersects(ByVal ChkLst As List(Of AGp.Point3d), ByVal PriPnt As AGp.Point3d, ByVal SecPnt As AGp.Point3d) As List(Of AGp.Point3d)
@@ -1732,12 +1736,18 @@ Public Module SupExtPoint3d
         Dim UsePnt As New AGp.Point3d
         Dim ReqLst As New List(Of AGp.Point3d)
         Dim RtnVal As New List(Of Integer)({1, 3, 4, 5})
+        Dim ClkWis As Boolean = Clockwise(ChkLst)
 
         For i As Integer = 0 To ChkLst.Count - 2
 
             Dim RtnInt As Integer = PntIntDirDir(PriPnt, SecPnt, ChkLst(i), ChkLst(i + 1), UsePnt)
+            ' The edge before a start met (3) or after an end met (4). Flat, it lies along the line, with the
+            ' inside above it where it runs east on a counter-clockwise outline or west on a clockwise one.
+            Dim FlaBeg As AGp.Point3d = If(RtnInt = 3, ChkLst(If(i = 0, ChkLst.Count - 2, i - 1)), ChkLst(i + 1))
+            Dim FlaEnd As AGp.Point3d = If(RtnInt = 3, ChkLst(i), ChkLst(If(i = ChkLst.Count - 2, 1, i + 2)))
+            Dim InsAbv As Boolean = FlaBeg.Y = FlaEnd.Y AndAlso (FlaEnd.X > FlaBeg.X) <> ClkWis
 
-            If RtnVal.Contains(RtnInt) AndAlso Not (RtnInt = 3 AndAlso ChkLst(i + 1).Y <= ChkLst(i).Y) AndAlso Not (RtnInt = 4 AndAlso ChkLst(i).Y <= ChkLst(i + 1).Y) Then
+            If RtnVal.Contains(RtnInt) AndAlso Not (RtnInt = 3 AndAlso (ChkLst(i + 1).Y <= ChkLst(i).Y) <> InsAbv) AndAlso Not (RtnInt = 4 AndAlso (ChkLst(i).Y <= ChkLst(i + 1).Y) <> InsAbv) Then
                 If ReqLst.Contains(UsePnt) Then ReqLst.Remove(UsePnt) Else ReqLst.Add(UsePnt)
             End If
 

@@ -65,6 +65,31 @@ Public Class MissingLogicSectionParcelTests
         Assert.Single(ParcelsTests.Ents(Of Line)(Doc))
     End Sub
 
+    ' ParManDia, Polylines tab, numbered with labels: each label goes to Centroid(AlwaysInside). Lot 1 (0,0)(10,0)(10,30)(30,30)
+    ' (30,0)(100,0)(100,20)(40,20)(40,40)(100,40)(100,60)(0,60): the box centre (50,30) lies in the east notch (x 40..100, y 20..40);
+    ' the ray west along y 30 crosses x 40, runs along the south notch's roof 30..10 (inside above and beside it, so both its ends
+    ' bound the inside) and crosses x 0: 40, 30, 10, 0, label halfway between the nearest two, (35,30), not (20,30) on the roof.
+    ' Lot 2, its mirror moved 200 east, (200,0)(300,0)(300,20)(240,20)(240,40)(300,40)(300,60)(230,60)(230,30)(210,30)(210,60)
+    ' (200,60), has the north notch's floor on y 30 (inside below it): 240, 230, 210, 200, label (235,30). Lot 3 (600,0)(660,0)
+    ' (660,10)(610,10)(610,50)(615,50)(615,30)(625,30)(625,50)(660,50)(660,60)(600,60): centre (630,30) in the gap, the ray west
+    ' runs along the hanging block's foot 625..615 (inside above, outside beside it: no crossing) and crosses 610 and 600: (605,30).
+    <Fact>
+    Public Sub ManagerLabelsLotsInside()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim P1 As ObjectId = ParcelsTests.AddPoly(Doc, True, 0, 0, 10, 0, 10, 30, 30, 30, 30, 0, 100, 0, 100, 20, 40, 20, 40, 40, 100, 40, 100, 60, 0, 60)
+        Dim P2 As ObjectId = ParcelsTests.AddPoly(Doc, True, 200, 0, 300, 0, 300, 20, 240, 20, 240, 40, 300, 40, 300, 60, 230, 60, 230, 30, 210, 30, 210, 60, 200, 60)
+        Dim P3 As ObjectId = ParcelsTests.AddPoly(Doc, True, 600, 0, 660, 0, 660, 10, 610, 10, 610, 50, 615, 50, 615, 30, 625, 30, 625, 50, 660, 50, 660, 60, 600, 60)
+        ShowDialog(New ParManager(), Sub(F As ParManager)
+                                         F.PlnBeg.Text = "1"
+                                         F.PlnNum.Checked = True
+                                         F.PlnLbl.Checked = True
+                                         HostIO.Feed(ParcelsTests.H(P1) & " " & ParcelsTests.H(P2) & " " & ParcelsTests.H(P3))
+                                         F.PlnSel.PerformClick()
+                                         F.PlnPrc.PerformClick()
+                                     End Sub)
+        Assert.Equal({"0001=(35,30,0)", "0002=(235,30,0)", "0003=(605,30,0)"}, ParcelsTests.Ents(Of MText)(Doc).Select(Function(M) M.Contents & "=" & M.Location.ToString()).ToArray())
+    End Sub
+
     ' ParManDia, parcels A (0,0 to 10,10) and B (20,0 to 40,20) of site S1: A's description typed in the grid; Show on B zooms
     ' to its extents (view centre 30,10); Rename on B, its InputBox answered "S1 | C", renames it C.
     <Fact>
