@@ -152,8 +152,12 @@ Namespace Autodesk.Civil.DatabaseServices
             IsPI.Insert(K + 1, Pi)
             Bulges.Insert(K + 1, B)
         End Sub
+        ''' <summary>True where P lies at Point's plan location (within 0.0001 in X and Y).</summary>
+        Private Shared Function AtPlan(ByVal P As Point3d, ByVal Point As Point3d) As Boolean
+            Return Math.Abs(P.X - Point.X) <= 0.0001 AndAlso Math.Abs(P.Y - Point.Y) <= 0.0001
+        End Function
         Private Function IndexAt(ByVal Point As Point3d) As Integer
-            Dim K As Integer = Pts.FindIndex(Function(P) Math.Abs(P.X - Point.X) <= 0.0001 AndAlso Math.Abs(P.Y - Point.Y) <= 0.0001)
+            Dim K As Integer = Pts.FindIndex(Function(P) AtPlan(P, Point))
             If K < 0 Then Throw New ArgumentException("no feature line point at that location")
             Return K
         End Function
@@ -182,12 +186,10 @@ Namespace Autodesk.Civil.DatabaseServices
         ''' <summary>Automation: for each X, Y, Z of the flat array, the points at that plan location take that Z.</summary>
         Public Sub SetPointsElevation(ByVal Points As Double())
             For I As Integer = 0 To Points.Length - 3 Step 3
-                Dim Px As Double = Points(I), Py As Double = Points(I + 1)
-                Dim Hit As Boolean = False
-                For K As Integer = 0 To Pts.Count - 1
-                    If Math.Abs(Pts(K).X - Px) <= 0.0001 AndAlso Math.Abs(Pts(K).Y - Py) <= 0.0001 Then Pts(K) = New Point3d(Pts(K).X, Pts(K).Y, Points(I + 2)) : Hit = True
+                Dim At As New Point3d(Points(I), Points(I + 1), 0)
+                For K As Integer = IndexAt(At) To Pts.Count - 1
+                    If AtPlan(Pts(K), At) Then Pts(K) = New Point3d(Pts(K).X, Pts(K).Y, Points(I + 2))
                 Next
-                If Not Hit Then Throw New ArgumentException("no feature line point at that location")
             Next
         End Sub
 
