@@ -1737,6 +1737,9 @@ Public Module SupExtPoint3d
         Dim ReqLst As New List(Of AGp.Point3d)
         Dim RtnVal As New List(Of Integer)({1, 3, 4, 5})
         Dim ClkWis As Boolean = Clockwise(ChkLst)
+        ' A vertex typed twice (within PntEqual's tolerance) is kept once, so the flat edge met at a
+        ' vertex is never the zero-length one between its copies.
+        ChkLst = ChkLst.Where(Function(ChkPnt, j) j = 0 OrElse Not PntEqual(ChkPnt, ChkLst(j - 1), False)).ToList
 
         For i As Integer = 0 To ChkLst.Count - 2
 

@@ -113,7 +113,9 @@ Public Class PointsTests
     ' (503125.472,4023472.042)(503127.597,4023479.041)(503143.597,4023479.041)(503143.597,4023456.791)(503151.722,4023456.791)
     ' (503151.722,4023487.293)(503111.222,4023487.293) has its tip on the centre's line, y (4023456.791 + 4023487.293) / 2 =
     ' 4023472.042 up to rounding; the ray west from (503131.472,4023472.042) only touches the tip and crosses x = 503119.347 and
-    ' 503111.222: (503115.2845,4023472.042).
+    ' 503111.222: (503115.2845,4023472.042). The slot-and-notch outline at 506511.317.. with its floor corner (506530.192,4031116.243)
+    ' typed twice has its floor (inside below) on the centre's line 4031116.243; the ray west from 506535.567 crosses x = 506533.942,
+    ' then meets the slot's walls at the floor's ends 506530.192 and 506517.442, and x = 506511.317: (506532.067,4031116.243).
     <Fact>
     Public Sub AddInsideCentroidOfComb()
         Dim Doc As Document = TestHost.NewDrawing("ALL", "Inside")
@@ -124,10 +126,13 @@ Public Class PointsTests
         FiguresTests.AddPoly(Doc, True, 2000, 2000, 2040, 2000, 2040, 2020, 2030, 2020, 2030, 2005, 2027, 2005, 2025, 2010, 2023, 2005, 2010, 2005, 2010, 2020, 2000, 2020)
         FiguresTests.AddPoly(Doc, True, 503111.222, 4023456.791, 503119.347, 4023456.791, 503119.347, 4023479.041, 503123.347, 4023479.041, 503125.472, 4023472.042,
                              503127.597, 4023479.041, 503143.597, 4023479.041, 503143.597, 4023456.791, 503151.722, 4023456.791, 503151.722, 4023487.293, 503111.222, 4023487.293)
+        FiguresTests.AddPoly(Doc, True, 506511.317, 4031132.37, 506517.442, 4031132.37, 506517.442, 4031116.243, 506530.192, 4031116.243, 506530.192, 4031116.243, 506530.192, 4031132.37,
+                             506559.817, 4031132.37, 506559.817, 4031122.493, 506533.942, 4031122.493, 506533.942, 4031109.993, 506559.817, 4031109.993, 506559.817, 4031100.116, 506511.317, 4031100.116)
         PntCmdUtils.Centroids()
         Dim Pts As List(Of CogoPoint) = Cogos(Doc)
         Assert.Equal({"12.5,15,0", "305,15,0", "1605,2010,0", "1803,2010,0", "2005,2010,0"}, XY(Pts.Take(5).ToList()))
         Assert.Equal({503115.2845, 4023472.042}, {Math.Round(Pts(5).Easting, 4), Math.Round(Pts(5).Northing, 4)})
+        Assert.Equal({506532.067, 4031116.243}, {Math.Round(Pts(6).Easting, 4), Math.Round(Pts(6).Northing, 4)})
     End Sub
 
     ' PntEdtDup: of two points at the same place with the same description, the second is erased; the third stays.
