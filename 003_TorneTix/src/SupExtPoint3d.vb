@@ -972,6 +972,9 @@ Public Module SupExtPoint3d
                         ' point, halfway between the two crossings nearest the centre.
                         If Not PntInPoly(TmpCen, OrgExt, ChkLst, True) Then
                             WrkLst = Closed(WrkLst, True)
+                            ' The centre's Y, worked in doubles, can miss a Y typed at a vertex on the box's middle line by a
+                            ' step of the last digit, so a flat edge there would not be met; the rays run at that typed Y.
+                            TmpCen = New AGp.Point3d(TmpCen.X, WrkLst.Select(Function(WrkPnt) WrkPnt.Y).Where(Function(WrkY) Math.Abs(WrkY - TmpCen.Y) < 0.00000001).DefaultIfEmpty(TmpCen.Y).First, TmpCen.Z)
                             '    past xMin             Y           Z
                             Dim TmpBeg As New AGp.Point3d(TmpCen.X - SupExtExtents3d.Width(OrgExt), TmpCen.Y, TmpCen.Z)
                             '      past xMax             Y           Z
