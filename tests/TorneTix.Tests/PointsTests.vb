@@ -116,6 +116,11 @@ Public Class PointsTests
     ' 503111.222: (503115.2845,4023472.042). The slot-and-notch outline at 506511.317.. with its floor corner (506530.192,4031116.243)
     ' typed twice has its floor (inside below) on the centre's line 4031116.243; the ray west from 506535.567 crosses x = 506533.942,
     ' then meets the slot's walls at the floor's ends 506530.192 and 506517.442, and x = 506511.317: (506532.067,4031116.243).
+    ' The outline (506011.317,4031100.176)(506017.442,4031100.176)(506017.442,4031116.303)
+    ' (506030.192,4031116.303)(506030.192,4031100.176)(506059.817,4031100.176)(506059.817,4031110.053)(506033.942,4031110.053)
+    ' (506033.942,4031122.553)(506059.817,4031122.553)(506059.817,4031132.430)(506011.317,4031132.430) has its box centre
+    ' (506035.567,4031116.303) in the east notch, on the line of the roof 506017.442..506030.192 (inside above it); the inside
+    ' run along that line west of the centre is 506030.192..506033.942: (506032.067,4031116.303).
     <Fact>
     Public Sub AddInsideCentroidOfComb()
         Dim Doc As Document = TestHost.NewDrawing("ALL", "Inside")
@@ -128,11 +133,14 @@ Public Class PointsTests
                              503127.597, 4023479.041, 503143.597, 4023479.041, 503143.597, 4023456.791, 503151.722, 4023456.791, 503151.722, 4023487.293, 503111.222, 4023487.293)
         FiguresTests.AddPoly(Doc, True, 506511.317, 4031132.37, 506517.442, 4031132.37, 506517.442, 4031116.243, 506530.192, 4031116.243, 506530.192, 4031116.243, 506530.192, 4031132.37,
                              506559.817, 4031132.37, 506559.817, 4031122.493, 506533.942, 4031122.493, 506533.942, 4031109.993, 506559.817, 4031109.993, 506559.817, 4031100.116, 506511.317, 4031100.116)
+        FiguresTests.AddPoly(Doc, True, 506011.317, 4031100.176, 506017.442, 4031100.176, 506017.442, 4031116.303, 506030.192, 4031116.303, 506030.192, 4031100.176, 506059.817,
+                             4031100.176, 506059.817, 4031110.053, 506033.942, 4031110.053, 506033.942, 4031122.553, 506059.817, 4031122.553, 506059.817, 4031132.43, 506011.317, 4031132.43)
         PntCmdUtils.Centroids()
         Dim Pts As List(Of CogoPoint) = Cogos(Doc)
         Assert.Equal({"12.5,15,0", "305,15,0", "1605,2010,0", "1803,2010,0", "2005,2010,0"}, XY(Pts.Take(5).ToList()))
         Assert.Equal({503115.2845, 4023472.042}, {Math.Round(Pts(5).Easting, 4), Math.Round(Pts(5).Northing, 4)})
-        Assert.Equal({506532.067, 4031116.243}, {Math.Round(Pts(6).Easting, 4), Math.Round(Pts(6).Northing, 4)})
+        Assert.Equal({506032.067, 4031116.303}, {Math.Round(Pts(6).Easting, 4), Math.Round(Pts(6).Northing, 4)})
+        Assert.Equal({506532.067, 4031116.243}, {Math.Round(Pts(7).Easting, 4), Math.Round(Pts(7).Northing, 4)})
     End Sub
 
     ' PntEdtDup: of two points at the same place with the same description, the second is erased; the third stays.
