@@ -230,7 +230,7 @@ Friend Module AliCmdUtils
                             If VerBeg.Bulge = 0.0 Then
                                 NewAli.Entities.AddFixedLine(VerBeg.Point, VerEnd.Point)
                             Else
-                                Using NewArc As CircularArc3d = New CircularArc3d(VerBeg.Point, PntLst(I), VerEnd.Point)
+                                Using NewArc As CircularArc3d = New CircularArc3d(SupExtPoint3d.Flattened(VerBeg.Point), SupExtPoint3d.Flattened(PntLst(I)), SupExtPoint3d.Flattened(VerEnd.Point))
                                     NewAli.Entities.AddFixedCurve(NewArc.StartPoint, NewArc.EndPoint, NewArc.Radius, ExtCircularArc.Clockwise(NewArc))
                                 End Using
                             End If

@@ -65,7 +65,7 @@ Public Class ProStaElevData
                                 ' The arc is defined by start, segment midpoint and end. AliMds is
                                 ' read with the same index as the start vertex, so it must hold
                                 ' one point per segment in vertex order.
-                                Using Crc3d As New CircularArc3d(VrtBeg.Point, AliMds.Item(Idx), VrtEnd.Point)
+                                Using Crc3d As New CircularArc3d(SupExtPoint3d.Flattened(VrtBeg.Point), SupExtPoint3d.Flattened(AliMds.Item(Idx)), SupExtPoint3d.Flattened(VrtEnd.Point))
                                     AliCiv.Entities.AddFixedCurve(Crc3d.StartPoint, Crc3d.EndPoint, Crc3d.Radius, ExtCircularArc.Clockwise(Crc3d))
                                 End Using
                             End If

@@ -327,7 +327,29 @@ Public Class AlignmentTests
         Assert.Equal("ALI" & PlyOid.Handle.ToString(), AliLst(0).Name)
         Assert.Equal(2, AliLst(0).Entities.Count)
         Assert.Equal(178.54, AliLst(0).Length, 2)
+        ' Feature lines whose arc ends differ in elevation give the plan arc: FA graded, line 40 + quarter arc R 30 (15π) +
+        ' line 30 = 117.1239; (200,0)(200,50) bulge -tan(π/8) to (220,70), (260,70) at 5, 6, 2, 1: 50 + 10π (R 20) + 40 = 121.4159.
+        Dim FeaOid As ObjectId() = {GradedFeature(Doc, {0, 0, 40, 0, 70, 30, 70, 60}, Math.Tan(Math.PI / 8), {10, 12, 18, 20}),
+                                    GradedFeature(Doc, {200, 0, 200, 50, 220, 70, 260, 70}, -Math.Tan(Math.PI / 8), {5, 6, 2, 1})}
+        HostIO.Feed({FeaOid(0).Handle.ToString() & " " & FeaOid(1).Handle.ToString(), "1", "1"})
+        TorneTix.AliCmdUtils.GenCommand()
+        Dim FeaAli As Alignment() = FeaOid.Select(Function(F) AllOf(Of Alignment)().Single(Function(A) A.Name = "ALI" & F.Handle.ToString())).ToArray
+        Assert.Equal({30.0, 117.1239, 20.0, 121.4159}, FeaAli.SelectMany(Function(A) {Math.Round(CType(A.Entities(1), AlignmentArc).Radius, 4), Math.Round(A.Length, 4)}))
     End Sub
+
+    ' A feature line along the plan polyline X,Y pairs, the second vertex's segment an arc of the bulge given, at the elevations given.
+    Friend Shared Function GradedFeature(ByVal Doc As Document, ByVal XY As Double(), ByVal Bulge As Double, ByVal Elv As Double()) As ObjectId
+        Dim PlyOid As ObjectId = FiguresTests.AddPoly(Doc, False, XY)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            CType(Tr.GetObject(PlyOid, OpenMode.ForWrite), Polyline).SetBulgeAt(1, Bulge)
+            GradedFeature = FeatureLine.Create("FA", PlyOid)
+            Dim FeaObj As FeatureLine = Tr.GetObject(GradedFeature, OpenMode.ForWrite)
+            For Idx As Integer = 0 To Elv.Length - 1
+                FeaObj.SetPointElevation(Idx, Elv(Idx))
+            Next
+            Tr.Commit()
+        End Using
+    End Function
 
     ' AliPntUdp and the SO1 update: the points are linked to the alignment and get their station and offset as UDPs of
     ' "C3DTools.Alignment"; moved later, the update of linked points rewrites them.
@@ -619,16 +641,18 @@ Public Class AlignmentTests
             Tr.Commit()
         End Using
         HostIO.Feed({PlyOid.Handle.ToString(), "500,0"})
-        FormDriver.OnNextDialog(Sub(F As WF.Form)
-                                    ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
-                                    Assert.Equal(4, Ctl(Of WF.DataGridView)(F, "ProGrd").RowCount)
-                                    Ctl(Of WF.TextBox)(F, "AliNam").Text = "CL"
-                                    Ctl(Of WF.TextBox)(F, "ProNam").Text = "FG"
-                                    For Each StyNam As String In {"AliSty", "AliSet", "ProSty", "ProSet", "VueSty", "VueSet"}
-                                        Ctl(Of WF.ComboBox)(F, StyNam).Text = "Standard"
-                                    Next
-                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
-                                End Sub)
+        Dim RowCnt As Integer = 4
+        Dim Drive As Action(Of WF.Form) = Sub(F As WF.Form)
+            ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
+            Assert.Equal(RowCnt, Ctl(Of WF.DataGridView)(F, "ProGrd").RowCount)
+            Ctl(Of WF.TextBox)(F, "AliNam").Text = "CL"
+            Ctl(Of WF.TextBox)(F, "ProNam").Text = "FG"
+            For Each StyNam As String In {"AliSty", "AliSet", "ProSty", "ProSet", "VueSty", "VueSet"}
+                Ctl(Of WF.ComboBox)(F, StyNam).Text = "Standard"
+            Next
+            Ctl(Of WF.Button)(F, "Accept").PerformClick()
+        End Sub
+        FormDriver.OnNextDialog(Drive)
         Application.ShowModalDialog(New TorneTix.ProStaElevData())
         Dim AliLst As List(Of Alignment) = AllOf(Of Alignment)()
         Assert.Single(AliLst)
@@ -643,6 +667,14 @@ Public Class AlignmentTests
             Assert.Equal({0.0, 60.0, 100.0}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Station, 3)).ToArray)
             Assert.Equal(1, AliLst(0).GetProfileViewIds().Count)
         End Using
+        ' FA graded (the arc climbs from 12 to 18) gives the plan alignment: arc R 30, 40 + 15π + 30 = 117.1239.
+        Doc = TestHost.NewDrawing()
+        RowCnt = 5
+        HostIO.Feed({GradedFeature(Doc, {0, 0, 40, 0, 70, 30, 70, 60}, Math.Tan(Math.PI / 8), {10, 12, 18, 20}).Handle.ToString(), "500,0"})
+        FormDriver.OnNextDialog(Drive)
+        Application.ShowModalDialog(New TorneTix.ProStaElevData())
+        Dim FeaAli As Alignment = AllOf(Of Alignment)().Single()
+        Assert.Equal({30.0, 117.1239}, {Math.Round(CType(FeaAli.Entities(1), AlignmentArc).Radius, 4), Math.Round(FeaAli.Length, 4)})
     End Sub
 
     ' SecAutLbl: a section polyline tagged with the alignment is listed with its station with their surface, offset range
