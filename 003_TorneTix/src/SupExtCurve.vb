@@ -545,6 +545,9 @@ Public Module SupExtCurve
 
                         Next
 
+                        ' A closed feature line repeats its start as its last point, which takes the start's elevation.
+                        If itmLwn.Closed Then LstElv.Add(LstElv.Item(0))
+
                         ' FeatureAdd takes an ObjectId, so each offset polyline is appended to the
                         ' block before the feature line is created from it.
                         Dim CrvIds As ObjectId = CivFeature.FeatureAdd(itmLwn.ObjectId, CivFeature.SiteName(FltLin), FltLin.StyleName, Nothing)

@@ -413,7 +413,10 @@ Public Class FiguresTests
     ' 105,60; each vertex takes the source vertex whose plan distance is nearest 5, plus 1: 0,0 (5) 11, 100,0 (√50) 13, 100,60 (5)
     ' 16. (b) From a polyline at 10, 0,0 → 20,0, arc bulge tan 22.5° (centre 20,20 R 20) → 40,20 → 40,50, Both: R 25 gives
     ' 0,-5 → 20,-5 → 45,20 → 45,50, R 15 gives 0,5 → 20,5 → 35,20 → 35,50, both keeping the quarter arc (0.4142), all at 11,
-    ' the tangent joins exact.
+    ' the tangent joins exact. (c) Closed 700,100,40 → 760,100,41 → 760,140,42, quarter arc (centre 740,140 R 20) → 740,160,43
+    ' → 700,160,44, 3 across and 0.5 up, Both: outer 697,97 → 763,97 → 763,140, arc R 23 → 740,163 → 697,163, inner 703,103 →
+    ' 757,103 → 757,140, arc R 17 → 740,157 → 703,157; nearest source vertex at 3 (or 3√2 at the corners) gives 40.5 … 44.5;
+    ' each closes on its start at 40.5 (the start repeated last), so it reads closed.
     <Fact>
     Public Sub OffsetsDrawnFromFeatureLines()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -435,6 +438,24 @@ Public Class FiguresTests
         Assert.Equal({New Point3d(0, -5, 11), New Point3d(20, -5, 11), New Point3d(45, 20, 11), New Point3d(45, 50, 11)}, News(0).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P, 9)))
         Assert.Equal({New Point3d(0, 5, 11), New Point3d(20, 5, 11), New Point3d(35, 20, 11), New Point3d(35, 50, 11)}, News(1).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P, 9)))
         Assert.All(News, Sub(F) Assert.Equal({0, Math.Round(Math.Tan(Math.PI / 8), 9), 0}, {0, 1, 2}.Select(Function(I) Math.Round(F.GetBulge(I), 9))))
+        Pid = AddPoly(Doc, True, 700, 100, 760, 100, 760, 140, 740, 160, 700, 160)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CType(T.GetObject(Pid, OpenMode.ForWrite), Polyline).SetBulgeAt(2, Math.Tan(Math.PI / 8)) : T.Commit()
+        End Using
+        Fid = AddFeature(Pid)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Src = CType(T.GetObject(Fid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine)
+            For Each I As Integer In {0, 1, 2, 3, 4, 5} : Src.SetPointElevation(I, 40 + I Mod 5) : Next
+            T.Commit()
+        End Using
+        Old = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Select(Function(F) F.ObjectId).ToList()
+        HostIOFeed(H(Fid), "3", "0.5", "Both")
+        FigCmdUtils.Offsets()
+        News = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Where(Function(F) Not Old.Contains(F.ObjectId)).ToList()
+        Assert.Equal({New Point3d(697, 97, 40.5), New Point3d(763, 97, 41.5), New Point3d(763, 140, 42.5), New Point3d(740, 163, 43.5), New Point3d(697, 163, 44.5), New Point3d(697, 97, 40.5)}, News(0).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P, 9)))
+        Assert.Equal({New Point3d(703, 103, 40.5), New Point3d(757, 103, 41.5), New Point3d(757, 140, 42.5), New Point3d(740, 157, 43.5), New Point3d(703, 157, 44.5), New Point3d(703, 103, 40.5)}, News(1).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P, 9)))
+        Assert.All(News, Sub(F) Assert.Equal({0, 0, Math.Round(Math.Tan(Math.PI / 8), 9), 0, 0}, {0, 1, 2, 3, 4}.Select(Function(I) Math.Round(F.GetBulge(I), 9))))
+        Assert.All(News, Sub(F) Assert.True(F.Closed))
     End Sub
 
     Private Shared Function AddFeature(ByVal Oid As ObjectId) As ObjectId
