@@ -156,7 +156,7 @@ Public Class ProStaElevData
                 ' one row per step. Example: EndParam 3 gives four rows. Station is the distance
                 ' along the curve in plan and elevation is the point's Z.
                 For PntPar As Double = 0 To PntEnd
-                    Offset = SupExtCurve.Flattened(SelCrv).GetDistanceAtParameter(PntPar)
+                    Offset = SupExtCurve.Flattened(SelCrv).GetDistAtPoint(SupExtPoint3d.Flattened(SelCrv.GetPointAtParameter(PntPar)))
                     ElvTyp = SelCrv.GetPointAtParameter(PntPar).Z
                     LenEle.Add(New Point2d(Offset, ElvTyp))
                 Next

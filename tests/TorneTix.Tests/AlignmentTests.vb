@@ -513,6 +513,21 @@ Public Class AlignmentTests
         Application.ShowModalDialog(New TorneTix.AliSample())
     End Sub
 
+    ''' <summary>A feature line "FA" of the site from the open polyline through the X,Y pairs with Bulge on its second segment,
+    ''' its points then at the elevations Zs.</summary>
+    Private Shared Function NewFeatureLine(ByVal SitOid As ObjectId, ByVal Bulge As Double, ByVal Zs As Double(), ParamArray XY As Double()) As ObjectId
+        Dim Doc As Document = Application.DocumentManager.MdiActiveDocument
+        Dim PlnOid As ObjectId = FiguresTests.AddPoly(Doc, False, XY)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            CType(Tr.GetObject(PlnOid, OpenMode.ForWrite), Polyline).SetBulgeAt(1, Bulge)
+            Dim FlnOid As ObjectId = FeatureLine.Create("FA", PlnOid, SitOid)
+            Dim FlnObj As FeatureLine = Tr.GetObject(FlnOid, OpenMode.ForWrite)
+            For I As Integer = 0 To Zs.Length - 1 : FlnObj.SetPointElevation(I, Zs(I)) : Next
+            Tr.Commit()
+            Return FlnOid
+        End Using
+    End Function
+
     ' AliSmpFig, Export Data to File on the Station Sample Data bar: alignment Spur2 (0,0)-(80,0), figure EDGE at y = -6
     ' with z = 50 + 0.05x, stations 20 and 60: the .csv holds the sample grid (offset 6, elevations 51 and 53).
     <Fact>
@@ -643,6 +658,20 @@ Public Class AlignmentTests
             Assert.Equal({0.0, 60.0, 100.0}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Station, 3)).ToArray)
             Assert.Equal(1, AliLst(0).GetProfileViewIds().Count)
         End Using
+        ' DesPik on FA, (0,0) to (40,0), a quarter arc of radius 30 about (40,30) to (70,30), then to (70,60): the stations are
+        ' plan distances. Flat at 15 (a polyline keeping the arc): 0, 40, 40 + 15pi = 87.1239, 117.1239. Graded 10, 12, 18, 20
+        ' (a 3D polyline, the arc as 18 chords of 5°, 18 * 60 sin 2.5° = 47.1089): 0, 40, 87.1089, 117.1089.
+        For Each Zs As Double() In {New Double() {15, 15, 15, 15}, New Double() {10, 12, 18, 20}}
+            HostIO.Feed({NewFeatureLine(ObjectId.Null, Math.Tan(Math.PI / 8), Zs, 0, 0, 40, 0, 70, 30, 70, 60).Handle.ToString()})
+            Dim StaTxt As String = ""
+            FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                        ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
+                                        Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "ProGrd")
+                                        StaTxt = String.Join(" ", Enumerable.Range(0, 4).Select(Function(R) CDbl(Grd(0, R).Value).ToString("0.0000")))
+                                    End Sub)
+            Application.ShowModalDialog(New TorneTix.ProStaElevData())
+            Assert.Equal(If(Zs(0) = 15, "0.0000 40.0000 87.1239 117.1239", "0.0000 40.0000 87.1089 117.1089"), StaTxt)
+        Next
     End Sub
 
     ' SecAutLbl: a section polyline tagged with the alignment is listed with its station with their surface, offset range

@@ -193,11 +193,30 @@ Namespace Autodesk.Civil.DatabaseServices
             Next
         End Sub
 
+        ''' <summary>Where every point has one elevation, a polyline with the bulges at that elevation; otherwise a 3D polyline
+        ''' through the points with each arc drawn as chords of at most 5 degrees of turn.</summary>
         Public Overrides ReadOnly Property BaseCurve As AcDb.Curve
             Get
-                Dim Pl As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(Pts.ToArray()), False)
-                Pl.SetPropertiesFrom(Me)
-                Return Pl
+                Dim Res As AcDb.Curve
+                If Pts.All(Function(P) P.Z = Pts(0).Z) Then
+                    Dim Pl As New Polyline() With {.Elevation = Pts(0).Z}
+                    For I As Integer = 0 To Pts.Count - 1
+                        Pl.AddVertexAt(I, New Point2d(Pts(I).X, Pts(I).Y), Bulges(I), 0, 0)
+                    Next
+                    Res = Pl
+                Else
+                    Dim Chords As New Point3dCollection()
+                    For Each S As Seg In Segs()
+                        Dim N As Integer = If(S.IsArc, CInt(Math.Ceiling(S.Sweep / (Math.PI / 36) - 0.000000001)), 1)
+                        For K As Integer = 0 To N - 1
+                            Chords.Add(S.PointAt(K / N))
+                        Next
+                    Next
+                    Chords.Add(Pts(Pts.Count - 1))
+                    Res = New Polyline3d(Poly3dType.SimplePoly, Chords, False)
+                End If
+                Res.SetPropertiesFrom(Me)
+                Return Res
             End Get
         End Property
     End Class
