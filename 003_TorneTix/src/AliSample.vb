@@ -444,17 +444,15 @@ Public Class AliSample
 
                                         If ElvSrc.Text = "(Object)" Then
                                             Dim CrvRef As Autodesk.AutoCAD.DatabaseServices.Curve = DirectCast(FigOid.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Curve)
-                                            Dim TmpCrv As Autodesk.AutoCAD.DatabaseServices.Curve = SupExtCurve.Flattened(CrvRef)
-                                            ' The parameter is found on the flattened copy,
-                                            ' because FndPnt has the cross line's elevation. It is
-                                            ' then applied to the original curve to read the real
-                                            ' Z.
-                                            Dim CrvPos As Double = TmpCrv.GetParameterAtPoint(FndPnt)
+                                            ' The parameter is found at the curve's point seen
+                                            ' from above FndPnt, because FndPnt has the cross
+                                            ' line's elevation. It is then applied to the original
+                                            ' curve to read the real Z.
+                                            Dim CrvPos As Double = CrvRef.GetParameterAtPoint(CrvRef.GetClosestPointTo(FndPnt, Autodesk.AutoCAD.Geometry.Vector3d.ZAxis, False))
                                             ' Rounding to 8 places and taking the absolute value
                                             ' removes tiny negative noise, so -1E-12 becomes 0.
                                             CrvPos = System.Math.Abs(DotNetSupp.GenDouble.RoundTo(CrvPos, 8))
                                             FndElv = CrvRef.GetPointAtParameter(CrvPos).Z
-                                            TmpCrv.Dispose()
                                         Else
 
                                             Dim SrcElv As Double = Surfaces.ElevAtPoint(FndPnt, ElvSrc.Text)

@@ -501,16 +501,24 @@ Public Class AlignmentTests
             Tr.AddNewlyCreatedDBObject(Ply, True)
             FeatureLine.Create("EP", PlyOid, SitOid)
             Tr.Commit()
+            ' FA: (20,-80) to (20,-40), a quarter arc of radius 30 about (50,-40) turning right to (50,-10), then to (80,-10), at
+            ' 10, 12, 18, 20; the arc climbs evenly along its plan length. Station 35 (x = 35): y = -40 + sqrt(900 - 15²) = -14.019,
+            ' 60° past (20,-40) of 90°, 12 + 6 * 60/90 = 16; station 45: y = -40 + sqrt(875) = -10.420, 90 - asin(5/30) = 80.406°
+            ' of 90°, 17.360; station 65 on the last line, 18 + 2 * 15/30 = 19.
+            NewFeatureLine(SitOid, -Math.Tan(Math.PI / 8), {10, 12, 18, 20}, 20, -80, 20, -40, 50, -10, 80, -10)
         End Using
+        Dim FaOfsElv As String = ""
         FormDriver.OnNextDialog(Sub(F As WF.Form)
                                     ToolItem(Of WF.ToolStripTextBox)(F, "SrcDis").Text = "50"
                                     Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "StaGrd")
-                                    Grd.Rows.Add("50")
+                                    For Each StaTxt As String In {"50", "35", "45", "65"} : Grd.Rows.Add(StaTxt) : Next
                                     ToolItem(Of WF.ToolStripButton)(F, "StaPrc").PerformClick()
                                     Assert.Equal("10.000", CStr(Grd("_EP_Ofs", 0).Value))
                                     Assert.Equal("6.000", CStr(Grd("_EP_Elv", 0).Value))
+                                    For RowNbr As Integer = 1 To 3 : FaOfsElv &= CStr(Grd("_FA_Ofs", RowNbr).Value) & "|" & CStr(Grd("_FA_Elv", RowNbr).Value) & " " : Next
                                 End Sub)
         Application.ShowModalDialog(New TorneTix.AliSample())
+        Assert.Equal("14.019|16.000 10.420|17.360 10.000|19.000 ", FaOfsElv)
     End Sub
 
     ''' <summary>A feature line "FA" of the site from the open polyline through the X,Y pairs with Bulge on its second segment,
