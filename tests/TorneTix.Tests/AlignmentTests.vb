@@ -337,12 +337,13 @@ Public Class AlignmentTests
         Assert.Equal({30.0, 117.1239, 20.0, 121.4159}, FeaAli.SelectMany(Function(A) {Math.Round(CType(A.Entities(1), AlignmentArc).Radius, 4), Math.Round(A.Length, 4)}))
     End Sub
 
-    ' A feature line along the plan polyline X,Y pairs, the second vertex's segment an arc of the bulge given, at the elevations given.
-    Friend Shared Function GradedFeature(ByVal Doc As Document, ByVal XY As Double(), ByVal Bulge As Double, ByVal Elv As Double()) As ObjectId
+    ' A feature line along the plan polyline X,Y pairs, the second vertex's segment an arc of the bulge given, at the elevations given,
+    ' in the site given, if any.
+    Friend Shared Function GradedFeature(ByVal Doc As Document, ByVal XY As Double(), ByVal Bulge As Double, ByVal Elv As Double(), Optional ByVal SitOid As ObjectId = Nothing) As ObjectId
         Dim PlyOid As ObjectId = FiguresTests.AddPoly(Doc, False, XY)
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
             CType(Tr.GetObject(PlyOid, OpenMode.ForWrite), Polyline).SetBulgeAt(1, Bulge)
-            GradedFeature = FeatureLine.Create("FA", PlyOid)
+            GradedFeature = FeatureLine.Create("FA", PlyOid, SitOid)
             Dim FeaObj As FeatureLine = Tr.GetObject(GradedFeature, OpenMode.ForWrite)
             For Idx As Integer = 0 To Elv.Length - 1
                 FeaObj.SetPointElevation(Idx, Elv(Idx))
@@ -523,16 +524,24 @@ Public Class AlignmentTests
             Tr.AddNewlyCreatedDBObject(Ply, True)
             FeatureLine.Create("EP", PlyOid, SitOid)
             Tr.Commit()
+            ' FA: (20,-80) to (20,-40), a quarter arc of radius 30 about (50,-40) turning right to (50,-10), then to (80,-10), at
+            ' 10, 12, 18, 20; the arc climbs evenly along its plan length. Station 35 (x = 35): y = -40 + sqrt(900 - 15²) = -14.019,
+            ' 60° past (20,-40) of 90°, 12 + 6 * 60/90 = 16; station 45: y = -40 + sqrt(875) = -10.420, 90 - asin(5/30) = 80.406°
+            ' of 90°, 17.360; station 65 on the last line, 18 + 2 * 15/30 = 19.
+            GradedFeature(Doc, {20, -80, 20, -40, 50, -10, 80, -10}, -Math.Tan(Math.PI / 8), {10, 12, 18, 20}, SitOid)
         End Using
+        Dim FaOfsElv As String = ""
         FormDriver.OnNextDialog(Sub(F As WF.Form)
                                     ToolItem(Of WF.ToolStripTextBox)(F, "SrcDis").Text = "50"
                                     Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "StaGrd")
-                                    Grd.Rows.Add("50")
+                                    For Each StaTxt As String In {"50", "35", "45", "65"} : Grd.Rows.Add(StaTxt) : Next
                                     ToolItem(Of WF.ToolStripButton)(F, "StaPrc").PerformClick()
                                     Assert.Equal("10.000", CStr(Grd("_EP_Ofs", 0).Value))
                                     Assert.Equal("6.000", CStr(Grd("_EP_Elv", 0).Value))
+                                    For RowNbr As Integer = 1 To 3 : FaOfsElv &= CStr(Grd("_FA_Ofs", RowNbr).Value) & "|" & CStr(Grd("_FA_Elv", RowNbr).Value) & " " : Next
                                 End Sub)
         Application.ShowModalDialog(New TorneTix.AliSample())
+        Assert.Equal("14.019|16.000 10.420|17.360 10.000|19.000 ", FaOfsElv)
     End Sub
 
     ' AliSmpFig, Export Data to File on the Station Sample Data bar: alignment Spur2 (0,0)-(80,0), figure EDGE at y = -6
@@ -642,9 +651,12 @@ Public Class AlignmentTests
         End Using
         HostIO.Feed({PlyOid.Handle.ToString(), "500,0"})
         Dim RowCnt As Integer = 4
+        Dim StaTxt As String = ""
         Dim Drive As Action(Of WF.Form) = Sub(F As WF.Form)
             ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
-            Assert.Equal(RowCnt, Ctl(Of WF.DataGridView)(F, "ProGrd").RowCount)
+            Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "ProGrd")
+            Assert.Equal(RowCnt, Grd.RowCount)
+            StaTxt = String.Join(" ", Enumerable.Range(0, RowCnt - 1).Select(Function(R) CDbl(Grd(0, R).Value).ToString("0.0000")))
             Ctl(Of WF.TextBox)(F, "AliNam").Text = "CL"
             Ctl(Of WF.TextBox)(F, "ProNam").Text = "FG"
             For Each StyNam As String In {"AliSty", "AliSet", "ProSty", "ProSet", "VueSty", "VueSet"}
@@ -667,14 +679,20 @@ Public Class AlignmentTests
             Assert.Equal({0.0, 60.0, 100.0}, PrfObj.PVIs.Select(Function(P) Math.Round(P.Station, 3)).ToArray)
             Assert.Equal(1, AliLst(0).GetProfileViewIds().Count)
         End Using
-        ' FA graded (the arc climbs from 12 to 18) gives the plan alignment: arc R 30, 40 + 15π + 30 = 117.1239.
-        Doc = TestHost.NewDrawing()
+        ' FA, (0,0) to (40,0), a quarter arc of radius 30 about (40,30) to (70,30), then to (70,60), flat at 15 and graded 10, 12,
+        ' 18, 20 (the arc climbs from 12 to 18). DesPik's stations are plan distances: flat (a polyline keeping the arc) 0, 40,
+        ' 40 + 15pi = 87.1239, 117.1239; graded (a 3D polyline, the arc as 18 chords of 5°, 18 * 60 sin 2.5° = 47.1089) 0, 40,
+        ' 87.1089, 117.1089. Accept gives the plan alignment either way: arc R 30, 40 + 15pi + 30 = 117.1239.
         RowCnt = 5
-        HostIO.Feed({GradedFeature(Doc, {0, 0, 40, 0, 70, 30, 70, 60}, Math.Tan(Math.PI / 8), {10, 12, 18, 20}).Handle.ToString(), "500,0"})
-        FormDriver.OnNextDialog(Drive)
-        Application.ShowModalDialog(New TorneTix.ProStaElevData())
-        Dim FeaAli As Alignment = AllOf(Of Alignment)().Single()
-        Assert.Equal({30.0, 117.1239}, {Math.Round(CType(FeaAli.Entities(1), AlignmentArc).Radius, 4), Math.Round(FeaAli.Length, 4)})
+        For Each Zs As Double() In {New Double() {15, 15, 15, 15}, New Double() {10, 12, 18, 20}}
+            Doc = TestHost.NewDrawing()
+            HostIO.Feed({GradedFeature(Doc, {0, 0, 40, 0, 70, 30, 70, 60}, Math.Tan(Math.PI / 8), Zs).Handle.ToString(), "500,0"})
+            FormDriver.OnNextDialog(Drive)
+            Application.ShowModalDialog(New TorneTix.ProStaElevData())
+            Assert.Equal(If(Zs(0) = 15, "0.0000 40.0000 87.1239 117.1239", "0.0000 40.0000 87.1089 117.1089"), StaTxt)
+            Dim FeaAli As Alignment = AllOf(Of Alignment)().Single()
+            Assert.Equal({30.0, 117.1239}, {Math.Round(CType(FeaAli.Entities(1), AlignmentArc).Radius, 4), Math.Round(FeaAli.Length, 4)})
+        Next
     End Sub
 
     ' SecAutLbl: a section polyline tagged with the alignment is listed with its station with their surface, offset range
