@@ -155,9 +155,11 @@ Public Class ProStaElevData
                 ' The curve is sampled at whole parameter values 0, 1, 2 up to EndParam, giving
                 ' one row per step. Example: EndParam 3 gives four rows. Station is the distance
                 ' along the curve in plan and elevation is the point's Z.
+                Dim FltCrv As Curve = SupExtCurve.Flattened(SelCrv)
                 For PntPar As Double = 0 To PntEnd
-                    Offset = SupExtCurve.Flattened(SelCrv).GetDistAtPoint(SupExtPoint3d.Flattened(SelCrv.GetPointAtParameter(PntPar)))
-                    ElvTyp = SelCrv.GetPointAtParameter(PntPar).Z
+                    Dim PntAt As Point3d = SelCrv.GetPointAtParameter(PntPar)
+                    Offset = FltCrv.GetDistAtPoint(SupExtPoint3d.Flattened(PntAt))
+                    ElvTyp = PntAt.Z
                     LenEle.Add(New Point2d(Offset, ElvTyp))
                 Next
                 Trans.Commit()
