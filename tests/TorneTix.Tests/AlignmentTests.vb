@@ -329,28 +329,13 @@ Public Class AlignmentTests
         Assert.Equal(178.54, AliLst(0).Length, 2)
         ' Feature lines whose arc ends differ in elevation give the plan arc: FA graded, line 40 + quarter arc R 30 (15π) +
         ' line 30 = 117.1239; (200,0)(200,50) bulge -tan(π/8) to (220,70), (260,70) at 5, 6, 2, 1: 50 + 10π (R 20) + 40 = 121.4159.
-        Dim FeaOid As ObjectId() = {GradedFeature(Doc, {0, 0, 40, 0, 70, 30, 70, 60}, Math.Tan(Math.PI / 8), {10, 12, 18, 20}),
-                                    GradedFeature(Doc, {200, 0, 200, 50, 220, 70, 260, 70}, -Math.Tan(Math.PI / 8), {5, 6, 2, 1})}
+        Dim FeaOid As ObjectId() = {FiguresTests.GradedFeature(Doc, False, {0, 0, 40, 0, 70, 30, 70, 60}, 1, Math.Tan(Math.PI / 8), {10, 12, 18, 20}),
+                                    FiguresTests.GradedFeature(Doc, False, {200, 0, 200, 50, 220, 70, 260, 70}, 1, -Math.Tan(Math.PI / 8), {5, 6, 2, 1})}
         HostIO.Feed({FeaOid(0).Handle.ToString() & " " & FeaOid(1).Handle.ToString(), "1", "1"})
         TorneTix.AliCmdUtils.GenCommand()
         Dim FeaAli As Alignment() = FeaOid.Select(Function(F) AllOf(Of Alignment)().Single(Function(A) A.Name = "ALI" & F.Handle.ToString())).ToArray
         Assert.Equal({30.0, 117.1239, 20.0, 121.4159}, FeaAli.SelectMany(Function(A) {Math.Round(CType(A.Entities(1), AlignmentArc).Radius, 4), Math.Round(A.Length, 4)}))
     End Sub
-
-    ' A feature line along the plan polyline X,Y pairs, the second vertex's segment an arc of the bulge given, at the elevations given,
-    ' in the site given, if any.
-    Friend Shared Function GradedFeature(ByVal Doc As Document, ByVal XY As Double(), ByVal Bulge As Double, ByVal Elv As Double(), Optional ByVal SitOid As ObjectId = Nothing) As ObjectId
-        Dim PlyOid As ObjectId = FiguresTests.AddPoly(Doc, False, XY)
-        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
-            CType(Tr.GetObject(PlyOid, OpenMode.ForWrite), Polyline).SetBulgeAt(1, Bulge)
-            GradedFeature = FeatureLine.Create("FA", PlyOid, SitOid)
-            Dim FeaObj As FeatureLine = Tr.GetObject(GradedFeature, OpenMode.ForWrite)
-            For Idx As Integer = 0 To Elv.Length - 1
-                FeaObj.SetPointElevation(Idx, Elv(Idx))
-            Next
-            Tr.Commit()
-        End Using
-    End Function
 
     ' AliPntUdp and the SO1 update: the points are linked to the alignment and get their station and offset as UDPs of
     ' "C3DTools.Alignment"; moved later, the update of linked points rewrites them.
@@ -528,7 +513,7 @@ Public Class AlignmentTests
             ' 10, 12, 18, 20; the arc climbs evenly along its plan length. Station 35 (x = 35): y = -40 + sqrt(900 - 15²) = -14.019,
             ' 60° past (20,-40) of 90°, 12 + 6 * 60/90 = 16; station 45: y = -40 + sqrt(875) = -10.420, 90 - asin(5/30) = 80.406°
             ' of 90°, 17.360; station 65 on the last line, 18 + 2 * 15/30 = 19.
-            GradedFeature(Doc, {20, -80, 20, -40, 50, -10, 80, -10}, -Math.Tan(Math.PI / 8), {10, 12, 18, 20}, SitOid)
+            FiguresTests.GradedFeature(Doc, False, {20, -80, 20, -40, 50, -10, 80, -10}, 1, -Math.Tan(Math.PI / 8), {10, 12, 18, 20}, SitOid)
         End Using
         Dim FaOfsElv As String = ""
         FormDriver.OnNextDialog(Sub(F As WF.Form)
@@ -686,7 +671,7 @@ Public Class AlignmentTests
         RowCnt = 5
         For Each Zs As Double() In {New Double() {15, 15, 15, 15}, New Double() {10, 12, 18, 20}}
             Doc = TestHost.NewDrawing()
-            HostIO.Feed({GradedFeature(Doc, {0, 0, 40, 0, 70, 30, 70, 60}, Math.Tan(Math.PI / 8), Zs).Handle.ToString(), "500,0"})
+            HostIO.Feed({FiguresTests.GradedFeature(Doc, False, {0, 0, 40, 0, 70, 30, 70, 60}, 1, Math.Tan(Math.PI / 8), Zs).Handle.ToString(), "500,0"})
             FormDriver.OnNextDialog(Drive)
             Application.ShowModalDialog(New TorneTix.ProStaElevData())
             Assert.Equal(If(Zs(0) = 15, "0.0000 40.0000 87.1239 117.1239", "0.0000 40.0000 87.1089 117.1089"), StaTxt)

@@ -346,15 +346,7 @@ Public Class FiguresTests
         ' An arc whose ends differ in elevation counts its plan length: 0,0 → 20,0 → (quarter arc of radius 20, bulge tan(pi/8), 10pi long) → 40,20 → 40,50
         ' at 10, 10, 14, 16, from 100 to 120: of 20 + 10pi + 30 = 81.4159, 20 give 100 + 20 * 20 / 81.4159 = 104.9130 and 51.4159 give 112.6304.
         Doc = TestHost.NewDrawing()
-        Dim Pl As ObjectId = AddPoly(Doc, False, 0, 0, 20, 0, 40, 20, 40, 50)
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Pln As Polyline = CType(T.GetObject(Pl, OpenMode.ForWrite), Polyline)
-            Pln.SetBulgeAt(1, Math.Tan(Math.PI / 8)) : Pln.Elevation = 10
-            Fid = Autodesk.Civil.DatabaseServices.FeatureLine.Create("Arc", Pl)
-            Dim Fl As Autodesk.Civil.DatabaseServices.FeatureLine = CType(T.GetObject(Fid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine)
-            Fl.SetPointElevation(2, 14) : Fl.SetPointElevation(3, 16)
-            T.Commit()
-        End Using
+        Fid = GradedFeature(Doc, False, {0, 0, 20, 0, 40, 20, 40, 50}, 1, Math.Tan(Math.PI / 8), {10, 10, 14, 16})
         HostIOFeed(H(Fid), "Elevations", "", "", "100", "120")
         FigCmdUtils.Grade()
         Pts = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints)
@@ -425,12 +417,7 @@ Public Class FiguresTests
         FigCmdUtils.Offsets()
         Dim Fl = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single(Function(F) F.ObjectId <> Fid)
         Assert.Equal({New Point3d(0, -5, 11), New Point3d(105, -5, 13), New Point3d(105, 60, 16)}, Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P)))
-        Dim Pid As ObjectId = AddPoly(Doc, False, 0, 0, 20, 0, 40, 20, 40, 50)
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Pl As Polyline = CType(T.GetObject(Pid, OpenMode.ForWrite), Polyline)
-            Pl.SetBulgeAt(1, Math.Tan(Math.PI / 8)) : Pl.Elevation = 10 : T.Commit()
-        End Using
-        Fid = AddFeature(Pid)
+        Fid = GradedFeature(Doc, False, {0, 0, 20, 0, 40, 20, 40, 50}, 1, Math.Tan(Math.PI / 8), {10, 10, 10, 10})
         Dim Old = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Select(Function(F) F.ObjectId).ToList()
         HostIOFeed(H(Fid), "5", "1", "Both")
         FigCmdUtils.Offsets()
@@ -438,16 +425,7 @@ Public Class FiguresTests
         Assert.Equal({New Point3d(0, -5, 11), New Point3d(20, -5, 11), New Point3d(45, 20, 11), New Point3d(45, 50, 11)}, News(0).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P, 9)))
         Assert.Equal({New Point3d(0, 5, 11), New Point3d(20, 5, 11), New Point3d(35, 20, 11), New Point3d(35, 50, 11)}, News(1).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P, 9)))
         Assert.All(News, Sub(F) Assert.Equal({0, Math.Round(Math.Tan(Math.PI / 8), 9), 0}, {0, 1, 2}.Select(Function(I) Math.Round(F.GetBulge(I), 9))))
-        Pid = AddPoly(Doc, True, 700, 100, 760, 100, 760, 140, 740, 160, 700, 160)
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            CType(T.GetObject(Pid, OpenMode.ForWrite), Polyline).SetBulgeAt(2, Math.Tan(Math.PI / 8)) : T.Commit()
-        End Using
-        Fid = AddFeature(Pid)
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Src = CType(T.GetObject(Fid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.FeatureLine)
-            For Each I As Integer In {0, 1, 2, 3, 4, 5} : Src.SetPointElevation(I, 40 + I Mod 5) : Next
-            T.Commit()
-        End Using
+        Fid = GradedFeature(Doc, True, {700, 100, 760, 100, 760, 140, 740, 160, 700, 160}, 2, Math.Tan(Math.PI / 8), {40, 41, 42, 43, 44, 40})
         Old = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Select(Function(F) F.ObjectId).ToList()
         HostIOFeed(H(Fid), "3", "0.5", "Both")
         FigCmdUtils.Offsets()
@@ -457,6 +435,21 @@ Public Class FiguresTests
         Assert.All(News, Sub(F) Assert.Equal({0, 0, Math.Round(Math.Tan(Math.PI / 8), 9), 0, 0}, {0, 1, 2, 3, 4}.Select(Function(I) Math.Round(F.GetBulge(I), 9))))
         Assert.All(News, Sub(F) Assert.True(F.Closed))
     End Sub
+
+    ' A feature line "FA" along the polyline through the X,Y pairs, the segment from vertex BlgIdx an arc of the bulge given, its
+    ' points (a closed line's start repeated last) at the elevations given, in the site given, if any.
+    Friend Shared Function GradedFeature(ByVal Doc As Document, ByVal Closed As Boolean, ByVal XY As Double(), ByVal BlgIdx As Integer, ByVal Bulge As Double, ByVal Elv As Double(), Optional ByVal SitOid As ObjectId = Nothing) As ObjectId
+        Dim PlyOid As ObjectId = AddPoly(Doc, Closed, XY)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            CType(Tr.GetObject(PlyOid, OpenMode.ForWrite), Polyline).SetBulgeAt(BlgIdx, Bulge)
+            GradedFeature = Autodesk.Civil.DatabaseServices.FeatureLine.Create("FA", PlyOid, SitOid)
+            Dim FeaObj As Autodesk.Civil.DatabaseServices.FeatureLine = Tr.GetObject(GradedFeature, OpenMode.ForWrite)
+            For Idx As Integer = 0 To Elv.Length - 1
+                FeaObj.SetPointElevation(Idx, Elv(Idx))
+            Next
+            Tr.Commit()
+        End Using
+    End Function
 
     Private Shared Function AddFeature(ByVal Oid As ObjectId) As ObjectId
         Using T As Transaction = Oid.Database.TransactionManager.StartTransaction()
