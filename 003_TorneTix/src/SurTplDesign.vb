@@ -87,12 +87,11 @@ Public Class SurTplDesign
                             ProgressInit(ActEdt, "Evaluating:", OffLen / OffInt)
                             For OffDst As Double = 0 To OffLen Step OffInt
                                 ' Stations are measured in plan on the flattened copy; the
-                                ' parameter is then read back on the original curve to pick up its
+                                ' original curve's point seen from above the station gives its
                                 ' elevation.
                                 Dim PthPnt As Point3d = SupExtCurve.PointAtDist(OffFlt, OffDst, True)
                                 Dim DirAng As Double = SupExtCurve.DirectionAtPoint(OffFlt, PthPnt, 0.01)
-                                Dim TanPrm As Double = OffFlt.GetParameterAtPoint(PthPnt)
-                                Dim SrfPnt As Point3d = OffCrv.GetPointAtParameter(TanPrm)
+                                Dim SrfPnt As Point3d = OffCrv.GetClosestPointTo(PthPnt, Vector3d.ZAxis, False)
                                 ' Template vertices with negative X go to the LftAng side,
                                 ' positive X to the RgtAng side, perpendicular to the path.
                                 Dim LftAng As Double = DirAng + 270

@@ -590,10 +590,16 @@ Public Class SurfaceDialogTests
 
     ' SurTplDes: template block TPL (edges 5 out 1 down, centre labelled CL) swept every 10 along a 50-long path at 100:
     ' 6 sections and the CL line become feature lines; section edges at 99, the CL line at 100.
+    ' Block DITCH (-4,2)(-2,0)(2,0)(4,2) every 20 along FC graded ((0,0)(40,0), left quarter arc about (40,30), (70,30)(70,60) at
+    ' 100, 102, 108, 110) over a TIN at 90: the plan path is its base curve, whose arc is 18 chords of 60 sin 2.5 deg, 117.1089 long
+    ' in all, so stations 0 to 117.1089 step 117.1089 / 6. Each section sits on FC seen from above its station: (0,0), (19.5182,0),
+    ' (39.0363,0) at 100 + 2 s / 40; on chords 8 and 15 at 35.447 and 72.737 deg round the arc, (57.3986,5.5605) and (68.6485,21.0970)
+    ' at 102 + 6 a / 90; (70,40.4818) at 108 + 2 x 10.4818 / 30; the end (70,60) at 110. Bottoms there, ends 2 higher.
     <Fact>
     Public Sub TemplateSweepAlongPath()
         Dim Doc = TestHost.NewDrawing()
         AddTin(Doc.Database, "G", Plane(-20, 70, -20, 20, 10, 100, 0, 0))
+        AddTin(Doc.Database, "W", Plane(-10, 80, -10, 70, 10, 90, 0, 0))
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
             Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite)
             Dim Blk As New BlockTableRecord With {.Name = "TPL"}
@@ -604,25 +610,39 @@ Public Class SurfaceDialogTests
             Blk.AppendEntity(Tpl) : Tr.AddNewlyCreatedDBObject(Tpl, True)
             Dim Lab As New MText With {.Contents = "CL", .Location = New Point3d(0, 0, 0)}
             Blk.AppendEntity(Lab) : Tr.AddNewlyCreatedDBObject(Lab, True)
+            Dim Dch As New BlockTableRecord With {.Name = "DITCH"}
+            Bt.Add(Dch) : Tr.AddNewlyCreatedDBObject(Dch, True)
+            Dim Dit As New Polyline()
+            Dit.AddVertexAt(0, New Point2d(-4, 2), 0, 0, 0) : Dit.AddVertexAt(1, New Point2d(-2, 0), 0, 0, 0) : Dit.AddVertexAt(2, New Point2d(2, 0), 0, 0, 0) : Dit.AddVertexAt(3, New Point2d(4, 2), 0, 0, 0)
+            Dch.AppendEntity(Dit) : Tr.AddNewlyCreatedDBObject(Dit, True)
             Tr.Commit()
         End Using
-        Dim PthId As ObjectId = AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 100), New Point3d(50, 0, 100)}), False))
-        HostIO.Feed(PthId.Handle.ToString)
-        FormDriver.OnNextDialog(Sub(F)
-                                    Ctl(Of ComboBox)(F, "SurNam").Text = "G"
-                                    Dim Lst As ListBox = Ctl(Of ListBox)(F, "BlkLst")
-                                    Lst.SelectedIndex = Lst.Items.IndexOf("TPL")
-                                    Ctl(Of NumericUpDown)(F, "TarInt").Value = 10
-                                    Ctl(Of CheckBox)(F, "GrpRes").Checked = False
-                                    Click(F, "Accept")
-                                End Sub)
-        AcApp.ShowModalDialog(New SurTplDesign())
+        Dim Sweep = Sub(PthId As ObjectId, Sur As String, Blk As String, Stp As Integer)
+                        HostIO.Feed(PthId.Handle.ToString)
+                        FormDriver.OnNextDialog(Sub(F)
+                                                    Ctl(Of ComboBox)(F, "SurNam").Text = Sur
+                                                    Dim Lst As ListBox = Ctl(Of ListBox)(F, "BlkLst")
+                                                    Lst.SelectedIndex = Lst.Items.IndexOf(Blk)
+                                                    Ctl(Of NumericUpDown)(F, "TarInt").Value = Stp
+                                                    Ctl(Of CheckBox)(F, "GrpRes").Checked = False
+                                                    Click(F, "Accept")
+                                                End Sub)
+                        AcApp.ShowModalDialog(New SurTplDesign())
+                    End Sub
+        Sweep(AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 100), New Point3d(50, 0, 100)}), False)), "G", "TPL", 10)
         Dim Fls As List(Of CivDbs.FeatureLine) = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database)
         Assert.Equal(7, Fls.Count)
         Dim Pts = Fls.Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
         Assert.Equal(6, Pts.Where(Function(L) L.Count = 3).Count)
         Assert.All(Pts.Where(Function(L) L.Count = 3), Sub(L) Assert.Equal(99.0, L(0).Z, 6))
         Assert.Contains(Pts, Function(L) L.Count = 6 AndAlso L.All(Function(P) Math.Abs(P.Z - 100) < 0.000001))
+        Dim Fc As ObjectId = FiguresTests.GradedFeature(Doc, False, {0, 0, 40, 0, 70, 30, 70, 60}, 1, Math.Tan(Math.PI / 8), {100, 102, 108, 110})
+        Sweep(Fc, "W", "DITCH", 20)
+        Pts = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Skip(8).Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
+        Assert.Equal({100.0, 100.976, 101.952, 104.363, 106.849, 108.699, 110.0}, Pts.Select(Function(L) Math.Round(L(1).Z, 3)))
+        Assert.All(Pts, Sub(L) Assert.Equal({L(1).Z + 2, L(1).Z, L(1).Z + 2}, {L(0).Z, L(2).Z, L(3).Z}))
+        Dim Mid As Point2d() = {New Point2d(0, 0), New Point2d(19.5182, 0), New Point2d(39.0363, 0), New Point2d(57.3986, 5.5605), New Point2d(68.6485, 21.097), New Point2d(70, 40.4818), New Point2d(70, 60)}
+        Assert.All(Mid.Zip(Pts, Function(M, L) M.GetDistanceTo(New Point2d((L(1).X + L(2).X) / 2, (L(1).Y + L(2).Y) / 2))), Sub(D) Assert.InRange(D, 0, 0.0001))
     End Sub
 
     ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and
