@@ -77,11 +77,9 @@ Partial Module FigCmdUtils
                                     ' has no effect on which point is chosen.
                                     Dim cPoint As Point3d = fltFig2.GetClosestPointTo(SrcPt.Flattened(0), False)
 
-                                    ' The parameter found on the flat copy is reused on the 3D
-                                    ' secondary curve to recover that point's elevation, so the
-                                    ' two are taken to share one parameterization.
-                                    Dim thePar As Double = fltFig2.GetParameterAtPoint(cPoint)
-                                    Dim devPoint As Point3d = curFig2.GetPointAtParameter(thePar)
+                                    ' The 3D secondary curve's point seen from above that plan
+                                    ' point gives its elevation.
+                                    Dim devPoint As Point3d = curFig2.GetClosestPointTo(cPoint, Vector3d.ZAxis, False)
 
                                     devLis.Add(SrcPt.Distance(devPoint, False))
                                     ' This is the absolute vertical gap, so sign is lost. For

@@ -300,6 +300,16 @@ Public Class FiguresTests
         HostIOFeed(H(A) & " 50,0", "Figure", H(B) & " 50,0")
         FigCmdUtils.Difference()
         Assert.Contains("2.0", Out())
+        ' A 3D polyline at 25 through (5000,5020), 45 degrees along FB's arc and (5060,5065) against FB graded (20, 22, 27, 30),
+        ' which is 21, 24.5 and 29.1 there.
+        Doc = TestHost.NewDrawing()
+        A = AddPoly3d(Doc, False, 5000, 5020, 25, 5007.3223, 5057.6777, 25, 5060, 5065, 25)
+        B = GradedFeature(Doc, False, {5000, 5000, 5000, 5040, 5025, 5065, 5075, 5065}, 1, -Math.Tan(Math.PI / 8), {20, 22, 27, 30})
+        HostIOFeed(H(A) & " 5000,5020", "Figure", H(B) & " 5000,5020")
+        FigCmdUtils.Difference()
+        Assert.Contains("Deviation 0.000 Minimum, 0.000 Maximum, 0.000 Average, 0.000 Median", Out())
+        Assert.Contains("Elevation 21.000 Minimum, 29.100 Maximum, 24.933 Average, 25.000 Median", Out())
+        Assert.Contains("VertDiffs 0.500 Minimum, 4.100 Maximum, 2.867 Average, 4.000 Median", Out())
     End Sub
 
 
