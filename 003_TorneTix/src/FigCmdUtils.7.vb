@@ -103,12 +103,12 @@ Partial Module FigCmdUtils
                             DstPromptOpts.AllowNone = True
                             Dim DstPromptResults As PromptDoubleResult = ActEdt.GetDistance(DstPromptOpts)
                             If DstPromptResults.Status = PromptStatus.OK Then
-                                ' The parameter is found on the flattened curve but evaluated on
-                                ' the original at the next line, so the new vertex takes the
-                                ' original figure's elevation at that plan distance; this depends
-                                ' on both curves sharing the same parameterization.
+                                ' The parameter is found on the flattened curve, and at the next
+                                ' line the original's point seen from above the flattened point
+                                ' there is taken, so the new vertex takes the original figure's
+                                ' elevation at that plan distance.
                                 Dim MyParameter As Double = MyFlattened.GetParameterAtDistance(DstPromptResults.Value)
-                                Dim NewVtx As New Vertex3d(MyCurve.GetPointAtParameter(MyParameter))
+                                Dim NewVtx As New Vertex3d(MyCurve.GetClosestPointTo(MyFlattened.GetPointAtParameter(MyParameter), Vector3d.ZAxis, False))
                                 DistByPoint.Add(DstPromptResults.Value, NewVtx)
                                 '
                                 ' Update the Figure
@@ -199,10 +199,10 @@ Partial Module FigCmdUtils
                                     ' anchor; an anchor at 25.0 with 10 entered gives 35.0, and a
                                     ' negative value lands before the anchor.
                                     Dim NewDst As Double = CtpDst + DstRslts.Value
-                                    ' As with the Distance option, the parameter found on the
-                                    ' flattened curve is evaluated on the original, so the new
+                                    ' As with the Distance option, the original's point seen from
+                                    ' above the flattened curve's point is taken, so the new
                                     ' vertex takes the figure's elevation at that plan distance.
-                                    Dim NewPnt As Point3d = MyCurve.GetPointAtParameter(MyFlattened.GetParameterAtDistance(NewDst))
+                                    Dim NewPnt As Point3d = MyCurve.GetClosestPointTo(MyFlattened.GetPointAtDist(NewDst), Vector3d.ZAxis, False)
                                     SupExtEditor.DrawDot(ActEdt, NewPnt, 8)
                                     DistByPoint.Add(NewDst, New Vertex3d(NewPnt))
                                     '

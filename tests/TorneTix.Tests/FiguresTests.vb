@@ -365,8 +365,12 @@ Public Class FiguresTests
 
     ' FigVtxIns on 3D polylines: Relative 20 after the start of 0,0,0 → 80,0,40 inserts 20,0,10 (the slope's z, as Distance gives);
     ' Surfaces on 0,10,0 → 80,10,40 over a surface at z 30 inserts where the leg meets it, 60,10,30.
+    ' On the feature line FB (north 40, a right quarter arc of radius 25 about 5025,5040, east 50) at 20, 22, 27, 30, distances run
+    ' along its base curve, whose arc is 18 chords of 5 degrees, 50 sin 2.5° each, 39.2574 in all: Distance 30 gives 5000,5030 at
+    ' 20 + 2 * 30 / 40 = 21.5; 100 gives 20.7426 past 5025,5065, 5045.7426,5065 at 27 + 3 * 20.7426 / 50 = 28.2446; Relative 20 after
+    ' 5025,5065 gives 5045,5065 at 27 + 3 * 20 / 50 = 28.2.
     <Fact>
-    Public Sub Insert3dPolylineRelativeAndSurfaces()
+    Public Sub Insert3dPolylineAndFeatureLine()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Sur As ObjectId = AddPlaneTin(Doc, 30, 0, 0)
         Dim A As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 80, 0, 40), B As ObjectId = AddPoly3d(Doc, False, 0, 10, 0, 80, 10, 40)
@@ -376,6 +380,14 @@ Public Class FiguresTests
         FigCmdUtils.Insert()
         Assert.Equal({New Point3d(0, 0, 0), New Point3d(20, 0, 10), New Point3d(80, 0, 40)}, Verts3d(Doc, A).Select(Function(P) R(P)))
         Assert.Equal({New Point3d(0, 10, 0), New Point3d(60, 10, 30), New Point3d(80, 10, 40)}, Verts3d(Doc, B).Select(Function(P) R(P)))
+        Dim Fb As ObjectId = GradedFeature(Doc, False, {5000, 5000, 5000, 5040, 5025, 5065, 5075, 5065}, 1, -Math.Tan(Math.PI / 8), {20, 22, 27, 30})
+        HostIOFeed(H(Fb), "Distance", "30", "100", "")
+        FigCmdUtils.Insert()
+        HostIOFeed(H(Fb), "Relative", "5025,5065", "20", "")
+        FigCmdUtils.Insert()
+        Assert.Equal({New Point3d(5000, 5000, 20), New Point3d(5000, 5030, 21.5), New Point3d(5000, 5040, 22), New Point3d(5025, 5065, 27), New Point3d(5045, 5065, 28.2),
+                      New Point3d(5045.7426, 5065, 28.2446), New Point3d(5075, 5065, 30)},
+                     AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P)))
     End Sub
 
     ' FigVtxLin: the collinear middle vertex of 0,0 → 5,0 → 10,0 → 10,10 is removed.
