@@ -229,10 +229,13 @@ Public Module SupExtCurve
         For ParVal As Double = CrvFlt.StartParam To CrvFlt.EndParam
 
             Dim CrvDep As Double = CrvFlt.GetDistanceAtParameter(ParVal)
-            Dim OrgDep As Double = CrvObj.GetDistanceAtParameter(ParVal)
+            ' CrvObj's point is the one seen from above the flattened point, as the two share no
+            ' parameters where CrvFlt draws CrvObj's arcs as chords.
+            Dim OrgPnt As Point3d = CrvObj.GetClosestPointTo(CrvFlt.GetPointAtParameter(ParVal), Vector3d.ZAxis, False)
+            Dim OrgDep As Double = CrvObj.GetDistAtPoint(OrgPnt)
 
             If Not ParOrgLst.ContainsKey(CrvDep) Then : ParOrgLst.Add(CrvDep, CrvFlt.GetPointAtParameter(ParVal)) : End If
-            If Not ParDndLst.ContainsKey(OrgDep) Then : ParDndLst.Add(OrgDep, CrvObj.GetPointAtParameter(ParVal)) : End If
+            If Not ParDndLst.ContainsKey(OrgDep) Then : ParDndLst.Add(OrgDep, OrgPnt) : End If
 
         Next
 
@@ -263,10 +266,7 @@ Public Module SupExtCurve
                         If OfsVal < Length2D(CrvFlt) Then
 
                             ParLstNew = CrvFlt.GetParameterAtDistance(OfsVal)
-                            ' A parameter taken from the flattened copy can run past the end of
-                            ' CrvObj. It is clamped so GetPointAtParameter stays in range.
-                            If ParLstNew > CrvObj.EndParam Then : ParLstNew = CrvObj.EndParam : End If
-                            If Not ParNewLst.ContainsKey(OfsVal) Then : ParNewLst.Add(OfsVal, CrvObj.GetPointAtParameter(ParLstNew)) : End If
+                            If Not ParNewLst.ContainsKey(OfsVal) Then : ParNewLst.Add(OfsVal, CrvObj.GetClosestPointTo(CrvFlt.GetPointAtParameter(ParLstNew), Vector3d.ZAxis, False)) : End If
 
                         End If
 

@@ -738,6 +738,9 @@ Public Class FiguresTests
     End Sub
 
     ' FigDrwDay: a figure at 110 over a flat surface at 100, fill slope 25%: the daylight line lies 40 off the figure on the picked side, at 100, with a projection line from each vertex.
+    ' Densify 5, FC graded (100, 102, 108, 110) over 90, side 0,60: the bisectors are 60 long (the pick's distance from the start), falling 15, so each
+    ' point at Z meets 90 at 4 × (Z − 90) off the line: 33 points (0..40 by 5, the arc's chord ends every 5°, 70,30..70,60 by 5), e.g. 20,0,101 → 20,44;
+    ' 61.2132,8.7868,105 (45°) → 60 towards 40,30; 70,45,109 → −6,45; a projection line from each of the 4 vertices, along its half-angle.
     <Fact>
     Public Sub DaylightToSurface()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -749,6 +752,24 @@ Public Class FiguresTests
         Assert.Equal(90.0, Math.Round(Day.StartPoint.Y, 4))
         Assert.Equal(100.0, Math.Round(Day.StartPoint.Z, 4))
         Assert.Equal(2, AllOf(Of Line)(Doc).Count)
+
+        Doc = TestHost.NewDrawing()
+        AddPlaneTin(Doc, 90, 0, 0)
+        Oid = GradedFeature(Doc, False, {0, 0, 40, 0, 70, 30, 70, 60}, 1, Math.Tan(Math.PI / 8), {100, 102, 108, 110})
+        Dim OldDen As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "FigDrwDay", "DenVal", 0.0)
+        Try
+            HostIOFeed("Densify", "5", H(Oid), "0,60")
+            FigCmdUtils.Daylight()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "FigDrwDay", "DenVal", OldDen)
+        End Try
+        Dim DayPts As Point3d() = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single(Function(F) F.ObjectId <> Oid).GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P)).ToArray()
+        Assert.Equal(33, DayPts.Length)
+        For Each P As Point3d In {New Point3d(0, 40, 90), New Point3d(20, 44, 90), New Point3d(18.7868, 51.2132, 90), New Point3d(-6, 45, 90), New Point3d(-10, 60, 90)}
+            Assert.Contains(P, DayPts)
+        Next
+        Assert.Equal({({New Point3d(0, 0, 100), New Point3d(0, 40, 90)}), ({New Point3d(40, 0, 102), New Point3d(38.9529, 47.9886, 90)}), ({New Point3d(70, 30, 108), New Point3d(-1.9829, 31.5707, 90)}), ({New Point3d(70, 60, 110), New Point3d(-10, 60, 90)})},
+                     AllOf(Of Line)(Doc).OrderBy(Function(L) L.StartPoint.X).ThenBy(Function(L) L.StartPoint.Y).Select(Function(L) {R(L.StartPoint), R(L.EndPoint)}))
     End Sub
 
 
