@@ -643,6 +643,23 @@ Public Class SurfaceDialogTests
         Assert.All(Pts, Sub(L) Assert.Equal({L(1).Z + 2, L(1).Z, L(1).Z + 2}, {L(0).Z, L(2).Z, L(3).Z}))
         Dim Mid As Point2d() = {New Point2d(0, 0), New Point2d(19.5182, 0), New Point2d(39.0363, 0), New Point2d(57.3986, 5.5605), New Point2d(68.6485, 21.097), New Point2d(70, 40.4818), New Point2d(70, 60)}
         Assert.All(Mid.Zip(Pts, Function(M, L) M.GetDistanceTo(New Point2d((L(1).X + L(2).X) / 2, (L(1).Y + L(2).Y) / 2))), Sub(D) Assert.InRange(D, 0, 0.0001))
+        ' Input T: block SLOPES (the DITCH outline, then its left ray 1 down per 2, then its right ray 1 down per 3) swept at
+        ' interval 10 along a level path 97 long running east, over a TIN at 90.
+        AddTin(Doc.Database, "F", Plane(-10, 110, -50, 40, 10, 90, 0, 0))
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite)
+            Dim Slp As New BlockTableRecord With {.Name = "SLOPES"}
+            Bt.Add(Slp) : Tr.AddNewlyCreatedDBObject(Slp, True)
+            Dim Dit As New Polyline()
+            Dit.AddVertexAt(0, New Point2d(-4, 2), 0, 0, 0) : Dit.AddVertexAt(1, New Point2d(-2, 0), 0, 0, 0) : Dit.AddVertexAt(2, New Point2d(2, 0), 0, 0, 0) : Dit.AddVertexAt(3, New Point2d(4, 2), 0, 0, 0)
+            For Each Ent As Entity In {Dit, New Ray With {.BasePoint = New Point3d(-4, 2, 0), .SecondPoint = New Point3d(-6, 1, 0)}, New Ray With {.BasePoint = New Point3d(4, 2, 0), .SecondPoint = New Point3d(7, 1, 0)}}
+                Slp.AppendEntity(Ent) : Tr.AddNewlyCreatedDBObject(Ent, True)
+            Next
+            Tr.Commit()
+        End Using
+        Dim Skp As Integer = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count
+        Sweep(AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 100), New Point3d(97, 0, 100)}), False)), "F", "SLOPES", 10)
+        Pts = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Skip(Skp).Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
     End Sub
 
     ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and
