@@ -220,9 +220,8 @@ Public Module SupExtCurve
 
         Dim CrvFlt As Curve = Flattened(CrvObj)
 
-        ' Both maps are keyed by distance along the curve and sorted. The output order follows
-        ' these keys, not the order of insertion. ParOrgLst holds distances along CrvFlt, and
-        ' ParDndLst holds distances along CrvObj.
+        ' Both maps are keyed by plan distance along CrvFlt and sorted, as the added points are.
+        ' The output order follows these keys, not the order of insertion.
         Dim ParDndLst As SortedDictionary(Of Double, Point3d) = New SortedDictionary(Of Double, Point3d)
         Dim ParOrgLst As SortedDictionary(Of Double, Point3d) = New SortedDictionary(Of Double, Point3d)
 
@@ -232,10 +231,9 @@ Public Module SupExtCurve
             ' CrvObj's point is the one seen from above the flattened point, as the two share no
             ' parameters where CrvFlt draws CrvObj's arcs as chords.
             Dim OrgPnt As Point3d = CrvObj.GetClosestPointTo(CrvFlt.GetPointAtParameter(ParVal), Vector3d.ZAxis, False)
-            Dim OrgDep As Double = CrvObj.GetDistAtPoint(OrgPnt)
 
             If Not ParOrgLst.ContainsKey(CrvDep) Then : ParOrgLst.Add(CrvDep, CrvFlt.GetPointAtParameter(ParVal)) : End If
-            If Not ParDndLst.ContainsKey(OrgDep) Then : ParDndLst.Add(OrgDep, OrgPnt) : End If
+            If Not ParDndLst.ContainsKey(CrvDep) Then : ParDndLst.Add(CrvDep, OrgPnt) : End If
 
         Next
 

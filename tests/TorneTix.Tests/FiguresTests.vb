@@ -792,6 +792,21 @@ Public Class FiguresTests
         Next
         Assert.Equal({({New Point3d(0, 0, 100), New Point3d(0, 40, 90)}), ({New Point3d(40, 0, 102), New Point3d(38.9529, 47.9886, 90)}), ({New Point3d(70, 30, 108), New Point3d(-1.9829, 31.5707, 90)}), ({New Point3d(70, 60, 110), New Point3d(-10, 60, 90)})},
                      AllOf(Of Line)(Doc).OrderBy(Function(L) L.StartPoint.X).ThenBy(Function(L) L.StartPoint.Y).Select(Function(L) {R(L.StartPoint), R(L.EndPoint)}))
+
+        ' A 20 % leg then a level one, Densify 1, fill 25 %, side 0,0: a point at Z casts 4 × (Z − 90) out, so the middle vertex 120 casts 120 along its bisector and the daylight runs in X from 0,60 to 212,34.
+        Doc = TestHost.NewDrawing()
+        AddPlaneTin(Doc, 90, 0, 0)
+        Oid = AddPoly3d(Doc, False, 0, 100, 100, 100, 100, 120, 140, 130, 120)
+        Try
+            HostIOFeed("Fill", "25", "Densify", "1", H(Oid), "0,0")
+            FigCmdUtils.Daylight()
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "FigDrwDay", "DenVal", OldDen)
+        End Try
+        Assert.Equal(New Point3d(137.9473, -13.842, 90), R(AllOf(Of Line)(Doc).Single(Function(L) L.StartPoint = New Point3d(100, 100, 120)).EndPoint))
+        DayPts = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P)).ToArray()
+        Assert.Equal({New Point3d(0, 60, 90), New Point3d(212, 34, 90)}, {DayPts.First(), DayPts.Last()})
+        Assert.Equal(DayPts.OrderBy(Function(P) P.X), DayPts)
     End Sub
 
 
