@@ -126,6 +126,9 @@ Public Class SurTplDesign
                                 ' rise scaled from the ray's own slope. Example: a ray from (5,0)
                                 ' to (7,-1) drops 50 over the 100.
                                 Dim VerOfs As Double = 100
+                                ' Rays start from the template's vertices as placed, whatever hits are
+                                ' inserted before them.
+                                Dim TplPts As New List(Of Point3d)(TemPts)
                                 For Each BlkLnt As KeyValuePair(Of Point2d, Point2d) In BlkLin
                                     Dim FrsPnt As Point2d = BlkLnt.Key
                                     Dim SecPnt As Point2d = BlkLnt.Value
@@ -142,7 +145,7 @@ Public Class SurTplDesign
                                         CurIdx = BlkPtc.LastIndexOf(FrsPnt)
                                     End If
                                     If CurIdx > -1 Then
-                                        Dim FrsPtf As Point3d = TemPts(CurIdx)
+                                        Dim FrsPtf As Point3d = TplPts(CurIdx)
                                         Dim FrsElv As Double = Surfaces.ElevAtPoint(FrsPtf, SurNam.Text)
                                         Dim CurDif As Double = FrsElv - FrsPtf.Z
                                         Dim DltYs As Double = SecPnt.Y - FrsPnt.Y

@@ -660,6 +660,8 @@ Public Class SurfaceDialogTests
         Dim Skp As Integer = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count
         Sweep(AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 100), New Point3d(97, 0, 100)}), False)), "F", "SLOPES", 10)
         Pts = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Skip(Skp).Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
+        ' Item 1: each section's right end (its least Y) and each RGT point 36 beyond (4,2) at 102, where 1:3 meets 90.
+        Assert.All(Pts.Take(Pts.Count - 2).Select(Function(L) L.OrderBy(Function(P) P.Y).First).Concat(Pts.Last), Sub(P) Assert.Equal({-40.0, 90.0}, {Math.Round(P.Y, 6), Math.Round(P.Z, 6)}))
     End Sub
 
     ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and
