@@ -85,7 +85,9 @@ Public Class SurTplDesign
                             ' longitudinal line.
                             Dim BlkCol As New Dictionary(Of String, List(Of Point3d))
                             ProgressInit(ActEdt, "Evaluating:", OffLen / OffInt)
-                            For OffDst As Double = 0 To OffLen Step OffInt
+                            ' The summed steps can land a hair past the end (10 x 9.7 > 97), so the end
+                            ' gets 0.005 to spare, within which PointAtDist gives the end point.
+                            For OffDst As Double = 0 To OffLen + 0.005 Step OffInt
                                 ' Stations are measured in plan on the flattened copy; the
                                 ' original curve's point seen from above the station gives its
                                 ' elevation.

@@ -660,6 +660,10 @@ Public Class SurfaceDialogTests
         Dim Skp As Integer = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count
         Sweep(AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 100), New Point3d(97, 0, 100)}), False)), "F", "SLOPES", 10)
         Pts = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Skip(Skp).Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
+        ' Item 2: 10 steps of 9.7 reach the path's end, so 11 sections (the last at x 97), then LFT and RGT with 11 points to x 97.
+        Assert.Equal(13, Pts.Count)
+        Assert.All(Pts(10), Sub(P) Assert.Equal(97.0, P.X, 6))
+        Assert.All(Pts.Skip(11), Sub(L) Assert.Equal({11, 97.0}, {L.Count, Math.Round(L.Last.X, 6)}))
     End Sub
 
     ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and
