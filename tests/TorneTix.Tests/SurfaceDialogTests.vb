@@ -662,6 +662,10 @@ Public Class SurfaceDialogTests
         Pts = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Skip(Skp).Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
         ' Item 1: each section's right end (its least Y) and each RGT point 36 beyond (4,2) at 102, where 1:3 meets 90.
         Assert.All(Pts.Take(Pts.Count - 2).Select(Function(L) L.OrderBy(Function(P) P.Y).First).Concat(Pts.Last), Sub(P) Assert.Equal({-40.0, 90.0}, {Math.Round(P.Y, 6), Math.Round(P.Z, 6)}))
+        ' Item 2: 10 steps of 9.7 reach the path's end, so 11 sections (the last at x 97), then LFT and RGT with 11 points to x 97.
+        Assert.Equal(13, Pts.Count)
+        Assert.All(Pts(10), Sub(P) Assert.Equal(97.0, P.X, 6))
+        Assert.All(Pts.Skip(11), Sub(L) Assert.Equal({11, 97.0}, {L.Count, Math.Round(L.Last.X, 6)}))
     End Sub
 
     ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and
