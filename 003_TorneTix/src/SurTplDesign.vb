@@ -177,7 +177,10 @@ Public Class SurTplDesign
                                         End If
                                     End If
                                 Next
-                                SupExtPoint3d.PurgeDups(TemPts, False)
+                                ' Points on one plan spot (to 5 places) collapse to the first, keeping the section's own order
+                                ' (left hit, template, right hit); it then runs toward increasing X, or either way where X ties.
+                                TemPts = TemPts.GroupBy(Function(TemPnt) SupExtPoint2d.Rounded(SupExtPoint3d.To2D(TemPnt), 5)).Select(Function(TemGrp) TemGrp.First).ToList
+                                If TemPts(0).X > TemPts(TemPts.Count - 1).X Then TemPts.Reverse()
                                 ' A polyline needs at least two points.
                                 If TemPts.Count > 1 Then
                                     Using CurPly As New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(TemPts), False)

@@ -660,6 +660,10 @@ Public Class SurfaceDialogTests
         Dim Skp As Integer = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count
         Sweep(AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 100), New Point3d(97, 0, 100)}), False)), "F", "SLOPES", 10)
         Pts = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Skip(Skp).Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
+        ' Item 3: each section in order across the path, north to south (or the reverse): 28, 4, 2, -2, -4, then the right end.
+        Dim Sec = Pts.Take(10).Select(Function(L) If(L(0).Y > L(L.Count - 1).Y, L, Enumerable.Reverse(L).ToList)).ToList
+        Assert.All(Sec, Sub(L) Assert.Equal({28.0, 4, 2, -2, -4}, L.Take(5).Select(Function(P) Math.Round(P.Y, 6))))
+        Assert.All(Sec, Sub(L) Assert.True(L.Count = 6 AndAlso L(5).Y < -30))
     End Sub
 
     ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and
