@@ -660,12 +660,16 @@ Public Class SurfaceDialogTests
         Dim Skp As Integer = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count
         Sweep(AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 100), New Point3d(97, 0, 100)}), False)), "F", "SLOPES", 10)
         Pts = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Skip(Skp).Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
-        ' Item 1: each section's right end (its least Y) and each RGT point 36 beyond (4,2) at 102, where 1:3 meets 90.
-        Assert.All(Pts.Take(Pts.Count - 2).Select(Function(L) L.OrderBy(Function(P) P.Y).First).Concat(Pts.Last), Sub(P) Assert.Equal({-40.0, 90.0}, {Math.Round(P.Y, 6), Math.Round(P.Z, 6)}))
-        ' Item 2: 10 steps of 9.7 reach the path's end, so 11 sections (the last at x 97), then LFT and RGT with 11 points to x 97.
+        ' As by hand, each section runs (x,28,90) (x,4,102) (x,2,100) (x,-2,100) (x,-4,102) (x,-40,90): 24 beyond (-4,2) where 102
+        ' falls 12 at 1:2, 36 beyond (4,2) at 1:3, in order across the path (north to south or the reverse). 10 steps of 9.7 reach
+        ' the path's end: 11 sections, the last at x 97, then LFT and RGT with a point a section, to x 97 at y 28 and -40.
         Assert.Equal(13, Pts.Count)
-        Assert.All(Pts(10), Sub(P) Assert.Equal(97.0, P.X, 6))
-        Assert.All(Pts.Skip(11), Sub(L) Assert.Equal({11, 97.0}, {L.Count, Math.Round(L.Last.X, 6)}))
+        For I As Integer = 0 To 10
+            Dim Sec As IEnumerable(Of Point3d) = If(Pts(I)(0).Y > 0, Pts(I), Enumerable.Reverse(Pts(I)))
+            Assert.Equal({28.0, 90, 4, 102, 2, 100, -2, 100, -4, 102, -40, 90}, Sec.SelectMany(Function(P) {Math.Round(P.Y, 6), Math.Round(P.Z, 6)}))
+            Assert.All(Sec, Sub(P) Assert.Equal(I * 9.7, P.X, 6))
+        Next
+        Assert.Equal({11.0, 97, 28, 11, 97, -40}, Pts.Skip(11).SelectMany(Function(L) {L.Count, Math.Round(L.Last.X, 6), Math.Round(L.Last.Y, 6)}))
     End Sub
 
     ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and
