@@ -220,10 +220,10 @@ Public Module SupExtCurve
 
         Dim CrvFlt As Curve = Flattened(CrvObj)
 
-        ' Both maps are keyed by plan distance along CrvFlt and sorted, as the added points are.
-        ' The output order follows these keys, not the order of insertion.
+        ' The map is keyed by plan distance along CrvFlt and sorted, as the added points are; its
+        ' vertex keys set the gaps to fill. The output order follows these keys, not the order of
+        ' insertion.
         Dim ParDndLst As SortedDictionary(Of Double, Point3d) = New SortedDictionary(Of Double, Point3d)
-        Dim ParOrgLst As SortedDictionary(Of Double, Point3d) = New SortedDictionary(Of Double, Point3d)
 
         For ParVal As Double = CrvFlt.StartParam To CrvFlt.EndParam
 
@@ -232,7 +232,6 @@ Public Module SupExtCurve
             ' parameters where CrvFlt draws CrvObj's arcs as chords.
             Dim OrgPnt As Point3d = CrvObj.GetClosestPointTo(CrvFlt.GetPointAtParameter(ParVal), Vector3d.ZAxis, False)
 
-            If Not ParOrgLst.ContainsKey(CrvDep) Then : ParOrgLst.Add(CrvDep, CrvFlt.GetPointAtParameter(ParVal)) : End If
             If Not ParDndLst.ContainsKey(CrvDep) Then : ParDndLst.Add(CrvDep, OrgPnt) : End If
 
         Next
@@ -241,7 +240,7 @@ Public Module SupExtCurve
         Dim ParLstNew As Double = Nothing
         Dim ParLstOld As Double = -1
 
-        For Each KvpVal As KeyValuePair(Of Double, Point3d) In ParOrgLst
+        For Each KvpVal As KeyValuePair(Of Double, Point3d) In ParDndLst
             If ParLstOld > -1 Then
 
                 Dim KeyVal As Double = KvpVal.Key
