@@ -670,6 +670,17 @@ Public Class SurfaceDialogTests
             Assert.All(Sec, Sub(P) Assert.Equal(I * 9.7, P.X, 6))
         Next
         Assert.Equal({11.0, 97, 28, 11, 97, -40}, Pts.Skip(11).SelectMany(Function(L) {L.Count, Math.Round(L.Last.X, 6), Math.Round(L.Last.Y, 6)}))
+        ' SLOPES swept north along x 285 over TIN "E" (at 90, east edge 300): the left ray meets 90 at x 257, the right one would
+        ' at 325, off the surface, so it adds nothing: 5 sections (257,y,90) (281,y,102) (283,y,100) (287,y,100) (289,y,102), LFT.
+        AddTin(Doc.Database, "E", Plane(-100, 300, -100, 300, 50, 90, 0, 0))
+        Skp = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count
+        Sweep(AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(285, 0, 100), New Point3d(285, 40, 100)}), False)), "E", "SLOPES", 10)
+        Pts = ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Skip(Skp).Select(Function(L) L.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList).ToList
+        Assert.Equal(6, Pts.Count)
+        For I As Integer = 0 To 4
+            Assert.Equal({257.0, I * 10, 90, 281, I * 10, 102, 283, I * 10, 100, 287, I * 10, 100, 289, I * 10, 102}, Pts(I).SelectMany(Function(P) {Math.Round(P.X, 6), Math.Round(P.Y, 6), Math.Round(P.Z, 6)}))
+        Next
+        Assert.Equal({257.0, 0, 90, 257, 10, 90, 257, 20, 90, 257, 30, 90, 257, 40, 90}, Pts(5).SelectMany(Function(P) {Math.Round(P.X, 6), Math.Round(P.Y, 6), Math.Round(P.Z, 6)}))
     End Sub
 
     ' SurFilRev: a folder holding one 3 x 3 grid (cells 10, 0–20): listed, its header shown (3 rows, URX 20), and

@@ -121,6 +121,10 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Overrides Function Equals(ByVal Obj As Object) As Boolean
             Return TypeOf Obj Is Point3d AndAlso IsEqualTo(DirectCast(Obj, Point3d))
         End Function
+        ' Typed, so Nothing arrives as the default point (the origin), as callers comparing with Nothing count on.
+        Public Overloads Function Equals(ByVal P As Point3d) As Boolean
+            Return Me = P
+        End Function
         Public Overrides Function GetHashCode() As Integer
             Return 0
         End Function
