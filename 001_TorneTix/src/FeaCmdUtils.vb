@@ -10,6 +10,7 @@ Imports System.Text
 Imports System.Windows.Forms
 Imports System.Collections.Generic
 Imports System.Linq
+Imports System.Globalization
 
 Module FeaCmdUtils
 
@@ -64,8 +65,8 @@ Module FeaCmdUtils
                   ' A line with fewer than four comma-separated fields throws here and ends the
                   ' import.
                   Dim args As New List(Of String)(ln.Split(","c))
-                  Dim pnt As New Point3d(CDbl(args.Item(0)), CDbl(args.Item(1)), CDbl(args.Item(2)))
-                  Dim vtx As New Vertex3d(pnt, CDbl(args.Item(3)))
+                  Dim pnt As New Point3d(Double.Parse(args.Item(0), CultureInfo.InvariantCulture), Double.Parse(args.Item(1), CultureInfo.InvariantCulture), Double.Parse(args.Item(2), CultureInfo.InvariantCulture))
+                  Dim vtx As New Vertex3d(pnt, Double.Parse(args.Item(3), CultureInfo.InvariantCulture))
                   vctlst.Add(vtx)
                 Next
                 Dim elvct As Integer = CInt(rdr.ReadLine)
@@ -73,7 +74,7 @@ Module FeaCmdUtils
                 For elvcti As Integer = 0 To elvct - 1
                   Dim ln As String = rdr.ReadLine
                   Dim args As New List(Of String)(ln.Split(","c))
-                  Dim elvpnt As New Point3d(CDbl(args.Item(0)), CDbl(args.Item(1)), CDbl(args.Item(2)))
+                  Dim elvpnt As New Point3d(Double.Parse(args.Item(0), CultureInfo.InvariantCulture), Double.Parse(args.Item(1), CultureInfo.InvariantCulture), Double.Parse(args.Item(2), CultureInfo.InvariantCulture))
                   elvlst.Add(elvpnt)
                 Next
                 '/// create featureline and add elevation points
@@ -89,6 +90,8 @@ Module FeaCmdUtils
                 fl.LayerId = SupExtDatabase.LayerAdd(SupExtDatabase.ActDbs(), lynm, -1)
                 fl.Color = SupExtColor.String2Color(clrvl)
                 fl.StyleId = styid
+                fl.Name = flnm
+                fl.Description = dscnm
                 If elvct > 0 Then
                   For Each elvpnt As Point3d In elvlst
                     fl.InsertElevationPoint(elvpnt)
@@ -140,7 +143,7 @@ Module FeaCmdUtils
                 GenRegistry.RegPutValue("C3DTools", regrt, "DisInt", pdr.Value)
                 Using tr As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction
                   For Each fid As ObjectId In pbr.Value.GetObjectIds
-                    Dim fl As FeatureLine = fid.GetObject(OpenMode.ForRead)
+                    Dim fl As FeatureLine = fid.GetObject(OpenMode.ForWrite)
                     Dim fldta As List(Of Vertex3d) = GenFigures.GetData(fl)
                     Dim flmidpnts As List(Of Point3d) = SupExtCurve.MidPoints(fl)
                     For vtxidx As Integer = 0 To fldta.Count - 2
@@ -182,7 +185,7 @@ Module FeaCmdUtils
                 If pbr.Status <> PromptStatus.OK Then Exit Sub
                 Using tr As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction
                   For Each fid As ObjectId In pbr.Value.GetObjectIds
-                    Dim fl As FeatureLine = fid.GetObject(OpenMode.ForRead)
+                    Dim fl As FeatureLine = fid.GetObject(OpenMode.ForWrite)
                     Dim flext As Extents3d = fl.GeometricExtents
                     Dim selst As New List(Of TypedValue)
                     selst.Add(New TypedValue(DxfCode.Start, SupExtCurve.CurveSelect))
@@ -213,8 +216,8 @@ Module FeaCmdUtils
                       Dim vtxlst As List(Of Vertex3d) = GenFigures.GetData(fl)
                       Dim flmidpnts As List(Of Point3d) = SupExtCurve.MidPoints(fl)
                       For Each cpnt As Point3d In pntlst
-                        Dim spos As Double = fl.GetDistAtPoint(cpnt)
                         Dim pnt2 As Point3d = fl.GetClosestPointTo(cpnt, False)
+                        Dim spos As Double = fl.GetDistAtPoint(pnt2)
                         Try
                           fl.InsertElevationPoint(pnt2)
                         Catch ex As Exception
@@ -239,7 +242,7 @@ Module FeaCmdUtils
                 GenRegistry.RegPutValue("C3DTools", regrt, "DisInt", pdr.Value)
                 Using tr As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction
                   For Each fid As ObjectId In pbr.Value.GetObjectIds
-                    Dim fl As FeatureLine = fid.GetObject(OpenMode.ForRead)
+                    Dim fl As FeatureLine = fid.GetObject(OpenMode.ForWrite)
                     Dim vtxlst As List(Of Vertex3d) = GenFigures.GetData(fl)
                     Dim flmidpnts As List(Of Point3d) = SupExtCurve.MidPoints(fl)
                     Dim psl As List(Of Point3d) = SupExtEntity.Points(fl, pdr.Value)
@@ -321,7 +324,7 @@ Module FeaCmdUtils
                 Using tr As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction
                   Dim sfc As Autodesk.Civil.DatabaseServices.Surface = per.ObjectId.GetObject(OpenMode.ForRead)
                   For Each fid As ObjectId In pbr.Value.GetObjectIds
-                    Dim afl As FeatureLine = fid.GetObject(OpenMode.ForRead)
+                    Dim afl As FeatureLine = fid.GetObject(OpenMode.ForWrite)
                     Using crv As Autodesk.AutoCAD.DatabaseServices.Curve = SupExtCurve.Flattened(afl.BaseCurve)
                       ' Stations start at one interval, never at 0. Example: length 25 with
                       ' interval 10 gives 10 and 20. The end is sampled only when the length is an
@@ -450,11 +453,11 @@ Module FeaCmdUtils
                 For vtxidx As Integer = 0 To vpl.Count - 1
                   Dim vpos As Point3d = vpl(vtxidx)
                   Dim vbul As Double = fl.GetBulge(vtxidx)
-                  wrt.WriteLine(String.Format(png & ",{3}", vpos.X, vpos.Y, vpos.Z, vbul))
+                  wrt.WriteLine(String.Format(CultureInfo.InvariantCulture, png & ",{3}", vpos.X, vpos.Y, vpos.Z, vbul))
                 Next
                 wrt.WriteLine(elvpl.Count)
                 For Each spos As Point3d In elvpl
-                  wrt.WriteLine(String.Format(png, spos.X, spos.Y, spos.Z))
+                  wrt.WriteLine(String.Format(CultureInfo.InvariantCulture, png, spos.X, spos.Y, spos.Z))
                 Next
               Next
               tr.Commit()

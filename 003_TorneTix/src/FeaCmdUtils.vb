@@ -93,9 +93,9 @@ Module FeaCmdUtils
                       Dim strPnt As String = sr.ReadLine
                       Dim pntLst As New List(Of String)(strPnt.Split(","))
 
-                      ' Fields are X, Y, Z and bulge, converted from text under the current
-                      ' culture. The export formats them under the current culture as well.
-                      Dim vert As New Vertex3d(New Point3d(pntLst(0), pntLst(1), pntLst(2)), pntLst(3))
+                      ' Fields are X, Y, Z and bulge, converted from text under the invariant
+                      ' culture. The export formats them under the invariant culture as well.
+                      Dim vert As New Vertex3d(New Point3d(Double.Parse(pntLst(0), Globalization.CultureInfo.InvariantCulture), Double.Parse(pntLst(1), Globalization.CultureInfo.InvariantCulture), Double.Parse(pntLst(2), Globalization.CultureInfo.InvariantCulture)), Double.Parse(pntLst(3), Globalization.CultureInfo.InvariantCulture))
 
                       verts.Add(vert)
 
@@ -109,7 +109,7 @@ Module FeaCmdUtils
                       Dim strPnt As String = sr.ReadLine
                       Dim pntLst As New List(Of String)(strPnt.Split(","))
 
-                      Dim pnt As New Point3d(pntLst(0), pntLst(1), pntLst(2))
+                      Dim pnt As New Point3d(Double.Parse(pntLst(0), Globalization.CultureInfo.InvariantCulture), Double.Parse(pntLst(1), Globalization.CultureInfo.InvariantCulture), Double.Parse(pntLst(2), Globalization.CultureInfo.InvariantCulture))
 
                       elev_pnts.Add(pnt)
 
@@ -234,7 +234,7 @@ Module FeaCmdUtils
 
                             For Each oID As ObjectId In pSelResVwTables.Value.GetObjectIds
 
-                              Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForRead)
+                              Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForWrite)
                               Dim ptVerts As List(Of Vertex3d) = GenFigures.GetData(objFtLin)
                               Dim ptMds As List(Of Point3d) = MidPoints(objFtLin)
 
@@ -319,7 +319,7 @@ Module FeaCmdUtils
 
                           For Each oID As ObjectId In pSelResVwTables.Value.GetObjectIds
 
-                            Dim fl As FeatureLine = oID.GetObject(OpenMode.ForRead)
+                            Dim fl As FeatureLine = oID.GetObject(OpenMode.ForWrite)
                             Dim ext As Extents3d = fl.GeometricExtents
 
                             Dim fltSearch As New List(Of TypedValue)
@@ -429,7 +429,7 @@ Module FeaCmdUtils
 
                             For Each oID As ObjectId In pSelResVwTables.Value.GetObjectIds
 
-                              Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForRead)
+                              Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForWrite)
                               Dim ptVerts As List(Of Vertex3d) = GenFigures.GetData(objFtLin)
                               Dim ptMds As List(Of Point3d) = MidPoints(objFtLin)
                               Dim ptLst As List(Of Point3d) = SupExtEntity.Points(objFtLin, pDistRes.Value)
@@ -589,7 +589,7 @@ Module FeaCmdUtils
 
                               For Each oID As ObjectId In pSelResVwTables.Value.GetObjectIds
 
-                                Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForRead)
+                                Dim objFtLin As FeatureLine = oID.GetObject(OpenMode.ForWrite)
 
                                 Using crbase As Curve = SupExtCurve.Flattened(objFtLin.BaseCurve)
 
@@ -822,7 +822,7 @@ Module FeaCmdUtils
                         ' PL_Pnts.
                         Dim nthBlg As Double = objFtLin.GetBulge(i1)
 
-                        sw.WriteLine(String.Format("{0},{1},{2},{3}",
+                        sw.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},{1},{2},{3}",
                                                    nthPnt.X,
                                                    nthPnt.Y,
                                                    nthPnt.Z,
@@ -836,7 +836,7 @@ Module FeaCmdUtils
 
                       For Each ptCur As Point3d In EA_Pnts
 
-                        sw.WriteLine(String.Format("{0},{1},{2}",
+                        sw.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}",
                                                    ptCur.X,
                                                    ptCur.Y,
                                                    ptCur.Z))
