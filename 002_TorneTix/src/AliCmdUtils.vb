@@ -1172,7 +1172,7 @@ Module AliCmdUtils
                         ' "1000.5,2000.25".
                         If Alignments.PointLocation(AleInf.HorOid, StaPmtRes.Value, OffPmtRes.Value, CmdLin, CmdCol) = True Then
                             Dim CmdStr As String = ""
-                            CmdStr = CmdStr & CmdCol.ToString & "," & CmdLin.ToString
+                            CmdStr = CmdStr & CmdCol.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CmdLin.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             CmdStr += vbCr
                             Call SupExtEditor.SendCommand(SupExtEditor.ActEdt, CmdStr, False, True, True)
                         End If
