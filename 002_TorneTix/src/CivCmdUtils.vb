@@ -58,6 +58,7 @@ Module CivCmdUtils
                             For Each CurId As ObjectId In Selection.Value.GetObjectIds
                                 Dim Leader As MLeader = CurId.GetObject(OpenMode.ForWrite)
                                 Using MText As MText = Leader.MText
+                                    If MText Is Nothing Then Continue For
                                     Dim ObjId As ObjectId = NoteLabel.Create(Leader.GetFirstVertex(0), IdTextStyle, IdMarkerStyle)
                                     Dim FirmLabel As NoteLabel = ObjId.GetObject(OpenMode.ForWrite)
                                     FirmLabel.LayerId = Leader.LayerId
