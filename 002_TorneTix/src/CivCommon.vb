@@ -56,7 +56,10 @@ Function CivAppStr() As String
     ' The product's registry key holds a Release value. Its first two dot-separated parts form the
     ' suffix of the COM program ID, so the value must have at least two parts.
     Dim RegKey As String = HostApplicationServices.Current.MachineRegistryProductRootKey
-    Dim BasKey As String = TryCast(Registry.LocalMachine.OpenSubKey(RegKey, False).GetValue("Release"), String)
+    Dim BasKey As String
+    Using ProKey As RegistryKey = Registry.LocalMachine.OpenSubKey(RegKey, False)
+        BasKey = TryCast(ProKey.GetValue("Release"), String)
+    End Using
     Dim AllVal As New List(Of String)(BasKey.Split("."c))
 
     CivAppStr = "AeccXUiLand.AeccApplication." & AllVal(0) & "." & AllVal(1)
