@@ -79,7 +79,7 @@ Partial Module ComSections
     ''' </summary>
     Public Function ViewGetParameters(ByVal VueOid As ObjectId) As SectViewData
         Dim CurInf As New SectViewData
-        Dim SecVue As SectionView = VueOid.GetObject(OpenMode.ForWrite)
+        Dim SecVue As SectionView = VueOid.GetObject(OpenMode.ForRead)
         CurInf.NamStr = SecVue.Name
         CurInf.DesStr = SecVue.Description
         CurInf.OidVal = SecVue.ObjectId

@@ -146,7 +146,7 @@ Module ComSections
     ''' </summary>
     Public Function ViewGetParameters(VueOid As Acad.ObjectId) As SectViewData
         Dim RetRec As New SectViewData
-        Dim VueObj As Civil.SectionView = VueOid.GetObject(Acad.OpenMode.ForWrite)
+        Dim VueObj As Civil.SectionView = VueOid.GetObject(Acad.OpenMode.ForRead)
         RetRec.NamStr = VueObj.Name
         RetRec.DesStr = VueObj.Description
         RetRec.OidVal = VueObj.ObjectId
