@@ -383,7 +383,9 @@ Public Module EntityData
                         End If
                     Next
 
-                    EdtApp.ActiveProject.ODTables.Add(TblNam, NewTbl, "Created by AlreMex C3DTools Convert", False)
+                    If Not EdtApp.ActiveProject.ODTables.IsTableDefined(TblNam) Then
+                        EdtApp.ActiveProject.ODTables.Add(TblNam, NewTbl, "Created by AlreMex C3DTools Convert", False)
+                    End If
 
                     Using ObjTbl As OdTable = EdtApp.ActiveProject.ODTables(TblNam)
                         For Each CurOid As ObjectId In ObjLst
@@ -406,9 +408,9 @@ Public Module EntityData
                                         Using FldDef As FieldDefinition = ObjDef(DefIdx)
                                             Dim DatHan As String = CurOid.Handle.Value.ToString("X")
                                             Dim DatSet() As DataRow = DatTbl.Select("Handle = '" & DatHan & "'")
-                                            Dim DatVal As String = DatSet(0)(FldDef.Name)
+                                            If DatSet.Length = 1 AndAlso Not IsDBNull(DatSet(0)(FldDef.Name)) Then
+                                                Dim DatVal As String = DatSet(0)(FldDef.Name)
 
-                                            If DatSet.Length = 1 Then
                                                 Select Case MapVal.Type
                                                     Case MapDataType.Character
                                                         MapVal.Assign(DatVal)
@@ -683,7 +685,7 @@ Public Module EntityData
                 Dim PrcDct As New Autodesk.Aec.PropertyData.DatabaseServices.DictionaryPropertySetDefinitions(SupExtDatabase.ActDbs)
                 Dim PrcDef As PropertySetDefinition = PrcDct.GetAt(TblNam).GetObject(OpenMode.ForRead)
 
-                If PrcDef.Definitions.IndexOf(ColNam) = -1 Then
+                If PrcDef.Definitions.IndexOf(ColNam) <> -1 Then
                     PrcDef.UpgradeOpen()
                     PrcDef.RemoveField(ColNam)
                 End If
@@ -817,8 +819,10 @@ Public Module EntityData
                 Using ObjTbl As OdTable = EdtApp.ActiveProject.ODTables(TblNam)
                     Dim ObjDef As FieldDefinitions = ObjTbl.FieldDefinitions
                     Dim CulRmv As Integer = ObjDef.GetColumnIndex(OldNam)
+                    Dim FldDef As FieldDefinition = ObjDef(CulRmv)
 
-                    ObjDef.RemoveColumn(CulRmv)
+                    FldDef.Name = NewNam
+                    ObjDef.SetColumn(FldDef, CulRmv)
                     EdtApp.ActiveProject.ODTables.UpdateTable(TblNam, ObjDef)
                 End Using
             Case "PS"
@@ -878,28 +882,30 @@ Public Module EntityData
                                             CurStr = CurVal.DoubleValue.ToString
                                     End Select
 
-                                    DatDic.Add(CurDef2.Name, CurStr)
+                                    DatDic(CurDef2.Name) = CurStr
                                 Next
                             Next
                         End If
                     End Using
                 End Using
             Case "PS"
-                ' Reads every property set on the entity, whatever table name the key holds.
+                ' Reads only the property set whose definition the key names.
                 For Each CurOid As ObjectId In PropertyDataServices.GetPropertySets(CurEnt)
                     Dim CurSet As PropertySet = CurOid.GetObject(OpenMode.ForRead)
                     Dim PsdOid As ObjectId = CurSet.PropertySetDefinition
                     Dim CurPsd As PropertySetDefinition = PsdOid.GetObject(OpenMode.ForRead)
                     Dim SdxCol As PropertySetDataCollection = CurSet.PropertySetData
 
-                    For SdxCnt As Integer = 0 To SdxCol.Count - 1
-                        ' Definitions and set data are paired by position. CurPdf is declared as
-                        ' Object, so Name is resolved late-bound.
-                        Dim CurPdf As Object = CurPsd.Definitions(SdxCnt)
-                        Dim CurPrp As String = SdxCol(SdxCnt).GetData.ToString
+                    If DirectCast(CurPsd, Autodesk.Aec.DatabaseServices.DictionaryRecord).Name.ToUpper = TblNam.ToUpper Then
+                        For SdxCnt As Integer = 0 To SdxCol.Count - 1
+                            ' Definitions and set data are paired by position. CurPdf is declared as
+                            ' Object, so Name is resolved late-bound.
+                            Dim CurPdf As Object = CurPsd.Definitions(SdxCnt)
+                            Dim CurPrp As String = SdxCol(SdxCnt).GetData.ToString
 
-                        DatDic.Add(CurPdf.Name, CurPrp)
-                    Next
+                            DatDic.Add(CurPdf.Name, CurPrp)
+                        Next
+                    End If
                 Next
         End Select
 
@@ -1051,7 +1057,7 @@ Public Module EntityData
                             BglBuf.Add(New TypedValue(1000, ColNew))
                         Next
 
-                        CurEnt.UpgradeOpen()
+                        If Not CurEnt.IsWriteEnabled Then CurEnt.UpgradeOpen()
                         CurEnt.XData = BglBuf
 
                         EncRes = True
@@ -1066,6 +1072,7 @@ Public Module EntityData
                         If ObjRcd.Count = 0 Then
                             Using NewRcd As Record = Record.Create
                                 ObjTbl.InitRecord(NewRcd)
+                                ObjTbl.AddRecord(NewRcd, EntOid)
                             End Using
                         End If
                     End Using
@@ -1210,9 +1217,15 @@ Public Module EntityData
                     Dim PrcOid As ObjectId = PrcDct.GetAt(TblNam)
                     Dim PrcLst As ObjectIdCollection = PropertyDataServices.GetPropertySets(CurEnt)
 
-                    ' The set is attached only when the entity has none. An entity with a
-                    ' different set gets no new one, and the loop below then finds no match.
-                    If PrcLst.Count = 0 Then
+                    ' The set is attached only when the entity doesn't carry one of this
+                    ' definition yet.
+                    Dim HasSet As Boolean = False
+
+                    For Each SetOid As ObjectId In PrcLst
+                        If CType(SetOid.GetObject(OpenMode.ForRead), PropertySet).PropertySetDefinition = PrcOid Then HasSet = True
+                    Next
+
+                    If Not HasSet Then
                         PropertyDataServices.AddPropertySet(CurEnt, PrcOid)
                         PrcLst = PropertyDataServices.GetPropertySets(CurEnt)
                     End If

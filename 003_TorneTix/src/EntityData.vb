@@ -407,7 +407,7 @@ Public Module EntityData
 
                     ' The new table's fields are read back by index below, so their order must
                     ' match the loop above.
-                    App.ActiveProject.ODTables.Add(TblNam, FldDefs, "Created by AlreMex C3DTools Convert", False)   'doctable=false
+                    If Not App.ActiveProject.ODTables.IsTableDefined(TblNam) Then App.ActiveProject.ODTables.Add(TblNam, FldDefs, "Created by AlreMex C3DTools Convert", False)   'doctable=false
 
                     Using OdTbl = App.ActiveProject.ODTables.Item(TblNam)
                         For Each OutOid As ObjectId In EntLst               '| Process Entities
@@ -425,8 +425,8 @@ Public Module EntityData
                                         Using FldDef As FieldDefinition = TblDefs.Item(FldDex)
                                             Dim OutHnd = OutOid.Handle.Value.ToString("X")
                                             Dim Rows = DatTbl.Select("Handle = '" & OutHnd & "'")
-                                            Dim ColVal = CType(Rows(0).Item(FldDef.Name), String)
-                                            If Rows.Length = 1 Then
+                                            If Rows.Length = 1 AndAlso Not IsDBNull(Rows(0).Item(FldDef.Name)) Then
+                                                Dim ColVal = CType(Rows(0).Item(FldDef.Name), String)
                                                 Select Case Value.Type
                                                     Case Constants.DataType.Character
                                                         Value.Assign(ColVal)
@@ -711,7 +711,7 @@ Public Module EntityData
                 Dim DicOid = DicSet.GetAt(TblNam)
                 Dim DefSet As PropertySetDefinition = DicOid.GetObject(OpenMode.ForRead)
 
-                If DefSet.Definitions.IndexOf(ColNam) = -1 Then '| Delete Field from Definition
+                If DefSet.Definitions.IndexOf(ColNam) <> -1 Then '| Delete Field from Definition
                     DefSet.UpgradeOpen()    '| Change record to Write Mode
                     DefSet.RemoveField(ColNam)
                 End If
@@ -842,7 +842,9 @@ Public Module EntityData
                 Using OutTbl = App.ActiveProject.ODTables.Item(TblNam)
                     Dim FldDefs = OutTbl.FieldDefinitions
                     Dim ColIdx = FldDefs.GetColumnIndex(OldNam)
-                    FldDefs.RemoveColumn(ColIdx)
+                    Dim FldDef = FldDefs.Item(ColIdx)
+                    FldDef.Name = NewNam
+                    FldDefs.SetColumn(FldDef, ColIdx)
                     App.ActiveProject.ODTables.UpdateTable(TblNam, FldDefs)
                 End Using
 
@@ -903,10 +905,9 @@ Public Module EntityData
                                         Case Constants.DataType.Real
                                             RetVal = Value.DoubleValue.ToString
                                     End Select
-                                    ' Dictionary.Add throws ArgumentException on a repeated name.
-                                    ' An entity holding more than one record in this table
-                                    ' therefore fails on its second record.
-                                    OutDic.Add(FldDef.Name, RetVal)     '| Add Value to Dictionary
+                                    ' A name repeated by a later record of this table overwrites
+                                    ' the earlier value, so the last record's values are returned.
+                                    OutDic(FldDef.Name) = RetVal     '| Add Value to Dictionary
                                 Next 'Field
                             Next 'OutRec
                         End If 'OutRecPack.Count > 0
@@ -915,12 +916,12 @@ Public Module EntityData
 
             Case "PS"       '| Property Set type
 
-                ' Every property set on the entity is read, not only the one named in the key. A
-                ' property name shared by two sets throws on Add.
+                ' Only the property set whose definition the key names is read.
                 For Each ReOid As ObjectId In PropertyDataServices.GetPropertySets(OutEnt)
                     Dim ReSet As PropertySet = ReOid.GetObject(OpenMode.ForRead)
                     Dim PrpDef As ObjectId = ReSet.PropertySetDefinition
                     Dim FldDef As PropertySetDefinition = PrpDef.GetObject(OpenMode.ForRead)
+                    If FldDef.Name.ToUpper <> TblNam.ToUpper Then Continue For
                     Dim ReCol As PropertySetDataCollection = ReSet.PropertySetData
                     For FldDex As Integer = 0 To ReCol.Count - 1
                         Dim DefSet = FldDef.Definitions.Item(FldDex)
@@ -1087,7 +1088,7 @@ Public Module EntityData
                             FldNam &= "¦"
                             OutArgs.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, FldNam))
                         Next
-                        OutEnt.UpgradeOpen()
+                        If Not OutEnt.IsWriteEnabled Then OutEnt.UpgradeOpen()
                         OutEnt.XData = OutArgs
                         Initialize = True
                     End Using
@@ -1241,10 +1242,8 @@ Public Module EntityData
                     Dim SetOid As ObjectId = DicSet.GetAt(TblNam)
                     Dim OutSet As ObjectIdCollection = PropertyDataServices.GetPropertySets(OutEnt)
 
-                    ' The set is attached only when the entity has no sets at all. An entity
-                    ' holding other sets but not this one gets no values, yet the result is still
-                    ' True.
-                    If OutSet.Count = 0 Then            '| Adds Parameter to Empty Properties
+                    ' The set is attached only when the entity carries no set of this definition yet.
+                    If Not OutSet.Cast(Of ObjectId).Any(Function(Sid) CType(Sid.GetObject(OpenMode.ForRead), PropertySet).PropertySetDefinition = SetOid) Then
                         PropertyDataServices.AddPropertySet(OutEnt, SetOid)
                         OutSet = PropertyDataServices.GetPropertySets(OutEnt)
                     End If

@@ -117,6 +117,10 @@ Namespace Autodesk.Gis.Map.ObjectData
             Items.Insert(Math.Max(0, Math.Min(Index, Items.Count)), Def)
             Return Def
         End Function
+        Public Function SetColumn(ByVal Def As FieldDefinition, ByVal Index As Integer) As FieldDefinition
+            Items(Index) = Def
+            Return Def
+        End Function
         Public Function GetColumnIndex(ByVal Name As String) As Integer
             Return Items.FindIndex(Function(F) String.Equals(F.Name, Name, StringComparison.OrdinalIgnoreCase))
         End Function
