@@ -79,7 +79,7 @@ Module FeaCmdUtils
                                     Dim oValues As List(Of String) = New List(Of String)(sVertex.Split(","c))
                                     ' The fourth value is the bulge of the segment starting at
                                     ' this vertex; zero means a straight segment.
-                                    Dim vVertex As New Vertex3d(New Point3d(CDbl(oValues(0)), CDbl(oValues(1)), CDbl(oValues(2))), CDbl(oValues(3)))
+                                    Dim vVertex As New Vertex3d(New Point3d(Double.Parse(oValues(0), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(oValues(1), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(oValues(2), System.Globalization.CultureInfo.InvariantCulture)), Double.Parse(oValues(3), System.Globalization.CultureInfo.InvariantCulture))
                                     oVerts.Add(vVertex)
                                 Next nStep
 
@@ -90,7 +90,7 @@ Module FeaCmdUtils
                                 For nStep = 0 To nElevations - 1
                                     Dim sPoint As String = oTxt.ReadLine
                                     Dim oValues As List(Of String) = New List(Of String)(sPoint.Split(","c))
-                                    Dim oValue As Point3d = New Point3d(CDbl(oValues(0)), CDbl(oValues(1)), CDbl(oValues(2)))
+                                    Dim oValue As Point3d = New Point3d(Double.Parse(oValues(0), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(oValues(1), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(oValues(2), System.Globalization.CultureInfo.InvariantCulture))
                                     oElevations.Add(oValue)
                                 Next nStep
 
@@ -109,6 +109,7 @@ Module FeaCmdUtils
                                     .LayerId = SupExtDatabase.LayerAdd(SupExtDatabase.ActDbs, sLayer, -1)
                                     .Color = SupExtColor.String2Color(sColor)
                                     .StyleId = oSTY
+                                    .Description = sDescript
                                 End With
 
                                 ' Elevation points go in after the line is created from its PI
@@ -613,13 +614,13 @@ Module FeaCmdUtils
                                     For nVar = 0 To oVerts.Count - 1
                                         Dim oPoint As Point3d = oVerts(nVar)
                                         Dim nBulge As Double = oFET_Curve.GetBulge(nVar)
-                                        ' Numbers are written with the current culture; import
-                                        ' parses them with CDbl, also under the current culture.
-                                        oStrm.WriteLine(String.Format("{0},{1},{2},{3}", oPoint.X, oPoint.Y, oPoint.Z, nBulge))
+                                        ' Numbers are written with the invariant culture; import
+                                        ' parses them under the invariant culture too.
+                                        oStrm.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2},{3}", oPoint.X, oPoint.Y, oPoint.Z, nBulge))
                                     Next nVar
                                     oStrm.WriteLine(oPoints.Count)
                                     For Each oPoint As Point3d In oPoints
-                                        oStrm.WriteLine(String.Format("{0},{1},{2}", oPoint.X, oPoint.Y, oPoint.Z))
+                                        oStrm.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", oPoint.X, oPoint.Y, oPoint.Z))
                                     Next oPoint
                                 Next oFET_ObjId
                                 oTrans.Commit()
