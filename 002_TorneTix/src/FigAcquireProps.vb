@@ -44,9 +44,9 @@ Partial Public Class FigAcquireProps
                 Next
                 ' With no parcel or catchment selected, nothing is done and the form stays open.
                 If AllIds.Count > 0 Then
-                    ' Values are keyed by the AsString text of the entity id, a dash, then the
-                    ' process name, e.g. the id text then "-SurFltAre". The third pass rebuilds
-                    ' the same key from each grid row.
+                    ' Values are keyed by the AsString text of the entity id, a dash, the object
+                    ' name, a dash, then the process name, e.g. the id text then "-EG-SurFltAre".
+                    ' The third pass rebuilds the same key from each grid row.
                     Dim ExtVal As New Dictionary(Of String, String)
                     '
                     '     Create Temp Data From Selected Entities
@@ -55,7 +55,7 @@ Partial Public Class FigAcquireProps
                         Dim AcMspObj As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
                         For Each TmpId As ObjectId In AllIds
                             Dim AllVrt As New List(Of Vertex3d)
-                            ' The trailing dash keeps the id text apart from the process name in
+                            ' The trailing dash keeps the id text apart from the object name in
                             ' every ExtVal key.
                             Dim EntKey As String = AsString(TmpId) & "-"
                             ' Only catchments and parcels give vertices; any other class leaves
@@ -134,7 +134,8 @@ Partial Public Class FigAcquireProps
                                                             End If
                                                         End If
                                                     Next
-                                                    ExtVal.Add(EntKey & "BlkInsCnt", InsCnt.ToString)
+                                                    ExtVal.Add(EntKey & ObjStr & "-BlkInsCnt", InsCnt.ToString)
+                                                    BlkRfr.Add(ObjStr)
                                                 End If
                                             End If
                                         ElseIf ProStr.StartsWith("Sur") Then
@@ -144,7 +145,7 @@ Partial Public Class FigAcquireProps
                                             If Not SurFlt.Contains(ObjStr) Then
                                                 If SurDic.ContainsKey(ObjStr) Then
                                                     Dim SurId As ObjectId = SurDic(ObjStr)
-                                                    Dim Sur As Autodesk.Civil.DatabaseServices.Surface = CType(SurId.GetObject(OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Surface)
+                                                    Dim Sur As Autodesk.Civil.DatabaseServices.Surface = CType(SurId.GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Surface)
                                                     ' All existing boundaries are removed, so the clip
                                                     ' is the only boundary. Removal runs from the last
                                                     ' index down so that the remaining indices stay
@@ -161,24 +162,24 @@ Partial Public Class FigAcquireProps
                                                         ' All five terrain values are stored at once,
                                                         ' whichever terrain process the row asked for.
                                                         Dim SurPrp As TerrainSurfaceProperties = CType(Sur, TinSurface).GetTerrainProperties
-                                                        ExtVal.Add(EntKey & "SurFltAre", SurPrp.SurfaceArea2D.ToString)
-                                                        ExtVal.Add(EntKey & "SurSlpAre", SurPrp.SurfaceArea3D.ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurFltAre", SurPrp.SurfaceArea2D.ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurSlpAre", SurPrp.SurfaceArea3D.ToString)
                                                         ' Grade is stored as a percent, e.g. 0.025 becomes
                                                         ' 2.5.
-                                                        ExtVal.Add(EntKey & "SurSlpMin", GenDouble.MultiplyBy(SurPrp.MinimumGradeOrSlope, 100.0).ToString)
-                                                        ExtVal.Add(EntKey & "SurSlpMax", GenDouble.MultiplyBy(SurPrp.MaximumGradeOrSlope, 100.0).ToString)
-                                                        ExtVal.Add(EntKey & "SurSlpAvg", GenDouble.MultiplyBy(SurPrp.MeanGradeOrSlope, 100.0).ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurSlpMin", GenDouble.MultiplyBy(SurPrp.MinimumGradeOrSlope, 100.0).ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurSlpMax", GenDouble.MultiplyBy(SurPrp.MaximumGradeOrSlope, 100.0).ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurSlpAvg", GenDouble.MultiplyBy(SurPrp.MeanGradeOrSlope, 100.0).ToString)
                                                         SurFlt.Add(ObjStr)
                                                     Else
                                                         ' A volume surface stores all six cut, fill and net
                                                         ' values at once.
                                                         Dim VolPrp As VolumeSurfaceProperties = CType(Sur, TinVolumeSurface).GetVolumeProperties
-                                                        ExtVal.Add(EntKey & "SurAdjCut", VolPrp.AdjustedCutVolume.ToString)
-                                                        ExtVal.Add(EntKey & "SurAdjFil", VolPrp.AdjustedFillVolume.ToString)
-                                                        ExtVal.Add(EntKey & "SurAdjNet", VolPrp.AdjustedNetVolume.ToString)
-                                                        ExtVal.Add(EntKey & "SurStdCut", VolPrp.UnadjustedCutVolume.ToString)
-                                                        ExtVal.Add(EntKey & "SurStdFil", VolPrp.UnadjustedFillVolume.ToString)
-                                                        ExtVal.Add(EntKey & "SurStdNet", VolPrp.UnadjustedNetVolume.ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurAdjCut", VolPrp.AdjustedCutVolume.ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurAdjFil", VolPrp.AdjustedFillVolume.ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurAdjNet", VolPrp.AdjustedNetVolume.ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurStdCut", VolPrp.UnadjustedCutVolume.ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurStdFil", VolPrp.UnadjustedFillVolume.ToString)
+                                                        ExtVal.Add(EntKey & ObjStr & "-SurStdNet", VolPrp.UnadjustedNetVolume.ToString)
                                                         SurFlt.Add(ObjStr)
                                                     End If
                                                 End If
@@ -207,7 +208,7 @@ Partial Public Class FigAcquireProps
                                     If Not SurFlt.Contains(ObjStr) Then
                                         If SurDic.ContainsKey(ObjStr) Then
                                             Dim SurId As ObjectId = SurDic(ObjStr)
-                                            Dim Sur As Autodesk.Civil.DatabaseServices.Surface = CType(SurId.GetObject(OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Surface)
+                                            Dim Sur As Autodesk.Civil.DatabaseServices.Surface = CType(SurId.GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Surface)
                                             Sur.Rebuild()
                                             SurFlt.Add(ObjStr)
                                         End If
@@ -245,7 +246,7 @@ Partial Public Class FigAcquireProps
                                     Dim ProStr As String = CStr(PrmGrd(1, OutRow).Value)
                                     Dim ObjStr As String = CStr(PrmGrd(2, OutRow).Value)
                                     Dim FldStr As String = CStr(PrmGrd(3, OutRow).Value)
-                                    Dim PrpKey As String = EntKey & ProStr
+                                    Dim PrpKey As String = EntKey & ObjStr & "-" & ProStr
                                     If ExtVal.ContainsKey(PrpKey) Then
                                         ' A missing output field is created as Double on first use
                                         ' and recorded in AllFld so that it is only added once.

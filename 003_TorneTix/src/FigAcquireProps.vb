@@ -206,7 +206,7 @@ Public Class FigAcquireProps
                                     If Not SurNams.Contains(ObjSta) Then
                                         If SurDic.ContainsKey(ObjSta) Then
                                             Dim SurId As ObjectId = SurDic.Item(ObjSta)
-                                            Dim SurObj As Autodesk.Civil.DatabaseServices.Surface = SurId.GetObject(OpenMode.ForRead)
+                                            Dim SurObj As Autodesk.Civil.DatabaseServices.Surface = SurId.GetObject(OpenMode.ForWrite)
                                             SurObj.Rebuild()
                                             SurNams.Add(ObjSta)
                                         End If
