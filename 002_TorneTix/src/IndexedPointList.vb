@@ -93,8 +93,8 @@ Public Class IndexedPointList : Implements IDisposable
       _RowHgt = Height(_DatExt) / _NumDiv
       _ColWid = Width(_DatExt) / _NumDiv
 
-      Dim Pos As UInteger = Count - 1
-      For I As UInteger = 0 To Pos
+      Dim Pos As Integer = Count - 1
+      For I As Integer = 0 To Pos
          DatPnt = _DatLst.Item(I)
          ' CInt rounds to the nearest whole number, so rows run from 0 to the division count. For
          ' example, a height of 1000 with 500 divisions gives a row height of 2.0, and a Y offset
@@ -210,8 +210,8 @@ Public Class IndexedPointList : Implements IDisposable
 
       For I As Integer = 0 To _DatLst.Count - 1
          If _DatLst.Item(I).T = _CurTyp Then
-            If Math.Abs(_DatLst.Item(I).R - CurRow) < SrcRow Then
-               If Math.Abs(_DatLst.Item(I).C - CurCol) < SrcCol Then
+            If Math.Abs(_DatLst.Item(I).R - CurRow) <= SrcRow + 1 Then
+               If Math.Abs(_DatLst.Item(I).C - CurCol) <= SrcCol + 1 Then
                   Dim DelX As Double = _DatLst.Item(I).X - PntLoc.X
                   Dim DelY As Double = _DatLst.Item(I).Y - PntLoc.Y
                   Dim Dist As Double = Math.Sqrt(DelY * DelY + DelX * DelX)
