@@ -151,8 +151,14 @@ Public Class ParObjData
                                     Case "Site"
                                         FldMap.Assign(ParInf.SitNam)
                                     Case Else
-                                        Dim ColVal As String = ParInf.ExtDat.Item(CmnFld.Name)
-                                        FldMap.Assign(ColVal)
+                                        Dim ColVal As String = Nothing
+                                        For Each Kvp As KeyValuePair(Of String, String) In ParInf.ExtDat
+                                            If String.Equals(Kvp.Key, CmnFld.Name, StringComparison.OrdinalIgnoreCase) Then
+                                                ColVal = Kvp.Value
+                                                If Kvp.Key = CmnFld.Name Then Exit For
+                                            End If
+                                        Next
+                                        If ColVal IsNot Nothing Then FldMap.Assign(ColVal)
                                 End Select
                             Next
                             ObjTbl.AddRecord(MapRec, PlnNew.ObjectId)

@@ -144,7 +144,7 @@ Public Class ParObjData
                                     Case "Site"
                                         Call odVal.Assign(parcelInfo.SitNam)
                                     Case Else
-                                        Call odVal.Assign(parcelInfo.ExtDat(odCol.Name))
+                                        If parcelInfo.ExtDat.ContainsKey(odCol.Name) Then Call odVal.Assign(parcelInfo.ExtDat(odCol.Name))
                                 End Select
                             Next
                             ' The record is attached only after the polyline is appended, because
