@@ -471,6 +471,8 @@ Public Module Parcels
 
         ActEdt.TransPush
 
+        Try
+
         Dim NamLst As New List(Of String)(ParNam.Replace(" | ", "|").Split("|"))        'Make List From Extended Name
 
         For Each SitOid As ObjectId In CivilApplication.ActiveDocument.GetSiteIds       'For Each Site
@@ -494,7 +496,9 @@ Public Module Parcels
 
         Next
 
-        ActEdt.TransPop()
+        Finally
+            ActEdt.TransPop()
+        End Try
 
         Return ResDes
 
@@ -534,7 +538,12 @@ Public Module Parcels
                     TmpVal.ObjOid = ParObj.ObjectId                                             'Get Object ObjectId
                     TmpVal.ParNam = ParObj.Name                                                 'Parcel Name
                     TmpVal.PerVal = ParObj.Length2D                                             'Get Perimeter
-                    TmpVal.PlnObj = DirectCast(ParObj, Autodesk.Aec.DatabaseServices.Entity).BaseCurve 'Get Polyline
+                    Dim BasCrv As Autodesk.AutoCAD.DatabaseServices.Entity = DirectCast(ParObj, Autodesk.Aec.DatabaseServices.Entity).BaseCurve
+                    If TypeOf BasCrv Is Polyline3d Then
+                        TmpVal.PlnObj = DirectCast(BasCrv, Polyline3d).ToPolyline              'Convert 3d Polyline
+                    Else
+                        TmpVal.PlnObj = BasCrv                                                 'Get Polyline
+                    End If
                     TmpVal.ClkWis = TmpVal.PlnObj.Clockwise                                     'Get Clockwise State
                     TmpVal.SitNam = SitObj.Name                                                 'Site Name
                     TmpVal.ValPar = True
@@ -765,7 +774,12 @@ Public Module Parcels
                 DupDef.DefaultData = ""
             End If
 
-            If Not ActDcl.Definitions.Contains(DupDef) Then
+            Dim HasDef As Boolean = False
+            For Each ExtDef As PropertyDefinition In ActDcl.Definitions
+                If ExtDef.Name = ParRec.Key Then HasDef = True
+            Next
+
+            If Not HasDef Then
                 ActDcl.Definitions.Add(DupDef)                                          'Add Key Definition To Dictionary
             End If
         Next

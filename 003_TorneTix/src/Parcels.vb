@@ -344,6 +344,7 @@ Public Module Parcels
       ' The lookup runs between TransPush and TransPop. An empty string is returned when no parcel
       ' matches.
       TransPush(ActEdt)
+      Try
       Dim ParNams As New List(Of String)(ParNam.Replace(" | ", "|").Split(CChar("|")))
       For Each SitOid As ObjectId In CivilApplication.ActiveDocument.GetSiteIds()
          Dim SitObj As Site = CType(SitOid.GetObject(OpenMode.ForRead), Site)
@@ -357,7 +358,9 @@ Public Module Parcels
             Next
          End If
       Next
+      Finally
       TransPop(ActEdt)
+      End Try
       Return RtnVar
    End Function
 
@@ -390,9 +393,9 @@ Public Module Parcels
                ParcelInf.ObjOid = ParcelObj.ObjectId
                ParcelInf.ParNam = ParcelObj.Name
                ParcelInf.PerVal = SupExtCurve.Length2D(ParcelObj)
-               ' Unlike GetData, the base curve is cast straight to Polyline, so a Polyline3d base
-               ' curve makes this cast throw.
-               ParcelInf.PlnObj = CType(ParcelObj.BaseCurve(), Polyline)
+               ' As in GetData, a Polyline3d base curve is converted to a Polyline.
+               Dim BasCrv As Autodesk.AutoCAD.DatabaseServices.Entity = ParcelObj.BaseCurve()
+               If TypeOf BasCrv Is Polyline3d Then ParcelInf.PlnObj = SupExtPolyline.ToPolyline(CType(BasCrv, Polyline3d)) Else ParcelInf.PlnObj = CType(BasCrv, Polyline)
                ParcelInf.ClkWis = SupExtPolyline.Clockwise(ParcelInf.PlnObj)
                ParcelInf.SitNam = SitObj.Name
                ParcelInf.ValPar = True
@@ -544,7 +547,7 @@ Public Module Parcels
                ParDef.DataType = Autodesk.Aec.PropertyData.DataType.Text
                ParDef.DefaultData = ""
          End Select
-         If Not SetDef2.Definitions.Contains(ParDef) Then SetDef2.Definitions.Add(ParDef)
+         If SetDef2.Definitions.IndexOf(ParVal.Key) = -1 Then SetDef2.Definitions.Add(ParDef)
       Next
       ' If the parcel is not found, the definition is still extended but no values are written.
       Dim ParOid As ObjectId = GetObjectId(ParNam)
