@@ -117,6 +117,7 @@ Public Module PipCmdUtils
         AddHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.PointMonitor,
             AddressOf PipeHoverCallBack
 
+        Try
         SupExtEditor.ActEdt.TurnForcedPickOn()
         Dim intBrk As Boolean = False
         ' Repeats until a selection is not OK, such as Esc or an empty Enter.
@@ -300,12 +301,14 @@ Public Module PipCmdUtils
 
         Loop
 
+        Finally
         ' The forced pick turned on above is turned off, and any hover glyph left on screen is
         ' cleared.
         SupExtEditor.ActEdt.TurnForcedPickOff()
         SupExtEditor.DrawClear(SupExtEditor.ActEdt)
         RemoveHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.PointMonitor,
             AddressOf PipeHoverCallBack
+        End Try
 
     End Sub
 
@@ -446,7 +449,7 @@ Public Module PipCmdUtils
                     For iteNum1 As Integer = 0 To ptrEnt.Length - 1
                         Dim ptrCur As FullSubentityPath = ptrEnt(iteNum1)
                         Dim objIdCur As ObjectId = ptrCur.GetObjectIds()(0)
-                        Dim strObj As String = DotNetSupp.GenStrings.SplitLast(CType(objIdCur.GetObject(OpenMode.ForWrite),
+                        Dim strObj As String = DotNetSupp.GenStrings.SplitLast(CType(objIdCur.GetObject(OpenMode.ForRead),
                                                                                      Entity).GetType.Name, "")
                         If strObj = "Pipe" Or strObj = "ProfileViewPart" Or strObj = "Structure" Then
                             pipBjc = objIdCur

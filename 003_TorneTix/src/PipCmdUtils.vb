@@ -120,6 +120,7 @@ Public Module PipCmdUtils
 		ActEdt.SetCommandHelp("")
 
 		AddHandler DocumentManager.MdiActiveDocument.Editor.PointMonitor, AddressOf PipeHoverCallBack
+		Try
 		ActEdt.TurnForcedPickOn()
 
 		Dim bolBrk As Boolean = False
@@ -290,11 +291,13 @@ Public Module PipCmdUtils
 
 		End While
 
+		Finally
 		ActEdt.TurnForcedPickOff()
 
 		ActEdt.DrawClear()
 
 		RemoveHandler DocumentManager.MdiActiveDocument.Editor.PointMonitor, AddressOf PipeHoverCallBack
+		End Try
 
 	End Sub
 
