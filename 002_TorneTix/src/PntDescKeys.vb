@@ -219,7 +219,7 @@ Partial Public Class PntDescKeys
                     Dim FilTbl As DataTable = DataGridLoad(.FileName)
                     ' After the merge, DataGridFill reloads from the drawing, so keys the merge
                     ' could not place do not appear.
-                    If FilTbl.Rows.Count > 0 Then
+                    If FilTbl IsNot Nothing AndAlso FilTbl.Rows.Count > 0 Then
                         DataGridMerge(FilTbl)
                         DataGridFill()
                         FilTbl.Clear() : FilTbl = Nothing
@@ -367,6 +367,7 @@ Partial Public Class PntDescKeys
                         Call DoEvents()
                         ScnTbl.Clear() : ScnTbl = Nothing
                     End If
+                    WrkGrd.ResumeLayout()
                 End If
             End With
         End Using
@@ -419,7 +420,7 @@ Partial Public Class PntDescKeys
                         Dim KeyOid As ObjectId = ObjectId.Null
                         If Not DscGrp.Contains(PntDsc.Code) Then
                             KeyOid = DscGrp.Add(PntDsc.Code)
-                        Else : SetOid = DscGrp.Item(PntDsc.Code)
+                        Else : KeyOid = DscGrp.Item(PntDsc.Code)
                         End If
                         '  Copy Settings to New Group
                         Dim NewDsc As PointDescriptionKey = KeyOid.GetObject(OpenMode.ForWrite)
@@ -432,7 +433,8 @@ Partial Public Class PntDescKeys
                         NewDsc.LayerId = PntDsc.LayerId
                         NewDsc.ScaleParameter = PntDsc.ScaleParameter
                         '  Delete Old Group Setting
-                        PntDsc.Erase()
+                        If KeyOid <> DwgOid Then PntDsc.Erase()
+                        WrkGrd.Item(HndCol, e.RowIndex).Value = KeyOid.Handle.Value.ToString("X")
                         PntDsc.Dispose()
                         NewDsc.Dispose()
                     End Using
@@ -585,7 +587,7 @@ Partial Public Class PntDescKeys
             Dim DscKey As String = DscGrp.ToUpper & "|" & DscCod.ToUpper
             Dim TmpSrt As New List(Of String)(DscKey.Split(CChar("|")))
             If Not GrpDct.ContainsKey(TmpSrt.Item(0)) Then
-                GrpOid = ColDsc.Add(TmpSrt.Item(0))
+                GrpOid = ColDsc.Add(DscGrp)
                 GrpDct.Add(TmpSrt.Item(0), GrpOid)
             Else : GrpOid = GrpDct.Item(TmpSrt.Item(0))
             End If
@@ -612,19 +614,21 @@ Partial Public Class PntDescKeys
                         If DatTbl.Columns.Contains("LabelStyle") AndAlso Rowx.Item("LabelStyle").ToString.IsValid Then
                             If DctLab.ContainsKey(CStr(Rowx.Item("LabelStyle"))) Then PntDsc.LabelStyleId = DctLab.Item(CStr(Rowx.Item("LabelStyle")))
                         End If
-                        PntDsc.Format = CStr(Rowx.Item("Format"))
+                        If DatTbl.Columns.Contains("Format") Then PntDsc.Format = Rowx.Item("Format").ToString
                         If DatTbl.Columns.Contains("Layer") AndAlso Rowx.Item("Layer").ToString.IsValid Then
                             Dim DwgLay As String = CStr(Rowx.Item("Layer"))
                             If DctLyr.ContainsKey(DwgLay) Then PntDsc.LayerId = DctLyr.Item(DwgLay)
                         End If
                         If DatTbl.Columns.Contains("Scale") AndAlso Rowx.Item("Scale").ToString.IsValid Then
-                            If DctLyr.ContainsKey(CStr(Rowx.Item("Scale"))) Then PntDsc.ScaleParameter = CInt(Rowx.Item("Scale"))
+                            If IsNumeric(Rowx.Item("Scale")) Then PntDsc.ScaleParameter = CInt(Rowx.Item("Scale"))
                         End If
                     End Using
                 End If
             End Using
         Next
         PrjCvl.Dispose()
+        WrkGrd.AllowUserToAddRows = True
+        WrkGrd.ResumeLayout()
         EchoString(ActEdt, "DS> Evaluating (" & CStr(DatTbl.Rows.Count) & ") Rows of Data ... " & Now.Subtract(TmeSta).TotalSeconds.ToString("0.0000 Seconds"), True)
         Call DoEvents()
 

@@ -211,7 +211,7 @@ Public Class PntDescKeys
         Using BoxDlg As New OpenFileDialog With {.Filter = "Microsoft Excel OpenXML (*.xlsx)|*.xlsx", .Title = "Specify Source File"} ' File Dialog Box
             If BoxDlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Dim GetTbl As DataTable = DataGridLoad(BoxDlg.FileName)
-                If GetTbl.Rows.Count > 0 Then       ' Do we need to process this Table?
+                If GetTbl IsNot Nothing AndAlso GetTbl.Rows.Count > 0 Then ' Do we need to process this Table?
                     DataGridMerge(GetTbl)           ' Merge into ActTable
                     DataGridFill()                  ' Fill the Actual DataGrid
                     GetTbl.Clear()                  ' Empty the Table
@@ -373,6 +373,7 @@ Public Class PntDescKeys
                     ChgTbl.Clear()                  ' Clear the Table
                     ChgTbl = Nothing                ' Release from Memory
                 End If                              ' Done with Table
+                Me.WrkGrd.ResumeLayout()                ' Restore Screen Updates
             End If
         End Using
     End Sub
@@ -402,7 +403,7 @@ Public Class PntDescKeys
                         ' Changing the Group moves the key. The target set is found or created by
                         ' name, and a key with the same code is found or added in it. Style, label
                         ' style, format, layer and scale values are copied onto that key, and the
-                        ' original key is erased.
+                        ' original key is erased unless it is that key.
                         Case 0                                  ' Default Group Column
                             Dim OscCol As PointDescriptionKeySetCollection = PointDescriptionKeySetCollection.GetPointDescriptionKeySets(SupExtDatabase.ActDbs()) ' Set Collection
                             Dim OidDsk As New ObjectId ' ObjectId of DescriptionSet
@@ -432,8 +433,10 @@ Public Class PntDescKeys
                                 DscOld.LayerId = DscNew.LayerId ' Is the Layer
                                 DscOld.ScaleParameter = DscNew.ScaleParameter ' Scaling Factor
                                 ' Erase comes only after every value is copied, since DscNew is
-                                ' the source of the copy.
-                                DscNew.Erase()          ' Erase this connecting record
+                                ' the source of the copy. A key left in its own set is kept, and
+                                ' the row's Handle follows the key it now stands for.
+                                If OidKey <> OidTab Then DscNew.Erase() ' Erase this connecting record
+                                WrkGrd.Item(HndCol, e.RowIndex).Value = OidKey.Handle.Value.ToString("X")
                                 DscNew.Dispose()        ' Close this New Key
                                 DscOld.Dispose()        ' Close this Old Key
                             End Using                   ' Done with Set
@@ -568,7 +571,7 @@ Public Class PntDescKeys
                     Dim SclCol As PointDescriptionKeySetCollection = PointDescriptionKeySetCollection.GetPointDescriptionKeySets(SupExtDatabase.ActDbs())
                     ' Keys are stored uppercased and also compared OrdinalIgnoreCase. Example: a
                     ' row with Group "Trees" and Code "oak" gives "TREES|OAK". With no such set,
-                    ' set "TREES" is created, key "OAK" is added, and the key's code is then set
+                    ' set "Trees" is created, key "OAK" is added, and the key's code is then set
                     ' back to "oak".
                     Dim GrpOid As New Dictionary(Of String, ObjectId)(StringComparer.OrdinalIgnoreCase)
                     Dim CodOid As New Dictionary(Of String, ObjectId)(StringComparer.OrdinalIgnoreCase)
@@ -593,9 +596,8 @@ Public Class PntDescKeys
                         Dim CmpTxt As String = GrpTxt.ToUpper + "|" + CodTxt.ToUpper
                         Dim CmpLst As New List(Of String)(CmpTxt.Split("|"c)) ' List
                         If GrpOid.ContainsKey(CmpLst(0)) = False Then ' Is the Group Already Added?
-                            ' New sets take the uppercased group name, since CmpLst holds the
-                            ' uppercased parts.
-                            GrpPnt = SclCol.Add(CmpLst(0))
+                            ' New sets take the group name as written in the row.
+                            GrpPnt = SclCol.Add(GrpTxt)
                             GrpOid.Add(CmpLst(0), GrpPnt) ' Add Group OID
                         Else ' Group Already Added
                             GrpPnt = GrpOid(CmpLst(0))
@@ -626,9 +628,9 @@ Public Class PntDescKeys
                                             If LabDic.ContainsKey(OrgRow.Item("LabelStyle")) = True Then SclKey.LabelStyleId = LabDic(OrgRow.Item("LabelStyle"))
                                         End If
                                     End If
-                                    ' Format is read without a column check, so a source table
-                                    ' must include a Format column.
-                                    SclKey.Format = OrgRow.Item("Format") ' Description Format
+                                    ' A missing Format column leaves the format as it is; a blank
+                                    ' cell gives an empty format.
+                                    If DatTbl.Columns.Contains("Format") = True Then SclKey.Format = OrgRow.Item("Format").ToString ' Description Format
                                     If DatTbl.Columns.Contains("Layer") = True Then ' Is the Layer Structure Here?
                                         If GenStrings.IsValid(OrgRow.Item("Layer").ToString) = True Then ' Is the item populated?
                                             Dim LayTxt As String = OrgRow.Item("Layer")
@@ -651,6 +653,8 @@ Public Class PntDescKeys
                         End Using
                     Next OrgRow                 ' Done with Rows
                     Call CivDbs.Dispose()
+                    WrkGrd.AllowUserToAddRows = True ' Allow adding rows again
+                    WrkGrd.ResumeLayout()       ' Restore Screen Updates
                     Call SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> Evaluating (" + DatTbl.Rows.Count.ToString + ") Rows of Data ... " + Now.Subtract(CalInt).TotalSeconds.ToString("0.0000 Seconds"), True) ' Write the command down and show time
                     DotNetSupp.GenSystem.DoEvents() ' Add event handler
                 End If ' Done with Code Column
