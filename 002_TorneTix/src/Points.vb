@@ -85,9 +85,8 @@ Public Module Points
                                 End If
                             Next
                             If Not UdpFnd Then
-                                ' A failed creation is swallowed. The key then stays out of
-                                ' UdpLst, and the lookup when values are written below throws for
-                                ' that key.
+                                ' A failed creation is rethrown with its original cause before
+                                ' any point is written.
                                 Try
                                     ' Only Double, Integer and String get a UDP. Any other type
                                     ' gets none, and any value of that type is skipped.
@@ -118,6 +117,7 @@ Public Module Points
                                             UdpLst.Add(UdpNam.Key.ToUpper, UdpStr)
                                     End Select
                                 Catch ex As Exception
+                                    Throw
                                 End Try
                             End If
                         End If
@@ -1104,6 +1104,7 @@ Public Module Points
                         Chk = False
                     End If
                 Else
+                    If Chk Then RngTxt &= "-" & LasUdp
                     RngTxt &= "," & NxtUdp
                     Chk = False
                 End If

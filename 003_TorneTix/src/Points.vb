@@ -168,7 +168,9 @@ Public Module Points
 
                                     End Select
                                 Catch ex As Exception
-
+                                    ' A failed creation is rethrown with its own cause, before any
+                                    ' value is written under the missing property.
+                                    Throw
                                 End Try
 
                             End If
@@ -1907,6 +1909,7 @@ Public Module Points
                         InRng = False
                     End If
                 Else
+                    If InRng = True Then RangeString = RangeString & "-" & ChkVal
                     RangeString = RangeString & "," & BgnVal
                     InRng = False
                 End If
