@@ -16,7 +16,7 @@ Partial Public Module SurCmdUtils
 
     'get current interval
     SupExtEditor.SetCommandHelp(SupExtEditor.ActEdt, "")
-    Dim lnterval As Double = 100
+    Dim lnterval As Double = GenRegistry.RegGetValue("C3DTools", "SurCnvSec", "IntOpt", 100.0)
 
     'prompt for option ("BREAKS","INTERVAL","PROCESS","TAG")
     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Current Interval (" + lnterval.ToString("0.00") + ")", True)
@@ -94,6 +94,7 @@ Partial Public Module SurCmdUtils
           Exit Sub
         End If
         lnterval = pdbr.Value
+        GenRegistry.RegPutValue("C3DTools", "SurCnvSec", "IntOpt", pdbr.Value)
       Case "PROCESS"
 
         'select alignment & break lines

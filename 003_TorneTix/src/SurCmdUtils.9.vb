@@ -132,7 +132,7 @@ Partial Public Module SurCmdUtils
       SupExtEditor.SetCommandHelp(SupExtEditor.ActEdt, "")
 
       '## SECTION STATION
-      Dim dSectSta As Double = 100
+      Dim dSectSta As Double = CDbl(GenRegistry.RegGetValue("C3DTools", "SurCnvSec", "IntOpt", 100.0))
       SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Current Interval (" & dSectSta.ToString("0.00") & ")", True)
 
       '## MENU PROMPT
@@ -225,6 +225,7 @@ Partial Public Module SurCmdUtils
 
                If rFzn.Status = PromptStatus.OK Then
                   dSectSta = rFzn.Value
+                  GenRegistry.RegPutValue("C3DTools", "SurCnvSec", "IntOpt", rFzn.Value)
                End If
 
             Case "PROCESS"
