@@ -234,7 +234,7 @@ Partial Public Module SurCmdUtils
                     Using slsFiD As New SaveFileDialog
                         slsFiD.Filter = "Data Table Zip (*.dtz)|*.dtz"
                         slsFiD.Title = "Specify Output File"
-                        slsFiD.FileName = System.IO.Path.ChangeExtension(DwgFull(ActEdt()), ".slz")
+                        slsFiD.FileName = System.IO.Path.ChangeExtension(DwgFull(ActEdt()), ".dtz")
                         If slsFiD.ShowDialog = DialogResult.OK Then
 
                             Dim dtbSlp As New DataTable
@@ -253,7 +253,7 @@ Partial Public Module SurCmdUtils
                             Dim slpObjs() As ObjectId = slpPrs1.Value.GetObjectIds
                             For Each slpID As ObjectId In slpObjs
 
-                                Dim dRow As DataRow = dtbSlp.Rows.Add()
+                                Dim dRow As DataRow = dtbSlp.NewRow()
                                 Dim slpLab As SurfaceSlopeLabel = slpID.GetObject(OpenMode.ForWrite)
                                 ' Labels on another surface are not exported. They only set the
                                 ' warning shown after commit.
@@ -272,6 +272,7 @@ Partial Public Module SurCmdUtils
                                         dRow("SecEas") = slpLab.Location2.X
                                     End If
                                     dRow("StyNam") = slpLab.StyleName
+                                    dtbSlp.Rows.Add(dRow)
                                 Else
                                     errStr = "DS> One or more labels did not belong to the " &
                                              "selected surface."
@@ -322,7 +323,7 @@ Partial Public Module SurCmdUtils
                                     ' A grid cell's slope is the mean of two triangles over its
                                     ' corners. For example, triangle slopes of 0.02 and 0.04 give
                                     ' 0.03 for the cell.
-                                    Dim trg1 As Triangle = New Triangle(p2, p3, p4, 0)
+                                    Dim trg1 As Triangle = New Triangle(p1, p2, p3, 0)
                                     Dim trg2 As Triangle = New Triangle(p3, p4, p1, 0)
                                     Dim slp1 As Double = trg1.Slope()
                                     Dim slp2 As Double = trg2.Slope()

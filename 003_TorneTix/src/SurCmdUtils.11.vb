@@ -247,7 +247,7 @@ Partial Public Module SurCmdUtils
                             Using SFD As New Windows.Forms.SaveFileDialog
                                 SFD.Filter = "Data Table Zip (*.dtz)|*.dtz"
                                 SFD.Title = "Specify Output File"
-                                SFD.FileName = IO.Path.ChangeExtension(SupExtEditor.DwgFull(SupExtEditor.ActEdt), ".slz")
+                                SFD.FileName = IO.Path.ChangeExtension(SupExtEditor.DwgFull(SupExtEditor.ActEdt), ".dtz")
                                 If SFD.ShowDialog = Windows.Forms.DialogResult.OK Then
                                     Dim DTB As New DataTable
                                     ' The table name marks the file format. Import accepts a file
@@ -261,12 +261,11 @@ Partial Public Module SurCmdUtils
                                     DTB.Columns.Add("SecEas", GetType(System.Double))
                                     DTB.Columns.Add("StyNam", GetType(System.String))
                                     For Each ObjID As AutoCAD.DatabaseServices.ObjectId In ALL.Value.GetObjectIds
-                                        Dim SLR As DataRow = DTB.Rows.Add
+                                        Dim SLR As DataRow = DTB.NewRow
                                         'Only for this one surface...
                                         Dim SSL As Autodesk.Civil.DatabaseServices.SurfaceSlopeLabel = ObjID.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
-                                        ' Labels from other surfaces are not written with
-                                        ' coordinates. They only set the message shown after the
-                                        ' command.
+                                        ' Labels from other surfaces are not written. They only
+                                        ' set the message shown after the command.
                                         If SSL.FeatureId = OID Then
                                             SLR.Item("PriNor") = SSL.Location.Y
                                             SLR.Item("PriEas") = SSL.Location.X
@@ -283,6 +282,7 @@ Partial Public Module SurCmdUtils
                                                 SLR.Item("SecEas") = SSL.Location2.X
                                             End If
                                             SLR.Item("StyNam") = SSL.StyleName
+                                            DTB.Rows.Add(SLR)
                                         Else
                                             Msg = "DS> One or more labels did not belong to the selected surface."
                                         End If
@@ -332,7 +332,7 @@ Partial Public Module SurCmdUtils
                                             ' Each cell's slope is the mean of the two triangle
                                             ' slopes. For example, 2.0 and 4.0 give 3.0. The label
                                             ' goes at the average of the four corners.
-                                            Dim Tr1 As New Triangle(P3d(1), P3d(2), P3d(3), 0)
+                                            Dim Tr1 As New Triangle(P3d(0), P3d(1), P3d(2), 0)
                                             Dim Tr2 As New Triangle(P3d(2), P3d(3), P3d(0), 0)
                                             Dim Sl1 As Double = Tr1.Slope
                                             Dim Sl2 As Double = Tr2.Slope
