@@ -273,7 +273,7 @@ Partial Public Module SurCmdUtils
                         End If
                     Case "Interval"
                         Dim dblOptInt As New Autodesk.AutoCAD.EditorInput.PromptDoubleOptions(vbCrLf & "DS> Standard Contour Interval:")
-                        dblOptInt.AllowZero = True
+                        dblOptInt.AllowZero = False
                         dblOptInt.AllowNone = True
                         dblOptInt.DefaultValue = dblConInt
                         Dim dblResInt As Autodesk.AutoCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDouble(dblOptInt)

@@ -244,7 +244,7 @@ Partial Public Module SurCmdUtils
                         End If
                     Case "Interval"
                         Dim gapDblOptions As New PromptDoubleOptions(vbCrLf & "DS> Standard Contour Interval:")
-                        gapDblOptions.AllowZero = True
+                        gapDblOptions.AllowZero = False
                         gapDblOptions.AllowNone = True
                         gapDblOptions.DefaultValue = intervalVal
                         Dim gapDblResults As PromptDoubleResult = SupExtEditor.ActEdt.GetDouble(gapDblOptions)
