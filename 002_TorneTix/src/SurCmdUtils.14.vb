@@ -74,6 +74,7 @@ Partial Public Module SurCmdUtils
                                 Dim sSurName As String = DotNetSupp.GenDateTime.DateTimeKey(Nothing)
                                 'set temp db
                                 Dim oTmpDb As New Database(True, True)
+                                Try
                                 'display
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Trimming " + oSur.Name.ToUpper + " ... ", False)
                                 ' Lets the message display before the long crop operation starts.
@@ -91,6 +92,9 @@ Partial Public Module SurCmdUtils
                                 ' Insert has already copied the contents into the active drawing,
                                 ' so the temporary database can be released.
                                 oTmpDb.Dispose()
+                                Finally
+                                    If Not oTmpDb.IsDisposed Then oTmpDb.Dispose()
+                                End Try
                                 'display
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Trimmed Surface [" + sSurName + "] Inserted Into Drawing.", True)
                                 DotNetSupp.GenSystem.DoEvents()
@@ -155,7 +159,12 @@ Partial Public Module SurCmdUtils
             'check for style
             If oCDoc.Styles.SurfaceStyles.Contains(strStyleName) = False Then
                 ' The hidden style is created only the first time and is reused after that.
-                oCDoc.Styles.SurfaceStyles.Add(strStyleName)
+                Dim oNewStyleId As ObjectId = oCDoc.Styles.SurfaceStyles.Add(strStyleName)
+                Dim oNewStyle As SurfaceStyle = CType(oTrans.GetObject(oNewStyleId, OpenMode.ForWrite), SurfaceStyle)
+                For Each oDispType As SurfaceDisplayStyleType In [Enum].GetValues(GetType(SurfaceDisplayStyleType))
+                    oNewStyle.GetDisplayStylePlan(oDispType).Visible = False
+                    oNewStyle.GetDisplayStyleModel(oDispType).Visible = False
+                Next
             End If
             'get style id
             Dim oInvStyleId As ObjectId = oCDoc.Styles.SurfaceStyles(strStyleName)
@@ -188,6 +197,7 @@ Partial Public Module SurCmdUtils
                 oDicSurs = VisDic.Item(sFingerKey)
                 For Each oKvp As KeyValuePair(Of ObjectId, ObjectId) In oDicSurs
                     Dim oSurid As ObjectId = oKvp.Key
+                    If oSurid.IsErased Then Continue For
                     Dim oSurfTyepId As ObjectId = oKvp.Value
                     Dim oSurf As Autodesk.Civil.DatabaseServices.Surface = CType(oTrans.GetObject(oSurid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Surface)
                     Dim bSurfLock As Boolean = oSurf.Lock

@@ -68,7 +68,7 @@ Partial Public Module SurCmdUtils
                                 ' The date-time key names the cropped surface, so repeated trims
                                 ' produce distinct names.
                                 Dim sSurKey As String = DotNetSupp.GenDateTime.DateTimeKey(Nothing)
-                                Dim oSurDbs As New Database(True, True)
+                                Using oSurDbs As New Database(True, True)
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Trimming " & oSur.Name.ToUpper & " ... ", False) : DotNetSupp.GenSystem.DoEvents()
                                 Dim oTinSur As TinSurface = AppTrn.GetObject(oSurId, OpenMode.ForWrite)
                                 ' The crop is built in a separate side database and the source
@@ -78,7 +78,8 @@ Partial Public Module SurCmdUtils
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Trimming " & oSur.Name.ToUpper & " ... Done.", True) : DotNetSupp.GenSystem.DoEvents()
                                 ' The identity matrix keeps the cropped surface at its original
                                 ' coordinates.
-                                SupExtDatabase.ActDbs.Insert(Matrix3d.Identity, oSurDbs, True) : oSurDbs.Dispose()
+                                SupExtDatabase.ActDbs.Insert(Matrix3d.Identity, oSurDbs, True)
+                                End Using
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Trimmed Surface [" & sSurKey & "] Inserted Into Drawing.", True) : DotNetSupp.GenSystem.DoEvents()
 
                             ElseIf TypeOf oSur Is Autodesk.Civil.DatabaseServices.GridSurface Then
@@ -146,6 +147,11 @@ Partial Public Module SurCmdUtils
             ' The blank style is made once per drawing and reused on later runs.
             If Not oCivDoc.Styles.SurfaceStyles.Contains(sNoDsp) Then
                 Dim oNewDspId As ObjectId = oCivDoc.Styles.SurfaceStyles.Add(sNoDsp)
+                Dim oNewDsp As SurfaceStyle = CmdTrn.GetObject(oNewDspId, OpenMode.ForWrite)
+                For Each oDspTyp As SurfaceDisplayStyleType In [Enum].GetValues(GetType(SurfaceDisplayStyleType))
+                    oNewDsp.GetDisplayStylePlan(oDspTyp).Visible = False
+                    oNewDsp.GetDisplayStyleModel(oDspTyp).Visible = False
+                Next
             End If
             Dim oNodspId As ObjectId = oCivDoc.Styles.SurfaceStyles.Item(sNoDsp)
 
@@ -173,6 +179,7 @@ Partial Public Module SurCmdUtils
                 Dim IdxDic As Dictionary(Of ObjectId, ObjectId) = VisDic.Item(sFinKey)
                 For Each DicPar As KeyValuePair(Of ObjectId, ObjectId) In IdxDic
                     Dim oSurId As ObjectId = DicPar.Key
+                    If oSurId.IsErased Then Continue For
                     Dim oStyId As ObjectId = DicPar.Value
                     Dim oSur As Autodesk.Civil.DatabaseServices.Surface = CmdTrn.GetObject(oSurId, OpenMode.ForWrite)
                     Dim bIsLoc As Boolean = oSur.Lock

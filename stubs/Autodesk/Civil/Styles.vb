@@ -92,9 +92,36 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Tag = 1
     End Enum
 
+    Public Enum SurfaceDisplayStyleType
+        Points = 0
+        Triangles = 1
+        Border = 2
+        MajorContour = 3
+        MinorContour = 4
+        UserContours = 5
+        Gridded = 6
+        Directions = 7
+        Elevations = 8
+        Slopes = 9
+        SlopeArrows = 10
+        Watersheds = 11
+    End Enum
     Public Class SurfaceStyle
         Inherits StyleBase
         Public ReadOnly Property ContourStyle As New ContourStyle()
+        Friend Plan As New StateList(Of DisplayStyle), Model As New StateList(Of DisplayStyle)
+        Public Function GetDisplayStylePlan(ByVal Kind As SurfaceDisplayStyleType) As DisplayStyle
+            While Plan.Count <= CInt(Kind)
+                Plan.Add(New DisplayStyle())
+            End While
+            Return Plan(CInt(Kind))
+        End Function
+        Public Function GetDisplayStyleModel(ByVal Kind As SurfaceDisplayStyleType) As DisplayStyle
+            While Model.Count <= CInt(Kind)
+                Model.Add(New DisplayStyle())
+            End While
+            Return Model(CInt(Kind))
+        End Function
     End Class
     Public Class LabelStyleTextComponent
         Inherits AcDb.DBObject
