@@ -172,7 +172,15 @@ Partial Public Module SurCmdUtils
                                 oTriList.Add(oTri)
                             End If
                         End If
+                        ' - Release exploded lines
+                        For Each oDbo As DBObject In oObjCol2
+                            oDbo.Dispose()
+                        Next
                     End If
+                Next
+                ' - Release exploded objects
+                For Each oDbo As DBObject In oObjColl
+                    oDbo.Dispose()
                 Next
                 ' - Set point number
                 oOTin.NumPts = oPtList.Count
