@@ -77,7 +77,7 @@ Partial Public Module SurCmdUtils
 
                 Using trx As Transaction = ActDbs.TransactionManager.StartTransaction
 
-                    Dim tin As TinSurface = resTin.ObjectId.GetObject(OpenMode.ForRead)
+                    Dim tin As TinSurface = resTin.ObjectId.GetObject(OpenMode.ForWrite)
 
                     EchoString(ActEdt, "DS> Collecting Points ... ", False)
                     GenSystem.DoEvents()
@@ -115,11 +115,13 @@ Partial Public Module SurCmdUtils
                     Dim perCur As Integer = 0
                     For i As Integer = 0 To cntInt
                         Dim pt3d As Point3d = pnt3d.Item(i)
-                        ' Int floors the quotient, so modVal is the height above the interval
-                        ' step below. For example, Z 10.25 with interval 0.5 gives 20.5,
+                        ' Int floors the quotient, so modVal is first the height above the interval
+                        ' step below, then the nearer of that and the distance to the step
+                        ' above. For example, Z 10.25 with interval 0.5 gives 20.5,
                         ' floored to 20, so modVal is 0.25 and the point is deleted at
                         ' tolerance 0.01. Z 10.005 gives modVal 0.005 and is kept.
                         Dim modVal As Double = Math.Abs(pt3d.Z - Int(pt3d.Z / spcInt) * spcInt)
+                        modVal = Math.Min(modVal, spcInt - modVal)
                         If modVal > spcTol Then pnt3dDel.Add(pt3d)
                         perCet = CInt((i / cntInt) * 100)
                         If perCet <> perCur Then
@@ -211,7 +213,7 @@ Partial Public Module SurCmdUtils
 
                 Using trx As Transaction = ActDbs.TransactionManager.StartTransaction
 
-                    Dim tin As TinSurface = resTin.ObjectId.GetObject(OpenMode.ForRead)
+                    Dim tin As TinSurface = resTin.ObjectId.GetObject(OpenMode.ForWrite)
 
                     EchoString(ActEdt, "DS> Collecting Points ... ", False)
                     GenSystem.DoEvents()

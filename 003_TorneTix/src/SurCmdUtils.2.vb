@@ -95,7 +95,7 @@ Partial Public Module SurCmdUtils
                                 Using DBTrans As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction()
 
                                     'Get Surface
-                                    Dim TinSurface As TinSurface = PERSurface.ObjectId.GetObject(OpenMode.ForRead)
+                                    Dim TinSurface As TinSurface = PERSurface.ObjectId.GetObject(OpenMode.ForWrite)
 
                                     'Collect Points
                                     SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> Collecting Points ... ", False)
@@ -130,14 +130,17 @@ Partial Public Module SurCmdUtils
                                     'Evaluate Points
                                     SupExtEditor.ProgressInit(SupExtEditor.ActEdt, "Evaluating:", 100)
                                     For Step0 As Integer = 0 To Temp
-                                        ' Int floors, so Valu is the height above the contour at
-                                        ' or below Z, from 0 up to Intr. Example: Z 12.37 at
-                                        ' interval 0.5 gives 12.37 - 24 * 0.5 = 0.37. A zero
-                                        ' interval makes Valu NaN, so no point qualifies.
+                                        ' Int floors, so Valu is first the height above the contour
+                                        ' at or below Z, from 0 up to Intr, then the nearer of that
+                                        ' and the depth below the next contour. Example: Z 12.37 at
+                                        ' interval 0.5 gives 12.37 - 24 * 0.5 = 0.37, then 0.13. A
+                                        ' zero interval makes Valu NaN, so no point qualifies.
                                         Valu = Points(Step0).Z - Int(Points(Step0).Z / Intr) * Intr
-                                        ' Points more than Tolr above their contour are the ones
-                                        ' deleted. At tolerance 0.01 the 0.37 example is deleted,
-                                        ' while 12.005 at interval 0.5 (0.005 above 12.0) stays.
+                                        Valu = Math.Min(Valu, Intr - Valu)
+                                        ' Points more than Tolr from their nearest contour are the
+                                        ' ones deleted. At tolerance 0.01 the 0.37 example is deleted,
+                                        ' while 12.005 and 11.995 at interval 0.5 (0.005 from 12.0)
+                                        ' stay.
                                         If (Math.Abs(Valu) > Tolr) Then
                                             PtsRaw.Add(Points(Step0))
                                         End If
@@ -248,7 +251,7 @@ Partial Public Module SurCmdUtils
                                     Using DBTrans As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction()
 
                                         'Get Surface
-                                        Dim TinSurface As TinSurface = PERSurface.ObjectId.GetObject(OpenMode.ForRead)
+                                        Dim TinSurface As TinSurface = PERSurface.ObjectId.GetObject(OpenMode.ForWrite)
 
                                         'Collect Points
                                         SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> Collecting Points ... ", False)
