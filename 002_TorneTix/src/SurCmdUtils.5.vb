@@ -115,6 +115,7 @@ Partial Public Module SurCmdUtils
                                 ' prompts succeed, so a cancel midway keeps the old
                                 ' defaults.
                                 OptInc.DefaultValue = RegGetValue("C3DTools", regKey, "StaInt", 25.0)
+                                OptInc.AllowZero = False
                                 Dim ResInc As PromptDoubleResult = ActEdt.GetDouble(OptInc)
                                 If ResInc.Status <> PromptStatus.OK Then Exit Select
 
@@ -311,6 +312,7 @@ Partial Public Module SurCmdUtils
                         Dim LayId As ObjectId = AcDb.LayerTableId
                         Dim LayTab As LayerTable = LayId.GetObject(OpenMode.ForRead)
                         For Each LayId In FrzLst
+                            If LayId.Equals(AcDb.Clayer) Then Continue For
                             Dim LayRecTab As LayerTableRecord = LayId.GetObject(OpenMode.ForWrite)
                             LayRecTab.IsFrozen = True
                         Next
@@ -445,10 +447,10 @@ Partial Public Module SurCmdUtils
                                     End Select
 
 
-                                    ' Only lines that split into exactly three fields
-                                    ' create a label. Blank lines and lines with more or
-                                    ' fewer columns are skipped.
-                                    If StrLst.Count = 3 Then
+                                    ' Only lines that split into exactly three numeric fields
+                                    ' create a label. Blank lines, text lines and lines with
+                                    ' more or fewer columns are skipped.
+                                    If StrLst.Count = 3 AndAlso StrLst.TrueForAll(Function(s) IsNumeric(s)) Then
                                         Dim Nn, Ee, Ev As Double
                                         Select Case DlgOpn.FilterIndex
                                             Case 1, 2

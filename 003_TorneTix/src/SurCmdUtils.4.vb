@@ -110,6 +110,7 @@ Partial Public Module SurCmdUtils
                                                     Dim dosSint As New PromptDoubleOptions(vbCrLf & "DS> Station Interval:")
                                                     dosSint.DefaultValue = DotNetSupp.GenRegistry.RegGetValue("C3DTools",
                                                                                                                  sCmdName, "StaInt", 25.0)
+                                                    dosSint.AllowZero = False
                                                     Dim dreSint As PromptDoubleResult = SupExtEditor.ActEdt.GetDouble(dosSint)
                                                     If dreSint.Status = PromptStatus.OK Then
 
@@ -373,6 +374,7 @@ Partial Public Module SurCmdUtils
                                         Dim oidLayerTable As ObjectId = dbsDocument.LayerTableId
                                         Dim ltbLayerTable As LayerTable = oidLayerTable.GetObject(OpenMode.ForRead)
                                         For Each oidLayer As ObjectId In oidLayers
+                                            If oidLayer.Equals(dbsDocument.Clayer) Then Continue For
                                             Dim ltrLayerTrec As LayerTableRecord = oidLayer.GetObject(OpenMode.ForWrite)
                                             ltrLayerTrec.IsFrozen = True
                                         Next oidLayer
@@ -545,12 +547,9 @@ Partial Public Module SurCmdUtils
                                             Dim dblNor As Double
                                             Dim dblEst As Double
                                             Dim dblElev As Double
-                                            ' Lines that do not split into exactly three fields,
-                                            ' such as blank lines or headers, are skipped. Three
-                                            ' fields that are not numbers raise a conversion
-                                            ' error, which ends the command and discards the whole
-                                            ' transaction.
-                                            If lst01.Count = 3 Then
+                                            ' Lines that do not split into exactly three numeric
+                                            ' fields, such as blank lines or headers, are skipped.
+                                            If lst01.Count = 3 AndAlso lst01.TrueForAll(Function(s) IsNumeric(s)) Then
                                                 Select Case ofd.FilterIndex
                                                     Case 1, 2
                                                         dblNor = lst01(1)
