@@ -97,7 +97,7 @@ Partial Public Module SurCmdUtils
 
       Using sw As New StreamWriter(outFil, False, Encoding.ASCII)
         For Each pnt As Point3d In pntLst
-          sw.WriteLine("{0},{1},{2}", pnt.X, pnt.Y, pnt.Z)
+          sw.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", pnt.X, pnt.Y, pnt.Z))
         Next
 
       sw.Close()

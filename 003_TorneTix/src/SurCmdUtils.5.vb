@@ -71,7 +71,7 @@ Partial Public Module SurCmdUtils
                     ' False overwrites any existing file instead of appending to it.
                     Using PtStreamWriter = New IO.StreamWriter(FilePath, False, Text.Encoding.ASCII)
                         For Each TmpPt In FilePts
-                            PtStreamWriter.WriteLine("{0},{1},{2}", TmpPt.X, TmpPt.Y, TmpPt.Z)
+                            PtStreamWriter.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", TmpPt.X, TmpPt.Y, TmpPt.Z))
                         Next
                         PtStreamWriter.Close()
                     End Using
