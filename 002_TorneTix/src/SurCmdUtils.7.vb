@@ -23,6 +23,7 @@ Partial Public Module SurCmdUtils
         POpt.Keywords.Add("Elevation")
         POpt.Keywords.Add("eXplode")
         POpt.Keywords.Add("Location")
+        POpt.Keywords.Add("Merge")
         POpt.Keywords.Add("Normals")
         POpt.Keywords.Add("Offsets")
         POpt.Keywords.Add("Point")
@@ -82,6 +83,7 @@ Partial Public Module SurCmdUtils
                             Next
 
                             '   Create the Outer Boundary(ies) ======================:
+                            If FaceColl.Count > 0 Then
                             Dim RgnColl As DBObjectCollection = Region.CreateFromCurves(FaceColl)
 
                             ' The first region is the accumulator. Every other region is united
@@ -106,6 +108,7 @@ Partial Public Module SurCmdUtils
                                 Next
 
                             End Using
+                            End If
 
                             ' The temporary plan polylines were never added to the database and
                             ' must be disposed here.
@@ -376,6 +379,7 @@ Partial Public Module SurCmdUtils
                                                                     DelObjs.Add(MgFcId)
                                                                 End If
                                                             Next
+                                                            If ProcObjs.Contains(FcObjId) Then Exit For
                                                         End If
                                                     End If
                                                 End If
@@ -550,8 +554,8 @@ Partial Public Module SurCmdUtils
                                                         TxBlkTblRec.AppendEntity(Fc)
                                                         CmdTrans.AddNewlyCreatedDBObject(Fc, True)
 
+                                                        FaceCount += 1
                                                     End If
-                                                    FaceCount += 1
                                                 End If
                                             End Using
                                         End If

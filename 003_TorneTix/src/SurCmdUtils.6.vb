@@ -24,6 +24,7 @@ Partial Public Module SurCmdUtils
         KeyOpts.Keywords.Add("Elevation")
         KeyOpts.Keywords.Add("eXplode")
         KeyOpts.Keywords.Add("Location")
+        KeyOpts.Keywords.Add("Merge")
         KeyOpts.Keywords.Add("Normals")
         KeyOpts.Keywords.Add("Offsets")
         KeyOpts.Keywords.Add("Point")
@@ -116,6 +117,7 @@ Partial Public Module SurCmdUtils
 
                             Next
 
+                            If AllObjs.Count > 0 Then
                             Dim Regions As DBObjectCollection
                             Regions = Region.CreateFromCurves(AllObjs)
 
@@ -137,6 +139,7 @@ Partial Public Module SurCmdUtils
                                 Next
 
                             End Using
+                            End If
 
                             ' These temporary polylines were never added to the database, so they
                             ' are disposed here.
@@ -587,6 +590,7 @@ Partial Public Module SurCmdUtils
                                                                                 Removed.Add(NxtObjID)
                                                                             End If
                                                                         Next
+                                                                        If Selected.Contains(ObjID) Then Exit For
 
                                                                     End If
 
@@ -845,9 +849,8 @@ Partial Public Module SurCmdUtils
                                                         Next
                                                         ActSpc.AppendEntity(NewFace)
                                                         PrcTrn.AddNewlyCreatedDBObject(NewFace, True)
+                                                        FCC = FCC + 1
                                                     End If
-
-                                                    FCC = FCC + 1
 
                                                 End If
 
