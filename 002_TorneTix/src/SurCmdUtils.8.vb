@@ -62,7 +62,7 @@ Partial Public Module SurCmdUtils
                     PDO_DST.DefaultValue = RegGetValue("C3DTools", Com_Key, "IntVal", 10.0)
                     PDO_DST.AllowNone = True
                     Dim PDR_DST As Aced.PromptDoubleResult = ActEdt.GetDistance(PDO_DST)
-                    If PDR_DST.Status = Aced.PromptStatus.OK Then
+                    If PDR_DST.Status = Aced.PromptStatus.OK AndAlso PDR_DST.Value > 0.0 Then
                         '
                         ' Write The Default Sampling Interval To The Registry
                         '
@@ -542,7 +542,7 @@ Partial Public Module SurCmdUtils
                 Dim STV_BND As New List(Of Acdb.TypedValue)
                 STV_BND.Add(New Acdb.TypedValue(CInt(Acdb.DxfCode.Start), "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
                 Dim PER_BND As Aced.PromptEntityResult = ActEdt.GetEntity(PEO_BND)
-                If PER_BND.Status <> Aced.PromptStatus.OK Then Exit Sub
+                If PER_BND.Status <> Aced.PromptStatus.OK OrElse Array.IndexOf(CStr(STV_BND(0).Value).Split(","c), PER_BND.ObjectId.ObjectClass.DxfName) < 0 Then Exit Sub
                 '
                 ' Ask User If Changes Are Absolute Or Relateive To The Existing
                 '
@@ -589,7 +589,7 @@ Partial Public Module SurCmdUtils
                         ' Perform The Operation
                         '
                         If SURUSR.SurTyp = "TIN" Then
-                            Dim SurObj As Cdb.TinSurface = SURUSR.ObjOid.GetObject(Acdb.OpenMode.ForRead)
+                            Dim SurObj As Cdb.TinSurface = SURUSR.ObjOid.GetObject(Acdb.OpenMode.ForWrite)
                             ' Only vertices inside the polygon built from the boundary's points
                             ' are changed.
                             Dim SurVrt() As Cdb.TinSurfaceVertex = SurObj.GetVerticesInsideBorder(SupExtPntCollection.ToCollection(PntBnd))
@@ -730,7 +730,7 @@ Partial Public Module SurCmdUtils
                                 SupExtPoint3d.SetElevAbsolute(SelTxt.Location, PDR.Value)
 
                                 If SURUSR.SurTyp = "TIN" Then
-                                    Dim SurObj As Cdb.TinSurface = SURUSR.ObjOid.GetObject(Acdb.OpenMode.ForRead)
+                                    Dim SurObj As Cdb.TinSurface = SURUSR.ObjOid.GetObject(Acdb.OpenMode.ForWrite)
                                     Dim SurVrt As Cdb.TinSurfaceVertex = SurObj.FindVertexAtXY(SelTxt.Location.X, SelTxt.Location.Y)
 
                                     SurObj.SetVertexElevation(SurVrt, PDR.Value)

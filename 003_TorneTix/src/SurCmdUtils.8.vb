@@ -66,7 +66,7 @@ Partial Public Module SurCmdUtils
 
                         Dim ObjRes1 As PromptEntityResult = SupExtEditor.ActEdt().GetEntity(ObjOps1)
 
-                        If ObjRes1.Status = PromptStatus.OK Then
+                        If ObjRes1.Status = PromptStatus.OK AndAlso Array.IndexOf(CStr(TypAry1(0).Value).Split(","c), ObjRes1.ObjectId.ObjectClass.DxfName) >= 0 Then
 
 
                             Dim PrtKey4 As New PromptKeywordOptions(vbCrLf & "DS> Change:")
@@ -104,7 +104,7 @@ Partial Public Module SurCmdUtils
 
                                         If TynSur.SurTyp = "TIN" Then
 
-                                            Dim TinSur1 As TinSurface = TynSur.ObjOid.GetObject(OpenMode.ForRead)
+                                            Dim TinSur1 As TinSurface = TynSur.ObjOid.GetObject(OpenMode.ForWrite)
                                             ' Only vertices inside the outline traced by the
                                             ' object's points are changed.
                                             Dim TinVer1 As TinSurfaceVertex() = TinSur1.GetVerticesInsideBorder(SupExtPntCollection.ToCollection(ObjPnts))
@@ -241,7 +241,7 @@ Partial Public Module SurCmdUtils
 
                                                 If TynSur.SurTyp = "TIN" Then
 
-                                                    Dim TinSur1 As TinSurface = TynSur.ObjOid.GetObject(OpenMode.ForRead)
+                                                    Dim TinSur1 As TinSurface = TynSur.ObjOid.GetObject(OpenMode.ForWrite)
 
                                                     ' The vertex is found by the tag's XY because each
                                                     ' tag was inserted exactly at a vertex location.
