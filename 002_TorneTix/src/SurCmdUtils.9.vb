@@ -71,6 +71,7 @@ Partial Public Module SurCmdUtils
                     Case "Density"
                         Dim drsoDist As New PromptDistanceOptions(vbNewLine & "DS> Search Radius:")
                         drsoDist.DefaultValue = GenRegistry.RegGetValue("C3DTools", strCmdNam, "DenRad", 10.0)
+                        drsoDist.UseDefaultValue = True
                         drsoDist.AllowNone = True
                         Dim drsDist As PromptDoubleResult = SupExtEditor.ActEdt().GetDistance(drsoDist)
                         ' Any status other than OK skips the density step, and the collected

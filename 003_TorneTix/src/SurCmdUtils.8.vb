@@ -343,6 +343,7 @@ Partial Public Module SurCmdUtils
                         ' The last radius used is offered, with 10 drawing units when none has
                         ' been stored.
                         PrtDbo1.DefaultValue = DotNetSupp.GenRegistry.RegGetValue("C3DTools", CNS1, "DenRad", 10.0)
+                        PrtDbo1.UseDefaultValue = True
                         PrtDbo1.AllowNone = True
                         Dim PrtDbr1 As PromptDoubleResult = SupExtEditor.ActEdt().GetDistance(PrtDbo1)
 
