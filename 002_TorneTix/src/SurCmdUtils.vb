@@ -275,7 +275,7 @@ Partial Public Module SurCmdUtils
                         Dim P_LOC As Point2dCollection = P_SCG.LabelLinePoints
                         P_SWR.WriteLine(P_LOC.Count)
                         For Each P_L3C As Point2d In P_LOC
-                          P_SWR.WriteLine("{0},{1}", P_L3C.X, P_L3C.Y)
+                          P_SWR.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1}", P_L3C.X, P_L3C.Y))
                         Next
                       Next
                       P_SWR.Close()

@@ -261,7 +261,7 @@ Partial Public Module SurCmdUtils
 
                                                 fleStr.WriteLine(labPoint.Count)
                                                 For Each lbPnt As Point2d In labPoint
-                                                    fleStr.WriteLine("{0},{1}", lbPnt.X, lbPnt.Y)
+                                                    fleStr.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1}", lbPnt.X, lbPnt.Y))
                                                 Next
                                             Next
                                             fleStr.Close()
