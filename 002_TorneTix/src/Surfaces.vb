@@ -302,8 +302,8 @@ Public Module Surfaces
                 Dim TinEdg As TinSupport.TinEdge() = Nothing
                 ComSurFileIO.TinEdgeSet(TinHed, TinEdg, TinTrx)
                 EchoString(ActEdt, "DS> Obtaining Tin Surface Data ... Done.", True)
-                Export = ComSurFileIO.WriteTinFile(FilNam, OutOpt, TinHed, TinEdg, TinTrx, TinPnt.ToArray, Nothing)
-                Export = True
+                Dim TinRes As Boolean = ComSurFileIO.WriteTinFile(FilNam, OutOpt, TinHed, TinEdg, TinTrx, TinPnt.ToArray, Nothing)
+                Export = TinRes
             ElseIf TypeOf SurFac Is GridSurface Then
                 Dim GrdHed As New GridSupport.GridHeader
                 Dim GrdObj As GridSurface = DirectCast(SurFac, GridSurface)
@@ -350,8 +350,8 @@ Public Module Surfaces
                 Next
                 EchoString(ActEdt, "DS> Obtaining Grid Surface Data ... Done.", True)
 
-                Export = ComSurFileIO.WriteGridFile(FilNam, OutOpt, GrdHed, ArrDbl)
-                Export = True
+                Dim GrdRes As Boolean = ComSurFileIO.WriteGridFile(FilNam, OutOpt, GrdHed, ArrDbl)
+                Export = GrdRes
 
             End If
             mTrans.Commit()
@@ -796,6 +796,8 @@ Public Module Surfaces
             ByVal SecPnt As Geometry.Point3d) As Geometry.Point3d
         Intersection = Nothing
         If SurNam <> CurNam Then
+            CurNam = ""
+            CurSur = Nothing
             For Each ObjOid As ade.ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
                 Dim SurObj As Surface = ObjOid.GetObject(ade.OpenMode.ForRead)
                 If SurObj.Name = SurNam Then
@@ -917,6 +919,7 @@ Public Module Surfaces
                 Dim CurSur As Surface = SurLst(0).GetObject(ade.OpenMode.ForWrite)
                 CurSur.Name = SurNam
                 CurSur.Description = "Split Solid " & GenDateTime.DateTimeKey(Nothing)
+                QuickMakeTin = True
             End If
         End If
         ' File.Delete does not throw when the file is missing, so this also runs when WriteXML
@@ -1131,6 +1134,7 @@ Public Module Surfaces
         For Each SurOid As ade.ObjectId In DocObj.GetSurfaceIds
             Dim SurObj As Surface = SurOid.GetObject(ade.OpenMode.ForRead)
             If SurNam.Contains(SurObj.Name) = False Then
+                SurObj.UpgradeOpen()
                 SurObj.StyleId = CivCommon.SurfaceStyleBasicId(DocObj)
                 SurObj.Rebuild()
                 Dim TinFac As TinSurface = SurObj

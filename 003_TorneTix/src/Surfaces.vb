@@ -301,7 +301,6 @@ Public Module Surfaces
                     ComSurFileIO.TinEdgeSet(TinHed, TinEdg, TinTri)
                     EchoString(ActEdt, "DS> Obtaining Tin Surface Data ... Done.", True)
                     Stat = ComSurFileIO.WriteTinFile(FilNam, OutOpt, TinHed, TinEdg, TinTri, PntLst.ToArray, Nothing)
-                    Stat = True
                 ElseIf TypeOf SurObj Is GridSurface Then
                     Dim GrdHed As New GridSupport.GridHeader
                     Dim GrdSur As GridSurface = SurObj
@@ -349,7 +348,6 @@ Public Module Surfaces
                     Next
                     EchoString(ActEdt, "DS> Obtaining Grid Surface Data ... Done.", True)
                     Stat = ComSurFileIO.WriteGridFile(FilNam, OutOpt, GrdHed, GrdVal)
-                    Stat = True
                 End If
                 PntTrn.Commit()
             End Using
@@ -794,12 +792,14 @@ Public Module Surfaces
         Return Stat
     End Function
     ''' <summary>
-    ''' The cache is keyed on the exact name. If no surface matches, CurSur keeps the previous
-    ''' surface, and CurTin and CurGrd are not updated.
+    ''' The cache is keyed on the exact name. If no surface matches, CurSur and CurNam are
+    ''' cleared and the origin is returned. CurTin and CurGrd are not updated.
     ''' </summary>
     Public Function Intersection(ByVal SurNam As String, ByVal PriPnt As Point3d, ByVal SecPnt As Point3d) As Point3d
         Dim IntPnt As New Point3d
         If SurNam <> CurNam Then
+            CurNam = ""
+            CurSur = Nothing
             For Each SurOid As ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
                 Dim TstSur As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForRead)
                 If TstSur.Name = SurNam Then
@@ -1128,6 +1128,7 @@ Public Module Surfaces
         For Each SurOid As ObjectId In ActDoc.GetSurfaceIds
             Dim TrgSur As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForRead)
             If Not SurLst.Contains(TrgSur.Name) Then
+                TrgSur.UpgradeOpen()
                 TrgSur.StyleId = CivCommon.SurfaceStyleBasicId(ActDoc)
                 TrgSur.Rebuild()
                 Dim TinSur As TinSurface = TrgSur
