@@ -81,9 +81,9 @@ Public Class AliBlkPlace
                         ' Get the Station
                         Dim BlkSta As Double = CType(WrkGrd.Item(1, IntX).Value, Double)
                         ' Cells hold text, so station, offset, scale and rotation must parse as
-                        ' numbers in the current culture. Rotation is entered in degrees and
-                        ' converted to radians below.
-                        Dim BlkOfs As Double = CType(WrkGrd.Item(2, IntX).Value, Double)
+                        ' numbers in the current culture, except an empty offset, which means zero.
+                        ' Rotation is entered in degrees and converted to radians below.
+                        Dim BlkOfs As Double = If(String.IsNullOrWhiteSpace(CStr(WrkGrd.Item(2, IntX).Value)), 0.0, CType(WrkGrd.Item(2, IntX).Value, Double))
                         Dim BlkSca As Double = CType(WrkGrd.Item(3, IntX).Value, Double)
                         Dim BlkRot As Double = CType(WrkGrd.Item(4, IntX).Value, Double)
                         Dim BlkLay As String = CType(WrkGrd.Item(5, IntX).Value, String)
@@ -138,7 +138,7 @@ Public Class AliBlkPlace
                                                                 ' line for the same tag wins. For example,
                                                                 ' "name:MH-1" sets tag NAME to MH-1. Tags with no
                                                                 ' line keep the definition's default.
-                                                                Dim StrSpl() As String = StrTmp.Split(":")
+                                                                Dim StrSpl() As String = StrTmp.Split(New Char() {":"c}, 2)
                                                                 If StrSpl(0).ToUpper = BlkAtr.Tag.ToUpper Then
                                                                     BlkAtr.TextString = StrSpl(1)
                                                                 End If
@@ -254,10 +254,10 @@ Public Class AliBlkPlace
                 ' Read the First Line
                 Dim StrLin As String = ReaStm.ReadLine
                 ' Test for File Header
-                If StrLin.StartsWith("AlreMex CBP") Then
+                If StrLin IsNot Nothing AndAlso StrLin.StartsWith("AlreMex CBP") Then
                     Dim RowCnt As Integer = GenStrings.ToInteger(ReaStm.ReadLine)
                     ' Set the Rows
-                    WrkGrd.Rows.Add(RowCnt)
+                    If RowCnt > 0 Then WrkGrd.Rows.Add(RowCnt)
                     ' Skip the Field Headings
                     Dim FldHdr As String = ReaStm.ReadLine
                     ' Add the Data
