@@ -650,7 +650,7 @@ Friend Module AliCmdUtils
 
         Dim EndFlg As Boolean = False
         While EndFlg = False
-            Dim EndPnt As Point3d = New Point3d
+            Dim EndPnt As Point3d? = Nothing
             Dim PntVal As List(Of Point3d) = New List(Of Point3d)
             Dim LabPnt As PromptPointOptions = New PromptPointOptions(vbNewLine & "DS> {" & PrcMod & " Mode} Pick Point or:")
             If PrcMod = "Block" Then LabPnt.Keywords.Add("Leader")
@@ -766,9 +766,14 @@ Friend Module AliCmdUtils
                                     Dim LabNew As ObjectId = StationOffsetLabel.Create(AliSet.HorOid, LabStl, PntStl, SupExtPoint3d.To2D(PntPos))
                                     If PrcMod = "Leader" Then
                                         Dim LabObj As StationOffsetLabel = CType(LabNew.GetObject(OpenMode.ForWrite), StationOffsetLabel)
-                                        ' In Leader mode the text is moved away from the point
-                                        ' by the label's own height, along direction 45.0.
-                                        LabObj.LabelLocation = SupExtMath.PntPolar(PntPos, 45.0, SupExtExtents3d.Height(LabObj.GeometricExtents), Double.MinValue)
+                                        ' In Leader mode the text goes to the picked second point.
+                                        ' Without one it is moved away from the point by the
+                                        ' label's own height, along direction 45.0.
+                                        If EndPnt.HasValue Then
+                                            LabObj.LabelLocation = EndPnt.Value
+                                        Else
+                                            LabObj.LabelLocation = SupExtMath.PntPolar(PntPos, 45.0, SupExtExtents3d.Height(LabObj.GeometricExtents), Double.MinValue)
+                                        End If
                                     End If
                                 End If
                             Next PntPos
@@ -1118,7 +1123,7 @@ Friend Module AliCmdUtils
                 Dim SndCom As String = ""
                 ' Sends "E,N" and Enter to the command line, e.g. "1000.5,2000.25", so it
                 ' answers whatever point prompt is active.
-                SndCom &= LblEstPnt.ToString() & "," & LblNorPnt.ToString()
+                SndCom &= LblEstPnt.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & LblNorPnt.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 SndCom &= vbCr
                 SupExtEditor.SendCommand(SupExtEditor.ActEdt, SndCom, False, True, True)
             End If
