@@ -79,6 +79,7 @@ Public Class AliProperties
         ' *** Get User Alignment Selection ***
         Dim PEO As PromptEntityOptions = New PromptEntityOptions(Chr(10) + "DS> Select Alignment: ")
         PEO.SetRejectMessage(Chr(10) + "DS> Selection Error, No Alignment Selected !")
+        PEO.AddAllowedClass(GetType(Alignment), True)
 
         Dim PER As PromptEntityResult = ActEdt.GetEntity(PEO)
 
