@@ -29,14 +29,19 @@ Public Class AliSample
             Dim BegSta As Double = DotNetSupp.GenStrings.ToDouble(AddBeg.Text)
             Dim EndSta As Double = DotNetSupp.GenStrings.ToDouble(AddEnd.Text)
             Dim IncLen As Double = DotNetSupp.GenStrings.ToDouble(AddInc.Text)
+            If IncLen = 0 Then
+                MsgBox("Increment must not be zero!", vbExclamation, Me.Text)
+                Exit Sub
+            End If
 
             ' Stations come from the begin value stepped by the increment and include the end
             ' value when it is hit exactly. For example, 0 to 800 at 50 gives 17 stations.
             For Station As Double = BegSta To EndSta Step IncLen
-                ' Skips any station whose distance from the alignment start reaches its length.
+                ' Skips any station before the alignment start or whose distance from the start
+                ' reaches its length.
                 ' With BegSta 100 and TotLen 500, station 600 is skipped and 550 is kept. This
                 ' requires an alignment to be loaded into AliInf first.
-                If (Station - AliInf.BegSta) < AliInf.TotLen Then
+                If Station >= AliInf.BegSta AndAlso (Station - AliInf.BegSta) < AliInf.TotLen Then
                     StaGrd.Rows.Add()
                     For i = 1 To StaGrd.ColumnCount - 1
                         ' With the new-row placeholder last, RowCount - 2 is the row just added.
@@ -318,6 +323,7 @@ Public Class AliSample
         For i As Integer = 0 To FigGrd.RowCount - 1
             FigGrd(0, i).Value = True
         Next
+        BuildColumns()
     End Sub
 
     Private Sub StaAdd_Click(sender As Object, e As EventArgs) Handles StaAdd.Click
@@ -528,7 +534,7 @@ Public Class AliSample
     ''' </summary>
     Private Sub StaGrd_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles StaGrd.CellEndEdit
         '''    CORRECT COLUMN VALUE IF CELL EDIT AND STATION COLUMN
-        If e.ColumnIndex = 0 Then StaGrd(0, StaGrd.CurrentCell.RowIndex).Value = CDbl(StaGrd(0, StaGrd.CurrentCell.RowIndex).Value)
+        If e.ColumnIndex = 0 Then StaGrd(0, StaGrd.CurrentCell.RowIndex).Value = CDbl(StaGrd(0, StaGrd.CurrentCell.RowIndex).Value.ToString.Replace("+", ""))
     End Sub
 
     Private Sub ShoHlp_Click(sender As Object, e As EventArgs) Handles ShoHlp.Click
