@@ -1946,7 +1946,7 @@ Public Class AppCommand
     Public Shared Sub PrjGpsPos()
         If SysLicValidate(1) Then
             If AppLstGps.IsValid Then
-                Dim AppStr As String = AppLstGps.X.ToString & "," & AppLstGps.Y.ToString & "," & AppLstGps.Z.ToString & vbCr
+                Dim AppStr As String = AppLstGps.X.ToString(Globalization.CultureInfo.InvariantCulture) & "," & AppLstGps.Y.ToString(Globalization.CultureInfo.InvariantCulture) & "," & AppLstGps.Z.ToString(Globalization.CultureInfo.InvariantCulture) & vbCr
                 SendCommand(ActEdt, AppStr, False, True, True)
             End If
         End If
