@@ -24,10 +24,13 @@ Public Class AppStartup : Implements IExtensionApplication
     Public Sub Initialize() Implements IExtensionApplication.Initialize
         Dim AppLodDir As String = My.Application.Info.DirectoryPath & "\"
         Dim AppLodDsc As String = My.Application.Info.Description
+        ' With no drawing open (a load at host start) there is no editor: messages are skipped, and
+        ' a drawing opened later gets its events through DocCreated.
+        Dim AppLodEdt As Editor = If(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument Is Nothing, Nothing, SupExtEditor.ActEdt)
 
         ' Applications //
         Dim AppLodDll As String = AppLodDir & My.Application.Info.AssemblyName & ".dll"
-        Dim AppLodCok As String = SupExtEditor.ProductKeyFull(SupExtEditor.ActEdt) & "\Applications\C3DTools"
+        Dim AppLodCok As String = SupExtEditor.ProductKeyFull(AppLodEdt) & "\Applications\C3DTools"
         ' A missing Description value counts as unregistered. If the value exists, only the LOADER
         ' path is checked and refreshed, so the other values are left as they are.
         If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & AppLodCok, "DESCRIPTION", Nothing) = Nothing Then
@@ -38,8 +41,9 @@ Public Class AppStartup : Implements IExtensionApplication
             ' a .NET assembly.
             AppLodCky.SetValue("LOADCTRLS", 2, RegistryValueKind.DWord)
             AppLodCky.SetValue("MANAGED", 1, RegistryValueKind.DWord)
+            AppLodCky.Close()
             Dim AppLodMsg As String = vbCr & "*** C3DTools Registered for Autoloading ***" & vbCrLf
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(AppLodMsg)
+            If AppLodEdt IsNot Nothing Then AppLodEdt.WriteMessage(AppLodMsg)
         Else
             Dim AppLodSWr As RegistryKey = Registry.CurrentUser.OpenSubKey(AppLodCok, True)
             ' Case-insensitive compare, so a path that differs only in letter case is not
@@ -47,8 +51,9 @@ Public Class AppStartup : Implements IExtensionApplication
             If AppLodSWr.GetValue("LOADER").ToString.ToUpper <> AppLodDll.ToUpper Then
                 AppLodSWr.SetValue("LOADER", AppLodDll, RegistryValueKind.String)
                 Dim AppRegMsg As String = vbCr & "*** C3DTools Autoloading Registration Updated ***" & vbCrLf
-                Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(AppRegMsg)
+                If AppLodEdt IsNot Nothing Then AppLodEdt.WriteMessage(AppRegMsg)
             End If
+            AppLodSWr.Close()
         End If
 
         Dim AppMenuNam As String = "C3DTools"
@@ -69,17 +74,17 @@ Public Class AppStartup : Implements IExtensionApplication
         AppSupport.AppOvrObj = New RegenOverrule : ' Overrule Object //
 
         AddHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.SystemVariableChanged, AddressOf SysVarChanged
-        AppSupport.AppUseBlu = SupExtEditor.VersionNum(SupExtEditor.ActEdt) >= 23.1
+        AppSupport.AppUseBlu = SupExtEditor.VersionNum(AppLodEdt) >= 23.1
         ' DocumentCreated does not fire for the document already open at load time, so that
         ' document is hooked here by hand.
         AddDocEvents(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
 
         ' The literal always starts with "C3D", so the banner always says "Civil3D".
-        Dim AppLodDiv As String = IIf("C3DTools".StartsWith("C3D"), "Civil3D", SupExtEditor.ProductName(SupExtEditor.ActEdt))
+        Dim AppLodDiv As String = IIf("C3DTools".StartsWith("C3D"), "Civil3D", SupExtEditor.ProductName(AppLodEdt))
         ' The pointer size gives the process bitness: 8 bytes gives 64, 4 bytes gives 32.
-        Dim AppDvrBit As Integer = Marshal.SizeOf(GetType(IntPtr)) * 8 : SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> AlreMex C3DTools " & My.Application.Info.Version.Major.ToString & "." & My.Application.Info.Version.Minor.ToString & " (" & AppDvrBit.ToString & "bit) for " & AppLodDiv & " Loaded.", True)
+        Dim AppDvrBit As Integer = Marshal.SizeOf(GetType(IntPtr)) * 8 : SupExtEditor.EchoString(AppLodEdt, "DS> AlreMex C3DTools " & My.Application.Info.Version.Major.ToString & "." & My.Application.Info.Version.Minor.ToString & " (" & AppDvrBit.ToString & "bit) for " & AppLodDiv & " Loaded.", True)
 
-        SupExtEditor.SetHelpFile(SupExtEditor.ActEdt, "Combined") ' Set Combined Help File //
+        SupExtEditor.SetHelpFile(AppLodEdt, "Combined") ' Set Combined Help File //
     End Sub
 
     Public Sub Terminate() Implements IExtensionApplication.Terminate
@@ -91,7 +96,7 @@ Public Class AppStartup : Implements IExtensionApplication
 
     Private Sub AddDocEvents(ByVal UseDoc As Document) ' Let's add document events //
         ' Documents without a database get no handlers, including no hover monitor.
-        If Not UseDoc.Database Is Nothing Then : AddHandler UseDoc.CommandWillStart, AddressOf CmdStarted : AddHandler UseDoc.CommandEnded, AddressOf CmdEnded
+        If UseDoc IsNot Nothing AndAlso Not UseDoc.Database Is Nothing Then : AddHandler UseDoc.CommandWillStart, AddressOf CmdStarted : AddHandler UseDoc.CommandEnded, AddressOf CmdEnded
             AddHandler UseDoc.Database.ObjectOpenedForModify, AddressOf ObjOpenForMod
             AddHandler UseDoc.Editor.PointMonitor, AddressOf HovCallBack
 
@@ -208,21 +213,23 @@ Public Class AppStartup : Implements IExtensionApplication
                 Dim UpdOid As ObjectId = e.DBObject.ObjectId
 
                 ' If XData Knows Update Set this Object for Update //
-                If Not e.DBObject.GetXDataForApplication("DSCT_UPDATE") Is Nothing Then
-                    If AppSupport.AppUpdLst.Contains(UpdOid) = False Then : AppSupport.AppUpdLst.Add(UpdOid) : End If
-                End If
+                Using UpdBuf As ResultBuffer = e.DBObject.GetXDataForApplication("DSCT_UPDATE")
+                    If Not UpdBuf Is Nothing Then
+                        If AppSupport.AppUpdLst.Contains(UpdOid) = False Then : AppSupport.AppUpdLst.Add(UpdOid) : End If
+                    End If
+                End Using
 
                 ' Check for DSCS_LNKGEOUPD XData //
-                If Not e.DBObject.GetXDataForApplication("DSCS_LNKGEOUPD") Is Nothing Then
-                    Using RetBuf As ResultBuffer = e.DBObject.GetXDataForApplication("DSCS_LNKGEOUPD")
+                Using RetBuf As ResultBuffer = e.DBObject.GetXDataForApplication("DSCS_LNKGEOUPD")
+                    If Not RetBuf Is Nothing Then
                         Dim BufDat As ResultBufferEnumerator = RetBuf.GetEnumerator : Do While BufDat.MoveNext
                             ' Group code 1005 holds a database handle. Each one is turned into an
                             ' ObjectId for the linked object, which is queued as well.
                             Dim CurVal As TypedValue = BufDat.Current : If CurVal.TypeCode = 1005 Then : Dim VisGeoOid As ObjectId = SupExtObjectId.ObjMix2Oid(CurVal.Value) : AppSupport.AppUpdLst.Add(VisGeoOid)
                             End If
                         Loop
-                    End Using
-                End If
+                    End If
+                End Using
             End If
         End If
     End Sub
