@@ -274,17 +274,18 @@ Public Module AppSupport
         GenCompression.DecompressFile(FilSpt, "DsDbsJet.exe", Path.GetTempPath)
 
         Dim StdOut As String
-        Dim ProLnk As New Process
-        With ProLnk
-            .StartInfo.UseShellExecute = False
-            .StartInfo.RedirectStandardOutput = True
-            .StartInfo.CreateNoWindow = True
-            .StartInfo.Arguments = "/GetFields " & InQuotes(FilNam, """") & " " & InQuotes(TblNam, """")
-            .StartInfo.FileName = FilDlt
-            .Start()
-            .WaitForExit()
-        End With
-        StdOut = ProLnk.StandardOutput.ReadToEnd
+        Using ProLnk As New Process
+            With ProLnk
+                .StartInfo.UseShellExecute = False
+                .StartInfo.RedirectStandardOutput = True
+                .StartInfo.CreateNoWindow = True
+                .StartInfo.Arguments = "/GetFields " & InQuotes(FilNam, """") & " " & InQuotes(TblNam, """")
+                .StartInfo.FileName = FilDlt
+                .Start()
+                StdOut = .StandardOutput.ReadToEnd
+                .WaitForExit()
+            End With
+        End Using
 
         If GenStrings.IsValid(StdOut) Then
             ' Drops the trailing CR LF that the output is expected to end with. Output shorter
@@ -312,17 +313,18 @@ Public Module AppSupport
         GenCompression.DecompressFile(FilSpt, "DsDbsJet.exe", Path.GetTempPath)
 
         Dim StdOut As String
-        Dim ProLnk As New Process
-        With ProLnk
-            .StartInfo.UseShellExecute = False
-            .StartInfo.RedirectStandardOutput = True
-            .StartInfo.CreateNoWindow = True
-            .StartInfo.Arguments = "/GetTables " & InQuotes(FilNam, """")
-            .StartInfo.FileName = FilDlt
-            .Start()
-            .WaitForExit()
-        End With
-        StdOut = ProLnk.StandardOutput.ReadToEnd
+        Using ProLnk As New Process
+            With ProLnk
+                .StartInfo.UseShellExecute = False
+                .StartInfo.RedirectStandardOutput = True
+                .StartInfo.CreateNoWindow = True
+                .StartInfo.Arguments = "/GetTables " & InQuotes(FilNam, """")
+                .StartInfo.FileName = FilDlt
+                .Start()
+                StdOut = .StandardOutput.ReadToEnd
+                .WaitForExit()
+            End With
+        End Using
 
         ' Same parsing as DbGetFieldList: one table name per CR LF line, and empty output gives an
         ' empty list.
