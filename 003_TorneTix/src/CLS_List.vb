@@ -135,6 +135,7 @@ Public Class IndexedPointList
     End Sub
     Public Sub Audit()
         _DatExt = New Extents3d
+        If _DatLst.Count > 0 Then _DatExt = New Extents3d(New Point3d(_DatLst(0).X, _DatLst(0).Y, _DatLst(0).Z), New Point3d(_DatLst(0).X, _DatLst(0).Y, _DatLst(0).Z))
 
         Dim CurPnt As Point3DX = Nothing
 
@@ -147,10 +148,10 @@ Public Class IndexedPointList
         _RowHgt = SupExtExtents3d.Height(_DatExt) / _NumDiv
         _ColWid = SupExtExtents3d.Width(_DatExt) / _NumDiv
 
-        ' Putting Count - 1 into UInt32 needs at least one point.
-        Dim EndIdx As UInt32 = Count - 1
+        ' An empty list gives EndIdx -1, so the loop does not run.
+        Dim EndIdx As Integer = Count - 1
 
-        For CurIdx As UInt32 = 0 To EndIdx
+        For CurIdx As Integer = 0 To EndIdx
             ' List items are structure copies, so each point is copied out, changed and written
             ' back.
             CurPnt = _DatLst(CurIdx)
@@ -249,8 +250,8 @@ Public Class IndexedPointList
         ' Every point is scanned; the grid only skips the distance check for far cells.
         For LstIdx = 0 To _DatLst.Count - 1
             If _DatLst(LstIdx).T = _CurTyp Then
-                If Math.Abs(_DatLst(LstIdx).R - PntRow) < RowDef Then
-                    If Math.Abs(_DatLst(LstIdx).C - PntCol) < ColDef Then
+                If Math.Abs(_DatLst(LstIdx).R - PntRow) <= RowDef + 1 Then
+                    If Math.Abs(_DatLst(LstIdx).C - PntCol) <= ColDef + 1 Then
                         Dim DX As Double = _DatLst(LstIdx).X - PntLoc.X
                         Dim DY As Double = _DatLst(LstIdx).Y - PntLoc.Y
                         CurDst = Math.Sqrt(DY * DY + DX * DX)
