@@ -81,8 +81,8 @@ Public Module CircularArcBy
         ' A result of zero or less is taken as no intersection, and Nothing is returned.
         If Not (IntInt <= 0) Then
             Dim IntAng As Double = SupExtMath.Angle3P(IntPnt, ChdBeg, ChdEnd, True)
-            ' Folds angles above 180 back so the central angle stays within 0 to 180.
-            IntAng = IIf(IntAng > 180, IntAng - 180, IntAng)
+            ' Turns the angle at the intersection point into the central angle, within 0 to 180.
+            IntAng = IIf(IntAng > 180, IntAng - 180, 180 - IntAng)
             Dim PntRad As Double = GenDouble.ToRadians(IntAng)
             Dim RadLen As Double = ChdLen / (2 * System.Math.Sin(PntRad / 2))
             Dim SagLen As Double = RadLen * (1 - System.Math.Cos(PntRad / 2))
