@@ -64,6 +64,7 @@ Module CivCmdUtils
                                 ' The MText read from the leader is held only long enough to copy
                                 ' its location and text.
                                 Using Mlt As MText = Mle.MText
+                                    If Mlt Is Nothing Then Continue For
                                     Dim NteOid As ObjectId
                                     ' The note label is anchored at the first vertex of leader 0,
                                     ' and its text is then moved to the MText location.
@@ -241,9 +242,9 @@ Module CivCmdUtils
                                             CrvCnt = CrvCnt + 1
                                             CrvHig = Math.Max(CrvHig, IntVal)
                                         End If
-                                        ' The tag text is the key, so two labels with the same
-                                        ' text make Add throw and end the command.
-                                        TagName.Add(StrVal, Oid)        'NameValDic
+                                        ' The tag text is the key, so of two labels with the same
+                                        ' text only the last one is kept here.
+                                        TagName(StrVal) = Oid        'NameValDic
                                         TagValu.Add(Oid, StrVal)        'ValuNamDic
                                         TagLoca.Add(Oid, GSL.AnchorInfo.Location)
                                         Dim TagStr As String
@@ -251,7 +252,7 @@ Module CivCmdUtils
                                         ' orders tags by number, not by text. Example: L7 becomes
                                         ' L00000007 and L12 becomes L00000012, so L7 sorts first.
                                         TagStr = StrDup(8 - IntVal.ToString.Length, "0") & IntVal.ToString
-                                        TagNams.Add(CStr(StrVal.Substring(0, 1) & TagStr), Oid)        'Tag Selection Order Sorted List
+                                        TagNams(CStr(StrVal.Substring(0, 1) & TagStr)) = Oid        'Tag Selection Order Sorted List
                                     End If
                                     ' Exploded objects are not added to the database, so each one
                                     ' is disposed here.
