@@ -28,7 +28,7 @@ Public Module CivCommon
     Public Function CivAppStr() As String
         'use the registry to find the current version of Civil3D running so that there is nomental conflict
         Dim AppKey As String = HostApplicationServices.Current.MachineRegistryProductRootKey
-        Dim regKey As RegistryKey = Global.Microsoft.Win32.Registry.LocalMachine.OpenSubKey(AppKey)
+        Using regKey As RegistryKey = Global.Microsoft.Win32.Registry.LocalMachine.OpenSubKey(AppKey)
         Dim verStr As String = TryCast(regKey.GetValue("Release"), String) ' will be something like "1999.1.23.559"
         Dim verLst As List(Of String) = New List(Of String)(verStr.Split(New [Char]() {"."c}))
         ' The first two parts of the release form the version suffix, so "1999.1.23.559" gives
@@ -36,6 +36,7 @@ Public Module CivCommon
         ' than two parts, throws here.
         Dim strApp As String = "AeccXUiLand.AeccApplication." & verLst(0) & "." & verLst(1)
         Return strApp
+        End Using
     End Function
 
     Public Function Get3dOffsets(OfsOid As ObjectId, PikPnt As Point3d, _

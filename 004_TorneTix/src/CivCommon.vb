@@ -81,7 +81,7 @@ Public Module CivCommon
     Public Function CivAppStr() As String
 
         Dim strKey As String = HostApplicationServices.Current.MachineRegistryProductRootKey
-        Dim regKey As Microsoft.Win32.RegistryKey = Registry.LocalMachine.OpenSubKey(strKey, False)
+        Using regKey As Microsoft.Win32.RegistryKey = Registry.LocalMachine.OpenSubKey(strKey, False)
         Dim strValue = TryCast(regKey.GetValue("Release"), String)
 
         Dim strArray = strValue.Split("."c)
@@ -91,6 +91,7 @@ Public Module CivCommon
         ' "1.2.3" gives "AeccXUiLand.AeccApplication.1.2". Release must have at least two parts or
         ' VerLst(1) throws.
         Return "AeccXUiLand.AeccApplication." & VerLst(0) & "." & VerLst(1)
+        End Using
 
     End Function
 
