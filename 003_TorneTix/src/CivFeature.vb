@@ -243,9 +243,9 @@ Module CivFeature
                     Dim EntCol As Object = BrkLin.BreaklineEntities
                     For Each Ent As Object In EntCol
                         If (DBObject.FromAcadObject(Ent).Equals(FeaLin.ObjectId)) Then
-                            ResLst.Add(Oid)
-                            ' Exit For leaves only the entity loop, so a surface is listed once
-                            ' for each breakline group that contains the line.
+                            If (Not ResLst.Contains(Oid)) Then ResLst.Add(Oid)
+                            ' Exit For leaves only the entity loop; the Contains test keeps a
+                            ' surface listed once even when several breakline groups contain the line.
                             Exit For
                         End If
                     Next
