@@ -31,7 +31,11 @@ Public Class CivObjReplace
 
     Private Sub MainForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' Runs on every close path (OK, Cancel, Escape, window close), so the toggles are always
-        ' remembered.
+        ' remembered. It also releases the transaction; one never committed is rolled back.
+        If TrnAct IsNot Nothing Then
+            TrnAct.Dispose()
+            TrnAct = Nothing
+        End If
         DotNetSupp.GenRegistry.RegPutValue("C3DTools", ObjKey, "PrcAli", PrcAli.Checked)
         DotNetSupp.GenRegistry.RegPutValue("C3DTools", ObjKey, "PrcAss", PrcAss.Checked)
         DotNetSupp.GenRegistry.RegPutValue("C3DTools", ObjKey, "PrcCor", PrcCor.Checked)
@@ -111,10 +115,11 @@ Public Class CivObjReplace
             ' Started only once, so a second Process click edits objects inside the same open
             ' transaction.
             If TrnAct Is Nothing Then TrnAct = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+            Try
             ActCivDoc = CivilApplication.ActiveDocument
             If PrcAli.Checked Then
                 For Each AliObjId In ActCivDoc.GetAlignmentIds
-                    AliCurObj = AliObjId.GetObject(OpenMode.ForRead)
+                    AliCurObj = AliObjId.GetObject(OpenMode.ForWrite)
                     ' Always assigned back. With no match, ObjectCheckAdd hands the old text back
                     ' unchanged.
                     AliCurObj.Name = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(AliCurObj.GetType.ToString, ""), AliCurObj.Name, IncNam)
@@ -123,49 +128,49 @@ Public Class CivObjReplace
             End If
             If PrcAss.Checked Then
                 For Each AssObjId In ActCivDoc.AssemblyCollection
-                    AssCurObj = AssObjId.GetObject(OpenMode.ForRead)
+                    AssCurObj = AssObjId.GetObject(OpenMode.ForWrite)
                     AssCurObj.Name = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(AssCurObj.GetType.ToString, ""), AssCurObj.Name, IncNam)
                     AssCurObj.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(AssCurObj.GetType.ToString, ""), AssCurObj.Description, IncDes)
                 Next
             End If
             If PrcCor.Checked Then
                 For Each CorObjId In ActCivDoc.CorridorCollection
-                    CorCurObj = CorObjId.GetObject(OpenMode.ForRead)
+                    CorCurObj = CorObjId.GetObject(OpenMode.ForWrite)
                     CorCurObj.Name = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(CorCurObj.GetType.ToString, ""), CorCurObj.Name, IncNam)
                     CorCurObj.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(CorCurObj.GetType.ToString, ""), CorCurObj.Description, IncDes)
                 Next
             End If
             If PrcInt.Checked Then
                 For Each IntObjId In ActCivDoc.GetIntersectionIds
-                    IntCurObj = IntObjId.GetObject(OpenMode.ForRead)
+                    IntCurObj = IntObjId.GetObject(OpenMode.ForWrite)
                     IntCurObj.Name = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(IntCurObj.GetType.ToString, ""), IntCurObj.Name, IncNam)
                     IntCurObj.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(IntCurObj.GetType.ToString, ""), IntCurObj.Description, IncDes)
                 Next
             End If
             If PrcPip.Checked Then
                 For Each PipObjId In ActCivDoc.GetPipeNetworkIds
-                    PipCurObj = PipObjId.GetObject(OpenMode.ForRead)
+                    PipCurObj = PipObjId.GetObject(OpenMode.ForWrite)
                     PipCurObj.Name = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(PipCurObj.GetType.ToString, ""), PipCurObj.Name, IncNam)
                     PipCurObj.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(PipCurObj.GetType.ToString, ""), PipCurObj.Description, IncDes)
                 Next
             End If
             If PrcSit.Checked Then
                 For Each SitObjId In ActCivDoc.GetSiteIds
-                    SitCurObj = SitObjId.GetObject(OpenMode.ForRead)
+                    SitCurObj = SitObjId.GetObject(OpenMode.ForWrite)
                     SitCurObj.Name = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(SitCurObj.GetType.ToString, ""), SitCurObj.Name, IncNam)
                     SitCurObj.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(SitCurObj.GetType.ToString, ""), SitCurObj.Description, IncDes)
                 Next
             End If
             If PrcSub.Checked Then
                 For Each SubObjId In ActCivDoc.SubassemblyCollection
-                    SubCurObj = SubObjId.GetObject(OpenMode.ForRead)
+                    SubCurObj = SubObjId.GetObject(OpenMode.ForWrite)
                     SubCurObj.Name = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(SubCurObj.GetType.ToString, ""), SubCurObj.Name, IncNam)
                     SubCurObj.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(SubCurObj.GetType.ToString, ""), SubCurObj.Description, IncDes)
                 Next
             End If
             If PrcSur.Checked Then
                 For Each SurObjId In ActCivDoc.GetSurfaceIds
-                    Dim SurCurObj As Autodesk.Civil.DatabaseServices.Surface = SurObjId.GetObject(OpenMode.ForRead)
+                    Dim SurCurObj As Autodesk.Civil.DatabaseServices.Surface = SurObjId.GetObject(OpenMode.ForWrite)
                     SurCurObj.Name = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(SurCurObj.GetType.ToString, ""), SurCurObj.Name, IncNam)
                     SurCurObj.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(SurCurObj.GetType.ToString, ""), SurCurObj.Description, IncDes)
                     ' Children are boundary names on any surface and breakline descriptions on TIN
@@ -184,7 +189,7 @@ Public Class CivObjReplace
                             If TinCurObj.BreaklinesDefinition.Count > 0 Then
                                 For ItemIdx = 0 To TinCurObj.BreaklinesDefinition.Count - 1
                                     Dim CurBrkLin As SurfaceOperationAddBreakline = TinCurObj.BreaklinesDefinition.Item(ItemIdx)
-                                    CurBrkLin.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(CurBrkLin.GetType.ToString, ""), CurBrkLin.Description, IncNam)
+                                    CurBrkLin.Description = ObjectCheckAdd(DotNetSupp.GenStrings.SplitLast(CurBrkLin.GetType.ToString, ""), CurBrkLin.Description, IncDes)
                                 Next
                             End If
                         End If
@@ -197,6 +202,14 @@ Public Class CivObjReplace
                 PrcGrd.CurrentCell = Nothing
                 Accept.Enabled = True
             End If
+            Catch ex As Exception
+                TrnAct.Abort()
+                TrnAct.Dispose()
+                TrnAct = Nothing
+                PrcGrd.Rows.Clear()
+                Accept.Enabled = False
+                MsgBox(Prompt:=ex.Message, Buttons:=MsgBoxStyle.Exclamation, Title:=Text)
+            End Try
         Else
             MsgBox(Prompt:="Find and/or Replace Fields Empty", Buttons:=MsgBoxStyle.Exclamation, Title:=Text)
         End If
