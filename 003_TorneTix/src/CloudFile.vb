@@ -191,6 +191,7 @@ Implements IDisposable 'DO NOT CHANGE
         _AddRec.R = _CurCol.R
         _AddRec.G = _CurCol.G
         _AddRec.B = _CurCol.B
+        UpdateExtents(_AddRec)
         _DatLst.Add(_AddRec)
     End Sub
     ''' <summary>
@@ -209,6 +210,7 @@ Implements IDisposable 'DO NOT CHANGE
         _AddRec.R = _CurCol.R
         _AddRec.G = _CurCol.G
         _AddRec.B = _CurCol.B
+        UpdateExtents(_AddRec)
         _DatLst.Add(_AddRec)
     End Sub
     ''' <summary>
@@ -349,9 +351,9 @@ Implements IDisposable 'DO NOT CHANGE
                                         _EvaRec.S = 0
                                         _DatLst(_EvaPnt) = _EvaRec
                                     ElseIf RetInt = 1 And _DifVal < 0 Then
-                                        _EvaRec = _DatLst(_ChkPnt)
+                                        _EvaRec = _DatLst(_EvaPnt)
                                         _EvaRec.S = 0
-                                        _DatLst(_ChkPnt) = _EvaRec
+                                        _DatLst(_EvaPnt) = _EvaRec
                                     End If
                                 End If
                             End If
@@ -360,7 +362,7 @@ Implements IDisposable 'DO NOT CHANGE
                 Next
             End If
 
-            _EvaLoc = _EvaPnt / _SrcCnt * 100
+            _EvaLoc = If(_SrcCnt > 0, _EvaPnt / _SrcCnt * 100, 100)
             If Not _EvaLoc = _EvaPrv Then
 
                 SupExtEditor.ProgressBump(SupExtEditor.ActEdt)
@@ -434,6 +436,7 @@ Implements IDisposable 'DO NOT CHANGE
                 Using _BinRdr As New IO.BinaryReader(IO.File.OpenRead(FilNam), System.Text.Encoding.ASCII)
                     Dim _FilSig As String = New String(_BinRdr.ReadChars(3))
                     If _FilSig = "CL3" Then
+                        _ValFil = True
                         _BinRdr.BaseStream.Seek(0, IO.SeekOrigin.Begin)
                         Dim _FilVer As String = New String(_BinRdr.ReadChars(32))
                         Dim _PrjNum As String = New String(_BinRdr.ReadChars(12))
@@ -478,14 +481,15 @@ Implements IDisposable 'DO NOT CHANGE
                         End If
                     Else
                         MsgBox("Invalid File Format! ", MsgBoxStyle.Information)
+                        _ValFil = False
                     End If
                     _BinRdr.Close()
                 End Using
-                _ValFil = True
             Case ".CSV"
                 Using _StrRdr As New IO.StreamReader(FilNam, System.Text.Encoding.Default)
                     Do Until _StrRdr.Peek < 0
                         Dim _LinStr As String = DotNetSupp.GenStrings.StripDouble(_StrRdr.ReadLine()).Replace(" ", ",")
+                        If _LinStr.StartsWith("X,") Then Continue Do
                         Dim _ValLst As New List(Of String)(_LinStr.Split(","c))
                         Dim _AddRec As New CloudSupport.CloudPoint
                         _AddRec.S = 1
@@ -558,6 +562,7 @@ Implements IDisposable 'DO NOT CHANGE
                     _BinRdr.BaseStream.Seek(0, IO.SeekOrigin.Begin)
                     _BufStr = New String(_BinRdr.ReadChars(4))
                     If _BufStr = "LASF" Then
+                        _ValFil = True
                         _BufStr = New String(_BinRdr.ReadChars(20))
                         _VerMaj = _BinRdr.ReadByte()
                         _VerMin = _BinRdr.ReadByte()
@@ -588,6 +593,7 @@ Implements IDisposable 'DO NOT CHANGE
                             Dim _MinLen As Short = If(_PntFmt = 7, CShort(24), CShort(16))
                             If _RecLen < _MinLen OrElse _PntOff > CULng(_BinRdr.BaseStream.Length) Then
                                 MsgBox("Invalid File Format! ", MsgBoxStyle.Information)
+                                _ValFil = False
                             ElseIf HeaderPass() Then
                                 _PntCnt = Math.Min(_PntCnt, CULng(_BinRdr.BaseStream.Length - CLng(_PntOff)) \ CULng(_RecLen))
                                 _BinRdr.BaseStream.Seek(_PntOff, IO.SeekOrigin.Begin)
@@ -611,9 +617,9 @@ Implements IDisposable 'DO NOT CHANGE
                                         _AddRec.C = CloudSupport.ClassValue(_BinRdr.ReadByte())
                                         _BinRdr.ReadByte()
                                         _BinRdr.ReadUInt16()
-                                        _AddRec.R = CByte(_BinRdr.ReadUInt16())
-                                        _AddRec.G = CByte(_BinRdr.ReadUInt16())
-                                        _AddRec.B = CByte(_BinRdr.ReadUInt16())
+                                        _AddRec.R = CByte(_BinRdr.ReadUInt16() \ 256)
+                                        _AddRec.G = CByte(_BinRdr.ReadUInt16() \ 256)
+                                        _AddRec.B = CByte(_BinRdr.ReadUInt16() \ 256)
                                     ElseIf _PntFmt = 2 AndAlso _RecLen = 26 Then
                                         _AddRec.I = CShort(_BinRdr.ReadUInt16())
                                         _BinRdr.ReadBytes(1)
@@ -621,14 +627,14 @@ Implements IDisposable 'DO NOT CHANGE
                                         _BinRdr.ReadByte()
                                         _BinRdr.ReadByte()
                                         _BinRdr.ReadUInt16()
-                                        _AddRec.R = CByte(_BinRdr.ReadUInt16())
-                                        _AddRec.G = CByte(_BinRdr.ReadUInt16())
-                                        _AddRec.B = CByte(_BinRdr.ReadUInt16())
+                                        _AddRec.R = CByte(_BinRdr.ReadUInt16() \ 256)
+                                        _AddRec.G = CByte(_BinRdr.ReadUInt16() \ 256)
+                                        _AddRec.B = CByte(_BinRdr.ReadUInt16() \ 256)
                                     ElseIf _PntFmt = 7 Then
                                         _AddRec.I = CShort(_BinRdr.ReadUInt16())
                                         _BinRdr.ReadBytes(2)
                                         _AddRec.C = CloudSupport.ClassValue(_BinRdr.ReadByte())
-                                        _BinRdr.ReadBytes(_RecLen - 24)
+                                        _BinRdr.ReadBytes(_RecLen - 23)
                                         _AddRec.R = CByte(_BinRdr.ReadUInt16() \ 256)
                                         _AddRec.G = CByte(_BinRdr.ReadUInt16() \ 256)
                                         _AddRec.B = CByte(_BinRdr.ReadUInt16() \ 256)
@@ -637,7 +643,7 @@ Implements IDisposable 'DO NOT CHANGE
                                         _AddRec.C = CloudSupport.ClassValue(_BinRdr.ReadByte())
                                         _BinRdr.ReadBytes(_RecLen - 16)
                                     End If
-                                    If _ClsLim.Contains(CByte(_AddRec.C)) Then _DatLst.Add(_AddRec)
+                                    If _ClsLim.Contains(CByte(_AddRec.C)) Then _DatLst.Add(_AddRec) : MarkClass(_AddRec.C)
                                 Next
                             End If
                         Else
@@ -645,10 +651,10 @@ Implements IDisposable 'DO NOT CHANGE
                         End If
                     Else
                         MsgBox("Invalid File Format! ", MsgBoxStyle.Information)
+                        _ValFil = False
                     End If
                     _BinRdr.Close()
                 End Using
-                _ValFil = True
             Case ".LAZ"
                 Dim _ClsVal As Byte = 0
                 Dim _LazRdr As New LASzip.Net.laszip
@@ -679,6 +685,7 @@ Implements IDisposable 'DO NOT CHANGE
                                 _AddRec.R = CByte(_RgbArr(0) \ 256)
                                 _AddRec.G = CByte(_RgbArr(1) \ 256)
                                 _AddRec.B = CByte(_RgbArr(2) \ 256)
+                                MarkClass(_ClsVal)
                                 _DatLst.Add(_AddRec)
                             End If
                         Next
@@ -692,6 +699,7 @@ Implements IDisposable 'DO NOT CHANGE
                 Using _BinRdr As New IO.BinaryReader(IO.File.OpenRead(FilNam), System.Text.Encoding.ASCII)
                     Dim _FilSig As String = New String(_BinRdr.ReadChars(5))
                     If _FilSig.StartsWith("MPB") Then
+                        _ValFil = True
                         Dim _DwgCod As Integer = _BinRdr.ReadInt32()
                         Dim _PntCnt As UInteger = CUInt(_BinRdr.ReadInt32())
                         _MinEas = _BinRdr.ReadDouble()
@@ -724,6 +732,7 @@ Implements IDisposable 'DO NOT CHANGE
                                         _AddRec.R = CByte(_BinRdr.ReadInt16())
                                         _AddRec.G = CByte(_BinRdr.ReadInt16())
                                         _AddRec.B = CByte(_BinRdr.ReadInt16())
+                                        MarkClass(_AddRec.C)
                                         _DatLst.Add(_AddRec)
                                     Next
                                 End If
@@ -733,10 +742,10 @@ Implements IDisposable 'DO NOT CHANGE
                         End If
                     Else
                         MsgBox("Invalid File Format! ", MsgBoxStyle.Information)
+                        _ValFil = False
                     End If
                     _BinRdr.Close()
                 End Using
-                _ValFil = True
             Case ".PCD"
                 Using _StrRdr As New IO.StreamReader(FilNam)
                     Dim _HdrLin As String = _StrRdr.ReadLine()
@@ -783,6 +792,7 @@ Implements IDisposable 'DO NOT CHANGE
                     _BinRdr.BaseStream.Seek(0, IO.SeekOrigin.Begin)
                     Dim _FilSig As String = New String(_BinRdr.ReadChars(3))
                     If _FilSig.StartsWith("PCG") Then
+                        _ValFil = True
                         Dim _VerMaj As Byte = _BinRdr.ReadByte()
                         Dim _VerMin As Byte = _BinRdr.ReadByte()
                         _BinRdr.ReadBytes(6)
@@ -814,10 +824,10 @@ Implements IDisposable 'DO NOT CHANGE
                         End If
                     Else
                         MsgBox("Invalid File Format! ", MsgBoxStyle.Information)
+                        _ValFil = False
                     End If
                     _BinRdr.Close()
                 End Using
-                _ValFil = True
             Case ".PTS"
                 Using _StrRdr As New IO.StreamReader(FilNam)
                     Dim _PntCnt As Long = CLng(Val(_StrRdr.ReadLine().Trim()))
@@ -830,7 +840,7 @@ Implements IDisposable 'DO NOT CHANGE
                         _AddRec.X = DotNetSupp.GenStrings.ToDouble(_ValLst(0))
                         _AddRec.Y = DotNetSupp.GenStrings.ToDouble(_ValLst(1))
                         _AddRec.Z = DotNetSupp.GenStrings.ToDouble(_ValLst(2))
-                        If Not _ValLst.Count < 4 Then _AddRec.C = CShort(_ValLst(3))
+                        If Not _ValLst.Count < 4 Then _AddRec.C = CShort(_ValLst(3)) : MarkClass(_AddRec.C)
                         If Not _ValLst.Count < 7 Then
                             _AddRec.R = DotNetSupp.GenStrings.ToByte(_ValLst(4))
                             _AddRec.G = DotNetSupp.GenStrings.ToByte(_ValLst(5))
@@ -854,6 +864,8 @@ Implements IDisposable 'DO NOT CHANGE
                                 _SepChr = ","
                             ElseIf _LinStr.Contains(" ") Then
                                 _SepChr = " "
+                            ElseIf _LinStr.Contains(vbTab) Then
+                                _SepChr = vbTab
                             End If
                         End If
                         _LinStr = DotNetSupp.GenStrings.StripDouble(_LinStr)
@@ -884,6 +896,7 @@ Implements IDisposable 'DO NOT CHANGE
                         _AddRec.Z = DotNetSupp.GenStrings.ToDouble(_ValLst(2))
                         If _FilExt = ".XYZC" Then
                             _AddRec.C = CShort(DotNetSupp.GenStrings.ToInteger(_ValLst(3)))
+                            MarkClass(_AddRec.C)
                         ElseIf _FilExt = ".XYZI" Then
                             _AddRec.I = CShort(DotNetSupp.GenStrings.ToInteger(_ValLst(3)))
                         End If
@@ -925,12 +938,12 @@ Implements IDisposable 'DO NOT CHANGE
                     DotNetSupp.GenBinary.WriteUInt32(_BinWrt, 1, 1)
                     DotNetSupp.GenBinary.WriteUInt32(_BinWrt, CUInt(_DatLst.Count), 1)
                     DotNetSupp.GenBinary.WriteByte(_BinWrt, 1, 1)
-                    For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                    For _PntInd As Integer = 0 To _DatLst.Count - 1
                         Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                         DotNetSupp.GenBinary.WriteDouble(_BinWrt, _OutRec.X * _SclFac, 1)
                         DotNetSupp.GenBinary.WriteDouble(_BinWrt, _OutRec.Y * _SclFac, 1)
                         DotNetSupp.GenBinary.WriteDouble(_BinWrt, _OutRec.Z * _SclFac, 1)
-                        DotNetSupp.GenBinary.WriteSingle(_BinWrt, _OutRec.I, 1)
+                        DotNetSupp.GenBinary.WriteSingle(_BinWrt, CSng(_OutRec.I / 100), 1)
                         If _HasCol Then
                             DotNetSupp.GenBinary.WriteByte(_BinWrt, _OutRec.R, 1)
                             DotNetSupp.GenBinary.WriteByte(_BinWrt, _OutRec.G, 1)
@@ -944,13 +957,13 @@ Implements IDisposable 'DO NOT CHANGE
                 Using _StrWrt As New IO.StreamWriter(FilNam, False, System.Text.Encoding.ASCII)
                     If Not _HasCls Then
                         _StrWrt.WriteLine("X,Y,Z")
-                        For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                        For _PntInd As Integer = 0 To _DatLst.Count - 1
                             Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                             _StrWrt.WriteLine("{0},{1},{2}", _OutRec.X, _OutRec.Y, _OutRec.Z)
                         Next
                     Else
                         _StrWrt.WriteLine("X,Y,Z,Class")
-                        For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                        For _PntInd As Integer = 0 To _DatLst.Count - 1
                             Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                             _StrWrt.WriteLine("{0},{1},{2},{3}", _OutRec.X, _OutRec.Y, _OutRec.Z, _OutRec.C)
                         Next
@@ -998,7 +1011,7 @@ Implements IDisposable 'DO NOT CHANGE
                     DotNetSupp.GenBinary.WriteDouble(_BinWrt, _MaxElv, 1)
                     DotNetSupp.GenBinary.WriteDouble(_BinWrt, _MinElv, 1)
                     Dim _DatPos As Integer = _BinWrt.BaseStream.Position
-                    For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                    For _PntInd As Integer = 0 To _DatLst.Count - 1
                         Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                         DotNetSupp.GenBinary.WriteInt32(_BinWrt, CInt((_OutRec.X - _MinEas) / _SclVal), 1)
                         DotNetSupp.GenBinary.WriteInt32(_BinWrt, CInt((_OutRec.Y - _MinNor) / _SclVal), 1)
@@ -1039,7 +1052,7 @@ Implements IDisposable 'DO NOT CHANGE
                     _ErrCod = _LazWrt.open_writer(FilNam, True)
                     If _ErrCod = 0 Then
                         Dim _CrdArr(2) As Double
-                        For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                        For _PntInd As Integer = 0 To _DatLst.Count - 1
                             Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                             _CrdArr(0) = _OutRec.X
                             _CrdArr(1) = _OutRec.Y
@@ -1070,7 +1083,7 @@ Implements IDisposable 'DO NOT CHANGE
                     _BinWrt.Write(_MaxEas)
                     _BinWrt.Write(_MaxNor)
                     _BinWrt.Write(_MaxElv)
-                    For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                    For _PntInd As Integer = 0 To _DatLst.Count - 1
                         Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                         DotNetSupp.GenBinary.WriteDouble(_BinWrt, _OutRec.X, 1)
                         DotNetSupp.GenBinary.WriteDouble(_BinWrt, _OutRec.Y, 1)
@@ -1098,12 +1111,12 @@ Implements IDisposable 'DO NOT CHANGE
                     _StrWrt.WriteLine("POINTS " & _DatLst.Count)
                     _StrWrt.WriteLine("DATA ascii")
                     If Not _HasCol Then
-                        For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                        For _PntInd As Integer = 0 To _DatLst.Count - 1
                             Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                             _StrWrt.WriteLine("{0} {1} {2}", _OutRec.X, _OutRec.Y, _OutRec.Z)
                         Next
                     Else
-                        For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                        For _PntInd As Integer = 0 To _DatLst.Count - 1
                             Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                             Dim _RgbVal As Integer = (CInt(_OutRec.R) << 16) Or (CInt(_OutRec.G) << 8) Or _OutRec.B
                             _StrWrt.WriteLine("{0} {1} {2} {3}", _OutRec.X, _OutRec.Y, _OutRec.Z, _RgbVal)
@@ -1115,7 +1128,7 @@ Implements IDisposable 'DO NOT CHANGE
             Case ".PTS"
                 Using _StrWrt As New IO.StreamWriter(FilNam, False, System.Text.Encoding.ASCII)
                     _StrWrt.WriteLine(_DatLst.Count)
-                    For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                    For _PntInd As Integer = 0 To _DatLst.Count - 1
                         Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                         _StrWrt.WriteLine("{0} {1} {2} {3} {4} {5} {6}", _OutRec.X, _OutRec.Y, _OutRec.Z, _OutRec.C, _OutRec.R, _OutRec.G, _OutRec.B)
                     Next
@@ -1124,7 +1137,7 @@ Implements IDisposable 'DO NOT CHANGE
                 _ValRet = True
             Case ".XYZ"
                 Using _StrWrt As New IO.StreamWriter(FilNam, False, System.Text.Encoding.ASCII)
-                    For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                    For _PntInd As Integer = 0 To _DatLst.Count - 1
                         Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                         _StrWrt.WriteLine("{0} {1} {2}", _OutRec.X, _OutRec.Y, _OutRec.Z)
                     Next
@@ -1133,7 +1146,7 @@ Implements IDisposable 'DO NOT CHANGE
                 _ValRet = True
             Case ".XYZC"
                 Using _StrWrt As New IO.StreamWriter(FilNam, False, System.Text.Encoding.ASCII)
-                    For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                    For _PntInd As Integer = 0 To _DatLst.Count - 1
                         Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                         _StrWrt.WriteLine("{0} {1} {2} {3}", _OutRec.X, _OutRec.Y, _OutRec.Z, _OutRec.C)
                     Next
@@ -1142,7 +1155,7 @@ Implements IDisposable 'DO NOT CHANGE
                 _ValRet = True
             Case ".XYZI"
                 Using _StrWrt As New IO.StreamWriter(FilNam, False, System.Text.Encoding.ASCII)
-                    For _PntInd As UInteger = 0 To _DatLst.Count - 1
+                    For _PntInd As Integer = 0 To _DatLst.Count - 1
                         Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
                         _StrWrt.WriteLine("{0} {1} {2} {3}", _OutRec.X, _OutRec.Y, _OutRec.Z, _OutRec.I)
                     Next
@@ -1183,6 +1196,10 @@ Implements IDisposable 'DO NOT CHANGE
             _MinElv = Math.Min(_MinElv, AddRec.Z)
             _MaxElv = Math.Max(_MaxElv, AddRec.Z)
         End If
+    End Sub
+    Private Sub MarkClass(ByVal ClsVal As Integer)
+        If ClsVal >= 0 AndAlso ClsVal <= 255 Then _ClsArr(ClsVal) = 1
+        _HasCls = True
     End Sub
     ''' <summary>
     ''' Set the classification value for all file data.
