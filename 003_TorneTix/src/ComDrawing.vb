@@ -52,6 +52,7 @@ Module ComDrawing
     Dim PtoRes As AcadEd.PromptNestedEntityResult = SupExtEditor.ActEdt.GetNestedEntity(PtoOpt)
     If PtoRes.Status = AcadEd.PromptStatus.OK Then
 
+      ProPln = Nothing
       Using UseTrn As AcadDb.Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
 
         ' - Open selected entity
@@ -90,7 +91,8 @@ Module ComDrawing
               If BlkOid.IsValid And RefOid.IsValid Then
 
                 ' - Polyline
-                ProPln = SwpEnt
+                ProPln = CType(SwpEnt.Clone(), AcadDb.Polyline)
+                SrcAct = False
 
                 ' - Attempt to get handle for source from DSMW_HANDREF and set corresponding ObjectId
                 Dim XType() As Short = Nothing, XData() As Object = Nothing
@@ -244,7 +246,7 @@ Module ComDrawing
                     End If
 
                     ' - Generate labels for each vertex
-                    For I As Integer = Ind1 To Ind2 - 1
+                    For I As Integer = Ind1 To Ind2
                       GenVertexLabel(ProPln.GetPoint3dAt(I))
                     Next I
                   End If
@@ -499,8 +501,8 @@ Module ComDrawing
     AcpPnt = SupExtMath.PntPolar(AcpPnt, SupExtMath.Azimuth(EndPnt, BegPnt) + 90, UseSiz / 3, Double.MinValue)
 
     ' - Calculate slope, gradient and ratio
-    Dim SwpDeg As Double = Math.Abs(IIf(SwpHor > 0, GenConvert.Rad2Deg(Math.Atan(CDbl(SwpVer / SwpHor))), 0))
-    Dim SwpGrd As Double = Math.Abs(IIf(SwpHor > 0, CDbl((SwpVer / SwpHor) * 100), 0))
+    Dim SwpDeg As Double = Math.Abs(IIf(SwpHor <> 0, GenConvert.Rad2Deg(Math.Atan(CDbl(SwpVer / SwpHor))), 0))
+    Dim SwpGrd As Double = Math.Abs(IIf(SwpHor <> 0, CDbl((SwpVer / SwpHor) * 100), 0))
     Dim SwpRat As Double = Math.Abs(IIf(SwpVer <> 0, Math.Abs(SwpHor) / Math.Abs(SwpVer), 0))
 
     ' - Start transaction and get definition and reference
