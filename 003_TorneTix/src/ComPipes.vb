@@ -73,21 +73,23 @@ Module ComPipes
             ' GetObject needs an active transaction, so the caller of NetworkCreate must have one
             ' open.
             Dim StrOid As ObjectId = StructureAdd2D(NetOid, StrDat, StrSty)
-            Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = StrOid.GetObject(OpenMode.ForWrite)
-            Ent.LayerId = LayOid
-            StrDat.StrOid = Ent.ObjectId
-            ' StrNam must be unique across StrDic, because Add throws on a duplicate key.
-            StrDic2.Add(StrDat.StrNam, Ent.ObjectId)
+            If StrOid.IsValid Then
+                Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = StrOid.GetObject(OpenMode.ForWrite)
+                Ent.LayerId = LayOid
+                StrDat.StrOid = Ent.ObjectId
+                ' StrNam must be unique across StrDic, because Add throws on a duplicate key.
+                StrDic2.Add(StrDat.StrNam, Ent.ObjectId)
+            End If
 
         Next
 
         For Each KvpPip As KeyValuePair(Of String, NetPipe) In PipDic
 
             Dim PipDat As NetPipe = KvpPip.Value
-            ' Every non-empty BegStr or EndStr must equal a StrNam from StrDic, or the dictionary
-            ' lookup throws KeyNotFoundException.
-            If GenStrings.IsValid(PipDat.BegStr) Then PipDat.BegOid = StrDic2(PipDat.BegStr)
-            If GenStrings.IsValid(PipDat.EndStr) Then PipDat.EndOid = StrDic2(PipDat.EndStr)
+            ' A BegStr or EndStr naming no added structure (none of that name, or one that could
+            ' not be sized) leaves that end's id unset.
+            If GenStrings.IsValid(PipDat.BegStr) AndAlso StrDic2.ContainsKey(PipDat.BegStr) Then PipDat.BegOid = StrDic2(PipDat.BegStr)
+            If GenStrings.IsValid(PipDat.EndStr) AndAlso StrDic2.ContainsKey(PipDat.EndStr) Then PipDat.EndOid = StrDic2(PipDat.EndStr)
             Dim PipOid As ObjectId = PipeAdd2D(NetOid, PipDat, PipSty)
             If PipOid.IsValid Then
                 Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = PipOid.GetObject(OpenMode.ForWrite)
