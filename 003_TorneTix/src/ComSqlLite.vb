@@ -36,7 +36,7 @@ Module ComSqlLite
                 EdtTab.TableName = RowNam
                 ' Embedded double quotes are doubled inside the quoted name, so My"Tab becomes
                 ' "My""Tab" and names with spaces or quotes still parse.
-                Dim cmd As New SqliteCommand("PRAGMA table_info(""" & RowNam.Replace("""", """""") & """)", Cnn)
+                Using cmd As New SqliteCommand("PRAGMA table_info(""" & RowNam.Replace("""", """""") & """)", Cnn)
                 Using rdr As SqliteDataReader = cmd.ExecuteReader()
                     ' The first Read happens here, so the Loop Until test moves to the next row. A
                     ' table that reports no columns skips this block.
@@ -73,6 +73,7 @@ Module ComSqlLite
                         Loop Until Not rdr.Read()
                     End If
                 End Using
+                End Using
                 '   Fill the table with data.
                 Dim SelCmd As String = "SELECT * FROM """ & RowNam.Replace("""", """""") & """"
                 Using SqlCmd As New SqliteCommand(SelCmd, Cnn)
@@ -101,25 +102,26 @@ Module ComSqlLite
             For Each dt1 As DataTable In DatSet.Tables
                 Dim ColNam As String = ""
                 Dim CmdTxt As String = ""
-                Dim TabNam As String = dt1.TableName
-                ' Table and column names go into the SQL unquoted, so they must be plain
-                ' identifiers.
+                Dim TabNam As String = """" & dt1.TableName.Replace("""", """""") & """"
+                ' Table and column names go into the SQL double-quoted, with embedded double
+                ' quotes doubled.
                 CmdTxt &= "CREATE TABLE " & TabNam & " ("
                 For t2 As Integer = 0 To dt1.Columns.Count - 1
                     '           Insert a comma between each field.
                     CmdTxt &= IIf(t2 > 0, ", ", "")
                     Dim col As DataColumn = dt1.Columns(t2)
+                    Dim QtdNam As String = """" & col.ColumnName.Replace("""", """""") & """"
                     '           See https://www.connectionstrings.com/store-and-retrieve-from-sqlite/
                     '           double integer bigint blob char
                     '           If System.Double then use double.
                     If col.DataType Is GetType(System.Double) Then
-                        CmdTxt &= col.ColumnName & " double"
+                        CmdTxt &= QtdNam & " double"
                         '           If System.Int32 then use integer.
                     ElseIf col.DataType Is GetType(System.Int32) Then
-                        CmdTxt &= col.ColumnName & " integer"
+                        CmdTxt &= QtdNam & " integer"
                         '           If System.Int64 then use bigint.
                     ElseIf col.DataType Is GetType(System.Int64) Then
-                        CmdTxt &= col.ColumnName & " bigint"
+                        CmdTxt &= QtdNam & " bigint"
                         '           If System.String then use char.
                     ElseIf col.DataType Is GetType(System.String) Then
                         Dim LenByt As Integer = 0
@@ -138,11 +140,15 @@ Module ComSqlLite
                             Next cRow
                         End If
                         '   Insert the char variable with length.
-                        CmdTxt &= col.ColumnName & " char(" & LenByt.ToString & ")"
+                        CmdTxt &= QtdNam & " char(" & LenByt.ToString & ")"
+                    ElseIf col.DataType Is GetType(System.Boolean) Then
+                        CmdTxt &= QtdNam & " boolean"
+                    Else
+                        CmdTxt &= QtdNam & " blob"
                     End If
                     '           Add each column name as a field.
                     ColNam &= IIf(ColNam.Length > 0, ",", "")
-                    ColNam &= col.ColumnName
+                    ColNam &= QtdNam
                 Next t2
                 CmdTxt &= ") "
                 Using SqlCmd As New SqliteCommand(CmdTxt, Cnn)
@@ -159,10 +165,17 @@ Module ComSqlLite
                             For t2 As Integer = 0 To dt1.Columns.Count - 1
                                 '               Insert a comma between each field.
                                 CmdTxt &= IIf(t2 > 0, ",", "")
-                                ' Every value is written as quoted text with single quotes
-                                ' doubled, so O'Neil becomes 'O''Neil'. Numbers use ToString under
-                                ' the current culture.
-                                CmdTxt &= "'" & dt1.Rows(RowDat).Item(t2).ToString.Replace("'", "''") & "'"
+                                ' A null is written as NULL and a boolean as 1 or 0, as SQLite keeps them.
+                                ' Every other value is quoted text with single quotes doubled, so O'Neil
+                                ' becomes 'O''Neil'. Numbers use the invariant culture.
+                                Dim ItmVal As Object = dt1.Rows(RowDat).Item(t2)
+                                If ItmVal Is DBNull.Value Then
+                                    CmdTxt &= "NULL"
+                                ElseIf TypeOf ItmVal Is Boolean Then
+                                    CmdTxt &= If(CBool(ItmVal), "1", "0")
+                                Else
+                                    CmdTxt &= "'" & System.Convert.ToString(ItmVal, System.Globalization.CultureInfo.InvariantCulture).Replace("'", "''") & "'"
+                                End If
                             Next
                             CmdTxt &= ")"
                             ' The command that created the table is reused for each insert by
