@@ -81,7 +81,7 @@ Public Module ComSurFileIO
             Dim TriVrt1 As Point3d
             Dim TriVrt2 As Point3d
             Dim TriVrt3 As Point3d
-            For TriIdx As UInteger = 0 To TnfHed.NumTri - 1
+            For TriIdx As Integer = 0 To TnfHed.NumTri - 1
                 TriVrt1 = TnfPts(TnfTri(TriIdx).Id1)
                 TriVrt2 = TnfPts(TnfTri(TriIdx).Id2)
                 TriVrt3 = TnfPts(TnfTri(TriIdx).Id3)
@@ -259,9 +259,9 @@ Public Module ComSurFileIO
         GrdFil.Elevations = GrdArr
 
         '*** Export the Grid File
-        Call GrdFil.Export(FilNam, FilOpt)
+        Dim RetVal As Boolean = GrdFil.Export(FilNam, FilOpt)
         GrdFil = Nothing
-        Return True
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -291,7 +291,13 @@ Public Module ComSurFileIO
         Dim TinMin As Point3d = New Point3d(TinHed.EasMin, TinHed.NorMin, TinHed.ElvMin)
         Dim TinMax As Point3d = New Point3d(TinHed.EasMax, TinHed.NorMax, TinHed.ElvMax)
         TinFil.Extents = New Extents3d(TinMin, TinMax)
+
+        '*** Assign the Header Information
+        ' A header without a project code (0) or date keeps the file's own: no code, the time of writing.
+        TinFil.Creator = TinHed.CreNam
         TinFil.Description = TinHed.DesStr
+        If TinHed.PrjCod <> 0 Then TinFil.ProjectCode = TinHed.PrjCod.ToString
+        If TinHed.DatTim <> Date.MinValue Then TinFil.DateTime = TinHed.DatTim
 
         '*** Assign the Points, Edges, and Triangles
         TinFil.Points = New List(Of Point3d)(TinPts)
