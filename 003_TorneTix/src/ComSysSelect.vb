@@ -222,6 +222,7 @@ Public Class ComSysSelect
     End Sub
     Private Sub WktSho_Click(sender As Object, e As EventArgs) _
     Handles WktSho.Click
+        If Me.WrkGrd.CurrentCell Is Nothing Then Exit Sub
         Dim CurCrd As String = WrkGrd.Rows(Me.WrkGrd.CurrentCell.RowIndex).Cells(0).Value
         Dim WktInf As String = WktInfo(CurCrd)
         If WktInf.IsValid Then
@@ -233,6 +234,7 @@ Public Class ComSysSelect
     End Sub
     Private Sub XmlSho_Click(sender As Object, e As EventArgs) _
     Handles XmlSho.Click
+        If Me.WrkGrd.CurrentCell Is Nothing Then Exit Sub
         Dim CurCrd As String = WrkGrd.Rows(Me.WrkGrd.CurrentCell.RowIndex).Cells(0).Value
         Dim XmlInf As String = XmlInfo(CurCrd)
         If XmlInf.IsValid Then
