@@ -42,10 +42,12 @@ Public Class ComWebElev
   WebProcess = String.Empty
   Try
    Dim HttReq As HttpWebRequest = WebRequest.Create(QryStr)
-   Dim HttRes As WebResponse = HttReq.GetResponse
-   Dim SreRdr As New IO.StreamReader(HttRes.GetResponseStream)
-   WebProcess = SreRdr.ReadToEnd()
-   SreRdr.Close()
+   Using HttRes As WebResponse = HttReq.GetResponse
+    Using SreRdr As New IO.StreamReader(HttRes.GetResponseStream)
+     WebProcess = SreRdr.ReadToEnd()
+     SreRdr.Close()
+    End Using
+   End Using
   Catch Excp As Exception
   End Try
  End Function
@@ -58,19 +60,19 @@ Public Class ComWebElev
     If GenStrings.IsValid(_ApiKey) Then
      Dim ComUrl As String = "http://dev.virtualearth.net/REST/v1/Elevation/List?points=[y],[x]&output=xml&key=" & _ApiKey
      ' The service takes latitude before longitude, so Y fills the first slot and X the second.
-     Dim EvlCmd As String = ComUrl.Replace("[x]", GeoPnt.X.ToString).Replace("[y]", GeoPnt.Y.ToString)
+     Dim EvlCmd As String = ComUrl.Replace("[x]", GeoPnt.X.ToString(Globalization.CultureInfo.InvariantCulture)).Replace("[y]", GeoPnt.Y.ToString(Globalization.CultureInfo.InvariantCulture))
      Dim ResStr As String = WebProcess(EvlCmd)
      If GenStrings.IsValid(ResStr) Then ElevAtPoint = GenStrings.ToDouble(GenStrings.Extract(ResStr, "<Elevations><int>", "</int></Elevations>"))
     End If
    Case WebProvider.Google
     Dim ComUrl As String = "https://maps.googleapis.com/maps/api/elevation/xml?locations=[y],[x]"
     If GenStrings.IsValid(_ApiKey) Then ComUrl &= "&key=" & _ApiKey
-    Dim EvlCmd As String = ComUrl.Replace("[x]", GeoPnt.X.ToString).Replace("[y]", GeoPnt.Y.ToString)
+    Dim EvlCmd As String = ComUrl.Replace("[x]", GeoPnt.X.ToString(Globalization.CultureInfo.InvariantCulture)).Replace("[y]", GeoPnt.Y.ToString(Globalization.CultureInfo.InvariantCulture))
     Dim ResStr As String = WebProcess(EvlCmd)
     If GenStrings.IsValid(ResStr) Then ElevAtPoint = GenStrings.ToDouble(GenStrings.Extract(ResStr, "<elevation>", "</elevation>"))
    Case WebProvider.USGS
     Dim ComUrl As String = "http://nationalmap.gov/epqs/pqs.php?x=[x]&y=[y]&units=Meters&output=xml"
-    Dim EvlCmd As String = ComUrl.Replace("[x]", GeoPnt.X.ToString).Replace("[y]", GeoPnt.Y.ToString)
+    Dim EvlCmd As String = ComUrl.Replace("[x]", GeoPnt.X.ToString(Globalization.CultureInfo.InvariantCulture)).Replace("[y]", GeoPnt.Y.ToString(Globalization.CultureInfo.InvariantCulture))
     Dim ResStr As String = WebProcess(EvlCmd)
     If GenStrings.IsValid(ResStr) Then ElevAtPoint = GenStrings.ToDouble(GenStrings.Extract(ResStr, "<Elevation>", "</Elevation>"))
   End Select
@@ -90,7 +92,7 @@ Public Class ComWebElev
      Dim ComLst As String = ""
      For Ind = BlcBeg To BlcEnd
       ComLst &= IIf(ComLst.Length <> 0, ",", "")
-      ComLst &= GeoPts(Ind).Y.ToString & "," & GeoPts(Ind).X.ToString
+      ComLst &= GeoPts(Ind).Y.ToString(Globalization.CultureInfo.InvariantCulture) & "," & GeoPts(Ind).X.ToString(Globalization.CultureInfo.InvariantCulture)
      Next
      Dim ComUrl As String = "http://dev.virtualearth.net/REST/v1/Elevation/List?points=" & ComLst & "&output=xml&key=" & _ApiKey
      Dim ResStr As String = WebProcess(ComUrl)
@@ -116,7 +118,7 @@ Public Class ComWebElev
      Dim ComLst As String = ""
      For Ind = BlcBeg To BlcEnd
       ComLst &= IIf(ComLst.Length <> 0, "|", "")
-      ComLst &= GeoPts(Ind).Y.ToString & "," & GeoPts(Ind).X.ToString
+      ComLst &= GeoPts(Ind).Y.ToString(Globalization.CultureInfo.InvariantCulture) & "," & GeoPts(Ind).X.ToString(Globalization.CultureInfo.InvariantCulture)
      Next
      Dim ComUrl As String = "https://maps.googleapis.com/maps/api/elevation/xml?locations=" & ComLst & "&sensor=false"
      If GenStrings.IsValid(_ApiKey) Then ComUrl &= "&key=" & _ApiKey
@@ -176,10 +178,12 @@ Public Class ComWebElev
     If Not (IO.File.Exists(ImgPth)) Then
      Dim ComUrl As String = "http://s3.amazonaws.com/elevation-tiles-prod/terrarium/" & ZomLev & "/" & ColInd & "/" & RowInd & ".png"
      Dim HttReq As HttpWebRequest = WebRequest.Create(ComUrl)
-     Dim HttRes As HttpWebResponse = HttReq.GetResponse
-     Dim EleImg As Image = Image.FromStream(HttRes.GetResponseStream)
-     EleImg.Save(ImgPth)
-     HttRes.Close()
+     Using HttRes As HttpWebResponse = HttReq.GetResponse
+      Using EleImg As Image = Image.FromStream(HttRes.GetResponseStream)
+       EleImg.Save(ImgPth)
+      End Using
+      HttRes.Close()
+     End Using
     End If
     If IO.File.Exists(ImgPth) Then
      Dim mWeb As Bitmap = Image.FromFile(ImgPth)
@@ -206,6 +210,7 @@ Public Class ComWebElev
       Next
       dYcrd -= yStp
      Next
+     mWeb.Dispose()
     End If
    Next
   Next
