@@ -333,11 +333,11 @@ Public Class CoordTransform
                 Dim vSolution() As Double
                 vSolution = SolveLinearSystem(Elements)
 
-                ' Transform's case 3 never reads these values. The scale properties read 1.0 after
-                ' a rigid solve, but the excess over 1 after cases 1 and 2.
-                _SclFacX = 1.0#
-                _SclFacY = 1.0#
-                _SclFacZ = 1.0#
+                ' Transform's case 3 never reads these values. The scale properties read 0.0 after
+                ' a rigid solve, the same excess over 1 convention as cases 1 and 2.
+                _SclFacX = 0.0#
+                _SclFacY = 0.0#
+                _SclFacZ = 0.0#
 
                 _TrnValX = vSolution(0)
                 _TrnValY = vSolution(1)
