@@ -83,6 +83,8 @@ Public Class CrvCalcDia
             SecAre.Text = CurWrk.SecAre.ToString("n8")
             SegAre.Text = CurWrk.SegAre.ToString("n8")
         End If
+
+        CurWrk.Dispose()
     End Sub
 
     Private Sub CalVal_Click(sender As Object, e As EventArgs) Handles CalVal.Click
@@ -218,9 +220,10 @@ Public Class CrvCalcDia
                 Gra.DrawImage(
                     CrvVue.InitialImage, New Rectangle(0, 0, CrvVue.InitialImage.Width, CrvVue.InitialImage.Height),
                     0, 0, CrvVue.InitialImage.Width, CrvVue.InitialImage.Height, GraphicsUnit.Pixel, ImgAtt)
+                ImgAtt.Dispose()
                 CrvVue.BackColor = Color.Black
                 CrvVue.BackgroundImageLayout = ImageLayout.Center
-                CrvVue.BackgroundImage = CType(TmpMap.Clone, Image)
+                CrvVue.BackgroundImage = TmpMap
             End Using
 
             LabLen.BackColor = Color.Black
