@@ -45,6 +45,16 @@ Public Class DisOrdByLayer
                     SupExtDatabase.XRecordSet(ActDbs, DicNam, TmpKey, TmpBuf)
                 End Using
             Next
+            ' Stored orders that are no longer in memory were deleted in the dialog.
+            Dim NodDic As DBDictionary = TrxLoc.GetObject(ActDbs.NamedObjectsDictionaryId, OpenMode.ForRead)
+            If NodDic.Contains(DicNam) Then
+                Dim OrdDic As DBDictionary = TrxLoc.GetObject(NodDic.GetAt(DicNam), OpenMode.ForWrite)
+                For Each TmpKey As String In XRecordKeys(ActDbs, DicNam)
+                    If Not WrkDic.ContainsKey(TmpKey) Then
+                        OrdDic.Remove(TmpKey)
+                    End If
+                Next
+            End If
             ActEdt.EchoString("DS> Storing XRecord Dictionary ... Done.", True)
             GenSystem.DoEvents()
 
@@ -130,6 +140,17 @@ Public Class DisOrdByLayer
 
     End Sub
 
+    Private Sub OrderStore(TmpKey As String, TmpDat As String)
+
+        Using TmpBuf As New ResultBuffer
+            For Each TmpVal As String In TmpDat.Split(",")
+                TmpBuf.Add(New TypedValue(1003, TmpVal))
+            Next
+            SupExtDatabase.XRecordSet(ActDbs, DicNam, TmpKey, TmpBuf)
+        End Using
+
+    End Sub
+
     Private Sub CnvOld_Click(sender As Object, e As EventArgs) _
             Handles CnvOld.Click
 
@@ -162,11 +183,12 @@ Public Class DisOrdByLayer
                                 Else
                                     WrkDic(TmpKey) = TmpDat
                                 End If
+                                OrderStore(TmpKey, TmpDat)
                         End Select
                     Next
                 End If
-                ' The old record is removed when this transaction commits, but the converted
-                ' orders reach the drawing only through OK.
+                ' The old record is removed when this transaction commits, and each converted
+                ' order is written to the drawing as it is read.
                 TmpDic.Remove(OldOne)
                 ListRefresh()
             ElseIf TmpDic.Contains(OldTwo) Then
@@ -186,6 +208,7 @@ Public Class DisOrdByLayer
                                     TmpDat &= TmpArr(I).Value
                                 Next
                                 WrkDic.Add(TmpKey, TmpDat)
+                                OrderStore(TmpKey, TmpDat)
                             End If
                         End If
                     Next
@@ -260,7 +283,7 @@ Public Class DisOrdByLayer
             ' Distinct layers are kept in the order their objects are first found in model space.
             ' Those layers are checked, and every other layer is appended unchecked.
             For Each TmpId As ObjectId In TmpRec
-                Dim TmpEnt As Entity = TrxLoc.GetObject(TmpId, OpenMode.ForWrite)
+                Dim TmpEnt As Entity = TrxLoc.GetObject(TmpId, OpenMode.ForRead)
                 Dim TmpLay As String = TmpEnt.Layer
                 If Not TmpLst.Contains(TmpLay) Then
                     TmpLst.Add(TmpLay)
@@ -487,6 +510,8 @@ Public Class DisOrdByLayer
     Private Sub OrdLst_SelectedIndexChanged(sender As Object, e As EventArgs) _
             Handles OrdLst.SelectedIndexChanged
 
+        If OrdLst.SelectedIndex = -1 Then Exit Sub
+
         'Generate CheckedListBox Data
         LayLst.Items.Clear()
 
@@ -545,7 +570,9 @@ Public Class DisOrdByLayer
             TmpVal &= LayNam
         Next
         ' This changes only the orders in memory. The drawing is updated on OK.
-        WrkDic(OrdLst.Text) = TmpVal
+        If OrdLst.SelectedIndex > -1 Then
+            WrkDic(OrdLst.Text) = TmpVal
+        End If
 
     End Sub
 
