@@ -483,8 +483,8 @@ Module DrwCmdUtils
                                     ' the gap is 25 and the list is 0, 25, 50, 75, 100. The end is
                                     ' added separately, so the last station sits exactly on the
                                     ' end.
-                                    For dLatLoc As Double = dGapPlnLin0 To dLenPln0 - dGapPlnLin0 Step dGapPlnLin0
-                                        aLatDstLst0.Add(dLatLoc)
+                                    For iLatStp As Integer = 1 To iCtlNmb - 1
+                                        aLatDstLst0.Add(dGapPlnLin0 * iLatStp)
                                     Next
                                     aLatDstLst0.Add(dLenPln0)
                                     Dim aPnt3dLst0 As List(Of Point3d) = SupExtCurve.PointsAtDist(aPlnLin0, aLatDstLst0)
@@ -493,8 +493,8 @@ Module DrwCmdUtils
                                     Dim dGapPlnLin1 As Double = dLenPln1 / DotNetSupp.GenInteger.ToDouble(iCtlNmb)
                                     Dim aLatDstLst1 As New List(Of Double)
                                     aLatDstLst1.Add(0)
-                                    For dLatLoc As Double = dGapPlnLin1 To dLenPln1 - dGapPlnLin1 Step dGapPlnLin1
-                                        aLatDstLst1.Add(dLatLoc)
+                                    For iLatStp As Integer = 1 To iCtlNmb - 1
+                                        aLatDstLst1.Add(dGapPlnLin1 * iLatStp)
                                     Next
                                     aLatDstLst1.Add(dLenPln1)
                                     Dim aPnt3dLst1 As List(Of Point3d) = SupExtCurve.PointsAtDist(aPlnLin1, aLatDstLst1)
@@ -591,6 +591,8 @@ Module DrwCmdUtils
             SupExtEditor.EchoString(SupExtEditor.ActEdt, _
                                     String.Format("DS> Extend [{0}], Polygons [{1}], Report [{2}], Trim [{3}]", sExtSeg, sDrwPol, sGenRep, sTrmSeg), True)
             Dim aPrmEnt As New PromptEntityOptions(vbCrLf + "DS> Boundary Polyline: ")
+            aPrmEnt.SetRejectMessage(vbCrLf + "DS> Select a polyline.")
+            aPrmEnt.AddAllowedClass(GetType(Polyline), True)
             aPrmEnt.Keywords.Add("Extend")
             aPrmEnt.Keywords.Add("Polygons")
             aPrmEnt.Keywords.Add("Report")
@@ -812,8 +814,11 @@ Module DrwCmdUtils
                                             aTrans.AddNewlyCreatedDBObject(aPly, True)
                                             aExtLst.Add(aPly.GeometricExtents)
                                             aOidLstPly.Add(aPly.ObjectId)
+                                        Else
+                                            aPly.Dispose()
                                         End If
                                     Next
+                                    aRgn.Dispose()
                                 ElseIf TypeOf aDboNxt Is Polyline Then
                                     Dim aPly As Polyline = aDboNxt
                                     If aExtLst.Contains(aPly.GeometricExtents) = False Then
@@ -821,6 +826,8 @@ Module DrwCmdUtils
                                         aTrans.AddNewlyCreatedDBObject(aPly, True)
                                         aExtLst.Add(aPly.GeometricExtents)
                                         aOidLstPly.Add(aPly.ObjectId)
+                                    Else
+                                        aPly.Dispose()
                                     End If
                                 End If
                             Next
@@ -966,6 +973,13 @@ Module DrwCmdUtils
                                 Next
                             End Using
 
+                            AddHandler aDtaGrd.SortCompare, _
+                                Sub(sender As Object, e As System.Windows.Forms.DataGridViewSortCompareEventArgs)
+                                    If (TypeOf e.CellValue1 Is Integer) Xor (TypeOf e.CellValue2 Is Integer) Then
+                                        e.SortResult = If(TypeOf e.CellValue1 Is Integer, -1, 1)
+                                        e.Handled = True
+                                    End If
+                                End Sub
                             aDtaGrd.Sort(aDtaGrd.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
                             ' Totals are added after the sort so they stay at the bottom. Area
                             ' Difference is the sum of polygon areas minus the boundary area.
