@@ -64,7 +64,7 @@ Partial Class DrwTxtAlongForm
     '
     'ShoHlp
     '
-    Me.ShoHlp.DialogResult = System.Windows.Forms.DialogResult.Cancel
+    Me.ShoHlp.DialogResult = System.Windows.Forms.DialogResult.None
     Me.ShoHlp.Dock = System.Windows.Forms.DockStyle.Fill
     Me.ShoHlp.Location = New System.Drawing.Point(146, 3)
     Me.ShoHlp.Name = "ShoHlp"
