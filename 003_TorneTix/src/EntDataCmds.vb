@@ -272,6 +272,9 @@ Public Module EntDataCmds
                                 ElseIf TypeOf Point_UDP Is UDPString Then
                                     Dim Point_UDP_Str As Autodesk.Civil.DatabaseServices.UDPString = Point_UDP
                                     CoPtRow.Item(Point_UDP.Name) = oCogoPoint.GetUDPValue(Point_UDP_Str)
+                                ElseIf TypeOf Point_UDP Is UDPEnumeration Then
+                                    Dim Point_UDP_Enm As UDPEnumeration = Point_UDP
+                                    CoPtRow.Item(Point_UDP.Name) = oCogoPoint.GetUDPValue(Point_UDP_Enm)
                                 End If
                             End If
                         Next 'Point_UDP
@@ -362,6 +365,10 @@ Public Module EntDataCmds
         Using TR As Transaction = ActDbs.TransactionManager.StartTransaction
             Dim MS As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
             Dim TBLS As List(Of String) = EntityData.TableList(ObjectId.Null)
+            If TBLS.Count = 0 Then
+                EchoString(ActEdt, "DS> No Data Tables Found in Drawing !!!", True)
+                Exit Sub
+            End If
             ' Only the first table in the list supplies the field choices and the values. At least
             ' one table must exist, because Item(0) on an empty list throws.
             Dim FLDS As List(Of DataColumn) = EntityData.FieldList(TBLS.Item(0))
