@@ -163,7 +163,7 @@ Public Class EntDataCont
               EntityData.Initialize(BndId, TblNam)
               Dim DatDic As Dictionary(Of String, String) = EntityData.GetDataDict(BndId, TblNam)
               For Each DatRec As TxtRec In TxtRecLst
-                If DatDic.ContainsKey(DatRec.FldNam) Then
+                If DatRec.FldNam IsNot Nothing AndAlso DatDic.ContainsKey(DatRec.FldNam) Then
                   DatDic.Item(DatRec.FldNam) = DatRec.FldVal
                   HasDat = True
                 End If
