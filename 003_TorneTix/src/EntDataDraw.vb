@@ -437,7 +437,7 @@ Partial Public Class EntDataDraw
 
                                                     If LspPnt.Count >= 2 Then
 
-                                                        mTxt.Rotation = Rad2Deg(AngleMath(LspPnt.Item(0), LspPnt.Item(1)))
+                                                        mTxt.Rotation = AngleMath(LspPnt.Item(0), LspPnt.Item(1))
 
                                                     End If
 
@@ -449,7 +449,7 @@ Partial Public Class EntDataDraw
 
                                                     Else
 
-                                                        mTxt.Rotation = LspRot
+                                                        mTxt.Rotation = Deg2Rad(ToDouble(LspRot))
 
                                                     End If
 
