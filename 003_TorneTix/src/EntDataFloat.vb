@@ -62,6 +62,9 @@ Public Class EntDataFloat
     Private Sub MainForm_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
         ' Remove our event-handler
         RemoveHandler Core.Application.DocumentManager.DocumentCreated, AddressOf DocCreated
+        For Each OpnDoc As Document In Core.Application.DocumentManager
+            RemoveHandler OpnDoc.ImpliedSelectionChanged, AddressOf SelChanged
+        Next
         ' Saved here and read back on load, so the sync toggle survives between sessions.
         GenRegistry.RegPutValue("C3DTools", ObjKey, "SynAtt", SynAtt.Checked)
     End Sub
@@ -212,7 +215,10 @@ Public Class EntDataFloat
                     Exit For
                 End If
             Next Curr
-            If ChkRow = -1 Then
+            If ChkRow = -1 AndAlso WrkGrd.CurrentRow Is Nothing Then
+                WrkGrd.Rows.Add(New Object() {NewKey, ""})
+                WrkGrd.FirstDisplayedScrollingRowIndex = WrkGrd.RowCount - 1
+            ElseIf ChkRow = -1 Then
                 ' Inserting at the current index pushes the current row down one, so the new blank
                 ' row is at CurrentRow.Index - 1. E.g. current row 3: the blank row lands at 3 and
                 ' the current row moves to 4.
