@@ -115,7 +115,8 @@ Public Class EntDataGrid
                         ' ColIdx is read before this line because setting CurrentCell raises
                         ' CurrentCellChanged. That handler resets FldLst.SelectedIndex to -1 and
                         ' re-enters this one, where the -1 check stops it.
-                        WrkGrd.CurrentCell = WrkGrd.Rows(0).Cells(ColIdx)
+                        Dim FstRow As Integer = WrkGrd.Rows.GetFirstRow(DataGridViewElementStates.Visible)
+                        If FstRow > -1 Then WrkGrd.CurrentCell = WrkGrd.Rows(FstRow).Cells(ColIdx)
                         ' Center Column ...
                         WrkGrd.FirstDisplayedScrollingColumnIndex = ColIdx
 
@@ -306,7 +307,7 @@ Public Class EntDataGrid
 
                 Dim PrpLst As New List(Of System.Reflection.PropertyInfo)
 
-                Using Ent As Entity = OidLst(0).GetObject(OpenMode.ForRead)
+                Using Ent As Entity = SupExtObjectId.ObjMix2Oid(WrkGrd(HndStr, 0).Value).GetObject(OpenMode.ForRead)
                     PrpLst = New List(Of System.Reflection.PropertyInfo)(Ent.GetType.GetProperties())
                 End Using
 
@@ -413,7 +414,7 @@ Public Class EntDataGrid
                              e As EventArgs) Handles ColDel.Click
 
         If WrkGrd.ColumnCount > 0 Then
-            If FldLst.SelectedIndex > -1 Then
+            If FldLst.SelectedIndex > -1 AndAlso Not FldLst.Text.ToUpper.Equals(HndStr.ToUpper) Then
 
                 Dim ColNam As String = FldLst.Text
 
@@ -685,7 +686,9 @@ Public Class EntDataGrid
     Private Sub CmdBeg_Click(sender As Object, _
                              e As EventArgs) Handles CmdBeg.Click
 
-        ' The count is taken once, and the loops index SelectedCells up to it.
+        ' The count is taken once, and the loops index SelectedCells, or a copy of it, up to it.
+        ' Changed cells are marked red and their row tagged for Accept, except in the read-only
+        ' handle column 0, which holds no field to write.
         Dim SelCnt As Integer = WrkGrd.GetCellCount(DataGridViewElementStates.Selected)
 
         If SelCnt > 0 Then
@@ -710,6 +713,7 @@ Public Class EntDataGrid
                     Row = WrkGrd.SelectedCells(i).RowIndex
                     Col = WrkGrd.SelectedCells(i).ColumnIndex
                     WrkGrd(Col, Row).Value = GenStrings.ToCase(WrkGrd(Col, Row).Value.ToString, CType(Cop, GenStrings.CaseMethod))
+                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
                 Next
 
             ElseIf ActLst.Text.Equals("Find/Replace") Then
@@ -720,6 +724,7 @@ Public Class EntDataGrid
                     Dim IniStr As String = WrkGrd(Col, Row).Value
                     Dim RepStr As String = IniStr.Replace(ValOne.Text, ValTwo.Text)
                     WrkGrd(Col, Row).Value = RepStr
+                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
                 Next
 
             ElseIf ActLst.Text.Equals("Find Fragment") Then
@@ -743,6 +748,7 @@ Public Class EntDataGrid
                     Dim IniStr As String = WrkGrd(Col, Row).Value
                     Dim RepStr As String = ValOne.Text & IniStr & ValTwo.Text
                     WrkGrd(Col, Row).Value = RepStr
+                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
                 Next
 
             ElseIf ActLst.Text.Equals("Round Value") Then
@@ -753,15 +759,18 @@ Public Class EntDataGrid
                     Dim IniNum As String = WrkGrd(Col, Row).Value
                     Dim RepNum As String = GenDouble.RoundTo(GenStrings.ToDouble(IniNum), CInt(ValTwo.Text))
                     WrkGrd(Col, Row).Value = RepNum
+                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
                 Next
 
             ElseIf ActLst.Text.Equals("Select Content") Then
 
                 Dim SelLst As New List(Of String)
+                Dim SelAry(SelCnt - 1) As DataGridViewCell
+                WrkGrd.SelectedCells.CopyTo(SelAry, 0)
 
                 For i As Integer = 0 To SelCnt - 1
-                    Row = WrkGrd.SelectedCells(i).RowIndex
-                    Col = WrkGrd.SelectedCells(i).ColumnIndex
+                    Row = SelAry(i).RowIndex
+                    Col = SelAry(i).ColumnIndex
                     Dim IniStr As String = WrkGrd(Col, Row).Value
                     If ValOne.Text.ToUpper.Equals(IniStr.ToUpper) Then
                         WrkGrd(Col, Row).Selected = True
@@ -826,6 +835,7 @@ Public Class EntDataGrid
                     Row = WrkGrd.SelectedCells(i).RowIndex
                     Col = WrkGrd.SelectedCells(i).ColumnIndex
                     WrkGrd(Col, Row).Value = ValOne.Text
+                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
                 Next
 
             ElseIf ActLst.Text.EndsWith("Value") Then
@@ -852,6 +862,7 @@ Public Class EntDataGrid
                         Case "INVERT" : NewVal = GenDouble.Inverted(CelVal)
                     End Select
                     WrkGrd(Col, Row).Value = GenDouble.RoundTo(NewVal, CInt(RndVal))
+                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
                 Next
 
             End If
