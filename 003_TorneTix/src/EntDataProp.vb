@@ -187,6 +187,7 @@ Public Class EntDataProp
 
     Private Sub TblNam_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TblNam.SelectedIndexChanged
         Dim FldLst As List(Of DataColumn)
+        Dim AcCbx As DataGridViewComboBoxColumn
 
         ' Clearing the rows raises RowsRemoved, which enables the table list again.
         WrkGrd.Rows.Clear()
@@ -194,19 +195,18 @@ Public Class EntDataProp
         Using AcTrs As Transaction = ActDbs.TransactionManager.StartTransaction
 
             FldLst = EntityData.FieldList(TblNam.Text)
-            Using AcCbx As DataGridViewComboBoxColumn = WrkGrd.Columns.Item("DatFld")
+            AcCbx = WrkGrd.Columns.Item("DatFld")
                 AcCbx.Items.Clear()
                 For Each AcDrw As DataColumn In FldLst
                     AcCbx.Items.Add(AcDrw.ColumnName)
                 Next
                 AcCbx.Sorted = True
-            End Using
 
             AcTrs.Commit()
 
         End Using
 
-        Using AcCbx As DataGridViewComboBoxColumn = WrkGrd.Columns.Item("ObjPrp")
+        AcCbx = WrkGrd.Columns.Item("ObjPrp")
             AcCbx.Items.Clear()
             AcCbx.Items.AddRange(
                 New String() {
@@ -223,7 +223,6 @@ Public Class EntDataProp
                     "StartPointZ",
                     "Thickness"}
                 )
-        End Using
 
     End Sub
 
