@@ -274,7 +274,11 @@ Public Class EpaSwmmImport
 
                             ElseIf LinStr.StartsWith("[") And LinStr.EndsWith("]") Then
                                 LinWrk = LinStr.ToUpper
-                                If TblLst.Contains(LinWrk) Then
+                                Do While Reader.Peek = AscW(" "c) OrElse Reader.Peek = 9
+                                    Reader.Read()
+                                Loop
+                                ' A table section is read only when a ";;" header block follows.
+                                If TblLst.Contains(LinWrk) AndAlso Reader.Peek = AscW(";"c) Then
 
                                     Dim LinBuf As New List(Of String)
                                     ' The header block is buffered up to and including the ";;-"
