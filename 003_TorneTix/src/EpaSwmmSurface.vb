@@ -100,7 +100,7 @@ Public Class EpaSwmmSurface
                 If (GenPts.Checked) Then
                     EchoString(ActEdt, "DS> Posting Points to Drawing ... ", False)
                     DoEvents()
-                    Points.Add(colLst, False, StripSpecial(Path.GetFileNameWithoutExtension(RepFil.Text), ""))
+                    Points.Add(colLst, False, StripSpecial(PntGrp.Text, ""))
                     EchoString(ActEdt, "DS> Posting Points to Drawing ... Done.", True)
                     DoEvents()
                 End If
@@ -167,7 +167,9 @@ Public Class EpaSwmmSurface
                 .Title = "Select Input File"
                 If (.ShowDialog = Windows.Forms.DialogResult.OK) Then
                     ReadInputFile(.FileName)
-                    Me.Text = Me.Text + " (" + CStr(PntGrd.RowCount) + ") Points"
+                    Dim basTxt As String = Me.Text
+                    If (basTxt.EndsWith(") Points")) Then basTxt = basTxt.Substring(0, basTxt.LastIndexOf(" ("))
+                    Me.Text = basTxt + " (" + CStr(PntGrd.RowCount) + ") Points"
                     InpFil.Text = .FileName
                 End If
             End With
