@@ -136,7 +136,8 @@ Public Class ExtCurveX
   Public Function SolveAlong(DesMio As Double) As List(Of TAS.Point3d)
     SolveAlong = New List(Of TAS.Point3d)
     If PtsSol Then
-      Dim AziDel As Double = Radius * 2.0R * GenMath.ArcCosine((Radius - DesMio) / Radius)
+      Dim AziDel As Double = GenConvert.Rad2Deg(2.0R * GenMath.ArcCosine((Radius - DesMio) / Radius))
+      If Not (AziDel > 0.0R) Then Exit Function
       ' Clockwise arcs step with increasing azimuth and counter-clockwise arcs with decreasing
       ' azimuth. EndAzi is wrapped by 360 so the loop doesn't cross north, and it stays changed
       ' afterward.
@@ -190,8 +191,8 @@ Public Class ExtCurveX
     Else '## clockwise ##
       CenPnt = SupExtMath.PntPolar(ChdMid, SupExtMath.Azimuth(BegPnt, EndPnt) + 90.0R, Radius - MidOrd, Double.MinValue)
     End If
-    ' Past a semicircle, the arc midpoint lies on the far side of the center from the chord.
-    If IntAng <= Math.PI Then CrvDir = SupExtMath.Azimuth(CenPnt, ChdMid) Else CrvDir = SupExtMath.Azimuth(ChdMid, CenPnt)
+    ' The arc midpoint lies on the bulge side of the chord, which the sign of the bulge gives.
+    If BulFac > 0.0R Then CrvDir = ChdAzi + 90.0R Else CrvDir = ChdAzi + 270.0R
     ArcMid = SupExtMath.PntPolar(CenPnt, CrvDir, Radius, Double.MinValue)
     IntPnt = SupExtMath.PntPolar(CenPnt, CrvDir, ExtDis + Radius, Double.MinValue)
     BegAzi = SupExtMath.Azimuth(CenPnt, BegPnt) : EndAzi = SupExtMath.Azimuth(CenPnt, EndPnt)
