@@ -20,8 +20,8 @@ Public Module ExtProperties
             Dim Key As String = ValOid.ObjectClass.Name
             Dim Dict As Dictionary(Of String, Object) = PropertyDetails(ValOid)
 
-            ' Columns are created only from the first object of each class. Later objects of that
-            ' class fill the existing columns by name.
+            ' Columns are created from the first object of each class. Later objects of that class
+            ' fill the columns by name and add any column they have that is still missing.
             If Not DatSet.Tables.Contains(Key) Then
                 Dim Tab As DataTable = DatSet.Tables.Add(Key)
                 For Each KVP As KeyValuePair(Of String, Object) In Dict
@@ -48,6 +48,17 @@ Public Module ExtProperties
 
             For Each KVP As KeyValuePair(Of String, Object) In Dict
                 Dim Lst As New List(Of String)(KVP.Key.Split("|"c))
+                If Not Table.Columns.Contains(Lst(0)) Then
+                    Dim DcolName As New DataColumn With {.ColumnName = Lst(0)}
+                    Select Case Lst(1)
+                        Case "B" : DcolName.DataType = GetType(Boolean)
+                        Case "D" : DcolName.DataType = GetType(Double)
+                        Case "I" : DcolName.DataType = GetType(Integer)
+                        Case "S" : DcolName.DataType = GetType(String)
+                    End Select
+                    DcolName.Caption = Lst(2)
+                    Table.Columns.Add(DcolName)
+                End If
                 Row.Item(Lst(0)) = KVP.Value
             Next
         Next
@@ -217,6 +228,7 @@ Public Module ExtProperties
                 Next
             End If
         Next
+        PutDone = True
         EchoString(ActEdt, "DS: Total of (" & ChgTotal & ") Valid Handles (" & ChgCount & ") Changes Processed.", True)
         ' The selection is only replaced when at least one value was written.
         If OidLst.Count > 0 Then
