@@ -116,7 +116,7 @@ Partial Module FigCmdUtils
                         ' vertex of the segment stays fixed. For example, SegPar 2.3 gives
                         ' IdxEnd 2 and IdxBeg 3, while 2.7 gives IdxEnd 3 and IdxBeg 2. A pick
                         ' exactly on vertex 3 (SegPar 3.0) moves vertex 3 and holds vertex 2.
-                        If SegFrc = 0.0# Then
+                        If SegFrc = 0.0# AndAlso SegPar > 0.0# Then
                             IdxEnd = CInt(Fix(SegPar) - 0.0#)
                             IdxBeg = CInt(Fix(SegPar) - 1.0#)
                         ElseIf SegFrc < 0.5 Then
@@ -265,7 +265,8 @@ Partial Module FigCmdUtils
                                     Dim FigIdt As ObjectId = SelRes.Value.GetObjectIds(ObjItm)
                                     ' ObjectId.GetObject opens through the top transaction, so
                                     ' it only works inside the Using block above.
-                                    Dim FigCrv As Curve = DirectCast(FigIdt.GetObject(OpenMode.ForRead), Curve)
+                                    Dim FigCrv As Curve = TryCast(FigIdt.GetObject(OpenMode.ForRead), Curve)
+                                    If FigCrv Is Nothing Then Continue For
                                     Dim FigAre As Double = SupExtCurve.Area2D(FigCrv)
                                     ' Both bounds are inclusive. Accepting both defaults keeps
                                     ' every figure from 0 up to the default maximum.
@@ -346,7 +347,8 @@ Partial Module FigCmdUtils
                             Using AcTrn As Transaction = ActDbs.TransactionManager.StartTransaction
                                 For ObjItm As Integer = 0 To SelRes.Value.GetObjectIds.Length - 1
                                     Dim FigIdt As ObjectId = SelRes.Value.GetObjectIds(ObjItm)
-                                    Dim FigCrv As Curve = DirectCast(FigIdt.GetObject(OpenMode.ForRead), Curve)
+                                    Dim FigCrv As Curve = TryCast(FigIdt.GetObject(OpenMode.ForRead), Curve)
+                                    If FigCrv Is Nothing Then Continue For
                                     Dim FigLen As Double = SupExtCurve.Length2D(FigCrv)
                                     If FigLen >= MinLen AndAlso FigLen <= MaxLen Then
                                         SelIds.Add(FigIdt)
