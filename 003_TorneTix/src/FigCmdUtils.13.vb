@@ -27,6 +27,10 @@ Partial Module FigCmdUtils
 
         If Result.Status <> PromptStatus.OK Then Return
 
+        If Array.IndexOf(CStr(qFltValues(0).Value).Split(","c), Result.ObjectId.ObjectClass.DxfName) < 0 Then
+            EchoString(ActEdt, "DS> Selected Object Was Not a Figure !!!", True)
+            Return
+        End If
 
         Dim Db As Database = Core.Application.DocumentManager.MdiActiveDocument.Database
 
