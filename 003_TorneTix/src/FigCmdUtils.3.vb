@@ -44,6 +44,8 @@ Partial Module FigCmdUtils
             GetEnt.Keywords.Add("Override")
             GetEnt.Keywords.Add("Projections")
             GetEnt.AllowNone = True
+            GetEnt.SetRejectMessage(vbCrLf & "DS> Select a curve figure.")
+            GetEnt.AddAllowedClass(GetType(Curve), False)
 
             'Figures only
             Dim FilterList As New List(Of TypedValue)
@@ -413,7 +415,8 @@ Partial Module FigCmdUtils
                 Using ComTrans As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                     Dim MdlSpc_Rec As BlockTableRecord = SupExtDatabase.ModelSpace(SupExtDatabase.ActDbs, OpenMode.ForWrite)
                     For Each CurFeaId As ObjectId In CurSet.Value.GetObjectIds
-                        Dim FigOff As Curve = DirectCast(CurFeaId.GetObject(OpenMode.ForRead), Curve)
+                        Dim FigOff As Curve = TryCast(CurFeaId.GetObject(OpenMode.ForRead), Curve)
+                        If FigOff Is Nothing Then Continue For
                         Dim FigEnt As Autodesk.AutoCAD.DatabaseServices.Entity = DirectCast(CurFeaId.GetObject(OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity)
                         ' Keys are distances along the curve, so vertices come out in order
                         ' along the figure. A point at an existing distance is skipped.
