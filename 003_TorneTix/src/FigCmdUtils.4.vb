@@ -26,6 +26,8 @@ Partial Module FigCmdUtils
         Dim strTitle As String = "FigDifCmd"
 
         Dim prNE1 As New PromptEntityOptions(vbCrLf & "DS> Select Primary Figure:")
+        Call prNE1.SetRejectMessage(vbLf & "DS> Selection Error !")
+        Call prNE1.AddAllowedClass(GetType(Curve), False)
 
         Dim tv1 As New List(Of TypedValue)
         Call tv1.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
@@ -50,6 +52,8 @@ Partial Module FigCmdUtils
                     Case "Figure"
 
                         Dim prNE2 As New PromptEntityOptions(vbCrLf & "DS> Select Secondary Figure:")
+                        Call prNE2.SetRejectMessage(vbLf & "DS> Selection Error !")
+                        Call prNE2.AddAllowedClass(GetType(Curve), False)
 
                         Dim tv12 As New List(Of TypedValue)
                         Call tv12.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
