@@ -169,6 +169,12 @@ Partial Module FigCmdUtils
 
                     Using acTrs As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction()
                         Dim acPly1 As Entity = DirectCast(oDcr.Key.GetObject(OpenMode.ForRead), Entity)
+                        For icnt As Integer = 0 To acLins.Count - 1
+                            acLins(icnt) = DirectCast(acTrs.GetObject(acLins(icnt).ObjectId, OpenMode.ForRead), Line)
+                        Next icnt
+                        For icnt As Integer = 0 To acArcs.Count - 1
+                            acArcs(icnt) = DirectCast(acTrs.GetObject(acArcs(icnt).ObjectId, OpenMode.ForRead), Arc)
+                        Next icnt
                         Dim acVrt As New List(Of Vertex3d)
                         For Each acLn As Line In acLins
                             acVrt.Add(New Vertex3d(acLn.StartPoint))
@@ -244,7 +250,10 @@ Partial Module FigCmdUtils
         Dim acPrp1 As New PromptPointOptions(vbCrLf & "DS> Figure Entry Point:")
         Dim acRst1 As PromptPointResult = SupExtEditor.ActEdt.GetPoint(acPrp1)
 
-        If acRst1.Status <> PromptStatus.OK Then Exit Sub
+        If acRst1.Status <> PromptStatus.OK Then
+            Application.SetSystemVariable("OSMODE", iCrr)
+            Exit Sub
+        End If
 
         SupExtEditor.DrawTriangle(SupExtEditor.ActEdt, acRst1.Value, 10)
 
@@ -338,6 +347,8 @@ Partial Module FigCmdUtils
             End If
 
         End If
+
+        Application.SetSystemVariable("OSMODE", iCrr)
 
         ' Removes the entry and exit markers. This also runs when the exit pick is cancelled.
         SupExtEditor.DrawClear(SupExtEditor.ActEdt)
