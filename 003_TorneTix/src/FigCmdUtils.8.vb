@@ -54,7 +54,8 @@ Partial Friend Module FigCmdUtils
 
 				Using trx As Transaction = ActDbs.TransactionManager.StartTransaction
 						For Each aid As ObjectId In pp.Value.GetObjectIds
-								Dim crv As Curve = aid.GetObject(OpenMode.ForRead)
+								Dim crv As Curve = TryCast(aid.GetObject(OpenMode.ForRead), Curve)
+								If (crv Is Nothing) Then Continue For
 								If (st.StringResult = "Both") Then
 										' "Both" makes one offset each way from the same source
 										' curve.
@@ -163,7 +164,8 @@ Partial Friend Module FigCmdUtils
 										Dim pts As List(Of Vertex3d) = GenFigures.GetData(ent)
 										Dim nm As String = GetNameDesc(ent).Item1
 
-										Dim crv As Curve = ent
+										Dim crv As Curve = TryCast(ent, Curve)
+										If (crv Is Nothing) Then Continue For
 										' Each figure starts with a row holding only its name, and
 										' its vertex and radius rows follow it.
 										dgv.Rows.Add(New Object() {nm, "", "", "", "", ""})

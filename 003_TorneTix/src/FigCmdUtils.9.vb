@@ -234,6 +234,8 @@ Partial Friend Module FigCmdUtils
                                     DatGrd.Columns.Add("COL009", "FigEast") : DatGrd.Columns.Add("COL010", "Description")
                                     For Each ObjId As ObjectId In SelRes.Value.GetObjectIds
                                         Dim CurEnt As Autodesk.AutoCAD.DatabaseServices.Entity = ObjId.GetObject(OpenMode.ForRead)
+                                        ' A multiline or catchment passes the filter but is no curve, so it is passed over.
+                                        If Not TypeOf CurEnt Is Curve Then Continue For
                                         ' The extents are computed once per figure and reused for
                                         ' every point.
                                         Dim EntExt As Extents3d = CurEnt.GeometricExtents.ExpandBy(MaxRes.Value)
