@@ -19,8 +19,8 @@ Partial Module FigCmdUtils
             Using Tri As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                 Dim Poly As Entity = PerRes.ObjectId.GetObject(OpenMode.ForRead)
                 Dim Verts As List(Of Vertex3d) = GenFigures.GetData(Poly)
-                Dim Crv As Curve = Poly
-                If Crv.Closed Then
+                Dim Crv As Curve = TryCast(Poly, Curve)
+                If Crv IsNot Nothing AndAlso Crv.Closed Then
                     Dim CurAra As Double = Vertex3dList.Area(Verts)
                     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Current Area: " & CurAra.ToString("N4"), True)
                     ' First Segment
@@ -42,8 +42,8 @@ Partial Module FigCmdUtils
                         SupExtEditor.DrawPointer(SupExtEditor.ActEdt, Verts(tis(1)).Point, ang1 + 180D, 8)
                         SupExtEditor.DrawDot(SupExtEditor.ActEdt, Verts(tis(1)).Point, 8)
                         SupExtEditor.DrawDot(SupExtEditor.ActEdt, Verts(tis(3)).Point, 8)
-                        SupExtEditor.DrawPointer(SupExtEditor.ActEdt, Verts(tis(2)).Point, ang1, 8)
-                        SupExtEditor.DrawPointer(SupExtEditor.ActEdt, Verts(tis(2)).Point, ang1 + 180D, 8)
+                        SupExtEditor.DrawPointer(SupExtEditor.ActEdt, Verts(tis(2)).Point, ang2, 8)
+                        SupExtEditor.DrawPointer(SupExtEditor.ActEdt, Verts(tis(2)).Point, ang2 + 180D, 8)
                         SupExtEditor.DrawDot(SupExtEditor.ActEdt, Verts(tis(2)).Point, 8)
                     End If
                     ' Target Area
@@ -205,6 +205,9 @@ Partial Module FigCmdUtils
                                 ' Only whether region creation throws matters here. The regions
                                 ' made are disposed and never added to the drawing.
                                 newrgns = Autodesk.AutoCAD.DatabaseServices.Region.CreateFromCurves(objects)
+                                For Each rgn As DBObject In newrgns
+                                    rgn.Dispose()
+                                Next
                                 newrgns.Dispose()
                             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                                 errs.Add(New KeyValuePair(Of String, Extents3d)("Region\PCheck\PFailed", Ent.GeometricExtents))
@@ -261,13 +264,15 @@ Partial Module FigCmdUtils
                                 ' figure's break is committed on its own.
                                 Using Tri As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                                     Dim Ent As Entity = Fig.GetObject(OpenMode.ForRead)
-                                    Dim Crv As Curve = Ent
+                                    Dim Crv As Curve = TryCast(Ent, Curve)
                                     ' Breaks start one interval in, not at the start point. A
                                     ' length of 250 with a distance of 100 gives breaks at 100 and
                                     ' 200. An exact multiple also includes the end point.
-                                    For var = pidoub.Value To SupExtCurve.Length2D(Crv) Step pidoub.Value
-                                        bkpts.Add(Crv.GetPointAtDist(var))
-                                    Next
+                                    If Crv IsNot Nothing Then
+                                        For var = pidoub.Value To SupExtCurve.Length2D(Crv) Step pidoub.Value
+                                            bkpts.Add(Crv.GetPointAtDist(var))
+                                        Next
+                                    End If
                                     SupExtEntity.Break(Ent, bkpts, True)
                                     Tri.Commit()
                                 End Using
@@ -317,6 +322,7 @@ Partial Module FigCmdUtils
                             Dim srinf As Surfaces.SurfaceInfo = Surfaces.EditorSelect
                             If srinf.ValRes Then
                                 For Each plyid As ObjectId In perr.Value.GetObjectIds
+                                    bkpts = New List(Of Point3d)
                                     Dim ent As Entity = plyid.GetObject(OpenMode.ForRead)
                                     Dim edt As List(Of Vertex3d) = GenFigures.GetData(ent)
                                     Dim pnt As List(Of Point3d) = Vertex3dList.Points(edt)
