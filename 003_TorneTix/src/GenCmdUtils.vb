@@ -186,9 +186,9 @@ Public Module GenCmdUtils
                 ' FilterIndex is 1-based and follows the filter order. Choices 1 and 2 write X
                 ' before Y, and choices 3 and 4 write Y before X.
                 Select Case Sfd.FilterIndex
-                  Case 1 : Sw.WriteLine(String.Format("{0},{1},{2}", Pt.X, Pt.Y, Pt.Z))
+                  Case 1 : Sw.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", Pt.X, Pt.Y, Pt.Z))
                   Case 2 : Sw.WriteLine(String.Format("{0} {1} {2}", Pt.X, Pt.Y, Pt.Z))
-                  Case 3 : Sw.WriteLine(String.Format("{0},{1},{2}", Pt.Y, Pt.X, Pt.Z))
+                  Case 3 : Sw.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", Pt.Y, Pt.X, Pt.Z))
                   Case 4 : Sw.WriteLine(String.Format("{0} {1} {2}", Pt.Y, Pt.X, Pt.Z))
                 End Select
               Next
@@ -1091,7 +1091,7 @@ Public Module GenCmdUtils
               SupExtEditor.ActEdt().SetCurrentView(UnstView)
               Dim Vec = UnstView.ViewDirection
               Dim Xsb As Adg.Vector3d = Vec.GetPerpendicularVector
-              Dim Ysb As Adg.Vector3d = Xsb.CrossProduct(Vec.Negate)
+              Dim Ysb As Adg.Vector3d = Vec.Negate.CrossProduct(Xsb)
               Dim NewUcs As Adg.Matrix3d = Adg.Matrix3d.AlignCoordinateSystem(Adg.Point3d.Origin,
                 Adg.Vector3d.XAxis, Adg.Vector3d.YAxis, Adg.Vector3d.ZAxis,
                 UnstView.Target, Xsb, Ysb, Vec.Negate)
