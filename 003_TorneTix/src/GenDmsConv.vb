@@ -57,10 +57,10 @@ Public Class GenDmsConv
         Dim TLon As Double = Math.Abs(CDbl(DmsLod.Value)) + CDbl(DmsLom.Text) / 60 + CDbl(DmsLos.Text) / 3600
         If (CDbl(DmsLad.Value) < 0) Then TDeg = -TDeg
         If (CDbl(DmsLod.Value) < 0) Then TLon = -TLon
-        ' "n8" follows the current culture, so the decimal separator may be a comma, the same
-        ' character the "Lat,Lon" format uses between values.
-        DmsLat.Text = TDeg.ToString("n8")
-        DmsLon.Text = TLon.ToString("n8")
+        ' "n8" uses the invariant culture, so the decimal separator is always a point and never
+        ' the comma the "Lat,Lon" format uses between values.
+        DmsLat.Text = TDeg.ToString("n8", System.Globalization.CultureInfo.InvariantCulture)
+        DmsLon.Text = TLon.ToString("n8", System.Globalization.CultureInfo.InvariantCulture)
     End Sub
 #End Region
 
