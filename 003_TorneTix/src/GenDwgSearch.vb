@@ -41,8 +41,12 @@ Public Class GenDwgSearch
                         ' Drawings (*.dwg)", Length-6 starts at "*" and 5 characters give "*.dwg".
                         ' Items must end this way.
                         Dim ExtVal As String = ExtStr.Substring(ExtStr.Length - 6, 5)
-                        Dim DirLst() As String = Directory.GetFiles(TopFol.Text, ExtVal, SearchOption.AllDirectories)
-                        DwgLst.AddRange(DirLst)
+                        Try
+                            Dim DirLst() As String = Directory.GetFiles(TopFol.Text, ExtVal, SearchOption.AllDirectories)
+                            DwgLst.AddRange(DirLst)
+                        Catch ex As Exception
+                            ErrStr = ex.Message
+                        End Try
                     Next
                 Else
                     ErrStr = "No Top Folder Specified"
@@ -84,6 +88,7 @@ Public Class GenDwgSearch
                             ' Created with no default objects and no document. Using disposes it
                             ' after every file.
                             Using ExtDb As Database = New Database(False, True)
+                                Try
                                 ' FileShare.Read lets other processes keep reading the file while
                                 ' it is loaded here.
                                 ExtDb.ReadDwgFile(DwgFil, IO.FileShare.Read, False, Nothing)
@@ -146,6 +151,11 @@ Public Class GenDwgSearch
                                         End Select
                                     Next
                                 End Using
+                                Catch ex As Exception
+                                    EchoString(ActEdt, "DS> Skipped, " & ex.Message, True)
+                                Finally
+                                    Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase = ObjDb
+                                End Try
                             End Using
                             '**
                             Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase = ObjDb
