@@ -228,7 +228,8 @@ Public Function GetNameDesc(ByVal ChkEnt As Autodesk.AutoCAD.DatabaseServices.En
         Case Else
             ' Other entities take NAME and DESC from their DSMW_XDATA extended data.
             Dim XrdDic As Dictionary(Of String, String) = SupExtEntity.GetExtended(ChkEnt, "DSMW_XDATA")
-            If XrdDic.ContainsKey("NAME") Then NamPar.Item1 = XrdDic("NAME") Else If XrdDic.ContainsKey("DESC") Then NamPar.Item2 = XrdDic("DESC")
+            If XrdDic.ContainsKey("NAME") Then NamPar.Item1 = XrdDic("NAME")
+            If XrdDic.ContainsKey("DESC") Then NamPar.Item2 = XrdDic("DESC")
     End Select
     Return NamPar
 End Function
@@ -419,6 +420,10 @@ Public Function SetData(ByVal PrcEnt As Autodesk.AutoCAD.DatabaseServices.Entity
                 NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, BulApp))
                 NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, "1.0"))
                 PlnEnt.XData = NewXrd
+            ElseIf SupExtEntity.XdataNames(PlnEnt).Contains(BulApp) Then
+                NewXrd = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
+                NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, BulApp))
+                PlnEnt.XData = NewXrd
             End If
 
             ' Every existing vertex is erased and new ones appended, so the vertex count always
@@ -477,7 +482,12 @@ Public Function SetElevList(ByVal PrcEnt As Autodesk.AutoCAD.DatabaseServices.En
     Select Case SysNam
         Case "Face"
             Dim FacEnt As Autodesk.AutoCAD.DatabaseServices.Face = PrcEnt
-            SetElevList(FacEnt, ElvLst)
+            Dim PtsLst As List(Of Autodesk.AutoCAD.Geometry.Point3d) = SupExtFace.UniquePoints(FacEnt)
+            For ChkInt As Short = 0 To 3
+                Dim FacPnt As Autodesk.AutoCAD.Geometry.Point3d = FacEnt.GetVertexAt(ChkInt)
+                FacPnt.SetElevAbsolute(ElvLst(PtsLst.IndexOf(FacPnt)))
+                FacEnt.SetVertexAt(ChkInt, FacPnt)
+            Next
 
         Case "FeatureLine"
             Dim IdxInt As Integer = 0
