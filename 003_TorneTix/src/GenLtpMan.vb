@@ -155,11 +155,11 @@ Public Class GenLtpMan
                 End If
             Else
                 If GenStrings.IsValid(TxtStr.Text.Trim) Then
-                    If Not Ltt.Has(TxtStr.Text.Trim) Then
+                    If Not Ltt.Has(TxtStr.Text.Trim.Replace("/", "FS").Replace("\", "BS")) Then
                         Dim NewLtt As LinetypeTableRecord
                         NewLtt = New LinetypeTableRecord()
                         ' Slashes are not accepted in symbol table names, so they are spelled out.
-                        ' The existence check above uses the trimmed text without this
+                        ' The existence check above uses the trimmed text with this same
                         ' substitution.
                         NewLtt.Name = TxtStr.Text.Trim.Replace("/", "FS").Replace("\", "BS")
                         ' Comments keeps the text exactly as typed, untrimmed and with any
@@ -179,7 +179,7 @@ Public Class GenLtpMan
                         Dim TxtNew As TextStyleTableRecord = Txt(TxtSty.Text).GetObject(OpenMode.ForRead)
                         NewLtt.SetShapeStyleAt(0, TxtNew.ObjectId)
                         NewLtt.SetShapeOffsetAt(0, New Vector2d(0.1, -0.03125))
-                        NewLtt.PatternLength = 0.625
+                        NewLtt.PatternLength = 3.0 + 0.185 * TxtStr.Text.Length
                         Ltt.Add(NewLtt)
                         Lock.AddNewlyCreatedDBObject(NewLtt, True)
                     Else

@@ -32,7 +32,7 @@ Public Class GeneralDialogTests
     End Sub
 
     ' GenLtpMan from typed text: "GAS" in style Standard gives linetype GAS, a 3.0 dash and a gap of 0.185 a letter
-    ' carrying the text.
+    ' carrying the text; the pattern is their absolute sum, 3.0 + 0.555 = 3.555.
     <Fact>
     Public Sub TextLinetypeCreated()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -43,7 +43,7 @@ Public Class GeneralDialogTests
         Assert.Equal(3.0, Rec.DashLengthAt(0), 9)
         Assert.Equal(-0.555, Rec.DashLengthAt(1), 9)
         Assert.Equal("GAS", Rec.TextAt(0))
-        Assert.Equal(0.625, Rec.PatternLength, 9)
+        Assert.Equal(3.555, Rec.PatternLength, 9)
     End Sub
 
     ' GenLtpMan: the same text again says the linetype exists; a slash is stored as FS in the name.
