@@ -62,7 +62,7 @@ Public Class GenSymMan
         ' path.
         If SupExtEditor.ProductType(SupExtEditor.ActEdt) = SupExtEditor.ProductEnum.IntelliCAD Then
           TgtDwg = TgtDwg.Replace("\", "/")
-          SupExtEditor.SendCommand(SupExtEditor.ActEdt, "_-Insert " & TgtDwg & " ", False, True, True)
+          SupExtEditor.SendCommand(SupExtEditor.ActEdt, "_-Insert """ & TgtDwg & """ ", False, True, True)
         Else
           ' Each carriage return acts as Enter, so a path containing spaces stays one answer to
           ' the insert prompt.
@@ -214,6 +214,9 @@ Public Class GenSymMan
     ''Only if open drawing(s)
     If Application.DocumentManager.Count = 0 Then Exit Sub
 
+    ''Keep the choice for the next session
+    GenRegistry.RegPutValue("C3DTools", ObjKey, "SclFac", SclFac.Text)
+
     ''Now scan and populate the grid
     FillGrid()
 
@@ -289,7 +292,12 @@ Public Class GenSymMan
     GenSystem.DoEvents()
 
     ''Download
-    My.Computer.Network.DownloadFile(WebRep, DowPat)
+    Try
+      My.Computer.Network.DownloadFile(WebRep, DowPat)
+    Catch ex As Exception
+      SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Unable To Download Library !!!", True)
+      Exit Sub
+    End Try
 
     ''Update Status
     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Downloading Library ... " & (Now.Subtract(T1).TotalSeconds.ToString("0.000 Seconds")), True)
@@ -335,8 +343,9 @@ Public Class GenSymMan
     If IsInit = True Then Exit Sub
 
     ''Scan the proper folder
-    Dim Scale As Single = CSng(SclFac.Text)
+    Dim Scale As Single = Single.Parse(SclFac.Text, Globalization.CultureInfo.InvariantCulture)
     Dim SubFld As String = SymFol & "\" & FolLst.Text
+    If Directory.Exists(SubFld) = False Then Exit Sub
 
     ''Get all drawing files
     Dim TgtDwg() As String = IO.Directory.GetFiles(SubFld, "*.dwg")
@@ -393,7 +402,7 @@ Public Class GenSymMan
     For Each NetFol As String In NetFols
       ' The +1 skips the separator that follows the root in each returned path. With root C:\Sym,
       ' the entry C:\Sym\Water lists as Water.
-      Me.FolLst.Items.Add(NetFol.Substring(SymFol.Length + 1))
+      Me.FolLst.Items.Add(NetFol.Substring(SymFol.TrimEnd("\"c).Length + 1))
     Next
 
     ''Update
