@@ -13,8 +13,8 @@ Public Class GeoBoreEditor
     Dim ObjKey As String = "GeoBorEdt" 'Program Key For Registry Access
 
     ''' <summary>
-    ''' Set once a new block is created, so later saves move the same block instead of adding
-    ''' another.
+    ''' Set when a borehole is loaded or a new block is created, so later saves move the same block
+    ''' instead of adding another.
     ''' </summary>
     Dim PrcOid As ObjectId = ObjectId.Null 'Oid Of Collar Block
     ''' <summary>
@@ -79,6 +79,7 @@ Public Class GeoBoreEditor
         OptEnt.AddAllowedClass(GetType(BlockReference), True)
         ResEnt = ActEdt.GetEntity(OptEnt)
         If ResEnt.Status = PromptStatus.OK Then
+            PrcOid = ResEnt.ObjectId
 
             ' The header grid is cleared only after a successful pick, so a cancelled pick keeps
             ' the current content.
@@ -88,11 +89,14 @@ Public Class GeoBoreEditor
                 Dim CurBtr As BlockReference = CType(ResEnt.ObjectId.GetObject(OpenMode.ForRead), BlockReference)
                 Dim InsBuf As ResultBuffer = CurBtr.GetXDataForApplication(GeoBoreSupport.GeoDatNam)
                 If InsBuf IsNot Nothing Then 'Get Borehole Header Data
+                    Dim NamRed As Boolean = False
                     For Each CurBuf As TypedValue In InsBuf 'Process Each Buffer Entry
                         If CurBuf.TypeCode = CInt(DxfCode.ExtendedDataAsciiString) Then
-                            ' Any string entry starting with NAME, in any case, is read as the
-                            ' borehole name.
-                            If CurBuf.Value.ToString.ToUpper.StartsWith("NAME") Then 'Borehole Name Item
+                            ' The first string entry starting with NAME and the delimiter, in any
+                            ' case, is read as the borehole name (the save writes it first); a
+                            ' header field named Name after it stays a header field.
+                            If Not NamRed AndAlso CurBuf.Value.ToString.ToUpper.StartsWith("NAME" & "¦") Then 'Borehole Name Item
+                                NamRed = True
                                 BorNam.Text = SplitLast(CurBuf.Value.ToString, "¦") 'Get Borehole Name
                             Else 'Assume Header Field Item
                                 ' The field name comes before the delimiter and the value after
@@ -242,10 +246,10 @@ Public Class GeoBoreEditor
                     HdrVal = CStr(HdrGrd(1, RowNdx).Value)
                     ModTyp.Add(1000)
                     ModVal.Add(HdrKey & "¦" & HdrVal)
-                    ' Attribute keys are upper-cased, and a header field named NAME or COLLAR in
-                    ' any case makes Add throw, since those keys are already present. North and
+                    ' Attribute keys are upper-cased, and a header field whose key is already
+                    ' present, such as NAME or COLLAR, stays in the xdata only. North and
                     ' East stay in the xdata only.
-                    If Not NoAtr.Contains(HdrKey.ToUpper) Then AtrLst.Add(HdrKey.ToUpper, HdrVal)
+                    If Not NoAtr.Contains(HdrKey.ToUpper) AndAlso Not AtrLst.ContainsKey(HdrKey.ToUpper) Then AtrLst.Add(HdrKey.ToUpper, HdrVal)
                 Next
                 CurHob.SetAttributes(AtrLst)
 
@@ -297,9 +301,9 @@ Public Class GeoBoreEditor
     Private Sub ColDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColDel.Click
 
         ' These columns are required by the depth and strata logic and must survive.
-        Dim AllLst As New List(Of String)({"Code", "Thick", "Strata"}) 'Fields That Can't Be Deleted
+        Dim AllLst As New List(Of String)({"CODE", "THICK", "STRATA", "DESCRIPTION", "DEPTH", "ELEVATION"}) 'Fields That Can't Be Deleted
         Dim CdelNam As String = BorGrd.Columns(BorGrd.CurrentCell.ColumnIndex).Name
-        If Not AllLst.Contains(CdelNam) Then
+        If Not AllLst.Contains(CdelNam.ToUpper) Then
             BorGrd.Columns.Remove(CdelNam)
         Else
             MsgBox("Cannot Delete This Column", MsgBoxStyle.Exclamation, Me.Text)
@@ -353,7 +357,7 @@ Public Class GeoBoreEditor
 
     Private Sub ColRgt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColRgt.Click
 
-        If BorGrd.CurrentCell.ColumnIndex < BorGrd.ColumnCount - 1 Then 'Prevent Move At Far Right Column
+        If BorGrd.CurrentCell.ColumnIndex >= 7 AndAlso BorGrd.CurrentCell.ColumnIndex < BorGrd.ColumnCount - 1 Then 'Prevent Move At Far Right Column
             Dim SrcCol As DataGridViewColumn = BorGrd.Columns(BorGrd.CurrentCell.ColumnIndex)
             Dim TmpCol As DataGridViewColumn = CType(BorGrd.Columns(BorGrd.CurrentCell.ColumnIndex).Clone, DataGridViewColumn)
             TmpCol.Name = DateTimeKey(Nothing) 'Must Have Unique Key
@@ -505,8 +509,8 @@ Public Class GeoBoreEditor
         ' Starting past row 0 carries on from the previous row's depth and elevation, so the rows
         ' above must already be calculated.
         If BegRow > 0 Then RemThk = CDbl(BorGrd.Item(3, BegRow - 1).Value) 'Last Depth
-        ' The collar must hold a number; CDbl throws on blank text.
-        Dim RemEle As Double = CDbl(BorCol.Text) 'Last Elevation
+        ' The collar is read with ToDouble, the same conversion the save uses.
+        Dim RemEle As Double = ToDouble(BorCol.Text) 'Last Elevation
         If BegRow > 0 Then RemEle = CDbl(BorGrd.Item(4, BegRow - 1).Value) 'Last Elevation
 
         'Update All Depths And Elevations
