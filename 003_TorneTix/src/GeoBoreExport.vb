@@ -42,6 +42,7 @@ Public Class GeoBoreExport
             ' The progress total is the number of selected holes, and it is bumped once per hole
             ' written.
             SupExtEditor.ProgressInit(SupExtEditor.ActEdt(), "Processing: ", CorLst.SelectedItems.Count)
+            Using WrkTrns As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
             ' Walking Items with GetSelected writes the holes in sorted list order, not in the
             ' order they were picked.
             For Idx As Integer = 0 To CorLst.Items.Count - 1
@@ -93,6 +94,8 @@ Public Class GeoBoreExport
                     SupExtEditor.ProgressBump(SupExtEditor.ActEdt())
                 End If
             Next
+                WrkTrns.Commit()
+            End Using
             SupExtEditor.ProgressStop(SupExtEditor.ActEdt())
             If OptExl.Checked Then
                 Dim XlsApp As Object
@@ -146,6 +149,7 @@ Public Class GeoBoreExport
     Private Sub CorLst_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CorLst.SelectedIndexChanged
         If Not IsInit Then
             SupExtEditor.ProgressInit(SupExtEditor.ActEdt(), "Evaluating: ", CorLst.SelectedItems.Count)
+            Using WrkTrns As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
             For Idx As Integer = 0 To CorLst.Items.Count - 1
                 If CorLst.GetSelected(Idx) Then
                     Dim WrkStr As String = CorLst.Items(Idx)
@@ -168,6 +172,8 @@ Public Class GeoBoreExport
                     SupExtEditor.ProgressBump(SupExtEditor.ActEdt())
                 End If
             Next
+                WrkTrns.Commit()
+            End Using
             SupExtEditor.ProgressStop(SupExtEditor.ActEdt())
             HdrLst.Items.Clear()
             HdrLst.Items.AddRange(HdrFld.ToArray)
@@ -186,7 +192,7 @@ Public Class GeoBoreExport
             End If
             Dim FbdRes As DialogResult = FbdExp.ShowDialog
             If FbdRes = Windows.Forms.DialogResult.OK Then
-                FolVal.Text = FbdExp.SelectedPath
+                FolVal.Text = FbdExp.SelectedPath.TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
             End If
         End Using
     End Sub
