@@ -120,7 +120,7 @@ Public Class GeoBorePoints
                                             Dim ValA01 As Double = 0            'Total Value * Area
                                             Dim ValA02 As Double = 0            'Total Area 
                                             For TblRow As Integer = Item.Value.BegInd To Item.Value.EndInd
-                                                If HoleTab.Rows(TblRow).Item(SelFld).isvalid Then
+                                                If Not IsDBNull(HoleTab.Rows(TblRow).Item(SelFld)) AndAlso IsNumeric(HoleTab.Rows(TblRow).Item(SelFld)) Then
                                                     ValSum = CDbl(HoleTab.Rows(TblRow).Item("Thick"))        'Thickness
                                                     ValA01 += ValSum * CDbl(HoleTab.Rows(TblRow).Item(SelFld))
                                                     ValA02 += ValSum
