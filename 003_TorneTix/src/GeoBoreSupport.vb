@@ -97,9 +97,9 @@ Module GeoBoreSupport
                     Case 1000
                         eDatNam = eTypVal.Value.ToString
                         Dim HdrLis As New List(Of String)(eDatNam.Split("¦"))
-                        ' Each string holds "key¦value". Text after a second ¦ is dropped, and a
-                        ' repeated key makes Add throw.
-                        GetBoreHead.Add(HdrLis(0), HdrLis(1))
+                        ' Each string holds "key¦value". Text after a second ¦ is dropped, and of a
+                        ' repeated key (a header field named NAME) the first value is kept.
+                        If Not GetBoreHead.ContainsKey(HdrLis(0)) Then GetBoreHead.Add(HdrLis(0), HdrLis(1))
                 End Select
             Next
         End If
@@ -202,6 +202,7 @@ Module GeoBoreSupport
                 BorRec.Dispose()
                 BorDic.Dispose()
             End Using
+            SetBoreData = True
         End Using
     End Function
     Public Function CoreBlockCheck() As Boolean
@@ -327,6 +328,7 @@ Module GeoBoreSupport
                 Dim cpRecord As New cp20Record
                 Dim LodStr As Integer = FreeFile()
                 FileOpen(LodStr, FilNam, Microsoft.VisualBasic.OpenMode.Binary)
+                Try
                 FileGet(LodStr, cpVersion)
                 FileGet(LodStr, cpHeader)
                 'add header items
@@ -386,7 +388,7 @@ Module GeoBoreSupport
                     HolDat.Columns.Add(ColStrCur, GetType(String))
                 Next
                 For RecIdx As Integer = 1 To cpHeader.Items
-                    FileGet(1, cpRecord)
+                    FileGet(LodStr, cpRecord)
                     Dim drNew As DataRow = HolDat.NewRow
                     drNew("Code") = cpRecord.Tcd.Trim
                     drNew("Description") = cpRecord.Des.Trim
@@ -406,8 +408,10 @@ Module GeoBoreSupport
                     drNew.Item("*") = cpRecord.Mark.ToString
                     HolDat.Rows.Add(drNew)
                 Next
-                FileClose(LodStr)
                 CoreProRead = True
+                Finally
+                    FileClose(LodStr)
+                End Try
             ' This layout matches CoreProWrite: VERSION:, the version, the header count, key¦value
             ' lines, the row count, the column count, the column names, then one ¦-joined line per
             ' row.
@@ -540,7 +544,7 @@ Module GeoBoreSupport
                             ' missing field or a value that will not convert to the column type
                             ' leaves that cell DBNull.
                             drNew(ItmIdx - 1) = Rwlis(ItmIdx - 1)
-                        Catch ex As Exception
+                        Catch ex As System.Exception
                             'just keep going
                         End Try
 
@@ -548,7 +552,7 @@ Module GeoBoreSupport
                     ' Strata files with a CorePro signature hold Scale at a tenth of this table's
                     ' scale, e.g. 2.5 becomes 25. StrataTablePut writes a MapWorks signature, so a
                     ' saved table is not scaled again on reload.
-                    If Sigtxt.StartsWith("CorePro") Then
+                    If Sigtxt.StartsWith("CorePro") AndAlso Not IsDBNull(drNew("Scale")) Then
                         drNew("Scale") *= 10.0
                     End If
                     StrataTableGet.Rows.Add(drNew)

@@ -441,10 +441,10 @@ Public Class PointFile
                                 If ptnum = "ÿÿÿÿÿÿÿ" Then
                                     Dun = True
                                 Else
-                                    FileGet(1, Ptnor)
-                                    FileGet(1, Pteas)
+                                    FileGet(fp, Ptnor)
+                                    FileGet(fp, Pteas)
                                     ' Elevations below -9999 are stored as 0.
-                                    FileGet(1, Ptelv) : Ptelv = IIf(Ptelv < -9999, 0, Ptelv)
+                                    FileGet(fp, Ptelv) : Ptelv = IIf(Ptelv < -9999, 0, Ptelv)
                                     ' A record holds a 7-character name and three 8-byte
                                     ' doubles (31 bytes); whatever remains of the Dta1-byte
                                     ' record is the description.
