@@ -17,7 +17,10 @@ Public Class GeoBoreZoom
                 Dim BloId = WrkDic.Item(CorLst.Text)
                 Dim INetwork As BlockReference = BloId.GetObject(OpenMode.ForRead)
 
-                ZoomCenter(ActEdt, INetwork.Position, 0.05)
+                Dim ViwSiz As Double
+                If Not Double.TryParse(ZomScl.Text, ViwSiz) Then ViwSiz = CDbl(Application.GetSystemVariable("VIEWSIZE"))
+
+                ZoomCenter(ActEdt, INetwork.Position, ViwSiz)
 
                 Tra.Commit()
 
