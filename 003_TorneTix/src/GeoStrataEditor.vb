@@ -27,12 +27,12 @@ Public Class GeoStrataEditor
             fd.InitialDirectory = MapDefault.GenDatFol
             'Return if Canceled
             If (fd.ShowDialog <> Windows.Forms.DialogResult.OK) Then Return
+            'Process the File
+            FileLoad(fd.FileName)
             'Get the Filename
             CurFil = fd.FileName
-            ' FileLoad sets the same title again after the table is read.
+            ' FileLoad has already set the same title after the table was read.
             Me.Text = TitStr & " [" & CurFil & "]"
-            'Process the File
-            FileLoad(CurFil)
         End Using
     End Sub
     '
