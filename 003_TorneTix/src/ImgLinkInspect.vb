@@ -14,8 +14,9 @@ Public Class ImgLinkInspect
     Private ExtLst As New List(Of String) From {"BMP", "EMF", "GIF", "JPG", "PNG",
                                                 "TIF", "TIFF", "WMF"}
     Private Sub DocCreated(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
-        ' Uses the active editor, not e, so the call from Load with Nothing works.
-        AddHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.PointMonitor, AddressOf HoverCallBack
+        ' Uses the created drawing from e, or the active one when Load calls with Nothing.
+        Dim Doc As Document = If(e IsNot Nothing, e.Document, Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
+        If Doc IsNot Nothing Then AddHandler Doc.Editor.PointMonitor, AddressOf HoverCallBack
     End Sub
     Private Sub ImgClr_Click(sender As Object, e As EventArgs) Handles ImgClr.Click
         If PicBox.Image IsNot Nothing Then
@@ -69,9 +70,13 @@ Public Class ImgLinkInspect
                         Else
                             ' ReadWrite sharing lets a file that another program holds open still
                             ' be read.
-                            Dim ANewFS As New System.IO.FileStream(HypStr, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-                            PicBox.Image = System.Drawing.Image.FromStream(ANewFS)
-                            ANewFS.Close()
+                            Dim AMemStr As New System.IO.MemoryStream()
+                            Using ANewFS As New System.IO.FileStream(HypStr, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+                                ANewFS.CopyTo(AMemStr)
+                            End Using
+                            AMemStr.Position = 0
+                            ' The in-memory copy stays open with the image, which needs its stream.
+                            PicBox.Image = System.Drawing.Image.FromStream(AMemStr)
                         End If
                         FilLbl.Text = System.IO.Path.GetFileNameWithoutExtension(HypStr)
                         FilLbl.ToolTipText = HypStr
