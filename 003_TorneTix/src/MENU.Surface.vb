@@ -70,6 +70,9 @@ Partial Public Module SurCmdUtils
                                         End If
                                     Next enpLin
                                 End If
+                                For Each dboSeg As DBObject In colSegMas
+                                    dboSeg.Dispose()
+                                Next dboSeg
                                 If segLst.Count = 3 Then
                                     Dim lstVecLst As List(Of Point3d) = SegmentList.JoinVectors(segLst)(0)
                                     Dim intLabSeq As Integer = 1
@@ -96,6 +99,9 @@ Partial Public Module SurCmdUtils
                                 End If
                             End If
                         Next enpReg2d
+                        For Each dboReg As DBObject In objColMas
+                            dboReg.Dispose()
+                        Next dboReg
                         '2.5 Point Counnt
                         intHed.NumPts = lstPnt3d.Count
                         intHed.NumTri = lstTri.Count
