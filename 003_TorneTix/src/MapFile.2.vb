@@ -213,9 +213,9 @@ Partial Public Class MapFile
                     ' piece keeps a leading LF, which 188 removes.
                     Dim LinAry() As String = Lin.Split(CChar(StrTyp))
 
-                    For Nr As Integer = 15 To LinAry.Length - 1
+                    For Nr As Integer = 15 To LinAry.Length
 
-                        Dim Rad1 As String = LinAry(Nr).Replace(vbLf, "")
+                        Dim Rad1 As String = If(Nr = LinAry.Length, "", LinAry(Nr).Replace(vbLf, ""))
 
                         Dim NewArc As Boolean = False
 
@@ -239,7 +239,7 @@ Partial Public Class MapFile
 
                             ' PntLst(0) is the record header, and its first character chooses
                             ' point, line or note.
-                            If PntLst(0).Length > 0 Then
+                            If PntLst.Count > 0 AndAlso PntLst(0).Length > 0 Then
 
                                 Select Case PntLst(0).Substring(0, 1)
 
@@ -899,9 +899,9 @@ Partial Public Class MapFile
 
                             Dim LatLonLst As New List(Of Point3d)
 
-                            ' Coordinate tokens are collected until the first key¦value token,
-                            ' which ends the vertex list.
-                            Do While Not ItmLst(Idx).Contains("¦")
+                            ' Coordinate tokens are collected until the first other token (a
+                            ' key¦value token, the next geometry word or END), which ends the vertex list.
+                            Do While Not ItmLst(Idx).Contains("¦") AndAlso IsNumeric(ItmLst(Idx).Split(","c)(0))
 
                                 Dim CrdLst As New List(Of String)(ItmLst(Idx).Split(","c))
 
@@ -1082,6 +1082,8 @@ Partial Public Class MapFile
 
                         End If
 
+                        Exit For
+
                     Next
 
                 Next
@@ -1204,7 +1206,7 @@ Partial Public Class MapFile
                                 ' here.
                                 LblTxt.Location = Str2P3D(Extract(xMbr.InnerXml, "<gml:coordinates>", "</gml:coordinates>"), "XYZ")
                                 LblTxt.Height = CDbl(Extract(xMbr.InnerXml, "<osgb:height>", "</osgb:height>"))
-                                LblTxt.Rotation = CDbl(Extract(xMbr.InnerXml, "<osgb:orientation>", "</osgb:orientation>")) / 10
+                                LblTxt.Rotation = CDbl(Extract(xMbr.InnerXml, "<osgb:orientation>", "</osgb:orientation>")) / 10 * Math.PI / 180
                                 LblTxt.Contents = Extract(xMbr.InnerXml, "<osgb:textString>", "</osgb:textString>")
                                 ' InnerXml keeps XML escapes, so "&amp;" is turned back into "&"
                                 ' for the label text.
@@ -1635,7 +1637,7 @@ Partial Public Class MapFile
 
                                     For Each xChd As XmlNode In ChdLst
 
-                                        If xChd.InnerText.Length < 256 Then ExtDic.Add(xChd.Name, xChd.InnerText)
+                                        If xChd.InnerText.Length < 256 AndAlso Not ExtDic.ContainsKey(xChd.Name) Then ExtDic.Add(xChd.Name, xChd.InnerText)
 
                                     Next
 
@@ -1696,7 +1698,7 @@ Partial Public Class MapFile
 
                             If Not xChd.LocalName.ToUpper.Equals("ELE") Then
 
-                                If xChd.InnerText.Length < 256 Then ExtDic.Add(xChd.Name, xChd.InnerText)
+                                If xChd.InnerText.Length < 256 AndAlso Not ExtDic.ContainsKey(xChd.Name) Then ExtDic.Add(xChd.Name, xChd.InnerText)
 
                             End If
 
@@ -1999,6 +2001,8 @@ Partial Public Class MapFile
 
                                         Case "POLYGON", "LINESTRING"
 
+                                            If Ent IsNot Nothing Then _EntLst.Add(Ent)
+
                                             Ent = KmlPolyline(xGeo, _CurLay, Elv, "")
 
                                             If Ent IsNot Nothing Then
@@ -2152,12 +2156,12 @@ Partial Public Class MapFile
 
                                     ' 09 96 and 09 99 both clear the key. Points after them
                                     ' without a code of their own are not added to any line.
-                                    ClsDic.Add(CodKey, True)
+                                    ClsDic(CodKey) = True
                                     CodKey = ""
 
                                 ElseIf StrLst(1) = "99" Then
 
-                                    ClsDic.Add(CodKey, False)
+                                    ClsDic(CodKey) = False
                                     CodKey = ""
 
                                 End If
@@ -2221,6 +2225,8 @@ Partial Public Class MapFile
                     Next
 
                 End If
+
+                _ValMap = True
 
             Case ".LIN"
 
@@ -2946,6 +2952,8 @@ Partial Public Class MapFile
                     _EntLst.Add(NewPln)
 
                 End If
+
+                _ValMap = True
 
             Case ".XML" ' LandXML
 
