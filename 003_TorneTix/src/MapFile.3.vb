@@ -119,7 +119,7 @@ Partial Public Class MapFile
                             For Each Kvp As KeyValuePair(Of String, String) In HshPpt
                                 PptCnt += 1
                                 ' PptCnt leaves out the comma after the last property.
-                                Str.AppendLine(StrDup(3, vbTab) & "'" & Kvp.Key & "': '" & Kvp.Value & "'" & If(PptCnt < HshPpt.Count, ",", ""))
+                                Str.AppendLine(StrDup(3, vbTab) & "'" & Kvp.Key & "': '" & Kvp.Value.Replace("'", "\u0027") & "'" & If(PptCnt < HshPpt.Count, ",", ""))
                             Next
                             Str.AppendLine(StrDup(2, vbTab) & "}")
                             Str.AppendLine(StrDup(1, vbTab) & "}")
@@ -135,8 +135,8 @@ Partial Public Class MapFile
 
                     Using Sw As New IO.StreamWriter(FilNam, False, Text.Encoding.Default)
                         ' Keys and values were built with single quotes. Every single quote in the
-                        ' text becomes a double quote here, including any inside property values
-                        ' or entity text.
+                        ' text becomes a double quote here. Apostrophes in property values were
+                        ' already written as \u0027, so they are kept.
                         Sw.Write(Str.ToString.Replace("'", """"))
                         Sw.Close()
                         FlgWrt = True
@@ -161,9 +161,9 @@ Partial Public Class MapFile
                 Str.AppendLine(StrDup(0, vbTab) & "<gml:FeatureCollection xmlns:xsi='http://www.w3c.org/2001/XMLSchema-instance' xsi:schemaLocation='" & XsdNam & ".xsd' xmlns:ogr='http://ogr.maptools.org/' xmlns:gml='http://www.opengis.net/gml'>")
                 Str.AppendLine(StrDup(1, vbTab) & "<gml:boundedBy>")
                 Str.AppendLine(StrDup(2, vbTab) & "<gml:Envelope srsName='" & "EPSG:" & DwgCod & "' srsDimension='3'>")
-                ' Corners are written in Y X Z order.
-                Str.AppendLine(StrDup(3, vbTab) & String.Format("<gml:lowerCorner>{0} {1} {2}</gml:lowerCorner>", GmlExt.MinPoint.Y, GmlExt.MinPoint.X, GmlExt.MinPoint.Z))
-                Str.AppendLine(StrDup(3, vbTab) & String.Format("<gml:upperCorner>{0} {1} {2}</gml:upperCorner>", GmlExt.MaxPoint.Y, GmlExt.MaxPoint.X, GmlExt.MaxPoint.Z))
+                ' Corners are written in X Y Z order, as the positions are.
+                Str.AppendLine(StrDup(3, vbTab) & String.Format("<gml:lowerCorner>{0} {1} {2}</gml:lowerCorner>", GmlExt.MinPoint.X, GmlExt.MinPoint.Y, GmlExt.MinPoint.Z))
+                Str.AppendLine(StrDup(3, vbTab) & String.Format("<gml:upperCorner>{0} {1} {2}</gml:upperCorner>", GmlExt.MaxPoint.X, GmlExt.MaxPoint.Y, GmlExt.MaxPoint.Z))
                 Str.AppendLine(StrDup(2, vbTab) & "</gml:Envelope>")
                 Str.AppendLine(StrDup(1, vbTab) & "</gml:boundedBy>")
 
@@ -181,9 +181,8 @@ Partial Public Class MapFile
                             StrPosLst &= IIf(J > 0, " ", "")
                             StrPosLst &= String.Format("{0} {1} {2}", LstPntCol(J).X, LstPntCol(J).Y, LstPntCol(J).Z)
                         Next
-                        Str.AppendLine(StrDup(2, vbTab) & "<gml:id='" & CStr(Ent.ObjectId.Handle.Value) & "'>")
                         Str.AppendLine(StrDup(2, vbTab) & "<gml:curveProperty>")
-                        Str.AppendLine(StrDup(3, vbTab) & "<gml:LineString srsName='" & "EPSG:" & DwgCod & "' srsDimension='3'>")
+                        Str.AppendLine(StrDup(3, vbTab) & "<gml:LineString gml:id='" & CStr(Ent.ObjectId.Handle.Value) & "' srsName='" & "EPSG:" & DwgCod & "' srsDimension='3'>")
                         Str.AppendLine(StrDup(4, vbTab) & "<gml:posList>" & StrPosLst.Trim & "</gml:posList>")
                         Str.AppendLine(StrDup(3, vbTab) & "</gml:LineString>")
                         Str.AppendLine(StrDup(2, vbTab) & "</gml:curveProperty>")
@@ -204,7 +203,7 @@ Partial Public Class MapFile
                 Dim DwgCod As String = Project.DwgCodeGet()
 
                 If DwgCod.IsValid Then
-                    Using Sw As New IO.StreamWriter(FilNam, False, Text.Encoding.Default)
+                    Using Sw As New IO.StreamWriter(FilNam, False, New Text.UTF8Encoding(False))
                         Using SupObj As New ProjectX(DwgCod, "LL84")
                             Sw.WriteLine("<?xml version='1.0' encoding='utf-8'?>")
                             Sw.WriteLine("<gpx version='" & "1.1" & "' creator='" & "AlreMex C3DTools http://www.alremex.example " & My.Application.Info.Version.ToString & "'>")
@@ -461,7 +460,7 @@ Partial Public Class MapFile
                     If StrNod.Length >= 2 Then StrNod = StrNod.Substring(0, StrNod.Length - 2)
                     StrDwg = StrDwg.Replace("NODELIST", StrNod)
 
-                    Using Sw As New IO.StreamWriter(FilNam, False, Text.Encoding.Default)
+                    Using Sw As New IO.StreamWriter(FilNam, False, New Text.UTF8Encoding(False))
                         Sw.Write(StrDwg)
                         Sw.Close()
                         FlgWrt = True
