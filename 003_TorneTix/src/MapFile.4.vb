@@ -133,7 +133,7 @@ Partial Public Class MapFile
                                     Case Autodesk.AutoCAD.DatabaseServices.UnitsValue.Meters
                                         PlnObj.ConstantWidth = (Val(NamNod.InnerText) * 0.3)
                                     Case Autodesk.AutoCAD.DatabaseServices.UnitsValue.Yards
-                                        PlnObj.ConstantWidth = (Val(NamNod.InnerText) * 1.0)
+                                        PlnObj.ConstantWidth = (Val(NamNod.InnerText) / 3.0)
                                 End Select
                             Case "COLOR"
                                 PlnObj.Color = Gei2Color(NamNod.InnerText)
@@ -154,7 +154,7 @@ Partial Public Class MapFile
         If CooLst.Count > 2 Then
             ZCoo = CDbl(CooLst(2))
         End If
-        Dim TxTPnt As Point3d = New Point3d(XCoo, YCoo, 0.0)
+        Dim TxTPnt As Point3d = New Point3d(XCoo, YCoo, ZCoo)
         Dim PntObj As New DBPoint(TxTPnt)
         PntObj.SetDatabaseDefaults()
         PntObj.LayerId = LayOid
@@ -238,18 +238,21 @@ Partial Public Class MapFile
             If XmlNam.Contains("LinearRing") Then
             Else
                 If _XmlDic.ContainsKey(XmlNam) = False Then
-                    _XmlDic.Add(XmlNam, StripPrefix(CurNod.InnerText))
+                    _XmlDic.Add(XmlNam, CurNod.InnerText)
                 End If
             End If
         ElseIf TypeOf CurNod Is XmlComment Then
             Dim XmlDum As Integer = 0
         End If
+        If Not TypeOf CurNod Is XmlElement AndAlso CurNod.NextSibling IsNot Nothing Then
+            BuildXmlList(CurNod.NextSibling)
+        End If
 
     End Sub
 
     ''' <summary>
-    ''' Cuts up to the colon only when exactly one colon occurs. Values pass through too, so "12:30"
-    ''' becomes "30".
+    ''' Cuts up to the colon only when exactly one colon occurs. Attribute values pass through too, so
+    ''' "12:30" becomes "30"; element text does not.
     ''' </summary>
     Private Function StripPrefix(ByVal ChkStr As String) As String
         ' Reduce <gml:pos> to pos
