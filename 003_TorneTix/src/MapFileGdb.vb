@@ -293,6 +293,7 @@ Public Class MapFileGdb
                 ' Closed polylines export as polygons and open ones as polylines.
                 LayNam &= IIf(IsClose, "_PG", "_PL")
               Case Else
+                Continue For
             End Select
 
             If Not ExpDic.ContainsKey(LayNam) Then
@@ -374,6 +375,7 @@ Public Class MapFileGdb
                   Cursor = Cursors.WaitCursor
                   EchoString(ActEdt(), "DS> Listing Extracted Tables ... ", False)
                   GenSystem.DoEvents()
+                  DatSet.Reset()
                   DatSet.ReadXmlSchema(XsdFil)
                   DatSet.ReadXml(XmlFil)
 
