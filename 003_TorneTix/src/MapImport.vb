@@ -18,11 +18,16 @@ Public Class MapImport
         If PrcGrd.RowCount > 0 Then
 
             If LimApp.Checked = True Then
-                ' Text boxes are converted to Double implicitly. LimLlx and LimUrx are easting
-                ' (X), and LimLly and LimUry are northing (Y). Text that is not a number throws
-                ' here.
-                Dim UslLll As New Point3d(LimLlx.Text, LimLly.Text, 0)
-                Dim UslUrr As New Point3d(LimUrx.Text, LimUry.Text, 0)
+                ' Text boxes are parsed to Double. LimLlx and LimUrx are easting
+                ' (X), and LimLly and LimUry are northing (Y). Text that is not a number stops
+                ' the import with a message.
+                Dim LlxVal, LlyVal, UrxVal, UryVal As Double
+                If Not (Double.TryParse(LimLlx.Text, LlxVal) AndAlso Double.TryParse(LimLly.Text, LlyVal) AndAlso Double.TryParse(LimUrx.Text, UrxVal) AndAlso Double.TryParse(LimUry.Text, UryVal)) Then
+                    MsgBox("Limits Must Be Numbers!", MsgBoxStyle.Exclamation, Me.Text)
+                    Exit Sub
+                End If
+                Dim UslLll As New Point3d(LlxVal, LlyVal, 0)
+                Dim UslUrr As New Point3d(UrxVal, UryVal, 0)
                 LimExt = New Extents3d(UslLll, UslUrr)
             End If
 
