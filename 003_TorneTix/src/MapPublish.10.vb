@@ -33,7 +33,7 @@ Partial Public Class MapPublish
             Case OutKml.Checked
                 '-----Placemark and entity name
                 SrcSB.AppendLine(StrDup(3, vbTab) & "<Placemark>")
-                SrcSB.AppendLine(StrDup(4, vbTab) & "<name>" & EntNam & "</name>")
+                SrcSB.AppendLine(StrDup(4, vbTab) & "<name>" & System.Security.SecurityElement.Escape(EntNam) & "</name>")
                 '-----Multi geometry
                 SrcSB.AppendLine(StrDup(4, vbTab) & "<MultiGeometry>")
                 '-----Polyline list

@@ -43,7 +43,7 @@ Partial Public Class MapPublish
 
     Private Sub EarthAddPoint(ByRef StrBld As StringBuilder, SvyPnt As SurveyPoint, GeoPnt As Point3d, PrpDic As Dictionary(Of String, String))
         StrBld.AppendLine(StrDup(3, vbTab) & "<Placemark>")
-        StrBld.AppendLine(StrDup(4, vbTab) & "<name>" & SvyPnt.Point & "</name>")
+        StrBld.AppendLine(StrDup(4, vbTab) & "<name>" & System.Security.SecurityElement.Escape(SvyPnt.Point) & "</name>")
         ' The table sits inside CDATA, so its HTML tags pass through the KML XML unparsed and are
         ' shown in the placemark balloon.
         StrBld.Append(StrDup(4, vbTab) & "<description><![CDATA[<table>")
@@ -86,7 +86,7 @@ Partial Public Class MapPublish
         If Me.KmlPrp.Checked Then
             ' With properties turned on, PrpDic must contain a "Name" key, or Item throws
             ' KeyNotFoundException.
-            StrBld.AppendLine(StrDup(4, vbTab) & "<name>" & PrpDic.Item("Name") & "</name>")
+            StrBld.AppendLine(StrDup(4, vbTab) & "<name>" & System.Security.SecurityElement.Escape(PrpDic.Item("Name")) & "</name>")
             StrBld.Append(StrDup(4, vbTab) & "<description><![CDATA[<table>")
             For Each DicKvp As KeyValuePair(Of String, String) In PrpDic
                 StrBld.Append("<tr><td align='right' valign='top'>" & DicKvp.Key & ":</td><td><b>" & DicKvp.Value.Replace("&", "+") & "</b></td></tr>")
@@ -130,7 +130,7 @@ Partial Public Class MapPublish
         If Me.KmlPrp.Checked Then
             ' With properties turned on, PrpDic must contain a "Name" key, or Item throws
             ' KeyNotFoundException.
-            StrBld.AppendLine(StrDup(4, vbTab) & "<name>" & PrpDic.Item("Name") & "</name>")
+            StrBld.AppendLine(StrDup(4, vbTab) & "<name>" & System.Security.SecurityElement.Escape(PrpDic.Item("Name")) & "</name>")
             StrBld.AppendLine(StrDup(4, vbTab) & "<description><![CDATA[<table>")
             For Each DicKvp As KeyValuePair(Of String, String) In PrpDic
                 StrBld.Append("<tr><td align='right' valign='top'>" & DicKvp.Key.Replace("&", "&amp;") & ":</td><td><b>" & DicKvp.Value.Replace("&", "+") & "</b></td></tr>")
