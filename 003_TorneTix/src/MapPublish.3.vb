@@ -110,7 +110,7 @@ Partial Public Class MapPublish
         Dim Res As String = SelectItem("Select Block", BlkLst, False)
         ' An empty result means no block was chosen, and the grid is left unchanged.
         If Res.Length > 0 Then
-            If KmlGrd.CurrentCell Is Nothing Then KmlGrd.Rows.Add(1)
+            If KmlGrd.CurrentCell Is Nothing Then KmlGrd.CurrentCell = KmlGrd.Item("BlkNam", KmlGrd.Rows.Add(1))
             KmlGrd.Item("BlkNam", KmlGrd.CurrentCell.RowIndex).Value = Res
             ' Marking the cell dirty makes the grid treat the programmatic value as a user edit.
             KmlGrd.NotifyCurrentCellDirty(True)
@@ -134,6 +134,7 @@ Partial Public Class MapPublish
             OpnDlg.Title = "Select Image File"
 
             If OpnDlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                If KmlGrd.CurrentCell Is Nothing Then KmlGrd.CurrentCell = KmlGrd.Item("ImgFil", KmlGrd.Rows.Add(1))
                 KmlGrd.Item("ImgFil", KmlGrd.CurrentCell.RowIndex).Value = OpnDlg.FileName
                 KmlGrd.NotifyCurrentCellDirty(True)
             End If
