@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Text
 Imports System.IO.Path
+Imports System.Globalization
 Imports DotNetSupp
 Imports Civil3DCmdExt
 Imports AppExtenders
@@ -25,6 +26,7 @@ Partial Public Class MapPublish
     If (FilNam.TextLength > 0) Then
       Dim dwgOut As String = FilNam.Text
       TabCon.Enabled = False
+      Try
       ' Lets the form repaint with the tabs disabled before the long export starts.
       GenSystem.DoEvents()
       Dim elvOff As Single = System.Convert.ToDouble(GeoFpv.Value) / 100  'convert to meters
@@ -142,6 +144,7 @@ Partial Public Class MapPublish
           ' itself. The layer key must already be in oDict.
           If (oLabels.Count > 0) Then
             For Each kv As KeyValuePair(Of String, List(Of ObjectId)) In oLabels
+              If (oDict.ContainsKey(kv.Key) = False) Then Continue For
               Dim oSelected As List(Of ObjectId) = oDict(kv.Key)
               For Each ol As ObjectId In kv.Value
                 If (oSelected.Contains(ol)) Then
@@ -155,6 +158,7 @@ Partial Public Class MapPublish
           ' Adds the pieces to their source layer's list, skipping ids already present.
           If (oCopied.Count > 0) Then
             For Each kv As KeyValuePair(Of String, List(Of ObjectId)) In oCopied
+              If (oDict.ContainsKey(kv.Key) = False) Then Continue For
               Dim oSelected As List(Of ObjectId) = oDict(kv.Key)
               For Each ol As ObjectId In kv.Value
                 If (oSelected.Contains(ol) = False) Then
@@ -279,7 +283,7 @@ Partial Public Class MapPublish
                         sb.AppendLine(StrDup(6, vbTab) & "<LinearRing>")
                         sb.AppendLine(StrDup(7, vbTab) & "<coordinates>")
                         For j As Integer = 0 To triLL.Count - 1
-                          sb.AppendLine(StrDup(8, vbTab) & triLL(j).X.ToString & "," & triLL(j).Y.ToString & "," & GenFormat.FormatSig(triLL(j).Z, 16))
+                          sb.AppendLine(StrDup(8, vbTab) & triLL(j).X.ToString(CultureInfo.InvariantCulture) & "," & triLL(j).Y.ToString(CultureInfo.InvariantCulture) & "," & GenFormat.FormatSig(triLL(j).Z, 16))
                         Next
                         sb.AppendLine(StrDup(7, vbTab) & "</coordinates>")
                         sb.AppendLine(StrDup(6, vbTab) & "</LinearRing>")
@@ -324,7 +328,7 @@ Partial Public Class MapPublish
                   sb.AppendLine(StrDup(6, vbTab) & "<LinearRing>")
                   sb.AppendLine(StrDup(7, vbTab) & "<coordinates>")
                   For j As Integer = 0 To v1.Count - 1
-                    sb.AppendLine(StrDup(8, vbTab) & v1(j).X.ToString & "," & v1(j).Y.ToString & "," & v1(j).Z.ToString)
+                    sb.AppendLine(StrDup(8, vbTab) & v1(j).X.ToString(CultureInfo.InvariantCulture) & "," & v1(j).Y.ToString(CultureInfo.InvariantCulture) & "," & v1(j).Z.ToString(CultureInfo.InvariantCulture))
                   Next
                   sb.AppendLine(StrDup(7, vbTab) & "</coordinates>")
                   sb.AppendLine(StrDup(6, vbTab) & "</LinearRing>")
@@ -439,22 +443,22 @@ Partial Public Class MapPublish
 
                   Dim iPath As String = maf.ActiveFileName
                   ' Inside a KMZ the image sits at the archive root beside doc.kml, so href is the
-                  ' bare file name. Without zipping it keeps the full local path.
+                  ' file name prefixed with its index in kmzRefs. Without zipping it keeps the full local path.
                   If (Me.KmlZip.Checked) Then
-                    kmzRefs.Add(maf.ActiveFileName)
-                    iPath = Path.GetFileName(iPath)
+                    If (kmzRefs.Contains(maf.ActiveFileName) = False) Then kmzRefs.Add(maf.ActiveFileName)
+                    iPath = kmzRefs.IndexOf(maf.ActiveFileName).ToString & "_" & Path.GetFileName(iPath)
                   End If
 
                   sb.AppendLine(StrDup(3, vbTab) & "<GroundOverlay>")
-                  sb.AppendLine(StrDup(4, vbTab) & "<name>" & rsr.Name & "</name>")
+                  sb.AppendLine(StrDup(4, vbTab) & "<name>" & System.Security.SecurityElement.Escape(rsr.Name) & "</name>")
                   sb.AppendLine(StrDup(4, vbTab) & "<Icon>")
-                  sb.AppendLine(StrDup(5, vbTab) & "<href>" & iPath & "</href>")
+                  sb.AppendLine(StrDup(5, vbTab) & "<href>" & System.Security.SecurityElement.Escape(iPath) & "</href>")
                   sb.AppendLine(StrDup(4, vbTab) & "</Icon>")
                   sb.AppendLine(StrDup(4, vbTab) & "<LatLonBox>")
-                  sb.AppendLine(StrDup(5, vbTab) & "<north>" & box.MaxPoint.Y.ToString & "</north>")
-                  sb.AppendLine(StrDup(5, vbTab) & "<south>" & box.MinPoint.Y.ToString & "</south>")
-                  sb.AppendLine(StrDup(5, vbTab) & "<east>" & box.MaxPoint.X.ToString & "</east>")
-                  sb.AppendLine(StrDup(5, vbTab) & "<west>" & box.MinPoint.X.ToString & "</west>")
+                  sb.AppendLine(StrDup(5, vbTab) & "<north>" & box.MaxPoint.Y.ToString(CultureInfo.InvariantCulture) & "</north>")
+                  sb.AppendLine(StrDup(5, vbTab) & "<south>" & box.MinPoint.Y.ToString(CultureInfo.InvariantCulture) & "</south>")
+                  sb.AppendLine(StrDup(5, vbTab) & "<east>" & box.MaxPoint.X.ToString(CultureInfo.InvariantCulture) & "</east>")
+                  sb.AppendLine(StrDup(5, vbTab) & "<west>" & box.MinPoint.X.ToString(CultureInfo.InvariantCulture) & "</west>")
                   sb.AppendLine(StrDup(4, vbTab) & "</LatLonBox>")
                   sb.AppendLine(StrDup(3, vbTab) & "</GroundOverlay>")
 
@@ -668,18 +672,18 @@ Partial Public Class MapPublish
             Directory.CreateDirectory(tmpDir)
             ' The main file in the archive is named doc.kml.
             Dim kml As String = tmpDir & "\doc.kml"
-            Using sw As New StreamWriter(kml, False, Encoding.Default)
+            Using sw As New StreamWriter(kml, False, New UTF8Encoding(False))
               sw.Write(sb.ToString) : sw.Close()
             End Using
             For Each png As String In kmzRefs
-              Dim fle As String = Path.GetFileName(png)
+              Dim fle As String = kmzRefs.IndexOf(png).ToString & "_" & Path.GetFileName(png)
               File.Copy(png, tmpDir & "\" & fle)
             Next
             ' The temp folder's contents, doc.kml plus the copied images, are zipped into dwgOut.
             GenCompression.CompressZip(tmpDir, dwgOut)
             Directory.Delete(tmpDir, True)
           Else
-            Using sw As New StreamWriter(dwgOut, False, Encoding.Default)
+            Using sw As New StreamWriter(dwgOut, False, New UTF8Encoding(False))
               sw.Write(sb.ToString) : sw.Close()
             End Using
           End If
@@ -694,8 +698,10 @@ Partial Public Class MapPublish
         End Using
       End Using
 
+      Finally
       TabCon.Enabled = True
       GenSystem.DoEvents()
+      End Try
     Else
       MsgBox("Output file is blank!", vbExclamation, Me.Text)
     End If
