@@ -39,9 +39,10 @@ Partial Public Class MapPublish
         If Me.FilNam.TextLength > 0 Then
             OutFil = Me.FilNam.Text
             ' Settings stay locked while the page is built, so the options read below cannot
-            ' change mid-run. They are unlocked again once the file has been written.
+            ' change mid-run. They are unlocked again when the run ends, even if it fails.
             Me.TabCon.Enabled = False
             DotNetSupp.GenSystem.DoEvents()
+            Try
             FacPtr = CSng(CDbl(Me.GeoFpv.Value) / 100)
             ' Every ToLatLon call below goes through this converter, from the drawing's DwgCod to
             ' LL84, and the Using block disposes it at the end.
@@ -123,7 +124,7 @@ Partial Public Class MapPublish
                     MapTxt.AppendLine(StrDup(3, vbTab) & "function initialize() {")
                     ' google.maps.LatLng takes latitude then longitude, so Y comes before X. The
                     ' option text must produce a google.maps.MapTypeId member name.
-                    MapTxt.AppendLine(StrDup(4, vbTab) & "var mapOptions = {zoom: " & Me.ZomIni.Text & ", center: new google.maps.LatLng(" & MapCen.Y.ToString & ", " & MapCen.X.ToString & "), mapTypeId: google.maps.MapTypeId." & GenStrings.SplitFirst(Me.GmpOpt.Text, "") & "};")
+                    MapTxt.AppendLine(StrDup(4, vbTab) & "var mapOptions = {zoom: " & Me.ZomIni.Text & ", center: new google.maps.LatLng(" & MapCen.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & MapCen.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "), mapTypeId: google.maps.MapTypeId." & GenStrings.SplitFirst(Me.GmpOpt.Text, "") & "};")
                     MapTxt.AppendLine(StrDup(4, vbTab) & "var map = new google.maps.Map(document.getElementById('map-canvas'), mapOptions);")
 
                     For Each LayPrp As KeyValuePair(Of String, List(Of ObjectId)) In LaySrt
@@ -155,7 +156,7 @@ Partial Public Class MapPublish
                                         For InxPtr = 0 To Me.KmlGrd.RowCount - 2
                                             ' Both sides are upper-cased, so block names match
                                             ' regardless of case.
-                                            If Me.KmlGrd.Item("BlkNam", InxPtr).Value.ToString.ToUpper = BlkNam Then
+                                            If System.Convert.ToString(Me.KmlGrd.Item("BlkNam", InxPtr).Value).ToUpper = BlkNam Then
                                                 ' This overwrites MapCen with the block's own
                                                 ' position; the view centre was already written into
                                                 ' mapOptions.
@@ -164,6 +165,7 @@ Partial Public Class MapPublish
                                                 BlkSiz = CSng(Me.KmlGrd.Item("ImgScl", InxPtr).Value)
                                                 BlkBgr = CBool(Me.KmlGrd.Item("ImgCol", InxPtr).Value)
 
+                                                If OutKml.Checked Then
                                                 MapTxt.AppendLine(StrDup(3, vbTab) & "<Placemark>")
                                                 MapTxt.AppendLine(StrDup(4, vbTab) & "<name></name>")
 
@@ -211,6 +213,12 @@ Partial Public Class MapPublish
                                                 MapTxt.AppendLine(StrDup(5, vbTab) & "</coordinates>")
                                                 MapTxt.AppendLine(StrDup(4, vbTab) & "</Point>")
                                                 MapTxt.AppendLine(StrDup(3, vbTab) & "</Placemark>")
+                                                Else
+                                                    ' A local path is written as a file URL: its backslashes would be escapes in the script string.
+                                                    Dim ImgUri As Uri = Nothing
+                                                    If Uri.TryCreate(BlkPth, UriKind.Absolute, ImgUri) Then BlkPth = ImgUri.AbsoluteUri
+                                                    MapTxt.AppendLine(StrDup(4, vbTab) & "new google.maps.Marker({position: new google.maps.LatLng(" & SupExtPoint3d.ToStringYX(MapCen) & "), icon: '" & BlkPth & "', map: map});")
+                                                End If
                                                 BlkFnd = True
                                                 Exit For
                                             End If
@@ -256,6 +264,15 @@ Partial Public Class MapPublish
                                     ' hatches are written as line segments of their pattern.
                                     If HatSid.PatternName.ToUpper = "SOLID" Then
                                         MulHrf = SupExtHatch.ToPolylines(HatSid)
+                                        MulPlg = New List(Of Polyline)
+                                        For Each HatRef As KeyValuePair(Of String, Polyline) In MulHrf
+                                            MulPlg.Add(HatRef.Value)
+                                        Next
+                                        PthClr = GenColor.Adjust(SupExtEntity.TrueColor(DwgEnt), CSng(Me.ColAdj.Value))
+                                        MapTxt.Append(MultiPoly(MapCod, DwgEnt.Handle.ToString, PthClr, MulPlg))
+                                        For Each PlgSeg As Polyline In MulPlg
+                                            PlgSeg.Dispose()
+                                        Next
                                     Else
                                         HatPth = SupExtHatch.ToSegments(HatSid)
                                         PthClr = GenColor.Adjust(SupExtEntity.TrueColor(DwgEnt), CSng(Me.ColAdj.Value))
@@ -336,8 +353,10 @@ Partial Public Class MapPublish
                     End If
                 End Using
             End Using
-            Me.TabCon.Enabled = True
-            DotNetSupp.GenSystem.DoEvents()
+            Finally
+                Me.TabCon.Enabled = True
+                DotNetSupp.GenSystem.DoEvents()
+            End Try
         Else
             ' Without an output file name nothing is generated.
             MsgBox("Output file is blank!", MsgBoxStyle.Exclamation, Me.Text)
