@@ -16,8 +16,9 @@ Private Sub GenerateLeaf()
     If FilNam.TextLength > 0 Then
         Dim FulLoc As String = FilNam.Text
         ' The tabs stay disabled while DoEvents pumps messages, so settings cannot change mid-run.
-        ' They are enabled again once the file has been written.
+        ' They are enabled again when the run ends, whether or not it succeeds.
         TabCon.Enabled = False
+        Try
         GenSystem.DoEvents()
 
         Dim LinFlt As Single = CDbl(GeoFpv.Value) / 100
@@ -230,12 +231,13 @@ Private Sub GenerateLeaf()
                                     ' row. Names are compared in upper case, and the first
                                     ' matching row wins through the Exit For below.
                                     For srw As Integer = 0 To KmlGrd.RowCount - 2
-                                        If KmlGrd.Item("BlkNam", srw).Value.ToString.ToUpper = val Then
+                                        If System.Convert.ToString(KmlGrd.Item("BlkNam", srw).Value).ToUpper = val Then
                                             Dim blkPos As Point3d = proj.ToLatLon(blkR.Position)
                                             Dim imgFil As String = CStr(KmlGrd.Item("ImgFil", srw).Value)
                                             Dim imgScl As Single = CType(KmlGrd.Item("ImgScl", srw).Value, Single)
                                             Dim imgCol As Boolean = CBool(KmlGrd.Item("ImgCol", srw).Value)
 
+                                            If OutKml.Checked Then
                                             strBld.AppendLine(StrDup(3, vbTab) + "<Placemark>")
                                             strBld.AppendLine(StrDup(4, vbTab) + "<name></name>")
 
@@ -291,6 +293,12 @@ Private Sub GenerateLeaf()
                                             strBld.AppendLine(StrDup(5, vbTab) + "</coordinates>")
                                             strBld.AppendLine(StrDup(4, vbTab) + "</Point>")
                                             strBld.AppendLine(StrDup(3, vbTab) + "</Placemark>")
+                                            Else
+                                                ' A local path is written as a file URL: its backslashes would be escapes in the script string.
+                                                Dim imgUri As Uri = Nothing
+                                                If Uri.TryCreate(imgFil, UriKind.Absolute, imgUri) Then imgFil = imgUri.AbsoluteUri
+                                                strBld.AppendLine(StrDup(3, vbTab) + "markers.push(L.marker([" + SupExtPoint3d.ToStringYX(blkPos) + "], {icon: L.icon({iconUrl: '" + imgFil + "'})}).addTo(map));")
+                                            End If
 
                                             bol = True
 
@@ -347,6 +355,15 @@ Private Sub GenerateLeaf()
                                 ' The pattern name is compared without regard to case.
                                 If htc.PatternName.ToUpper = "SOLID" Then
                                     Dim plyLst As List(Of KeyValuePair(Of String, Polyline)) = SupExtHatch.ToPolylines(htc)
+                                    Dim pls As New List(Of Polyline)
+                                    For Each plyRef As KeyValuePair(Of String, Polyline) In plyLst
+                                        pls.Add(plyRef.Value)
+                                    Next
+                                    Dim colVal As Color = DotNetSupp.GenColor.Adjust(SupExtEntity.TrueColor(ent), CType(ColAdj.Value, Single))
+                                    strBld.Append(MultiPoly(proj, ent.Handle.ToString, colVal, pls))
+                                    For Each pl As Polyline In pls
+                                        pl.Dispose()
+                                    Next
                                 Else
                                     Dim fkJnk As List(Of Segment) = SupExtHatch.ToSegments(htc)
                                     Dim colVal As Color = DotNetSupp.GenColor.Adjust(SupExtEntity.TrueColor(ent), CType(ColAdj.Value, Single))
@@ -448,8 +465,10 @@ Private Sub GenerateLeaf()
             End Using
         End Using
 
+        Finally
         TabCon.Enabled = True
         GenSystem.DoEvents()
+        End Try
     Else
         ' Nothing is generated without a file name.
         MsgBox("Output file is blank!", MsgBoxStyle.Exclamation, Text)
