@@ -159,7 +159,7 @@ Partial Public Class MapPublish
             ' label in GetTileLayer exactly.
             If LeaOvl.Item(0, R).Value = True Then
                 Dim UseObj As OverlayData = GetTileLayer(LeaOvl.Item(1, R).Value)
-                MinZom = Math.Min(MinZom, UseObj.MinZom)
+                MinZom = Math.Max(MinZom, UseObj.MinZom)
                 ' The maximum zoom is narrowed to the smallest maximum of the base layer and every
                 ' checked overlay, so no layer is asked for tiles past its range. Example: a base
                 ' max of 16 with an overlay max of 20 gives 16.
@@ -239,8 +239,8 @@ Partial Public Class MapPublish
                 ResStr.AppendLine(StrDup(8, vbTab) + "<coordinates>")
                 For K As Integer = 0 To LatLst.Count - 1
                     ' Z is written to 16 significant digits, while X and Y use the default
-                    ' ToString.
-                    ResStr.AppendLine(StrDup(9, vbTab) + LatLst(K).X.ToString + "," + LatLst(K).Y.ToString + "," + GenFormat.FormatSig(LatLst(K).Z, 16))
+                    ' ToString of the invariant culture.
+                    ResStr.AppendLine(StrDup(9, vbTab) + LatLst(K).X.ToString(Globalization.CultureInfo.InvariantCulture) + "," + LatLst(K).Y.ToString(Globalization.CultureInfo.InvariantCulture) + "," + GenFormat.FormatSig(LatLst(K).Z, 16))
                 Next
                 ResStr.AppendLine(StrDup(8, vbTab) + "</coordinates>")
                 ResStr.AppendLine(StrDup(7, vbTab) + "</LinearRing>")
