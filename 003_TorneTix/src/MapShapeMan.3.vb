@@ -474,7 +474,7 @@ Bypass: If GenStrings.IsInvalid(RtnStr) Then
                     Case ShapeSupport.ShapeType.Polyline, ShapeSupport.ShapeType.Polygon, ShapeSupport.ShapeType.PolylineZ, ShapeSupport.ShapeType.PolygonZ
 
                         ' Instantiate a new extent
-                        Dim GeExt As New Extents3d()
+                        Dim GeExt As New Extents3d() : Dim ExtSet As Boolean = False
 
                         ' Extract the points
                         Call GenPanel.AddOverlay(DwgVue, "S|255|45|174|242|0")
@@ -496,7 +496,9 @@ Bypass: If GenStrings.IsInvalid(RtnStr) Then
                                 End If
 
                                 ' Add to the Extents
-                                For Each PntTmp As Point3d In LinTmp : GeExt.AddPoint(PntTmp) : Next
+                                For Each PntTmp As Point3d In LinTmp
+                                    If ExtSet Then GeExt.AddPoint(PntTmp) Else GeExt = New Extents3d(PntTmp, PntTmp) : ExtSet = True
+                                Next
 
                             Next
 
