@@ -230,9 +230,9 @@ Partial Public Class MapShapeMan
 
                         Dim AcExpNod As TreeNode = AcTrnNod.Nodes.Add(ExpKee, ExpKee)
                         TreeViewExt.HideCheckBox(AcExpNod)
-                        ' Each collection needs at least one object, because Item(0) throws on an
-                        ' empty list. Only the first object's class is recorded.
-                        AcObjTyp.Add(AcExpNod.Name, ExpVal.Item(0).ObjectClass.Name)
+                        ' An empty collection records no class. Only the first object's class is
+                        ' recorded.
+                        If ExpVal.Count > 0 Then AcObjTyp.Add(AcExpNod.Name, ExpVal.Item(0).ObjectClass.Name)
 
                         Dim AcGdaNod As TreeNode = AcExpNod.Nodes.Add(ExpKee & "_DATA", "Object Data")
                         TreeViewExt.HideCheckBox(AcGdaNod)
