@@ -250,6 +250,36 @@ Public Class FigureDialogTests
         IO.File.Delete(Fil)
     End Sub
 
+    ' FeaEdtCmd eXport then Import under a comma-decimal culture (de-DE): feature line 0,0,0 / 12.5,7.25,3.5 is written as
+    ' "12.5,7.25,3.5,0" and comes back with the same points.
+    <Fact>
+    Public Sub FeatureLinesExportImportCommaCulture()
+        Dim Cul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".fef")
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Dim Doc As Document = TestHost.NewDrawing()
+            Dim Pln As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 12.5, 7.25, 3.5)
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                CivFeature.FeatureAdd(Pln, "", "Standard", Nothing)
+                T.Commit()
+            End Using
+            FormDriver.ClearFileDialogs()
+            FormDriver.AnswerNextFileDialog(Fil)
+            HostIOFeed("eXport", "ALL")
+            FeaCmdUtils.EditCommands()
+            Assert.Contains("12.5,7.25,3.5,0", IO.File.ReadAllLines(Fil))
+            Dim Doc2 As Document = TestHost.NewDrawing()
+            FormDriver.AnswerNextFileDialog(Fil)
+            HostIOFeed("Import")
+            FeaCmdUtils.EditCommands()
+            Assert.Equal({New Point3d(0, 0, 0), New Point3d(12.5, 7.25, 3.5)}, AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc2).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).Select(Function(P) R(P)).ToArray())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Cul
+            IO.File.Delete(Fil)
+        End Try
+    End Sub
+
     ' FeaEdtCmd Elevation Add Surface: feature line 0,0,50 → 0,80,58, surface z = 100 + 0.1y, interval 20: elevation points
     ' 0,20,102 / 0,40,104 / 0,60,106 (the surface's elevations at the stations' plan positions).
     <Fact>
