@@ -127,6 +127,26 @@ Public Class EntityDataTests
         Assert.Contains("DS> 2 Qualifying Objects Found.", Out())
     End Sub
 
+    ' EntDatMan on an object data table: table PARCELS (OWNER) written for A (Smith), written back for B (Jones), then field
+    ' OWNER renamed to HOLDER: A reads HOLDER=Smith and B HOLDER=Jones.
+    <Fact>
+    Public Sub ObjectDataWriteBackAndRename()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim A As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        Dim B As ObjectId = AddPoly(Doc, False, 0, 5, 10, 5)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            For Each Row As Object() In {New Object() {A, "Smith"}, New Object() {B, "Jones"}}
+                Dim Tbl As New System.Data.DataTable()
+                Tbl.Columns.Add("Handle") : Tbl.Columns.Add("OWNER")
+                Tbl.Rows.Add(CType(Row(0), ObjectId).Handle.Value.ToString("X"), Row(1))
+                Assert.True(EntityData.SetDataTable("OD¦PARCELS", Tbl))
+            Next
+            EntityData.FieldRename("OD¦PARCELS", "OWNER", "HOLDER")
+            Assert.Equal("Smith", EntityData.GetDataDict(A, "OD¦PARCELS")("HOLDER"))
+            Assert.Equal("Jones", EntityData.GetDataDict(B, "OD¦PARCELS")("HOLDER"))
+        End Using
+    End Sub
+
     ' EntDatCnv: the extended-data table converted to a property set (old kept): the object's property set holds Owner=Smith.
     <Fact>
     Public Sub ConvertToPropertySet()
