@@ -870,6 +870,22 @@ Public Class PointsDialogTests
         Assert.Equal({"MH*", "TREE*"}, KeyCodes(Doc).ToArray())
     End Sub
 
+    ' PntDesKey: the Group cell of key TREE* edited and left at its set "Survey", then OK: both keys MH* and TREE* stay.
+    <Fact>
+    Public Sub DescriptionKeysGroupUnchanged()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddKeys(Doc, "MH*", "TREE*")
+        Drive(New PntDescKeys(), Sub(F)
+                                     Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                     Grd.CurrentCell = Grd.Rows.Cast(Of DataGridViewRow).Single(Function(R) System.Convert.ToString(R.Cells(1).Value) = "TREE*").Cells(0)
+                                     Grd.BeginEdit(True)
+                                     Grd.EditingControl.Text = "Survey"
+                                     Grd.EndEdit()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal({"MH*", "TREE*"}, KeyCodes(Doc).ToArray())
+    End Sub
+
     ' PntDrwAut: with Generic Connect, the control row EP (3DPoly, open) joins the points coded EP into one 3D polyline; the tree is left out.
     <Fact>
     Public Sub AutoDrawConnectsCodes()
