@@ -180,6 +180,28 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    ' SurStyVis: EG and OG hidden by the first run, EG erased, second run: OG gets its own style back (the erased EG is
+    ' skipped; opening it threw and the restore never ran).
+    <Fact>
+    Public Sub SurStyVis_RestoresAfterAHiddenSurfaceWasErased()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Eg As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 0, 10, 0, 1, 0, 10, 2)
+        Dim Og As ObjectId = MakeTin(Doc.Database, "OG", 0, 0, 5, 10, 0, 6, 0, 10, 7)
+        Dim OwnSty As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            OwnSty = CType(Tr.GetObject(Og, OpenMode.ForRead), CivDb.Surface).StyleId
+        End Using
+        SurCmdUtils.Visibility()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Tr.GetObject(Eg, OpenMode.ForWrite).Erase()
+            Tr.Commit()
+        End Using
+        SurCmdUtils.Visibility()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal(OwnSty, CType(Tr.GetObject(Og, OpenMode.ForRead), CivDb.Surface).StyleId)
+        End Using
+    End Sub
+
     ' SurTinGrd: a TIN sampled at interval 10 over a window, written as an ESRI ASCII grid the grid file class reads back.
     <Fact>
     Public Sub SurTinGrd_WritesGridFileOfTheTin()
