@@ -575,6 +575,20 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    ' SurDelPts: Contour rule at interval 1 and tolerance 0.01: the vertex at 10.995 lies 0.005 below contour 11 and stays
+    ' with the four on whole elevations (it was measured 0.995 above contour 10 and deleted).
+    <Fact>
+    Public Sub SurDelPts_ContourRuleKeepsPointJustBelowContour()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 10, 10, 0, 11, 10, 10, 12, 0, 10, 13, 5, 5, 10.995)
+        HostIO.Feed({Hex(Id), "", "Contour", "1", "0.01"})
+        SurCmdUtils.DeletePoints()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal(5, Sur.Vertices.Count)
+        End Using
+    End Sub
+
     ' SurDrwMes: interval 50 over a 100 × 100 window of the plane z = 10 + x/10, Average labels: a 3 × 3 mesh of 4
     ' faces with the sampled elevations, and one label per cell holding the mean of its corners.
     <Fact>
