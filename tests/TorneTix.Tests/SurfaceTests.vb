@@ -779,6 +779,21 @@ Public Class SurfaceTests
         Assert.Equal(Id, Lab.FeatureId)
     End Sub
 
+    ' SurElvLab: Import of an X,Y,Z file whose first line is the header "X,Y,Z": the header is skipped and the line
+    ' 20,30,0 gives one spot label at 20,30 (the header's conversion threw and no label was made).
+    <Fact>
+    Public Sub SurElvLab_ImportSkipsTextHeader()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 10, 100, 0, 10, 100, 100, 10, 0, 100, 10)
+        Dim Fil As String = TempName(".csv")
+        IO.File.WriteAllLines(Fil, {"X,Y,Z", "20,30,0"})
+        FormDriver.AnswerNextFileDialog(Fil)
+        HostIO.Feed({Hex(Id), "Import"})
+        SurCmdUtils.ElevLabels()
+        Dim Lab As CivDb.SurfaceElevationLabel = Assert.Single(ModelEntities(Of CivDb.SurfaceElevationLabel)(Doc.Database))
+        Assert.Equal(New Point2d(20, 30), Lab.Location)
+    End Sub
+
     ' SurSlpLab: Add at two selected points (vertex interval): one slope label at each point.
     <Fact>
     Public Sub SurSlpLab_AddsSlopeLabelsAtObjects()
