@@ -823,6 +823,24 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    ' SurFacCmd: Merge on triangle A (0,0 10,0 0,10), B (10,0 10,10 0,10) sharing A's edge 10,0-0,10 and C (0,0 0,10
+    ' -10,5) sharing A's edge 0,0-0,10: A takes in B and becomes the square (area 100), B is erased, C stays (area 50).
+    <Fact>
+    Public Sub SurFacCmd_MergeJoinsATriangleWithOneNeighbour()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Tri As Func(Of Double(), Face) = Function(P) New Face(New Point3d(P(0), P(1), 0), New Point3d(P(2), P(3), 0), New Point3d(P(4), P(5), 0), New Point3d(P(4), P(5), 0), True, True, True, True)
+        Dim A As ObjectId = AddEntity(Doc.Database, Tri({0, 0, 10, 0, 0, 10}))
+        AddEntity(Doc.Database, Tri({10, 0, 10, 10, 0, 10}))
+        Dim C As ObjectId = AddEntity(Doc.Database, Tri({0, 0, 0, 10, -10, 5}))
+        HostIO.Feed({"Merge", "ALL"})
+        SurCmdUtils.FaceCmds()
+        Dim Fcs As List(Of Face) = ModelEntities(Of Face)(Doc.Database)
+        Assert.Equal({A, C}, Fcs.Select(Function(F) F.ObjectId).ToArray())
+        Dim Sq As Face = Fcs(0)
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0), New Point3d(0, 10, 0)}, Enumerable.Range(0, 4).Select(Function(I) Sq.GetVertexAt(CShort(I))).ToArray())
+        Assert.Equal(New Point3d(-10, 5, 0), Fcs(1).GetVertexAt(2))
+    End Sub
+
     ' dsmw_maketin: (dsmw_maketin '("data.asc") "LISPTIN" p1 p2) with a window round the upper row of the grid file:
     ' T, and a TIN named LISPTIN holding the three nodes inside the window.
     <Fact>
