@@ -45,6 +45,26 @@ Public Class AppTests
         Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(DllPath), "C3DTools.cuix")))
     End Sub
 
+    ' Loaded with no drawing open (the host's start page): Initialize still runs to its end without an editor, here
+    ' refreshing the moved DLL's LOADER path, and throws nothing.
+    <Fact>
+    Public Sub InitializeRunsWithNoDrawingOpen()
+        TestHost.NewDrawing()
+        Dim KeyNam As String = SupExtEditor.ProductKeyFull(SupExtEditor.ActEdt) & "\Applications\C3DTools"
+        Using Key As RegistryKey = Registry.CurrentUser.OpenSubKey(KeyNam, True)
+            Key.SetValue("LOADER", "/elsewhere/TorneTix.dll")
+        End Using
+        For Each Doc As Document In Application.DocumentManager.Cast(Of Document)().ToList()
+            Doc.CloseAndDiscard()
+        Next
+        Dim App As New AppStartup()
+        App.Initialize()
+        App.Terminate()
+        Using Key As RegistryKey = Registry.CurrentUser.OpenSubKey(KeyNam)
+            Assert.Equal(DllPath, Key.GetValue("LOADER").ToString)
+        End Using
+    End Sub
+
     Private Shared MovedTo As Point3d
     Private Shared MovedPnt As ObjectId
 
