@@ -144,6 +144,29 @@ Public Class EntityDataDialogTests
         End Using
     End Sub
 
+    ' CivNamRep: Process finds "Pile Ground", then the window is closed (Escape, close button) instead of OK: the
+    ' rename is rolled back and no transaction stays open on the drawing.
+    <Fact>
+    Public Sub ReplaceInCivilNamesClosedWithoutOk()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Sid As ObjectId = AddPlaneTin(Doc, 100, 0, 0)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CType(T.GetObject(Sid, OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Surface).Name = "Pile Ground"
+            T.Commit()
+        End Using
+        Drive(New CivObjReplace(), Sub(F)
+                                       F.IncNam.Checked = True
+                                       F.FndStr.Text = "Pile"
+                                       F.RepStr.Text = "Stockpile"
+                                       F.PrcChg.PerformClick()
+                                       F.Close()
+                                   End Sub)
+        Assert.Equal(0, Doc.Database.TransactionManager.NumberOfActiveTransactions)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal("Pile Ground", CType(T.GetObject(Sid, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Surface).Name)
+        End Using
+    End Sub
+
     ' EntDatMan: the object's row in the grid editor, its Owner cell edited to Jones and OK: the object's data reads Jones.
     <Fact>
     Public Sub GridEditorWritesEditedCells()
