@@ -452,6 +452,19 @@ Public Class AlignmentTests
         Assert.Equal("SIGNS", BlkLst(0).Layer)
     End Sub
 
+    ' AliBlkPlc: a row whose offset is left at its default empty text puts the block on the centreline, (50,0).
+    <Fact>
+    Public Sub AliBlkPlcEmptyOffsetIsOnTheCentreline()
+        Dim AliOid As ObjectId = NewAlignment()
+        AddBlockDef(AliOid.Database, "MK")
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    Ctl(Of WF.DataGridView)(F, "WrkGrd").Rows.Add("MK", "50", "", "1", "0", "SIGNS", "")
+                                    Ctl(Of WF.Button)(F, "Accept").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.AliBlkPlace())
+        Assert.Equal(New Point3d(50, 0, 0), Assert.Single(AllOf(Of BlockReference)()).Position)
+    End Sub
+
     Private Shared Function Labels() As List(Of StationOffsetLabel)
         Return AllOf(Of StationOffsetLabel)()
     End Function
