@@ -469,6 +469,15 @@ Public Class AlignmentTests
         Return AllOf(Of StationOffsetLabel)()
     End Function
 
+    ' AliLabOfs in Leader mode: the label's text goes to the picked leader second point (40,15), not 45 degrees off the point.
+    <Fact>
+    Public Sub AliLabOfsLeaderTextAtTheSecondPoint()
+        Dim AliOid As ObjectId = NewAlignment()
+        HostIO.Feed({AliOid.Handle.ToString(), "Leader", "20,5", "40,15", "1", "1", "Block", ""})
+        TorneTix.AliCmdUtils.LabelStaOfs()
+        Assert.Equal(New Point3d(40, 15, 0), Assert.Single(Labels()).LabelLocation)
+    End Sub
+
     ' AliLabOfs: a station/offset label at each picked point on the alignment (Block mode), in a loop that Enter ends.
     <Fact>
     Public Sub AliLabOfsLabelsPickedPoints()
