@@ -235,6 +235,45 @@ Public Class AppTests
         Assert.Equal({3.0, 7.0, 9.0}, Surs("EGW").Select(Function(P) P.Z).OrderBy(Function(Z) Z).ToArray())
     End Sub
 
+    ' dsmw_maketin on three files of the points (0,0,1) (10,0,2) (10,10,3) (0,10,4): a LAS 1.4 file of point format 7
+    ' (36-byte records, the colour after the GPS time), a LAS 1.2 file of format 2 with full 16-bit white (65535), and a
+    ' tab-separated XYZ file: each makes a TIN of those four points.
+    <Fact>
+    Public Sub LispMakeTinReadsLasFormatsAndTabbedXyz()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tt-app3-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Pts As Double()() = {New Double() {0, 0, 1}, New Double() {10, 0, 2}, New Double() {10, 10, 3}, New Double() {0, 10, 4}}
+        For Each Fmt As Byte In {7, 2}
+            Dim Las As New LASzip.Net.laszip
+            Las.clean()
+            Las.header.version_minor = If(Fmt = 7, CByte(4), CByte(2))
+            Las.header.point_data_format = Fmt
+            Las.header.number_of_point_records = If(Fmt = 7, 0UI, 4UI)
+            Las.header.extended_number_of_point_records = 4UL
+            Assert.Equal(0, Las.open_writer(IO.Path.Combine(Dir, "f" & Fmt & ".las"), False))
+            For Each P As Double() In Pts
+                Las.set_coordinates(P)
+                Las.point.rgb(0) = 65535 : Las.point.rgb(1) = 65535 : Las.point.rgb(2) = 65535
+                Las.write_point()
+            Next
+            Las.close_writer()
+        Next
+        IO.File.WriteAllLines(IO.Path.Combine(Dir, "tab.xyz"), Pts.Select(Function(P) String.Join(vbTab, P)).ToArray())
+        Try
+            For Each Nam As String In {"f7.las", "f2.las", "tab.xyz"}
+                Assert.True(CommandRunner.Execute("(dsmw_maketin '(""" & IO.Path.Combine(Dir, Nam) & """) """ & Nam.Replace(".", "") & """ nil nil)"))
+            Next
+        Finally
+            IO.Directory.Delete(Dir, True)
+        End Try
+        Dim Surs As Dictionary(Of String, List(Of Point3d)) = SurfaceVertices(Doc.Database)
+        For Each Nam As String In {"f7las", "f2las", "tabxyz"}
+            Assert.True(Surs.ContainsKey(Nam), TestHost.Output.ToString())
+            Assert.Equal({"0,0,1", "0,10,4", "10,0,2", "10,10,3"}, Surs(Nam).Select(Function(P) String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.##},{1:0.##},{2:0.##}", P.X, P.Y, P.Z)).OrderBy(Function(S) S).ToArray())
+        Next
+    End Sub
+
     ' A transparent command typed inside another command's prompt runs there (here UC, which the licence check refuses) and
     ' the outer command resumes with the next answer; a command not marked transparent is refused inside a prompt.
     <Fact>
