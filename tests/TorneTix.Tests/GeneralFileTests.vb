@@ -125,6 +125,24 @@ Public Class GeneralFileTests
         End Try
     End Sub
 
+    ' ObjCrdTrn, Sixparm (rigid) by three point pairs moved by (100,50): an MText of height 2.5 at 1,2 moves to 101,52 and
+    ' keeps its height (no scale: the average XY scale is 1).
+    <Fact>
+    Public Sub TransformRigidKeepsTextHeight()
+        Dim Doc As Document = TestHost.NewDrawing("Sixparm", "Points",
+                                                  "0,0", "10,0", "0,10", "100,50", "110,50", "100,60",
+                                                  "ALL", "List", "No")
+        CurvesTests.AddEnt(Doc, New MText() With {.Location = New Point3d(1, 2, 0), .TextHeight = 2.5, .Contents = "A"})
+        Try
+            GenCmdUtils.Transform()
+            Dim Txt As MText = FiguresTests.AllOf(Of MText)(Doc).Single()
+            Assert.Equal("101,52,0", R(Txt.Location))
+            Assert.Equal(2.5, Txt.TextHeight, 6)
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "ObjCrdTrn", "CanRec", False)
+        End Try
+    End Sub
+
     ' ObjCrdTrn, Lines: only two lines where three are needed: the points are not set and nothing moves.
     <Fact>
     Public Sub TransformNeedsThreeLines()
