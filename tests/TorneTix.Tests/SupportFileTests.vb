@@ -39,6 +39,28 @@ Public Class SupportFileTests
         End Try
     End Sub
 
+    ' ComSqlLite: a Boolean column and a null number are saved and read back as they were (True, False; null, 1.5).
+    <Fact>
+    Public Sub SqliteDataSetKeepsBooleansAndNulls()
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-sup-" & Guid.NewGuid.ToString("N") & ".sqlite")
+        Dim Src As New DataSet
+        Dim Tab As DataTable = Src.Tables.Add("Flags")
+        Tab.Columns.Add("Done", GetType(Boolean))
+        Tab.Columns.Add("Elev", GetType(Double))
+        Tab.Rows.Add(True, DBNull.Value)
+        Tab.Rows.Add(False, 1.5)
+        Try
+            SqlModule.GetMethod("PutSqlDataSet").Invoke(Nothing, {Fil, Src})
+            Dim Got As DataTable = DirectCast(SqlModule.GetMethod("GetSqlDataSet").Invoke(Nothing, {Fil}), DataSet).Tables("Flags")
+            Assert.Equal(GetType(Boolean), Got.Columns("Done").DataType)
+            Assert.Equal({True, False}, Got.Rows.Cast(Of DataRow).Select(Function(R) CBool(R("Done"))).ToArray())
+            Assert.True(Got.Rows(0).IsNull("Elev"))
+            Assert.Equal(1.5, CDbl(Got.Rows(1)("Elev")), 9)
+        Finally
+            IO.File.Delete(Fil)
+        End Try
+    End Sub
+
     ' SupExtXmlFile: coordinates come in pairs or triples by srsDimension (any case, default 2); attributes match without case.
     <Fact>
     Public Sub XmlCoordinatesAndAttributes()
