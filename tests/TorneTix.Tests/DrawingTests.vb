@@ -330,4 +330,29 @@ Public Class DrawingTests
         End Using
     End Sub
 
+    ' ObjOrdLay Convert, then Cancel: the old record DSDOBYLAY10 (300 O1, 301 A, 301 B, 302), which the convert removes, leaves
+    ' the order O1 = A, B stored under DSDOBYLAYER.
+    <Fact>
+    Public Sub OrderByLayerConvertKeptOnCancel()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Nod As DBDictionary = CType(T.GetObject(Doc.Database.NamedObjectsDictionaryId, OpenMode.ForWrite), DBDictionary)
+            Dim Old As New Xrecord() With {.Data = New ResultBuffer(New TypedValue(300, "O1"), New TypedValue(301, "A"), New TypedValue(301, "B"), New TypedValue(302, ""))}
+            Nod.SetAt("DSDOBYLAY10", Old) : T.AddNewlyCreatedDBObject(Old, True)
+            T.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As DisOrdByLayer = CType(F, DisOrdByLayer)
+                                    Frm.CnvOld.PerformClick()
+                                    Frm.Cancel.PerformClick()
+                                End Sub)
+        AcApp.ShowModalDialog(New DisOrdByLayer())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Buf As ResultBuffer = SupExtDatabase.XRecordGet(Doc.Database, "DSDOBYLAYER", "O1")
+            Assert.NotNull(Buf)
+            Assert.Equal({"A", "B"}, Buf.AsArray().Select(Function(V) CStr(V.Value)).ToArray())
+            T.Commit()
+        End Using
+    End Sub
+
 End Class
