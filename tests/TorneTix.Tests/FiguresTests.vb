@@ -545,6 +545,27 @@ Public Class FiguresTests
         Assert.All(Enumerable.Range(0, V.Length), Sub(I) Assert.Equal(0.0, AllOf(Of Polyline)(Doc)(0).GetBulgeAt(I)))
     End Sub
 
+    ' FigRemArc: the half circle 0,1000 (bulge 1, counterclockwise) → 10,1000 (centre on the chord's middle 5,1000, R 5) at
+    ' middle ordinate 0.2 becomes 6 chords of 30° (5·(1 − cos 15°) = 0.17; 5 of 36° would give 0.24), bowing south of the chord:
+    ' 7 vertices, the middle one at 5,995.
+    <Fact>
+    Public Sub RemoveArcsHalfCircle()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Pln As New Polyline()
+            Pln.AddVertexAt(0, New Point2d(0, 1000), 1, 0, 0)
+            Pln.AddVertexAt(1, New Point2d(10, 1000), 0, 0, 0)
+            Oid = Spc.AppendEntity(Pln) : T.AddNewlyCreatedDBObject(Pln, True) : T.Commit()
+        End Using
+        HostIOFeed(H(Oid), "0.2")
+        FigCmdUtils.RemoveArcs()
+        Dim V As Point2d() = Verts(Doc, Oid)
+        Assert.Equal(7, V.Length)
+        Assert.Equal(New Point2d(5, 995), New Point2d(Math.Round(V(3).X, 6), Math.Round(V(3).Y, 6)))
+    End Sub
+
     ' FigSclOpt Length: a 10 long polyline scaled from 0,0 to length 25 ends at 25,0.
     <Fact>
     Public Sub ScaleToLength()
