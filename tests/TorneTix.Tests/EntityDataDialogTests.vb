@@ -187,6 +187,22 @@ Public Class EntityDataDialogTests
         Assert.Equal("Jones", GetEntData(Doc, Oid)("Owner"))
     End Sub
 
+    ' EntDatMan: the object's Owner cell (Smith) selected, the action Upper Case run and OK: the object's data reads SMITH.
+    <Fact>
+    Public Sub GridEditorWritesActionResults()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        SetEntData(Doc, Oid, "Owner", "Smith")
+        Drive(New EntDataGrid(), Sub(F)
+                                     F.WrkGrd.ClearSelection()
+                                     F.WrkGrd.Rows(0).Cells("Owner").Selected = True
+                                     F.ActLst.SelectedItem = "Upper Case"
+                                     F.CmdBeg.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Assert.Equal("SMITH", GetEntData(Doc, Oid)("Owner"))
+    End Sub
+
     ' EntDatFlt: the palette as the command builds it follows the selection (the one selected object's Owner=Smith shows); edited to Jones and saved, the object's data reads Jones.
     <Fact>
     Public Sub FloatingEditorFollowsSelection()
@@ -231,6 +247,26 @@ Public Class EntityDataDialogTests
         Dim Txt As MText = AllOf(Of MText)(Doc).Single()
         Assert.Equal("Class A", Txt.Contents)
         Assert.Equal(New Point3d(5, 5, 0), R(Txt.Location))
+    End Sub
+
+    ' EntDatDrw Rotate in degrees, as for blocks: on the square 0,0 0,10 10,10 10,0 (first segment due north) the MTEXT rows
+    ' rotated {ANGLE} and 90 both draw their text at a quarter turn, rotation pi/2.
+    <Fact>
+    Public Sub DrawMTextRotation()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim A As ObjectId = AddPoly(Doc, True, 0, 0, 0, 10, 10, 10, 10, 0)
+        SetEntData(Doc, A, "CLASS", "A")
+        HostIOFeed("ALL")
+        Drive(New EntDataDraw(), Sub(F)
+                                     F.DelOld.Checked = False
+                                     F.PrcGrd.Rows.Add(True, "", "MTEXT", "[CLASS]1", "", "{ANGLE}", "", "", "", "")
+                                     F.PrcGrd.Rows.Add(True, "", "MTEXT", "[CLASS]2", "", "90", "", "", "", "")
+                                     F.ObjSel.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        Dim Txs As List(Of MText) = AllOf(Of MText)(Doc)
+        Assert.Equal(Math.PI / 2, Txs.Single(Function(M) M.Contents = "A1").Rotation, 9)
+        Assert.Equal(Math.PI / 2, Txs.Single(Function(M) M.Contents = "A2").Rotation, 9)
     End Sub
 
     ' CivCmdUtils.NoteCommands (no command calls it): a multileader "Hello" converted Forward becomes a general note label with that text, and Reverse (Template) gives a multileader "Hello" back.
