@@ -739,6 +739,30 @@ Public Class FiguresTests
         End Using
     End Sub
 
+    ' FigResArc then FigVtxDen 20 on an open 3D polyline: 0,0 → 40,0, 9 points 10° apart on the arc centre 40,10 R 10 from
+    ' -80° to 0°, then 50,30. The arc becomes one bulge on 40,0; densifying rebuilds the figure from points, straight chords
+    ' (40, √200 = 14.14, 20 long: 2, 1 and 1 steps of 20), so 0,0 → 20,0 → 40,0 → 50,10 → 50,30, every bulge 0.
+    <Fact>
+    Public Sub DensifyDropsRestoredArcs()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim XYZ As New List(Of Double)({0, 0, 0, 40, 0, 0})
+        For A As Integer = -80 To 0 Step 10
+            XYZ.AddRange({40 + 10 * Math.Cos(A * Math.PI / 180), 10 + 10 * Math.Sin(A * Math.PI / 180), 0})
+        Next
+        XYZ.AddRange({50, 30, 0})
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, XYZ.ToArray())
+        HostIOFeed(H(Oid))
+        FigCmdUtils.RestoreArcs()
+        HostIOFeed(H(Oid), "20")
+        FigCmdUtils.Densify()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Vs As List(Of Vertex3d) = GenFigures.GetData(CType(T.GetObject(Oid, OpenMode.ForRead), Polyline3d))
+            Assert.Equal({New Point3d(0, 0, 0), New Point3d(20, 0, 0), New Point3d(40, 0, 0), New Point3d(50, 10, 0), New Point3d(50, 30, 0)}, Vs.Select(Function(V) R(V.Point)))
+            Assert.All(Vs, Sub(V) Assert.Equal(0.0, V.Bulge))
+            T.Commit()
+        End Using
+    End Sub
+
     ' FigResArc on closed polylines whose start lies inside a dense run. (a) 0,0 → 60,0, 9 points 11.25° apart on the arc centre
     ' 50,30 R 10 from 60,30 to 50,40, then 0,40, begun at the arc's 45° point: the run becomes one quarter arc (bulge tan 22.5°)
     ' on five vertices, area 60·40 − 50 (corner) + 50(π/2 − 1) (segment) = 2378.540. (b) 24 points R 10 about 100,100: two
