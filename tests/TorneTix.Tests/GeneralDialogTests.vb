@@ -46,10 +46,12 @@ Public Class GeneralDialogTests
         Assert.Equal(3.555, Rec.PatternLength, 9)
     End Sub
 
-    ' GenLtpMan: the same text again says the linetype exists; a slash is stored as FS in the name.
+    ' GenLtpMan: the same text again says the linetype exists; a slash is stored as FS in the name, and "W/S" a second
+    ' time finds WFSS, the name the first made.
     <Fact>
     Public Sub TextLinetypeRules()
         Dim Doc As Document = TestHost.NewDrawing()
+        TextLinetype("W/S")
         TextLinetype("W/S")
         Assert.NotNull(Linetype(Doc, "WFSS"))
         TextLinetype("GAS")
