@@ -592,6 +592,17 @@ Public Class FiguresTests
         Assert.True(Sum < 0)
     End Sub
 
+    ' FigSegAdj Distance picked on the first vertex of 0,0,0 → 4,0,3 → 10,0,3: the first vertex moves; the segment (4 in plan,
+    ' 3 up, 5 long) keeps its bearing and grade at 3D length 10, so from 4,0,3 it runs 8 back in plan and 6 down: -4,0,-3.
+    <Fact>
+    Public Sub SegmentDistanceAtFirstVertex()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 0, 0, 0, 4, 0, 3, 10, 0, 3)
+        HostIOFeed(H(Oid) & " 0,0", "Distance", "10")
+        FigCmdUtils.Segment()
+        Assert.Equal({New Point3d(-4, 0, -3), New Point3d(4, 0, 3), New Point3d(10, 0, 3)}, Verts3d(Doc, Oid).Select(Function(P) R(P)))
+    End Sub
+
     ' FigSegAdj Elevation: the last segment 10,0,10 → 20,0,12 (grade 0.2) extended along its grade to elevation 14 ends at 30,0,14.
     <Fact>
     Public Sub SegmentEndElevation()
