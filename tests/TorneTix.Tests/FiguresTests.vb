@@ -249,6 +249,20 @@ Public Class FiguresTests
         Assert.Equal({New Point2d(0, 0), New Point2d(10, 0), New Point2d(20, 0), New Point2d(30, 0)}, Verts(Doc, Oid))
     End Sub
 
+    ' FigVtxDen on a multiline and a 30 long polyline, to 10: the multiline is no curve and is passed over; the polyline
+    ' gets vertices every 10.
+    <Fact>
+    Public Sub DensifyPassesOverMultiline()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Mln As New Mline()
+        Mln.AppendSegment(New Point3d(0, 50, 0)) : Mln.AppendSegment(New Point3d(30, 50, 0))
+        Dim Mid As ObjectId = CurvesTests.AddEnt(Doc, Mln)
+        Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 30, 0)
+        HostIOFeed(H(Mid) & " " & H(Oid), "10")
+        FigCmdUtils.Densify()
+        Assert.Equal({New Point2d(0, 0), New Point2d(10, 0), New Point2d(20, 0), New Point2d(30, 0)}, Verts(Doc, Oid))
+    End Sub
+
     ' FigVtxDel: the vertex picked near 10,0 goes from 0,0 → 10,0 → 10,10 → 20,10.
     <Fact>
     Public Sub DeleteVertex()
