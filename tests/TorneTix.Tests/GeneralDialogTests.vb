@@ -120,8 +120,9 @@ Public Class GeneralDialogTests
         End Try
     End Sub
 
-    ' GenDwgSearch (no command opens it): a folder with a drawing holding alignment "Main Street" and an empty one, searched
-    ' for alignment names containing "main" in *.dwg files: one result row, the first drawing, naming the match.
+    ' GenDwgSearch (no command opens it): a folder with a drawing holding alignment "Main Street", an empty one and a bad.dwg
+    ' that is no drawing, searched for alignment names containing "main" in *.dwg files: bad.dwg is said to be skipped and
+    ' the search goes on, one result row, the first drawing, naming the match.
     <Fact>
     Public Sub DrawingSearchFindsAlignment()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -135,6 +136,7 @@ Public Class GeneralDialogTests
         Using Db As New Database(True, True)
             Db.SaveAs(IO.Path.Combine(Dir, "empty.dwg"), DwgVersion.Current)
         End Using
+        IO.File.WriteAllText(IO.Path.Combine(Dir, "bad.dwg"), "not a drawing")
         Dim Rows As New List(Of String)
         FormDriver.OnNextDialog(Sub(F)
                                     Dim Frm As GenDwgSearch = CType(F, GenDwgSearch)
@@ -155,6 +157,7 @@ Public Class GeneralDialogTests
             AcApp.ShowModalDialog(Dlg)
         End Using
         Assert.Equal({"roads: Alignment Name [Main Street] Match"}, Rows.ToArray())
+        Assert.Contains("DS> Skipped, ", FiguresTests.Out())
     End Sub
 
     ' GenDwgSearch with no extension checked: "No File Extensions Checked" and no rows.
