@@ -300,6 +300,22 @@ Public Class GeologyTests
         Assert.Equal({"CL", "SD"}, Layers(Hol("BH1")).Rows.Cast(Of DataRow).Select(Function(R) CStr(R("Code"))).ToArray())
     End Sub
 
+    ' Editor: a borehole loaded from the drawing and saved again moves its own block (east 100 -> 150); no second block is made.
+    <Fact>
+    Public Sub EditorSavesALoadedBoreholeInPlace()
+        Dim Doc As Document = TestHost.NewDrawing()
+        TwoHoles(NewFolder())
+        HostIO.Feed({Holes()("BH1").Handle.ToString()})
+        FormDriver.OnNextDialog(Sub(F)
+                                    Click(F, "BorLod")
+                                    Ctl(Of TextBox)(F, "BorEas").Text = "150"
+                                    Click(F, "BorSav")
+                                End Sub)
+        AcApp.ShowModalDialog(New GeoBoreEditor())
+        Assert.Equal(2, ModelEntities(Of BlockReference)(Doc.Database).Count)
+        Assert.Equal(New Point3d(150, 200, 50), Position(Holes()("BH1")))
+    End Sub
+
     ' Strata table: a layer whose code the table lists takes its colour and layer for cylinders; other codes keep the dialog layer's defaults.
     <Fact>
     Public Sub StrataTableColoursCylinders()
