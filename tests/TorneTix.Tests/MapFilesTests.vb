@@ -108,6 +108,21 @@ Public Class MapFilesTests
         Assert.Equal(5.0, Pls(0).Elevation, 6)
     End Sub
 
+    ' MapFilImp: a KOF file of two numbered lines (09 91), each ended by 09 96 and 09 99, gives two polylines (east,north).
+    <Fact>
+    Public Sub ImportKofLinesWithEndRecords()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = IO.Path.Combine(NewFolder(), "site.kof")
+        IO.File.WriteAllLines(FilNam, {"09 91", "05 A 100 200 1", "05 B 110 200 1", "09 96", "09 99", "09 91", "05 C 100 300 1", "05 D 110 300 1", "09 96", "09 99"})
+        FormDriver.AnswerNextFileDialog(FilNam)
+        FormDriver.OnNextDialog(Sub(F)
+                                    Click(F, "TbrOpn")
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New MapImport())
+        Assert.Equal({"200,100 200,110", "300,100 300,110"}, ModelEntities(Of Polyline)(Doc.Database).Select(Function(P) Vertices(P)).ToArray())
+    End Sub
+
     ' MapFilExt: a LAS file of three points gives its extents as a closed outline at the top elevation, walls down to the lowest, and a label.
     <Fact>
     Public Sub FileExtentsOutlineAndLabel()
