@@ -123,6 +123,25 @@ Public Class MapFilesTests
         Assert.Equal({"200,100 200,110", "300,100 300,110"}, ModelEntities(Of Polyline)(Doc.Database).Select(Function(P) Vertices(P)).ToArray())
     End Sub
 
+    ' GeoJSON: a line feature with empty properties ends its vertices at the next feature's geometry word: one polyline of two vertices and the point.
+    <Fact>
+    Public Sub ImportGeoJsonLineWithoutProperties()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Project.DwgCodeSet("UTM84-11N")
+        Dim FilNam As String = IO.Path.Combine(NewFolder(), "trail.geojson")
+        IO.File.WriteAllText(FilNam, "{""type"": ""FeatureCollection"", ""features"": [" & vbCrLf &
+                             "{""type"": ""Feature"", ""geometry"": {""type"": ""LineString"", ""coordinates"": [[-117.0, 34.0], [-117.001, 34.001]]}, ""properties"": {}}," & vbCrLf &
+                             "{""type"": ""Feature"", ""geometry"": {""type"": ""Point"", ""coordinates"": [-117.0, 34.0]}, ""properties"": {""name"": ""well""}}" & vbCrLf & "]}")
+        Dim Map As New MapFile()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Map.Import(FilNam)
+            Tr.Commit()
+        End Using
+        Assert.True(Map.IsValid)
+        Assert.Equal({"Polyline", "DBPoint"}, Map.Entities.Select(Function(E) E.GetType().Name).ToArray())
+        Assert.Equal(2, CType(Map.Entities(0), Polyline).NumberOfVertices)
+    End Sub
+
     ' MapFilExt: a LAS file of three points gives its extents as a closed outline at the top elevation, walls down to the lowest, and a label.
     <Fact>
     Public Sub FileExtentsOutlineAndLabel()
