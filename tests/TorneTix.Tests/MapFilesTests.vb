@@ -142,6 +142,27 @@ Public Class MapFilesTests
         Assert.Equal(2, CType(Map.Entities(0), Polyline).NumberOfVertices)
     End Sub
 
+    ' MapFilExp to GML: a polyline 0,0-10,5 gives a well-formed file, the id on its LineString and the envelope in X Y Z order.
+    <Fact>
+    Public Sub ExportGmlIsWellFormed()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        AddPolyline(Doc.Database, False, 0, 0, 10, 5)
+        Dim FilNam As String = IO.Path.Combine(NewFolder(), "roads.gml")
+        FormDriver.OnNextDialog(Sub(F)
+                                    Click(F, "ObjSel")
+                                    Ctl(Of RadioButton)(F, "OptOth").Checked = True
+                                    Ctl(Of TextBox)(F, "TarFil").Text = FilNam
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New MapExport())
+        Dim Gml As XDocument = XDocument.Load(FilNam)
+        Dim Ns As XNamespace = "http://www.opengis.net/gml"
+        Assert.Equal("0 0 0", Gml.Descendants(Ns + "lowerCorner").Single().Value)
+        Assert.Equal("10 5 0", Gml.Descendants(Ns + "upperCorner").Single().Value)
+        Assert.NotNull(Gml.Descendants(Ns + "LineString").Single().Attribute(Ns + "id"))
+    End Sub
+
+
     ' MapFilExt: a LAS file of three points gives its extents as a closed outline at the top elevation, walls down to the lowest, and a label.
     <Fact>
     Public Sub FileExtentsOutlineAndLabel()
