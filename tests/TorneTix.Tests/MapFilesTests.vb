@@ -162,7 +162,6 @@ Public Class MapFilesTests
         Assert.NotNull(Gml.Descendants(Ns + "LineString").Single().Attribute(Ns + "id"))
     End Sub
 
-
     ' MapFilExt: a LAS file of three points gives its extents as a closed outline at the top elevation, walls down to the lowest, and a label.
     <Fact>
     Public Sub FileExtentsOutlineAndLabel()
