@@ -335,6 +335,18 @@ Public Class GeologyTests
         Assert.Equal(3, Cir.Where(Function(C) C.Layer <> "GEO-CL").Count())
     End Sub
 
+    ' Strata table: a CorePro table row with an empty Scale is kept without a scale; the next row's 1 still reads as 10.
+    <Fact>
+    Public Sub StrataTableKeepsARowWithoutScale()
+        TestHost.NewDrawing()
+        Dim Cst As String = IO.Path.Combine(NewFolder(), "old.cst")
+        IO.File.WriteAllLines(Cst, {"CorePro Strata 2.0", "2", "TS¦Topsoil¦SOLID¦3¦¦0¦GEO-TS¦¦", "CL¦Clay¦ANSI31¦5¦1¦45¦GEO-CL¦¦"}, System.Text.Encoding.Default)
+        Dim Tbl As DataTable = GeoBoreSupport.StrataTableGet(Cst)
+        Assert.Equal({"TS", "CL"}, Tbl.Rows.Cast(Of DataRow).Select(Function(R) CStr(R("Code"))).ToArray())
+        Assert.True(IsDBNull(Tbl.Rows(0)("Scale")))
+        Assert.Equal(10.0F, CSng(Tbl.Rows(1)("Scale")))
+    End Sub
+
     ' With no hole selected the drawing dialogs do nothing but say so.
     <Fact>
     Public Sub NothingSelectedDrawsNothing()
