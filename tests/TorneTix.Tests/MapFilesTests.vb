@@ -365,6 +365,48 @@ Public Class MapFilesTests
         Assert.Equal(1, Lines.Count(Function(L) L.StartsWith("L.polyline([")))
     End Sub
 
+    ' MapFilPub web pages: a block TREE on the central meridian at 34 N; on the KML page of the wizard the image tree.png is picked
+    ' into the empty icon grid (a new row) and the row named TREE. Leaflet and Google pages each show the block as one marker at
+    ' [34, -117] (lat, lng) with the image's file URL as icon, and write no KML Placemark into the script.
+    <Fact>
+    Public Sub PublishBlockIconsAsMarkers()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Project.DwgCodeSet("UTM84-11N")
+        Dim BlkId As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite)
+            Dim BlkDef As New BlockTableRecord() With {.Name = "TREE"}
+            BlkId = Bt.Add(BlkDef)
+            Tr.AddNewlyCreatedDBObject(BlkDef, True)
+            Tr.Commit()
+        End Using
+        CurvesTests.AddEnt(Doc, New BlockReference(New Point3d(500000, 3762155.978, 0), BlkId))
+        Dim Dir As String = NewFolder()
+        Dim Png As String = IO.Path.Combine(Dir, "tree.png")
+        IO.File.WriteAllBytes(Png, {0})
+        For Each Out As String In {"OutLea", "OutGmp"}
+            Dim OutFil As String = IO.Path.Combine(Dir, Out & ".htm")
+            FormDriver.OnNextDialog(Sub(F)
+                                        CType(F, MapPublish).GmpKey.Text = "KEY"
+                                        Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "KmlGrd")
+                                        Assert.Equal(0, Grd.RowCount)
+                                        FormDriver.AnswerNextFileDialog(Png)
+                                        Click(F, "KmlImg")
+                                        Grd.Item("BlkNam", 0).Value = "TREE"
+                                        ' the lookups leave out the grid's last row, its new-entry row: a blank row stands for it
+                                        Grd.Rows.Add()
+                                        PublishWizard(F, Out, OutFil, "0")
+                                    End Sub)
+            AcApp.ShowModalDialog(New MapPublish())
+            Dim Htm As String = IO.File.ReadAllText(OutFil)
+            Assert.DoesNotContain("<Placemark>", Htm)
+            Dim Pat As String = If(Out = "OutLea", "markers\.push\(L\.marker\(\[([-\d.]+),([-\d.]+)\], \{icon: L\.icon\(\{iconUrl: '([^']*)'", "new google\.maps\.Marker\(\{position: new google\.maps\.LatLng\(([-\d.]+),([-\d.]+)\), icon: '([^']*)'")
+            Dim Mrk As Text.RegularExpressions.Match = Assert.Single(Text.RegularExpressions.Regex.Matches(Htm, Pat).Cast(Of Text.RegularExpressions.Match))
+            Assert.Equal({34.0, -117.0}, {1, 2}.Select(Function(G) Math.Round(Double.Parse(Mrk.Groups(G).Value, Globalization.CultureInfo.InvariantCulture), 6)).ToArray())
+            Assert.Equal("file://" & Png, Mrk.Groups(3).Value)
+        Next
+    End Sub
+
     ' MapFilGdb: its bundled Windows programs (FileGDBEXP/IMP.exe and the FileGDB API, unpacked from SupportExec.bin) write and read
     ' the file-geodatabase format; no small replacement does that, so the export is checked up to the hand-over. A UTM 11N drawing with
     ' an open polyline on Roads and a closed one on Lots, all selected: the grid lists LOTS_PG (Polygon) and ROADS_PL (Polyline) with
