@@ -407,6 +407,48 @@ Public Class MapFilesTests
         Next
     End Sub
 
+    ' MapFilPub (KMZ): the image R&D.png inserted twice on layer 0, published zipped: the archive holds doc.kml and the image once
+    ' (0_R&D.png); doc.kml reads as XML, with two overlays named "R&D" whose href is that image.
+    <Fact>
+    Public Sub PublishImageTwiceAsKmz()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Project.DwgCodeSet("UTM84-11N")
+        Dim Dir As String = NewFolder()
+        Dim Png As String = IO.Path.Combine(Dir, "R&D.png")
+        Using Bmp As New Drawing.Bitmap(4, 4)
+            Bmp.Save(Png, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        For Each X As Double In {500000, 500100}
+            Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Dim Def As RasterImageDef = SupExtDatabase.ImageLoad(Doc.Database, Png)
+                Dim Img As New RasterImage With {.ImageDefId = Def.ObjectId}
+                Img.Orientation = New CoordinateSystem3d(New Point3d(X, 3762155.978, 0), New Vector3d(10, 0, 0), New Vector3d(0, 10, 0))
+                SupExtDatabase.ModelSpace(Doc.Database, OpenMode.ForWrite).AppendEntity(Img)
+                Tr.AddNewlyCreatedDBObject(Img, True)
+                Img.AssociateRasterDef(Def)
+                Tr.Commit()
+            End Using
+        Next
+        Dim OutFil As String = IO.Path.Combine(Dir, "web.kmz")
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of RadioButton)(F, "KmlZip").Checked = True
+                                        PublishWizard(F, "OutKml", OutFil, "0")
+                                    End Sub)
+            AcApp.ShowModalDialog(New MapPublish())
+        Finally
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "MapFilPub", "KmlZip", False)
+            DotNetSupp.GenRegistry.RegPutValue("C3DTools", "MapFilPub", "KmlAsc", True)
+        End Try
+        Assert.True(IO.File.Exists(OutFil), TestHost.Output.ToString())
+        Dim UnzDir As String = NewFolder()
+        DotNetSupp.GenCompression.DecompressZip(OutFil, UnzDir)
+        Assert.Equal({"0_R&D.png", "doc.kml"}, IO.Directory.GetFiles(UnzDir).Select(Function(N) IO.Path.GetFileName(N)).OrderBy(Function(N) N, StringComparer.Ordinal).ToArray())
+        Dim Kml As XElement = XElement.Load(IO.Path.Combine(UnzDir, "doc.kml"))
+        Dim Ovl As XElement() = Kml.Descendants().Where(Function(E) E.Name.LocalName = "GroundOverlay").ToArray()
+        Assert.Equal({"R&D|0_R&D.png", "R&D|0_R&D.png"}, Ovl.Select(Function(O) O.Elements().First(Function(E) E.Name.LocalName = "name").Value & "|" & O.Descendants().First(Function(E) E.Name.LocalName = "href").Value).ToArray())
+    End Sub
+
     ' MapFilGdb: its bundled Windows programs (FileGDBEXP/IMP.exe and the FileGDB API, unpacked from SupportExec.bin) write and read
     ' the file-geodatabase format; no small replacement does that, so the export is checked up to the hand-over. A UTM 11N drawing with
     ' an open polyline on Roads and a closed one on Lots, all selected: the grid lists LOTS_PG (Polygon) and ROADS_PL (Polyline) with
