@@ -564,6 +564,34 @@ Public Class MapFilesTests
         Assert.Equal(Before, ModelEntities(Of Entity)(Doc.Database).Count)
     End Sub
 
+    ' MapShpMan export: in Group Name mode a drawing group holding no objects, Empty (01), is listed; building the export tree gives
+    ' the drawing node with the group's node (Object Data, Object Properties) and echoes that no data table matches it.
+    <Fact>
+    Public Sub ShapefileManagerExportTreeWithEmptyGroup()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Grps As DBDictionary = Tr.GetObject(Doc.Database.GroupDictionaryId, OpenMode.ForWrite)
+            Dim Grp As New Group("", True)
+            Grps.SetAt("Empty (01)", Grp)
+            Tr.AddNewlyCreatedDBObject(Grp, True)
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Tab As TabControl = Ctl(Of TabControl)(F, "TabCon")
+                                    Tab.SelectedTab = Tab.TabPages("TabExp")
+                                    Dim Cbo As ToolStripComboBox = Ctl(Of ToolStripComboBox)(F, "ExpCbo")
+                                    Cbo.SelectedIndex = -1
+                                    Cbo.SelectedIndex = Cbo.Items.IndexOf("Group Name")
+                                    Assert.Equal({"Empty (01)"}, Ctl(Of CheckedListBox)(F, "ExpLst").Items.Cast(Of String).ToArray())
+                                    Click(F, "ExpCol")
+                                    Dim Nod As TreeNode = Assert.Single(Assert.Single(Ctl(Of TreeView)(F, "ExpTre").Nodes.Cast(Of TreeNode)).Nodes.Cast(Of TreeNode))
+                                    Assert.Equal("Empty (01)", Nod.Text)
+                                    Assert.Equal({"Object Data", "Object Properties"}, Nod.Nodes.Cast(Of TreeNode).Select(Function(N) N.Text).ToArray())
+                                    Assert.Contains("Collection [Empty (01)] Does Not Match Any Collection", TestHost.Output.ToString())
+                                End Sub)
+        AcApp.ShowModalDialog(New MapShapeMan())
+    End Sub
+
     ' MapShpMan settings: a settings file (one "File¦Checked¦Draw¦Properties" line a row, "|" between mappings) opened with Import
     ' Settings sets the listed row (matched without case) and leaves the others; a line for a file not listed is ignored.
     <Fact>
