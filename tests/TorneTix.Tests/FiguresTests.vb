@@ -528,13 +528,17 @@ Public Class FiguresTests
     End Sub
 
     ' FigPntRep: L 0,0 80,0 80,60, offsets 0..5: 40,2 and 40,-2.5 and 83,30 (the last two outside the figure's extents) are
-    ' reported and joined to 40,0 / 40,0 / 80,30; 40,30 (40 off) is not.
+    ' reported and joined to 40,0 / 40,0 / 80,30; 40,30 (40 off) is not. A multiline selected with it is no curve and is
+    ' passed over.
     <Fact>
     Public Sub PointReportNearFigure()
         Dim Doc As Document = TestHost.NewDrawing()
+        Dim Mln As New Mline()
+        Mln.AppendSegment(New Point3d(0, 1, 0)) : Mln.AppendSegment(New Point3d(80, 1, 0))
+        Dim Mid As ObjectId = CurvesTests.AddEnt(Doc, Mln)
         Dim Oid As ObjectId = AddPoly(Doc, False, 0, 0, 80, 0, 80, 60)
         AddCogo(40, 2, 0, "X") : AddCogo(40, -2.5, 0, "X") : AddCogo(83, 30, 0, "X") : AddCogo(40, 30, 0, "Y")
-        HostIOFeed(H(Oid), "All", "0", "5", "Yes")
+        HostIOFeed(H(Mid) & " " & H(Oid), "All", "0", "5", "Yes")
         FigCmdUtils.PointReport()
         Assert.Equal({New Point3d(40, 0, 0), New Point3d(40, 0, 0), New Point3d(80, 30, 0)}, AllOf(Of Line)(Doc).Select(Function(L) R(L.EndPoint)))
     End Sub
