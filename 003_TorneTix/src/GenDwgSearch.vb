@@ -157,9 +157,6 @@ Public Class GenDwgSearch
                                     Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase = ObjDb
                                 End Try
                             End Using
-                            '**
-                            Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase = ObjDb
-                            '**
                             If GenStrings.IsValid(ResStr) Then
                                 ' One grid row per drawing, and only when something matched. Rows
                                 ' are appended to any rows from earlier runs.
