@@ -20,26 +20,9 @@ Public Module ExtProperties
             Dim Key As String = ValOid.ObjectClass.Name
             Dim Dict As Dictionary(Of String, Object) = PropertyDetails(ValOid)
 
-            ' Columns are created from the first object of each class. Later objects of that class
-            ' fill the columns by name and add any column they have that is still missing.
-            If Not DatSet.Tables.Contains(Key) Then
-                Dim Tab As DataTable = DatSet.Tables.Add(Key)
-                For Each KVP As KeyValuePair(Of String, Object) In Dict
-                    ' Part 0 of the key is the column name, part 1 is the type code and part 2 is
-                    ' the access tag, which is kept as the caption. For example, "Center.X|D|RW"
-                    ' gives column "Center.X" of type Double with caption "RW".
-                    Dim Lst As New List(Of String)(KVP.Key.Split("|"c))
-                    Dim DcolName As New DataColumn With {.ColumnName = Lst(0)}
-                    Select Case Lst(1)
-                        Case "B" : DcolName.DataType = GetType(Boolean)
-                        Case "D" : DcolName.DataType = GetType(Double)
-                        Case "I" : DcolName.DataType = GetType(Integer)
-                        Case "S" : DcolName.DataType = GetType(String)
-                    End Select
-                    DcolName.Caption = Lst(2)
-                    Tab.Columns.Add(DcolName)
-                Next
-            End If
+            ' One table per class. The first object of a class makes its columns; later objects of
+            ' that class fill the columns by name and add any column they have that is still missing.
+            If Not DatSet.Tables.Contains(Key) Then DatSet.Tables.Add(Key)
 
             Dim Table As DataTable = DatSet.Tables(Key)
             ' Rows.Add with no values adds a blank row to the table at once. Its cells are then
@@ -47,6 +30,9 @@ Public Module ExtProperties
             Dim Row As DataRow = Table.Rows.Add
 
             For Each KVP As KeyValuePair(Of String, Object) In Dict
+                ' Part 0 of the key is the column name, part 1 is the type code and part 2 is
+                ' the access tag, which is kept as the caption. For example, "Center.X|D|RW"
+                ' gives column "Center.X" of type Double with caption "RW".
                 Dim Lst As New List(Of String)(KVP.Key.Split("|"c))
                 If Not Table.Columns.Contains(Lst(0)) Then
                     Dim DcolName As New DataColumn With {.ColumnName = Lst(0)}
