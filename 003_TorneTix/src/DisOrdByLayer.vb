@@ -34,16 +34,7 @@ Public Class DisOrdByLayer
             GenSystem.DoEvents()
             ' Every order in memory is written, not only the selected one.
             For Each TmpRec As KeyValuePair(Of String, String) In WrkDic
-                Dim TmpKey As String = TmpRec.Key
-                Dim TmpLst As New List(Of String)(TmpRec.Value.Split(","))
-                Using TmpBuf As New ResultBuffer
-                    For Each TmpVal As String In TmpLst
-                        ' Each order is stored as one value per layer name. The names come from
-                        ' the comma-joined string kept in memory.
-                        TmpBuf.Add(New TypedValue(1003, TmpVal))
-                    Next
-                    SupExtDatabase.XRecordSet(ActDbs, DicNam, TmpKey, TmpBuf)
-                End Using
+                OrderStore(TmpRec.Key, TmpRec.Value)
             Next
             ' Stored orders that are no longer in memory were deleted in the dialog.
             Dim NodDic As DBDictionary = TrxLoc.GetObject(ActDbs.NamedObjectsDictionaryId, OpenMode.ForRead)
@@ -144,6 +135,8 @@ Public Class DisOrdByLayer
 
         Using TmpBuf As New ResultBuffer
             For Each TmpVal As String In TmpDat.Split(",")
+                ' Each order is stored as one value per layer name. The names come from the
+                ' comma-joined string kept in memory.
                 TmpBuf.Add(New TypedValue(1003, TmpVal))
             Next
             SupExtDatabase.XRecordSet(ActDbs, DicNam, TmpKey, TmpBuf)
