@@ -8,6 +8,7 @@ Imports System.Xml
 Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 Imports System.Text
+Imports System.Globalization
 Imports DotNetSupp
 
 ''' <summary>
@@ -151,9 +152,9 @@ Public Class MeshFile
                         Dim Red, Grn, Blu As Byte
                         ' Kd components run from 0 to 1 and are scaled to bytes with rounding. 0.5
                         ' gives 127.5, which rounds to 128. A value above 1 overflows the Byte.
-                        Red = CDbl(DatLst(1)) * 255
-                        Grn = CDbl(DatLst(2)) * 255
-                        Blu = CDbl(DatLst(3)) * 255
+                        Red = Double.Parse(DatLst(1), CultureInfo.InvariantCulture) * 255
+                        Grn = Double.Parse(DatLst(2), CultureInfo.InvariantCulture) * 255
+                        Blu = Double.Parse(DatLst(3), CultureInfo.InvariantCulture) * 255
                         ' A Kd line before any NEWMTL is stored under an empty name. A material
                         ' given two Kd lines, or one already present, throws on Add.
                         _MatDic.Add(CurMat, "255," & Red & "," & Grn & "," & Blu)
@@ -258,6 +259,9 @@ Public Class MeshFile
                                     ' must come before vertices in the mesh, because xmlAttLst
                                     ' only holds sources already seen in this mesh.
                                     _PntLst.AddRange(xmlAttLst(InpLinker.Substring(1)))
+                                    For Each DaePnt As Point3d In xmlAttLst(InpLinker.Substring(1))
+                                        UpdateExtents(DaePnt)
+                                    Next
                                 End If
                             Next
                         ElseIf xmlSubNod.Name = "triangles" Then
@@ -491,7 +495,7 @@ Public Class MeshFile
                         ' larger than the file can hold is replaced by the number of whole records
                         ' present.
                         If TriNbr < 0 OrElse TriNbr > TriMax Then TriNbr = CInt(Math.Max(0L, Math.Min(TriMax, CLng(Integer.MaxValue))))
-                        For Idx0 As UInteger = 0 To TriNbr - 1
+                        For Idx0 As Integer = 0 To TriNbr - 1
                             r.BaseStream.Seek(12, SeekOrigin.Current) 'discarding triangle normal
                             Dim baseTria As New MeshSupport.MesTriangle
                             For Idx1 As Short = 1 To 3
@@ -546,7 +550,7 @@ Public Class MeshFile
                 ' One "x,y,z" line per point. Triangles are not written.
                 Using sw As StreamWriter = New StreamWriter(FilNam, False, System.Text.Encoding.Default)
                     For Each curPnt As Point3d In _PntLst
-                        sw.WriteLine(String.Format("{0},{1},{2}", curPnt.X, curPnt.Y, curPnt.Z))
+                        sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "{0},{1},{2}", curPnt.X, curPnt.Y, curPnt.Z))
                     Next
                     sw.Close()
                 End Using
@@ -571,31 +575,31 @@ Public Class MeshFile
                         sw.WriteLine("  8")
                         sw.WriteLine("0")
                         sw.WriteLine(" 10")
-                        sw.WriteLine(_PntLst(myFaces.Id1).X.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id1).X.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 20")
-                        sw.WriteLine(_PntLst(myFaces.Id1).Y.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id1).Y.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 30")
-                        sw.WriteLine(_PntLst(myFaces.Id1).Z.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id1).Z.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 11")
-                        sw.WriteLine(_PntLst(myFaces.Id2).X.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id2).X.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 21")
-                        sw.WriteLine(_PntLst(myFaces.Id2).Y.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id2).Y.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 31")
-                        sw.WriteLine(_PntLst(myFaces.Id2).Z.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id2).Z.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 12")
-                        sw.WriteLine(_PntLst(myFaces.Id3).X.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id3).X.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 22")
-                        sw.WriteLine(_PntLst(myFaces.Id3).Y.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id3).Y.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 32")
-                        sw.WriteLine(_PntLst(myFaces.Id3).Z.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id3).Z.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 13")
                         ' A 3DFACE always has four corners. Repeating the third corner makes it a
                         ' triangle.
-                        sw.WriteLine(_PntLst(myFaces.Id3).X.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id3).X.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 23")
-                        sw.WriteLine(_PntLst(myFaces.Id3).Y.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id3).Y.ToString(CultureInfo.InvariantCulture))
                         sw.WriteLine(" 33")
-                        sw.WriteLine(_PntLst(myFaces.Id3).Z.ToString)
+                        sw.WriteLine(_PntLst(myFaces.Id3).Z.ToString(CultureInfo.InvariantCulture))
                     Next
                     sw.WriteLine("  0")
                     sw.WriteLine("ENDSEC")
@@ -613,7 +617,7 @@ Public Class MeshFile
                         Dim ObjNam As String = Path.GetFileNameWithoutExtension(FilNam).ToLower
                         Using sw As StreamWriter = New StreamWriter(FilNam, False, System.Text.Encoding.Default)
                             sw.WriteLine("solid " & ObjNam)
-                            For Idx0 As UInteger = 0 To _TriLst.Count - 1
+                            For Idx0 As Integer = 0 To _TriLst.Count - 1
                                 Dim Pnt1 As Point3d = _PntLst(_TriLst(Idx0).Id1)
                                 Dim Pnt2 As Point3d = _PntLst(_TriLst(Idx0).Id2)
                                 Dim Pnt3 As Point3d = _PntLst(_TriLst(Idx0).Id3)
@@ -625,11 +629,11 @@ Public Class MeshFile
                                 Dim NrmY As Double = (Pnt2.Z - Pnt1.Z) * (Pnt3.X - Pnt1.X) - (Pnt3.Z - Pnt1.Z) * (Pnt2.X - Pnt1.X)
                                 Dim NrmZ As Double = (Pnt2.X - Pnt1.X) * (Pnt3.Y - Pnt1.Y) - (Pnt3.X - Pnt1.X) * (Pnt2.Y - Pnt1.Y)
                                 Dim TriNrm As New Point3d(NrmX, NrmY, NrmZ)
-                                sw.WriteLine(String.Format("  facet normal {0} {1} {2}", TriNrm.X, TriNrm.Y, TriNrm.Z))
+                                sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "  facet normal {0} {1} {2}", TriNrm.X, TriNrm.Y, TriNrm.Z))
                                 sw.WriteLine("    outer loop")
-                                sw.WriteLine(String.Format("      vertex {0} {1} {2}", Pnt1.X, Pnt1.Y, Pnt1.Z))
-                                sw.WriteLine(String.Format("      vertex {0} {1} {2}", Pnt2.X, Pnt2.Y, Pnt2.Z))
-                                sw.WriteLine(String.Format("      vertex {0} {1} {2}", Pnt3.X, Pnt3.Y, Pnt3.Z))
+                                sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "      vertex {0} {1} {2}", Pnt1.X, Pnt1.Y, Pnt1.Z))
+                                sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "      vertex {0} {1} {2}", Pnt2.X, Pnt2.Y, Pnt2.Z))
+                                sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "      vertex {0} {1} {2}", Pnt3.X, Pnt3.Y, Pnt3.Z))
                                 sw.WriteLine("    endloop")
                                 sw.WriteLine("  endfacet")
                             Next
@@ -651,7 +655,7 @@ Public Class MeshFile
                         FilePut(FilNum, SolNam)
                         ' The triangle count follows the header as a 4-byte integer.
                         FilePut(FilNum, SolCnt)
-                        For Idx0 As UInteger = 0 To _TriLst.Count - 1
+                        For Idx0 As Integer = 0 To _TriLst.Count - 1
                             Dim Pnt1 As Point3d = _PntLst(_TriLst(Idx0).Id1)
                             Dim Pnt2 As Point3d = _PntLst(_TriLst(Idx0).Id2)
                             Dim Pnt3 As Point3d = _PntLst(_TriLst(Idx0).Id3)

@@ -29,7 +29,7 @@ Public Module SupExtSolid3d
                     Dim ntri As Integer = sr.ReadInt32
 
                     ' Read triangles
-                    Dim jj As UInteger
+                    Dim jj As Integer
                     For jj = 0 To ntri - 1 'how many triangles there are
                         ' Skips the facet normal.
                         sr.BaseStream.Seek(12, SeekOrigin.Current)
