@@ -407,7 +407,7 @@ Public Class NetConvGeom
       ResStr.Text = "(" & OidLst.Count.ToString & ") Objects"
 
       'Enable Accept
-      Accept.Enabled = True
+      Accept.Enabled = SurLst.Items.Count > 0
 
     End If
 
