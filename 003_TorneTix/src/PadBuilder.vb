@@ -155,7 +155,7 @@ Public Class PadBuilder
                 End If
             Next
 
-            If SegCnt = 2 Then
+            If SegCnt = 2 AndAlso LstLst.Contains(UseSeg) = False Then
                 ' Two segments from one start point are merged into one aimed midway between their
                 ' ends.
                 Dim MidPnt As Point3d = SupExtPoint3d.HalfWayTo(UseSeg.EndPnt, CmpSeg.EndPnt)
@@ -183,7 +183,7 @@ Public Class PadBuilder
         Dim ReturnDict As New Dictionary(Of String, String)
 
         '---Ensure no intersects---
-        Dim TmpLst As List(Of Segment) = GetVectors()
+        Dim TmpLst As New List(Of Segment)(GetVectors())
         ' With crossing segments no volumes are computed, and an empty dictionary is returned.
         If SegmentList.HasIntersects(TmpLst) = False Then
 
