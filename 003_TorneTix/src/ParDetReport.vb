@@ -88,8 +88,8 @@ Public Class ParDetReport
                 Dim ExtDat As Dictionary(Of String, String) = Parcels.GetExtended(ParVal)
                 For Each KvpRec As KeyValuePair(Of String, String) In ExtDat
                     ' Extended keys get a colon appended, so a key such as "Parcel" or "Drawing"
-                    ' would collide with the fixed labels and make Add throw.
-                    RepHdr.Add(KvpRec.Key & ":", KvpRec.Value)
+                    ' would collide with the fixed labels; such keys are skipped.
+                    If Not RepHdr.ContainsKey(KvpRec.Key & ":") Then RepHdr.Add(KvpRec.Key & ":", KvpRec.Value)
                 Next
             End If
 
@@ -103,11 +103,12 @@ Public Class ParDetReport
             ' fails.
             Dim ColExc As New List(Of String) From {"SegBrgVal:", "AliFndSta:", "AliSelNam:", "PntFndNum:", "PntFndDes:", "CrvBegCen:", "CrvCenEnd:", "CrvChdBrg:", "SegAziVal:", "CrvIntAng:", "CrvDirBrg:"}
             For RowCnt As Integer = 0 To FldGrd.RowCount - 1
+                If FldGrd.Item(1, RowCnt).Value = True AndAlso RepTbl.Columns.Contains(FldGrd.Item(2, RowCnt).Value) Then FldGrd.Item(1, RowCnt).Value = False
                 If FldGrd.Item(1, RowCnt).Value = True Then
                     If ColExc.Contains(FldGrd.Item(0, RowCnt).Value) Then
                         ' Columns are named by the user's header text, and cells are later
-                        ' addressed by that same name. Two checked fields with the same header
-                        ' make Columns.Add throw.
+                        ' addressed by that same name. A later checked field with the same header
+                        ' as an earlier one is unchecked above.
                         RepTbl.Columns.Add(FldGrd.Item(2, RowCnt).Value, GetType(String))
                     Else
                         RepTbl.Columns.Add(FldGrd.Item(2, RowCnt).Value, GetType(Double))
@@ -244,6 +245,7 @@ Public Class ParDetReport
             Else
                 WebWin.Navigate("about:blank")
                 MsgBox("Parcel Data Error", MsgBoxStyle.Exclamation, Me.Text)
+                Exit Sub
             End If
         End Using
 
