@@ -71,9 +71,6 @@ Partial Public Class ParLegWriter
       RtfPan.Dock = DockStyle.Fill
       TooTip.SetToolTip(ActMod, "Configuration Editor")
     End If
-    ' This runs in both directions, so any description text in RtfBox is discarded on every mode
-    ' switch.
-    RtfBox.Clear()
   End Sub
 
 #End Region
