@@ -381,8 +381,9 @@ Partial Public Class ParLegWriter
                     Using SelTrn As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                         ' Sets the global bounding date polyline and reference lines.
                         BndPln = SupExtObjectId.ToPolyline(AllRef)
-                        ' RefPln is assigned only when reference geometry was picked. Otherwise a
-                        ' reference from an earlier selection stays in place.
+                        ' RefPln is assigned only when reference geometry was picked. Otherwise it
+                        ' is cleared so no reference from an earlier selection remains.
+                        RefPln = Nothing
                         If RefIds.Count > 0 Then RefPln = SupExtObjectId.ToPolyline(RefIds)
                     End Using
 
