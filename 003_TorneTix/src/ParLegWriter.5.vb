@@ -34,11 +34,13 @@ Partial Public Class ParLegWriter
             PrvPnt = PrcPln.GetPoint3dAt(VtxCnt - 1)
             Bulge = PrcPln.GetBulgeAt(VtxCnt - 1)
             If Not Bulge = 0 Then
-                FroPnt = PrcPln.GetPoint3dAt(VtxCnt - 2)
-                ToPnt = PrcPln.GetPoint3dAt(VtxCnt - 1)
+                FroPnt = PrcPln.GetPoint3dAt(VtxCnt - 1)
+                ToPnt = PrcPln.GetPoint3dAt(0)
                 Dim CenFac As Double = (1 / Bulge - Bulge) * 0.5
                 Dim CenX As Double = (FroPnt.X + ToPnt.X - (ToPnt.Y - FroPnt.Y) * CenFac) / 2
                 Dim CenY As Double = (FroPnt.Y + ToPnt.Y + (ToPnt.X - FroPnt.X) * CenFac) / 2
+                PrvCen = New Point3d(CenX, CenY, 0)
+                PrvBlg = Bulge
                 PrvCrv = True
             End If
             VtxCnt += 1
@@ -193,13 +195,13 @@ Partial Public Class ParLegWriter
                         IsTan = False
                         If PrvCrv Then
                             ' After a curve, the angle at the shared point between the previous
-                            ' center and this center is tested against every multiple of 90 from 0
+                            ' center and this center is tested against every multiple of 180 from 0
                             ' to 360.
                             Dim CenAng As Double = Math.Abs(SupExtMath.AngleInt(FroPnt, PrvCen, Crv.CenPnt))
                             Dim ChkAng As Double = 0
                             Do
                                 If GenDouble.FuzzEqual(CenAng, ChkAng, TanTol) Then IsTan = True
-                                ChkAng += 90
+                                ChkAng += 180
                             Loop While ChkAng <= 360
                         Else
                             ' The optional PI check treats the curve as tangent when the previous
@@ -298,7 +300,7 @@ Partial Public Class ParLegWriter
                 If GenStrings.IsValid(VarDic("EndStr").ToString()) Then
                     If InStr(CalStr, "[PntDesc]") > 0 Then
                         CalStr = CalStr.Replace("[PntDesc]", CStr(VarDic("EndStr")))
-                        CalStr = CalStr.Replace("to a", "to")
+                        CalStr = System.Text.RegularExpressions.Regex.Replace(CalStr, "\bto a\b", "to")
                     Else
                         If CalStr.EndsWith(";") Then
                             If VarDic("EndStr").ToUpper().Trim().StartsWith("TO") Then
@@ -320,9 +322,9 @@ Partial Public Class ParLegWriter
                         End If
                     End If
                 End If
-            Else
-                ' For every call except the closing one, this vertex is the call's end point.
-                Dim VtxPnt As Point3d = PrcPln.GetPoint3dAt(SegIdx)
+            End If
+                ' For every call, this vertex is the call's end point.
+                Dim VtxPnt As Point3d = ToPnt
                 CalStr = CalStr.Replace("[PntNorth]", SpecFormat(VtxPnt.Y, CrdMsk, CBool(VarDic("WrdCrd"))))
                 CalStr = CalStr.Replace("[PntEast]", SpecFormat(VtxPnt.X, CrdMsk, CBool(VarDic("WrdCrd"))))
                 If InStr(CalStr, "[PntDesc]") > 0 Then
@@ -344,7 +346,6 @@ Partial Public Class ParLegWriter
                         End If
                     End If
                 End If
-            End If
             ' LinBrk greater than zero puts each call on its own line after that many breaks. Zero
             ' joins the calls with spaces.
             If VarDic("LinBrk") > 0 Then
