@@ -123,7 +123,10 @@ Public Class ParShapeWrite
 
   '==================================================================================================
   Private Sub MainForm_FormClosing(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-
+    'Clean up objects not already released...
+    For Each DatInf As TorneTix.Parcels.ParcelInfo In DatDic.Values
+      If Not DatInf.PlnObj.IsDisposed Then DatInf.PlnObj.Dispose()
+    Next
   End Sub
 
   '==================================================================================================

@@ -368,7 +368,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Overridable Sub ForgetChild(ByVal Child As DBObject)
         End Sub
         Public Overridable Sub Dispose() Implements IDisposable.Dispose
+            _IsDisposed = True
         End Sub
+        Public ReadOnly Property IsDisposed As Boolean
     End Class
 
 End Namespace
