@@ -87,7 +87,7 @@ Public Class PipSetReference
                                 If Not RefAliId.Equals(AliOid) Then
                                     PIP.RefAlignmentId = AliOid
 
-                                    Dim PipLblOidLst As List(Of ObjectId) = PIP.GetAvailablePipeLabelIds.ToList
+                                    Dim PipLblOidLst As List(Of ObjectId) = If(PipLbl.Checked, PIP.GetAvailablePipeLabelIds.ToList, New List(Of ObjectId))
                                     For Each PipLblOid As ObjectId In PipLblOidLst
                                         Dim PipLab As PipeLabel = PipLblOid.GetObject(OpenMode.ForWrite)
                                         PipLab.ReferenceAlignmentId = AliOid
@@ -109,7 +109,7 @@ Public Class PipSetReference
                                 If Not RefAliId.Equals(AliOid) Then
                                     STR.RefAlignmentId = AliOid
 
-                                    Dim StrLblOidLst As List(Of ObjectId) = STR.GetAvailableStructureLabelIds.ToList
+                                    Dim StrLblOidLst As List(Of ObjectId) = If(StrLbl.Checked, STR.GetAvailableStructureLabelIds.ToList, New List(Of ObjectId))
                                     For Each StrLblOid As ObjectId In StrLblOidLst
                                         Dim StrLab As StructureLabel = StrLblOid.GetObject(OpenMode.ForWrite)
                                         StrLab.ReferenceAlignmentId = AliOid

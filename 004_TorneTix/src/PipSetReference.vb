@@ -80,9 +80,9 @@ Public Class PipSetReference
 
                                     CurPip.RefAlignmentId = AliOid
 
-                                    ' Every available label is re-pointed, whatever the pipe label
-                                    ' option shows.
-                                    For Each CurPipLblOid As ObjectId In ToList(CurPip.GetAvailablePipeLabelIds)
+                                    ' Every available label is re-pointed when the pipe label
+                                    ' option is checked.
+                                    For Each CurPipLblOid As ObjectId In If(PipLbl.Checked, ToList(CurPip.GetAvailablePipeLabelIds), New List(Of ObjectId))
 
                                         Dim CurPipLbl As PipeLabel = CurPipLblOid.GetObject(OpenMode.ForWrite)
 
@@ -116,7 +116,7 @@ Public Class PipSetReference
 
                                     CurStr.RefAlignmentId = AliOid
 
-                                    For Each CurStrLblOid As ObjectId In ToList(CurStr.GetAvailableStructureLabelIds)
+                                    For Each CurStrLblOid As ObjectId In If(StrLbl.Checked, ToList(CurStr.GetAvailableStructureLabelIds), New List(Of ObjectId))
 
                                         Dim CurStrLbl As StructureLabel = CurStrLblOid.GetObject(OpenMode.ForWrite)
 
