@@ -252,7 +252,7 @@ Public Module PlcCmdUtils
               ' A contour goes on the major layer only when its elevation divides evenly by the
               ' major interval. With interval 2 the major interval is 10, so 100 goes on LayMaj
               ' and 102 on LayMin.
-              ContPln.LayerId = SupExtDatabase.LayerAdd(ActDbs, IIf(MinMod Mod MajMod = 0, LayMaj, LayMin), -1)
+              ContPln.LayerId = SupExtDatabase.LayerAdd(ActDbs, IIf(MajMod <> 0 AndAlso CDec(MinMod) Mod CDec(MajMod) = 0, LayMaj, LayMin), -1)
               ' Colour 256 is ByLayer, so the contour takes its colour from the layer just
               ' assigned.
               ContVal.ColorIndex = 256
