@@ -120,7 +120,15 @@ Public Class PlcElevEdit
                     Dim ObjId As ObjectId = WrkGrd.Rows(Ix).Tag
                     Dim ObjPol As Polyline = ObjId.GetObject(OpenMode.ForWrite)
                     ' CDbl is used because a hand-edited cell may hold text instead of a Double.
-                    Dim NewVal As Double = CDbl(WrkGrd.Item(3, Ix).Value)
+                    ' A row whose text is not a number is skipped and stays red.
+                    Dim NewVal As Double
+                    Try
+                        NewVal = CDbl(WrkGrd.Item(3, Ix).Value)
+                    Catch ex As InvalidCastException
+                        Continue For
+                    Catch ex As OverflowException
+                        Continue For
+                    End Try
 
                     '' Proses Is Here
                     ObjPol.Elevation = NewVal
