@@ -205,7 +205,7 @@ Partial Class PlcShapeRead
         Me.ShpLyo.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle)
         Me.ShpLyo.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100!))
         Me.ShpLyo.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle)
-        Me.ShpLyo.Controls.Add(Me.CrdSel, 3, 1)
+        Me.ShpLyo.Controls.Add(Me.CrdSel, 2, 1)
         Me.ShpLyo.Controls.Add(Me.SysLbl, 0, 1)
         Me.ShpLyo.Controls.Add(Me.ShpLab, 0, 0)
         Me.ShpLyo.Controls.Add(Me.ShpSel, 2, 0)
