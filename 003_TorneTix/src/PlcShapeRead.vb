@@ -243,6 +243,13 @@ Public Class PlcShapeRead
                     ' Field names come from the .dbf beside the .shp. OK stays disabled unless
                     ' that file exists.
                     DbfFil = Path.ChangeExtension(ShpFil.Text, ".dbf")
+                    ElvLst.Items.Clear()
+                    For ItmIdx As Integer = MajLst.Items.Count - 1 To 0 Step -1
+                        If CStr(MajLst.Items(ItmIdx)).StartsWith("<") Then MajLst.Items.RemoveAt(ItmIdx)
+                    Next
+                    For ItmIdx As Integer = MinLst.Items.Count - 1 To 0 Step -1
+                        If CStr(MinLst.Items(ItmIdx)).StartsWith("<") Then MinLst.Items.RemoveAt(ItmIdx)
+                    Next
                     If File.Exists(DbfFil) Then
                         FldLst = GenDataTable.DbfFields(DbfFil)
                         For Each ThrFld As GenDataTable.DataField In FldLst
