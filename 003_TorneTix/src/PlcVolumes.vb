@@ -542,7 +542,7 @@ Public Class PlcVolumes
                 BasTin.BoundariesDefinition.AddBoundaries(ObjOids, 1.0, Autodesk.Civil.SurfaceBoundaryType.DataClip, True)
                 BasTin.Rebuild()
                 '
-                Dim CtrNam As String = CtrElv.ToString()
+                Dim CtrNam As String = CtrElv.ToString() + SurNam
                 '
                 Dim CtrSur = Autodesk.Civil.DatabaseServices.TinSurface.Create(CtrNam, SurSty)
                 Dim CtrTin As Autodesk.Civil.DatabaseServices.TinSurface = CtrSur.GetObject(OpenMode.ForWrite)

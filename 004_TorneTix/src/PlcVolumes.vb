@@ -633,7 +633,7 @@ Public Class PlcVolumes
 
                 '***** Create HighSurf for Contour Volume *****
 
-                Dim HigNam As String = CrtCtv.ToString
+                Dim HigNam As String = CrtCtv.ToString & SrfNam
                 Dim HigSrf As TinSurface
                 Dim HigOid As ObjectId
 
