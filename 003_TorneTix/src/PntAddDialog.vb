@@ -96,7 +96,7 @@ Public Class PntAddDialog
         ' The transaction is committed on every path, including the error branches.
         Using TR = ActDbs.TransactionManager.StartTransaction
             Dim Point As New SurveyPoint
-            If PntNor.Text.Length > 0 AndAlso PntEas.Text.Length > 0 Then
+            If PntNor.Text.Length > 0 AndAlso PntEas.Text.Length > 0 AndAlso IsNumeric(PntNor.Text) AndAlso IsNumeric(PntEas.Text) Then
                 Point.Point = PntNum.Text
                 Point.Northing = CDbl(PntNor.Text)
                 Point.Easting = CDbl(PntEas.Text)
