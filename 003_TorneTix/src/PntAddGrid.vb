@@ -20,6 +20,8 @@ Public Class PntAddGrid
         If HghEas.Text = "" Then FrmOK = False
         If IntVer.Text = "" Then FrmOK = False
         If IntHor.Text = "" Then FrmOK = False
+        If GenStrings.ToDouble(IntVer.Text) = 0 Then FrmOK = False
+        If GenStrings.ToDouble(IntHor.Text) = 0 Then FrmOK = False
 
         Dim PntElvNum As Boolean = False
         If IsNumeric(PntElv.Text) Then
@@ -114,7 +116,7 @@ Public Class PntAddGrid
 
         Else
 
-            MsgBox("One or more fields are blank", MsgBoxStyle.Exclamation, Me.Text)
+            MsgBox("One or more fields are blank or zero", MsgBoxStyle.Exclamation, Me.Text)
 
         End If
 
@@ -176,6 +178,8 @@ Public Class PntAddGrid
         Dim SnapOld As Int16 = Core.Application.GetSystemVariable("SNAPMODE")
         Dim IntOld As Point2d = Core.Application.GetSystemVariable("SNAPUNIT")
 
+        Try
+
         ' Snap is set to the grid intervals so the picked corners land on the spacing.
         Core.Application.SetSystemVariable("SNAPMODE", CShort(1))
         Core.Application.SetSystemVariable("SNAPUNIT",
@@ -196,7 +200,7 @@ Public Class PntAddGrid
 
                 ' Extents sort the two picks, so corners picked in any order still fill the
                 ' lower-left and upper-right fields. Y is northing and X is easting.
-                Dim ExtSel As New Extents3d : ExtSel.AddPoint(PntRes.Value)
+                Dim ExtSel As New Extents3d(PntRes.Value, PntRes.Value) : ExtSel.AddPoint(PntRes.Value)
                 ExtSel.AddPoint(ChnRes.Value)
 
                 LowNor.Text = Format(ExtSel.MinPoint.Y, "0.00")
@@ -208,10 +212,14 @@ Public Class PntAddGrid
 
         End If
 
+        Finally
+
         Core.Application.SetSystemVariable("SNAPUNIT", IntOld)
         Core.Application.SetSystemVariable("SNAPMODE", SnapOld)
 
         SupExtEditor.FormShow(ActEdt, Me, False)
+
+        End Try
 
     End Sub
 
