@@ -281,6 +281,7 @@ Public Class PntAddObjects
         PrcEnd.Checked = CBool(RegGetValue("C3DTools", ObjKey, "PrcEnd", False))
         PrcVtx.Checked = CBool(RegGetValue("C3DTools", ObjKey, "PrcVtx", True))
         PrcGeo.Checked = CBool(RegGetValue("C3DTools", ObjKey, "PrcGeo", False))
+        PrcInt.Checked = CBool(RegGetValue("C3DTools", ObjKey, "PrcInt", False))
         PtsInt.Checked = CBool(RegGetValue("C3DTools", ObjKey, "PtsInt", False))
 
         PntDes.Text = CStr(RegGetValue("C3DTools", ObjKey, "PntDes", ""))
