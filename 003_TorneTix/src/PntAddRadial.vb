@@ -36,6 +36,10 @@ Public Class PntAddRadial
                         locEnd += 360
                     End If
                     Dim locInc As Double = ToDouble(IncAng.Text)
+                    If locInc = 0 Then
+                        MsgBox("Angle Increment Cannot Be Zero", MsgBoxStyle.Exclamation, Me.Text)
+                        Exit Sub
+                    End If
                     '
                     ' Do I Need To Calculat A Slope For Transition ?
                     '
@@ -147,13 +151,17 @@ Public Class PntAddRadial
     End Sub
 
     Private Sub HorPik_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HorPik.Click
-        FormHide(ActEdt, Me, False)
-        Dim locOpt As New PromptDistanceOptions(vbCrLf & "DS> Horizontal Distance:")
-        locOpt.UseBasePoint = True
-        locOpt.BasePoint = HubPnt.PntLoc
-        Dim locRes As PromptDoubleResult = ActEdt.GetDistance(locOpt)
-        If locRes.Status = PromptStatus.OK Then HorDis.Text = Format(locRes.Value, "0.0000")
-        FormShow(ActEdt, Me, False)
+        If HubPnt.ValPik Then
+            FormHide(ActEdt, Me, False)
+            Dim locOpt As New PromptDistanceOptions(vbCrLf & "DS> Horizontal Distance:")
+            locOpt.UseBasePoint = True
+            locOpt.BasePoint = HubPnt.PntLoc
+            Dim locRes As PromptDoubleResult = ActEdt.GetDistance(locOpt)
+            If locRes.Status = PromptStatus.OK Then HorDis.Text = Format(locRes.Value, "0.0000")
+            FormShow(ActEdt, Me, False)
+        Else
+            MsgBox("Hub Point Not Defined", MsgBoxStyle.Exclamation, Me.Text)
+        End If
     End Sub
 
     Private Sub HubPik_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HubPik.Click
