@@ -485,8 +485,8 @@ Partial Public Class PntAddTraverse
             ' the begin point so it is not repeated and skipping the EndFor point.
             CloGrd.Rows.Add(New Object() {BegNum.Text})
             For Rec As Integer = 0 To WrkGrd.RowCount - 2
-                Dim Cod As String = WrkGrd.Item("ShtCod", Rec).Value.ToString
-                Dim Pnt As String = WrkGrd.Item("StoPnt", Rec).Value.ToString
+                Dim Cod As String = System.Convert.ToString(WrkGrd.Item("ShtCod", Rec).Value)
+                Dim Pnt As String = System.Convert.ToString(WrkGrd.Item("StoPnt", Rec).Value)
                 If Cod = "TR" Then
                     If Pnt <> BegNum.Text Then
                         If Pnt <> EndFor.Text Then
