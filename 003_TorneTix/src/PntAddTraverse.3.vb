@@ -39,7 +39,7 @@ Partial Public Class PntAddTraverse
                     OnePnt.RawDescription = WrkGrd("PntDes", Row).FormattedValue
                     OnePnt.FullDescription = WrkGrd("PntDes", Row).FormattedValue
                     'Don't add Point 0 (ALL nulls)
-                    If Math.Abs(OnePnt.Northing + OnePnt.Easting) <> 0 Then
+                    If OnePnt.Northing <> 0 OrElse OnePnt.Easting <> 0 Then
                         MrgPts.Add(OnePnt)
                     End If
                 End If
@@ -229,6 +229,8 @@ Partial Public Class PntAddTraverse
                                                 Val1 = HorAng + 180.0 + LclVa1
                                         End Select
                                     End If
+                                Case Else
+                                    Found = False
                             End Select
                             ' Only one full turn is removed, and exactly 360 is left as it is.
                             If Val1 > 360 Then Val1 -= 360
