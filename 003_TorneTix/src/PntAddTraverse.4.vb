@@ -21,6 +21,7 @@ Partial Public Class PntAddTraverse
     ' slow. It is restored once all rows are in.
     WrkGrd.Enabled = False
     WrkGrd.SuspendLayout()
+    Try
 
     WrkGrd.Rows.Clear()
 
@@ -103,7 +104,7 @@ Partial Public Class PntAddTraverse
               ' The row uses STN, BS and PRISM values from earlier lines, so those lines must come
               ' first. The shot line itself needs at least six tokens.
               Case "AD", "F1", "FC1" ' Create a new record
-                STN_TyTR = IIf(STN_TyTR = "AD", "TR", "SS")
+                STN_TyTR = IIf(S2(0) = "AD", "TR", "SS")
                 STN_BakA = Trim(S2(3))
                 STN_BakV = Trim(S2(5))
                 STN_InsH = Trim(S2(4))
@@ -274,10 +275,13 @@ Partial Public Class PntAddTraverse
                   ' Angle words carry implied decimals. Rec2 "1234567" gives "12" and "3456", so
                   ' the result is "12.3456" and the final digit is not kept. An all-zero word
                   ' trims to an empty string, so it is written as 0.0000 instead of being split.
+                  Rec2 = Rec2.PadLeft(6, "0"c)
                   STN_BakA = If(IsNonZero, Mid(Rec2, 1, Len(Rec2) - 5) & "." & Mid(Rec2, Len(Rec2) - 4, 4), "0.0000")
                 Case "22" ' Foresight Horizontal Angle N/E/Z
+                  Rec2 = Rec2.PadLeft(6, "0"c)
                   STN_BakV = Mid(Rec2, 1, Len(Rec2) - 5) & "." & Mid(Rec2, Len(Rec2) - 4, 4)
                 Case "31" ' Backsight Vertical Angle
+                  Rec2 = Rec2.PadLeft(4, "0"c)
                   STN_InsH = Mid(Rec2, 1, Len(Rec2) - 3) & "." & Microsoft.VisualBasic.Right(Rec2, 3)
                 Case "71" To "79" ' Attribute Code
                   If IsNonZero Then
@@ -288,8 +292,10 @@ Partial Public Class PntAddTraverse
                   End If
                 Case "81", "84" ' Northing
                   ' Three implied decimals, so "123456789" becomes "123456.789".
+                  Rec2 = Rec2.PadLeft(4, "0"c)
                   STN_HzDi = Mid(Rec2, 1, Len(Rec2) - 3) & "." & Microsoft.VisualBasic.Right(Rec2, 3)
                 Case "82", "85" ' Easting
+                  Rec2 = Rec2.PadLeft(4, "0"c)
                   STN_HzDa = Mid(Rec2, 1, Len(Rec2) - 3) & "." & Microsoft.VisualBasic.Right(Rec2, 3)
                 Case "83", "86" ' Elevation
                   If Len(Rec2) > 2 Then
@@ -301,11 +307,13 @@ Partial Public Class PntAddTraverse
                   End If
                 Case "87" ' Prism Constant
                   If DotNetSupp.GenStrings.IsValid(Rec2.Trim) Then
+                    Rec2 = Rec2.PadLeft(4, "0"c)
                     STN_TrgH = IIf(IsNonZero, Mid(Rec2, 1, Len(Rec2) - 3) & "." & Microsoft.VisualBasic.Right(Rec2, 3), "0.000")
                   Else
                     STN_TrgH = "0.00"
                   End If
                 Case "88" ' Inst or Target Height
+                  Rec2 = Rec2.PadLeft(4, "0"c)
                   STN_PrmC = If(IsNonZero, Mid(Rec2, 1, Len(Rec2) - 3) & "." & Microsoft.VisualBasic.Right(Rec2, 3), "0.000")
               End Select
             End If
@@ -339,12 +347,13 @@ Partial Public Class PntAddTraverse
         STN_TyTR = "SS"
         Dim Line1Key As String = ""
         FileOpen(1, FilNam, OpenMode.Input)
+        Try
 
         Do
           Dim S1 As String = LineInput(1)
           ' The keyword ends at the first space and the rest is comma-separated. For example "BS
           ' 12,1.500" gives S3 "BS" and S5 {"12", "1.500"}.
-          Dim S2 As Short = InStr(S1, " ")
+          Dim S2 As Short = InStr(S1 & " ", " ")
           Dim S3 As String = Trim(Mid(S1, 1, S2))
           Dim S4 As String = Trim(Mid(S1, S2, 1024))
           Dim S5() As String = Split(S4, ",")
@@ -415,7 +424,9 @@ Partial Public Class PntAddTraverse
           ' Keep this line's keyword so the next SD or XYZ line can tell what preceded it.
           Line1Key = S3
         Loop Until EOF(1)
+        Finally
         FileClose(1)
+        End Try
 
       Case "LUP"
 
@@ -569,12 +580,13 @@ Partial Public Class PntAddTraverse
         Dim ptDesc As String = ""
 
         FileOpen(1, FilNam, OpenMode.Input)
+        Try
 
         Do
           PrjLin = LineInput(1).Trim
           RecAct = UCase(Mid(PrjLin, 1, 2))
           ' RecDat drops the two-letter type and the character after it, so "PN,101" gives "101".
-          RecDat = Microsoft.VisualBasic.Right(PrjLin, Len(PrjLin) - 3)
+          RecDat = Mid(PrjLin, 4)
 
           Select Case RecAct
             ' An AC line closes the group read since the previous AC. That group is written using
@@ -646,8 +658,20 @@ Partial Public Class PntAddTraverse
               Elevts = RecDat
           End Select
         Loop Until EOF(1)
-
+        ' The last group has no AC line after it, so it is written here.
+        If DotNetSupp.GenStrings.IsValid(PrvKey) Then
+          Select Case PrvKey
+            Case "OS", "SS", "BS"
+              If AzKey = "SP" Then
+                AddRecord("T", "", AzKey, "", "", "", "", "", "", "", ptName, Easts, Norths, Elevts, ptCodes)
+              Else
+                AddRecord("T", StnTtl, AzKey, AzTyp, AzA_Pt, AzVts, AzHDs, ptDesc, AzVer, AzHDr, ptName, Easts, Norths, Elevts, ptCodes)
+              End If
+          End Select
+        End If
+        Finally
         FileClose(1)
+        End Try
 
       Case "RW5"
         Dim RwTxt As Integer = 0
@@ -927,7 +951,7 @@ Partial Public Class PntAddTraverse
                     Dim ptOpt As String = ProcLine.Substring(4, 4).Trim
                     Dim atAzTp As String = DotNetSupp.GenConvert.Dec2Dms(DotNetSupp.GenStrings.ToDouble(ProcLine.Substring(32, 10).Trim), 0)
                     Dim atPmTp As String = DotNetSupp.GenConvert.Dec2Dms(DotNetSupp.GenStrings.ToDouble(ProcLine.Substring(22, 10).Trim), 0)
-                    Dim atSdBp As Double = DotNetSupp.GenStrings.ToDouble(ProcLine.Substring(12, 16).Trim)
+                    Dim atSdBp As Double = DotNetSupp.GenStrings.ToDouble(ProcLine.Substring(12, 10).Trim)
                     Dim atDesc As String = ProcLine.Substring(42).Trim
                     Dim atShot As String = ProcLine.Substring(8, 4).Trim
                     If ptShot.Contains(atShot) = False Then
@@ -1053,11 +1077,13 @@ Partial Public Class PntAddTraverse
     WrkGrd.AutoResizeColumns()
     WrkGrd.AutoResizeRows()
 
+    Finally
     WrkGrd.ResumeLayout()
     WrkGrd.Enabled = True
 
     Cursor = Cursors.Default
     DotNetSupp.GenSystem.DoEvents()
+    End Try
   End Sub
 #End Region
 
