@@ -79,6 +79,7 @@ Public Class PntAutoDraw
                             If WrkGrd("ColTog", ControlRow).Value = True _
                             Then
                                 Dim SegClose As String = "N"
+                                InSpline = False
                                 Dim PntLast As String = ""
                                 Dim PntList As String = ""
 
@@ -228,9 +229,9 @@ Public Class PntAutoDraw
                                                             Then
                                                                 If PlineKeys(PntKey).EndsWith("}," & PntFeed) _
                                                                 Then
-                                                                    PlineKeys(PntKey) = PlineKeys(PntKey).Replace(PntFeed, "{" & PntLast & "," & PntFeed)
+                                                                    PlineKeys(PntKey) = PlineKeys(PntKey).Substring(0, PlineKeys(PntKey).Length - PntFeed.Length) & "{" & PntLast & "," & PntFeed
                                                                 Else
-                                                                    PlineKeys(PntKey) = PlineKeys(PntKey).Replace(PntLast, "{" & PntLast)
+                                                                    PlineKeys(PntKey) = BraceLast(PlineKeys(PntKey), PntLast)
                                                                 End If
                                                                 InSpline = True
                                                             End If
@@ -308,10 +309,10 @@ Public Class PntAutoDraw
                                 For ControlRow As Integer = 0 To WrkGrd.Rows.Count - 2
                                     If WrkGrd("ColTog", ControlRow).Value = True _
                                     Then
-                                        ' This style stores the whole ColCls text, not its first
-                                        ' letter, as the close flag. The C code below replaces it
+                                        ' This style stores the first letter of the ColCls text as
+                                        ' the close flag. The C code below replaces it
                                         ' with C.
-                                        CodeName = WrkGrd("ColCls", ControlRow).Value
+                                        CodeName = Strings.Left(CStr(WrkGrd("ColCls", ControlRow).Value), 1).ToUpper
                                         Dim ForCode As String = WrkGrd("ColCod", ControlRow).Value.ToString.ToUpper
                                         If GenStrings.IsValid(WrkGrd("ColDrw", ControlRow).Value.ToString.ToUpper) _
                                         Then
@@ -365,7 +366,9 @@ Public Class PntAutoDraw
                                     Then
                                         PntLast = PlineKeys(FeatCode)
                                         PlineKeys.Remove(FeatCode)
-                                        FeatAdd = PntLast.Replace("¦" & CodeName & "¦", "¦C¦")
+                                        Dim FeatPart As String() = PntLast.Split("¦"c)
+                                        FeatPart(1) = "C"
+                                        FeatAdd = String.Join("¦", FeatPart)
                                         PlineKeys.Add(FeatCode, FeatAdd)
                                     End If
                                 End If
@@ -507,6 +510,8 @@ Public Class PntAutoDraw
                             Next
                         Else
                             MsgBox("Data File Not Found", MsgBoxStyle.Exclamation, Me.Text)
+                            Me.Cursor = Cursors.Default
+                            Exit Sub
                         End If
 
                     Case "TGO Style Coding"
@@ -909,6 +914,7 @@ Public Class PntAutoDraw
                                         NewSpline.ColorIndex = SupExtColor.String2Index(SegColr)
                                         ModelSpaceBlock.AppendEntity(NewSpline)
                                         DocTrans.AddNewlyCreatedDBObject(NewSpline, True)
+                                        LineWork.Add(NewSpline.ObjectId)
                                     End Using
 
                             End Select
@@ -1337,6 +1343,21 @@ Public Class PntAutoDraw
     End Function
 
     ''' <summary>
+    ''' This puts "{" before the last item of the point list that equals ItemName.
+    ''' </summary>
+    Private Function BraceLast(ByVal KeyText As String, ByVal ItemName As String) As String
+        Dim HeadLen As Integer = KeyText.LastIndexOf("¦"c) + 1
+        Dim ItemList As New List(Of String)(KeyText.Substring(HeadLen).Split(","c))
+        For ItemLoop As Integer = ItemList.Count - 1 To 0 Step -1
+            If ItemList(ItemLoop) = ItemName Then
+                ItemList(ItemLoop) = "{" & ItemName
+                Exit For
+            End If
+        Next
+        Return KeyText.Substring(0, HeadLen) & String.Join(",", ItemList)
+    End Function
+
+    ''' <summary>
     ''' This loads the control file named in the status bar. A file whose first line is not the
     ''' exact signature is ignored, and the grid is left as is.
     ''' </summary>
@@ -1354,7 +1375,9 @@ Public Class PntAutoDraw
                         ' every cell.
                         WrkGrd.Columns(ColumnLoop).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
                     Next
-                    WrkGrd.Rows.Add(GrdCount)
+                    If GrdCount > 0 Then
+                        WrkGrd.Rows.Add(GrdCount)
+                    End If
                     Inputs = WrkFil.ReadLine
 
                     For RowLoop As Integer = 0 To GrdCount - 1
