@@ -253,6 +253,7 @@ Partial Public Module PntCmdUtils
                     ' The default is the last accepted slope, or 10.0 on first use. It is saved
                     ' back only after an OK answer. Zero is refused.
                     Pdo.DefaultValue = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "PerSlp", 10.0)
+                    Pdo.UseDefaultValue = True
                     Dim Pdr As PromptDoubleResult = edt.GetDouble(Pdo)
                     If Pdr.Status = PromptStatus.OK Then
 
@@ -390,7 +391,11 @@ Partial Public Module PntCmdUtils
 
                                         Dim i As Integer = pcp.PointNumber + intv
 
-                                        nPtD.Add(selId, i)
+                                        If i > 0 Then
+                                            nPtD.Add(selId, i)
+                                        Else
+                                            SupExtEditor.EchoString(edt, "DS> Cannot Renumber (" & pcp.PointNumber & ") To (" & i & ")", True)
+                                        End If
 
                                     Next
 

@@ -76,10 +76,14 @@ Partial Public Module PntCmdUtils
 
                     For Each pId As ObjectId In ptCol
                         Dim pnt As CogoPoint = pId.GetObject(OpenMode.ForRead)
-                        ' A negative result does not fit the UInteger map and raises an overflow
-                        ' error, so the amount must keep every number at zero or above.
+                        ' A result below 1 does not fit as a point number; that point is
+                        ' reported and left out.
                         Dim num As Integer = pnt.PointNumber + pir.Value
-                        normPnts.Add(pId, num)
+                        If num > 0 Then
+                            normPnts.Add(pId, num)
+                        Else
+                            EchoString(ActEdt, "DS> Cannot Renumber (" & pnt.PointNumber & ") To (" & num & ")", True)
+                        End If
                     Next
 
                 Case Is = "SEQUENTIAL"
