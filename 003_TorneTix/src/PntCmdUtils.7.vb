@@ -163,6 +163,7 @@ Partial Public Module PntCmdUtils
                         ConvrtdN += 1
                     Else
                         If CogoPnt.IsLocked Then
+                            CogoPnt.UpgradeOpen()
                             CogoPnt.IsLocked = False
                             UnlockdN += 1
                         End If
@@ -254,7 +255,7 @@ Partial Public Module PntCmdUtils
                         If PtrRes.StringResult.Length > 0 Then
                             ' An asterisk zooms to the extents of all collected points.
                             If PtrRes.StringResult = "*" Then
-                                Dim PntExt As New Extents3d
+                                Dim PntExt As New Extents3d(SurLst(0).Location, SurLst(0).Location)
                                 For Each Point As SurveyPoint In SurLst
                                     PntExt.AddPoint(Point.Location)
                                 Next
