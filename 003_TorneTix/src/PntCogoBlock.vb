@@ -120,7 +120,7 @@ Public Class PntCogoBlock
         FldGrd.Columns.Remove("AttNam")
         FldGrd.Columns.Add(ComboBox)
         '' Loop Through Columns And Attempt To Match To Block Attributes
-        Dim AvlCol As List(Of String) = VldCol
+        Dim AvlCol As New List(Of String)(VldCol)
         For RowPos As Integer = 0 To FldGrd.RowCount - 1
 
           '' Correct Field Names With Pipe Delimiter
@@ -184,6 +184,11 @@ Public Class PntCogoBlock
         Using myTransaction = ActDbs.TransactionManager.StartTransaction()
           Dim MdlSpc As BlockTableRecord = ModelSpace(ActDbs, OpenMode.ForWrite)
           Dim totblkRec As BlockTableRecord = BlockRecByName(ActDbs, BlkNam.Text, OpenMode.ForRead)
+          If totblkRec Is Nothing Then
+            ProgressStop(ActEdt)
+            MsgBox("Block Not Found", MsgBoxStyle.Exclamation, Text)
+            Exit Sub
+          End If
           '' Add SurveyPoint To Database
           For Each PntItm As SurveyPoint In PntLst
             '' Define Point Entity Dictionary
@@ -202,21 +207,21 @@ Public Class PntCogoBlock
                 Select Case PntDes
                   Case "POINT"
                     '' Always Use Layout Data Before Custom
-                    AttExt.Add(PntDes, PntItm.Point)
+                    AttExt(PntDes) = PntItm.Point
                   Case "NORTHING"
                     '' Always Use Layout Data Before Custom
-                    AttExt.Add(PntDes, PntItm.Northing.ToString(LenOut))
+                    AttExt(PntDes) = PntItm.Northing.ToString(LenOut)
                   Case "EASTING"
                     '' Before Custom
-                    AttExt.Add(PntDes, PntItm.Easting.ToString(LenOut))
+                    AttExt(PntDes) = PntItm.Easting.ToString(LenOut)
                   ' ELEV is accepted as a short form of ELEVATION.
                   Case "ELEVATION", "ELEV"  '' Before Custom 
-                    AttExt.Add(PntDes, PntItm.Elevation.ToString(LenOut))
+                    AttExt(PntDes) = PntItm.Elevation.ToString(LenOut)
                   Case "DESCRIPTION", "DESC", "FULLDESCRIPTION"
                     '' Always Use Layout Data Before Custom
-                    AttExt.Add(PntDes, PntItm.FullDescription)
+                    AttExt(PntDes) = PntItm.FullDescription
                   Case "RAWDESCRIPTION"
-                    AttExt.Add(PntDes, PntItm.RawDescription)
+                    AttExt(PntDes) = PntItm.RawDescription
                   Case Else
 
                     '' Test All Extended Properties For Custom Field
@@ -227,7 +232,7 @@ Public Class PntCogoBlock
                       ' Keys are upper-cased and pipe-stripped first, matching the form used for
                       ' the grid rows.
                       If Keyval = PntDes Then
-                        AttExt.Add(PntDes, KeyItm.Value)
+                        AttExt(PntDes) = KeyItm.Value
                         Found = True
                       End If
                     Next

@@ -24,6 +24,11 @@ Public Class PntCogoBlock
                     '----------------------------------- Get The Insertion Block '-------------------------------'
                     Dim mSpace As BlockTableRecord = SupExtDatabase.ModelSpace(SupExtDatabase.ActDbs, OpenMode.ForWrite)
                     Dim sBtr As BlockTableRecord = SupExtDatabase.BlockRecByName(SupExtDatabase.ActDbs, BlkNam.Text, OpenMode.ForRead)
+                    If sBtr Is Nothing Then
+                        SupExtEditor.ProgressStop(ActEdt)
+                        MsgBox("Block Not Found", MsgBoxStyle.Exclamation, Me.Text)
+                        Exit Sub
+                    End If
 
                     For Each CpPnt As SurveyPoint In PntLst
                         '------------------------- Create The Attribute List ----------------------------'
@@ -40,17 +45,17 @@ Public Class PntCogoBlock
                                 Select Case AttNam
                                     Case "POINT"
 
-                                        ' Each tag may be mapped in only one row, because
-                                        ' Dictionary.Add throws on a repeated key.
-                                        AutLst.Add(AttNam, CpPnt.Point)
+                                        ' A tag mapped in several rows takes the value of the
+                                        ' last of them.
+                                        AutLst(AttNam) = CpPnt.Point
                                     Case "NORTHING"
-                                        AutLst.Add(AttNam, CpPnt.Northing.ToString(fmt))
+                                        AutLst(AttNam) = CpPnt.Northing.ToString(fmt)
                                     Case "EASTING"
-                                        AutLst.Add(AttNam, CpPnt.Easting.ToString(fmt))
+                                        AutLst(AttNam) = CpPnt.Easting.ToString(fmt)
                                     Case "ELEVATION", "ELEV"
-                                        AutLst.Add(AttNam, CpPnt.Elevation.ToString(fmt))
+                                        AutLst(AttNam) = CpPnt.Elevation.ToString(fmt)
                                     Case "DESCRIPTION", "DESC"
-                                        AutLst.Add(AttNam, CpPnt.FullDescription)
+                                        AutLst(AttNam) = CpPnt.FullDescription
                                     Case Else
                                         Dim Match As Boolean = False
                                         For Each kvp As KeyValuePair(Of String, String) In DctPnt
@@ -60,7 +65,7 @@ Public Class PntCogoBlock
                                             If AttFld.Contains("|") Then AttFld = GenStrings.SplitLast(AttFld, "|")
 
                                             If AttFld = AttNam Then
-                                                AutLst.Add(AttNam, kvp.Value)
+                                                AutLst(AttNam) = kvp.Value
                                                 Match = True
                                             End If
                                         Next
@@ -122,10 +127,9 @@ Public Class PntCogoBlock
                 FldGrd.Columns.Remove("AttNam")
                 ' The column keeps the name "AttNam" because cells are looked up by that name.
                 FldGrd.Columns.Add(AttNam)
-                ' This is the same list object as TagLst, not a copy. Removing a matched tag also
-                ' takes it out of the exact-match test for later rows. The combo items were
-                ' already copied, so they are unaffected.
-                Dim TagPsl As List(Of String) = TagLst
+                ' This is a copy of TagLst, so removing a matched tag leaves the exact-match test
+                ' for later rows whole.
+                Dim TagPsl As New List(Of String)(TagLst)
                 For RowIdx As Integer = 0 To FldGrd.RowCount - 1
                     Dim Test As String = FldGrd.Item("FldNam", RowIdx).Value.ToString.ToUpper
                     If Test.Contains("|") Then Test = GenStrings.SplitLast(Test, "|")
