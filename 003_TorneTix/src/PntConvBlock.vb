@@ -63,11 +63,12 @@ Public Class PntConvBlock
                         If TypeOf BenCur Is Leader Then
                             If BlkPos.Text.StartsWith("Leader") Then
                                 Dim BldCur As Leader = BenCur
+                                Dim LdrPnt As Point3d = BldCur.StartPoint.TransformBy(BrfRec.BlockTransform)
                                 ' A leader tip at Z 0 keeps the insert's elevation, so an
                                 ' elevation read from text or attributes is not lost.
                                 If BldCur.StartPoint.Z.Equals(0) Then
-                                    BlkLxy = New Point3d(BldCur.StartPoint.X, BldCur.StartPoint.Y, BlkLxy.Z)
-                                Else : BlkLxy = BldCur.StartPoint
+                                    BlkLxy = New Point3d(LdrPnt.X, LdrPnt.Y, BlkLxy.Z)
+                                Else : BlkLxy = LdrPnt
                                 End If
                             End If
                         ElseIf SupExtEntity.HasText(BenCur) Then
