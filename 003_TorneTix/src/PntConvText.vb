@@ -244,12 +244,10 @@ Public Class PntConvText
                       ' SortedDictionary.Add throws on a duplicate key, so a text at exactly the
                       ' same distance is stored under a key raised by 0.00000001.
                       DfsDis += 0.00000001
-                      Do Until FndDat.ContainsKey(DfsDis)
-                        FndDat.Add(DfsDis, TxtDat)
-                        If Not FndDat.ContainsKey(DfsDis) Then
-                          DfsDis += 0.00000001
-                        End If
+                      Do While FndDat.ContainsKey(DfsDis)
+                        DfsDis += 0.00000001
                       Loop
+                      FndDat.Add(DfsDis, TxtDat)
                     End If
                   End If
                   ' Reset for each text, so every text records its own nearest corner rather than
