@@ -97,8 +97,8 @@ Public Class PntEditClusters
             TotLst = Points.GetGroup(GrpLst.Text)
             ' Work on a copy so that removing clustered points leaves TotLst whole for OK.
             Dim SptTot As New System.Collections.Generic.List(Of SurveyPoint)(TotLst.ToArray)
+            WrkGrd.Rows.Clear()
             If SptTot.Count > 0 Then
-                WrkGrd.Rows.Clear()
                 WrkGrd.SuspendLayout()
                 Dim Nxt As Integer = Points.GetNext
                 Dim SptLst As New System.Collections.Generic.List(Of SurveyPoint)
