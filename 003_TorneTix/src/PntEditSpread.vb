@@ -184,8 +184,8 @@ Public Class PntEditSpread
 
     Private Sub CmdBeg_Click(sender As Object, e As EventArgs) Handles CmdBeg.Click
 
-        ' True for Select Number Range and False for Clear Number Range. The selected rows in
-        ' range take this value.
+        ' True for Select Number Range and False for Clear Number Range. The rows in range take
+        ' this value.
         Dim CtlSel As Boolean = ActLst.Text.StartsWith("Select")
 
         Select Case ActLst.Text
@@ -197,13 +197,13 @@ Public Class PntEditSpread
                         ' With 10 and 11 both selected and an offset of 1, 10 is refused because
                         ' 11 still holds that number, while 11 becomes 12.
                         For J = 0 To WrkGrd.RowCount - 1
-                            If WrkGrd.Rows(J).Selected Then
+                            If WrkGrd.Rows(J).Selected AndAlso IsNumeric(WrkGrd.Item(PntCol, J).Value) Then
                                 ' CInt needs every point value to be numeric.
                                 Dim PntVal As Integer = CInt(WrkGrd.Item(PntCol, J).Value)
                                 Dim AddVal As Integer = PntVal + GenStrings.ToInteger(ValOne.Text)
                                 Dim PntUse As Boolean = False
                                 For I = 0 To WrkGrd.RowCount - 1
-                                    If I <> J Then
+                                    If I <> J AndAlso IsNumeric(WrkGrd.Item(PntCol, I).Value) Then
                                         Dim IntVal As Integer = CInt(WrkGrd.Item(PntCol, I).Value)
                                         If AddVal.Equals(IntVal) Then
                                             PntUse = True
@@ -269,7 +269,7 @@ Public Class PntEditSpread
                     For N = 0 To WrkGrd.RowCount - 1
                         If WrkGrd.Rows(N).Selected Then
                             If WrkGrd.Item(DesCol, N).Value.ToString.ToUpper.Contains(ValOne.Text.ToUpper) Then
-                                WrkGrd.Item(DesCol, N).Value = WrkGrd.Item(DesCol, N).Value.ToString.Replace(ValOne.Text, ValTwo.Text)
+                                WrkGrd.Item(DesCol, N).Value = Strings.Replace(WrkGrd.Item(DesCol, N).Value.ToString, ValOne.Text, ValTwo.Text, 1, -1, CompareMethod.Text)
                             End If
                         End If
                     Next
@@ -363,7 +363,7 @@ Public Class PntEditSpread
                         Dim BegNum As Integer = GenStrings.ToInteger(ValOne.Text)
                         Dim EndNum As Integer = GenStrings.ToInteger(ValTwo.Text)
                         For N = 0 To WrkGrd.RowCount - 1
-                            If WrkGrd.Rows(N).Selected Then
+                            If (CtlSel OrElse WrkGrd.Rows(N).Selected) AndAlso IsNumeric(WrkGrd.Item(PntCol, N).Value) Then
                                 Dim PntNum As Integer = CInt(WrkGrd.Item(PntCol, N).Value)
                                 If PntNum.Between(BegNum, EndNum) Then
                                     WrkGrd.Rows(N).Selected = CtlSel
@@ -466,9 +466,9 @@ Public Class PntEditSpread
     End Sub
 
     Private Sub WrkGrd_CellValidating(sender As Object, e As Windows.Forms.DataGridViewCellValidatingEventArgs) Handles WrkGrd.CellValidating
-        ' Only cells with uncommitted edits are checked. A case-insensitive match with any row's
-        ' point value cancels the edit and keeps focus in the cell.
-        If WrkGrd.IsCurrentCellDirty Then
+        ' Only point cells with uncommitted edits are checked. A case-insensitive match with any
+        ' row's point value cancels the edit and keeps focus in the cell.
+        If WrkGrd.IsCurrentCellDirty AndAlso e.ColumnIndex = PntCol Then
             Dim VldMsg As String = ""
             Dim ChkStr As String = e.FormattedValue.ToString.ToUpper
             For I = 0 To WrkGrd.RowCount - 1
