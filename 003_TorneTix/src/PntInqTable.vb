@@ -230,6 +230,8 @@ Public Class PntInqTable
 
         Dim PrvBmp As Bitmap = SupExtEditor.DwgBitmap(PrvPth, 1.0F)
 
+        Dim OldImg As Image = PreImg.Image
+
         If PrvBmp IsNot Nothing Then
 
             PreImg.SizeMode = PictureBoxSizeMode.CenterImage
@@ -242,6 +244,8 @@ Public Class PntInqTable
 
             SclGrp.DrawImage(PrvBmp, 0, 0)
 
+            SclGrp.Dispose()
+
             PrvBmp.Dispose()
 
             PreImg.Image = SclBmp
@@ -251,6 +255,8 @@ Public Class PntInqTable
             PreImg.Image = Nothing
 
         End If
+
+        If OldImg IsNot Nothing Then OldImg.Dispose()
 
     End Sub
 
