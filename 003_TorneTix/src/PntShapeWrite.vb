@@ -55,9 +55,9 @@ Public Class PntShapeWrite
                         For Each PntObj As SurveyPoint In PntLst
                             OutExt.AddPoint(PntObj.Location)
                         Next
-                        ' Upper-cases become lower-case so the .shx and .dbf names derived below
-                        ' also match a ".SHP" path.
-                        Dim OutSpn As String = OutFil.Text.Replace(".SHP", ".shp")
+                        ' The extension is set to lower-case ".shp" so the .shx and .dbf names derived
+                        ' below also match a ".SHP" or mixed-case path.
+                        Dim OutSpn As String = Path.ChangeExtension(OutFil.Text, ".shp")
                         ' File.Delete does nothing if the file is absent. This keeps files from an
                         ' earlier export from being left beside the new set.
                         File.Delete(OutSpn)
@@ -66,7 +66,7 @@ Public Class PntShapeWrite
                         Dim OutSbf As String = OutSpn.Replace(".shp", ".dbf")
                         File.Delete(OutSbf)
                         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Writing Shape Geometry ... ", False)
-                        Dim ShpBwr As New BinaryWriter(File.Open(OutSpn, FileMode.Create))
+                        Using ShpBwr As New BinaryWriter(File.Open(OutSpn, FileMode.Create))
                         ' The 100-byte header starts with file code 9994, written big-endian,
                         ' followed by five unused big-endian integers.
                         ShpBwr.Write(GenConvert.EndianInteger(9994))
@@ -131,6 +131,7 @@ Public Class PntShapeWrite
                         ShpBwr.BaseStream.Seek(24, SeekOrigin.Begin)
                         ShpBwr.Write(GenConvert.EndianInteger(ShpBwr.BaseStream.Length / 2))
                         ShpBwr.Close()
+                        End Using
                         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Writing Shape Geometry ... Done.", True)
                         '
                         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Writing Shape Index ... ", False)
@@ -169,6 +170,7 @@ Public Class PntShapeWrite
                         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Writing Shape Database ... Done.", True)
                         ' The .prj is written only when the drawing's WKT string passes IsValid.
                         Dim PrjStr As String = Project.WktInfo(Project.DwgCodeGet)
+                        File.Delete(Path.ChangeExtension(OutSpn, ".prj"))
                         If PrjStr.IsValid Then
                             Dim ProOutFil As String = Path.ChangeExtension(OutSpn, ".prj")
                             File.WriteAllText(ProOutFil, PrjStr)
