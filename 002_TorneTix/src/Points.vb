@@ -429,7 +429,7 @@ Public Module Points
     Public Function HasExtended(ByVal PntLst As List(Of CogoPoint)) As Boolean
         Dim hasExt As Boolean = False ' flagged true if extended
         For Each PntCgo As CogoPoint In PntLst
-            If Extended(PntCgo) IsNot Nothing Then
+            If Extended(PntCgo).Count > 0 Then
                 hasExt = True
                 Exit For
             End If
@@ -450,7 +450,8 @@ Public Module Points
     End Function
     Public Function Relocate(ByRef SvyPnt As SurveyPoint) As Boolean
         ' Erased points and points on locked layers are skipped, and points for which
-        ' IsSurveyPoint is True are left unmoved.
+        ' IsSurveyPoint is True are left unmoved, and give False.
+        Dim Moved As Boolean = False
         If SvyPnt.ObjectId.IsErased = False Then ' could have been erased during processing
             Dim PntObj As Autodesk.AutoCAD.DatabaseServices.Entity = SvyPnt.ObjectId.GetObject(OpenMode.ForRead)
             Dim LayObj As LayerTableRecord = PntObj.LayerId.GetObject(OpenMode.ForRead)
@@ -460,12 +461,13 @@ Public Module Points
                         CogPnt.Northing = SvyPnt.Northing
                         CogPnt.Easting = SvyPnt.Easting
                         CogPnt.Elevation = SvyPnt.Elevation
+                        Moved = True
                     End If
                 End Using
             End If
             PntObj.Dispose()
         End If
-        Return True
+        Return Moved
     End Function
     Public Function Relocate(ByRef PntLst As List(Of SurveyPoint)) As Boolean
         Dim TstRes As New List(Of Boolean)
@@ -1141,9 +1143,9 @@ Public Module Points
         Return RngTxt
     End Function
     ''' <summary>
-    ''' Inverse of RangeString: "1-3,5,A" expands to 1,2,3,5,A, and duplicates are dropped. Any item
-    ''' containing "-" is read as a numeric range, so names used here must not contain "-"; a name
-    ''' like "TP-1" throws in CInt.
+    ''' Inverse of RangeString: "1-3,5,A" expands to 1,2,3,5,A, and duplicates are dropped. An item
+    ''' with numbers on both sides of "-" is read as a numeric range; any other item, such as the
+    ''' name "TP-1", is kept as it is.
     ''' </summary>
     Public Function RangeList(ByVal RngStr As String) As List(Of String)
         Dim RngLst As New List(Of String)
@@ -1151,7 +1153,7 @@ Public Module Points
             Dim TmpLst As New List(Of String)
             Dim RngSpl() As String = Split(RngStr, ",")
             For SplNum As Integer = 0 To UBound(RngSpl)
-                If InStr(RngSpl(SplNum), "-") Then
+                If InStr(RngSpl(SplNum), "-") AndAlso IsNumeric(Split(RngSpl(SplNum), "-")(0)) AndAlso IsNumeric(Split(RngSpl(SplNum), "-")(1)) Then
                         Dim RngBeg As Integer = Nothing
                     Dim RngEnd As Integer = Nothing
                     Dim PntDas() As String = Split(RngSpl(SplNum), "-")

@@ -117,8 +117,8 @@ Public Module Points
                             For Each CurPrp As UDP In UdpCls.UDPs
                                 If CurPrp IsNot Nothing Then
                                     If CurPrp.Name.ToUpper.Equals(UdpPrpNam.ToUpper) Then
-                                        If Not UdpTrg.ContainsKey(CurPrp.Name.ToUpper) Then
-                                            UdpTrg.Add(CurPrp.Name.ToUpper, CurPrp)
+                                        If Not UdpTrg.ContainsKey(UdpKey.Key.ToUpper) Then
+                                            UdpTrg.Add(UdpKey.Key.ToUpper, CurPrp)
                                         End If
                                         ItmFnd = True
                                         Exit For
@@ -709,7 +709,7 @@ Public Module Points
         HasExtended = False
 
         For Each CurPnt As CogoPoint In PntLst
-            If Not Points.Extended(CurPnt) Is Nothing Then
+            If Points.Extended(CurPnt).Count > 0 Then
                 HasExtended = True
                 Exit For
             End If
@@ -768,8 +768,6 @@ Public Module Points
             CurEnt.Dispose()
 
         End If
-
-        Relocate = True
 
     End Function
 
@@ -1179,7 +1177,7 @@ Public Module Points
                     Dim RdLne As String = MapRdr.ReadLine
                     Dim SpnLst As New List(Of String)(RdLne.Split("¦"))
 
-                    If Not AutDic.ContainsKey(SpnLst(0)) Then
+                    If Not UseDic.ContainsKey(SpnLst(0)) Then
 
                         Dim NewPnt As New PointFormat
 
@@ -1399,6 +1397,7 @@ Public Module Points
             NewGrp = NewOid.GetObject(OpenMode.ForWrite)
 
             NewGrp.SetQuery(SrcGrp.GetQuery)
+            GroupCopy = True
         End If
 
     End Function
@@ -1982,9 +1981,9 @@ Public Module Points
 
             For SrcCnt = 0 To SrcLim
 
-                ' Any part containing a hyphen is read as a numeric range, so both ends must
-                ' convert to Integer.
-                If InStr(SrcArr(SrcCnt), "-") Then
+                ' A part whose text on both sides of the hyphen is numeric is read as a numeric
+                ' range. Any other part is kept as a single entry.
+                If InStr(SrcArr(SrcCnt), "-") AndAlso IsNumeric(Split(SrcArr(SrcCnt), "-")(0)) AndAlso IsNumeric(Split(SrcArr(SrcCnt), "-")(1)) Then
 
                     Dim SubArr As String()
                     SubArr = Split(SrcArr(SrcCnt), "-")
