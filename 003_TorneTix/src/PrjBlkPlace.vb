@@ -182,13 +182,13 @@ Public Class PrjBlkPlace
                     LinTyp.Add("LL,0,-1.0,0.0,1.0,0.0")      ' Horizontal Line (left to right)
                     LinTyp.Add("LL,0,0.0,-1.0,0.0,1.0")      ' Vertical Line (bottom to top)
                     LinTyp.Add("LC,0,0.0,0.0,0.5")
-                    Dim TxtTal As Integer = 0
+                    Dim TxtTal As Double = 0
                     For Each Col As DataColumn In WrkDat.Columns
                         ' One entry per column, in column order, using the column name as its
                         ' text.
-                        LinTyp.Add("TA,255,1.2," & TxtTal.ToString & "," & Col.ColumnName & ",1.0,BL")
-                        ' TxtTal is an Integer, so each subtraction rounds: the offsets run 0, -2,
-                        ' -4, -6, placing one line per column two units apart rather than 1.6.
+                        LinTyp.Add("TA,255,1.2," & TxtTal.ToString(Globalization.CultureInfo.InvariantCulture) & "," & Col.ColumnName & ",1.0,BL")
+                        ' The offsets run 0, -1.6, -3.2, placing one line per column 1.6 units
+                        ' apart.
                         TxtTal -= 1.6
                     Next
                     SupExtBlockRec.AddStrings(Bt1, LinTyp)
