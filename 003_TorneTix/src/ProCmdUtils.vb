@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Text
+Imports System.Globalization
 Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
@@ -56,9 +57,8 @@ Module ProCmdUtils
             oPrtKeyOpts.Keywords.Add("Csv")
             oPrtKeyOpts.Keywords.Add("dXf")
             oPrtKeyOpts.Keywords.Add("dWg")
-            ' This default is read from the "OutOpt" key, while the choice below is saved under
-            ' "FilTyp".
-            oPrtKeyOpts.Keywords.Default = GenRegistry.RegGetValue("C3DTools", sNod, "OutOpt", "dXf")
+            ' This default is the current type, which is read from and saved under "FilTyp".
+            oPrtKeyOpts.Keywords.Default = sFilTyp
             Dim oPrtRes2 As PromptResult = ActEdt.GetKeywords(oPrtKeyOpts)
             If oPrtRes2.Status = PromptStatus.OK Or oPrtRes2.Status = PromptStatus.Keyword Then
               sFilTyp = oPrtRes2.StringResult
@@ -97,13 +97,13 @@ Module ProCmdUtils
                   Dim oPrfClr As New List(Of Integer)
                   Dim oPrfPts As New List(Of List(Of Point2d))
                   Using oTrs As Transaction = ActDbs.TransactionManager.StartTransaction
+                    ' The frame box gathers the profile objects selected so far. A polyline adds
+                    ' nothing to it, and while it is empty the validity check below skips the frame.
+                    Dim oExtMin As New Extents3d()
                     For Each oPrfId As ObjectId In oSsr.Value.GetObjectIds
                       Dim dProMin As Double = 0.0
                       Dim bIsCls As Boolean = False
                       Dim oAlnPts As New List(Of Point2d)
-                      ' The frame box is filled only for profile objects. For a polyline it stays
-                      ' empty, and the validity check below skips the frame.
-                      Dim oExtMin As New Extents3d()
                       If oPrfId.ObjectClass.DxfName = "AECC_PROFILE" Then
                         Dim oPrf As Profile = oPrfId.GetObject(OpenMode.ForRead)
                         Dim oPvis As ProfilePVICollection = oPrf.PVIs
@@ -115,12 +115,15 @@ Module ProCmdUtils
                         Dim oAlnRbs As Alignment = CType(oPrf.AlignmentId.GetObject(OpenMode.ForRead), Alignment)
                         ' Extents and minimum elevation come from the alignment's first profile
                         ' view, even when the profile is drawn in several views.
-                        Dim oPrfVew As ProfileView = CType(oAlnRbs.GetProfileViewIds()(0).GetObject(OpenMode.ForRead), ProfileView)
-                        If sAddExt = "Yes" Then
-                          oExtMin.AddPoint(New Point3d(oPrfVew.StationStart, oPrfVew.ElevationMin, 0.0))
-                          oExtMin.AddPoint(New Point3d(oPrfVew.StationEnd, oPrfVew.ElevationMax, 0.0))
+                        Dim oVewIds As ObjectIdCollection = oAlnRbs.GetProfileViewIds()
+                        If oVewIds.Count > 0 Then
+                          Dim oPrfVew As ProfileView = CType(oVewIds(0).GetObject(OpenMode.ForRead), ProfileView)
+                          If sAddExt = "Yes" Then
+                            oExtMin.AddPoint(New Point3d(oPrfVew.StationStart, oPrfVew.ElevationMin, 0.0))
+                            oExtMin.AddPoint(New Point3d(oPrfVew.StationEnd, oPrfVew.ElevationMax, 0.0))
+                          End If
+                          dProMin = oPrfVew.ElevationMin
                         End If
-                        dProMin = oPrfVew.ElevationMin
                         oPrfNam.Add(oPrf.Name)
                         oPrfClr.Add(oPrf.ColorIndex)
                       ElseIf oPrfId.ObjectClass.DxfName = "LWPOLYLINE" Then
@@ -170,7 +173,7 @@ Module ProCmdUtils
                               oWrt.WriteLine("Station,Elevation")
                               For Each lPnts As List(Of Point2d) In oPrfPts
                                 For Each oPnt As Point2d In lPnts
-                                  oWrt.WriteLine("{0},{1}", oPnt.X, oPnt.Y)
+                                  oWrt.WriteLine(String.Format(CultureInfo.InvariantCulture, "{0},{1}", oPnt.X, oPnt.Y))
                                 Next
                               Next
                               oWrt.Close()
@@ -178,7 +181,7 @@ Module ProCmdUtils
                           Case "dXf", "dWg"
                             ' This builds a new drawing with default tables that is not opened as
                             ' a document. It only lives until it is written out.
-                            Dim oNewDbs As New Database(True, False)
+                            Using oNewDbs As New Database(True, False)
                             Using oNewTrs As Transaction = oNewDbs.TransactionManager.StartTransaction()
                               Dim oBlkTbr As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord = ModelSpace(oNewDbs, OpenMode.ForWrite)
                               Dim iLoc As Integer = 0
@@ -223,6 +226,7 @@ Module ProCmdUtils
                               SupExtDatabase.ZoomExtents(oNewDbs)
                               oNewDbs.SaveAs(oDlg.FileName, DwgVersEnum(sDwgVer))
                             End If
+                            End Using
                         End Select
                       Else
                         EchoString(ActEdt(), "DS> Object (" & oPrfId.AsString() & ") No Profile Points Found !!!", True)
@@ -279,7 +283,13 @@ Module ProCmdUtils
               oVtxLst.Add(oVtx2)
             End If
           Next
+          For Each oObj As DBObject In oObjCol2
+            oObj.Dispose()
+          Next
         End Using
+        For i As Integer = 1 To oObjCol.Count - 1
+          oObjCol(i).Dispose()
+        Next
         ' Nothing was changed or added in this transaction; it was only used to read the profile.
         oTrs.Abort()
       End Using

@@ -71,7 +71,7 @@ Module ProCmdUtils
                         pKeyOptsTyp.Keywords.Add("Csv")
                         pKeyOptsTyp.Keywords.Add("dXf")
                         pKeyOptsTyp.Keywords.Add("dWg")
-                        pKeyOptsTyp.Keywords.Default = RegGetValue("C3DTools", strKey, "OutOpt", "dXf")
+                        pKeyOptsTyp.Keywords.Default = strType
                         Dim pKeyResTyp As PromptResult = ActEdt.GetKeywords(pKeyOptsTyp)
                         If pKeyResTyp.Status = PromptStatus.OK _
                         Or pKeyResTyp.Status = PromptStatus.Keyword Then
@@ -117,11 +117,11 @@ Module ProCmdUtils
                                         ' Each selected object is read through this transaction,
                                         ' which must stay open until the loop ends. GetObject with
                                         ' no transaction uses the top transaction.
+                                        Dim dExtXYZ As New Extents3d
                                         For Each iObjId As ObjectId In pSelRes.Value.GetObjectIds
                                             Dim dMinElv As Double = 0.0
                                             Dim blnCloPly As Boolean = False
                                             Dim pPt2ds As New List(Of Point2d)
-                                            Dim dExtXYZ As New Extents3d
                                             If iObjId.ObjectClass.DxfName = "AECC_PROFILE" Then
                                                 Dim pProfil As Autodesk.Civil.DatabaseServices.Profile = iObjId.GetObject(OpenMode.ForRead)
                                                 Dim pPVICol As Autodesk.Civil.DatabaseServices.ProfilePVICollection = pProfil.PVIs
@@ -134,12 +134,14 @@ Module ProCmdUtils
                                                 Dim pAlignmnt As Autodesk.Civil.DatabaseServices.Alignment = pProfil.AlignmentId.GetObject(OpenMode.ForRead)
                                                 ' The first profile view of the profile's alignment
                                                 ' supplies the frame extents.
-                                                Dim pProfVw As Autodesk.Civil.DatabaseServices.ProfileView = pAlignmnt.GetProfileViewIds()(0).GetObject(OpenMode.ForRead)
-                                                If strExtents = "Yes" Then
-                                                    dExtXYZ.AddPoint(New Point3d(pProfVw.StationStart, pProfVw.ElevationMin, 0))
-                                                    dExtXYZ.AddPoint(New Point3d(pProfVw.StationEnd, pProfVw.ElevationMax, 0))
+                                                If pAlignmnt.GetProfileViewIds().Count > 0 Then
+                                                    Dim pProfVw As Autodesk.Civil.DatabaseServices.ProfileView = pAlignmnt.GetProfileViewIds()(0).GetObject(OpenMode.ForRead)
+                                                    If strExtents = "Yes" Then
+                                                        dExtXYZ.AddPoint(New Point3d(pProfVw.StationStart, pProfVw.ElevationMin, 0))
+                                                        dExtXYZ.AddPoint(New Point3d(pProfVw.StationEnd, pProfVw.ElevationMax, 0))
+                                                    End If
+                                                    dMinElv = pProfVw.ElevationMin
                                                 End If
-                                                dMinElv = pProfVw.ElevationMin
                                                 aPrfNam.Add(pProfil.Name)
                                                 aPrfClr.Add(pProfil.ColorIndex)
                                             ElseIf iObjId.ObjectClass.DxfName = "LWPOLYLINE" Then
@@ -190,13 +192,13 @@ Module ProCmdUtils
                                                     Case "Csv"
                                                         ' The file is overwritten (append is False) on each
                                                         ' qualifying object and holds every point list
-                                                        ' gathered so far. Values use the current culture's
-                                                        ' number format.
+                                                        ' gathered so far. Values use the invariant number
+                                                        ' format.
                                                         Using pFleSW As New StreamWriter(pFileDlg.FileName, False, Encoding.Default)
                                                             pFleSW.WriteLine("Station,Elevation")
                                                             For Each aPntList As List(Of Point2d) In aPrfPts
                                                                 For Each pPt2d As Point2d In aPntList
-                                                                    pFleSW.WriteLine("{0},{1}", pPt2d.X, pPt2d.Y)
+                                                                    pFleSW.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},{1}", pPt2d.X, pPt2d.Y))
                                                                 Next
                                                             Next
                                                             pFleSW.Close()
@@ -221,9 +223,9 @@ Module ProCmdUtils
                                                                     pTransNew.AddNewlyCreatedDBObject(pPline, True)
                                                                     iCnt += 1
                                                                 Next
-                                                                ' dExtXYZ holds only the current object's view
-                                                                ' extents. It gets points only for a profile when
-                                                                ' Extents is Yes.
+                                                                ' dExtXYZ holds the view extents of the profiles
+                                                                ' selected so far. It gets points only for a profile
+                                                                ' when Extents is Yes.
                                                                 If strExtents = "Yes" AndAlso SupExtExtents3d.IsValid(dExtXYZ) Then
                                                                     ' These four lines draw the frame left, top, right,
                                                                     ' bottom. For example, stations 0 to 500 and
@@ -301,6 +303,9 @@ Module ProCmdUtils
                 ' The first exploded object is taken as a BlockReference and exploded again to
                 ' reach the profile's line segments.
                 Dim pBltRef As BlockReference = pDBOCol(0)
+                For iObj As Integer = 1 To pDBOCol.Count - 1
+                    pDBOCol(iObj).Dispose()
+                Next
                 ' The exploded block reference is never added to a database, so disposing it here
                 ' releases it.
                 Using pBltRef
@@ -321,6 +326,9 @@ Module ProCmdUtils
                             pVrtEnd.Point = pLine.EndPoint
                             lstVrts.Add(pVrtEnd)
                         End If
+                    Next
+                    For Each pObj As DBObject In pDBOCol
+                        pObj.Dispose()
                     Next
                 End Using
                 ' Exploding leaves the profile unchanged, so the read transaction is aborted.
