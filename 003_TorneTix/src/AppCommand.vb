@@ -287,7 +287,7 @@ Public Class AppCommand
                                 Dim StaAlg As Double = CType(LnkDat.AsArray(OfsCnt + 0).Value, Double)
                                 Dim OfsAlg As Double = CType(LnkDat.AsArray(OfsCnt + 1).Value, Double)
                                 Dim HexHan As String = LnkDat.AsArray(OfsCnt + 2).Value.ToString
-                                Dim HanLng As Long = Integer.Parse(HexHan, Globalization.NumberStyles.HexNumber)
+                                Dim HanLng As Long = Long.Parse(HexHan, Globalization.NumberStyles.HexNumber)
                                 ' A zero handle marks a triple with no target. It is skipped,
                                 ' and the index still moves on by three.
                                 If HanLng > 0 Then
@@ -329,7 +329,7 @@ Public Class AppCommand
                 ' with another code.
                 Case "FL1"  'Field Object
                     Dim FldRef As String = XdcDat(2).Value.ToString
-                    Dim FldHan As Long = Integer.Parse(FldRef, Globalization.NumberStyles.HexNumber)
+                    Dim FldHan As Long = Long.Parse(FldRef, Globalization.NumberStyles.HexNumber)
                     Dim FldOid As ObjectId = ActDbs.GetObjectId(False, New Handle(FldHan), 0)
                     ObjectUpdate(FldOid)
                 ' For a block reference only the fields in its attributes are refreshed. Any

@@ -130,7 +130,7 @@ Public Class SecAutoLabel
                                     End If
                                 ElseIf CType(Dat(2), TypedValue).TypeCode = 1005 Then  '// Alignment Oid
                                     Dim AliOid As String = CType(Dat(2), TypedValue).Value.ToString
-                                    Dim AliHnd As Long = Integer.Parse(AliOid, Globalization.NumberStyles.HexNumber)
+                                    Dim AliHnd As Long = Long.Parse(AliOid, Globalization.NumberStyles.HexNumber)
                                     If AliHnd = AliInf.HorOid.Handle.Value Then
                                         Rtn = True
                                     End If

@@ -267,7 +267,7 @@ Public Class AppCommand
                                 ' Integer.Parse with HexNumber treats eight-digit values from
                                 ' 80000000 upward as negative, so the check below skips them. More
                                 ' than eight significant digits raises an OverflowException.
-                                Dim OfsNum As Long = Integer.Parse(OfsHex, Globalization.NumberStyles.HexNumber)
+                                Dim OfsNum As Long = Long.Parse(OfsHex, Globalization.NumberStyles.HexNumber)
                                 ' A zero handle means no offset object is linked to this slot.
                                 If OfsNum > 0 Then
                                     Dim OldOid As ObjectId = ActDbs.GetObjectId(False, New Handle(OfsNum), 0)
@@ -304,7 +304,7 @@ Public Class AppCommand
                     ' FL1 holds the hex handle of a feature line in item 2. The same Integer.Parse
                     ' limits apply as for the FLO handles.
                     Dim FlnHex As String = CType(XdtArr(2), TypedValue).Value.ToString
-                    Dim FlnNum As Long = Integer.Parse(FlnHex, Globalization.NumberStyles.HexNumber)
+                    Dim FlnNum As Long = Long.Parse(FlnHex, Globalization.NumberStyles.HexNumber)
                     Dim FlnOid As ObjectId = ActDbs.GetObjectId(False, New Handle(FlnNum), 0)
                     ' The linked feature line is updated recursively in the same transaction, so
                     ' it must carry DSCT_UPDATE itself. A feature line that is also in the batch

@@ -182,7 +182,7 @@ Module CivFeature
             AcadFea.Name = Guid.NewGuid.ToString.ToUpper
             AcadFea.Description = ""
             ' The COM handle is a hex string, and it is turned back into a managed ObjectId here.
-            Dim LngHnd As Integer = Integer.Parse(AcadFea.Handle, System.Globalization.NumberStyles.HexNumber)
+            Dim LngHnd As Long = Long.Parse(AcadFea.Handle, System.Globalization.NumberStyles.HexNumber)
             FeaOid = SupExtDatabase.ActDbs.GetObjectId(False, New Handle(LngHnd), 0)
             ' The source polyline is always erased once the feature line exists, so the PlnOid
             ' passed in is no longer usable afterwards.

@@ -78,7 +78,7 @@ Public Class SecAutoLabel
                                 Else
                                     If Dat(2).TypeCode = DxfCode.ExtendedDataHandle Then
                                         Dim Hndl As String = Dat(2).Value.ToString
-                                        Dim Hval As Long = Integer.Parse(Hndl, System.Globalization.NumberStyles.HexNumber)
+                                        Dim Hval As Long = Long.Parse(Hndl, System.Globalization.NumberStyles.HexNumber)
                                         If Hval = AliInf.HorOid.Handle.Value Then
                                             Goo = True
                                         End If
