@@ -282,6 +282,7 @@ Public Module SegmentList
         For i As Integer = 0 To SegLst.Count - 1
             RetPln.AddVertexAt(i, SupExtPoint3d.To2D(SegLst(i).BegPnt), SegLst(i).BulFac, 0, 0)
         Next
+        RetPln.Closed = ClsPln
         Return RetPln
     End Function
     Public Function ToPolyline(SegLst As List(Of Segment)) As Polyline
