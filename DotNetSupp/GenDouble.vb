@@ -186,8 +186,8 @@ Namespace DotNetSupp
         End Sub
 
         ''' <summary>The list becomes Count copies of Val.</summary>
-        Public Sub SetValues(ByVal Lst As List(Of Double), ByVal Count As Integer, ByVal Val As Double)
-            If Lst Is Nothing Then Return
+        Public Sub SetValues(ByRef Lst As List(Of Double), ByVal Count As Integer, ByVal Val As Double)
+            If Lst Is Nothing Then Lst = New List(Of Double)
             Lst.Clear()
             For Idx As Integer = 1 To Count
                 Lst.Add(Val)

@@ -523,7 +523,7 @@ Public Module SupExtBlockRec
 			Dim PolObj As New Polyline(PntLst.Count)
 			PolObj.SetDatabaseDefaults()
 			For I As Integer = 0 To PntLst.Count - 1
-				PolObj.AddVertexAt(I, SupExtPoint3d.To2D(PntLst(I)), 0, 0, 0)
+				PolObj.AddVertexAt(I, SupExtPoint3d.To2D(PntLst(I)), BulLst(I), 0, 0)
 			Next
 			PolObj.Closed = Clo
 			PolObj.Elevation = PntLst(0).Z
@@ -572,7 +572,7 @@ Public Module SupExtBlockRec
 			Dim PolObj As New Polyline(PntLst.Count)
 			PolObj.SetDatabaseDefaults()
 			For I As Integer = 0 To PntLst.Count - 1
-				PolObj.AddVertexAt(I, SupExtPoint3d.To2D(PntLst(I)), 0, 0, 0)
+				PolObj.AddVertexAt(I, SupExtPoint3d.To2D(PntLst(I)), BulLst(I), 0, 0)
 			Next
 			PolObj.Closed = Clo
 			' Only the first point's Z is kept, as the elevation. Other Z values are dropped.
@@ -662,7 +662,12 @@ Public Module SupExtBlockRec
 		End If
 		' Order 4 makes a cubic fit through the points, with zero fit tolerance. A repeated
 		' closing point is removed from the caller's list.
-		Dim Spl As New Spline(SupExtPntCollection.ToCollection(PntLst), 4, 0.0)
+		Dim Spl As Spline
+		If Clo Then
+			Spl = New Spline(SupExtPntCollection.ToCollection(PntLst), True, KnotParameterizationEnum.Chord, 3, 0.0)
+		Else
+			Spl = New Spline(SupExtPntCollection.ToCollection(PntLst), 4, 0.0)
+		End If
 		Spl.SetDatabaseDefaults()
 		If Clo Then
 			Dim S As NurbsData = Spl.NurbsData
@@ -1035,21 +1040,29 @@ Public Module SupExtBlockRec
 		Dim KerDsc As New Autodesk.AutoCAD.GraphicsSystem.KernelDescriptor()
 		KerDsc.addRequirement(Autodesk.AutoCAD.UniqueString.Intern("3D Drawing"))
 		Dim GraKer As Autodesk.AutoCAD.GraphicsSystem.GraphicsKernel = Autodesk.AutoCAD.GraphicsSystem.Manager.AcquireGraphicsKernel(KerDsc)
-		Dim DevOff As Autodesk.AutoCAD.GraphicsSystem.Device = GraMgr.CreateAutoCADOffScreenDevice(GraKer)
-		Dim ModOff As Autodesk.AutoCAD.GraphicsSystem.Model = GraMgr.CreateAutoCADModel(GraKer)
-		Dim VieOff As Autodesk.AutoCAD.GraphicsSystem.View = GraMgr.CreateAutoCADView(GraKer, BlkRec)
-		' The device is one pixel larger each way than the snapshot rectangle.
-		DevOff.OnSize(New System.Drawing.Size(UseWid + 1, UseHgt + 1))
-		DevOff.Add(VieOff)
-		DevOff.Update()
-		VieOff.Add(BlkRec, ModOff)
-		VieOff.ZoomExtents(Ext3d.MinPoint, Ext3d.MaxPoint)
-		' A factor below 1 zooms out from the extents, so 0.95 leaves a small margin.
-		VieOff.Zoom(ZomFac)
-		SnpIcon = VieOff.GetSnapshot(IcoRct)
-		VieOff.EraseAll()
-		DevOff.Erase(VieOff)
-		VieOff.Dispose()
+		Dim DevOff As Autodesk.AutoCAD.GraphicsSystem.Device = Nothing
+		Dim ModOff As Autodesk.AutoCAD.GraphicsSystem.Model = Nothing
+		Try
+			DevOff = GraMgr.CreateAutoCADOffScreenDevice(GraKer)
+			ModOff = GraMgr.CreateAutoCADModel(GraKer)
+			Dim VieOff As Autodesk.AutoCAD.GraphicsSystem.View = GraMgr.CreateAutoCADView(GraKer, BlkRec)
+			' The device is one pixel larger each way than the snapshot rectangle.
+			DevOff.OnSize(New System.Drawing.Size(UseWid + 1, UseHgt + 1))
+			DevOff.Add(VieOff)
+			DevOff.Update()
+			VieOff.Add(BlkRec, ModOff)
+			VieOff.ZoomExtents(Ext3d.MinPoint, Ext3d.MaxPoint)
+			' A factor below 1 zooms out from the extents, so 0.95 leaves a small margin.
+			VieOff.Zoom(ZomFac)
+			SnpIcon = VieOff.GetSnapshot(IcoRct)
+			VieOff.EraseAll()
+			DevOff.Erase(VieOff)
+			VieOff.Dispose()
+		Finally
+			If ModOff IsNot Nothing Then ModOff.Dispose()
+			If DevOff IsNot Nothing Then DevOff.Dispose()
+			GraKer.Dispose()
+		End Try
 		Return SnpIcon
 	End Function
 

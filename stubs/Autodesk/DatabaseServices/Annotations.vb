@@ -303,6 +303,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     ''' A spline kept by its fit points (or control points); the stand-in evaluates it as the polyline through
     ''' those points, and its control points are its fit points where it was made from fit points.
     ''' </summary>
+    Public Enum KnotParameterizationEnum
+        Chord
+        SqrtChord
+        Uniform
+        Custom
+    End Enum
+
     Public Class Spline
         Inherits Curve
         Friend FitPts As New StateList(Of Point3d)
@@ -318,6 +325,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New(ByVal FitPoints As Point3dCollection, ByVal Order As Integer, ByVal FitTolerance As Double)
             FitPts.AddRange(FitPoints.Cast(Of Point3d)()) : Degree = Math.Max(1, Order - 1) : Me.FitTolerance = FitTolerance
             ClosedFlag = FitPts.Count > 2 AndAlso FitPts(0).IsEqualTo(FitPts(FitPts.Count - 1))
+        End Sub
+        ''' <summary>Fit points, closed (periodic) or not; the stand-in keeps no knot parameterization.</summary>
+        Public Sub New(ByVal FitPoints As Point3dCollection, ByVal IsPeriodic As Boolean, ByVal KnotParam As KnotParameterizationEnum, ByVal Degree As Integer, ByVal FitTolerance As Double)
+            Me.New(FitPoints, Degree + 1, FitTolerance)
+            ClosedFlag = ClosedFlag OrElse IsPeriodic
         End Sub
         Public Sub New(ByVal FitPoints As Point3dCollection, ByVal StartTangent As Vector3d, ByVal EndTangent As Vector3d, ByVal Order As Integer, ByVal FitTolerance As Double)
             Me.New(FitPoints, Order, FitTolerance)

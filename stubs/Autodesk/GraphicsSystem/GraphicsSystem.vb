@@ -36,9 +36,12 @@ Namespace Autodesk.AutoCAD.GraphicsSystem
     End Class
 
     Public Class GraphicsKernel
+        Implements IDisposable
         Public ReadOnly Property Descriptor As KernelDescriptor
         Friend Sub New(ByVal Descriptor As KernelDescriptor)
             Me.Descriptor = Descriptor
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 
