@@ -82,6 +82,7 @@ Public Module SupExtBlockRef
 				' in the outer block's space. The nested reference itself is not added, only its
 				' contents.
 				ExplodedRecursive(BRef, BRef.BlockTransform.PreMultiplyBy(UseMat), AppLst)
+				BRef.Dispose()
 			ElseIf TypeOf cln Is AttributeDefinition Then
 				Try
 					'> explode attribute
@@ -94,10 +95,11 @@ Public Module SupExtBlockRef
 					Txt.VerticalMode = adef.VerticalMode
 					' Mode 0 is left. Left-baseline text is placed by Position alone, and every
 					' other justification needs AlignmentPoint.
-					If Not Txt.VerticalMode = TextVerticalMode.TextBase AndAlso Not CInt(Txt.HorizontalMode) = 0 Then
+					If Not Txt.VerticalMode = TextVerticalMode.TextBase OrElse Not CInt(Txt.HorizontalMode) = 0 Then
 						Txt.AlignmentPoint = adef.AlignmentPoint
 					End If
 					Txt.Height = adef.Height
+					Txt.Rotation = adef.Rotation
 					'-> set text
 					For Each attId As ObjectId In BlkRef.AttributeCollection
 						Dim attRef As AttributeReference = attId.GetObject(OpenMode.ForRead)
@@ -108,6 +110,8 @@ Public Module SupExtBlockRef
 					Next
 					AppLst.Add(Txt)
 				Catch ex As Exception
+				Finally
+					cln.Dispose()
 				End Try
 			Else
 				' Invisible entities are dropped.
@@ -115,6 +119,8 @@ Public Module SupExtBlockRef
 					cln.TransformBy(UseMat)
 					cln.SetPropertiesFrom(BlkRef)
 					AppLst.Add(cln)
+				Else
+					cln.Dispose()
 				End If
 			End If
 		Next
@@ -204,7 +210,7 @@ Public Module SupExtBlockRef
 						Select Case prp.PropertyTypeCode
 							Case 1                    '-> string
 								If IsNumeric(PrpDic(prp.PropertyName)) Then
-									prp.Value = CDbl(PrpDic(prp.PropertyName))
+									prp.Value = PrpDic(prp.PropertyName)
 								Else
 									prp.Value = PrpDic(prp.PropertyName)
 								End If
@@ -217,7 +223,7 @@ Public Module SupExtBlockRef
 							Case 40 '-> double
 								prp.Value = CDbl(PrpDic(prp.PropertyName))
 							Case Else
-								prp.Value = PrpDic(prp.PropertyName)
+								prp.Value = System.Convert.ChangeType(PrpDic(prp.PropertyName), prp.Value.GetType())
 						End Select
 					End If
 				End If
