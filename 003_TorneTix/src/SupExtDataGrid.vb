@@ -25,7 +25,7 @@ Public Module SupExtDataGrid
         Next
         ' Only values and fore and back colours are copied per cell. Other style settings of the
         ' cells are not copied.
-        NewGrd.Rows.Add(OrgGrd.RowCount)
+        If ActualRows(OrgGrd) > 0 Then : NewGrd.Rows.Add(ActualRows(OrgGrd)) : End If
         For Row As Integer = 0 To OrgGrd.RowCount - 1
             For Col As Integer = 0 To OrgGrd.ColumnCount - 1
                 NewGrd(Col, Row).Value = OrgGrd(Col, Row).Value
@@ -80,7 +80,7 @@ Public Module SupExtDataGrid
     Public Sub ColumnInsert(WrkGrd As DataGridView)
 
         If WrkGrd.ColumnCount > 0 Then
-            Dim Column As New DataGridViewColumn
+            Dim Column As New DataGridViewTextBoxColumn
             Column.Name = GenDateTime.DateTimeKey(Nothing)
             ' Inserting at the current column index puts the new column to the left of the current
             ' one.
@@ -149,7 +149,7 @@ Public Module SupExtDataGrid
                     ' line holds "¦"-separated column names, then one "¦"-separated line per row.
                     Dim GrdCnt As Integer = CInt(SR.ReadLine)
                     WrkGrd.Rows.Clear()
-                    WrkGrd.Rows.Add(GrdCnt)
+                    If GrdCnt > 0 Then : WrkGrd.Rows.Add(GrdCnt) : End If
                     Dim TmpStr As String = SR.ReadLine
                     Dim HdrStr() As String = TmpStr.Split(New Char() {"¦"c})
                     For Row As Integer = 0 To GrdCnt - 1
@@ -391,7 +391,7 @@ Public Module SupExtDataGrid
         TarGrd.Tag = ""     ' Reset the Tag property of the Grid to receive the table Title
         ' If the table works only with column headers the Title of the table is also the
         ' label of the first column and is not returned here.
-        If Not TblStl.IsHeaderSuppressed Then
+        If Not TblStl.IsTitleSuppressed Then
             TarGrd.Tag = SrcTbl.Cells(0, 0).GetTextString(FormatOption.IgnoreMtextFormat)
             ' Rwoffs counts the table rows used up by title and header. Grid row = table row -
             ' Rwoffs.
@@ -413,7 +413,7 @@ Public Module SupExtDataGrid
             Next
         End If
 
-        TarGrd.Rows.Add(RowCnt - Rwoffs)                    ' Add the rest of the rows
+        If RowCnt > Rwoffs Then : TarGrd.Rows.Add(RowCnt - Rwoffs) : End If ' Add the rest of the rows
 
         ' FILL GRID WITH DATA IF ANY
         ' -----------------------------------------------------------------------------------------------------------
@@ -564,9 +564,9 @@ Public Module SupExtDataGrid
                 Dim Row As DataGridViewRow = WrkGrd.SelectedRows.Item(0)
                 WrkGrd.Rows.Remove(Row)
                 GenSystem.DoEvents()
-                WrkGrd.Rows.Insert(WrkGrd.RowCount, Row)
+                WrkGrd.Rows.Insert(ActualRows(WrkGrd), Row)
                 GenSystem.DoEvents()
-                WrkGrd.Rows(WrkGrd.RowCount - 1).Selected = True
+                WrkGrd.Rows(ActualRows(WrkGrd) - 1).Selected = True
             End If
         End If
 
@@ -1183,16 +1183,16 @@ Public Module SupExtDataGrid
             Dim ClpStr As String = ""
             If Not WrkGrd.Tag Is Nothing Then : ClpStr &= WrkGrd.Tag & "\P"
             End If
-            For Row As Integer = 0 To WrkGrd.RowCount - 1
+            For Row As Integer = 0 To ActualRows(WrkGrd) - 1
                 Dim TmpStr As String = ""
                 For Col As Integer = 0 To WrkGrd.ColumnCount - 1
                     TmpStr &= IIf(Col > 0, vbTab, "")
-                    TmpStr &= WrkGrd(Col, Row).Value.ToString
+                    TmpStr &= System.Convert.ToString(WrkGrd(Col, Row).Value)
                 Next
                 ClpStr &= TmpStr
                 ' "\P" is the MText paragraph break. Rows end with it except the last row, and
                 ' cells within a row are separated by tabs.
-                ClpStr &= IIf(Row < WrkGrd.RowCount - 1, "\P", "")
+                ClpStr &= IIf(Row < ActualRows(WrkGrd) - 1, "\P", "")
             Next
 
             Dim PPO As New PromptPointOptions(vbCrLf & "DS> Upper Left Corner:")
@@ -1282,7 +1282,7 @@ Public Module SupExtDataGrid
                         If Not TblStl.IsHeaderSuppressed And WrkGrd.ColumnHeadersVisible Then
                             For Col As Integer = 0 To DxlCol - 1
                                 Dim Txt As String = WrkGrd.Columns(Col).HeaderText
-                                ActTbl.Cells(1, Col).TextString = Txt
+                                ActTbl.Cells(RowCnt - 1, Col).TextString = Txt
                                 MxStrLen(Col) = Txt.Length
                             Next
                         End If
@@ -1711,10 +1711,11 @@ Public Module SupExtDataGrid
                                     End If
                                 Next
                             Next
-                            ColFrc = "<td " & ColAli & "><img border='0' src='data:image/bmp;base64," & GenImage.ToBase64(TmpBmp) & "'</td>"
+                            ColFrc = "<td " & ColAli & "><img border='0' src='data:image/bmp;base64," & GenImage.ToBase64(TmpBmp) & "'></td>"
                         Else
 
                             Dim TmpStr As String = WrkGrd(Col, Row).FormattedValue.ToString.Trim
+                            TmpStr = System.Net.WebUtility.HtmlEncode(TmpStr)
                             TmpStr = TmpStr.Replace(vbLf, "<br>").Replace(vbCr, "<br>")
                             ColFrc = "<td " & ColAli & ">" & ColSta & TmpStr & ColEnd & "</td>"
                         End If
