@@ -691,7 +691,7 @@ Public Module SupExtDatabase
             LtpRcd.SetShapeOffsetAt(0, New Vector2d(0.1, -0.03125))
 
             ' Make sure the repeating pattern is properly sized.
-            LtpRcd.PatternLength = 5 * 0.125
+            LtpRcd.PatternLength = 3 + 0.185 * TxtStr.Length
             LtpTbl.Add(LtpRcd)
             ActTrn.AddNewlyCreatedDBObject(LtpRcd, True)
             LtypeAddText = True
@@ -712,6 +712,7 @@ Public Module SupExtDatabase
         Dim LtpTbl As LinetypeTable = DatBas.LinetypeTableId.GetObject(OpenMode.ForRead)
         For Each Oid As ObjectId In LtpTbl
             Dim LtpRcd As LinetypeTableRecord = Oid.GetObject(OpenMode.ForRead, False)
+            If InStr(LtpRcd.Name, "|") > 0 And Not IncXrf Then Continue For
             LtpLst.Add(LtpRcd.Name, Oid)
         Next
         LtypeDictionary = New Dictionary(Of String, ObjectId)
@@ -1094,6 +1095,7 @@ Public Module SupExtDatabase
                 If Not WorkDic.Contains(NewNam) Then
                     ' OldNam must exist and NewNam must be free, so an existing record is never
                     ' overwritten by a rename.
+                    WorkDic.UpgradeOpen()
                     WorkDic.SetName(OldNam, NewNam)
                     XRecordRename = True
                 End If
@@ -1185,6 +1187,7 @@ Public Module SupExtDatabase
                 VitAct.CenterPoint = NewMin + (NewMax - NewMin) / 2.0
                 VitAct.Height = NewMax.Y - NewMin.Y
                 VitAct.Width = NewMax.X - NewMin.X
+                If DatBas Is ActDbs Then ActEdt.UpdateTiledViewportsFromDatabase()
 
             Else
 

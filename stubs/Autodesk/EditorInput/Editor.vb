@@ -39,6 +39,8 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Sub
         Public Sub UpdateScreen()
         End Sub
+        Public Sub UpdateTiledViewportsFromDatabase()
+        End Sub
         Public Sub DrawVector(ByVal From As Point3d, ByVal [To] As Point3d, ByVal Color As Integer, ByVal Highlighted As Boolean)
         End Sub
         Public Sub TurnForcedPickOn()
