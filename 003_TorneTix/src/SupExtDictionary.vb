@@ -96,7 +96,7 @@ Public Module SupExtDictionary
                     If ConUpp Then
                         ElmStr.AddRange(Reader.ReadLine.ToUpper.Split(FilDel))
                     Else : ElmStr.AddRange(Reader.ReadLine.Split(FilDel))
-                    End If : If Not PrcDic.ContainsKey(ElmStr(0)) Then PrcDic.Add(ElmStr(0), ElmStr(1))
+                    End If : If ElmStr.Count > 1 AndAlso Not PrcDic.ContainsKey(ElmStr(0)) Then PrcDic.Add(ElmStr(0), ElmStr(1))
                 End While : Reader.Close()
             End Using
         End If
@@ -108,10 +108,10 @@ Public Module SupExtDictionary
             Using Reader As New StreamReader(FilNam, Encoding.Default)
                 ' The header must match ReqHdr ignoring case, or nothing is loaded. After it, keys
                 ' and values sit on alternating lines, and the first occurrence of a key wins.
-                If Reader.ReadLine.ToUpper.Equals(ReqHdr.ToUpper) Then
-                    Do : Dim StrKey = Reader.ReadLine, StrVal = Reader.ReadLine
+                If Not Reader.EndOfStream AndAlso Reader.ReadLine.ToUpper.Equals(ReqHdr.ToUpper) Then
+                    Do Until Reader.EndOfStream : Dim StrKey = Reader.ReadLine, StrVal = Reader.ReadLine
                         If Not PrcDic.ContainsKey(StrKey) Then PrcDic.Add(StrKey, StrVal)
-                    Loop Until Reader.EndOfStream
+                    Loop
                 End If : Reader.Close()
             End Using
         End If
@@ -178,9 +178,8 @@ Public Module SupExtDictionary
 
     <Extension> Public Function TryGetValue(PrcDic As Dictionary(Of String, Object), _
                                             FndKey As String, Optional DefRet As Object = Nothing) As Object
-        ' The result passes through a String variable, so stored values come back converted to
-        ' String.
-        Dim RetStr As String = DefRet
+        ' The stored value is returned as it is, without conversion.
+        Dim RetStr As Object = DefRet
         If PrcDic.ContainsKey(FndKey) Then RetStr = PrcDic(FndKey)
         Return RetStr
     End Function
