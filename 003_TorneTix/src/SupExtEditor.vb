@@ -236,8 +236,8 @@ Public Module SupExtEditor
 
     Public Function CurrExtents(ByVal CurEdt As Editor) As Extents3d
 
-        Dim CurExt As New Extents3d
         Dim WinPts As List(Of Geometry.Point3d) = CurrWindow(ActEdt)
+        Dim CurExt As New Extents3d(WinPts(0), WinPts(0))
 
         For Each WinPnt As Geometry.Point3d In WinPts
             CurExt.AddPoint(WinPnt)
@@ -443,7 +443,7 @@ Public Module SupExtEditor
 
     Public Sub DrawCircle(ByVal CurEdt As Editor, ByVal CenPnt As Geometry.Point3d, ByVal RadDis As Double, Optional ByVal DrwCol As Integer = 7)
 
-        Dim NewCrl As New Circle(CenPnt, New Geometry.Vector3d, RadDis)
+        Dim NewCrl As New Circle(CenPnt, New Geometry.Vector3d(0, 0, 1), RadDis)
 
         NewCrl.ColorIndex = DrwCol
         DrawAdd(ActEdt, CType(NewCrl, Entity))
@@ -769,6 +769,7 @@ Public Module SupExtEditor
         Dim IsOpn As Boolean = False
 
         Dim ttt As Object = Application.AcadApplication.Documents.Open(DwgNam, False)
+        IsOpn = True
 
         If SetAct Then
 
@@ -1241,7 +1242,7 @@ Public Module SupExtEditor
                                         ' When several image entries exist, each later BMP or PNG
                                         ' entry replaces RetBmp, so the last one read is returned.
                                         RetBmp = CType(System.Drawing.Image.FromStream(bmpThm), System.Drawing.Bitmap)
-                                    Catch Exx As Autodesk.AutoCAD.Runtime.Exception
+                                    Catch Exx As ArgumentException
                                     End Try
                                 Case 6
                                     Dim pngByt As Byte() = New Byte(ThmLen) {}
@@ -1318,12 +1319,14 @@ Public Module SupExtEditor
     Public Function Extents(ByVal CurEdt As Editor, ByVal OidLst As List(Of ObjectId)) As Extents3d
 
         Dim RetExt As New Extents3d
+        Dim HasExt As Boolean = False
 
         For Each TmpOid As ObjectId In OidLst
             ' The objects are opened with erased ones excluded and locked layers allowed. An empty
             ' list returns a default Extents3d.
             Dim TmpEnt As Entity = CType(TmpOid.GetObject(OpenMode.ForRead, False, True), Entity)
-            RetExt.AddExtents(TmpEnt.GeometricExtents)
+            If HasExt Then RetExt.AddExtents(TmpEnt.GeometricExtents) Else RetExt = TmpEnt.GeometricExtents
+            HasExt = True
         Next TmpOid
 
         Extents = RetExt
@@ -1369,12 +1372,13 @@ Public Module SupExtEditor
 
         End If
 
-        ' Points are ordered by distance from BegPnt. Two points at exactly the same distance make
-        ' SortedDictionary.Add throw.
-        Dim SrtDst As New SortedDictionary(Of Double, Geometry.Point3d)
+        ' Points are ordered by distance from BegPnt. Points at exactly the same distance are all
+        ' kept.
+        Dim SrtDst As New List(Of KeyValuePair(Of Double, Geometry.Point3d))
         For Each SrcPnt As KeyValuePair(Of Geometry.Point3d, ObjectId) In PntLst
-            SrtDst.Add(DistanceTo(BegPnt, SrcPnt.Key, False), SrcPnt.Key)
+            SrtDst.Add(New KeyValuePair(Of Double, Geometry.Point3d)(DistanceTo(BegPnt, SrcPnt.Key, False), SrcPnt.Key))
         Next SrcPnt
+        SrtDst.Sort(Function(KvpOne, KvpTwo) KvpOne.Key.CompareTo(KvpTwo.Key))
 
         Dim SlnLst As New Dictionary(Of Geometry.Point3d, ObjectId)
         For Each SrtKvp As KeyValuePair(Of Double, Geometry.Point3d) In SrtDst
@@ -2310,6 +2314,8 @@ Public Module SupExtEditor
             AcadApp = Nothing
 
         Catch Exx As Autodesk.AutoCAD.Runtime.Exception
+            SavGud = False
+        Catch Exx As COMException
             SavGud = False
         End Try
 
