@@ -70,6 +70,7 @@ Public Module SupExtEntity
                     FldAea.Evaluate()
                     ' If the field does not evaluate to a number, the area stays 0.
                     If IsNumeric(MtxAnn.Contents) Then RetVal = CDbl(MtxAnn.Contents)
+                    MtxAnn.Erase()
                 End Using
 
             Case "AcDbRegion"
@@ -138,7 +139,7 @@ Public Module SupExtEntity
                 Try
                     ' Points are projected and the curve split on an in-memory clone, so the
                     ' original is left alone unless DelOrg is set.
-                    Dim CurCrv As Curve = ChkEnt.Clone
+                    Using CurCrv As Curve = ChkEnt.Clone
                     Dim BrkPnts As New Point3dCollection
                     For Each BrkPnt As Point3d In PntLst
                         ' Each point is snapped to its nearest point on the curve, so a point far
@@ -172,6 +173,7 @@ Public Module SupExtEntity
                         End If
 
                     End If
+                    End Using
                 Catch ex As System.Exception
                     ' Avoid Failing In Batch Mode:
                 End Try
@@ -291,11 +293,13 @@ Public Module SupExtEntity
 
             ' Sort The List
             AllPnts.Sort(AddressOf SupExtPoint3d.Point3dByXY)
-            ' With no intersections AllPnts is empty and AllPnts(0) throws, so the transaction is
-            ' never committed and every change made so far, including the exploded polylines, is
-            ' rolled back.
-            Dim LstPnt As Point3d : LstPnt = AllPnts(0)
-            SavPnts.Add(LstPnt)
+            ' With no intersections AllPnts is empty and no points are saved, so nothing is broken
+            ' below.
+            Dim LstPnt As Point3d
+            If AllPnts.Count > 0 Then
+                LstPnt = AllPnts(0)
+                SavPnts.Add(LstPnt)
+            End If
             ' Only adjacent equal points are dropped, which relies on the sort placing equal
             ' points next to each other.
             For Each CurPnt In AllPnts
@@ -468,7 +472,7 @@ Public Module SupExtEntity
                             If ChkAr0.StartPoint.Equals(ChkAr1.StartPoint) Then
                                 If ChkAr0.EndPoint.Equals(ChkAr1.EndPoint) Then
                                     ' Add To Delete List
-                                    TodDel.Add(Arc1)
+                                    If Not TodDel.Contains(Arc0) Then TodDel.Add(Arc1)
                                 Else
                                     '' Do Nothing
                                 End If
@@ -488,10 +492,10 @@ Public Module SupExtEntity
                         Dim ChkLn1 As Line : ChkLn1 = Lin1.GetObject(OpenMode.ForRead)
                         If ChkLn0.StartPoint.Equals(ChkLn1.StartPoint) AndAlso _
                            ChkLn0.EndPoint.Equals(ChkLn1.EndPoint) Then
-                            TodDel.Add(Lin1)
+                            If Not TodDel.Contains(Lin0) Then TodDel.Add(Lin1)
                         ElseIf ChkLn0.StartPoint.Equals(ChkLn1.EndPoint) AndAlso _
                            ChkLn0.EndPoint.Equals(ChkLn1.StartPoint) Then
-                            TodDel.Add(Lin1)
+                            If Not TodDel.Contains(Lin0) Then TodDel.Add(Lin1)
                         Else
                             '' Nothing To Do
                         End If
@@ -720,8 +724,8 @@ Public Module SupExtEntity
                 RetLst = IntPnt2DVal.ToList3D
 
                 ' Dispose
-                PriCrv.Dispose()
-                SecCrv.Dispose()
+                If PriCrv IsNot PriEnt Then PriCrv.Dispose()
+                If SecCrv IsNot SecEnt Then SecCrv.Dispose()
             End If
         End If
 
@@ -741,9 +745,9 @@ Public Module SupExtEntity
     Public Function LtypeShown(ByVal ChkEnt As Entity) As String
 
         Dim LtpStr As String = "Continuous"
-        ' The comparison is exact and case-sensitive; any other value, BYBLOCK included, is
+        ' The comparison ignores case; any other value, BYBLOCK included, is
         ' returned unchanged.
-        If ChkEnt.Linetype = "BYLAYER" Then
+        If String.Equals(ChkEnt.Linetype, "BYLAYER", StringComparison.OrdinalIgnoreCase) Then
 
             ' Derive From Layer
             Dim CurLyr As LayerTableRecord : CurLyr = ChkEnt.LayerId.GetObject(OpenMode.ForRead)
@@ -1161,7 +1165,7 @@ Public Module SupExtEntity
                     RetLst.Add(SplEnt.StartPoint)
                     ' The loop stops one step short of the end because EndPoint is appended
                     ' separately.
-                    For CurDis As Double = 0 To SplLen - SegLen Step SegLen
+                    For CurDis As Double = SegLen To SplLen - SegLen Step SegLen
                         Dim CurPnt As Point3d = SplEnt.GetPointAtDist(CurDis)
                         RetLst.Add(New Point3d(CurPnt.X, CurPnt.Y, CurPnt.Z))
                     Next CurDis
@@ -1977,6 +1981,7 @@ Public Module SupExtEntity
                 Dim NewRec As New Xrecord
                 NewRec.Data = ResBuf
                 ModDic.SetAt(DicKey, NewRec)
+                PrcEnt.Database.TransactionManager.AddNewlyCreatedDBObject(NewRec, True)
             End If
 
             ' Success

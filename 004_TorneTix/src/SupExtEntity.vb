@@ -216,6 +216,7 @@ Public Module SupExtEntity
 
                 ' Evaluated contents that are not numeric leave the result at 0.
                 If IsNumeric(OlePnt.Contents) Then Area2D = CType(OlePnt.Contents, Double)
+                OlePnt.Erase()
 
             End Using
 
@@ -416,7 +417,7 @@ Public Module SupExtEntity
 
                         ' The split works on a clone, so the original stays as it is unless DelOrg
                         ' asks for it to be erased.
-                        Dim SegCrv As Curve = DirectCast(ChkEnt, Curve).Clone()
+                        Using SegCrv As Curve = DirectCast(ChkEnt, Curve).Clone()
 
                         Dim OrgPnt As New Point3dCollection
 
@@ -461,6 +462,7 @@ Public Module SupExtEntity
                             End If
 
                         End If
+                        End Using
 
                     Catch ex As Exception
 
@@ -600,9 +602,9 @@ Public Module SupExtEntity
 
             PntLst.Sort(AddressOf SupExtPoint3d.Point3dByXY)
 
-            Dim LstPnt As Point3d = PntLst(0)
+            Dim LstPnt As Point3d
 
-            UnqLst.Add(LstPnt)
+            If PntLst.Count > 0 Then LstPnt = PntLst(0) : UnqLst.Add(LstPnt)
 
             For Each ChkPnt As Point3d In PntLst
 
@@ -1207,6 +1209,7 @@ Public Module SupExtEntity
                 Dim XrdObj As New Xrecord With {.Data = ResBuf}
 
                 DicObj.SetAt(DicKey, XrdObj)
+                PrcEnt.Database.TransactionManager.AddNewlyCreatedDBObject(XrdObj, True)
 
             End If
 
@@ -1373,8 +1376,8 @@ Public Module SupExtEntity
 
                 PntLst = SupExtPntCollection.ToList3D(IntPnt)
 
-                PriCrv.Dispose()
-                SecCrv.Dispose()
+                If PriCrv IsNot PriEnt Then PriCrv.Dispose()
+                If SecCrv IsNot SecEnt Then SecCrv.Dispose()
 
             End If
 
@@ -1395,7 +1398,7 @@ Public Module SupExtEntity
 
         LtypeShown = "Continuous"
 
-        If ChkEnt.Linetype = "BYLAYER" Then
+        If String.Equals(ChkEnt.Linetype, "BYLAYER", StringComparison.OrdinalIgnoreCase) Then
 
             Dim LayRcd As LayerTableRecord = ChkEnt.LayerId.GetObject(OpenMode.ForRead)
             Dim LtpRcd As LinetypeTableRecord = LayRcd.LinetypeObjectId.GetObject(OpenMode.ForRead)
@@ -2108,7 +2111,7 @@ Public Module SupExtEntity
 
                         ' The loop stops one step short of the length, and the end point is added
                         ' afterwards.
-                        For SegLen As Double = 0 To SplLen - SegInt Step SegInt
+                        For SegLen As Double = SegInt To SplLen - SegInt Step SegInt
 
                             Dim EndPnt As Point3d = .GetPointAtDist(SegLen)
                             Points.Add(New Point3d(EndPnt.X, EndPnt.Y, EndPnt.Z))
