@@ -30,7 +30,8 @@ Public Module SupExtFace
     End Function
     Public Function Average(ByVal FacObj As Face) As Double
         If IsTriangle(FacObj) = True Then
-            Return (FacObj.GetVertexAt(0).Z + FacObj.GetVertexAt(1).Z + FacObj.GetVertexAt(2).Z) / 3
+            Dim Pnts As List(Of Point3d) = UniquePoints(FacObj)
+            Return (Pnts(0).Z + Pnts(1).Z + Pnts(2).Z) / 3
         Else
             Return (FacObj.GetVertexAt(0).Z + FacObj.GetVertexAt(1).Z + FacObj.GetVertexAt(2).Z + FacObj.GetVertexAt(3).Z) / 4
         End If
@@ -71,8 +72,8 @@ Public Module SupExtFace
         Dim Out As New List(Of Double)
         Dim Ind As New List(Of Integer) From {0, 1, 2, 0}
         For I As Integer = 0 To Ind.Count - 2
-            Dim Dist As Double = Distance(FacObj.GetVertexAt(I + 0),
-                                          FacObj.GetVertexAt(I + 1), False)
+            Dim Dist As Double = Distance(FacObj.GetVertexAt(Ind(I + 0)),
+                                          FacObj.GetVertexAt(Ind(I + 1)), False)
             If Dist > 0 Then Out.Add(Dist) Else If IncZer = True Then Out.Add(Dist)
         Next
         Return Out
@@ -148,14 +149,14 @@ Public Module SupExtFace
         Do
             RowP1.Add(PntOnLine(FacObj.GetVertexAt(1), FacObj.GetVertexAt(2), DistTot))
             DistTot += [Step]
-        Loop Until DistTot > Dist + ([Step] * 0.1)
+        Loop Until DistTot > Dist + ([Step] * 0.1) OrElse RowP1.Count > NumDiv
         Dist = Distance(FacObj.GetVertexAt(0), FacObj.GetVertexAt(3), False)
         [Step] = Dist / NumDiv
         DistTot = 0
         Do
             RowP2.Add(PntOnLine(FacObj.GetVertexAt(0), FacObj.GetVertexAt(3), DistTot))
             DistTot += [Step]
-        Loop Until DistTot > Dist + ([Step] * 0.1)
+        Loop Until DistTot > Dist + ([Step] * 0.1) OrElse RowP2.Count > NumDiv
         '===============================================================================
         Dim Pnts(NumDiv, NumDiv)
         Dim I, J As Integer
@@ -172,7 +173,7 @@ Public Module SupExtFace
                     Pnts(J, I) = PntOnLine(ColP1, ColP2, DistTot)
                     DistTot += [Step]
                     I += 1
-                Loop Until DistTot > Dist + ([Step] * 0.1)
+                Loop Until DistTot > Dist + ([Step] * 0.1) OrElse I > NumDiv
             Next
         End If
         For J = 0 To NumDiv - 1
