@@ -47,7 +47,7 @@ Public Module SupExtHatch
                         Dim ActPts As BulgeVertex = CntPts(IdxPts)
                         ' The bulge is copied per vertex, so arc segments of the loop keep their
                         ' curvature.
-                        ActPol.AddVertexAt(IdxPts, ActPts.Vertex, ActPts.Bulge, 1.0, 1.0)
+                        ActPol.AddVertexAt(IdxPts, ActPts.Vertex, ActPts.Bulge, 0, 0)
                     Next
                     '------------------------------------------------------------------- Add
                     BtrBlk.AppendEntity(ActPol)
@@ -89,7 +89,7 @@ Public Module SupExtHatch
                             End If
                         Next
                         '----------------------------------------------------------- Close if Needed
-                        If ActPol.GetPoint2dAt(ActPol.NumberOfVertices - 1) = ActPol.GetPoint2dAt(0) Then ActPol.RemoveVertexAt(ActPol.NumberOfVertices - 1) : ActPol.Closed = True
+                        If ActPol.NumberOfVertices > 0 AndAlso ActPol.GetPoint2dAt(ActPol.NumberOfVertices - 1) = ActPol.GetPoint2dAt(0) Then ActPol.RemoveVertexAt(ActPol.NumberOfVertices - 1) : ActPol.Closed = True
                         '----------------------------------------------------------------- Add
                         BtrBlk.AppendEntity(ActPol)
                         ActTrn.AddNewlyCreatedDBObject(ActPol, True)
@@ -138,7 +138,7 @@ Public Module SupExtHatch
                 '--------------------------------------------------------------------------- Vertices
                 For IdxPts As Integer = 0 To CntPts.Count - 1
                     Dim ActPts As BulgeVertex = CntPts(IdxPts)
-                    ActPol.AddVertexAt(IdxPts, ActPts.Vertex, ActPts.Bulge, 1.0, 1.0)
+                    ActPol.AddVertexAt(IdxPts, ActPts.Vertex, ActPts.Bulge, 0, 0)
                 Next
                 ' Loop flags are matched through their text, so a combined type such as External
                 ' with Polyline still gives O. Every loop without External gives I.
@@ -168,7 +168,7 @@ Public Module SupExtHatch
                         End If
                     Next
                     '------------------------------------------------------------- Close if Needed
-                    If ActPol.GetPoint2dAt(ActPol.NumberOfVertices - 1) = ActPol.GetPoint2dAt(0) Then ActPol.RemoveVertexAt(ActPol.NumberOfVertices - 1) : ActPol.Closed = True
+                    If ActPol.NumberOfVertices > 0 AndAlso ActPol.GetPoint2dAt(ActPol.NumberOfVertices - 1) = ActPol.GetPoint2dAt(0) Then ActPol.RemoveVertexAt(ActPol.NumberOfVertices - 1) : ActPol.Closed = True
                     ' The same O/I rule applies to edge-built loops as to polyline loops.
                     Dim tKey As String = IIf(ActLop.LoopType.ToString.Contains("External"), "O", "I")
                     OutPols.Add(New KeyValuePair(Of String, Polyline)(tKey, ActPol))
