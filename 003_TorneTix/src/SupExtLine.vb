@@ -49,7 +49,7 @@ Public Module SupExtLine
         Dim PrjPtY As Double = PrjPnt.Y + CofOne * (LinObj.EndPoint.X - LinObj.StartPoint.X)
 
         'For the elevation take the ratio of the start point over the Length of the Line.
-        Dim LinDis2D As Double = Distance(LinObj.StartPoint, New Point3d(PrjPtX, PrjPtY, 0), False)
+        Dim LinDis2D As Double = Distance(LinObj.StartPoint, New Point3d(PrjPtX, PrjPtY, 0), False) * Math.Sign((PrjPtX - LinObj.StartPoint.X) * (LinObj.EndPoint.X - LinObj.StartPoint.X) + (PrjPtY - LinObj.StartPoint.Y) * (LinObj.EndPoint.Y - LinObj.StartPoint.Y))
         Dim LinLen2D As Double = Distance(LinObj.StartPoint, LinObj.EndPoint, False)
         ' Elevation is interpolated by plan distance from the start, so a foot 3 of 10 along gets
         ' start Z plus 30% of the rise.
