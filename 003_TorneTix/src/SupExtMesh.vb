@@ -54,12 +54,12 @@ Public Module SupExtMesh
 
                 Next
                 ' Faces with fewer than three used corners are skipped. A quad 0,1,2,3 is split
-                ' along the diagonal from corner 1 to corner 2.
+                ' along the diagonal from corner 0 to corner 2.
                 If VerCol.Count = 3 Then
                     ResCol.Add(New Triangle(VerCol(0), VerCol(1), VerCol(2), 0))
                 ElseIf VerCol.Count = 4 Then
                     ResCol.Add(New Triangle(VerCol(0), VerCol(1), VerCol(2), 0))
-                    ResCol.Add(New Triangle(VerCol(1), VerCol(2), VerCol(3), 0))
+                    ResCol.Add(New Triangle(VerCol(0), VerCol(2), VerCol(3), 0))
                 End If
             End If
         Next
@@ -150,7 +150,7 @@ Public Module SupExtMesh
         Dim VerLst As List(Of Point3d) = MesObj.Vertices.ToList3D 'Data is a single continuous grid.
 
         'Flatten the Point List.
-        VerLst = VerLst.Flattened(0)
+        VerLst = VerLst.Flattened(NewElv)
         ' The face array is reused as it stands, since flattening keeps the vertex order and
         ' count.
         MesObj.SetSubDMesh(VerLst.ToCollection, VerInd, 0)
@@ -235,9 +235,9 @@ Public Module SupExtMesh
             If IdxMod = 3 Then
                 ResCol.Add(New Triangle(VerCol(CntLst(CntInd + 1)), VerCol(CntLst(CntInd + 2)), VerCol(CntLst(CntInd + 3)), 0))
             ElseIf IdxMod = 4 Then
-                ' A quad a,b,c,d is split into a,b,c and b,c,d.
+                ' A quad a,b,c,d is split into a,b,c and a,c,d.
                 ResCol.Add(New Triangle(VerCol(CntLst(CntInd + 1)), VerCol(CntLst(CntInd + 2)), VerCol(CntLst(CntInd + 3)), 0))
-                ResCol.Add(New Triangle(VerCol(CntLst(CntInd + 2)), VerCol(CntLst(CntInd + 3)), VerCol(CntLst(CntInd + 4)), 0))
+                ResCol.Add(New Triangle(VerCol(CntLst(CntInd + 1)), VerCol(CntLst(CntInd + 3)), VerCol(CntLst(CntInd + 4)), 0))
             End If
             CntInd += IdxMod + 1
         Loop
