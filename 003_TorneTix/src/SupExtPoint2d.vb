@@ -100,7 +100,7 @@ Public Module SupExtPoint2d
         If KepOrd Then
           Dim ordLst As New List(Of Point2d)(UseLst.Count)
           For Each ChkPnt As Point2d In ChkPts
-            If UseLst.Contains(ChkPnt) Then ordLst.Add(ChkPnt)
+            If Not ordLst.Contains(ChkPnt) Then ordLst.Add(ChkPnt)
           Next
           ChkPts = ordLst
         Else
