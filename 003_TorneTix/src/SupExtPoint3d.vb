@@ -2360,7 +2360,7 @@ Public Module SupExtPoint3d
             ChkDis = DistanceTo(NewLst(NewLst.Count - 1), PntLst(i), False)
 
             ' CurAzi starts at 0, so the first leg's direction is compared against north.
-            If Math.Abs(ChkAzi - CurAzi) >= DefAng Then
+            If Math.Min(Math.Abs(ChkAzi - CurAzi) Mod 360.0, 360.0 - Math.Abs(ChkAzi - CurAzi) Mod 360.0) >= DefAng Then
 
                 If ChkDis >= MinDis Then
 

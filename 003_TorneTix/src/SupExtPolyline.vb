@@ -16,7 +16,7 @@ Public Module SupExtPolyline
         ' last vertex is dropped and the Closed flag supplies the closing segment instead.
         If PntDis < 0.05 Then
             ' Needs an active transaction; the object may arrive open for read.
-            PlnObj.UpgradeOpen()
+            If PlnObj.IsWriteEnabled = False Then PlnObj.UpgradeOpen()
             PlnObj.RemoveVertexAt(PlnObj.NumberOfVertices - 1)
             PlnObj.Closed = True
         End If
@@ -181,9 +181,9 @@ Public Module SupExtPolyline
         ' entity it replaced is left unchanged.
         PlnObj = PlnObj.Clone
         PlnObj.ReverseCurve()
-        ' After ReverseCurve the old start vertex is last. Rotating it back to index 0 turns
-        ' A,B,C,D into A,D,C,B rather than D,C,B,A.
-        SetOrigin(PlnObj, OldPnt)
+        ' After ReverseCurve the old start vertex is last. For a closed polyline, rotating it back
+        ' to index 0 turns A,B,C,D into A,D,C,B; an open one stays D,C,B,A.
+        If PlnObj.Closed = True Then SetOrigin(PlnObj, OldPnt)
     End Sub
 
 #End Region
@@ -259,7 +259,7 @@ Public Module SupExtPolyline
             ' direction and is at least MinDis long. A segment that keeps the same direction is
             ' kept only when it is at least MaxDis long. OrgAzi starts at 0, so the first segment
             ' is compared against azimuth 0.
-            If Math.Abs(ChkAzi - OrgAzi) >= DefAng Then
+            If Math.Min(Math.Abs(ChkAzi - OrgAzi) Mod 360.0, 360.0 - Math.Abs(ChkAzi - OrgAzi) Mod 360.0) >= DefAng Then
                 If ChkDis >= MinDis Then
                     LetInd.Add(ChkInd)
                     OrgAzi = ChkAzi
@@ -271,6 +271,7 @@ Public Module SupExtPolyline
                 End If
             End If
         Next ChkInd
+        LetInd.Add(PlnObj.NumberOfVertices - 1)
         ' Every vertex not kept above is removed, in descending index order, so earlier indices
         ' stay valid.
         Dim RemInd As New List(Of Integer)
