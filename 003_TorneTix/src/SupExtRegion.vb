@@ -29,6 +29,7 @@ Public Module SupExtRegion
 
                 'Cycle through extracted curves
                 For CrvInd As Integer = 0 To CrvLst.Count - 1
+                    If CrvInd >= CrvLst.Count Then Exit For
 
                     ' Non-curves, such as nested regions from the explode, are counted in
                     ' DroQty and never chained.
