@@ -20,6 +20,7 @@ Public Module SupExtRichTextBox
             CtlFrm.Hide()
             CtlFrm.Enabled = False
         End If
+        Try
 
         Dim StrPtr As PromptPointOptions = New PromptPointOptions(vbCrLf & "DS> Pick Upper Left Corner:")
         Dim StrRes As PromptPointResult = ActEdt.GetPoint(StrPtr)
@@ -29,6 +30,7 @@ Public Module SupExtRichTextBox
             ' It is restored only when a first point was accepted.
             Dim OthMod As Integer = Core.Application.GetSystemVariable("ORTHOMODE")
             Core.Application.SetSystemVariable("ORTHOMODE", 1)
+            Try
             Dim EndPtr As PromptPointOptions = New PromptPointOptions(vbCrLf & "DS> Second Point to determine Rotation & Width:")
             ' Rubber-bands the second pick from the first point.
             EndPtr.UseBasePoint = True
@@ -59,14 +61,18 @@ Public Module SupExtRichTextBox
 
             End If
 
+            Finally
             Core.Application.SetSystemVariable("ORTHOMODE", OthMod)
+            End Try
 
         End If
 
+        Finally
         If Not RtfBox.Parent Is Nothing Then
             CtlFrm.Enabled = True
             CtlFrm.Show()
         End If
+        End Try
 
     End Sub
 #End Region
