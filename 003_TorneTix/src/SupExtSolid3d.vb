@@ -11,9 +11,9 @@ Public Module SupExtSolid3d
 
         If StlOutCapable() Then
 
-            ' Fixed name in the temp folder, so concurrent calls share one file. Deleting
+            ' Unique name in the temp folder, so each call uses its own file. Deleting
             ' first keeps a stale file from being read if the export writes nothing.
-            Dim TmpFil As String = Path.GetTempPath & "tempfile.stl"
+            Dim TmpFil As String = Path.GetTempPath & System.Guid.NewGuid().ToString("N") & ".stl"
             File.Delete(TmpFil)
 
             ' False asks for binary output, which the reader below expects.
