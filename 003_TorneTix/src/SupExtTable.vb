@@ -99,8 +99,8 @@ Public Module SupExtTable
         Next
 
         For RowInd As Int32 = 0 To TblObj.Rows.Count - 1
-            ' For example, text height 0.2, SclFac 1.05 and margin 0.06 give 0.21 + 0.36 = 0.57.
-            TblObj.Rows.Item(RowInd).Height = (RowHgt.Item(RowInd) * SclFac) + (VrtMrg * 6.0)
+            ' For example, text height 0.2, SclFac 1.05 and margin 0.06 give 0.21 + 0.12 = 0.33.
+            TblObj.Rows.Item(RowInd).Height = (RowHgt.Item(RowInd) * SclFac) + (VrtMrg * 2.0)
         Next
 
         TblObj.SuppressRegenerateTable(False)
@@ -137,9 +137,8 @@ Public Module SupExtTable
             If Not TblStyObj.IsHeaderSuppressed Then FirstRow = FirstRow + 1
         End If
 
-        ' This is HeaderRow's count clamped to 0: title and header shown gives 1, only one of them
-        ' gives 0, and neither gives 0 instead of -1.
-        FirstRow = Math.Max(0, FirstRow - 1)
+        ' The count is the first data row, HeaderRow plus one: title and header shown gives 2,
+        ' only one of them gives 1, and neither gives 0.
 
     End Function
 
