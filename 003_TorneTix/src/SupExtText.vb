@@ -168,6 +168,8 @@ Public Module SupExtText
             For Each MtxOkeObjItm As DBObject In MtxOkeObjCol
                 If TypeOf MtxOkeObjItm Is DBText Then
                     TxtObjLst.Add(MtxOkeObjItm)
+                Else
+                    MtxOkeObjItm.Dispose()
                 End If
             Next
         End If
@@ -266,6 +268,7 @@ Public Module SupExtText
         ' conversion, including its shift for middle alignment.
         MtxObj = ToMtext(TxtObj)
         BndPnt = Boundary(MtxObj)
+        MtxObj.Dispose()
         Return BndPnt
     End Function
 
@@ -431,9 +434,14 @@ Public Module SupExtText
                                             Dim AttRef As AttributeReference
                                             AttRef = Oid2.GetObject(OpenMode.ForRead)
                                             ' Pieces in a cell are joined in order of distance
-                                            ' from the cell's top-left corner. Two pieces at
-                                            ' exactly the same distance make Add throw.
-                                            BlkAtt.Add(SupExtMath.Distance(BegPnt, AttRef.Position, False), AttRef.TextString)
+                                            ' from the cell's top-left corner. An attribute at
+                                            ' exactly the same distance is joined to that entry.
+                                            Dim AttDst As Double = SupExtMath.Distance(BegPnt, AttRef.Position, False)
+                                            If BlkAtt.ContainsKey(AttDst) Then
+                                                BlkAtt(AttDst) &= IIf(AddRet, vbNewLine, " ") & AttRef.TextString
+                                            Else
+                                                BlkAtt.Add(AttDst, AttRef.TextString)
+                                            End If
                                             AngLst.Add(GenDouble.ToDegrees(AttRef.Rotation))
                                         Next
                                     ElseIf TypeOf SelEnt Is MText Then
