@@ -273,6 +273,7 @@ Public Module SupExtTransform
 								TmpLop.Polyline.Item(j).Vertex = TmpPnt
 								FndLop += 1
 							Next
+							ChkObj.SetLoopAt(i, TmpLop)
 						Else
 							For Each TmpCrv As Curve2d In TmpLop.Curves
 								Select Case True
@@ -381,8 +382,8 @@ Public Module SupExtTransform
 							Using VxrEnt As Vertex2d = CType(VxrOid.GetObject(OpenMode.ForWrite), Vertex2d)
 								VxrEnt.Position = PntLst(SetCtr)
 							End Using
+							SetCtr += 1
 						End If
-						SetCtr += 1
 					Next
 					ChkObj.ConstantWidth *= AvgScl
 				End Using
@@ -395,8 +396,8 @@ Public Module SupExtTransform
 							Using VxrEnt As PolylineVertex3d = CType(VxrOid.GetObject(OpenMode.ForWrite), PolylineVertex3d)
 								VxrEnt.Position = PntLst(SetCtr)
 							End Using
+							SetCtr += 1
 						End If
-						SetCtr += 1
 					Next
 				End Using
 				RetVal = True
@@ -436,17 +437,25 @@ Public Module SupExtTransform
 				RetVal = True
 			Case "AcDbSpline"
 				Using ChkObj As Spline = CType(ChkOid.GetObject(OpenMode.ForWrite), Spline)
-					For i As Integer = 0 To ChkObj.NumFitPoints - 1
-						ChkObj.SetFitPointAt(i, PntLst(i))
-					Next
+					If ChkObj.NumControlPoints > 0 Then
+						For i As Integer = 0 To ChkObj.NumControlPoints - 1
+							ChkObj.SetControlPointAt(i, PntLst(i))
+						Next
+					ElseIf ChkObj.NumFitPoints > 0 Then
+						For i As Integer = 0 To ChkObj.NumFitPoints - 1
+							ChkObj.SetFitPointAt(i, PntLst(i))
+						Next
+					End If
 				End Using
 				RetVal = True
 			Case "AcDbSubDMesh"
 				Using ChkObj As SubDMesh = CType(ChkOid.GetObject(OpenMode.ForWrite), SubDMesh)
-					ChkObj.Vertices.Clear()
+					Dim NewVxr As Point3dCollection = ChkObj.Vertices
+					NewVxr.Clear()
 					For i As Integer = 0 To PntLst.Count - 1
-						ChkObj.Vertices.Item(i) = PntLst(i)
+						NewVxr.Add(PntLst(i))
 					Next
+					ChkObj.SetSubDMesh(NewVxr, ChkObj.FaceArray, ChkObj.SmoothLevel)
 				End Using
 			Case "AcDbText"
 				Using ChkObj As DBText = CType(ChkOid.GetObject(OpenMode.ForWrite), DBText)

@@ -161,6 +161,23 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
         End Sub
 
+        ''' <summary>The loop at Index is replaced by the given loop.</summary>
+        Public Sub SetLoopAt(ByVal Index As Integer, ByVal HLoop As HatchLoop)
+            Dim S As Integer, E As Integer
+            LoopRange(Index, S, E)
+            AppendLoop(HLoop)
+            Dim Last As Integer = LoopTypes.Count - 1, Ns As Integer = LoopStart(Last), Cnt As Integer = Verts.Count - Ns
+            Dim Pts As List(Of Point2d) = Verts.GetRange(Ns, Cnt), Bs As List(Of Double) = Bulges.GetRange(Ns, Cnt)
+            Verts.RemoveRange(Ns, Cnt) : Bulges.RemoveRange(Ns, Cnt)
+            Verts.RemoveRange(S, E - S) : Bulges.RemoveRange(S, E - S)
+            Verts.InsertRange(S, Pts) : Bulges.InsertRange(S, Bs)
+            LoopTypes(Index) = LoopTypes(Last) : LoopCurved(Index) = LoopCurved(Last)
+            LoopTypes.RemoveAt(Last) : LoopCurved.RemoveAt(Last) : LoopStart.RemoveAt(Last)
+            For K As Integer = Index + 1 To LoopStart.Count - 1
+                LoopStart(K) += Cnt - (E - S)
+            Next
+        End Sub
+
         Private Sub LoopRange(ByVal Index As Integer, ByRef S As Integer, ByRef E As Integer)
             If Index < 0 OrElse Index >= LoopTypes.Count Then Throw New Runtime.Exception(ErrorStatus.InvalidIndex)
             S = LoopStart(Index) : E = If(Index + 1 < LoopStart.Count, LoopStart(Index + 1), Verts.Count)
