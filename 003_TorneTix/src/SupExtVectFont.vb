@@ -97,7 +97,7 @@ Module SupExtVectFont
         ' Width fitting works on the unrotated text, because it uses the axis-aligned extents of
         ' all strokes together. Rotation is therefore left until the end.
         If OvrWid <> 0 Then
-            Dim TotExt As New Extents3d
+            Dim TotExt As Extents3d = If(PolLst.Count > 0, PolLst(0).GeometricExtents, New Extents3d)
             For Each TmpPol As Polyline In PolLst : TotExt.AddExtents(TmpPol.GeometricExtents) : Next TmpPol
             Dim WidSca As Double = 1
             If SupExtExtents3d.Width(TotExt) > 0 Then
@@ -110,7 +110,7 @@ Module SupExtVectFont
             ' its distance from the overall lower-left corner is stretched.
             If WidSca <> 1 Then
                 For Each TmpPol As Polyline In PolLst
-                    Dim OldDis As Double = SupExtPoint3d.DistanceTo(TotExt.MinPoint, TmpPol.GeometricExtents.MinPoint, False)
+                    Dim OldDis As Double = TmpPol.GeometricExtents.MinPoint.X - TotExt.MinPoint.X
                     Dim NewDis As Double = OldDis * WidSca
                     ' For example, WidSca 1.5 and a distance of 4 move that polyline by 2 along X.
                     Dim CurVec As New Vector3d(NewDis - OldDis, 0, 0)
@@ -168,7 +168,7 @@ Module SupExtVectFont
                 FntDic.Add(Chr(CInt("61")), "0,12 18,12 * 0,6 18,6 *")
                 FntDic.Add((CChar(">")), "0,18 16,9 0,0 *")
                 FntDic.Add(Chr(CInt("63")), "0,16 0,17 1,19 2,20 4,21 8,21 10,20 11,19 12,17 12,15 11,13 10,12 6,10 6,7 * 6,2 5,1 6,0 7,1 6,2 *")
-                FntDic.Add((CChar("@")), "14,8 13,6 11,5 8,5 6,6 5,8 5,11 6,14 7,15 9,16 12,16 14,15 15,13 15,10 14,8 14,6 16,5 18,5 20,7 21,10 21,12 20,15 19,17 17,19 15,20 12,21 9,21 6,20 4,19 2,17 1,15 0,12 0,9 1,6 2,4 4,26,1 9,0 12,0 15,1 17,2 18,3 *")
+                FntDic.Add((CChar("@")), "14,8 13,6 11,5 8,5 6,6 5,8 5,11 6,14 7,15 9,16 12,16 14,15 15,13 15,10 14,8 14,6 16,5 18,5 20,7 21,10 21,12 20,15 19,17 17,19 15,20 12,21 9,21 6,20 4,19 2,17 1,15 0,12 0,9 1,6 2,4 4,2 6,1 9,0 12,0 15,1 17,2 18,3 *")
                 FntDic.Add(Chr(CInt("65")), "0,0 8,21 16,0 * 3,7 13,7 *")
                 FntDic.Add((CChar("Ã")), "0,0 8,17 16,0 * 4,8 12,8 * 3,19 5,21, 7,21, 9,19 11,19 13,21 *")
                 FntDic.Add(Chr(CInt("66")), "0,0 0,21 9,21 12,20 13,19 14,17 14,15 13,13 12,12 9,11 12,10 13,9 14,7 14,4 13,2 12,1 9,0 0,0 * 0,11 9,11 *")
@@ -231,7 +231,7 @@ Module SupExtVectFont
                 FntDic.Add(Chr(CInt("123")), "3,24 2,22 2,20 3,18 4,17 5,15 5,13 4,11 0,9 4,7 5,5 5,3 4,1 3,0 2,-2 2,-4 3,-6 *")
                 FntDic.Add(Chr(CInt("124")), "0,25 0,-7 *")
                 FntDic.Add(Chr(CInt("125")), "2,24 3,22 3,20 2,18 1,17 0,15 0,13 1,11 5,9 1,7 0,5 0,3 1,1 2,0 3,-2 3,-4 2,-6 *")
-                FntDic.Add(Chr(CInt("126")), "0,-2 21,-2 *")
+                FntDic.Add(Chr(CInt("126")), "0,6 0,8 1,11 3,12 5,12 7,11 11,8 13,7 15,7 17,8 18,10 * 0,8 1,10 3,11 5,11 7,10 11,7 13,6 15,6 17,7 18,10 18,12 *")
                 FntDic.Add((CChar("ø")), "0,-2 21,-2 *")
         End Select
         Return FntDic
