@@ -260,7 +260,7 @@ Public Module SupExtWebBrowser
 						'enter a blank caption
 						StrBldr.Append("<td></td>")
 					Else
-						' Only Double, Integer and String columns produce a cell. Doubles use the
+						' Every column type produces a cell. Doubles use the
 						' decimal and comma format built from RepDec and RepCom.
 						If WrkDat.Columns.Item(DatCol).DataType Is GetType(Double) Then
 
@@ -285,6 +285,10 @@ Public Module SupExtWebBrowser
 								'single line text can remain plain
 								StrBldr.Append(StrHTD.Replace("<td>", "<td valign='top'>") + WrkStr + EndHTD)
 							End If
+						Else
+
+							'enter any other type as plain text
+							StrBldr.Append(StrHTD.Replace("<td>", "<td valign='top'>") + WrkDat.Rows.Item(DatRow).Item(DatCol).ToString() + EndHTD)
 						End If
 					End If
 				Next
