@@ -17,7 +17,7 @@ Public Module SupExtXmlFile
 
         ' Spaces become commas, so space- and comma-separated text both split into one token
         ' per ordinate, read in X, Y and optional Z order.
-        Dim VtxTxt As New List(Of String)(ChkNod.InnerText.Replace(" ", ",").Split(","c))
+        Dim VtxTxt As New List(Of String)(ChkNod.InnerText.Replace(" ", ",").Split(New Char() {","c}, System.StringSplitOptions.RemoveEmptyEntries))
         ' The srsDimension attribute is matched without regard to case and defaults to 2 when
         ' missing. Any value other than 2 or 3 returns an empty list.
         Dim DimLen As Integer = DotNetSupp.GenStrings.ToInteger(TryFetch(ChkNod.Attributes, "srsDimension", "2"))
@@ -30,7 +30,7 @@ Public Module SupExtXmlFile
                 Coordinates.Add(New Point3d(PntX, PntY, 0))
             Next Indx
         ElseIf DimLen = 3 Then
-            For Indx As Integer = 0 To VtxTxt.Count - 2 Step 3
+            For Indx As Integer = 0 To VtxTxt.Count - 3 Step 3
                 Dim PntX As Double = DotNetSupp.GenStrings.ToDouble(VtxTxt(Indx + 0))
                 Dim PntY As Double = DotNetSupp.GenStrings.ToDouble(VtxTxt(Indx + 1))
                 Dim PntZ As Double = DotNetSupp.GenStrings.ToDouble(VtxTxt(Indx + 2))
