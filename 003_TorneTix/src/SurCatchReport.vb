@@ -173,7 +173,8 @@ Public Class SurCatchReport
                         Dim ObjEnt As Catchment = ObjId.GetObject(OpenMode.ForRead)
                         Dim ObjBndSrf As New List(Of Point3d)
                         Dim ObjFloSeg As New List(Of Point3d)
-                        Dim ObjMasDic As Dictionary(Of String, String) = MasDic(ObjNam)
+                        Dim ObjMasDic As Dictionary(Of String, String) = Nothing
+                        If Not MasDic.TryGetValue(ObjNam, ObjMasDic) Then ObjMasDic = New Dictionary(Of String, String)
                         Dim ObjLabStr As String = ""
                         '
                         Dim IdsLab As ObjectIdCollection = ObjEnt.GetAvailableFlowSegmentLabelIds
