@@ -120,13 +120,13 @@ Partial Public Module SurCmdUtils
 									Dim D2 As Double = ElevationR(L1 + 1, L2 + 0)
 									Dim D3 As Double = ElevationR(L1 + 1, L2 + 1)
 									Dim D4 As Double = ElevationR(L1 + 0, L2 + 1)
-									' Only elevations above zero count, so samples left at zero
-									' drop out of the average, and a cell with no positive corner
+									' Only nonzero elevations count, so samples left at zero
+									' drop out of the average, and a cell with no nonzero corner
 									' gets no label.
-									If D1 > 0 Then P += D1 : S += 1
-									If D2 > 0 Then P += D2 : S += 1
-									If D3 > 0 Then P += D3 : S += 1
-									If D4 > 0 Then P += D4 : S += 1
+									If D1 <> 0 Then P += D1 : S += 1
+									If D2 <> 0 Then P += D2 : S += 1
+									If D3 <> 0 Then P += D3 : S += 1
+									If D4 <> 0 Then P += D4 : S += 1
 									If S > 0 Then
 										Dim AV As Double = P / S.ToDouble
 										Dim px As Double = mn.X + L2 * CellSize.Value + CellSize.Value * 0.5
@@ -179,7 +179,7 @@ ExitCommand:
 				Dim RList As List(Of TinSurfaceEdge) = New List(Of TinSurfaceEdge)
 				GenRegistry.RegPutValue("C3DTools", "SurEdgPrc", "MaxLen", res2.Value)
 				Using Trans As Global.Autodesk.AutoCAD.DatabaseServices.Transaction = ActDbs.TransactionManager.StartTransaction()
-					Dim Surface As CivilTin = res.ObjectId.GetObject(OpenMode.ForRead)
+					Dim Surface As CivilTin = res.ObjectId.GetObject(OpenMode.ForWrite)
 					ProgressInit(ActEdt, "Evaluating:", Surface.Triangles.Count)
 					For Each Tri As TinSurfaceTriangle In Surface.Triangles
 						If Tri.Edge1.Vertex1.Location.DistanceTo(Tri.Edge1.Vertex2.Location) > res2.Value Then

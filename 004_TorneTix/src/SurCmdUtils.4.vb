@@ -153,16 +153,16 @@ Partial Public Module SurCmdUtils
                                             rSte11 = rDblAryTmp(j + 1, i + 1)
                                             rSte01 = rDblAryTmp(j + 0, i + 1)
                                             '---
-                                            If rSte00 > 0.0 Then
+                                            If rSte00 <> 0.0 Then
                                                 rCnrVal = rCnrVal + rSte00 : rCelCnt = rCelCnt + 1
                                             End If
-                                            If rSte10 > 0.0 Then
+                                            If rSte10 <> 0.0 Then
                                                 rCnrVal = rCnrVal + rSte10 : rCelCnt = rCelCnt + 1
                                             End If
-                                            If rSte11 > 0.0 Then
+                                            If rSte11 <> 0.0 Then
                                                 rCnrVal = rCnrVal + rSte11 : rCelCnt = rCelCnt + 1
                                             End If
-                                            If rSte01 > 0.0 Then
+                                            If rSte01 <> 0.0 Then
                                                 rCnrVal = rCnrVal + rSte01 : rCelCnt = rCelCnt + 1
                                             End If
                                             '---
@@ -232,7 +232,7 @@ Partial Public Module SurCmdUtils
                 Dim rTrans As Transaction = ActDbs.TransactionManager.StartTransaction
                 Using rTrans
                     Dim rEntId As ObjectId = peRes.ObjectId
-                    Dim rTinSur As TinSurface = DirectCast(rEntId.GetObject(OpenMode.ForRead), TinSurface)
+                    Dim rTinSur As TinSurface = DirectCast(rEntId.GetObject(OpenMode.ForWrite), TinSurface)
                     ProgressInit(ActEdt, "Evaluating:", rTinSur.Triangles.Count)
                     For Each rSurTri As TinSurfaceTriangle In rTinSur.Triangles
                         ' An edge is collected when its length is greater than the maximum and the
