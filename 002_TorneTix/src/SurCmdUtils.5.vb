@@ -527,7 +527,8 @@ Partial Public Module SurCmdUtils
                                     If lbl.FeatureId.Equals(SurfOid) Then
                                         Dim p3d As Point3d = To3D(lbl.Location)
                                         For Each crvOid As ObjectId In rotCurveSet.Value.GetObjectIds
-                                            Dim crv As Curve = crvOid.GetObject(OpenMode.ForRead)
+                                            Dim crv As Curve = TryCast(crvOid.GetObject(OpenMode.ForRead), Curve)
+                                            If crv Is Nothing Then Continue For
                                             ' Only a figure passing within 0.0001 of the label
                                             ' location counts, and the first such figure in
                                             ' selection order sets the rotation. A label on no

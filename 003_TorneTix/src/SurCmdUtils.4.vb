@@ -632,7 +632,8 @@ Partial Public Module SurCmdUtils
 
                                                             For Each oidFigure As ObjectId In slsCopy.Value.GetObjectIds
 
-                                                                Dim entEmt As Curve = oidFigure.GetObject(OpenMode.ForRead)
+                                                                Dim entEmt As Curve = TryCast(oidFigure.GetObject(OpenMode.ForRead), Curve)
+                                                                If entEmt Is Nothing Then Continue For
 
                                                                 ' Extend is False, so only the curve as drawn
                                                                 ' counts. A label must lie within 0.0001 drawing
@@ -641,9 +642,8 @@ Partial Public Module SurCmdUtils
                                                                 Dim dblDistance As Double = SupExtPoint3d.DistanceTo(pt3dClosPoint, pt3dLabel, False)
                                                                 Dim dblTolerance As Double = 0.0001
                                                                 If dblDistance < dblTolerance Then
-                                                                    ' GetClosestPointTo needs a Curve. All entity types
-                                                                    ' allowed by the figure filter are cast to Curve
-                                                                    ' here.
+                                                                    ' GetClosestPointTo needs a Curve. Figures that are
+                                                                    ' not curves are skipped above.
                                                                     Dim dblDirAng As Double = SupExtCurve.DirectionAtPoint(entEmt, pt3dClosPoint, 0.1)
                                                                     sedSurLabel.RotationAngle = DotNetSupp.GenMath.Azimuth2Math(dblDirAng)
                                                                     ' The first figure within tolerance wins. Labels

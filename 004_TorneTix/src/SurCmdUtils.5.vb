@@ -665,7 +665,7 @@ Partial Public Module SurCmdUtils
                                                 '
                                                 FilSet = New List(Of TypedValue)
                                                 SupExtEditor.ActEdt.WriteMessage(vbLf & "DS> Select Direction Figures ...")
-                                                ' Any figure used here must be a Curve, because it
+                                                ' A figure is used only if it is a Curve, because it
                                                 ' is cast to Curve below to find direction.
                                                 FilSet.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
                                                 FigOpt = SupExtEditor.ActEdt.GetSelection(New SelectionFilter(FilSet.ToArray()))
@@ -689,7 +689,8 @@ Partial Public Module SurCmdUtils
                                                             For Each CrvOid As ObjectId In FigOpt.Value.GetObjectIds()
                                                                 Dim CgCrv As Autodesk.AutoCAD.DatabaseServices.Curve
                                                                 '
-                                                                CgCrv = CType(CrvOid.GetObject(OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Curve)
+                                                                CgCrv = TryCast(CrvOid.GetObject(OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Curve)
+                                                                If CgCrv Is Nothing Then Continue For
                                                                 ' False keeps the closest point on the curve itself
                                                                 ' rather than on its extension.
                                                                 CurPn3 = CgCrv.GetClosestPointTo(RotPn3, False)
