@@ -104,7 +104,7 @@ Partial Public Module SurCmdUtils
                                 ' Stations are measured on the flattened copy, and this maps each
                                 ' one back onto the 3D centerline within its ends, so the cross
                                 ' line starts from the stream's own elevation.
-                                Dim PntCln As Acg.Point3d = CrvCen.GetClosestPointTo(PntCen, False)
+                                Dim PntCln As Acg.Point3d = CrvCen.GetClosestPointTo(PntCen, Acg.Vector3d.ZAxis, False)
                                 '
                                 ' Get 90 Degree Direction Angles At Corridor Centerline Point
                                 '

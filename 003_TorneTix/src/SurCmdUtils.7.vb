@@ -98,7 +98,7 @@ Partial Public Module SurCmdUtils
                 '									Get Point Along flattened Vertical for calculation purposes
                 Dim OnlPntFlt As Point3d = VurFlt.GetPointAtDist(Intrrvl)
                 '									Get the closest point to the Flatttened Vertical from the 3DPolyline
-                Dim OnlPntOrg As Point3d = VurHorIni.GetClosestPointTo(OnlPntFlt, False)
+                Dim OnlPntOrg As Point3d = VurHorIni.GetClosestPointTo(OnlPntFlt, Vector3d.ZAxis, False)
                 '									Determine the direction of the Vertical from the Flattened Line.
                 Dim VurDir As Double = SupExtCurve.DirectionAtPoint(VurFlt, OnlPntFlt, 0.01)
                 ' The two directions differ by 180, so UsPntFlt and DsPntFlt lie on opposite sides

@@ -115,7 +115,7 @@ Partial Public Module SurCmdUtils		  'Surfaces Module
                                 ' The station is measured on the flattened curve, so it is mapped
                                 ' back to the 3D centerline to start the section at the stream's
                                 ' real elevation.
-                                PNTBAS = BASLIN.GetClosestPointTo(PNTMSS, False)		 'The 3D Point on the curve near the flat
+                                PNTBAS = BASLIN.GetClosestPointTo(PNTMSS, Vector3d.ZAxis, False)		 'The 3D Point on the curve near the flat
                                 ' Direction is taken from the flattened curve so the section angle
                                 ' is a plan direction unaffected by the centerline grade.
                                 DIRSEC = DirectionAtPoint(BASFLT, PNTMSS, 0.01)	      'Flattened point as AutoCAD uses 2D
