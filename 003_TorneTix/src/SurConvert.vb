@@ -103,6 +103,7 @@ Public Class SurConvert
                         ' characters are ".csv)", and taking four of them gives ".csv".
                         Dim OutFmt As String = ExpFmt.Text.Substring(ExpFmt.Text.Length - 5, 4).ToLower
                         Dim TarTyp As String = SurExpType(OutFmt)
+                        If TarTyp = "GRD" AndAlso OutFmt = ".grd" Then GrdOpt = GridSupport.GrdOutputOption(ExpFmt.Text)
                         For Xnt As Integer = 0 To MulGrd.Rows.Count - 1
                             ' Scrolls and selects the row so the file being processed stays
                             ' visible during the loop.
@@ -111,9 +112,10 @@ Public Class SurConvert
                             ' Column 1 holds the folder with its trailing backslash and column 0
                             ' the file name, so plain concatenation gives a full path.
                             SrcPth = MulGrd.Item(1, Xnt).Value & MulGrd.Item(0, Xnt).Value
-                            ' The target is written beside the source file, with only its
-                            ' extension replaced.
+                            ' The target keeps the source file name with its extension replaced,
+                            ' in the output folder when one is chosen, else beside the source.
                             Dim TarPth As String = System.IO.Path.ChangeExtension(SrcPth, OutFmt)
+                            If OutFol.Text.Length > 0 Then TarPth = System.IO.Path.Combine(OutFol.Text, System.IO.Path.GetFileName(TarPth))
                             Dim InpFmt As String = System.IO.Path.GetExtension(SrcPth).Replace(".", "").ToUpper
                             ' This local shadows the SrcFmt field. In batch mode the source type
                             ' comes from each file's own extension, not from the Single tab radio
@@ -131,6 +133,10 @@ Public Class SurConvert
                                             MyTin.ConvertGrid(SurGrd)
                                             MyTin.SaveFile(TarPth, TinOpt)
                                             MyTin = Nothing
+                                        Case "PNT"
+                                            Dim GrdPts As List(Of Point3d) = SurGrd.GetPoints
+                                            SupExtPoint3d.Save(GrdPts, TarPth)
+                                            GrdPts.Clear()
                                     End Select
                                     SurGrd = Nothing
                                 Case "TIN"
@@ -141,7 +147,7 @@ Public Class SurConvert
                                             Dim SurGrd As New SurfaceModel.GridSurface(GenDateTime.DateTimeKey(Nothing), MyTin.Extents, SurSiz)
                                             SurGrd.ApplyTriangulation(MyTin)
                                             SurGrd.SaveFile(TarPth, GrdOpt)
-                                        Case "TIN"
+                                        Case "TIN", "PNT"
                                             MyTin.SaveFile(TarPth, TinOpt)
                                     End Select
                                     MyTin = Nothing
@@ -274,7 +280,7 @@ Public Class SurConvert
     Private Sub MulAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MulAdd.Click
         Dim MyDlg As New OpenFileDialog()
         MyDlg.Title = "Select Data Files"
-        MyDlg.Filter = GenSystem.ExtFilters(GridSupport.GrdExportFilters)
+        MyDlg.Filter = GenSystem.ExtFilters(ComSurFileIO.SurImpFmtList)
         MyDlg.Multiselect = True
         If MyDlg.ShowDialog() = DialogResult.OK Then
             Dim FilPth As String
