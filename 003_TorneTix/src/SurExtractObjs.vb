@@ -17,15 +17,16 @@ Public Class SurExtractObjs
                 Dim ActBlkTbl As BlockTable = CType(ActDwg.BlockTableId.GetObject(OpenMode.ForWrite), BlockTable)
                 Dim ActBlkTblRcd As BlockTableRecord = CType(ActTrn.GetObject(ActBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
                 Dim ExtObjCol As New ObjectIdCollection
+                Dim EmpSet As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
                 If BdrTog.Checked Then
                     For Each SurNam In SurLst.SelectedItems
                         ' The "<Surface>" token is swapped for the surface name, so
                         ' "<Surface>-Border" on surface "EG" gives layer "EG-Border", one layer
                         ' per selected surface.
                         Dim LayNam As String = BdrLay.Text.Replace("<Surface>", CStr(SurNam))
-                        ' The layer is emptied before this surface's objects are placed on it;
-                        ' doing it afterwards would delete what was just extracted.
-                        If BdrEmp.Checked Then SupExtDatabase.LayerEmpty(ActDwg, LayNam)
+                        ' The layer is emptied once, before the first surface's objects are placed
+                        ' on it; doing it afterwards would delete what was just extracted.
+                        If BdrEmp.Checked AndAlso EmpSet.Add(LayNam) Then SupExtDatabase.LayerEmpty(ActDwg, LayNam)
                         Dim ActSur As Surface = CType(ActTrn.GetObject(SurCol.Item(CStr(SurNam)), OpenMode.ForRead), Surface)
                         If TypeOf ActSur Is TinSurface Then
                             ' A triangulated and a grid surface share no extract method, so each
@@ -55,7 +56,7 @@ Public Class SurExtractObjs
                 If FacTog.Checked Then
                     For Each SurNam In SurLst.SelectedItems
                         Dim LayNam As String = FacLay.Text.Replace("<Surface>", CStr(SurNam))
-                        If FacEmp.Checked Then SupExtDatabase.LayerEmpty(ActDwg, LayNam)
+                        If FacEmp.Checked AndAlso EmpSet.Add(LayNam) Then SupExtDatabase.LayerEmpty(ActDwg, LayNam)
                         Dim ActSur As Surface = CType(ActTrn.GetObject(SurCol.Item(CStr(SurNam)), OpenMode.ForRead), Surface)
                         If TypeOf ActSur Is TinSurface Then
                             Dim TinSur As TinSurface = CType(ActSur, TinSurface)
@@ -97,7 +98,7 @@ Public Class SurExtractObjs
                         ' surface's points.
                         Dim ActPtCol As New List(Of Point3d)
                         Dim LayNam As String = PntLay.Text.Replace("<Surface>", CStr(SurNam))
-                        If PntEmp.Checked Then SupExtDatabase.LayerEmpty(ActDwg, LayNam)
+                        If PntEmp.Checked AndAlso EmpSet.Add(LayNam) Then SupExtDatabase.LayerEmpty(ActDwg, LayNam)
                         Dim ActSur As Surface = CType(ActTrn.GetObject(SurCol.Item(CStr(SurNam)), OpenMode.ForRead), Surface)
                         If TypeOf ActSur Is TinSurface Then
                             Dim TinSur As TinSurface = CType(ActSur, TinSurface)
@@ -143,8 +144,8 @@ Public Class SurExtractObjs
                         Dim MinObjCol As New ObjectIdCollection
                         Dim MajLayNam As String = MajLay.Text.Replace("<Surface>", CStr(SurNam))
                         Dim MinLayNam As String = MinLay.Text.Replace("<Surface>", CStr(SurNam))
-                        If MajEmp.Checked Then SupExtDatabase.LayerEmpty(ActDwg, MajLayNam)
-                        If MinEmp.Checked Then SupExtDatabase.LayerEmpty(ActDwg, MinLayNam)
+                        If MajEmp.Checked AndAlso EmpSet.Add(MajLayNam) Then SupExtDatabase.LayerEmpty(ActDwg, MajLayNam)
+                        If MinEmp.Checked AndAlso EmpSet.Add(MinLayNam) Then SupExtDatabase.LayerEmpty(ActDwg, MinLayNam)
                         ' Layer ids are looked up once per surface here and reused for every
                         ' contour below.
                         Dim MajLayId As ObjectId = SupExtDatabase.LayerAdd(ActDwg, MajLayNam, -1)

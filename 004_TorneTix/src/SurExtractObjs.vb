@@ -22,16 +22,17 @@ Public Class SurExtractObjs
                 Dim lBlkTbl As Autodesk.AutoCAD.DatabaseServices.BlockTable = lID.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
                 Dim lBlkRec As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord = lTrans.GetObject(lBlkTbl(Autodesk.AutoCAD.DatabaseServices.BlockTableRecord.ModelSpace), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
                 Dim lIdCol As New Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
+                Dim EmpSet As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
                 If BdrTog.Checked Then
                     For Each lItm As String In SurLst.SelectedItems
                         ' The "<Surface>" token is replaced by each surface name, so every surface
                         ' gets its own layer. If the text lacks the token, all selected surfaces
-                        ' share one layer, and the empty step runs again before each surface is
-                        ' extracted.
+                        ' share one layer, and the empty step runs only before the first surface
+                        ' is extracted.
                         Dim lLay As String = BdrLay.Text.Replace("<Surface>", lItm)
                         ' The layer is emptied before anything is extracted onto it, so this run's
                         ' new objects are never removed.
-                        If BdrEmp.Checked Then SupExtDatabase.LayerEmpty(lDb, lLay)
+                        If BdrEmp.Checked AndAlso EmpSet.Add(lLay) Then SupExtDatabase.LayerEmpty(lDb, lLay)
 
                         Dim lSur As Autodesk.Civil.DatabaseServices.Surface
                         lSur = lTrans.GetObject(SurCol(lItm), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
@@ -63,7 +64,7 @@ Public Class SurExtractObjs
                 If FacTog.Checked Then
                     For Each lItm As String In SurLst.SelectedItems
                         Dim lLay As String = FacLay.Text.Replace("<Surface>", lItm)
-                        If FacEmp.Checked Then SupExtDatabase.LayerEmpty(lDb, lLay)
+                        If FacEmp.Checked AndAlso EmpSet.Add(lLay) Then SupExtDatabase.LayerEmpty(lDb, lLay)
 
                         Dim lSur As Autodesk.Civil.DatabaseServices.Surface
                         lSur = lTrans.GetObject(SurCol(lItm), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
@@ -109,7 +110,7 @@ Public Class SurExtractObjs
                         ' handled within one surface and not across surfaces.
                         Dim lPntCol As New List(Of Autodesk.AutoCAD.Geometry.Point3d)
                         Dim lLay As String = PntLay.Text.Replace("<Surface>", lItm)
-                        If PntEmp.Checked Then SupExtDatabase.LayerEmpty(lDb, lLay)
+                        If PntEmp.Checked AndAlso EmpSet.Add(lLay) Then SupExtDatabase.LayerEmpty(lDb, lLay)
 
                         Dim lSur As Autodesk.Civil.DatabaseServices.Surface
                         lSur = lTrans.GetObject(SurCol(lItm), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
@@ -162,8 +163,8 @@ Public Class SurExtractObjs
                         Dim lMinLay As String = MinLay.Text.Replace("<Surface>", lItm)
                         ' Each contour layer is emptied when its Empty box is checked, whether or
                         ' not that contour kind is being extracted.
-                        If MajEmp.Checked Then SupExtDatabase.LayerEmpty(lDb, lMajLay)
-                        If MinEmp.Checked Then SupExtDatabase.LayerEmpty(lDb, lMinLay)
+                        If MajEmp.Checked AndAlso EmpSet.Add(lMajLay) Then SupExtDatabase.LayerEmpty(lDb, lMajLay)
+                        If MinEmp.Checked AndAlso EmpSet.Add(lMinLay) Then SupExtDatabase.LayerEmpty(lDb, lMinLay)
                         ' Both contour layers are added once per surface, before extraction, and
                         ' are reused for every contour of that surface.
                         Dim lMajLayId As Autodesk.AutoCAD.DatabaseServices.ObjectId = SupExtDatabase.LayerAdd(lDb, lMajLay, -1)
