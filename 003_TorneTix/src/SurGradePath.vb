@@ -147,8 +147,9 @@ Public Class SurGradePath
                     End If
 
                 ElseIf MthPol.Checked = True Then
-                    ' Activation is undone by Surfaces.Deactivate once the trace loop ends.
+                    ' Activation is undone by Surfaces.Deactivate when this branch ends.
                     Surfaces.Activate(SurNam.Text)
+                    Try
                     Dim ObjElv As Double = Surfaces.ElevAtPoint(ObjPnt, SurNam.Text)                     'briefly activate surface to query elevation
                     ' Elevations of -32000 or lower are treated as no surface at the point.
                     If ObjElv > -32000 Then
@@ -258,7 +259,7 @@ Public Class SurGradePath
                                         End If
                                     End If
                                 Next
-                                If OldDif > -1 Then
+                                If MinAng < Double.MaxValue Then
                                     OriAng = OldDif
                                     Dim SegPnt As Autodesk.AutoCAD.Geometry.Point3d = SupExtMath.PntPolar(ObjPnt, OriAng, HorDis, -9999)
                                     ObjElv = Surfaces.ElevAtPoint(SegPnt, SurNam.Text)
@@ -291,10 +292,12 @@ Public Class SurGradePath
                                 DotNetSupp.GenSystem.DoEvents
                             End If
                         Loop Until BrkOut = True
-                        Surfaces.Deactivate()                                                           'deactivate surface
                     Else
                         SupExtEditor.EchoString(ActEdt, "DS> Error Obtaining Starting Elevation !!!", True)
                     End If
+                    Finally
+                        Surfaces.Deactivate()                                                           'deactivate surface
+                    End Try
                 End If
                 SupExtEditor.EchoString(ActEdt, vbCrLf & vbCrLf, True)
                 ' A lone start point produces no polyline.
