@@ -113,7 +113,7 @@ Partial Public Class SurMassPoints
                             OutCld = 0
 
                             Dim LazRed As New LASzip.Net.laszip
-                            LazRed.open_reader(FilNme, True)
+                            Dim LazErr As Integer = LazRed.open_reader(FilNme, True)
                             ' The header's min and max corners are moved into drawing
                             ' coordinates so the overlap test compares like with like. Only
                             ' these two corners are transformed.
@@ -126,7 +126,7 @@ Partial Public Class SurMassPoints
 
                             ' A file whose header box misses the boundary box is skipped
                             ' unread, so its row shows 0 points.
-                            If SupExtExtents3d.Overlaps(BndExt, New Extents3d(BegPnt, EndPnt), True) Then
+                            If LazErr = 0 AndAlso SupExtExtents3d.Overlaps(BndExt, New Extents3d(BegPnt, EndPnt), True) Then
 
                                 ' The legacy 32-bit record count can be 0, and then the
                                 ' extended count is used.
@@ -428,13 +428,15 @@ Partial Public Class SurMassPoints
                     NewGrd.ApplyTriangulation(NewSur)
                     ' The grid is written to a temporary ASCII grid file for
                     ' Surfaces.ImportGrid to read, and removed after the import commits.
-                    Dim TmpFil As String = System.IO.Path.GetTempFileName & ".asc"
+                    Dim TmpBas As String = System.IO.Path.GetTempFileName
+                    Dim TmpFil As String = TmpBas & ".asc"
                     NewGrd.SaveFile(TmpFil, 0)
                     Using Trans As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                         Call Surfaces.ImportGrid(TmpFil, GrdNam.Text, "")
                         Trans.Commit()
                     End Using
                     System.IO.File.Delete(TmpFil)
+                    System.IO.File.Delete(TmpBas)
                     NewGrd = Nothing
 
                     GenForms.SetValue(OutPro, 100)
