@@ -63,7 +63,7 @@ Public Class SurPadDesJig
         Dim DraRes As PromptPointResult = JigPmt.AcquirePoint(JigOpt)
 
         '---Changed point---
-        Dim PntVec As Vector3d = LstPnt.GetVectorTo(DraRes.Value)
+        Dim PntVec As Vector3d = If(DraRes.Status = PromptStatus.OK, LstPnt.GetVectorTo(DraRes.Value), New Vector3d())
 
         If DraRes.Status = PromptStatus.Keyword Then
             Select Case DraRes.StringResult
@@ -82,12 +82,12 @@ Public Class SurPadDesJig
                 PrcAct = True
 
                 MsgStr = "Calculating ..."
-                ' These points are taken before the move, so MinElv and MaxElv describe the pad's
-                ' previous position.
+                BldCls.MovePadBase(PntVec)
+
+                ' These points are taken after the move, so MinElv and MaxElv describe the pad's
+                ' current position.
                 Dim DrwPts As List(Of Point3d) = BldCls.GetPadBase
                 Dim Extent As Extents3d = SupExtPoint3d.Extents(DrwPts)
-
-                BldCls.MovePadBase(PntVec)
 
                 Using _
                 Tr1 As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction()
@@ -125,8 +125,8 @@ Public Class SurPadDesJig
 
         End If
 
-        ' This is updated on every sample, so the next move is measured from this point.
-        LstPnt = DraRes.Value
+        ' This is updated on every picked point, so the next move is measured from this point.
+        If DraRes.Status = PromptStatus.OK Then LstPnt = DraRes.Value
 
         If DraRes.Value = JigPnt Then
             Return SamplerStatus.NoChange
