@@ -388,13 +388,13 @@ Public Class SurPlotAll
                                 Pt3 = Project.TransformPoint(SrcTxt.Text, DwgCod, Pt3)
                             End If
 
-                            SupExtPoint3d.CheckAdd(MshPts, Pt1)
-                            SupExtPoint3d.CheckAdd(MshPts, Pt2)
-                            SupExtPoint3d.CheckAdd(MshPts, Pt3)
-
                             If (CheckPoint(Pt1) = True AndAlso
                                 CheckPoint(Pt2) = True AndAlso
                                 CheckPoint(Pt3) = True) Then
+
+                                SupExtPoint3d.CheckAdd(MshPts, Pt1)
+                                SupExtPoint3d.CheckAdd(MshPts, Pt2)
+                                SupExtPoint3d.CheckAdd(MshPts, Pt3)
 
                                 ' IndexOf returns -1 for a corner not found in MshPts, and such a
                                 ' triangle is dropped.
@@ -458,7 +458,9 @@ Public Class SurPlotAll
                     End If
 
                     Dim TmpPts() As Point3d = Nothing
-                    TinGetBorder(TinHed, TinEdg, TinLnk, TinPts, TmpPts)
+                    Dim BrdLst As New List(Of Point3d)(TinPts)
+                    If (PrjAct) Then BrdLst = Project.TransformPoints(SrcTxt.Text, DwgCod, BrdLst)
+                    TinGetBorder(TinHed, TinEdg, TinLnk, BrdLst.ToArray(), TmpPts)
 
                     ' The polyline is 2D, so border vertices lose their elevation.
                     Dim Plyln As New Polyline(TmpPts.Length)
@@ -824,9 +826,9 @@ Public Class SurPlotAll
             ' Only a numeric code is passed on; otherwise -1 is sent to the picker. A returned -1
             ' leaves the text unchanged.
             If (IsNumeric(SrcTxt.Text)) Then SrcCod = CLng(SrcTxt.Text)
-            Dim ProCod As Integer = Project.SelectSystem(SrcCod)
-            If (ProCod > -1) Then SrcTxt.Text = ProCod.ToString
         End If
+        Dim ProCod As Integer = Project.SelectSystem(SrcCod)
+        If (ProCod > -1) Then SrcTxt.Text = ProCod.ToString
 
     End Sub
 #End Region
@@ -843,8 +845,8 @@ Public Class SurPlotAll
         Dim ExtMax As Point3d = MaxPnt
 
         If (GenStrings.IsValid(SrcTxt.Text) AndAlso GenStrings.IsValid(DwgCod)) Then
-            Project.TransformPoint(DwgCod, SrcTxt.Text, ExtMin)
-            Project.TransformPoint(DwgCod, SrcTxt.Text, ExtMax)
+            ExtMin = Project.TransformPoint(SrcTxt.Text, DwgCod, ExtMin)
+            ExtMax = Project.TransformPoint(SrcTxt.Text, DwgCod, ExtMax)
         End If
 
         Select Case ProCmd
