@@ -670,7 +670,7 @@ Partial Class SurPondDesign
         '
         Me.MaxItr.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.MaxItr.AutoSize = True
-        Me.MaxItr.Increment = New Decimal(New Integer() {250, 0, 0, 65536})
+        Me.MaxItr.Increment = New Decimal(New Integer() {1, 0, 0, 0})
         Me.MaxItr.Location = New System.Drawing.Point(83, 211)
         Me.MaxItr.Maximum = New Decimal(New Integer() {99, 0, 0, 0})
         Me.MaxItr.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
