@@ -348,12 +348,10 @@ Public Class SurPondDesign
 
         If PtrSel.Status = PromptStatus.OK Then
 
-            FeaOid = PtrSel.ObjectId
-
             Dim ActDbs As Database = Core.Application.DocumentManager.MdiActiveDocument.Database
             Using ActTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-                Dim CurBnd As FeatureLine = ActTrn.GetObject(FeaOid, OpenMode.ForRead)
+                Dim CurBnd As FeatureLine = ActTrn.GetObject(PtrSel.ObjectId, OpenMode.ForRead)
 
                 ' The pick must be a closed line with positive area. Only then are the read-outs
                 ' filled and OK enabled.
@@ -373,6 +371,7 @@ Public Class SurPondDesign
                         ' gives 25000.
                         TarVol.Value = Math.Round((CurBnd.Area * 10.0), 0)
 
+                        FeaOid = PtrSel.ObjectId
                         Accept.Enabled = True
 
                         PndNam.SelectAll()
@@ -380,13 +379,13 @@ Public Class SurPondDesign
 
                     Else
 
-                        EchoString(ActEdt(), "DS> FeatureLine contains no area!", True)
+                        EchoString(ActEdt, "DS> FeatureLine contains no area!", True)
 
                     End If
 
                 Else
 
-                    EchoString(ActEdt(), "DS> FeatureLine must be closed!", True)
+                    EchoString(ActEdt, "DS> FeatureLine must be closed!", True)
 
                 End If
 
@@ -467,6 +466,8 @@ Public Class SurPondDesign
             PriSty.Text = SurfaceStyleBasic(CurDoc)
             SecSty.Text = SurfaceStyleBasic(CurDoc)
             VolSty.Text = SurfaceStyleBasic(CurDoc)
+
+            ActTrn.Commit()
 
         End Using
 

@@ -273,10 +273,9 @@ Public Class SurPondDesign
         Dim PER As PromptEntityResult = CivEdt.GetEntity(PEO)
         '
         If PER.Status = PromptStatus.OK Then
-            FeaOid = PER.ObjectId
             Dim CivDwg As Database = Application.DocumentManager.MdiActiveDocument.Database
             Using CivTrx As Transaction = CivDwg.TransactionManager.StartTransaction
-                Dim FeaLin As FeatureLine = CivTrx.GetObject(FeaOid, OpenMode.ForRead)
+                Dim FeaLin As FeatureLine = CivTrx.GetObject(PER.ObjectId, OpenMode.ForRead)
                 '
                 If FeaLin.Closed Then
                     If FeaLin.Area > 0 Then
@@ -291,6 +290,7 @@ Public Class SurPondDesign
                         ' The default target is ten times the plane area, rounded; an area of
                         ' 1234.56 gives 12346.
                         TarVol.Value = Math.Round(FeaLin.Area * 10, 0)
+                        FeaOid = PER.ObjectId
                         Accept.Enabled = True
                         PndNam.SelectAll()
                         PndNam.Focus()
@@ -360,6 +360,7 @@ Public Class SurPondDesign
             PriSty.Text = CivCommon.SurfaceStyleBasic(CivDoc)
             SecSty.Text = CivCommon.SurfaceStyleBasic(CivDoc)
             VolSty.Text = CivCommon.SurfaceStyleBasic(CivDoc)
+            StrTrx.Commit()
         End Using
         FeaPik.Focus()
     End Sub
