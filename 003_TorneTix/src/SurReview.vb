@@ -38,7 +38,7 @@ Public Class SurReview
     Private Sub CpyClp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CpyClp.Click
 
         ' CurFil holds the full path last passed to Preview.
-        Clipboard.SetText(CurFil)
+        If Not String.IsNullOrEmpty(CurFil) Then Clipboard.SetText(CurFil)
 
     End Sub
     Private Sub DirTreAdd(ByVal ParNod As TreeNode)
@@ -62,9 +62,12 @@ Public Class SurReview
                         CldNod = ParNod.Nodes.Add(DirInf.FullName, DirInf.Name, 5, 5)           '               Add a Child Node
                         ' An empty array has an upper bound of -1, so only folders with subfolders
                         ' get the dummy "+" child.
-                        If DirInf.GetDirectories.GetUpperBound(0) >= 0 Then                     '               If it has Child Directories
-                            CldNod.Nodes.Add(".")                                               '                   Add a Dummy Node to show a "+"
-                        End If                                                                  '               End If
+                        Try
+                            If DirInf.GetDirectories.GetUpperBound(0) >= 0 Then                 '               If it has Child Directories
+                                CldNod.Nodes.Add(".")                                           '                   Add a Dummy Node to show a "+"
+                            End If                                                              '               End If
+                        Catch ex As UnauthorizedAccessException
+                        End Try
                     End If                                                                      '           End If
                 Next                                                                            '       Next
             End If                                                                              '   End If
@@ -315,6 +318,7 @@ Public Class SurReview
 
         ' Requires a current row in FilLst. The path is rebuilt from the selected row rather than
         ' from CurFil, with slashes turned forward for the table.
+        If FilLst.CurrentCell Is Nothing Then Exit Sub
         ResGrd.Tag = (CurPth & "\" & FilLst(0, FilLst.CurrentCell.RowIndex).Value).Replace("\", "/")
         SupExtDataGrid.SendToTable(ResGrd)
 
@@ -388,6 +392,7 @@ Public Class SurReview
             ' AutoCheck is off, so the user cannot change these buttons. They only report the file
             ' type.
             TypGrd.Checked = True                                                                       '   Show this as the type of file
+            TypTin.Checked = False
             If ComSurFileIO.ReadGridFile(FilNam, GrdHed, GrdDat, HdrOnl.Checked) Then               '   If the file could be read
                 DatFrm.Text = Path.GetFileName(FilNam)                                                  '       Update the Results title with the file name
                 ' Any positive null value is shown as -32767; zero and negative values are kept.
@@ -416,6 +421,7 @@ Public Class SurReview
             End If
         ElseIf DotNetSupp.GenSystem.ExtString(TinSupport.TinImportFilters).Contains(FilExt) Then    '   If this is a TIN file
             TypTin.Checked = True                                                                       '       Show this as the type of file
+            TypGrd.Checked = False
             If ComSurFileIO.ReadTinFile(FilNam, TinHed, TinEdg, TinLnk, TinPts, HdrOnl.Checked) Then    '   If the file could be read
                 DatFrm.Text = Path.GetFileName(FilNam)                                                  '       Update the Results title with the file name
                 MinPnt = New Point3d(TinHed.EasMin, TinHed.NorMin, TinHed.ElvMin)                       '       Set the Minimum Extent
