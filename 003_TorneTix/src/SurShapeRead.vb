@@ -166,12 +166,13 @@ Public Class SurShapeRead
 
         If GenStrings.IsValid(FilCod) AndAlso GenStrings.IsValid(DwgCod) Then
             If Not FilCod.ToUpper.Equals(DwgCod.ToUpper) Then
-                ' Only the zoom window is transformed. The rectangle below is drawn from the
-                ' values as read.
+                ' The zoom window and the rectangle below both use the transformed extents.
                 ShpExt = Project.TransformExtents(FilCod, DwgCod, ShpExt)
             End If
         End If
         ZoomWindow(ActEdt, ShpExt.MinPoint, ShpExt.MaxPoint, 0.05F)
+        MinPnt = ShpExt.MinPoint
+        MaxPnt = ShpExt.MaxPoint
 
         GrDraw(New Point3d(MinPnt.X, MinPnt.Y, 0.0), New Point3d(MinPnt.X, MaxPnt.Y, 0.0), 1, True)
         GrDraw(New Point3d(MinPnt.X, MaxPnt.Y, 0.0), New Point3d(MaxPnt.X, MaxPnt.Y, 0.0), 1, True)
@@ -248,6 +249,8 @@ Public Class SurShapeRead
                         MaxEas.Text = Shape.Extents.MaxPoint.X.ToString("0.00")
                         DatLyo.ResumeLayout()
 
+                        FldLst.Items.Clear()
+                        FldDic.Clear()
                         For Each DbfFld As GenDataTable.DataField In Shape.FieldList
                             FldDic.Add(DbfFld.FldNam, DbfFld)
                             FldLst.Items.Add(DbfFld.FldNam)
