@@ -185,7 +185,7 @@ Public Class SurVolumeIncr
                         ' cut and fill, rounded to one decimal, are subtracted from every row, so
                         ' that row reads about zero.
                         If LupCnt = 0 Then
-                            BasElv.Text = Cut.ToString("0.00")
+                            BasElv.Text = Val.ToString("0.00")
                             If BasUse.Checked = True Then
                                 BasCut = Math.Round(Cut, 1)
                                 BasFil = Math.Round(Fil, 1)
@@ -249,7 +249,7 @@ Public Class SurVolumeIncr
 
                     ' The first row is the base and gets zeros in every column. With a single
                     ' elevation, only this row appears.
-                    Dim BasVal As Double = Math.Round(DblLst(0), 2)
+                    Dim BasVal As Double = DblLst(0)
                     Dim RowCnt As Integer = Me.ResGrd.Rows.Add
                     Me.ResGrd.Item(0, RowCnt).Value = BasVal
                     Me.ResGrd.Item(1, RowCnt).Value = 0.0

@@ -164,12 +164,12 @@ Public Class SurVolumeIncr
                         Dim TotCut As Double = VolPrp.UnadjustedCutVolume
                         Dim TotFil As Double = VolPrp.UnadjustedFillVolume
                         Dim TotNet As Double = VolPrp.UnadjustedNetVolume
-                        ' The first elevation's cut is shown as the base volume. When BasUse is
+                        ' The first elevation is shown as the base elevation. When BasUse is
                         ' on, the first row's totals, rounded to 0.1, are subtracted from every
                         ' row. A cut of 1200.04 at the first elevation and 1500.0 later shows as
                         ' 0.04 and 300.0.
                         If Cnt = 0 Then
-                            BasElv.Text = TotCut.ToString("0.00")
+                            BasElv.Text = Elv.ToString("0.00")
                             If BasUse.Checked Then
                                 CutTot = Math.Round(TotCut, 1)
                                 FilTot = Math.Round(TotFil, 1)
@@ -234,7 +234,7 @@ Public Class SurVolumeIncr
                     ' Plane heights in the loop are then rises above that shifted surface.
                     PrmEdt.RaiseSurface(GenDouble.Inverted(PrmEdt.GeometricExtents.MinPoint.Z))
                     Dim DwyTin As List(Of Triangle) = CivCommon.GetTrianglesBasic(PrmEdt)
-                    Dim BasLst As Double = Math.Round(ElvArr(0), 2)
+                    Dim BasLst As Double = ElvArr(0)
                     Dim PrmLst As Double = 0.0
                     'Add Base Row With Zero Value
                     Dim Ind As Integer = ResGrd.Rows.Add
@@ -246,7 +246,7 @@ Public Class SurVolumeIncr
                     For Incr As Integer = 1 To ElvArr.Count - 1
                         Dim CurElv As Double = ElvArr(Incr)
                         ' BasLst becomes CurElv at the end of each pass, so PrmLst always equals
-                        ' CurElv minus the first elevation rounded to two decimals. Elevations
+                        ' CurElv minus the first elevation. Elevations
                         ' 100, 102, 105 give 2 and then 5.
                         PrmLst += CurElv - BasLst
                         ElvLst.SelectedIndex = Incr
