@@ -97,12 +97,14 @@ Public Class SurWebElev
                             SmgObj.ApplyOrtho(Ptslst)
                         ElseIf TilMth.Checked Then
                             Dim FcsLst As New Int32Collection(WebSrv.MeshData.ToArray)
-                            ' When the face list has 5 or fewer entries, a message is shown and no
-                            ' geometry is set on the mesh.
+                            ' When the face list has 5 or fewer entries, a message is shown and the
+                            ' mesh is discarded.
                             If FcsLst.Count > 5 Then
                                 SmgObj.SetSubDMesh(Ptslst.ToCollection, FcsLst, 0)
                             Else
                                 MsgBox("Error Building Mesh Index", vbExclamation)
+                                SmgObj.Dispose()
+                                Exit Sub
                             End If
                         End If
                         ModSpc.AppendEntity(SmgObj)
@@ -366,6 +368,8 @@ Public Class SurWebElev
         If TilMth.Checked Then
             KeyReq = False
             GrdApi.Enabled = False
+        Else
+            WebSrv_SelectedIndexChanged(Nothing, Nothing)
         End If
     End Sub
 End Class

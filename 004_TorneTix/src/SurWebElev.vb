@@ -186,6 +186,8 @@ Public Class SurWebElev
                                 NewMsh.SetSubDMesh(SupExtPntCollection.ToCollection(NewPts), NewVtx, 0)
                             Else
                                 MsgBox("Error Building Mesh Index", MsgBoxStyle.Exclamation)
+                                NewMsh.Dispose()
+                                Exit Sub
                             End If
                         End If
                         btr.AppendEntity(NewMsh)
@@ -529,7 +531,7 @@ Public Class SurWebElev
         TilLbz.Enabled = TilMth.Checked : TilZom.Enabled = TilMth.Checked
         TilLbr.Enabled = TilMth.Checked : TilPik.Enabled = TilMth.Checked
         ' Tile mode never requires a key, so the Accept check skips it.
-        If TilMth.Checked Then KeyReq = False : GrdApi.Enabled = False
+        If TilMth.Checked Then KeyReq = False : GrdApi.Enabled = False Else WebSrv_SelectedIndexChanged(Nothing, Nothing)
         '
     End Sub
 End Class
