@@ -360,6 +360,7 @@ Public Class TinSurface
 
                         _PntCnt = _PntLst.Count
                         _TriCnt = _TriLst.Count
+                        SetEdges()
 
                     Else
                         SkpCnt += 1
@@ -380,6 +381,7 @@ Public Class TinSurface
         '   initialize TIN surface
 
         _PntLst.Clear()
+        _TriLst.Clear()
         _ExtBox = GrdObj.Extents
 
         Dim PntIds(GrdObj.NumRow - 1, GrdObj.NumCol - 1) As Integer
@@ -677,7 +679,7 @@ Public Class TinSurface
                             End If
                         Next IntE
 
-                        Dim StaPrc As Integer = (IntT / IntP) * 100D
+                        Dim StaPrc As Integer = (IntI / IntP) * 100D
 
                         '   display progress
                         If StaPrc <> TinMth Then
@@ -763,6 +765,7 @@ Public Class TinSurface
 
                     Dim MshObj As New TriangleNet.Meshing.GenericMesher
                     Dim MshRes As TriangleNet.Meshing.IMesh = MshObj.Triangulate(VrtLst)
+                    _TriLst.Clear()
                     '   construct the triangle list
                     Dim TriObj As New TinTriangle
                     For Each MshTri As TriangleNet.Topology.Triangle In MshRes.Triangles
@@ -852,7 +855,7 @@ Public Class TinSurface
                         ElseIf DifE1 <= 0 AndAlso DifE2 <= 0 AndAlso DifE3 <= 0 Then
                             '   all points are below the contour
                             NumC = 0
-                        ElseIf Math.Sign(DifE1) <> Math.Sign(DifE2) AndAlso
+                        ElseIf DifE1 <> 0 AndAlso Math.Sign(DifE1) <> Math.Sign(DifE2) AndAlso
                     Math.Sign(DifE1) <> Math.Sign(DifE3) Then
                             '   1 is above [either 2 and 3 are below]
                             '   or 1 is below [either 2 and 3 are above]
@@ -861,7 +864,7 @@ Public Class TinSurface
                             IntX2 = Pnt01.X - ((DifE1 * (Pnt02.X - Pnt01.X)) / (DifE2 - DifE1))
                             IntY2 = Pnt01.Y - ((DifE1 * (Pnt02.Y - Pnt01.Y)) / (DifE2 - DifE1))
                             NumC = 2
-                        ElseIf Math.Sign(DifE2) <> Math.Sign(DifE1) AndAlso
+                        ElseIf DifE2 <> 0 AndAlso Math.Sign(DifE2) <> Math.Sign(DifE1) AndAlso
                     Math.Sign(DifE2) <> Math.Sign(DifE3) Then
                             '   2 is above [either 1 or 3 is below]
                             '   or 2 is below [either 1 or 3 is above]
@@ -1280,8 +1283,8 @@ Public Class TinSurface
         Dim TriArr() As TinTriangle = Nothing
         Dim PntArr() As Point3d = Nothing
         If ComSurFileIO.ReadTinFile(FilNam, HdrObj, EdgArr, TriArr, PntArr, False) Then
-            ' The header's extents are added to the current _ExtBox, so it can grow but never
-            ' shrink here. Edges are replaced only when the file holds them.
+            ' The header's extents replace the current _ExtBox. Edges are replaced only when the
+            ' file holds them.
             GetHeader(HdrObj)
             _PntLst = New List(Of Point3d)(PntArr)
             If EdgArr IsNot Nothing Then _EdgLst = New List(Of TinEdge)(EdgArr)
@@ -1319,6 +1322,7 @@ Public Class TinSurface
 
                             Dim ResBuf As ResultBuffer = XreObj.Data
                             Dim RbfArr As Array = ResBuf.AsArray()
+                            ResBuf.Dispose()
                             Dim RbfCnt As Long = 0
                             '   get and verify version number
                             '   read header information
@@ -1455,9 +1459,8 @@ Public Class TinSurface
                             ' When LoadFile reads the header, it replaces this date with the
                             ' header's date.
                             _DatTim = IO.Directory.GetLastWriteTime(LnkFil)
-                            LoadFile(LnkFil)
+                            FncVal = LoadFile(LnkFil)
                             _LnkFil = LnkFil
-                            FncVal = True
                         End If
 
                 End Select
@@ -1505,8 +1508,8 @@ Public Class TinSurface
                 Pt3 = New Point3d(PntC.X, PntC.Y, ElvC)
                 CutLst.Add(New Triangle(Pt1, Pt2, Pt3, 0))
             Else
-                Dim NewTri As New Triangle(SupExtPoint3d.Flattened(Pt1, 0), SupExtPoint3d.Flattened(Pt2, 0),
-                                           SupExtPoint3d.Flattened(Pt3, 0), 0)
+                Dim NewTri As New Triangle(SupExtPoint3d.Flattened(PntA, 0), SupExtPoint3d.Flattened(PntB, 0),
+                                           SupExtPoint3d.Flattened(PntC, 0), 0)
                 CutLst.Add(NewTri)
                 FilLst.Add(NewTri)
 
@@ -1843,7 +1846,7 @@ Public Class TinSurface
         _DesStr = UseHed.DesStr
         _PrjCod = UseHed.PrjCod.ToString
         _DatTim = UseHed.DatTim
-        _ExtBox.AddPoint(New Point3d(UseHed.EasMin, UseHed.NorMin, UseHed.ElvMin))
+        _ExtBox = New Extents3d(New Point3d(UseHed.EasMin, UseHed.NorMin, UseHed.ElvMin), New Point3d(UseHed.EasMin, UseHed.NorMin, UseHed.ElvMin))
         _ExtBox.AddPoint(New Point3d(UseHed.EasMax, UseHed.NorMax, UseHed.ElvMax))
     End Sub
     Private Sub SetHeader(ByRef UseHed As OldHeader)
