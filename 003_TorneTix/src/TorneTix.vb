@@ -91,8 +91,8 @@ Public Class Segment
                 End Using
             End Using
         ElseIf Not Me.BulFac = 0 AndAlso Not CmpSeg.BulFac = 0 Then
-            Using ArcCrc1 As CircularArc3d = CircularArcBy.ChordBulge(Me._BegPnt, Me._EndPnt, Me._BulFac, ExtCircularArc.ArcDirFromBulge(Me._BulFac))
-                Using ArcCrc2 As CircularArc3d = CircularArcBy.ChordBulge(CmpSeg.BegPnt, CmpSeg.EndPnt, CmpSeg.BulFac, ExtCircularArc.ArcDirFromBulge(CmpSeg.BulFac))
+            Using ArcCrc1 As CircularArc3d = CircularArcBy.ChordBulge(SupExtPoint3d.Flattened(Me._BegPnt, 0), SupExtPoint3d.Flattened(Me._EndPnt, 0), Me._BulFac, ExtCircularArc.ArcDirFromBulge(Me._BulFac))
+                Using ArcCrc2 As CircularArc3d = CircularArcBy.ChordBulge(SupExtPoint3d.Flattened(CmpSeg.BegPnt, 0), SupExtPoint3d.Flattened(CmpSeg.EndPnt, 0), CmpSeg.BulFac, ExtCircularArc.ArcDirFromBulge(CmpSeg.BulFac))
                     Dim IntPnts() As Point3d = ArcCrc1.IntersectWith(ArcCrc2)
                     If IntPnts IsNot Nothing Then RetPnt = SupExtPoint3d.To2D(IntPnts(0))
                 End Using
@@ -147,7 +147,7 @@ Public Class Segment
                 ' The arc is rebuilt through its midpoint, so its length depends on MidPnt and
                 ' the bulge.
                 Using ArcSeg As New CircularArc2d(SupExtPoint3d.To2D(Me._BegPnt), SupExtPoint3d.To2D(Me.MidPnt), SupExtPoint3d.To2D(Me._EndPnt))
-                    Return ArcSeg.GetLength(0, 1)
+                    Return ArcSeg.GetLength(ArcSeg.GetParameterOf(ArcSeg.StartPoint), ArcSeg.GetParameterOf(ArcSeg.EndPoint))
                 End Using
             End If
         End Get
@@ -159,7 +159,7 @@ Public Class Segment
                 Return DistanceTo(Me._BegPnt, Me._EndPnt, True)
             Else
                 Using ArcSeg As New CircularArc3d(Me._BegPnt, Me.MidPnt, Me._EndPnt)
-                    Return ArcSeg.GetLength(0, 1, 0.00000001)
+                    Return ArcSeg.GetLength(ArcSeg.GetParameterOf(ArcSeg.StartPoint), ArcSeg.GetParameterOf(ArcSeg.EndPoint), 0.00000001)
                 End Using
             End If
         End Get
