@@ -83,7 +83,7 @@ Public Class Triangle
     ''' </summary>
     Public Function Audited() As Triangle
         Audited = Me
-        If Area2D() < 0 Then
+        If Clockwise() Then
             Dim PA As Point3d = Me.PointA
             Dim PB As Point3d = Me.PointB
             Dim PC As Point3d = Me.PointC
@@ -114,7 +114,7 @@ Public Class Triangle
         End Get
     End Property
     Public Function Clockwise() As Boolean
-        Clockwise = Me.Area2D < 0
+        Clockwise = ((Me.PointB.X - Me.PointA.X) * (Me.PointC.Y - Me.PointA.Y) - (Me.PointC.X - Me.PointA.X) * (Me.PointB.Y - Me.PointA.Y)) < 0
     End Function
     ''' <summary>
     ''' The copy takes only the points; its indices are -1.
