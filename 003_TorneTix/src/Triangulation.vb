@@ -50,7 +50,7 @@ Public Module Triangulation
         Dim Ppl As New List(Of Point3d)(PntLst.ToArray())
         Call SupExtPoint3d.PurgeDups(Ppl, False)
 
-        Dim cPl As Integer = PntLst.Count
+        Dim cPl As Integer = Ppl.Count
 
         Dim intri As UInteger
         Dim dup As UInteger
@@ -231,8 +231,8 @@ End Function
 
 ''' <summary>
 ''' Returns False when the three points are collinear, either all at one Y or with equal
-''' perpendicular-bisector slopes. r always ends as the squared distance from P2 to (xc, yc),
-''' matching the squared comparison in Triangulate.
+''' perpendicular-bisector slopes. Otherwise r ends as the squared distance from P2 to (xc, yc),
+''' matching the squared comparison in Triangulate; when False, r stays Double.MaxValue.
 ''' </summary>
 Public Function CircumCircle( _
             ByVal P1 As Point3d, ByVal P2 As Point3d, _
@@ -299,7 +299,7 @@ Public Function CircumCircle( _
 
         Dim dx As Double = P2.X - xc
         Dim dy As Double = P2.Y - yc
-        r = dx * dx + dy * dy
+        If OK Then r = dx * dx + dy * dy
 
         Return OK
 
