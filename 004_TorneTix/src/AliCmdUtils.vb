@@ -781,9 +781,10 @@ Module AliCmdUtils
                   Dim SofOid As ObjectId = StationOffsetLabel.Create(AliInf.HorOid, LabSty, MrkSty, SupExtPoint3d.To2D(CurPnt))
                   If PrcOpt = "Leader" Then
                     Dim SOfObj As StationOffsetLabel = SofOid.GetObject(OpenMode.ForWrite)
-                    ' Leader mode moves the text from the anchor in direction 45, as PntPolar
-                    ' reads it, by the label's extent height: height 2.5 places it 2.5 units away.
-                    SOfObj.LabelLocation = SupExtMath.PntPolar(CurPnt, 45, SupExtExtents3d.Height(SOfObj.GeometricExtents), Double.MinValue)
+                    ' Leader mode moves the text to the picked leader second point. Without one it
+                    ' moves the text from the anchor in direction 45, as PntPolar reads it, by the
+                    ' label's extent height: height 2.5 places it 2.5 units away.
+                    SOfObj.LabelLocation = If(OfsPnt.IsEqualTo(Point3d.Origin), SupExtMath.PntPolar(CurPnt, 45, SupExtExtents3d.Height(SOfObj.GeometricExtents), Double.MinValue), OfsPnt)
                   End If
                 End If
               Next
@@ -1178,7 +1179,7 @@ Module AliCmdUtils
           Dim ComStr As String = ""
           ' Easting first, as X,Y, ended by a carriage return so the active command takes it as a
           ' point. E 5000.5 and N 2000.25 give "5000.5,2000.25".
-          ComStr = ComStr & EasVal.ToString & "," & NorVal.ToString
+          ComStr = ComStr & EasVal.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & NorVal.ToString(System.Globalization.CultureInfo.InvariantCulture)
           ComStr = ComStr & vbCr
           SupExtEditor.SendCommand(SupExtEditor.ActEdt, ComStr, False, True, True)
         End If
