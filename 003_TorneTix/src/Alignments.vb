@@ -38,8 +38,8 @@ Module Alignments
 		Dim OldOid As ObjectId = ObjectId.Null
 		Using ActTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 			' Records the last entity before the import so that only objects added by -LANDXMLIN
-			' are scanned afterwards. If the drawing is empty, OldOid is invalid and the result
-			' stays Nothing.
+			' are scanned afterwards. If the drawing is empty, OldOid is invalid and every
+			' alignment is new.
 			OldOid = Utils.EntLast()
 			ActTrn.Commit()
 		End Using
@@ -76,6 +76,13 @@ Module Alignments
 					End If
 					OldOid = CurOid
 				Loop While CurOid.IsNull = False
+				ActTrn.Commit()
+			End Using
+		Else
+			Using ActTrn As Transaction = ActDbs.TransactionManager.StartTransaction
+				For Each CurOid As ObjectId In CivilApplication.ActiveDocument.GetAlignmentIds
+					CreateFromPoly = GetInfo(CurOid)
+				Next
 				ActTrn.Commit()
 			End Using
 		End If
@@ -273,7 +280,7 @@ Module Alignments
 		' The name is escaped because it is written inside single-quoted attributes.
 		Dim XmlNam As String = System.Security.SecurityElement.Escape(AliNam)
 		Using ActTrn As Transaction = ActDbs.TransactionManager.StartTransaction()
-			Using RetFil As New StreamWriter(XmlFil, False, Encoding.Default)
+			Using RetFil As New StreamWriter(XmlFil, False, Encoding.UTF8)
 				RetFil.WriteLine("<?xml version=" & GenStrings.InQuotes("1.0", """") & "?>")
 				RetFil.WriteLine("<LandXML xmlns=" & GenStrings.InQuotes("http://www.landxml.org/schema/LandXML-1.2", """") &
 								 " xmlns:xsi=" & GenStrings.InQuotes("http://www.w3.org/2001/XMLSchema-instance", """") &
@@ -282,8 +289,8 @@ Module Alignments
 								 " time=" & GenStrings.InQuotes("15:12:52", """") & " readOnly=" & GenStrings.InQuotes("false", """") &
 								 " language=" & GenStrings.InQuotes("English", """") & ">")
 				RetFil.WriteLine(StrDup(2, " ") & "<Alignments>")
-				RetFil.WriteLine(StrDup(4, " ") & "<Alignment name='" & XmlNam & "' staStart='" & BegSta.ToString &
-								 "' length='" & Vertex3dList.Length(VtxLst).ToString & "'>")
+				RetFil.WriteLine(StrDup(4, " ") & "<Alignment name='" & XmlNam & "' staStart='" & BegSta.ToString(Globalization.CultureInfo.InvariantCulture) &
+								 "' length='" & Vertex3dList.Length(VtxLst).ToString(Globalization.CultureInfo.InvariantCulture) & "'>")
 				RetFil.WriteLine(StrDup(6, " ") & "<CoordGeom>")
 				Dim CurPts, NxtPts As Point3d
 				Dim CurBlg As Double
@@ -296,16 +303,16 @@ Module Alignments
 					If CurBlg.Equals(0) Then
 						RetFil.WriteLine(StrDup(8, " ") & "<Line>")
 						' LandXML expects northing before easting, so Y is written before X.
-						RetFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPts.Y.ToString("F8") & " " & CurPts.X.ToString("F8") & "</Start>")
-						RetFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPts.Y.ToString("F8") & " " & NxtPts.X.ToString("F8") & "</End>")
+						RetFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPts.Y.ToString("F8", Globalization.CultureInfo.InvariantCulture) & " " & CurPts.X.ToString("F8", Globalization.CultureInfo.InvariantCulture) & "</Start>")
+						RetFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPts.Y.ToString("F8", Globalization.CultureInfo.InvariantCulture) & " " & NxtPts.X.ToString("F8", Globalization.CultureInfo.InvariantCulture) & "</End>")
 						RetFil.WriteLine(StrDup(8, " ") & "</Line>")
 					Else
 						' The arc is built from 2D points, so Z is dropped.
 						Using ArcVal As CircularArc3d = CircularArcBy.ChordBulge(To3D(SupExtPoint3d.To2D(CurPts)), To3D(SupExtPoint3d.To2D(NxtPts)), CurBlg, ArcDirFromBulge(CurBlg))
-							RetFil.WriteLine(StrDup(8, " ") & "<Curve rot='" & IIf(ExtCircularArc.Clockwise(ArcVal), "cw", "ccw") & "' radius='" & ArcVal.Radius.ToString & "' crvType='arc'>")
-							RetFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPts.Y.ToString("F8") & " " & CurPts.X.ToString("F8") & "</Start>")
-							RetFil.WriteLine(StrDup(10, " ") & "<Center>" & ArcVal.Center.Y.ToString("F8") & " " & ArcVal.Center.X.ToString("F8") & "</Center>")
-							RetFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPts.Y.ToString("F8") & " " & NxtPts.X.ToString("F8") & "</End>")
+							RetFil.WriteLine(StrDup(8, " ") & "<Curve rot='" & IIf(ExtCircularArc.Clockwise(ArcVal), "cw", "ccw") & "' radius='" & ArcVal.Radius.ToString(Globalization.CultureInfo.InvariantCulture) & "' crvType='arc'>")
+							RetFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPts.Y.ToString("F8", Globalization.CultureInfo.InvariantCulture) & " " & CurPts.X.ToString("F8", Globalization.CultureInfo.InvariantCulture) & "</Start>")
+							RetFil.WriteLine(StrDup(10, " ") & "<Center>" & ArcVal.Center.Y.ToString("F8", Globalization.CultureInfo.InvariantCulture) & " " & ArcVal.Center.X.ToString("F8", Globalization.CultureInfo.InvariantCulture) & "</Center>")
+							RetFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPts.Y.ToString("F8", Globalization.CultureInfo.InvariantCulture) & " " & NxtPts.X.ToString("F8", Globalization.CultureInfo.InvariantCulture) & "</End>")
 							RetFil.WriteLine(StrDup(8, " ") & "</Curve>")
 						End Using
 					End If
@@ -318,7 +325,7 @@ Module Alignments
 						RetFil.WriteLine(StrDup(4, " ") & "<Profile name='" & XmlNam & "'>")
 						RetFil.WriteLine(StrDup(6, " ") & "<ProfAlign name='" & "PVI List - " & XmlNam & "'>")
 						For Each CurPvi As Point2d In PviLst
-							RetFil.WriteLine(StrDup(8, " ") & "<PVI>" & CurPvi.X.ToString & " " & CurPvi.Y.ToString & "</PVI>")
+							RetFil.WriteLine(StrDup(8, " ") & "<PVI>" & CurPvi.X.ToString(Globalization.CultureInfo.InvariantCulture) & " " & CurPvi.Y.ToString(Globalization.CultureInfo.InvariantCulture) & "</PVI>")
 						Next
 						RetFil.WriteLine(StrDup(6, " ") & "</ProfAlign>")
 						RetFil.WriteLine(StrDup(4, " ") & "</Profile>")

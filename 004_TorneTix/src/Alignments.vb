@@ -12,6 +12,7 @@ Imports DotNetSupp.GenStrings
 Imports DotNetSupp.GenWindowsUI
 Imports System.IO
 Imports System.Text
+Imports System.Globalization
 
 Module Alignments
 
@@ -120,6 +121,15 @@ Module Alignments
                 Loop While Not NxtOid.IsNull
 
                 ' Chiudo la transazione
+                ActTrans.Commit()
+            End Using
+        Else
+
+            ' Nessuna entita' prima del comando: ogni allineamento presente e' nuovo
+            Using ActTrans As Transaction = ActDbs.TransactionManager.StartTransaction
+                For Each NewOid As ObjectId In ActiveDocument.GetAlignmentIds
+                    AliInf = Alignments.GetInfo(NewOid)
+                Next
                 ActTrans.Commit()
             End Using
         End If
@@ -504,7 +514,7 @@ Module Alignments
         Using ActTrans As Transaction = ActDbs.TransactionManager.StartTransaction
 
             ' Preparo la file temporaneo
-            Using CadFil As StreamWriter = New StreamWriter(XmlFil, False, Encoding.Default)
+            Using CadFil As StreamWriter = New StreamWriter(XmlFil, False, Encoding.UTF8)
 
                 ' Segnalo la versione e l'encoding
                 CadFil.WriteLine("<?xml version=" & InQuotes("1.0", Chr(34)) & "?>")
@@ -523,10 +533,10 @@ Module Alignments
                                        ">")
                 ' Costruisco la geometria dell'allineamento
                 CadFil.WriteLine(StrDup(2, " ") & "<Alignments>")
-                ' The name goes into a single-quoted attribute as it is. A name containing an
-                ' apostrophe, "<" or "&" makes the file unreadable as XML.
-                CadFil.WriteLine(StrDup(4, " ") & "<Alignment name='" & AliNam & "' staStart='" & _
-                                 BegSta.ToString & "' length='" & Vertex3dList.Length(VtxLst).ToString & "'>")
+                ' The name is escaped before it goes into a single-quoted attribute, so an
+                ' apostrophe, "<" or "&" keeps the file readable as XML.
+                CadFil.WriteLine(StrDup(4, " ") & "<Alignment name='" & System.Security.SecurityElement.Escape(AliNam) & "' staStart='" & _
+                                 BegSta.ToString(CultureInfo.InvariantCulture) & "' length='" & Vertex3dList.Length(VtxLst).ToString(CultureInfo.InvariantCulture) & "'>")
                 CadFil.WriteLine(StrDup(6, " ") & "<CoordGeom>")
                 Dim CurPt As Point3d, NxtPt As Point3d, CurBlg As Double
                 ' Each vertex is paired with the next one. The last vertex is used only as an end
@@ -546,8 +556,8 @@ Module Alignments
                         CadFil.WriteLine(StrDup(8, " ") & "<Line>")
                         ' LandXML coordinates are written northing first, so Y comes before X,
                         ' fixed to eight decimals.
-                        CadFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPt.Y.ToString("F8") & " " & CurPt.X.ToString("F8") & "</Start>")
-                        CadFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPt.Y.ToString("F8") & " " & NxtPt.X.ToString("F8") & "</End>")
+                        CadFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPt.Y.ToString("F8", CultureInfo.InvariantCulture) & " " & CurPt.X.ToString("F8", CultureInfo.InvariantCulture) & "</Start>")
+                        CadFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPt.Y.ToString("F8", CultureInfo.InvariantCulture) & " " & NxtPt.X.ToString("F8", CultureInfo.InvariantCulture) & "</End>")
                         CadFil.WriteLine(StrDup(8, " ") & "</Line>")
 
                     Else
@@ -555,10 +565,10 @@ Module Alignments
                         Using CirPrm As CircularArc3d = CircularArcBy.ChordBulge(CurPt.To2D.To3D, NxtPt.To2D.To3D, CurBlg, ExtCircularArc.ArcDirFromBulge(CurBlg))
                             ' The rotation comes from the arc direction, so a negative bulge gives
                             ' "cw".
-                            CadFil.WriteLine(StrDup(8, " ") & "<Curve rot='" & IIf(ExtCircularArc.Clockwise(CirPrm), "cw", "ccw") & "' radius='" & CirPrm.Radius.ToString & "' crvType='arc'>")
-                            CadFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPt.Y.ToString("F8") & " " & CurPt.X.ToString("F8") & "</Start>")
-                            CadFil.WriteLine(StrDup(10, " ") & "<Center>" & CirPrm.Center.Y.ToString("F8") & " " & CirPrm.Center.X.ToString("F8") & "</Center>")
-                            CadFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPt.Y.ToString("F8") & " " & NxtPt.X.ToString("F8") & "</End>")
+                            CadFil.WriteLine(StrDup(8, " ") & "<Curve rot='" & IIf(ExtCircularArc.Clockwise(CirPrm), "cw", "ccw") & "' radius='" & CirPrm.Radius.ToString(CultureInfo.InvariantCulture) & "' crvType='arc'>")
+                            CadFil.WriteLine(StrDup(10, " ") & "<Start>" & CurPt.Y.ToString("F8", CultureInfo.InvariantCulture) & " " & CurPt.X.ToString("F8", CultureInfo.InvariantCulture) & "</Start>")
+                            CadFil.WriteLine(StrDup(10, " ") & "<Center>" & CirPrm.Center.Y.ToString("F8", CultureInfo.InvariantCulture) & " " & CirPrm.Center.X.ToString("F8", CultureInfo.InvariantCulture) & "</Center>")
+                            CadFil.WriteLine(StrDup(10, " ") & "<End>" & NxtPt.Y.ToString("F8", CultureInfo.InvariantCulture) & " " & NxtPt.X.ToString("F8", CultureInfo.InvariantCulture) & "</End>")
                             CadFil.WriteLine(StrDup(8, " ") & "</Curve>")
                         End Using
                     End If
@@ -570,12 +580,12 @@ Module Alignments
                     ' The profile is written only when there is one PVI per vertex. Otherwise it
                     ' is left out without any notice.
                     If PviLst.Count = VtxLst.Count Then
-                        CadFil.WriteLine(StrDup(4, " ") & "<Profile name='" & AliNam & "'>")
-                        CadFil.WriteLine(StrDup(6, " ") & "<ProfAlign name='PVI List - " & AliNam & "'>")
+                        CadFil.WriteLine(StrDup(4, " ") & "<Profile name='" & System.Security.SecurityElement.Escape(AliNam) & "'>")
+                        CadFil.WriteLine(StrDup(6, " ") & "<ProfAlign name='PVI List - " & System.Security.SecurityElement.Escape(AliNam) & "'>")
                         For Each CurPvi As Point2d In PviLst
                             ' LandXML reads a PVI as station then elevation, so X must hold the
                             ' station and Y the elevation.
-                            CadFil.WriteLine(StrDup(8, " ") & "<PVI>" & CurPvi.X.ToString & " " & CurPvi.Y.ToString & "</PVI>")
+                            CadFil.WriteLine(StrDup(8, " ") & "<PVI>" & CurPvi.X.ToString(CultureInfo.InvariantCulture) & " " & CurPvi.Y.ToString(CultureInfo.InvariantCulture) & "</PVI>")
                         Next
                         CadFil.WriteLine(StrDup(6, " ") & "</ProfAlign>")
                         CadFil.WriteLine(StrDup(4, " ") & "</Profile>")
