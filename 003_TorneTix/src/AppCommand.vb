@@ -149,6 +149,7 @@ Public Class AppCommand
                     ' opened for read and left alone.
                     If TypeOf SurObj Is TinSurface Then
                         Dim TinSur As TinSurface = CType(SurObj, TinSurface)
+                        TinSur.UpgradeOpen()
                         ' RebuildSnapshot needs an existing snapshot, so one is created first
                         ' for TIN surfaces that have none.
                         If Not TinSur.HasSnapshot Then TinSur.CreateSnapshot()
@@ -304,10 +305,13 @@ Public Class AppCommand
                                         FitFea.Color = LinFea.Color
                                         FitFea.LayerId = LinFea.LayerId
                                         FitFea.LinetypeId = LinFea.LinetypeId
-                                        ' Dictionary.Add throws on a duplicate key, so a
-                                        ' target handle may be regenerated only once per
-                                        ' batch.
-                                        SwpDic.Add(FeaOid, LenLst(0))
+                                        ' A target handle is regenerated only once per
+                                        ' batch; a second new curve for it is erased.
+                                        If SwpDic.ContainsKey(FeaOid) Then
+                                            DelLst.Add(LenLst(0))
+                                        Else
+                                            SwpDic.Add(FeaOid, LenLst(0))
+                                        End If
                                     Else
                                         DelLst.AddRange(LenLst.ToArray)
                                     End If
@@ -957,8 +961,8 @@ Public Class AppCommand
     <CommandMethod("EntDatFlt")>
     Public Shared Sub EntDatFlt()
         If SysLicValidate(1) Then
-            ' Built only once per session. Visible is set only here, so a later run leaves the
-            ' palette as it is.
+            ' Built only once per session. Each run makes it visible again, also after the user
+            ' has closed it.
             If FltEdt Is Nothing Then
                 ' The fixed GUID lets AutoCAD save and restore the palette's size, position
                 ' and docking between sessions. A new GUID starts that saved state afresh.
@@ -971,6 +975,7 @@ Public Class AppCommand
                 FltMem.Dock = DockStyle.Fill
                 FltEdt.KeepFocus = True
             End If
+            FltEdt.Visible = True
         End If
     End Sub
 

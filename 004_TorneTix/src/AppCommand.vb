@@ -116,7 +116,7 @@ Public Class AppCommand
                 Next
                 ' carry out surface rebuilds (should be last before deletes)
                 For Each Oid As ObjectId In SurLst
-                    Dim Sur As Civ.Surface = Dbt.GetObject(Oid, OpenMode.ForRead)
+                    Dim Sur As Civ.Surface = Dbt.GetObject(Oid, OpenMode.ForWrite)
                     If TypeOf (Sur) Is Civ.TinSurface Then
                         Dim TinSur As Civ.TinSurface = Sur
                         ' RebuildSnapshot needs a snapshot to exist, so a TIN surface without one
@@ -281,7 +281,11 @@ Public Class AppCommand
                                         NewEnt.Color = OldEnt.Color
                                         NewEnt.LayerId = OldEnt.LayerId
                                         NewEnt.LinetypeId = OldEnt.LinetypeId
-                                        SwpDic.Add(OldOid, NewOidCol.Item(0))
+                                        If SwpDic.ContainsKey(OldOid) Then
+                                            DelLst.Add(NewOidCol.Item(0))
+                                        Else
+                                            SwpDic.Add(OldOid, NewOidCol.Item(0))
+                                        End If
                                     Else ' delete entirely they must be of the wrong type
                                         ' With zero curves, or more than one, the new curves are
                                         ' all queued for erasure and the old offset is left as it
@@ -1024,6 +1028,7 @@ Public Class AppCommand
         FltCon.Dock = DockStyle.Fill
         FltEdt.KeepFocus = True
       End If
+      FltEdt.Visible = True
     End If
   End Sub
 
@@ -2088,7 +2093,7 @@ Public Class AppCommand
         If SysLicValidate(LicFlags.NumShot) AndAlso SupExtPoint3d.IsValid(AppLstGps) Then
             ' Sends "X,Y,Z" followed by Enter to answer the pending point prompt. For example,
             ' (1000.5, 2000.25, 10) is sent as "1000.5,2000.25,10".
-            Dim PtsXyz As String = AppLstGps.X.ToString & ","c & AppLstGps.Y.ToString & ","c & AppLstGps.Z.ToString & vbCr
+            Dim PtsXyz As String = AppLstGps.X.ToString(Globalization.CultureInfo.InvariantCulture) & ","c & AppLstGps.Y.ToString(Globalization.CultureInfo.InvariantCulture) & ","c & AppLstGps.Z.ToString(Globalization.CultureInfo.InvariantCulture) & vbCr
             SendCommand(ActEdt, PtsXyz, False, True, True)
         End If
     End Sub
