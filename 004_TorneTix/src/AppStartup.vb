@@ -37,6 +37,7 @@ Public Class AppStartup
             ' assembly.
             ThsReg.SetValue("LOADCTRLS", 2, RegistryValueKind.DWord)
             ThsReg.SetValue("MANAGED", 1, RegistryValueKind.DWord)
+            ThsReg.Close()
             Dim msgd As String = vbCr & "*** C3DTools Registered for Autoloading ***" & vbCrLf
             Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(msgd)
         Else
@@ -49,6 +50,7 @@ Public Class AppStartup
                 Dim msgd As String = vbCr & "*** C3DTools Autoloading Registration Updated ***" & vbCrLf
                 Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(msgd)
             End If
+            ThsReg.Close()
         End If
         '
         AppChk = "C3DTools"
@@ -253,8 +255,10 @@ Public Class AppStartup
             If Not XrcUpd Is Nothing AndAlso Not AppSupport.AppUpdLst.Contains(ObjId) Then
                 AppSupport.AppUpdLst.Add(ObjId)
             End If
+            If Not XrcUpd Is Nothing Then XrcUpd.Dispose()
             XrcUpd = e.DBObject.GetXDataForApplication("DSCS_LNKGEOUPD")
             If Not XrcUpd Is Nothing Then
+                XrcUpd.Dispose()
                 Using XrcLst As ResultBuffer = e.DBObject.GetXDataForApplication("DSCS_LNKGEOUPD")
                     For Each ThsXrc In XrcLst
                         ' Group code 1005 holds a database handle. Each handle names a linked
