@@ -500,6 +500,7 @@ Module CivCmdUtils
             CivDoc.Settings.TagSettings.Renumbering.LinesStartingNumber = LinBeg
             CivDoc.Settings.TagSettings.Renumbering.CurvesStartingNumber = CrvBeg
             '---------------------------
+            Dim OldEcho As Object = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("CMDECHO")
             Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("CMDECHO", 0)
             Using ReqBuf As ResultBuffer = New ResultBuffer
                 ' 5005 is a string and 5006 is an entity name. The command name comes first, then
@@ -512,7 +513,7 @@ Module CivCmdUtils
                 ReqBuf.Add(New TypedValue(5005, String.Empty))
                 SupExtEditor.RunCommand(ReqBuf)
             End Using
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("CMDECHO", 1)
+            Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("CMDECHO", OldEcho)
             '---------------------------
             TR.Commit()
         End Using

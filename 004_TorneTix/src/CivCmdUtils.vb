@@ -152,17 +152,18 @@ Module CivCmdUtils
                                             CurCrv += 1
                                             CurCrvMax = Math.Max(CurCrvMax, Txt02)
                                         End If
-                                        ' Dictionary.Add throws on a repeated key. Each tag text
-                                        ' must be unique, and each label may carry only one MText.
-                                        LblCtlDic.Add(Txt01, LblOid)
+                                        ' A repeated tag text keeps the last label found for Zoom.
+                                        ' Each label may carry only one MText.
+                                        LblCtlDic(Txt01) = LblOid
                                         LblTextDic.Add(LblOid, Txt01)
                                         LblLocDic.Add(LblOid, GnlLbl.AnchorInfo.Location)
                                         ' Pads the number to eight digits so keys sort by number
-                                        ' within each prefix. "L7" becomes "L00000007" and sorts
-                                        ' before "L00000012". "C" keys sort ahead of "L" keys, so
-                                        ' the report lists curves first.
+                                        ' within each prefix. The key for "L7" starts "L00000007"
+                                        ' and sorts before "L00000012". "C" keys sort ahead of "L"
+                                        ' keys, so the report lists curves first. The label's id
+                                        ' ends the key so repeated tag texts each keep a row.
                                         Dim TxtDup As String = StrDup(8 - Txt02.ToString.Length, "0") & Txt02.ToString
-                                        LblOidDic.Add(Txt01.Substring(0, 1) & TxtDup, LblOid)
+                                        LblOidDic.Add(Txt01.Substring(0, 1) & TxtDup & AsString(LblOid), LblOid)
                                     End If
                                     ' Exploded objects are not in the database, so each one is
                                     ' disposed here.
@@ -344,21 +345,25 @@ Module CivCmdUtils
             ' so they are set before it runs.
             CivDoc.Settings.TagSettings.Renumbering.LinesStartingNumber = LinBeg
             CivDoc.Settings.TagSettings.Renumbering.CurvesStartingNumber = CrvBeg
+            Dim OldEcho As Object = Core.Application.GetSystemVariable("CMDECHO")
             Core.Application.SetSystemVariable("CMDECHO", 0)
-            Using Rb01 As New ResultBuffer
-                ' Type code 5005 passes a string and 5006 an entity name. This runs
-                ' _EDITTAGNUMBERS, feeds each label as a selected object, then an empty string to
-                ' end the selection.
-                Rb01.Add(New TypedValue(5005, "_EDITTAGNUMBERS"))
-                ' The order of ids in the list is the order tags are numbered, which is why the
-                ' callers reverse the lists beforehand.
-                For Each LblOid As ObjectId In OidLst
-                    Rb01.Add(New TypedValue(5006, LblOid))
-                Next
-                Rb01.Add(New TypedValue(5005, ""))
-                RunCommand(Rb01)
-            End Using
-            Core.Application.SetSystemVariable("CMDECHO", 1)
+            Try
+                Using Rb01 As New ResultBuffer
+                    ' Type code 5005 passes a string and 5006 an entity name. This runs
+                    ' _EDITTAGNUMBERS, feeds each label as a selected object, then an empty string to
+                    ' end the selection.
+                    Rb01.Add(New TypedValue(5005, "_EDITTAGNUMBERS"))
+                    ' The order of ids in the list is the order tags are numbered, which is why the
+                    ' callers reverse the lists beforehand.
+                    For Each LblOid As ObjectId In OidLst
+                        Rb01.Add(New TypedValue(5006, LblOid))
+                    Next
+                    Rb01.Add(New TypedValue(5005, ""))
+                    RunCommand(Rb01)
+                End Using
+            Finally
+                Core.Application.SetSystemVariable("CMDECHO", OldEcho)
+            End Try
             Trans.Commit()
         End Using
     End Sub
