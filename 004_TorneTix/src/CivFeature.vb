@@ -205,7 +205,7 @@ Module CivFeature
                     Dim Brls As Object = BLin.BreaklineEntities
                     For Each BEnt In Brls
                         Dim BEnm As ObjectId = DBObject.FromAcadObject(BEnt)
-                        If BEnm.Equals(FeaLin.ObjectId) Then
+                        If BEnm.Equals(FeaLin.ObjectId) AndAlso Not CSrOids.Contains(Oid) Then
                             CSrOids.Add(Oid)
                             Exit For
                         End If
