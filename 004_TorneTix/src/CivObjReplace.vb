@@ -26,6 +26,9 @@ Public Class CivObjReplace
     ''' match the ones read in MainForm_Load.
     ''' </summary>
     Private Sub MainForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Disposing a transaction that was not committed aborts its pending edits.
+        If TrnAct IsNot Nothing Then TrnAct.Dispose()
+        TrnAct = Nothing
         GenRegistry.RegPutValue("C3DTools", ObjKey, "PrcAli", PrcAli.Checked)
         GenRegistry.RegPutValue("C3DTools", ObjKey, "PrcAss", PrcAss.Checked)
         GenRegistry.RegPutValue("C3DTools", ObjKey, "PrcCor", PrcCor.Checked)
@@ -93,7 +96,7 @@ Public Class CivObjReplace
                 If PrcAli.Checked Then
                     For Each AliId As ObjectId In CivDoc.GetAlignmentIds
                         ObjID = AliId
-                        ThsAli = ObjID.GetObject(OpenMode.ForRead)
+                        ThsAli = ObjID.GetObject(OpenMode.ForWrite)
                         ThsAli.Name = ObjectCheckAdd(SplitLast(ThsAli.GetType.ToString, ""), ThsAli.Name, IncNam)
                         ThsAli.Description = ObjectCheckAdd(SplitLast(ThsAli.GetType.ToString, ""), ThsAli.Description, IncDes)
                     Next
@@ -101,7 +104,7 @@ Public Class CivObjReplace
                 If PrcAss.Checked Then
                     For Each AssId As ObjectId In CivDoc.AssemblyCollection
                         ObjID = AssId
-                        ThsAss = ObjID.GetObject(OpenMode.ForRead)
+                        ThsAss = ObjID.GetObject(OpenMode.ForWrite)
                         ThsAss.Name = ObjectCheckAdd(SplitLast(ThsAss.GetType.ToString, ""), ThsAss.Name, IncNam)
                         ThsAss.Description = ObjectCheckAdd(SplitLast(ThsAss.GetType.ToString, ""), ThsAss.Description, IncDes)
                     Next
@@ -109,7 +112,7 @@ Public Class CivObjReplace
                 If PrcCor.Checked Then
                     For Each CorId As ObjectId In CivDoc.CorridorCollection
                         ObjID = CorId
-                        ThsCor = ObjID.GetObject(OpenMode.ForRead)
+                        ThsCor = ObjID.GetObject(OpenMode.ForWrite)
                         ThsCor.Name = ObjectCheckAdd(SplitLast(ThsCor.GetType.ToString, ""), ThsCor.Name, IncNam)
                         ThsCor.Description = ObjectCheckAdd(SplitLast(ThsCor.GetType.ToString, ""), ThsCor.Description, IncDes)
                     Next
@@ -117,7 +120,7 @@ Public Class CivObjReplace
                 If PrcInt.Checked Then
                     For Each IntId As ObjectId In CivDoc.GetIntersectionIds
                         ObjID = IntId
-                        ThsInt = ObjID.GetObject(OpenMode.ForRead)
+                        ThsInt = ObjID.GetObject(OpenMode.ForWrite)
                         ThsInt.Name = ObjectCheckAdd(SplitLast(ThsInt.GetType.ToString, ""), ThsInt.Name, IncNam)
                         ThsInt.Description = ObjectCheckAdd(SplitLast(ThsInt.GetType.ToString, ""), ThsInt.Description, IncDes)
                     Next
@@ -125,7 +128,7 @@ Public Class CivObjReplace
                 If PrcPip.Checked Then
                     For Each PipId As ObjectId In CivDoc.GetPipeNetworkIds
                         ObjID = PipId
-                        ThsPip = ObjID.GetObject(OpenMode.ForRead)
+                        ThsPip = ObjID.GetObject(OpenMode.ForWrite)
                         ThsPip.Name = ObjectCheckAdd(SplitLast(ThsPip.GetType.ToString, ""), ThsPip.Name, IncNam)
                         ThsPip.Description = ObjectCheckAdd(SplitLast(ThsPip.GetType.ToString, ""), ThsPip.Description, IncDes)
                     Next
@@ -133,7 +136,7 @@ Public Class CivObjReplace
                 If PrcSit.Checked Then
                     For Each SitId As ObjectId In CivDoc.GetSiteIds
                         ObjID = SitId
-                        ThsSit = ObjID.GetObject(OpenMode.ForRead)
+                        ThsSit = ObjID.GetObject(OpenMode.ForWrite)
                         ThsSit.Name = ObjectCheckAdd(SplitLast(ThsSit.GetType.ToString, ""), ThsSit.Name, IncNam)
                         ThsSit.Description = ObjectCheckAdd(SplitLast(ThsSit.GetType.ToString, ""), ThsSit.Description, IncDes)
                     Next
@@ -141,7 +144,7 @@ Public Class CivObjReplace
                 If PrcSub.Checked Then
                     For Each SubId As ObjectId In CivDoc.SubassemblyCollection
                         ObjID = SubId
-                        ThsSub = ObjID.GetObject(OpenMode.ForRead)
+                        ThsSub = ObjID.GetObject(OpenMode.ForWrite)
                         ThsSub.Name = ObjectCheckAdd(SplitLast(ThsSub.GetType.ToString, ""), ThsSub.Name, IncNam)
                         ThsSub.Description = ObjectCheckAdd(SplitLast(ThsSub.GetType.ToString, ""), ThsSub.Description, IncDes)
                     Next
@@ -149,7 +152,7 @@ Public Class CivObjReplace
                 If PrcSur.Checked Then
                     For Each SurId As ObjectId In CivDoc.GetSurfaceIds
                         ObjID = SurId
-                        ThsSur = ObjID.GetObject(OpenMode.ForRead)
+                        ThsSur = ObjID.GetObject(OpenMode.ForWrite)
                         ThsSur.Name = ObjectCheckAdd(SplitLast(ThsSur.GetType.ToString, ""), ThsSur.Name, IncNam)
                         ThsSur.Description = ObjectCheckAdd(SplitLast(ThsSur.GetType.ToString, ""), ThsSur.Description, IncDes)
                         ' Children go one level down only: boundary names on every surface, and
@@ -167,7 +170,7 @@ Public Class CivObjReplace
                                 If ThsSTi.BreaklinesDefinition.Count > 0 Then
                                     For SubInt As Integer = 0 To ThsSTi.BreaklinesDefinition.Count - 1
                                         Dim ThsBrk = ThsSTi.BreaklinesDefinition.Item(SubInt)
-                                        ThsBrk.Description = ObjectCheckAdd(SplitLast(ThsBrk.GetType.ToString, ""), ThsBrk.Description, IncNam)
+                                        ThsBrk.Description = ObjectCheckAdd(SplitLast(ThsBrk.GetType.ToString, ""), ThsBrk.Description, IncDes)
                                     Next
                                 End If
                             End If
