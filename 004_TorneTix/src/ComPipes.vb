@@ -82,13 +82,16 @@ Module ComPipes
 
             ' GetObject needs an open transaction, so callers must start one before calling this.
             StrOid = StructureAdd2D(NetOid, Str1, StrSty)
-            Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = CType(StrOid.GetObject(OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity)
-            Ent.LayerId = Layer
 
-            Str1.StrOid = Ent.ObjectId
+            If StrOid.IsValid Then
+                Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = CType(StrOid.GetObject(OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity)
+                Ent.LayerId = Layer
 
-            ' Pipes find their end structures by this name, so names must be unique within StrDic.
-            StrOids.Add(Str1.StrNam, Ent.ObjectId)
+                Str1.StrOid = Ent.ObjectId
+
+                ' Pipes find their end structures by this name, so names must be unique within StrDic.
+                StrOids.Add(Str1.StrNam, Ent.ObjectId)
+            End If
 
         Next
 
