@@ -34,8 +34,8 @@ Public Module EntDataCmds
                     Dim PPQ As New PromptPointOptions(vbCrLf & "DS> Second Break Point:")
                     Dim PPS As PromptPointResult = ActEdt.GetPoint(PPQ)
                     If PPS.Status = PromptStatus.OK Then
-                        ' Any exception here is swallowed, and the transaction still commits the
-                        ' work done before it.
+                        ' Any exception here is reported, and the transaction is abandoned without
+                        ' committing the work done before it.
                         Try
                             Dim TBLS As List(Of String) = EntityData.TableList(PSR.ObjectId)
                             ' Extend is False, so each pick is projected onto the curve itself and
@@ -70,6 +70,8 @@ Public Module EntDataCmds
                             CRV.Erase()
                             CRV.Dispose()
                         Catch ex As Exception
+                            EchoString(ActEdt, "DS> Error: " & ex.Message, True)
+                            Exit Sub
                         End Try
                     End If
                 End If
@@ -472,10 +474,9 @@ Public Module EntDataCmds
                                 ' The value test is a case-insensitive substring match, so an
                                 ' empty value matches every field that passed the name pattern.
                                 If FLD.ToUpper.Contains(PQR.StringResult.ToUpper) Then
-                                    ' An object is added once per matching field, so it can appear
-                                    ' several times and the reported total counts matches, not
-                                    ' distinct objects.
-                                    ObjLst.Add(OID)
+                                    ' An object is added only once, however many of its fields
+                                    ' match, so the reported total counts distinct objects.
+                                    If Not ObjLst.Contains(OID) Then ObjLst.Add(OID)
                                 End If
                             End If
                         Next

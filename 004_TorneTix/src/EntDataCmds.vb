@@ -64,11 +64,13 @@ Public Module EntDataCmds
                                     Next
                                 End If
                                 ' The source is erased even when GetSplitCurves returned nothing.
-                                ' Any exception below this Try is swallowed, and the transaction
-                                ' still commits the pieces appended so far.
+                                ' Any exception below this Try is reported, and the transaction
+                                ' is abandoned without committing the pieces appended so far.
                                 cur_crv.Erase()
                                 cur_crv.Dispose()
                             Catch ex As Exception
+                                SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Error: " & ex.Message, True)
+                                Exit Sub
                             End Try
                         End If
                     End If
@@ -293,6 +295,9 @@ Public Module EntDataCmds
                                 ElseIf TypeOf C3D_UDP Is UDPString Then
                                     Dim C3D_UDPStrAp As UDPString = C3D_UDP
                                     dr.Item(C3D_UDP.Name) = cCgo.GetUDPValue(C3D_UDPStrAp)
+                                ElseIf TypeOf C3D_UDP Is UDPEnumeration Then
+                                    Dim C3D_UDPEnmAp As UDPEnumeration = C3D_UDP
+                                    dr.Item(C3D_UDP.Name) = cCgo.GetUDPValue(C3D_UDPEnmAp)
                                 End If
                             End If
                         Next
@@ -394,6 +399,7 @@ Public Module EntDataCmds
                 Dim aFld As List(Of String) = DotNetSupp.GenDataTable.Names(EntityData.FieldList(aTbl.Item(0)))
                 aFld.Sort()
                 Dim r1 As PromptIntegerResult = SupExtEditor.ListSelect(SupExtEditor.ActEdt, aFld, "Enter Choice")
+                If r1.Status <> PromptStatus.OK Then Exit Sub
                 ' ListSelect returns a 1-based choice, hence the -1.
                 Dim sFld As String = aFld.Item(r1.Value - 1)
 
@@ -494,10 +500,9 @@ Public Module EntDataCmds
                                             ' match. An empty value matches every field that
                                             ' passed the name test.
                                             If sVal.ToUpper.Contains(r3.StringResult.ToUpper) = True Then
-                                                ' An object is added once for each matching field,
-                                                ' so the same id can appear several times in the
-                                                ' list.
-                                                lIds.Add(idx)
+                                                ' An object is added only once, however many of
+                                                ' its fields match.
+                                                If lIds.Contains(idx) = False Then lIds.Add(idx)
                                             End If
                                         End If
                                     Next
@@ -538,7 +543,7 @@ Public Module EntDataCmds
                 Using tr As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                     ' for every selected object
                     For Each idx As ObjectId In rBs.Value.GetObjectIds
-                        Dim bVal As Boolean = False
+                        Dim bVal As Boolean = (r1.StringResult = "Absent")
 
                         Dim aTbl As List(Of String) = EntityData.TableList(idx)
                         For Each sTbl As String In aTbl
