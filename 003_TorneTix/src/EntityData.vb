@@ -71,7 +71,8 @@ Public Module EntityData
                             Continue For
                         End If
 
-                        Dim XdaArg = Ent.GetXDataForApplication(XdaNam).AsArray
+                        Dim XdaArg = XdaOut.AsArray
+                        XdaOut.Dispose()
                         If XdaArg.Length > 0 Then
 
                             For Each TypVal As TypedValue In XdaArg     '| Analyze for new columns and add
@@ -1419,12 +1420,13 @@ Public Module EntityData
                         Dim FltDat As New SelectionFilter(FltArg.ToArray)
                         Dim SelRes As PromptSelectionResult = ActEdt.SelectAll(FltDat)
                         If SelRes.Value IsNot Nothing Then                  ' Create An Empty XData For Current Application
-                            Dim OutRes As New ResultBuffer
-                            OutRes.Add(New TypedValue(1001, XdaNam))
-                            For Each OutOid As ObjectId In SelRes.Value.GetObjectIds
-                                Dim OutEnt As Entity = OutOid.GetObject(OpenMode.ForWrite)
-                                OutEnt.XData = OutRes                       ' Remove XData From Processed Entity
-                            Next
+                            Using OutRes As New ResultBuffer
+                                OutRes.Add(New TypedValue(1001, XdaNam))
+                                For Each OutOid As ObjectId In SelRes.Value.GetObjectIds
+                                    Dim OutEnt As Entity = OutOid.GetObject(OpenMode.ForWrite)
+                                    OutEnt.XData = OutRes                       ' Remove XData From Processed Entity
+                                Next
+                            End Using
                         End If
                         Dim EntLst As New ObjectIdCollection
                         RegOid = RegTbl.Item(XdaNam)

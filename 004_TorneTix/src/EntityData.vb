@@ -53,7 +53,8 @@ Public Module EntityData
                         ' only names the returned table.
                         Dim ObjXda = Ent.GetXDataForApplication(XdaNam)
                         If Not ObjXda Is Nothing Then
-                            Dim ValArr As Array = Ent.GetXDataForApplication(XdaNam).AsArray
+                            Dim ValArr As Array = ObjXda.AsArray
+                            ObjXda.Dispose()
                             If ValArr.Length > 0 Then
                                 For Each RbfVal As Autodesk.AutoCAD.DatabaseServices.TypedValue In ValArr
                                     ' This first pass only creates columns, so every name on this
@@ -314,7 +315,7 @@ Public Module EntityData
                             FldCnt += 1
                         End If
                     Next
-                    APP.ActiveProject.ODTables.Add(TblNam, FDsNew, "Created by AlreMex C3DTools Convert", False)
+                    If Not APP.ActiveProject.ODTables.IsTableDefined(TblNam) Then APP.ActiveProject.ODTables.Add(TblNam, FDsNew, "Created by AlreMex C3DTools Convert", False)
                     Dim OD_Tbl As ObjectData.Table = APP.ActiveProject.ODTables.Item(TblNam)
                     Using OD_Tbl
                         For Each ObjOid As ObjectId In OidLst
@@ -333,8 +334,8 @@ Public Module EntityData
                                         Using FldDef
                                             Dim ObjHan As String = ObjOid.Handle.Value.ToString("X")
                                             Dim DatLst() As DataRow = DatTbl.Select("Handle = '" & ObjHan & "'")
-                                            Dim ValTxt As String = DatLst(0).Item(FldDef.Name)
-                                            If DatLst.Length = 1 Then
+                                            If DatLst.Length = 1 AndAlso Not IsDBNull(DatLst(0).Item(FldDef.Name)) Then
+                                                Dim ValTxt As String = DatLst(0).Item(FldDef.Name)
                                                 Select Case MapVal.Type
                                                     Case Autodesk.Gis.Map.Constants.DataType.Character
                                                         MapVal.Assign(ValTxt)
@@ -576,7 +577,7 @@ Public Module EntityData
                 Dim DictPs As New DictionaryPropertySetDefinitions(ActDbs)
                 Dim EntOid As ObjectId = DictPs.GetAt(TblNam)
                 Dim EntPsd As PropertySetDefinition = EntOid.GetObject(OpenMode.ForRead)
-                If EntPsd.Definitions.IndexOf(ColNam) = -1 Then
+                If EntPsd.Definitions.IndexOf(ColNam) <> -1 Then
                     EntPsd.UpgradeOpen()
                     EntPsd.RemoveField(ColNam)
                 End If
@@ -691,7 +692,9 @@ Public Module EntityData
                 Using ODT
                     Dim FDsCol As FieldDefinitions = ODT.FieldDefinitions
                     Dim FldNdx As Integer = FDsCol.GetColumnIndex(OldNam)
-                    FDsCol.RemoveColumn(FldNdx)
+                    Dim FldDef As FieldDefinition = FDsCol(FldNdx)
+                    FldDef.Name = NewNam
+                    FDsCol.SetColumn(FldDef, FldNdx)
                     APP.ActiveProject.ODTables.UpdateTable(TblNam, FDsCol)
                 End Using 'ODT
             Case "PS" 'FieldRename
@@ -891,7 +894,7 @@ Public Module EntityData
                             Dim FldTxt As String = Nam & "¦"
                             ColVal.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, FldTxt))
                         Next
-                        Ent.UpgradeOpen()
+                        If Not Ent.IsWriteEnabled Then Ent.UpgradeOpen()
                         Ent.XData = ColVal
                         boAns = True
                     Finally
@@ -1182,13 +1185,14 @@ Public Module EntityData
                         Dim FltOid As New SelectionFilter(FltLst.ToArray)
                         Dim PrrSel As PromptSelectionResult = ActEdt.SelectAll(New SelectionFilter(FltLst.ToArray))
                         If Not PrrSel.Value Is Nothing Then
-                            Dim RsbRem As New ResultBuffer
-                            RsbRem.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, XdaNam))
-                            For Each ObjOid As ObjectId In PrrSel.Value.GetObjectIds
-                                Dim OdeEnt As Entity = ObjOid.GetObject(OpenMode.ForWrite)
-                                ' The same one-value buffer is assigned to every matching entity.
-                                OdeEnt.XData = RsbRem
-                            Next
+                            Using RsbRem As New ResultBuffer
+                                RsbRem.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, XdaNam))
+                                For Each ObjOid As ObjectId In PrrSel.Value.GetObjectIds
+                                    Dim OdeEnt As Entity = ObjOid.GetObject(OpenMode.ForWrite)
+                                    ' The same one-value buffer is assigned to every matching entity.
+                                    OdeEnt.XData = RsbRem
+                                Next
+                            End Using
                         End If
                         Dim ObjLst As ObjectIdCollection = New ObjectIdCollection()
                         Dim Ador As RegAppTableRecord = RegApp(XdaNam).GetObject(OpenMode.ForWrite)
