@@ -190,9 +190,9 @@ Public Module ExtProperties
                                                 Case "String"
                                                     Dim OldVal As String = CallByName(TypEnt, PropName, CallType.Get)
                                                     Dim NewVal As String = Row(Icol)
-                                                    ' The compare ignores case, so an edit that only
-                                                    ' changes letter case is not written.
-                                                    If Not NewVal.ToUpper.Equals(OldVal.ToUpper) Then
+                                                    ' The compare is case-sensitive, so an edit that
+                                                    ' only changes letter case is written.
+                                                    If Not NewVal.Equals(OldVal) Then
                                                         CallByName(TypEnt, PropName, CallType.Set, NewVal)
                                                         SupExtObjectId.CheckAdd(OidLst, HandOid)
                                                         ChgCount += 1

@@ -227,9 +227,9 @@ Public Module ExtProperties
                                                 PrevVal = CStr(CallByName(ObjEnt, NewProp, CallType.Get))
                                                 Dim CurrVal As String
                                                 CurrVal = CStr(DatRow(indx))
-                                                ' The comparison ignores case, so an edit that only
-                                                ' changes letter case is not written to the drawing.
-                                                If CurrVal.ToUpper.Equals(PrevVal.ToUpper) = False Then
+                                                ' The comparison is case-sensitive, so an edit that
+                                                ' only changes letter case is written to the drawing.
+                                                If CurrVal.Equals(PrevVal) = False Then
                                                     CallByName(ObjEnt, NewProp, CallType.Set, CurrVal)
                                                     CheckAdd(changes, OidVal)
                                                     Changed += 1
