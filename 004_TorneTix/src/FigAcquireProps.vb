@@ -55,8 +55,8 @@ Public Class FigAcquireProps
             For Each EntId As ObjectId In EntIds
                 Dim EntNam As String = ""
                 Dim Pnts As New List(Of Vertex3d)
-                ' Every value for one entity shares this prefix. An entity whose id string is X
-                ' gives keys such as "X-BlkInsCnt" and "X-SurSlpAvg".
+                ' Every value for one entity shares this prefix. Each grid row adds its object name,
+                ' so an entity whose id string is X gives keys such as "X-<object>-BlkInsCnt".
                 Dim Idx As String = SupExtObjectId.AsString(EntId) & "-"
                 Select Case EntId.ObjectClass.DxfName
                     Case "AECC_CATCHMENT"
@@ -106,6 +106,7 @@ Public Class FigAcquireProps
                             Dim ProNam As String = PrmGrd.Item(1, Jin).Value
                             Dim ObjNam As String = PrmGrd.Item(2, Jin).Value
                             Dim FldNam As String = PrmGrd.Item(3, Jin).Value
+                            Idx = SupExtObjectId.AsString(EntId) & "-" & ObjNam & "-"
                             If ProNam.StartsWith("Blk") = True Then
                                 ' Each block name is counted at most once per entity, even when
                                 ' several rows name it.
@@ -133,7 +134,7 @@ Public Class FigAcquireProps
                                 If SurNams.Contains(ObjNam) = False Then
                                     If SurDic.ContainsKey(ObjNam) = True Then
                                         Dim SurId As ObjectId = SurDic(ObjNam)
-                                        Dim SurAbc As Autodesk.Civil.DatabaseServices.Surface = SurId.GetObject(OpenMode.ForRead)
+                                        Dim SurAbc As Autodesk.Civil.DatabaseServices.Surface = SurId.GetObject(OpenMode.ForWrite)
                                         If SurAbc.BoundariesDefinition.Count > 0 Then
                                             ' Removing from the last index down keeps the
                                             ' remaining indices valid while the collection
@@ -241,10 +242,10 @@ Public Class FigAcquireProps
                         Dim ObjNam As String = PrmGrd.Item(1, Jin).Value
                         Dim ProNam As String = PrmGrd.Item(2, Jin).Value
                         Dim FldNam As String = PrmGrd.Item(3, Jin).Value
-                        ' The key is the entity prefix plus the Process column value, which is the
-                        ' form the acquisition step used, for example "<id>-SurFltAre". A checked
-                        ' row that produced no value for this entity is skipped.
-                        Dim IdxNam As String = EntIdx & ObjNam
+                        ' The key is the entity prefix plus the Object and Process column values,
+                        ' the form the acquisition step used, for example "<id>-<object>-SurFltAre".
+                        ' A checked row that produced no value for this entity is skipped.
+                        Dim IdxNam As String = EntIdx & ProNam & "-" & ObjNam
                         If DatDic.ContainsKey(IdxNam) = True Then
                             ' Fields missing from the table are added as Double and recorded in
                             ' TblFlds, so later entities do not add them again.
