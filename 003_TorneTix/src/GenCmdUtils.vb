@@ -900,7 +900,7 @@ Public Module GenCmdUtils
         Dim Rst = ppr.Value * scF
         ' The trailing carriage return submits the number as typed input, so it answers whatever
         ' prompt is active. With a factor of 0.3048, entering 10 sends 3.048.
-        Dim Fin = Rst.ToString & vbCr
+        Dim Fin = Rst.ToString(Globalization.CultureInfo.InvariantCulture) & vbCr
         SupExtEditor.SendCommand(SupExtEditor.ActEdt, Fin, False, True, True)
       End If
     End If

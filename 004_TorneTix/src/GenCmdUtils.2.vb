@@ -32,7 +32,7 @@ Partial Public Module GenCmdUtils
                     ConvertResult.Value * UnitDouble
                 ' The value is sent to the command line followed by a carriage return, so it
                 ' answers whatever prompt is active, such as a distance inside another command.
-                Dim ComandString As String = AlternativeVAlue.ToString & vbCr
+                Dim ComandString As String = AlternativeVAlue.ToString(Globalization.CultureInfo.InvariantCulture) & vbCr
                 SupExtEditor.SendCommand(SupExtEditor.ActEdt,
                                        ComandString, False, True, True)
             End If
