@@ -297,7 +297,7 @@ Partial Public Module GenCmdUtils
                             Dim PrpVec As Axg.Vector3d =
                                 MyDir.GetPerpendicularVector()
                             Dim HorVec As Axg.Vector3d =
-                                PrpVec.CrossProduct(MyDir.Negate)
+                                MyDir.Negate.CrossProduct(PrpVec)
                             ' After the UCS is set to world, a new UCS is built from the current
                             ' view: origin at the view target, Z along the negated view direction,
                             ' X from GetPerpendicularVector and Y from the cross product.
