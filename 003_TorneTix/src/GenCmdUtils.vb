@@ -520,6 +520,9 @@ Public Module GenCmdUtils
                   For Each Odb In Txt
                     Odb.Dispose()
                   Next
+                  For Each Odb As Adb.DBObject In Dbctoo
+                    If Not Odb.IsDisposed Then Odb.Dispose()
+                  Next
                 End Using
               End If
             End If
@@ -811,10 +814,10 @@ Public Module GenCmdUtils
                       Dim Sdl As Double = 0
                       For Each NodOb As Xml.XmlNode In NodTr.ChildNodes
                         If NodOb.Name = "Location" Then
-                          ' The X and Y attribute strings are converted to Double implicitly.
-                          Pnt = New Adg.Point3d(NodOb.Attributes("X").Value, NodOb.Attributes("Y").Value, 0)
+                          ' The X and Y attribute strings are read with a dot as the decimal separator.
+                          Pnt = New Adg.Point3d(Double.Parse(NodOb.Attributes("X").Value, Globalization.CultureInfo.InvariantCulture), Double.Parse(NodOb.Attributes("Y").Value, Globalization.CultureInfo.InvariantCulture), 0)
                         ElseIf NodOb.Name = "Radius" Then
-                          Rad = NodOb.FirstChild.Value
+                          Rad = Double.Parse(NodOb.FirstChild.Value, Globalization.CultureInfo.InvariantCulture)
                         ElseIf NodOb.Name = "StartAngle" Then
                           SAn = DNS.GenStrings.ToDouble(NodOb.FirstChild.Value)
                         ElseIf NodOb.Name = "DeltaAngle" Then
@@ -828,12 +831,12 @@ Public Module GenCmdUtils
                         Dim circ = SupExtBlockRec.AddCircle(Btr, Pnt, Rad).GetObject(Adb.OpenMode.ForWrite)
                       Else
                         ' With no EndAngle but a DeltaAngle, the end is built from start plus
-                        ' delta and the two are then swapped. StartAngle 30 and DeltaAngle 90
-                        ' therefore give an arc passed from 120 to 30 degrees, converted to
-                        ' radians.
+                        ' delta, and for a negative delta the two are then swapped. StartAngle 30
+                        ' and DeltaAngle -90 therefore give an arc passed from -60 to 30 degrees,
+                        ' converted to radians.
                         If EAn.Equals(0.0) And Sdl.Equals(0.0) = False Then
                           EAn = SAn + Sdl
-                          DNS.GenSystem.SwapWith(EAn, SAn)
+                          If Sdl < 0 Then DNS.GenSystem.SwapWith(EAn, SAn)
                         End If
                         Dim arc = SupExtBlockRec.AddArc(Btr, Pnt, Rad, DNS.GenDouble.ToRadians(SAn), DNS.GenDouble.ToRadians(EAn))
                       End If
@@ -842,8 +845,8 @@ Public Module GenCmdUtils
                       ' points.
                       Dim nod1 As Xml.XmlNode = NodTr.FirstChild
                       Dim nod2 As Xml.XmlNode = NodTr.LastChild
-                      Dim p1 = New Adg.Point3d(nod1.Attributes("X").Value, nod1.Attributes("Y").Value, 0)
-                      Dim p2 = New Adg.Point3d(nod2.Attributes("X").Value, nod2.Attributes("Y").Value, 0)
+                      Dim p1 = New Adg.Point3d(Double.Parse(nod1.Attributes("X").Value, Globalization.CultureInfo.InvariantCulture), Double.Parse(nod1.Attributes("Y").Value, Globalization.CultureInfo.InvariantCulture), 0)
+                      Dim p2 = New Adg.Point3d(Double.Parse(nod2.Attributes("X").Value, Globalization.CultureInfo.InvariantCulture), Double.Parse(nod2.Attributes("Y").Value, Globalization.CultureInfo.InvariantCulture), 0)
                       Dim line = SupExtBlockRec.AddLine(Btr, p1, p2).GetObject(Adb.OpenMode.ForWrite)
                   End Select
                 Next

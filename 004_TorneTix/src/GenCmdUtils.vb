@@ -878,6 +878,9 @@ Public Module GenCmdUtils
                                 For Each MyObject As Axd.MText In ObjMText
                                     MyObject.Dispose()
                                 Next
+                                For Each MyObject As Axd.DBObject In MyBlkCollection
+                                    If Not MyObject.IsDisposed Then MyObject.Dispose()
+                                Next
                             End Using
 
                         End If
@@ -1391,10 +1394,10 @@ Partial Public Module GenCmdUtils
                                             For Each MyItem As Xml.XmlNode In MyComp.ChildNodes
                                                 If MyItem.Name = "Location" Then
                                                     Cen = New Axg.Point3d(
-                                                CDbl(MyItem.Attributes("X").Value),
-                                                CDbl(MyItem.Attributes("Y").Value), 0)
+                                                Double.Parse(MyItem.Attributes("X").Value, System.Globalization.CultureInfo.InvariantCulture),
+                                                Double.Parse(MyItem.Attributes("Y").Value, System.Globalization.CultureInfo.InvariantCulture), 0)
                                                 ElseIf MyItem.Name = "Radius" Then
-                                                    Rad = CDbl(MyItem.FirstChild.Value)
+                                                    Rad = Double.Parse(MyItem.FirstChild.Value, System.Globalization.CultureInfo.InvariantCulture)
                                                 ElseIf MyItem.Name = "StartAngle" Then
                                                     StartAngle = DotNetSupp.GenStrings.ToDouble(MyItem.FirstChild.Value)
                                                 ElseIf MyItem.Name = "DeltaAngle" Then
@@ -1414,11 +1417,14 @@ Partial Public Module GenCmdUtils
                                                            Axd.Circle)
                                             Else
                                                 ' When only a delta is given, the end is start plus
-                                                ' delta, and the two are then swapped: start 30 with
-                                                ' delta 90 gives start 120 and end 30.
+                                                ' delta, and for a negative delta the two are then
+                                                ' swapped: start 30 with delta -90 gives start -60
+                                                ' and end 30.
                                                 If EndAngle.Equals(0) And Not DeltaAngle.Equals(0) Then
                                                     EndAngle = StartAngle + DeltaAngle
-                                                    DotNetSupp.GenSystem.SwapWith(Of Double)(EndAngle, StartAngle)
+                                                    If DeltaAngle < 0 Then
+                                                        DotNetSupp.GenSystem.SwapWith(Of Double)(EndAngle, StartAngle)
+                                                    End If
                                                 End If
                                                 Dim MyArc As Axd.Arc =
                                                     SupExtBlockRec.AddArc(MyBtr, Cen, Rad,
@@ -1433,11 +1439,11 @@ Partial Public Module GenCmdUtils
                                             Dim MyComp1 As Xml.XmlNode =
                                             MyComp.LastChild
                                             Dim MyPnt0 As New Axg.Point3d(
-                                                CDbl(MyComp0.Attributes("X").Value),
-                                                CDbl(MyComp0.Attributes("Y").Value), 0)
+                                                Double.Parse(MyComp0.Attributes("X").Value, System.Globalization.CultureInfo.InvariantCulture),
+                                                Double.Parse(MyComp0.Attributes("Y").Value, System.Globalization.CultureInfo.InvariantCulture), 0)
                                             Dim MyPnt1 As New Axg.Point3d(
-                                                CDbl(MyComp1.Attributes("X").Value),
-                                                CDbl(MyComp1.Attributes("Y").Value), 0)
+                                                Double.Parse(MyComp1.Attributes("X").Value, System.Globalization.CultureInfo.InvariantCulture),
+                                                Double.Parse(MyComp1.Attributes("Y").Value, System.Globalization.CultureInfo.InvariantCulture), 0)
                                             Dim MyLineID As Axd.ObjectId =
                                                 SupExtBlockRec.AddLine(MyBtr,
                                                                        MyPnt0, MyPnt1)
