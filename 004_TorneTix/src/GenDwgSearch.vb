@@ -27,8 +27,13 @@ Public Class GenDwgSearch
                         Dim SrcStr As String = Str.Substring(Str.Length - 6, 5)
                         ' Subfolders are searched as well. Each checked extension adds its own set
                         ' of files.
-                        Dim SrcArr() As String = System.IO.Directory.GetFiles(TopFol.Text, SrcStr, System.IO.SearchOption.AllDirectories)
-                        SrcLst.AddRange(SrcArr)
+                        Try
+                            Dim SrcArr() As String = System.IO.Directory.GetFiles(TopFol.Text, SrcStr, System.IO.SearchOption.AllDirectories)
+                            SrcLst.AddRange(SrcArr)
+                        Catch ex As System.Exception
+                            ErrMsg = ex.Message
+                            Exit For
+                        End Try
                     Next
                 Else
                     ErrMsg = "No Top Folder Specified"
@@ -72,6 +77,7 @@ Public Class GenDwgSearch
                             ' This creates a side database with no default objects and no
                             ' document, so the file is read without opening it in the editor.
                             Using ObjDwg As New Database(False, True)
+                                Try
                                 ObjDwg.ReadDwgFile(SrcStr, IO.FileShare.Read, False, Nothing)
                                 Using SrcTrn As Transaction = ObjDwg.TransactionManager.StartTransaction
                                     ' Civil objects are read with the side database as the working
@@ -122,10 +128,12 @@ Public Class GenDwgSearch
                                         End Select
                                     Next
                                 End Using
+                                Finally
+                                    ' The working database is restored after the transaction is
+                                    ' disposed and before the side database is disposed.
+                                    HostApplicationServices.WorkingDatabase = SrcDwg
+                                End Try
                             End Using
-                            ' The working database is restored only after the transaction and the
-                            ' side database are disposed.
-                            HostApplicationServices.WorkingDatabase = SrcDwg
 
                             If GenStrings.IsValid(SrcMsg) Then
                                 ' Each drawing with at least one match adds one row. Rows are
