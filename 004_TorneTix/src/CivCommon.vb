@@ -106,9 +106,11 @@ Public Module CivCommon
         Dim TypVal As TypedValue
         Dim AddObjId As ObjectId
 
-        ' Command echo is off while the command runs and is set to 1 afterwards, whatever it was
-        ' before.
+        ' Command echo is off while the command runs and is restored afterwards to its previous
+        ' value.
+        Dim OldEcho As Object = Application.GetSystemVariable("CMDECHO")
         Application.SetSystemVariable("CMDECHO", 0)
+        Try
 
         Dim Dbs As Database = ActDbs()
         ' Taking the last ObjectId before the command lets NewObjectIds return only the entities
@@ -139,8 +141,10 @@ Public Module CivCommon
             GroMgm.Add(AddObjId)
         Next
 
-        Application.SetSystemVariable("CMDECHO", 1)
         Return GroMgm
+        Finally
+            Application.SetSystemVariable("CMDECHO", OldEcho)
+        End Try
 
     End Function
 
