@@ -55,6 +55,24 @@ Public Class HostGeometryTests
         Assert.InRange(Shore.Area, 3470.7, 3470.9)
     End Sub
 
+    ' SurPndDes's offset (Get3dOffsets) with the command echo off: a closed 10 x 10 feature line offset 2 towards -5,-5
+    ' gives the one offset line, and CMDECHO is 0 again afterwards, as the user had it.
+    <Fact>
+    Public Sub SurPndDes_OffsetKeepsCommandEcho()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fid As ObjectId
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Fid = CivDb.FeatureLine.Create("Pond", FiguresTests.AddPoly3d(Doc, True, 0, 0, 5, 10, 0, 5, 10, 10, 5, 0, 10, 5))
+            Tr.Commit()
+        End Using
+        Application.SetSystemVariable("CMDECHO", 0)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Single(CivCommon.Get3dOffsets(Fid, New Point3d(-5, -5, 0), 2, 1))
+            Tr.Commit()
+        End Using
+        Assert.Equal(0, CInt(Application.GetSystemVariable("CMDECHO")))
+    End Sub
+
     ' SurPndDes near the ring's top: floor 40 x 20 at 50, offset 10 at side slope 2 (ring top 55), V(h) = 800h + 120h² +
     ' 16h³/3 (capacity 7666.7), target 7000: 51 (925.3) and 52 (2122.7) point to 56.07, above the top, so the next pass is
     ' 54.999 (7664.3); then 54.6048, 54.7601, 54.6978 and 7016.2 at 54.72 (h 4.7226), the 8th pass; shore 58.89 x 38.89.
