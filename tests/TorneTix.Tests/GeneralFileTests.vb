@@ -96,6 +96,36 @@ Public Class GeneralFileTests
         End Using
     End Sub
 
+    ' TrmFxlCmd where the decimal separator is a comma (de-DE): a symbol arc at 1.5,0, radius 2.5, start 30 and delta 90
+    ' is the quarter arc from 30° to 120° (0.5236 to 2.0944 rad) round 1.5,0 of radius 2.5 (not 25 round 15,0).
+    <Fact>
+    Public Sub TrimbleFxlArcByDelta()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fil As String = TempFile("arc.fxl")
+        IO.File.WriteAllText(Fil,
+            "<FeatureDefinition><SymbolDefinitions><SymbolDefinition Name=""ARC""><Component>" &
+            "<Arc><Location X=""1.5"" Y=""0"" /><Radius>2.5</Radius><StartAngle>30</StartAngle><DeltaAngle>90</DeltaAngle></Arc>" &
+            "</Component></SymbolDefinition></SymbolDefinitions></FeatureDefinition>")
+        Dim Was As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            FormDriver.AnswerNextFileDialog(Fil)
+            GenCmdUtils.TrimbleFXL()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Was
+        End Try
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
+            Dim Btr As BlockTableRecord = CType(T.GetObject(Bt("ARC"), OpenMode.ForRead), BlockTableRecord)
+            Dim Arc As Arc = CType(T.GetObject(Btr.Cast(Of ObjectId)().Single(), OpenMode.ForRead), Arc)
+            Assert.Equal("1.5,0,0", R(Arc.Center))
+            Assert.Equal(2.5, Arc.Radius, 6)
+            Assert.Equal(Math.PI / 6, Arc.StartAngle, 6)
+            Assert.Equal(Math.PI * 2 / 3, Arc.EndAngle, 6)
+            T.Commit()
+        End Using
+    End Sub
+
     ' TrmFxlCmd, a file name that does not exist given to the file dialog: echoed as not found, the dialog cancelled, and the
     ' command takes its Cancel path (nothing imported).
     <Fact>
