@@ -111,6 +111,18 @@ Public Class EntityDataTests
         Assert.Contains("Total of (1) Figures Selected", Out())
     End Sub
 
+    ' EntDatFnd: one object whose two fields Owner (Smith) and OwnerWas (Smithers) both contain "smi" counts once.
+    <Fact>
+    Public Sub FindValueCountsObjectOnce()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim A As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
+        SetEntData(Doc, A, "Owner", "Smith", "OwnerWas", "Smithers")
+        HostIOFeed("ALL", "Own*", "smi")
+        EntDataCmds.FindValue()
+        Assert.Equal({A}, Doc.Editor.SelectImplied().Value.GetObjectIds())
+        Assert.Contains("Total of (1) Figures Selected", Out())
+    End Sub
+
     ' EntDatLit Present/Absent: of two objects one carries data.
     <Fact>
     Public Sub HighlightPresentAbsent()
