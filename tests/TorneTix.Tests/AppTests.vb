@@ -120,6 +120,35 @@ Public Class AppTests
         Assert.False(AppSupport.AppUpdAct)
     End Sub
 
+    ' FLO link: a source queued twice in one batch (the DSCS_LNKGEOUPD handler adds without a check) regenerates its
+    ' target once: polyline (0,0)-(100,0), "L" 5 gives the offset 5 to the right, (0,-5)-(100,-5), under the target's id.
+    <Fact>
+    Public Sub ObjectUpdateRegeneratesALinkTwiceQueuedOnce()
+        Dim Db As Database = TestHost.NewDrawing().Database
+        Dim SrcId, TarId As ObjectId
+        Using T As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Rat As RegAppTable = CType(T.GetObject(Db.RegAppTableId, OpenMode.ForWrite), RegAppTable)
+            For Each Nam As String In {"DSCT_UPDATE", "DSCT_FEALNKOFS"}
+                If Not Rat.Has(Nam) Then Dim Rec As New RegAppTableRecord() With {.Name = Nam} : Rat.Add(Rec) : T.AddNewlyCreatedDBObject(Rec, True)
+            Next
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForWrite), BlockTableRecord)
+            Dim Tar As New Line(New Point3d(0, 9, 0), New Point3d(100, 9, 0))
+            TarId = Ms.AppendEntity(Tar) : T.AddNewlyCreatedDBObject(Tar, True)
+            Dim Src As New Polyline()
+            Src.AddVertexAt(0, New Point2d(0, 0), 0, 0, 0) : Src.AddVertexAt(1, New Point2d(100, 0), 0, 0, 0)
+            SrcId = Ms.AppendEntity(Src) : T.AddNewlyCreatedDBObject(Src, True)
+            Src.XData = New ResultBuffer(New TypedValue(1001, "DSCT_UPDATE"), New TypedValue(1000, "FLO"))
+            Src.XData = New ResultBuffer(New TypedValue(1001, "DSCT_FEALNKOFS"), New TypedValue(1000, "1.0"), New TypedValue(1000, "L"),
+                                         New TypedValue(1070, 1), New TypedValue(1040, 5.0), New TypedValue(1040, 0.0), New TypedValue(1000, Tar.Handle.ToString))
+            T.Commit()
+        End Using
+        AppCommand.ObjectUpdate(New List(Of ObjectId) From {SrcId, SrcId})
+        Using T As Transaction = Db.TransactionManager.StartTransaction()
+            Dim Tar As Polyline = CType(T.GetObject(TarId, OpenMode.ForRead), Polyline)
+            Assert.Equal({New Point3d(0, -5, 0), New Point3d(100, -5, 0)}, {Tar.StartPoint, Tar.EndPoint})
+        End Using
+    End Sub
+
     ' At the host prompt an Always command runs its job and a licensed one refuses.
     <Fact>
     Public Sub TheHostAppliesTheLicenceGate()
