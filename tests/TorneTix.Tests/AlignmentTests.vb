@@ -337,6 +337,24 @@ Public Class AlignmentTests
         Assert.Equal({30.0, 117.1239, 20.0, 121.4159}, FeaAli.SelectMany(Function(A) {Math.Round(CType(A.Entities(1), AlignmentArc).Radius, 4), Math.Round(A.Length, 4)}))
     End Sub
 
+    ' CreateFromPoly (the alignment import of MapShpMan) in a drawing with no entity yet, under a comma culture (de-DE): the
+    ' alignment (0,0)-(100.5,0) is returned and is 100.5 long; before, nothing was returned and "100,5" was read as 1005.
+    <Fact>
+    Public Sub CreateFromPolyInAnEmptyDrawingUnderACommaCulture()
+        Dim Db As Database = TestHost.NewDrawing().Database
+        Dim OldCul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim Inf As TorneTix.Alignments.AlignInfo
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Inf = TorneTix.Alignments.CreateFromPoly(New List(Of Vertex3d) From {New Vertex3d(Point3d.Origin), New Vertex3d(New Point3d(100.5, 0, 0))}, "A1", 0.0)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = OldCul
+        End Try
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Assert.Equal(100.5, CType(Tr.GetObject(Inf.HorOid, OpenMode.ForRead), Alignment).Length, 6)
+        End Using
+    End Sub
+
     ' AliPntUdp and the SO1 update: the points are linked to the alignment and get their station and offset as UDPs of
     ' "C3DTools.Alignment"; moved later, the update of linked points rewrites them.
     <Fact>
