@@ -421,9 +421,9 @@ Partial Public Module SurCmdUtils
                                                         D1 = GenStrings.StripDouble(D1.Replace(ControlChars.Tab, " "))
                                                         L1.AddRange(D1.Split(" "c))
                                                 End Select
-                                                ' Only lines with exactly three fields make labels.
+                                                ' Only lines with exactly three numeric fields make labels.
                                                 ' Other lines are passed over.
-                                                If L1.Count = 3 Then
+                                                If L1.Count = 3 AndAlso IsNumeric(L1(0)) AndAlso IsNumeric(L1(1)) AndAlso IsNumeric(L1(2)) Then
                                                     Select Case odg.FilterIndex
                                                         ' Filters 1 and 2 read X first and filters 3 and 4
                                                         ' read Y first. Only easting and northing place the
