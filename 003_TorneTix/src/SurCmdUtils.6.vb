@@ -865,7 +865,7 @@ Partial Public Module SurCmdUtils
                                 Next
 
                                 'Delete the objects
-                                If Acad.GetSystemVariable("DELOBJ") = 1 Then
+                                If Acad.GetSystemVariable("DELOBJ") > 0 Then
                                     ObjectErase(ActDbs, ObjIDs)
                                 End If
 
