@@ -343,10 +343,10 @@ Partial Public Module SurCmdUtils
                                     ' or right by sign. Example: a vertex at X 1012 with the tag
                                     ' at X 1000 gives an offset of 12 at the tag's station.
                                     Dim xDelta As Double = pnt3d.X - ptOrigin3d.X
-                                    ' The vertical offset from the tag point is multiplied by the
+                                    ' The vertical offset from the tag point is divided by the
                                     ' exaggeration value. Example: a vertex 3 units above the tag
                                     ' with exaggeration 1 ends up 3 above the tag elevation.
-                                    Dim yDelta As Double = (pnt3d.Y - ptOrigin3d.Y) * rOpt.Value
+                                    Dim yDelta As Double = (pnt3d.Y - ptOrigin3d.Y) / rOpt.Value
 
                                     '## SECTION ELEVATION
                                     Dim xStaPln As Double = dTagEle + yDelta
@@ -477,7 +477,7 @@ Partial Public Module SurCmdUtils
                            ' Each new tag defaults to the previous station plus the interval. With
                            ' the interval at 100, tags default to 0, 100, 200 and so on. The
                            ' elevation default repeats the last value entered.
-                           dInitSta += dSectSta
+                           dInitSta = rSta.Value + dSectSta
                         Else
                            Exit Do
                         End If
