@@ -564,9 +564,9 @@ Partial Public Module SurCmdUtils
                                     End If
                                 Next
 
-                                ' The source lines are erased only when DELOBJ is exactly 1; any
-                                ' other value keeps them.
-                                If Core.Application.GetSystemVariable("DELOBJ") = 1 Then ObjectErase(ActDbs, FcColl)
+                                ' The source lines are erased when DELOBJ is positive; zero or a
+                                ' negative value keeps them.
+                                If Core.Application.GetSystemVariable("DELOBJ") > 0 Then ObjectErase(ActDbs, FcColl)
                                 EchoString(ActEdt, "DS> Restored (" & FaceCount & ") 3dFace Objects", True)
 
                             Catch ex As System.Exception

@@ -618,9 +618,9 @@ Partial Public Module SurCmdUtils
                                     rg.Dispose()
                                 Next
 
-                                ' The source lines are erased only when DELOBJ is 1, following the
+                                ' The source lines are erased when DELOBJ is positive, following the
                                 ' drawing's own setting for deleting source objects.
-                                If Core.Application.GetSystemVariable("DELOBJ") = 1 Then SupExtDatabase.ObjectErase(SupExtDatabase.ActDbs, oLst)
+                                If Core.Application.GetSystemVariable("DELOBJ") > 0 Then SupExtDatabase.ObjectErase(SupExtDatabase.ActDbs, oLst)
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Restored (" & CStr(nSeg) & ") 3dFace Objects", True)
 
                             Catch ex As System.Exception
