@@ -192,10 +192,10 @@ Partial Public Module SurCmdUtils
                 Dim pntd As Point2d = lpoly.GetPoint2dAt(lD)
                 ' The offset is measured horizontally from the datum, and the elevation is scaled
                 ' by the exaggeration. For example, a datum at (500,200) tagged elevation 50 and a
-                ' vertex at (512,230) with exaggeration 0.1 give offset 12 and elevation 50 + 30 ×
-                ' 0.1 = 53.
+                ' vertex at (512,230) with exaggeration 10 give offset 12 and elevation 50 + 30 /
+                ' 10 = 53.
                 Dim nstat As Double = pntd.X - lBdtum.X
-                Dim delev As Double = (pntd.Y - lBdtum.Y) * pdbr.Value
+                Dim delev As Double = (pntd.Y - lBdtum.Y) / pdbr.Value
                 Dim nelev As Double = lBelev + delev
                 Dim prst As Double
                 Dim pson As Double
@@ -261,7 +261,7 @@ Partial Public Module SurCmdUtils
 
           'input station
           Dim psdo As New PromptDoubleOptions(vbCrLf & "DS> Station Value:")
-          ' The first station defaults to 0. Each later station defaults to the previous default
+          ' The first station defaults to 0. Each later station defaults to the previous station
           ' plus the interval, so an interval of 100 gives 0, 100, 200. The elevation defaults to
           ' the last value entered.
           psdo.DefaultValue = lStat
@@ -300,7 +300,7 @@ Partial Public Module SurCmdUtils
 
           'update station & elevation
           lElev = pedr.Value
-          lStat += lnterval
+          lStat = psdr.Value + lnterval
         Loop
     End Select
   End Sub

@@ -233,12 +233,12 @@ Partial Public Module SurCmdUtils
                                 '
                                 Dim WP_Vtps As Point2d = WO_Pl.GetPoint2dAt(WI_Cn)
                                 ' Offset is the unscaled horizontal distance from the tag, and the
-                                ' height above the tag is multiplied by the exaggeration. For
+                                ' height above the tag is divided by the exaggeration. For
                                 ' example, a vertex 12 right and 3 above a tag of elevation 100
-                                ' gives offset 12 and elevation 103 at factor 1, or 101.5 at
-                                ' factor 0.5.
+                                ' gives offset 12 and elevation 103 at exaggeration 1, or 101.5 at
+                                ' exaggeration 2.
                                 Dim WX_Offs As Double = WP_Vtps.X - WP_Ins.X
-                                Dim WX_Elev As Double = (WP_Vtps.Y - WP_Ins.Y) * WS_Result2.Value
+                                Dim WX_Elev As Double = (WP_Vtps.Y - WP_Ins.Y) / WS_Result2.Value
                                 Dim WX_Topo As Double = WX_Elv + WX_Elev
                                 '
                                 Dim WZ_Stao As Double
@@ -355,7 +355,7 @@ Partial Public Module SurCmdUtils
                     WS_Elev = WS_Result4.Value
                     ' Steps by WX_Interval. In this branch it is always the 100 set at the top,
                     ' since a call runs only one option.
-                    WS_Station += WX_Interval
+                    WS_Station = WS_Result2.Value + WX_Interval
                 Loop
                 '
             End Select
