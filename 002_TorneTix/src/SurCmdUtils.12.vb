@@ -424,9 +424,9 @@ Partial Public Module SurCmdUtils
                                         End Select
                                         ' Only lines with exactly three fields are used, so header
                                         ' lines or lines with extra fields are skipped. A
-                                        ' non-numeric field in a three-field line makes CDbl
-                                        ' throw.
-                                        If coord.Count = 3 Then
+                                        ' three-field line with a non-numeric field is skipped
+                                        ' too.
+                                        If coord.Count = 3 AndAlso IsNumeric(coord(0)) AndAlso IsNumeric(coord(1)) AndAlso IsNumeric(coord(2)) Then
                                             Dim Ns As Double
                                             Dim Ea As Double
                                             Select Case slpOpD.FilterIndex

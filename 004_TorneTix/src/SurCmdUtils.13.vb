@@ -364,10 +364,10 @@ Partial Public Module SurCmdUtils
                                             LIN = GenStrings.StripDouble(LIN)
                                             PV.AddRange(LIN.Split(" "))
                                         End If
-                                        ' Lines that do not split into exactly three fields are
+                                        ' Lines that do not split into exactly three numeric fields are
                                         ' skipped. The Z value does not affect the label, which is
                                         ' placed by XY.
-                                        If PV.Count = 3 Then
+                                        If PV.Count = 3 AndAlso IsNumeric(PV(0)) AndAlso IsNumeric(PV(1)) AndAlso IsNumeric(PV(2)) Then
                                             If OFD.FilterIndex = 1 Or OFD.FilterIndex = 2 Then
                                                 Y = CDbl(PV(1)) : X = CDbl(PV(0))
                                             ElseIf OFD.FilterIndex = 3 Or OFD.FilterIndex = 4 Then
