@@ -607,6 +607,20 @@ Public Class SurfaceTests
         Dim Lab As MText = Labs.Single(Function(M) Math.Abs(M.Location.X - 25) < 0.001 AndAlso Math.Abs(M.Location.Y - 25) < 0.001)
         Assert.Equal(12.5, Double.Parse(Lab.Contents, Globalization.CultureInfo.InvariantCulture), 6)
     End Sub
+    ' SurDrwMes: the same window and Average labels on the plane z = -20 + x/10, all below zero: still one label per cell
+    ' holding the mean of its corners (-17.5 at 25,25 from -20, -20, -15, -15; -12.5 at 75,25).
+    <Fact>
+    Public Sub SurDrwMes_AveragesNegativeElevations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 25, -20, 0.1))
+        HostIO.Feed({Hex(Id), "50", "0,0", "100,100", "Average"})
+        SurCmdUtils.DrawMesh()
+        Dim Labs As List(Of MText) = ModelEntities(Of MText)(Doc.Database)
+        Assert.Equal(4, Labs.Count)
+        Dim LabAt As Func(Of Double, Double, Double) = Function(X, Y) Double.Parse(Labs.Single(Function(M) Math.Abs(M.Location.X - X) < 0.001 AndAlso Math.Abs(M.Location.Y - Y) < 0.001).Contents, Globalization.CultureInfo.InvariantCulture)
+        Assert.Equal(-17.5, LabAt(25, 25), 6)
+        Assert.Equal(-12.5, LabAt(75, 25), 6)
+    End Sub
 
     ' SurTrmBnd: a TIN over 0–100 trimmed by the square 15–65 at vertex interval: a second surface whose vertices all
     ' lie in the square, the first one left whole.
