@@ -760,6 +760,16 @@ Public Class SurfaceTests
         Assert.Equal("100\P55.5", Tag.Contents)
         AssertNear(New Point3d(10, 20, 0), Tag.Location)
     End Sub
+    ' SurCnvSec: Tag twice at interval 100, the first station typed as 250 over the offered 0, the second taken with
+    ' Enter: the second default is the station entered plus the interval, so the tags read 250 and 350.
+    <Fact>
+    Public Sub SurCnvSec_NextTagStationFollowsTheStationEntered()
+        Dim Doc As Document = TestHost.NewDrawing()
+        DotNetSupp.GenRegistry.RegPutValue("C3DTools", "SurCnvSec", "IntOpt", 100.0)
+        HostIO.Feed({"Tag", "10,20", "250", "55.5", "30,20", "", ""})
+        SurCmdUtils.SectToPlan()
+        Assert.Equal({"250\P55.5", "350\P55.5"}, ModelEntities(Of MText)(Doc.Database).Select(Function(M) M.Contents).ToArray())
+    End Sub
 
     ' SurConLab: Import of a .clc file with two label lines gives two contour label groups on the only surface; Export
     ' of all of them writes the same definition back.
