@@ -864,6 +864,22 @@ Public Class SurfaceTests
         Assert.Equal({New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0), New Point3d(0, 10, 0)}, Enumerable.Range(0, 4).Select(Function(I) Sq.GetVertexAt(CShort(I))).ToArray())
         Assert.Equal(New Point3d(-10, 5, 0), Fcs(1).GetVertexAt(2))
     End Sub
+    ' SurFacCmd: Restore on the three 3D lines of the triangle (0,0,1) (10,0,2) (0,10,3) with DELOBJ 3 (delete all
+    ' defining geometry): one 3D face through the three corners, and the lines erased.
+    <Fact>
+    Public Sub SurFacCmd_RestoreErasesTheLinesAtDelobj3()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddEntity(Doc.Database, New Line(New Point3d(0, 0, 1), New Point3d(10, 0, 2)))
+        AddEntity(Doc.Database, New Line(New Point3d(10, 0, 2), New Point3d(0, 10, 3)))
+        AddEntity(Doc.Database, New Line(New Point3d(0, 10, 3), New Point3d(0, 0, 1)))
+        Autodesk.AutoCAD.ApplicationServices.Application.SetSystemVariable("DELOBJ", 3)
+        HostIO.Feed({"Restore", "ALL"})
+        SurCmdUtils.FaceCmds()
+        Dim Fce As Face = Assert.Single(ModelEntities(Of Face)(Doc.Database))
+        Dim Vts As Point3d() = Enumerable.Range(0, 4).Select(Function(I) Fce.GetVertexAt(CShort(I))).ToArray()
+        Assert.Contains(New Point3d(0, 0, 1), Vts) : Assert.Contains(New Point3d(10, 0, 2), Vts) : Assert.Contains(New Point3d(0, 10, 3), Vts)
+        Assert.Empty(ModelEntities(Of Line)(Doc.Database))
+    End Sub
 
     ' dsmw_maketin: (dsmw_maketin '("data.asc") "LISPTIN" p1 p2) with a window round the upper row of the grid file:
     ' T, and a TIN named LISPTIN holding the three nodes inside the window.
