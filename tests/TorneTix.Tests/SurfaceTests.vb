@@ -607,6 +607,7 @@ Public Class SurfaceTests
         Dim Lab As MText = Labs.Single(Function(M) Math.Abs(M.Location.X - 25) < 0.001 AndAlso Math.Abs(M.Location.Y - 25) < 0.001)
         Assert.Equal(12.5, Double.Parse(Lab.Contents, Globalization.CultureInfo.InvariantCulture), 6)
     End Sub
+
     ' SurDrwMes: the same window and Average labels on the plane z = -20 + x/10, all below zero: still one label per cell
     ' holding the mean of its corners (-17.5 at 25,25 from -20, -20, -15, -15; -12.5 at 75,25).
     <Fact>
@@ -760,6 +761,7 @@ Public Class SurfaceTests
         Assert.Equal("100\P55.5", Tag.Contents)
         AssertNear(New Point3d(10, 20, 0), Tag.Location)
     End Sub
+
     ' SurCnvSec: Tag twice at interval 100, the first station typed as 250 over the offered 0, the second taken with
     ' Enter: the second default is the station entered plus the interval, so the tags read 250 and 350.
     <Fact>
@@ -864,6 +866,7 @@ Public Class SurfaceTests
         Assert.Equal({New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0), New Point3d(0, 10, 0)}, Enumerable.Range(0, 4).Select(Function(I) Sq.GetVertexAt(CShort(I))).ToArray())
         Assert.Equal(New Point3d(-10, 5, 0), Fcs(1).GetVertexAt(2))
     End Sub
+
     ' SurFacCmd: Restore on the three 3D lines of the triangle (0,0,1) (10,0,2) (0,10,3) with DELOBJ 3 (delete all
     ' defining geometry): one 3D face through the three corners, and the lines erased.
     <Fact>
