@@ -318,6 +318,30 @@ Public Class SurfaceDialogTests
         Assert.All(Pts, Sub(P) Assert.Equal(50.0, P.Position.Z, 6))
     End Sub
 
+    ' SurExtObj: TINs "G" (over 0–20) and "H" (over 100–120), border only, one layer "Border" for both (no <Surface>
+    ' token) with Empty ticked: the layer is emptied once, before the first surface, so both outlines stay on it.
+    <Fact>
+    Public Sub ExtractBordersOfTwoSurfacesToOneLayer()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(0, 20, 0, 20, 10, 50, 0, 0))
+        AddTin(Doc.Database, "H", Plane(100, 120, 0, 20, 10, 60, 0, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of ListBox)(F, "SurLst").SetSelected(0, True)
+                                    Ctl(Of ListBox)(F, "SurLst").SetSelected(1, True)
+                                    For Each Tog As String In {"FacTog", "PntTog", "MajTog", "MinTog"}
+                                        Ctl(Of CheckBox)(F, Tog).Checked = False
+                                    Next
+                                    Ctl(Of CheckBox)(F, "BdrTog").Checked = True
+                                    Ctl(Of TextBox)(F, "BdrLay").Text = "Border"
+                                    Ctl(Of CheckBox)(F, "BdrEmp").Checked = True
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurExtractObjs())
+        Dim Bdrs As List(Of Curve) = ModelEntities(Of Curve)(Doc.Database).Where(Function(C) C.Layer = "Border").ToList
+        Assert.Equal(2, Bdrs.Count)
+        Assert.Single(Bdrs, Function(C) C.GeometricExtents.MinPoint.X >= 100)
+    End Sub
+
     ''' <summary>SurFilExp: the drawing's first TIN (Kind "Grd": grid) exported in the format Fmt into a new folder (returned).</summary>
     Private Shared Function ExportTin(ByVal Fmt As String, Optional ByVal Kind As String = "Tin") As String
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N"))
