@@ -486,6 +486,36 @@ Public Class SurfaceDialogTests
         End Try
     End Sub
 
+    ' SurFilCvt, Multiple tab: the same 3 x 3 grid listed, an output folder chosen and the default format (CSV points):
+    ' the 9 points in grid.csv in that folder, nothing beside the source.
+    <Fact>
+    Public Sub ConvertBatchToCsvInOutputFolder()
+        TestHost.NewDrawing()
+        Dim SrcDir As String = IO.Path.GetDirectoryName(TempFile("")), OutDir As String = TempFile("")
+        Dim Src As String = TempFile(".asc")
+        IO.Directory.CreateDirectory(OutDir)
+        Dim Hed As New GridSupport.GridHeader With {.DesStr = "test", .EasMin = 0, .NorMin = 0, .EasMax = 20, .NorMax = 20, .ElvMin = 10, .ElvMax = 14,
+            .NumRow = 3, .NumCol = 3, .CelWid = 10, .CelHgt = 10, .NulVal = -32767}
+        Dim Dat(2, 2) As Double
+        For R As Integer = 0 To 2 : For C As Integer = 0 To 2 : Dat(R, C) = 10 + R + C : Next : Next
+        ComSurFileIO.WriteGridFile(Src, 0, Hed, Dat)
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of TabControl)(F, "TabCon").SelectedTab = Ctl(Of TabPage)(F, "CnvMul")
+                                        Ctl(Of DataGridView)(F, "MulGrd").Rows.Add(IO.Path.GetFileName(Src), SrcDir & IO.Path.DirectorySeparatorChar)
+                                        Ctl(Of TextBox)(F, "OutFol").Text = OutDir
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurConvert())
+            Assert.False(IO.File.Exists(IO.Path.ChangeExtension(Src, ".csv")))
+            Dim Lns As String() = IO.File.ReadAllLines(IO.Path.Combine(OutDir, IO.Path.GetFileNameWithoutExtension(Src) & ".csv")).Where(Function(L) L.Trim.Length > 0).ToArray
+            Assert.Equal(9, Lns.Length)
+            Assert.Contains(Lns, Function(L) L.Replace(" ", "").StartsWith("20,20,14"))
+        Finally
+            IO.File.Delete(Src) : IO.File.Delete(IO.Path.ChangeExtension(Src, ".csv")) : IO.Directory.Delete(OutDir, True)
+        End Try
+    End Sub
+
     ' SurGrdPth (TIN method): a plane rising 10 % eastward, path at 5 % from (55,55) picked northward: a feature line
     ' whose every leg climbs 5 %.
     <Fact>
