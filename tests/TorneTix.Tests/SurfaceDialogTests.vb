@@ -540,6 +540,32 @@ Public Class SurfaceDialogTests
         Next
     End Sub
 
+    ' SurGrdPth (polyline method): a plane rising 5 % toward azimuth 357, a 5 % path from (55,55) in steps of 5 up to a
+    ' length of 18. The sweep offers headings 321–360 and 0–33; the pick at (56,100) (azimuth 1.3) takes heading 1, and
+    ' the best heading from there is -3, up the plane: 4 steps along it (20 > 18), ending at
+    ' (55 - 20 sin 3°, 55 + 20 cos 3°) = (53.953, 74.973), without a second direction prompt.
+    <Fact>
+    Public Sub GradePathFollowsHeadingWestOfNorth()
+        Dim Doc = TestHost.NewDrawing("55,55", "56,100", "")
+        Dim Azm As Double = 357 * Math.PI / 180
+        AddTin(Doc.Database, "G", Plane(0, 100, 0, 100, 10, 100, 0.05 * Math.Sin(Azm), 0.05 * Math.Cos(Azm)))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of RadioButton)(F, "MthPol").Checked = True
+                                    Ctl(Of ComboBox)(F, "SurNam").Text = "G"
+                                    Ctl(Of NumericUpDown)(F, "PerGrd").Value = 5
+                                    Ctl(Of NumericUpDown)(F, "HorVal").Value = 5
+                                    Ctl(Of NumericUpDown)(F, "TolVal").Value = 0.99D
+                                    Ctl(Of NumericUpDown)(F, "MaxVal").Value = 18
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurGradePath())
+        Dim Fl As CivDbs.FeatureLine = Assert.Single(ModelEntities(Of CivDbs.FeatureLine)(Doc.Database))
+        Dim Vts As List(Of Point3d) = Fl.GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d).ToList
+        Assert.Equal(5, Vts.Count)
+        Assert.Equal(53.953, Vts(4).X, 2)
+        Assert.Equal(74.973, Vts(4).Y, 2)
+    End Sub
+
     ' SurIncVol (one surface): a flat 10 x 10 surface at 10, elevations 0 to 10 every 5: cut 1000, 500, 0 between the
     ' surface and a plane raised to each elevation.
     <Fact>
