@@ -884,6 +884,31 @@ Public Class SurfaceTests
         Assert.Empty(ModelEntities(Of Line)(Doc.Database))
     End Sub
 
+    ' SurValFil: the valley z = 100 + |x - 50|/2 + y/10 and a centerline 3D polyline (50,0,105)-(50,100,115) 5 above its
+    ' floor, interval 25: at each plan station 0, 25 … 100 a level line across the valley between its walls, from
+    ' (40, s, 105 + s/10) to (60, s, 105 + s/10).
+    <Fact>
+    Public Sub SurValFil_DrawsCrossLinesAtThePlanStations()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Xyz As New List(Of Double)
+        For X As Double = 0 To 100 Step 10
+            For Y As Double = 0 To 100 Step 10
+                Xyz.AddRange({X, Y, 100 + Math.Abs(X - 50) / 2 + Y / 10})
+            Next
+        Next
+        MakeTin(Doc.Database, "EG", Xyz.ToArray)
+        Dim Cl As ObjectId = AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(50, 0, 105), New Point3d(50, 100, 115)}), False))
+        HostIO.Feed({Hex(Cl), "25"})
+        SurCmdUtils.ValleyFill()
+        Dim Lns As List(Of Line) = ModelEntities(Of Line)(Doc.Database)
+        Assert.Equal({0.0, 25, 50, 75, 100}, Lns.Select(Function(L) Math.Round(L.StartPoint.Y, 6)).OrderBy(Function(Y) Y).ToArray())
+        For Each Ln As Line In Lns
+            Assert.Equal(40.0, Math.Min(Ln.StartPoint.X, Ln.EndPoint.X), 6)
+            Assert.Equal(60.0, Math.Max(Ln.StartPoint.X, Ln.EndPoint.X), 6)
+            Assert.Equal(105 + Ln.StartPoint.Y / 10, Ln.StartPoint.Z, 6)
+        Next
+    End Sub
+
     ' dsmw_maketin: (dsmw_maketin '("data.asc") "LISPTIN" p1 p2) with a window round the upper row of the grid file:
     ' T, and a TIN named LISPTIN holding the three nodes inside the window.
     <Fact>
