@@ -9,7 +9,7 @@ Public Class SupportPointTests
         Dim Pts As New List(Of Point2d) From {New Point2d(5, 1), New Point2d(1, 1), New Point2d(5, 1), New Point2d(0, 2)}
         Dim Kept As New List(Of Point2d)(Pts)
         SupExtPoint2d.PurgeDups(Kept, True)
-        Assert.Equal(Pts.ToArray, Kept.ToArray)
+        Assert.Equal({New Point2d(5, 1), New Point2d(1, 1), New Point2d(0, 2)}, Kept.ToArray)
         Dim Sorted As New List(Of Point2d)(Pts)
         SupExtPoint2d.PurgeDups(Sorted)
         Assert.Equal({New Point2d(0, 2), New Point2d(1, 1), New Point2d(5, 1)}, Sorted.ToArray)
