@@ -89,7 +89,8 @@ Public Class LegendsTests
         Return Rows
     End Function
 
-    ' GenLtpLeg: lines drawn in FENCE and GAS; a new legend at 0,0 lists each linetype used and its comment, tagged LL1, with its sample blocks.
+    ' GenLtpLeg: lines drawn in FENCE and GAS; a new legend at 0,0 lists each linetype used and its comment, tagged LL1, with its sample blocks;
+    ' the data rows start below the title and header rows, so the headers (row 1) stay.
     <Fact>
     Public Sub LinetypeLegendPlaced()
         Dim Doc As Document = TestHost.NewDrawing("0,0")
@@ -101,6 +102,7 @@ Public Class LegendsTests
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Tbl As Table = ParcelsTests.Ents(Of Table)(Doc).Single()
             Assert.Equal("LL1", CStr(Tbl.GetXDataForApplication("DSCT_UPDATE").AsArray()(1).Value))
+            Assert.Equal({"Example", "Name", "Description"}, {CStr(Tbl.Cells(1, 0).Value), CStr(Tbl.Cells(1, 1).Value), CStr(Tbl.Cells(1, 2).Value)})
             Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
             Assert.True(Bt.Has("ZLT-FENCE"))
             Assert.True(Bt.Has("ZLT-GAS"))
