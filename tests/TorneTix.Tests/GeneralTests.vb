@@ -54,6 +54,26 @@ Public Class GeneralTests
         Assert.Equal({"2,3,4", "4,6,8"}, FiguresTests.Verts3d(Doc, Oid).Select(Function(P) R(P)).ToArray())
     End Sub
 
+    ' GenSclXyz from 0,0 by X 2, Y 3, Z 4 on a hatch (one polyline loop 0,0 10,0 10,10 0,10) and a spline given by control points
+    ' 0,0,0 10,0,0 10,10,0: the loop becomes 0,0 20,0 20,30 0,30 and the control points 0,0,0 20,0,0 20,30,0.
+    <Fact>
+    Public Sub ScaleByAxisHatchAndSpline()
+        Dim Doc As Document = TestHost.NewDrawing("ALL", "0,0", "2", "3", "4")
+        Dim Hat As New Hatch()
+        Hat.AppendLoop(HatchLoopTypes.Outermost, New Point2dCollection({New Point2d(0, 0), New Point2d(10, 0), New Point2d(10, 10), New Point2d(0, 10)}), New DoubleCollection({0, 0, 0, 0}))
+        Dim Hid As ObjectId = AddEnt(Doc, Hat)
+        Dim Cps As New Point3dCollection({New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 10, 0)})
+        Dim Sid As ObjectId = AddEnt(Doc, New Spline(2, False, False, False, Cps, New DoubleCollection({0, 0, 0, 1, 1, 1}), New DoubleCollection(), 0, 0))
+        GenCmdUtils.ScaleXYZ()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Lop As HatchLoop = CType(T.GetObject(Hid, OpenMode.ForRead), Hatch).GetLoopAt(0)
+            Assert.Equal({"0,0", "20,0", "20,30", "0,30"}, Lop.Polyline.Cast(Of BulgeVertex).Select(Function(B) B.Vertex.X & "," & B.Vertex.Y).ToArray())
+            Dim Spl As Spline = CType(T.GetObject(Sid, OpenMode.ForRead), Spline)
+            Assert.Equal({"0,0,0", "20,0,0", "20,30,0"}, Enumerable.Range(0, Spl.NumControlPoints).Select(Function(I) R(Spl.GetControlPointAt(I))).ToArray())
+            T.Commit()
+        End Using
+    End Sub
+
     ' GenSclXyz with equal factors: nothing changes, the user is sent to SCALE.
     <Fact>
     Public Sub ScaleByAxisEqualFactors()
