@@ -54,7 +54,8 @@ Public Class SupportRuleTests
     End Sub
 
     ' SupExtPolyline: clockwise test, collinear vertices removed, a reversed copy keeps its start vertex,
-    ' and Audit closes a polyline whose ends meet (dropping the repeated last vertex).
+    ' and Audit closes a polyline whose ends meet (dropping the repeated last vertex); Weed (20 degrees) drops the vertex
+    ' 11,10 whose legs (5.7 and 354.3 degrees) turn by 11.4 across north, and keeps the end vertex 10,20.
     <Fact>
     Public Sub PolylineHelpers()
         TestHost.NewDrawing()
@@ -82,6 +83,10 @@ Public Class SupportRuleTests
             SupExtPolyline.Audit(Far)
             Assert.False(Far.Closed)
             Assert.Equal(4, Far.NumberOfVertices)
+        End Using
+        Using Wed As Polyline = Pline(False, 0, 0, 10, 0, 11, 10, 10, 20)
+            SupExtPolyline.Weed(Wed, 20, 1, 100)
+            Assert.Equal({New Point2d(0, 0), New Point2d(10, 0), New Point2d(10, 20)}, Enumerable.Range(0, Wed.NumberOfVertices).Select(Function(I) Wed.GetPoint2dAt(I)).ToArray())
         End Using
     End Sub
 
