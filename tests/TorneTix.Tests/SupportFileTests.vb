@@ -61,7 +61,8 @@ Public Class SupportFileTests
         End Try
     End Sub
 
-    ' SupExtXmlFile: coordinates come in pairs or triples by srsDimension (any case, default 2); attributes match without case.
+    ' SupExtXmlFile: coordinates come in pairs or triples by srsDimension (any case, default 2), blanks around and between the
+    ' numbers ignored and a partial last pair or triple skipped; attributes match without case.
     <Fact>
     Public Sub XmlCoordinatesAndAttributes()
         Dim Doc As New XmlDocument
@@ -76,6 +77,9 @@ Public Class SupportFileTests
         Assert.True(SupExtXmlFile.Contains(Att, "srsdimension"))
         Assert.Equal("3", SupExtXmlFile.TryFetch(Att, "SrsDimension", "2"))
         Assert.Equal("x", SupExtXmlFile.TryFetch(Att, "none", "x"))
+        Doc.LoadXml("<r><d> 1  2, 3 4 </d><e srsDimension=""3"">1 2 3 4 5 6 7 8</e></r>")
+        Assert.Equal({New Point3d(1, 2, 0), New Point3d(3, 4, 0)}, SupExtXmlFile.Coordinates(Doc.DocumentElement("d")).ToArray())
+        Assert.Equal({New Point3d(1, 2, 3), New Point3d(4, 5, 6)}, SupExtXmlFile.Coordinates(Doc.DocumentElement("e")).ToArray())
     End Sub
 
     ' MapSupport: the map file dialogs offer the formats MapFile handles; the export list names the shapefile the
