@@ -158,7 +158,7 @@ Public Class ParcelsTests
         Assert.Matches("B\s+400", Out)
     End Sub
 
-    ' ParBrkAll: two crossing lines break into four pieces.
+    ' ParBrkAll: two crossing lines break into four pieces; a single line, which meets nothing, stays whole.
     <Fact>
     Public Sub BreakAllAtCrossings()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -168,6 +168,11 @@ Public Class ParcelsTests
         ParCmdUtils.BreakAll()
         Assert.Contains("Total of (4) Objects Remain", TestHost.Output.ToString())
         Assert.Equal(4, Ents(Of Line)(Doc).Count)
+        Doc = TestHost.NewDrawing()
+        HostIO.Feed(H(AddEnt(Doc, New Line(New Point3d(0, 5, 0), New Point3d(10, 5, 0)))))
+        ParCmdUtils.BreakAll()
+        Assert.Contains("Total of (1) Objects Remain", TestHost.Output.ToString())
+        Assert.Equal(1, Ents(Of Line)(Doc).Count)
     End Sub
 
     ' ParDedInp: from 0,0 bearing N90E 100 then N0E 100, End: two lines drawn, closure reported, script written.
