@@ -45,6 +45,19 @@ Public Class ContoursTests
         Dim Lst As List(Of Polyline) = Plines(Doc)
         Assert.Equal({8.0, 10.0, 12.0}, Lst.Select(Function(P) P.Elevation).ToArray())
         Assert.Equal({"MIN", "MAJ", "MIN"}, Lst.Select(Function(P) P.Layer).ToArray())
+        ' A fourth contour over the second in plan, at elevation 5: the fence meets both at the same distance, 2, and they
+        ' take 10 and 12 between the first's 8 and the third's 14.
+        Doc = TestHost.NewDrawing("Interval", "2", "Layers", "MAJ", "MIN", "5,0", "5,10", "8")
+        Contours(Doc, 0, 0, 0)
+        Dim Dup As ObjectId = FiguresTests.AddPoly(Doc, False, 0, 2, 10, 2)
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CType(T.GetObject(Dup, OpenMode.ForWrite), Polyline).Elevation = 5
+            T.Commit()
+        End Using
+        PlcCmdUtils.SetElevations()
+        Lst = Plines(Doc)
+        Assert.Equal({8.0, 14.0}, {Lst(0).Elevation, Lst(2).Elevation})
+        Assert.Equal({10.0, 12.0}, {Lst(1).Elevation, Lst(3).Elevation}.OrderBy(Function(E) E).ToArray())
     End Sub
 
     ' PlcGrpCmd Add: two contours grouped as "POND" make the group DSCG_POND holding both; Ungroup removes it again.
