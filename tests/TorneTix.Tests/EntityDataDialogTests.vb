@@ -103,6 +103,25 @@ Public Class EntityDataDialogTests
         Assert.Equal(0.0, AllOf(Of Polyline)(Doc)(0).Elevation)
     End Sub
 
+    ' EntDatPrp Save with no rows writes a map of 0 rows; Load of that file, after a row was added, leaves the grid empty.
+    <Fact>
+    Public Sub PropertyMapEmptyFileLoads()
+        TestHost.NewDrawing()
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "entdatprp_empty.opx")
+        Dim Cnt As Integer = -1
+        FormDriver.AnswerNextFileDialog(Fil)
+        FormDriver.AnswerNextFileDialog(Fil)
+        Drive(New EntDataProp(), Sub(F)
+                                     F.FilSav.PerformClick()
+                                     F.WrkGrd.Rows.Add()
+                                     F.FilLod.PerformClick()
+                                     Cnt = F.WrkGrd.RowCount
+                                     F.Cancel.PerformClick()
+                                 End Sub)
+        Assert.Equal("0", IO.File.ReadAllLines(Fil)(0))
+        Assert.Equal(0, Cnt)
+    End Sub
+
     ' EntDatPrp on the extended-data table: a line on layer ROADS with an empty LAY field, row LAY<->Layer, properties to data: LAY reads ROADS.
     <Fact>
     Public Sub PropertyToExtendedData()
