@@ -209,6 +209,21 @@ Public Class GeneralFileTests
         Assert.Contains("DS> Found (2) Columns, (1) Rows.", O)
         Assert.Contains("Stakes", O)
         Assert.Contains("P1    12.5", O)
+        ' The same header and row in a table whose style suppresses the title: row 0 is the header, and the row is found as before.
+        Dim Doc As Document = TestHost.NewDrawing()
+        Oid = CurvesTests.AddEnt(Doc, New Table())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Tbl As Table = CType(T.GetObject(Oid, OpenMode.ForWrite), Table)
+            Tbl.SetSize(2, 2)
+            Tbl.Cells(0, 0).TextString = "Name" : Tbl.Cells(0, 1).TextString = "Value" : Tbl.Cells(1, 0).TextString = "P1" : Tbl.Cells(1, 1).TextString = "12.5"
+            CType(T.GetObject(Tbl.TableStyle, OpenMode.ForWrite), TableStyle).IsTitleSuppressed = True
+            T.Commit()
+        End Using
+        HostIO.Feed({FiguresTests.H(Oid), "List"})
+        GenCmdUtils.TableOutput()
+        O = FiguresTests.Out()
+        Assert.Contains("DS> Found (2) Columns, (1) Rows.", O)
+        Assert.Contains("P1    12.5", O)
     End Sub
 
     ' GenTblOut: a table (title, headers Lot / Area (sq m) / Owner name, rows A 12.5 Li and B 300 Ng) picked, Save as
