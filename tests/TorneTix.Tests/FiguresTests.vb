@@ -354,6 +354,17 @@ Public Class FiguresTests
         Assert.Equal({100.0, 105.0, 110.0}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
     End Sub
 
+    ' FigGrdElv proJect: 10,0 -> 0,5 -> 20,0 projected on the line from 10,0 at 100 to 20,0 at 110: the middle vertex's foot, 0,0,
+    ' lies 10 before the start, so it takes 100 - 10 * 10 / 10 = 90.
+    <Fact>
+    Public Sub GradeByProjection()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, 10, 0, 0, 0, 5, 0, 20, 0, 0)
+        HostIOFeed(H(Oid), "proJect", "", "", "100", "110")
+        FigCmdUtils.Grade()
+        Assert.Equal({100.0, 90.0, 110.0}, Verts3d(Doc, Oid).Select(Function(P) Math.Round(P.Z, 6)).ToArray())
+    End Sub
+
     ' FigGrdElv Elevations on a feature line 100,100 → 130,100 → 130,140 → 180,140 at 0, from its beginning at 100 to its end at 112: legs 30, 40, 50 of 120 give 100, 103, 107, 112.
     <Fact>
     Public Sub GradeFeatureLineByElevations()
