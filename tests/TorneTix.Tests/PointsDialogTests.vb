@@ -944,6 +944,27 @@ Public Class PointsDialogTests
         Assert.Equal(1070.71068, Pnt2.Easting, 5)
     End Sub
 
+    ' PntAddTrv, raw file read (Open): a PRJ file's last group, with no AC line after it, still gives its row (points 1 and 2);
+    ' an SDR22 shot's slope distance is its 10-wide field, 100 (not 0 from a 16-wide cut into the vertical angle); a GSI
+    ' record with a zero word 81 reads easting 0.000 (not an error).
+    <Theory>
+    <InlineData("raw.prj", "AC,OS|PN,1|XC,5000|YC,1000|ZC,100|AC,SS|PN,2|HZ,45.0000", "StoPnt", "1,2")>
+    <InlineData("raw.sdr", "00NMSDR22 V03-05|09F100010002   100.000   90.0000   45.0000IP", "SlpDis", "100")>
+    <InlineData("raw.gsi", "11....+00000001 81..10+00000000 82..10+00002000 83..10+00010000 ", "RawEas", "0.000")>
+    Public Sub TraverseRawFileRead(ByVal Nam As String, ByVal Txt As String, ByVal Col As String, ByVal Expected As String)
+        TestHost.NewDrawing()
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & Nam)
+        IO.File.WriteAllText(Fil, Txt.Replace("|", vbCrLf) & vbCrLf)
+        Dim Got As String = ""
+        FormDriver.AnswerNextFileDialog(Fil)
+        Drive(New PntAddTraverse(), Sub(F)
+                                        F.TbrOpn.PerformClick()
+                                        Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                        Got = String.Join(",", Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) Not R.IsNewRow).Select(Function(R) CStr(R.Cells(Col).Value)))
+                                    End Sub)
+        Assert.Equal(Expected, Got)
+    End Sub
+
     ' PntCogBlk: group _All Points into block PB (its tags matched to the fields by name): one insert at each point, attributes filled;
     ' RAWDESCRIPTION and FULLDESCRIPTION take the point's raw and full description (no description keys: both the raw one),
     ' and the field FullDescription falls to the tag DESCRIPTION by name containment.
