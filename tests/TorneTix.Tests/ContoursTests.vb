@@ -60,6 +60,20 @@ Public Class ContoursTests
         Assert.Equal({10.0, 12.0}, {Lst(1).Elevation, Lst(3).Elevation}.OrderBy(Function(E) E).ToArray())
     End Sub
 
+    ' PlcSetElv: interval 0.2 (major 1), first elevation 100 across six contours: 100 and 101 (reached by five additions of
+    ' 0.2, 101.00000000000001 in doubles) are major, the four between minor.
+    <Fact>
+    Public Sub SetElevationsFractionalInterval()
+        Dim Dir As String = CStr(DotNetSupp.GenRegistry.RegGetValue("C3DTools", "PlcSetElv", "PrcDir", "Up"))
+        Dim Lines As New List(Of String)
+        If Dir <> "Up" Then Lines.Add("Direction")
+        Lines.AddRange({"Interval", "0.2", "Layers", "MAJ", "MIN", "5,0", "5,10", "100"})
+        Dim Doc As Document = TestHost.NewDrawing(Lines.ToArray())
+        Contours(Doc, 0, 0, 0, 0, 0, 0)
+        PlcCmdUtils.SetElevations()
+        Assert.Equal({"MAJ", "MIN", "MIN", "MIN", "MIN", "MAJ"}, Plines(Doc).Select(Function(P) P.Layer).ToArray())
+    End Sub
+
     ' PlcGrpCmd Add: two contours grouped as "POND" make the group DSCG_POND holding both; Ungroup removes it again.
     <Fact>
     Public Sub ContourGroupAddAndUngroup()
