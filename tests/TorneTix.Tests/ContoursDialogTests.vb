@@ -114,6 +114,35 @@ Public Class ContoursDialogTests
         Assert.Equal({New Point2d(0, 0), New Point2d(10, 0), New Point2d(10, 5)}, Enumerable.Range(0, Lst(0).NumberOfVertices).Select(Function(I) Lst(0).GetPoint2dAt(I)).ToArray())
     End Sub
 
+    ' PlcShpRed: a shapefile with field ELEV picked, then in the same dialog another with field Z (105): only <Z> is listed,
+    ' so it is the elevation field and the contour is drawn at 105 (not a lookup of the first file's ELEV).
+    <Fact>
+    Public Sub ShapefileChosenAgain()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Fils As New List(Of String)
+        For Each Fld As String In {"ELEV", "Z"}
+            Fils.Add(IO.Path.Combine(TempDir(), "contours.shp"))
+            Using Shp As New ShapeFile
+                Shp.Create(Fils.Last, ShapeSupport.ShapeType.Polyline)
+                Shp.AddField(Fld, "N", 10, 0)
+                Shp.WritePoints(New List(Of List(Of Point3d)) From {New List(Of Point3d) From {New Point3d(0, 0, 0), New Point3d(10, 0, 0)}})
+                Shp.WriteData(New Dictionary(Of String, String) From {{Fld, "105"}})
+            End Using
+        Next
+        FormDriver.AnswerNextFileDialog(Fils(0))
+        FormDriver.AnswerNextFileDialog(Fils(1))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As PlcShapeRead = CType(F, PlcShapeRead)
+                                    Frm.ShpSel.PerformClick()
+                                    Frm.ShpSel.PerformClick()
+                                    Frm.Accept.PerformClick()
+                                End Sub)
+        Using Dlg As New PlcShapeRead()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
+        Assert.Equal({105.0}, FiguresTests.AllOf(Of Polyline)(Doc).Select(Function(P) P.Elevation).ToArray())
+    End Sub
+
     ' PlcShpRed with a shapefile of points: "does not contain polylines" and nothing is drawn.
     <Fact>
     Public Sub ShapefileOfPointsRefused()
