@@ -944,6 +944,29 @@ Public Class PointsDialogTests
         Assert.Equal(1070.71068, Pnt2.Easting, 5)
     End Sub
 
+    ' PntAddTrv: after a shot at azimuth 45 from point 1, a shot from point 2 with no angle type is not computed (its
+    ' coordinates stay blank), rather than taking the previous row's azimuth.
+    <Fact>
+    Public Sub TraverseShotWithoutAngleType()
+        TestHost.NewDrawing()
+        Dim Raw As String = "x"
+        Drive(New PntAddTraverse(), Sub(F)
+                                        Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "WrkGrd")
+                                        Dim R0 As Integer = Grd.Rows.Add()
+                                        Grd("ShtCod", R0).Value = "SP" : Grd("StoPnt", R0).Value = "1"
+                                        Grd("RawNor", R0).Value = "5000" : Grd("RawEas", R0).Value = "1000" : Grd("RawElv", R0).Value = "100"
+                                        For Each Shot As String() In {New String() {"1", "2", "AZ"}, New String() {"2", "3", ""}}
+                                            Dim R As Integer = Grd.Rows.Add()
+                                            Grd("ShtCod", R).Value = "TR" : Grd("OccPnt", R).Value = Shot(0) : Grd("StoPnt", R).Value = Shot(1)
+                                            Grd("AngTyp", R).Value = Shot(2) : Grd("HorAng", R).Value = "45" : Grd("VerAng", R).Value = ""
+                                            Grd("SlpDis", R).Value = "100" : Grd("InsHgt", R).Value = "0" : Grd("RodHgt", R).Value = "0"
+                                        Next
+                                        F.CalCrd.PerformClick()
+                                        Raw = CStr(Grd("RawNor", 2).Value)
+                                    End Sub)
+        Assert.Equal("", Raw)
+    End Sub
+
     ' PntAddTrv, raw file read (Open): a PRJ file's last group, with no AC line after it, still gives its row (points 1 and 2);
     ' an SDR22 shot's slope distance is its 10-wide field, 100 (not 0 from a 16-wide cut into the vertical angle); a GSI
     ' record with a zero word 81 reads easting 0.000 (not an error).
