@@ -61,17 +61,20 @@ Public Class ContoursTests
     End Sub
 
     ' PlcSetElv: interval 0.2 (major 1), first elevation 100 across six contours: 100 and 101 (reached by five additions of
-    ' 0.2, 101.00000000000001 in doubles) are major, the four between minor.
-    <Fact>
-    Public Sub SetElevationsFractionalInterval()
+    ' 0.2, 101.00000000000001 in doubles) are major, the four between minor. Interval 0 (no major interval) sets all six to
+    ' 100 on the minor layer.
+    <Theory>
+    <InlineData("0.2", "MAJ MIN MIN MIN MIN MAJ")>
+    <InlineData("0", "MIN MIN MIN MIN MIN MIN")>
+    Public Sub SetElevationsFractionalInterval(ByVal Interval As String, ByVal Layers As String)
         Dim Dir As String = CStr(DotNetSupp.GenRegistry.RegGetValue("C3DTools", "PlcSetElv", "PrcDir", "Up"))
         Dim Lines As New List(Of String)
         If Dir <> "Up" Then Lines.Add("Direction")
-        Lines.AddRange({"Interval", "0.2", "Layers", "MAJ", "MIN", "5,0", "5,10", "100"})
+        Lines.AddRange({"Interval", Interval, "Layers", "MAJ", "MIN", "5,0", "5,10", "100"})
         Dim Doc As Document = TestHost.NewDrawing(Lines.ToArray())
         Contours(Doc, 0, 0, 0, 0, 0, 0)
         PlcCmdUtils.SetElevations()
-        Assert.Equal({"MAJ", "MIN", "MIN", "MIN", "MIN", "MAJ"}, Plines(Doc).Select(Function(P) P.Layer).ToArray())
+        Assert.Equal(Layers.Split(" "c), Plines(Doc).Select(Function(P) P.Layer).ToArray())
     End Sub
 
     ' PlcGrpCmd Add: two contours grouped as "POND" make the group DSCG_POND holding both; Ungroup removes it again.
