@@ -314,7 +314,7 @@ Public Class ParObjData
         FldLst.Items.AddRange(ColNam.ToArray)
         ' Every field is reselected whenever the parcel selection changes, so earlier field
         ' choices are lost.
-        FldAll.PerformClick()
+        FldAll_Click(Nothing, Nothing)
         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Collecting Parcel Fields ... " & Now.Subtract(StrTim).TotalSeconds.ToString("0.0000 Seconds"), True)
         GenSystem.DoEvents()
 
@@ -373,7 +373,7 @@ Public Class ParObjData
         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Collecting Site Parcel Data ... " & Now.Subtract(StrTim).TotalSeconds.ToString("0.0000 Seconds"), True)
         GenSystem.DoEvents()
         ' Selecting all parcels also rebuilds the field list.
-        ParAll.PerformClick()
+        ParAll_Click(Nothing, Nothing)
 
     End Sub
 

@@ -284,7 +284,7 @@ Public Class ParObjData
             FldLst.Items.AddRange(fldCol.ToArray)
             ' Any field choice made earlier is replaced by all fields after each parcel selection
             ' change.
-            Call FldAll.PerformClick()
+            Call FldAll_Click(Nothing, Nothing)
 
             Call EchoString(ActEdt, "DS> Collecting Parcel Fields ... " & Now.Subtract(IniTim).TotalSeconds.ToString("0.0000 Seconds"), True)
             Call GenSystem.DoEvents()
@@ -343,7 +343,7 @@ Public Class ParObjData
         Call GenSystem.DoEvents()
 
         '>>>>> Gather Fields
-        Call ParAll.PerformClick()
+        Call ParAll_Click(Nothing, Nothing)
 
     End Sub
 

@@ -155,10 +155,8 @@ Public Class ParObjData
                                         ITMval.Assign(PlnPrc.SitNam)
                                     Case Else
                                         ' A property collected from other parcels but absent on
-                                        ' this one makes Item throw, and leaving the Using block
-                                        ' without Commit discards every polyline and record made
-                                        ' so far.
-                                        ITMval.Assign(PlnPrc.ExtDat.Item(ITMfld.Name))
+                                        ' this one is left empty.
+                                        If PlnPrc.ExtDat.ContainsKey(ITMfld.Name) Then ITMval.Assign(PlnPrc.ExtDat.Item(ITMfld.Name))
                                 End Select
                             Next
                             ' AddRecord needs the ObjectId that exists only after AppendEntity.
@@ -286,7 +284,7 @@ Public Class ParObjData
             FldLst.Items.AddRange(FldAlc.ToArray)
             ' Each change of parcel selection resets the field list to fully selected, so earlier
             ' field picks are lost.
-            FldAll.PerformClick()
+            FldAll_Click(Nothing, Nothing)
             EchoString(ActEdt, "DS> Collecting Parcel Fields ... " & Now.Subtract(NowStr).TotalSeconds.ToString("0.0000 Seconds"), True) : DND.GenSystem.DoEvents()
         End If
     End Sub
@@ -330,7 +328,7 @@ Public Class ParObjData
         Me.TblNam.Text = SrcSit.Text.ToUpper & "-ODTABLE"
         Me.LayLst.Text = SrcSit.Text & "-Polylines"
         EchoString(ActEdt, "DS> Collecting Site Parcel Data ... " & Now.Subtract(NowStr).TotalSeconds.ToString("0.0000 Seconds"), True) : DND.GenSystem.DoEvents()
-        ParAll.PerformClick()
+        ParAll_Click(Nothing, Nothing)
     End Sub
     Private Sub ShoHlp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShoHlp.Click
         ShowHelp(ActEdt, ObjKey)
