@@ -68,10 +68,10 @@ Public Module Parcels
         ' The new parcel is found by comparing ids before and after the segments are added; the
         ' last and first entries are tried before a full scan, and only the first new id found is
         ' used.
-        If Not ParLst.Contains(LstLst(LstLst.Count - 1)) Then                           'If Last Not In List
+        If LstLst.Count > 0 AndAlso Not ParLst.Contains(LstLst(LstLst.Count - 1)) Then  'If Last Not In List
 
             AddOid = LstLst(LstLst.Count - 1)
-        ElseIf Not ParLst.Contains(LstLst(0)) Then                                      'If First Not In List
+        ElseIf LstLst.Count > 0 AndAlso Not ParLst.Contains(LstLst(0)) Then             'If First Not In List
 
             AddOid = LstLst(0)
         Else                                                                            'For Each Lot

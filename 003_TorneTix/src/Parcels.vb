@@ -39,9 +39,9 @@ Public Module Parcels
       ' Parcel ids taken before and after AddFromEntity are compared to find the parcel the
       ' polyline created. The last id is checked first, then the first id, then every id. If none
       ' is new, Null is returned and nothing is renamed.
-      If Not ParOids.Contains(ParOids2.Item(ParOids2.Count - 1)) Then
+      If ParOids2.Count > 0 AndAlso Not ParOids.Contains(ParOids2.Item(ParOids2.Count - 1)) Then
          RtnOid = ParOids2.Item(ParOids2.Count - 1)
-      ElseIf Not ParOids.Contains(ParOids2.Item(0)) Then
+      ElseIf ParOids2.Count > 0 AndAlso Not ParOids.Contains(ParOids2.Item(0)) Then
          RtnOid = ParOids2.Item(0)
       Else
          For Each ParOid As ObjectId In ParOids2

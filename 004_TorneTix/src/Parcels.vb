@@ -57,9 +57,9 @@ Public Module Parcels
         Dim SegIds1 As ObjectIdCollection = SitObj.GetParcelIds
         ' The new parcel is the id that was missing from the snapshot. The last and first ids are
         ' checked before scanning, so the usual cases skip the loop.
-        If Not SegIds.Contains(SegIds1(SegIds1.Count - 1)) Then
+        If SegIds1.Count > 0 AndAlso Not SegIds.Contains(SegIds1(SegIds1.Count - 1)) Then
             AddPolyline = SegIds1(SegIds1.Count - 1)
-        ElseIf Not SegIds.Contains(SegIds1(0)) Then
+        ElseIf SegIds1.Count > 0 AndAlso Not SegIds.Contains(SegIds1(0)) Then
             AddPolyline = SegIds1(0)
         Else
             For Each SegIdTst As ObjectId In SegIds1
@@ -360,7 +360,8 @@ Public Module Parcels
                     ExtObj.ObjOid = ParObj.ObjectId
                     ExtObj.ParNam = ParObj.Name
                     ExtObj.PerVal = Length2D(ParObj)
-                    ExtObj.PlnObj = ParObj.BaseCurve
+                    Dim BasObj As Autodesk.AutoCAD.DatabaseServices.Entity = ParObj.BaseCurve
+                    If TypeOf (BasObj) Is Polyline3d Then ExtObj.PlnObj = ToPolyline(CType(BasObj, Polyline3d)) Else ExtObj.PlnObj = BasObj
                     ' Direction is taken from the base curve outline of the parcel.
                     ExtObj.ClkWis = Clockwise(ExtObj.PlnObj)
                     ExtObj.SitNam = SitObj.Name
@@ -746,7 +747,7 @@ Public Module Parcels
             End Select
 
             'Add property
-            If Not ComObj.Definitions.Contains(NewDef) Then
+            If ComObj.Definitions.IndexOf(NewDef.Name) = -1 Then
                 ComObj.Definitions.Add(NewDef)
             End If
 
