@@ -168,6 +168,7 @@ Public Module PipCmdUtils
 
         ' Forced pick stays on for the whole loop and is turned off after it ends.
         SupExtEditor.ActEdt().TurnForcedPickOn()
+        Try
 
         Dim exitPrc As Boolean = False
         ' The loop repeats until a selection prompt returns anything other than OK; only then is
@@ -423,9 +424,11 @@ Public Module PipCmdUtils
             End If
         End While
 
+        Finally
         SupExtEditor.ActEdt().TurnForcedPickOff()
         SupExtEditor.DrawClear(SupExtEditor.ActEdt())
         RemoveHandler Core.Application.DocumentManager.MdiActiveDocument.Editor.PointMonitor, AddressOf PipeHoverCallBack
+        End Try
 
     End Sub
 
