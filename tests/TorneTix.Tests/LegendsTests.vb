@@ -52,6 +52,45 @@ Public Class LegendsTests
         Assert.Equal(10000.0, Math.Round(Plns.Last().Area, 3))
     End Sub
 
+    ''' <summary>Appends a lightweight polyline through X, Y, bulge triples to model space.</summary>
+    Private Shared Function AddArcPoly(ByVal Doc As Document, ByVal Closed As Boolean, ParamArray XYB As Double()) As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Pln As New Polyline()
+            For I As Integer = 0 To XYB.Length - 1 Step 3
+                Pln.AddVertexAt(I \ 3, New Point2d(XYB(I), XYB(I + 1)), XYB(I + 2), 0, 0)
+            Next
+            Pln.Closed = Closed
+            Dim Oid As ObjectId = Spc.AppendEntity(Pln)
+            T.AddNewlyCreatedDBObject(Pln, True)
+            T.Commit()
+            Return Oid
+        End Using
+    End Function
+
+    ' ParWrtDes, curves after curves: a round parcel of two half circles, 1000,1000 to 1100,1000 and back (bulges 1), whose
+    ' closing call is the curve before the first: both calls are compound tangent curves, none non-tangent. A closed outline
+    ' 2000,2000 -> 2100,2000 (half circle, centre 2050,2000) -> 2100,2100 (half circle, centre 2100,2050) -> 2000,2100 -> back:
+    ' the radii meet at 90 degrees at 2100,2000, so the second curve is non-tangent, not compound.
+    <Fact>
+    Public Sub WriteLegalDescriptionCurveAfterCurve()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Rnd As ObjectId = AddArcPoly(Doc, True, 1000, 1000, 1, 1100, 1000, 1)
+        Dim Knk As ObjectId = AddArcPoly(Doc, True, 2000, 2000, 1, 2100, 2000, 1, 2100, 2100, 0, 2000, 2100, 0)
+        Dim Txt As New List(Of String)
+        For Each Pid As ObjectId In {Rnd, Knk}
+            FormDriver.Drive(New ParLegWriter(), Sub(F As ParLegWriter)
+                                                     HostIO.Feed(ParcelsTests.H(Pid), "")
+                                                     F.SelPln.PerformClick()
+                                                     Txt.Add(F.RtfBox.Text)
+                                                 End Sub)
+        Next
+        Assert.Equal(2, Text.RegularExpressions.Regex.Matches(Txt(0), "compound tangent curve").Count)
+        Assert.DoesNotContain("non-tangent", Txt(0))
+        Assert.Contains("non-tangent curve", Txt(1))
+        Assert.DoesNotContain("compound", Txt(1))
+    End Sub
+
     ''' <summary>Adds linetype records (name, comments) and one line in each linetype to model space.</summary>
     Private Shared Sub AddLinetypeLines(ByVal Doc As Document, ByVal Y As Double, ParamArray NamCom As String())
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
