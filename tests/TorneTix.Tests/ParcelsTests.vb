@@ -93,6 +93,19 @@ Public Class ParcelsTests
         Assert.Empty(Ents(Of DBText)(Doc))
     End Sub
 
+    ' ParCnvObj on an open polyline 0,0 -> 10,0 -> 10,10 in a drawing with no parcels: it forms no parcel, so it stays, turned
+    ' red (color 1), and is listed as failed.
+    <Fact>
+    Public Sub ConvertOpenPolylineFails()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Pid As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0, 10, 10)
+        HostIO.Feed(H(Pid))
+        ParCmdUtils.Convert()
+        Assert.Empty(ParcelAreas(Doc))
+        Assert.Equal(1, Ents(Of Polyline)(Doc).Single().ColorIndex)
+        Assert.Contains("Failed To Produce Parcel !!!", TestHost.Output.ToString())
+    End Sub
+
     ' ParRenMul: parcels "Lot 1" and "Lot 2", find "Lot", replace with "Unit".
     <Fact>
     Public Sub RenameParcels()
