@@ -172,12 +172,17 @@ Public Class PipesDialogTests
         Assert.Empty(FiguresTests.AllOf(Of Network)(Doc).Where(Function(N) N.Name = "Sewer"))
     End Sub
 
-    ' With no surface in the drawing there is nothing to take heights from: Accept starts disabled.
+    ' With no surface in the drawing there is nothing to take heights from: Accept starts disabled, and stays so once a
+    ' polyline (0,0 -> 100,0) is selected.
     <Fact>
     Public Sub ConvertWithoutSurfaceRefused()
-        TestHost.NewDrawing()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        FiguresTests.AddPoly(Doc, False, 0, 0, 100, 0)
         DriveConvert(Sub(F)
                          Assert.Equal(0, F.SurLst.Items.Count)
+                         Assert.False(F.Accept.Enabled)
+                         F.SelObj.PerformClick()
+                         Assert.Equal("(1) Objects", F.ResStr.Text)
                          Assert.False(F.Accept.Enabled)
                          F.Cancel.PerformClick()
                      End Sub)
