@@ -96,4 +96,31 @@ Public Class SupportFileTests
         Assert.Contains("GPS Exchange Format (*.gpx)", Exp)
     End Sub
 
+    ' MeshFile: a mesh with no triangles exports to binary STL (an 84-byte header and count 0) and reads back empty; under
+    ' a comma-decimal culture (de-DE) the point 1.5,2.25,3 exports to CSV as "1.5,2.25,3".
+    <Fact>
+    Public Sub MeshFileEmptyStlAndCsvCulture()
+        TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-mesh-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Dim Cul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Dim Stl As String = IO.Path.Combine(Dir, "empty.stl")
+            Assert.True(New MeshFile().Export(Stl, 2))
+            Assert.Equal(84L, New IO.FileInfo(Stl).Length)
+            Dim Back As New MeshFile()
+            Back.Import(Stl)
+            Assert.Empty(Back.Triangles)
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Dim Csv As String = IO.Path.Combine(Dir, "pts.csv")
+            Dim Msh As New MeshFile()
+            Msh.Points.Add(New Point3d(1.5, 2.25, 3))
+            Assert.True(Msh.Export(Csv))
+            Assert.Equal({"1.5,2.25,3"}, IO.File.ReadAllLines(Csv))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Cul
+            IO.Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
 End Class
