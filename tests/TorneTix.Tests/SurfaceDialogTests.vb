@@ -1103,27 +1103,33 @@ Public Class SurfaceDialogTests
     End Function
 
     ' SurPadDes (lines): the same flat pad drawn as lines: the new pad, 32 slope vectors and the daylight boundary
-    ' become 34 feature lines, and the picked outline is gone.
+    ' become 34 feature lines, and the picked outline is gone. An L-shaped pad (0,0 50,0 50,20 20,20 20,50 0,50 at 105),
+    ' vectors 20 long every 10 along the sides, fans every 30 degrees: 26 side vectors and two fan vectors at each of the
+    ' 5 outer corners; the inner corner's fan is dropped and its two side vectors merge into one, so 35 vectors, with the
+    ' pad and the daylight boundary 37 feature lines.
     <Fact>
     Public Sub PadDesignDrawsLines()
-        Dim Doc = TestHost.NewDrawing()
-        AddTin(Doc.Database, "G", Plane(-100, 200, -100, 200, 25, 100, 0, 0))
-        Dim PadId As ObjectId = AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, 0, 105), New Point3d(50, 0, 105), New Point3d(50, 50, 105), New Point3d(0, 50, 105)}), True))
-        HostIO.Feed(PadId.Handle.ToString)
-        FormDriver.OnNextDialog(Sub(F)
-                                    Ctl(Of ComboBox)(F, "SurNam").Text = "G"
-                                    Ctl(Of TextBox)(F, "VecLen").Text = "20"
-                                    Ctl(Of TextBox)(F, "LinSpc").Text = "10"
-                                    Ctl(Of TextBox)(F, "AngSpc").Text = "30"
-                                    Ctl(Of CheckBox)(F, "IntMod").Checked = False
-                                    Ctl(Of CheckBox)(F, "CalVol").Checked = False
-                                    Ctl(Of CheckBox)(F, "GrpRes").Checked = False
-                                    Ctl(Of RadioButton)(F, "DrwLin").Checked = True
-                                    Click(F, "Accept")
-                                End Sub)
-        Using Dlg As New SurPadDesign() : AcApp.ShowModalDialog(Dlg) : End Using
-        Assert.Equal(34, ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count)
-        Assert.Empty(ModelEntities(Of Polyline3d)(Doc.Database))
+        For Each Pad As Tuple(Of Double(), Integer) In {Tuple.Create({0.0, 0, 50, 0, 50, 50, 0, 50}, 34), Tuple.Create({0.0, 0, 50, 0, 50, 20, 20, 20, 20, 50, 0, 50}, 37)}
+            Dim Doc = TestHost.NewDrawing()
+            AddTin(Doc.Database, "G", Plane(-100, 200, -100, 200, 25, 100, 0, 0))
+            Dim Xy As Double() = Pad.Item1
+            Dim PadId As ObjectId = AddEntity(Doc.Database, New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection(Enumerable.Range(0, Xy.Length \ 2).Select(Function(K) New Point3d(Xy(2 * K), Xy(2 * K + 1), 105)).ToArray()), True))
+            HostIO.Feed(PadId.Handle.ToString)
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of ComboBox)(F, "SurNam").Text = "G"
+                                        Ctl(Of TextBox)(F, "VecLen").Text = "20"
+                                        Ctl(Of TextBox)(F, "LinSpc").Text = "10"
+                                        Ctl(Of TextBox)(F, "AngSpc").Text = "30"
+                                        Ctl(Of CheckBox)(F, "IntMod").Checked = False
+                                        Ctl(Of CheckBox)(F, "CalVol").Checked = False
+                                        Ctl(Of CheckBox)(F, "GrpRes").Checked = False
+                                        Ctl(Of RadioButton)(F, "DrwLin").Checked = True
+                                        Click(F, "Accept")
+                                    End Sub)
+            Using Dlg As New SurPadDesign() : AcApp.ShowModalDialog(Dlg) : End Using
+            Assert.Equal(Pad.Item2, ModelEntities(Of CivDbs.FeatureLine)(Doc.Database).Count)
+            Assert.Empty(ModelEntities(Of Polyline3d)(Doc.Database))
+        Next
     End Sub
 
     ' SurPadDes: an open outline is refused and nothing is drawn.
