@@ -334,6 +334,29 @@ Public Class ParcelsTests
         Assert.Matches("Perimeter:.*112\.1699", Htm)
     End Sub
 
+    ' ParDetRep with the Easting field's header typed as "Northing" too: the report is still built, with the one Northing
+    ' column (2000, 2025); the later field of that header is left out (no easting 1040) and unticked.
+    <Fact>
+    Public Sub DetailReportSameHeaderTwice()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddParcel(Doc, "S1|A", 1000, 2000, 1040, 2000, 1040, 2025)
+        Dim Htm As String = "", EasChk As Boolean = True
+        ShowDialog(New ParDetReport(), Sub(F As ParDetReport)
+                                           Dim Eas As System.Windows.Forms.DataGridViewRow = F.FldGrd.Rows.Cast(Of System.Windows.Forms.DataGridViewRow).First(Function(R) CStr(R.Cells(0).Value) = "ParPntEas:")
+                                           IO.File.Delete(IO.Path.GetTempPath() + "tempfile.htm")
+                                           Eas.Cells(2).Value = "Northing"
+                                           F.ParLst.SelectedIndex = -1
+                                           F.ParLst.SelectedIndex = 0
+                                           Htm = IO.File.ReadAllText(IO.Path.GetTempPath() + "tempfile.htm")
+                                           EasChk = CBool(Eas.Cells(1).Value)
+                                           Eas.Cells(2).Value = "Easting"
+                                           Eas.Cells(1).Value = True
+                                       End Sub)
+        Assert.Contains("2025", Htm)
+        Assert.DoesNotContain("1040", Htm)
+        Assert.False(EasChk)
+    End Sub
+
     ' ParDrwSet: a 100 x 100 parcel, front 10 / side 5 / rear 20, front picked from 100,0 to 0,0 and rear from 0,100 to 100,100: one closed setback outline 90 x 70.
     <Fact>
     Public Sub SetbackOutline()
