@@ -167,7 +167,7 @@ Public Class PointFile
                 Dim MastFld As New List(Of String)(New String() {"DT", "ID", "PR", "VR"})
                 For cnt As Integer = 0 To csvfil.Count - 1
                     Dim csvful As String = csvfil(cnt)
-                    If csvful.Equals("AC:PR") Then Continue For
+                    If csvful.Equals("AC:PR") OrElse csvful.Equals("AC:PD") Then Continue For
                     ' Each line is split on ":". A value containing a colon keeps only the
                     ' part before it, and a line with no colon raises at csvdat(1).
                     Dim csvdat As List(Of String) = csvful.Split(":").ToList
@@ -228,6 +228,7 @@ Public Class PointFile
                 Dim PntElv As Single
                 Dim fp As Integer = FreeFile()
                 FileOpen(fp, FilNam, OpenMode.Binary)
+                Try
                 Dim txt As String
                 Dim inp As String
                 Dim des As String
@@ -267,13 +268,15 @@ Public Class PointFile
                         End If
                     Loop Until Seek(fp) >= LOF(fp)
                 End If
+                Finally
                 FileClose(fp)
+                End Try
                 _ValFil = True
             Case ".CGX"
-                ' The fixed temp name is shared with the .MDB and .ZAK branches. File.Copy
-                ' without overwrite raises if the file is still present.
+                ' The fixed temp name is shared with the .MDB and .ZAK branches. The copy
+                ' overwrites one left behind by a read that failed.
                 Dim TmpMdb As String = Path.GetTempPath & "tempfile.mdb"
-                File.Copy(FilNam, TmpMdb)
+                File.Copy(FilNam, TmpMdb, True)
                 EchoString(ActEdt(), "DS> Reading Point Table ...", False)
                 Dim dt As DataTable = DbGetDataTable(TmpMdb, "COORDS")
                 EchoString(ActEdt(), "DS> Reading Point Table ... Done.", True)
@@ -284,7 +287,7 @@ Public Class PointFile
                         cpn.Northing = dt.Rows(cnt).Item("North")
                         cpn.Easting = dt.Rows(cnt).Item("East")
                         cpn.Elevation = dt.Rows(cnt).Item("Elev")
-                        cpn.RawDescription = dt.Rows(cnt).Item("Desc")
+                        If Not IsDBNull(dt.Rows(cnt).Item("Desc")) Then cpn.RawDescription = dt.Rows(cnt).Item("Desc")
                         UpdateExtents(cpn.Location)
                         _PntLst.Add(cpn)
                     Next
@@ -297,6 +300,7 @@ Public Class PointFile
                 Dim CrdRcd As TripodDataRecord = Nothing
                 Dim fp As Integer = FreeFile()
                 FileOpen(fp, FilNam, OpenMode.Binary)
+                Try
                 FileGet(fp, CrdHdr)
                 ' The header is 38 bytes (10 + 20 + 4 + 4) and each record is 45 bytes (4 + 8
                 ' + 8 + 8 + 17). For example, a 173-byte file gives (173 - 38) / 45 = 3
@@ -316,7 +320,9 @@ Public Class PointFile
                         _PntLst.Add(cpn)
                     End If
                 Next
+                Finally
                 FileClose(fp)
+                End Try
                 _ValFil = True
             Case ".CRD"
                 Dim IsAlpha As Boolean = True
@@ -327,6 +333,7 @@ Public Class PointFile
                 Dim CrdHdr As SurvCADDAlphaHeader = Nothing
                 Dim CrdRcd As SurvCADDAlphaRecord = Nothing
                 FileOpen(fp, FilNam, OpenMode.Binary)
+                Try
                 TstNbr = LOF(fp)
                 ' The header is 104 bytes (8 + 3 x 32). A file no longer than that adds no
                 ' points but is still marked valid.
@@ -466,7 +473,9 @@ Public Class PointFile
                         End If
                     End If
                 End If
+                Finally
                 FileClose(fp)
+                End Try
                 ' Attribute files are read only for the alphanumeric and numeric layouts,
                 ' never for the abnormal layout.
                 If IsAlpha Then
@@ -745,7 +754,7 @@ Public Class PointFile
                 _ValFil = True
             Case ".MDB"
                 Dim TmpMdb As String = Path.GetTempPath & "tempfile.mdb"
-                File.Copy(FilNam, TmpMdb)
+                File.Copy(FilNam, TmpMdb, True)
                 EchoString(ActEdt(), "DS> Reading Point Table ...", False)
                 Dim dt As DataTable = DbGetDataTable(TmpMdb, "POINTS")
                 EchoString(ActEdt(), "DS> Reading Point Table ... Done.", True)
@@ -772,7 +781,7 @@ Public Class PointFile
                         If prong.ToUpper.StartsWith("STORE") Then
                             Dim prolist As List(Of String) = New List(Of String)(prong.Split(","))
                             Dim prorcd As SurveyPoint = New SurveyPoint()
-                            prorcd.Point = prolist(0).Trim.Substring(5)
+                            prorcd.Point = prolist(0).Trim.Substring(5).Trim
                             prorcd.Northing = prolist(1).Trim
                             prorcd.Easting = prolist(2).Trim
                             ' The fourth field is "elevation*description", matching the " *"
@@ -789,6 +798,7 @@ Public Class PointFile
             Case ".TDS"
                 Dim fp As Integer = FreeFile()
                 FileOpen(fp, FilNam, OpenMode.Binary)
+                Try
                 Dim txt As String
                 txt = InputString(fp, 25)
                 If txt = "TDS Construction Job File" Then
@@ -823,7 +833,9 @@ Public Class PointFile
                         Next
                     End If
                 End If
+                Finally
                 FileClose(fp)
+                End Try
                 _ValFil = True
             Case ".XLSX"
                 Dim datset As DataSet = New DataSet()
@@ -891,7 +903,7 @@ Public Class PointFile
                 datset.Clear()
             Case ".ZAK"
                 Dim TmpMdb As String = Path.GetTempPath & "tempfile.mdb"
-                File.Copy(FilNam, TmpMdb)
+                File.Copy(FilNam, TmpMdb, True)
                 EchoString(ActEdt(), "DS> Reading Point Table ...", False)
                 Dim dt As DataTable = DbGetDataTable(TmpMdb, "Coordinates")
                 EchoString(ActEdt(), "DS> Reading Point Table ... Done.", True)
@@ -902,7 +914,7 @@ Public Class PointFile
                         cpn.Northing = dt.Rows(cnt).Item("N")
                         cpn.Easting = dt.Rows(cnt).Item("E")
                         cpn.Elevation = dt.Rows(cnt).Item("Z")
-                        cpn.RawDescription = dt.Rows(cnt).Item("D")
+                        If Not IsDBNull(dt.Rows(cnt).Item("D")) Then cpn.RawDescription = dt.Rows(cnt).Item("D")
                         UpdateExtents(cpn.Location)
                         _PntLst.Add(cpn)
                     Next
@@ -987,7 +999,7 @@ Public Class PointFile
             Case ".CRD"
                 Dim csvhdr As New SurvCADDAlphaHeader
                 Dim csvrcd As New SurvCADDAlphaRecord
-                csvhdr.DatTim = Format(Now, "MM/DD/YYYY") & StrDup(32, vbNullChar)
+                csvhdr.DatTim = Format(Now, "MM/dd/yyyy") & StrDup(32, vbNullChar)
                 csvhdr.FilDes = "Created by AlreMex Civil/Survey" & StrDup(32, vbNullChar)
                 ' This is the marker text Import requires to recognise the alphanumeric
                 ' layout.
@@ -1208,7 +1220,7 @@ Public Class PointFile
                 SBx.AppendLine(StrDup(2, vbTab) & "</Style>")
                 For Each Spt As SurveyPoint In _PntLst
                     SBx.AppendLine(StrDup(3, vbTab) & "<Placemark>")
-                    SBx.AppendLine(StrDup(4, vbTab) & "<name>" & Spt.Point & "</name>")
+                    SBx.AppendLine(StrDup(4, vbTab) & "<name>" & System.Security.SecurityElement.Escape(Spt.Point) & "</name>")
                     SBx.Append(StrDup(4, vbTab) & "<description><![CDATA[<table>")
                     SBx.Append("<tr><td align='right'>Point:</td><td><b>" & Spt.Point.Replace("&", "+") & "</b></td></tr>")
                     SBx.Append("<tr><td align='right'>Description:</td><td><b>" & Spt.RawDescription.Replace("&", "+") & "</b></td></tr>")
@@ -1309,11 +1321,11 @@ Public Class PointFile
                     sw.WriteLine("<TableData>")
                     For Each Spt As SurveyPoint In _PntLst
                         sw.WriteLine(StrDup(1, vbTab) & "<PointData>")
-                        sw.WriteLine(StrDup(2, vbTab) & "<Name>" & Spt.Point & "</Name>")
+                        sw.WriteLine(StrDup(2, vbTab) & "<Name>" & System.Security.SecurityElement.Escape(Spt.Point) & "</Name>")
                         sw.WriteLine(StrDup(2, vbTab) & "<Northing>" & Spt.Northing & "</Northing>")
                         sw.WriteLine(StrDup(2, vbTab) & "<Easting>" & Spt.Easting & "</Easting>")
                         sw.WriteLine(StrDup(2, vbTab) & "<Elevation>" & Spt.Elevation & "</Elevation>")
-                        sw.WriteLine(StrDup(2, vbTab) & "<Description>" & Spt.RawDescription & "</Description>")
+                        sw.WriteLine(StrDup(2, vbTab) & "<Description>" & System.Security.SecurityElement.Escape(Spt.RawDescription) & "</Description>")
                         sw.WriteLine(StrDup(1, vbTab) & "</PointData>")
                     Next
                     sw.WriteLine("</TableData>")
