@@ -299,7 +299,7 @@ Public Class PntDescKeys
                                                     ' DataTable.Select compares text case-insensitively
                                                     ' unless CaseSensitive is set, so "Trees"/"OAK" and
                                                     ' "TREES"/"oak" count as one pair.
-                                                    Dim CmpTxt As String = "Group = '" + DscSet.Name + "' And Code = '" + DscKey.Code + "'" ' Composite Text
+                                                    Dim CmpTxt As String = "Group = '" + DscSet.Name.Replace("'", "''") + "' And Code = '" + DscKey.Code.Replace("'", "''") + "'" ' Composite Text
                                                     Dim CmpRow As DataRow() = ChgTbl.Select(CmpTxt)
                                                     If CmpRow.Length = 0 Then ' Does row already exist?
                                                         Dim NewRow As DataRow = ChgTbl.Rows.Add ' Add Row to Table
