@@ -622,7 +622,8 @@ Public Class ProjectionTests
     End Sub
 
     ' PrjBlkPlc: CSV rows (longitude, latitude, elevation, layer) placed as inserts of a block built from the columns, at their drawing places,
-    ' each on the layer its Layer column names (the column picked when the file is read).
+    ' each on the layer its Layer column names (the column picked when the file is read). The block holds one attribute a column,
+    ' 1.6 apart: at Y 0, -1.6, -3.2, -4.8.
     <Fact>
     Public Sub BlockPlaceFromCsv()
         Dim Doc = UtmDrawing()
@@ -643,6 +644,11 @@ Public Class ProjectionTests
         Assert.Equal(NorthAt34, Ins(0).Position.Y, 2)
         Assert.Equal(12.0, Ins(0).Position.Z, 6)
         Assert.Equal({"TREES-A", "TREES-B"}, Ins.Select(Function(I) I.Layer).ToArray())
+        Using Trn As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim BlkDef As BlockTableRecord = Trn.GetObject(Ins(0).BlockTableRecord, OpenMode.ForRead)
+            Dim AttY As Double() = BlkDef.Cast(Of ObjectId).Select(Function(I) Trn.GetObject(I, OpenMode.ForRead)).OfType(Of AttributeDefinition).Select(Function(A) Math.Round(A.Position.Y, 6)).ToArray()
+            Assert.Equal({0.0, -1.6, -3.2, -4.8}, AttY)
+        End Using
     End Sub
 
     ' PrjGooMap Link: a picked point as a map link holding its latitude and longitude.
