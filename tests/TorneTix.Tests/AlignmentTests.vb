@@ -916,6 +916,18 @@ Public Class AlignmentTests
         Assert.Equal({"Station,Elevation", "0,100", "60,103", "178.54,101"}, IO.File.ReadAllLines(CsvNam))
     End Sub
 
+    ' ProExpFil: with Csv saved as the type, opening Type again and pressing Enter keeps Csv, so the file is still the CSV.
+    <Fact>
+    Public Sub ProExpFilTypeEnterKeepsSavedType()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim PrfOid As ObjectId = NewProfile(AliOid)
+        Dim CsvNam As String = TempName(".csv")
+        HostIO.Feed({"Type", "Csv", "Type", "", "Proceed", PrfOid.Handle.ToString()})
+        FormDriver.AnswerNextFileDialog(CsvNam)
+        TorneTix.ProCmdUtils.ExportFile()
+        Assert.Equal({"Station,Elevation", "0,100", "60,103", "178.54,101"}, IO.File.ReadAllLines(CsvNam))
+    End Sub
+
     ' A drawing with the alignment, its sample lines and a section view of the line at station 60, written as the
     ' stand-in's drawing file (the view is added in the file, as a drawing made elsewhere would bring it) and opened.
     Private Shared Sub OpenWithSectionView()
