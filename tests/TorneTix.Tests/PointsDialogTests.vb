@@ -770,6 +770,24 @@ Public Class PointsDialogTests
         Assert.Equal({"0,0,9.5"}, XY(Pts))
     End Sub
 
+    ' PntEdtSpr, Select Number Range 2 to 3 with no row selected: the rows of points 2 and 3 become selected, point 1's does not.
+    <Fact>
+    Public Sub SpreadsheetSelectNumberRange()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 5, "A"}, {1, 1, 6, "B"}, {2, 2, 7, "C"})
+        Dim Sel As String() = Nothing
+        Drive(New PntEditSpread(), Sub(F)
+                                       Dim Grd As DataGridView = F.WrkGrd
+                                       Grd.ClearSelection()
+                                       F.ActLst.Text = "Select Number Range"
+                                       F.ValOne.Text = "2" : F.ValTwo.Text = "3"
+                                       F.CmdBeg.PerformClick()
+                                       Sel = Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) R.Selected).Select(Function(R) System.Convert.ToString(R.Cells(0).Value)).OrderBy(Function(V) V).ToArray()
+                                       F.Cancel.PerformClick()
+                                   End Sub)
+        Assert.Equal({"2", "3"}, Sel)
+    End Sub
+
     ' PntAddDif: over surface EG (flat at 100), point 1 at 5,5,97 differs by 3 (surface minus point); Accept makes point 2 at 5,5 with elevation 3.
     <Fact>
     Public Sub VerticalDifferencePoints()
