@@ -230,6 +230,18 @@ Public Class PointsTests
         Assert.Contains("Cannot Renumber (2) To (4)", TestHost.Output.ToString())
     End Sub
 
+    ' PntEdtRen: All from 10 gives 10, 11, 12; Increment -11 would take them to -1, 0 and 1: the first two are refused and kept,
+    ' 12 becomes 1.
+    <Fact>
+    Public Sub RenumberIncrementBelowOne()
+        Dim Doc As Document = TestHost.NewDrawing("All", "10", "No", "Increment", "All", "-11", "No")
+        AddCogos(Doc, {0, 0, 0, "A"}, {1, 0, 0, "B"}, {2, 0, 0, "C"})
+        PntCmdUtils.Renumber() : PntCmdUtils.Renumber()
+        Assert.Equal({1UI, 10UI, 11UI}, Cogos(Doc).Select(Function(P) P.PointNumber).ToArray())
+        Assert.Contains("Cannot Renumber (10) To (-1)", TestHost.Output.ToString())
+        Assert.Contains("Cannot Renumber (11) To (0)", TestHost.Output.ToString())
+    End Sub
+
     ' PntEdtScl: scaled by 2 about 0,0 with elevations, 1,2,3 goes to 2,4,6.
     <Fact>
     Public Sub ScalePoints()
@@ -334,6 +346,23 @@ Public Class PointsTests
         Dim Pts As List(Of CogoPoint) = Cogos(Doc)
         Assert.Equal({"200,100,10", "210,110,11"}, XY(Pts))
         Assert.Equal({"MH", "CB"}, Pts.Select(Function(P) P.RawDescription).ToArray())
+    End Sub
+
+    ' PntFilImp of files PntFilExp wrote: point 7 (N 100, E 200, Z 10, MH) comes back named "7" from the .PRO file (whose names
+    ' are right-aligned after STORE), and from the .CAL file without the "AC:PD" header line as the point's AC value.
+    <Fact>
+    Public Sub PointFileReadsBackItsOwnExport()
+        For Each Ext As String In {".pro", ".cal"}
+            Dim FilNam As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts2-round" & Ext)
+            Dim Spt As New SurveyPoint() With {.Point = "7", .Northing = 100, .Easting = 200, .Elevation = 10, .RawDescription = "MH"}
+            Dim OutFil As New PointFile() With {.SurveyPoints = New List(Of SurveyPoint)({Spt})}
+            Assert.True(OutFil.Export(FilNam))
+            Dim InpFil As New PointFile()
+            InpFil.Import(FilNam)
+            Assert.Equal("7", InpFil.SurveyPoints.Single().Point)
+            Assert.Equal(200.0, InpFil.SurveyPoints.Single().Easting, 6)
+            If Ext = ".cal" Then Assert.Equal("", InpFil.SurveyPoints.Single().Extended("AC"))
+        Next
     End Sub
 
     ''' <summary>Appends entities to model space.</summary>
