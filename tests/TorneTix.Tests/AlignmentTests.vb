@@ -890,15 +890,15 @@ Public Class AlignmentTests
         Assert.Contains(EntLst.OfType(Of MText)(), Function(M) M.Layer = "river (CUT LINE)" AndAlso M.Contents = "0+60.00")
     End Sub
 
-    ' A design profile "FG" on the alignment (PVIs at 0/100, 60/103, 178.54/101) and a profile view of it.
-    Private Shared Function NewProfile(ByVal AliOid As ObjectId) As ObjectId
+    ' A design profile "FG" on the alignment (PVIs at 0/100, 60/103, 178.54/101) and a profile view of it (unless WithView is False).
+    Private Shared Function NewProfile(ByVal AliOid As ObjectId, Optional ByVal WithView As Boolean = True) As ObjectId
         Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
             Dim PrfOid As ObjectId = Profile.CreateByLayout("FG", CivilApplication.ActiveDocument, "Main", "0", "Standard", "Standard")
             Dim PrfObj As Profile = Tr.GetObject(PrfOid, OpenMode.ForWrite)
             PrfObj.PVIs.AddPVI(0, 100)
             PrfObj.PVIs.AddPVI(60, 103)
             PrfObj.PVIs.AddPVI(178.54, 101)
-            ProfileView.Create(AliOid, New Point3d(0, -200, 0), "PV", ObjectId.Null, ObjectId.Null)
+            If WithView Then ProfileView.Create(AliOid, New Point3d(0, -200, 0), "PV", ObjectId.Null, ObjectId.Null)
             Tr.Commit()
             Return PrfOid
         End Using
@@ -909,6 +909,18 @@ Public Class AlignmentTests
     Public Sub ProExpFilWritesProfileCsv()
         Dim AliOid As ObjectId = NewAlignment()
         Dim PrfOid As ObjectId = NewProfile(AliOid)
+        Dim CsvNam As String = TempName(".csv")
+        HostIO.Feed({"Type", "Csv", "Proceed", PrfOid.Handle.ToString()})
+        FormDriver.AnswerNextFileDialog(CsvNam)
+        TorneTix.ProCmdUtils.ExportFile()
+        Assert.Equal({"Station,Elevation", "0,100", "60,103", "178.54,101"}, IO.File.ReadAllLines(CsvNam))
+    End Sub
+
+    ' ProExpFil, Csv, of a profile whose alignment has no profile view: its PVIs are written all the same.
+    <Fact>
+    Public Sub ProExpFilWithoutProfileView()
+        Dim AliOid As ObjectId = NewAlignment()
+        Dim PrfOid As ObjectId = NewProfile(AliOid, False)
         Dim CsvNam As String = TempName(".csv")
         HostIO.Feed({"Type", "Csv", "Proceed", PrfOid.Handle.ToString()})
         FormDriver.AnswerNextFileDialog(CsvNam)
