@@ -420,6 +420,28 @@ Public Class PointsDialogTests
         Assert.Equal(0, Rows)
     End Sub
 
+    ' PntEdtClu: after _All Points fills the grid with the cluster of points 1 and 2, choosing the group EMPTY (no points) empties it.
+    <Fact>
+    Public Sub ClusterEmptyGroupClearsGrid()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 1, "A"}, {0.5, 0, 3, "A"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivilApplication.ActiveDocument.PointGroups.Add("EMPTY")
+            T.Commit()
+        End Using
+        Dim Rows As New List(Of Integer)
+        Drive(New PntEditClusters(), Sub(F)
+                                         F.FndRad.Text = "1"
+                                         For Each GrpNam As String In {"_All Points", "EMPTY"}
+                                             F.GrpLst.Text = GrpNam
+                                             Rows.Add(F.WrkGrd.Rows.Cast(Of DataGridViewRow).Count(Function(R) Not R.IsNewRow))
+                                         Next
+                                         F.Cancel.PerformClick()
+                                     End Sub)
+        Assert.True(Rows(0) > 0)
+        Assert.Equal(0, Rows(1))
+    End Sub
+
     ' PntCnvBlk: an insert at 5,6 with attributes PNT 17, ELEV 12.5 and DESC MH becomes point 17 at 5,6,12.5 described MH; the insert is erased.
     <Fact>
     Public Sub ConvertBlocksToPoints()
