@@ -480,6 +480,35 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntCnvBlk, Leader Tip: block LD holds a leader from 1,2 to 3,4; its insert at 10,20 becomes a point at the tip as drawn,
+    ' 11,22,0.
+    <Fact>
+    Public Sub ConvertBlockAtLeaderTip()
+        Dim Doc As Document = TestHost.NewDrawing("ALL")
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Bt As BlockTable = CType(T.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable)
+            Dim Def As New BlockTableRecord() With {.Name = "LD"}
+            Dim DefId As ObjectId = Bt.Add(Def) : T.AddNewlyCreatedDBObject(Def, True)
+            Dim Ldr As New Leader()
+            Ldr.AppendVertex(New Point3d(1, 2, 0)) : Ldr.AppendVertex(New Point3d(3, 4, 0))
+            Def.AppendEntity(Ldr) : T.AddNewlyCreatedDBObject(Ldr, True)
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Ref As New BlockReference(New Point3d(10, 20, 0), DefId)
+            Ms.AppendEntity(Ref) : T.AddNewlyCreatedDBObject(Ref, True)
+            T.Commit()
+        End Using
+        Try
+            Drive(New PntConvBlock(), Sub(F)
+                                          F.BlkPos.Text = "Leader Tip"
+                                          F.BlkSel.PerformClick()
+                                          F.Accept.PerformClick()
+                                      End Sub)
+            Assert.Equal({"11,22,0"}, XY(Cogos(Doc)))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntCnvBlk", "BlkPos", 0)
+        End Try
+    End Sub
+
     ' PntGrpMgr: group FIRE holds points 1 and 3 (HYD); chosen, its two rows are selected; Add Description Match MH* adds point 2
     ' to them; Accept keeps FIRE as 1-3.
     <Fact>
