@@ -984,6 +984,31 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntDrwAut: with FBK Style Coding, the control row FN (2DPoly, Close) joins the points coded FN at 0,0, 10,0 and 10,10
+    ' into one closed polyline.
+    <Fact>
+    Public Sub AutoDrawFbkRowClose()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "FN"}, {10, 0, 0, "FN"}, {10, 10, 0, "FN"})
+        Try
+            Drive(New PntAutoDraw(), Sub(F)
+                                         F.OptGrp.Checked = True : F.GrpLst.Text = "_All Points"
+                                         F.PrcMth.Text = "FBK Style Coding"
+                                         F.WrkGrd.Rows.Clear()
+                                         F.WrkGrd.Rows.Add(True, "FN", "", "1", "2DPoly", "Close", False, "FENCE", "1", "Continuous", "fence")
+                                         F.Accept.PerformClick()
+                                     End Sub)
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+                Dim Pl As Polyline = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of Polyline).Single()
+                Assert.Equal(3, Pl.NumberOfVertices)
+                Assert.True(Pl.Closed)
+            End Using
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntDrwAut", "PrcMth", "Generic Connect")
+        End Try
+    End Sub
+
     ' PntAddTrv: from start point 1 at N 5000 E 1000 Z 100, a level shot at azimuth 45 over 100 gives point 2 at
     ' N 5000 + 100·cos 45° = 5070.71068, E 1070.71068, Z 100; plotted, point 2 is stored with those values (not the 3-decimal
     ' text 5070.711).
