@@ -773,6 +773,7 @@ Public Class PntDescKeys
 						OldPdk.ScaleParameter = NewPdk.ScaleParameter
 						'
 						NewPdk.Erase()
+						WrkGrd.Item(HndCol, e.RowIndex).Value = SrcPdk.Handle.Value.ToString("X")
 						'
 						NewPdk.Dispose()
 						OldPdk.Dispose()
@@ -1110,6 +1111,8 @@ Public Class PntDescKeys
 			'	Release Memory
 			'
 			PrcCiv.Dispose()
+			WrkGrd.AllowUserToAddRows = True
+			WrkGrd.ResumeLayout()
 			'
 			'	Log Results
 			'
