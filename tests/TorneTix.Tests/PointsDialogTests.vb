@@ -375,6 +375,23 @@ Public Class PointsDialogTests
         Assert.Contains("No Points Found", TestHost.Output.ToString())
     End Sub
 
+    ' PntCogBlk: with group _All Points chosen but no block, OK says Block Not Found and inserts nothing; the dialog stays open.
+    <Fact>
+    Public Sub CogoBlockWithoutBlock()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {1, 2, 3, "A"})
+        Drive(New PntCogoBlock(), Sub(F)
+                                      F.GrpLst.Text = "_All Points"
+                                      F.Accept.PerformClick()
+                                      F.Cancel.PerformClick()
+                                  End Sub)
+        Assert.Contains("Block Not Found", TestHost.Output.ToString())
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+            Assert.Empty(Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of BlockReference))
+        End Using
+    End Sub
+
     ' PntEdtClu: points 1 and 2 lie 0.5 apart (radius 1): by default a new point 4 is made at their average 0.25,0,2.
     <Fact>
     Public Sub ClusterToNewPoint()
