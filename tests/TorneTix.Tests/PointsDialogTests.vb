@@ -552,6 +552,31 @@ Public Class PointsDialogTests
         End Using
     End Sub
 
+    ' PntGrpMgr: group FIRE (points 1 and 3) copied as FIRE2 (answered in the InputBox): the copy is listed, no error is shown.
+    <Fact>
+    Public Sub GroupManagerCopiesGroup()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "HYD"}, {1, 0, 0, "MH 1"}, {2, 0, 0, "HYD"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Points.GroupAdd("FIRE")
+            Points.GroupPointsSet("FIRE", New List(Of String) From {"1", "3"})
+            T.Commit()
+        End Using
+        Dim Listed As Boolean = False
+        Drive(New PntGroupMgr(), Sub(F)
+                                     F.GrpLst.SelectedItem = "FIRE"
+                                     FormDriver.OnNextDialog(Sub(Box As Form)
+                                                                 Box.Controls.OfType(Of TextBox)().Single().Text = "FIRE2"
+                                                                 Box.DialogResult = DialogResult.OK
+                                                             End Sub)
+                                     F.GrpCpy.PerformClick()
+                                     Listed = F.GrpLst.Items.Contains("FIRE2")
+                                     F.Cancel.PerformClick()
+                                 End Sub)
+        Assert.True(Listed)
+        Assert.DoesNotContain("Error Copying Group", TestHost.Output.ToString())
+    End Sub
+
     ' PntGrpMgr: New TEMP (its name answered in the InputBox), Add All into it, then Cancel: the drawing keeps only _All Points.
     <Fact>
     Public Sub GroupManagerCancelDropsNewGroup()
