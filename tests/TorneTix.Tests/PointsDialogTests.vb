@@ -1026,6 +1026,34 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntDrwAut: a polyline drawn by Generic Connect (row FN), then SDMS Figure Code from the group with no data file named and
+    ' Delete Previous on: Data File Not Found, and the earlier polyline is still there.
+    <Fact>
+    Public Sub AutoDrawSdmsWithoutFileKeepsPrevious()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "FN"}, {10, 0, 0, "FN"})
+        Try
+            For Each Mth As String In {"Generic Connect", "SDMS Figure Code"}
+                Drive(New PntAutoDraw(), Sub(F)
+                                             F.OptGrp.Checked = True : F.GrpLst.Text = "_All Points"
+                                             F.PrcMth.Text = Mth
+                                             F.SvyFil.Text = "" : F.DelOld.Checked = True
+                                             F.WrkGrd.Rows.Clear()
+                                             F.WrkGrd.Rows.Add(True, "FN", "", "1", "2DPoly", "Open", False, "FENCE", "1", "Continuous", "fence")
+                                             F.Accept.PerformClick()
+                                             If F.Visible Then F.Cancel.PerformClick()
+                                         End Sub)
+            Next
+            Assert.Contains("Data File Not Found", TestHost.Output.ToString())
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
+                Assert.Single(Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of Polyline))
+            End Using
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntDrwAut", "PrcMth", "Generic Connect")
+        End Try
+    End Sub
+
     ' PntDrwAut: with FBK Style Coding, the control row FN (2DPoly, Close) joins the points coded FN at 0,0, 10,0 and 10,10
     ' into one closed polyline.
     <Fact>
