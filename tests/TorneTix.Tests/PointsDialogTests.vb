@@ -863,14 +863,16 @@ Public Class PointsDialogTests
         Assert.Equal({"0,0,9.5"}, XY(Pts))
     End Sub
 
-    ' PntEdtSpr, Select Number Range 2 to 3 with no row selected: the rows of points 2 and 3 become selected, point 1's does not.
+    ' PntEdtSpr, Select Number Range 2 to 3 with no row selected: the rows of points 2 and 3 become selected, point 1's does not,
+    ' nor the row whose point name was edited to A1.
     <Fact>
     Public Sub SpreadsheetSelectNumberRange()
         Dim Doc As Document = TestHost.NewDrawing()
-        AddCogos(Doc, {0, 0, 5, "A"}, {1, 1, 6, "B"}, {2, 2, 7, "C"})
+        AddCogos(Doc, {0, 0, 5, "A"}, {1, 1, 6, "B"}, {2, 2, 7, "C"}, {3, 3, 8, "D"})
         Dim Sel As String() = Nothing
         Drive(New PntEditSpread(), Sub(F)
                                        Dim Grd As DataGridView = F.WrkGrd
+                                       Grd.Rows.Cast(Of DataGridViewRow).Single(Function(R) System.Convert.ToString(R.Cells(0).Value) = "4").Cells(0).Value = "A1"
                                        Grd.ClearSelection()
                                        F.ActLst.Text = "Select Number Range"
                                        F.ValOne.Text = "2" : F.ValTwo.Text = "3"
