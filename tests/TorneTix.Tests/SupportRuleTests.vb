@@ -216,6 +216,11 @@ Public Class SupportRuleTests
         Dim Ell As New List(Of Point3d) From {New Point3d(0, 0, 0), New Point3d(2, 0, 0), New Point3d(2, 1, 0), New Point3d(1, 1, 0), New Point3d(1, 2, 0), New Point3d(0, 2, 0)}
         Assert.Equal(3.5, Triangulation.Triangulate(Ell, False).Sum(Function(T) T.Area2D), 6)
         Assert.Equal(3.0, Triangulation.Triangulate(Ell, True).Sum(Function(T) T.Area2D), 6)
+        ' A repeated point is dropped: the same 4 triangles over the 10 by 8 rectangle, none reaching the outer vertices.
+        Dim Dup As New List(Of Point3d)(Pts) From {New Point3d(4, 3, 5)}
+        Dim DupTris As List(Of TorneTix.Triangle) = Triangulation.Triangulate(Dup, False)
+        Assert.Equal(4, DupTris.Count)
+        Assert.Equal(80.0, DupTris.Sum(Function(T) T.Area2D), 6)
     End Sub
 
     ' SupExtEditor.TransPaperToModel through the managed acedTrans: paper display coordinates to the world, through
