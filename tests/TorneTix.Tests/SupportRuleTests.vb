@@ -196,6 +196,22 @@ Public Class SupportRuleTests
         Assert.Equal(Hit, Half.IntersectPoint(Vert))
         Dim Miss As New Segment(New Point3d(30, -10, 0), New Point3d(30, 10, 0))
         Assert.False(Miss.Intersects(Half))
+        ' Arcs meet in plan whatever their elevations: a half circle of radius 5 about (10,0) at Z 3 cuts Half at
+        ' X 7.5, Y Sqrt(25 - 2.5 ^ 2) = 4.330127.
+        Dim Raised As New Segment(New Point3d(5, 0, 3), New Point3d(15, 0, 3), -1.0)
+        Assert.True(Raised.Intersects(Half))
+        Dim Cut As Point2d = Raised.IntersectPoint(Half)
+        Assert.Equal(7.5, Cut.X, 6)
+        Assert.Equal(4.330127, Math.Abs(Cut.Y), 6)
+    End Sub
+
+    ' TorneTix.vb Segment: an arc's length runs from its start to its end, whatever its radius: a half circle of
+    ' radius 5 is 5 Pi long, in plan and (lying flat) in space.
+    <Fact>
+    Public Sub SegmentArcLength()
+        Dim Half As New Segment(New Point3d(0, 0, 0), New Point3d(10, 0, 0), -1.0)
+        Assert.Equal(5 * Math.PI, Half.Length2D, 6)
+        Assert.Equal(5 * Math.PI, Half.Length3D, 6)
     End Sub
 
     ' Triangulation.Triangulate: every point is used, the triangles tile the hull (areas add up) and none holds
