@@ -239,6 +239,22 @@ Public Class SupportRuleTests
         Assert.Equal(80.0, DupTris.Sum(Function(T) T.Area2D), 6)
     End Sub
 
+    ' SurfaceModel.TinSurface.Contours: a contour through a corner that lies on its level runs from that corner to
+    ' the opposite side. A(0,0,10) on level 10, B(10,0,20) above, C(0,10,0) below: BC is at 10 halfway, at (5,5).
+    <Fact>
+    Public Sub TinContourThroughCorner()
+        TestHost.NewDrawing()
+        Dim Tin As New SurfaceModel.TinSurface
+        Tin.ShowProgress = False
+        Tin.ShowPrompt(False)
+        Tin.SetPoints(New List(Of Point3d) From {New Point3d(0, 0, 10), New Point3d(10, 0, 20), New Point3d(0, 10, 0)})
+        Tin.SetTriangleIds(New List(Of TinTriangle) From {New TinTriangle With {.Id1 = 0, .Id2 = 1, .Id3 = 2}})
+        Dim Con As List(Of Point3d) = Assert.Single(Tin.Contours(New List(Of Double) From {10.0})).OrderBy(Function(P) P.X).ToList
+        Assert.Equal(2, Con.Count)
+        Assert.True(Near(New Point3d(0, 0, 10), Con(0)))
+        Assert.True(Near(New Point3d(5, 5, 10), Con(1)))
+    End Sub
+
     ' SupExtEditor.TransPaperToModel through the managed acedTrans: paper display coordinates to the world, through
     ' the current view's target and twist (the host here has no paper space viewports, so PSDCS is the DCS).
     <Fact>
