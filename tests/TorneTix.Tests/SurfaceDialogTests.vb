@@ -594,6 +594,29 @@ Public Class SurfaceDialogTests
         End Using
     End Sub
 
+    ' SurIncVol (one surface), base: the same surface at 10, elevations 5 and 10: the base box shows the first
+    ' elevation, 5.00, and the base button takes it off the elevation column, 5 and 10 becoming 0 and 5.
+    <Fact>
+    Public Sub IncrementalVolumesBaseElevation()
+        Dim Doc = TestHost.NewDrawing()
+        AddTin(Doc.Database, "G", Plane(0, 10, 0, 10, 10, 10, 0, 0))
+        FormDriver.OnNextDialog(Sub(F)
+                                    Ctl(Of CheckBox)(F, "SecTog").Checked = False
+                                    Ctl(Of ComboBox)(F, "PriNam").Text = "G"
+                                    Ctl(Of NumericUpDown)(F, "BegElv").Value = 5
+                                    Ctl(Of NumericUpDown)(F, "EndElv").Value = 10
+                                    Ctl(Of NumericUpDown)(F, "IntVal").Value = 5
+                                    Click(F, "AddInt")
+                                    Ctl(Of ToolStripButton)(F, "BasUse").Checked = False
+                                    Ctl(Of ToolStripButton)(F, "PrcLst").PerformClick()
+                                    Assert.Equal("5.00", Ctl(Of ToolStripTextBox)(F, "BasElv").Text)
+                                    Ctl(Of ToolStripButton)(F, "BasUse").PerformClick()
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "ResGrd")
+                                    Assert.Equal({0.0, 5.0}, Enumerable.Range(0, 2).Select(Function(I) CDbl(Grd(0, I).Value)).ToArray)
+                                End Sub)
+        AcApp.ShowModalDialog(New SurVolumeIncr())
+    End Sub
+
     ' SurVolCal: base plane at 0 and comparison plane at 2 over 10 x 10, fill factor 1.5: unadjusted fill 200, adjusted 300.
     <Fact>
     Public Sub VolumesBetweenPlanes()
