@@ -857,7 +857,8 @@ Public Class SurfaceDialogTests
     End Sub
 
     ' SurShpRed: a point shapefile of 4 points with an ELEV field (10, 11, 12, 13), picked through the dialog's own file
-    ' button (which selects the first field): a TIN "spots" of 4 points from 10 to 13.
+    ' button (which selects the first field): a TIN "spots" of 4 points from 10 to 13. Picked a second time, its 2
+    ' fields are listed once.
     <Fact>
     Public Sub ShapeReadMakesTin()
         Dim Doc = TestHost.NewDrawing()
@@ -876,8 +877,11 @@ Public Class SurfaceDialogTests
         End Using
         Try
             FormDriver.AnswerNextFileDialog(Fil)
+            FormDriver.AnswerNextFileDialog(Fil)
             FormDriver.OnNextDialog(Sub(F)
                                         Click(F, "ShpSel")
+                                        Click(F, "ShpSel")
+                                        Assert.Equal(2, Ctl(Of ListBox)(F, "FldLst").Items.Count)
                                         Assert.Equal("ELEV", Ctl(Of ListBox)(F, "FldLst").Text)
                                         Assert.Equal("Numeric", Ctl(Of Label)(F, "FldTyp").Text)
                                         Assert.Equal("4", Ctl(Of Label)(F, "PntCnt").Text)
