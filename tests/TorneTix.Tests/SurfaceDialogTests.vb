@@ -935,6 +935,36 @@ Public Class SurfaceDialogTests
         End Try
     End Sub
 
+    ' SurPltAll (TIN, subdivision mesh): one triangle (0,0,10) (10,0,12) (0,10,14) in a .net file, vertical scale 2 from
+    ' base 0: one face on the corners at 20, 24 and 28.
+    <Fact>
+    Public Sub PlotAllTinAsScaledMesh()
+        Dim Doc = TestHost.NewDrawing()
+        Dim Src As String = TempFile(".net")
+        Dim Tin As New SurfaceModel.TinSurface With {.IsValid = True}
+        Tin.SetPoints(New List(Of Point3d) From {New Point3d(0, 0, 10), New Point3d(10, 0, 12), New Point3d(0, 10, 14)})
+        Tin.SetTriangleIds(New List(Of TinSupport.TinTriangle) From {New TinSupport.TinTriangle With {.Id1 = 0, .Id2 = 1, .Id3 = 2}})
+        Assert.True(Tin.SaveFile(Src))
+        Try
+            FormDriver.AnswerNextFileDialog(Src)
+            FormDriver.OnNextDialog(Sub(F)
+                                        Click(F, "FilSel")
+                                        Ctl(Of RadioButton)(F, "DrwSdm").Checked = True
+                                        Ctl(Of CheckBox)(F, "DrwInt").Checked = True
+                                        Ctl(Of CheckBox)(F, "DrwExt").Checked = False
+                                        Ctl(Of ComboBox)(F, "VerExg").Text = "2"
+                                        Ctl(Of TextBox)(F, "VerBas").Text = "0"
+                                        Click(F, "Accept")
+                                    End Sub)
+            Using Dlg As New SurPlotAll() : AcApp.ShowModalDialog(Dlg) : End Using
+            Dim Msh As SubDMesh = Assert.Single(ModelEntities(Of SubDMesh)(Doc.Database))
+            Assert.Equal(1, Msh.NumberOfFaces)
+            Assert.Equal({20.0, 24.0, 28.0}, Msh.Vertices.Cast(Of Point3d).Select(Function(P) P.Z).OrderBy(Function(Z) Z).ToArray)
+        Finally
+            IO.File.Delete(Src)
+        End Try
+    End Sub
+
 #End Region
 
 #Region "Rules and error paths"
