@@ -76,7 +76,7 @@ Public Module EntDataCmds
                     End If
                 End If
             End If
-            ' The commit runs on every path, including when the selected object is not a curve.
+            ' The commit runs on every path but an error, including when the object is not a curve.
             TR.Commit()
         End Using
     End Sub
