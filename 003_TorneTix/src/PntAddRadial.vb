@@ -14,8 +14,8 @@ Public Class PntAddRadial
     Dim ObjKey As String = "PntAddRad"
 
     ''' <summary>
-    ''' Only the hub point and the radius are checked before building. The azimuths and the
-    ''' increment are read as they stand.
+    ''' Only the hub point, the radius and a zero increment are checked before building. The
+    ''' azimuths and the increment are otherwise read as they stand.
     ''' </summary>
     Private Sub Accept_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Accept.Click
         Dim EndVal As Double
