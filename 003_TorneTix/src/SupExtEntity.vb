@@ -2003,12 +2003,14 @@ Public Module SupExtEntity
 
         ' Returns
         Dim RetExt As New Extents3d
+        Dim HasExt As Boolean = False
 
         ' Add Extents
         For Each ChkEnt As Entity In ChkLst
             ' An empty list returns a default Extents3d; every entity must have geometric extents,
             ' or the call throws.
-            RetExt.AddExtents(ChkEnt.GeometricExtents)
+            If HasExt Then RetExt.AddExtents(ChkEnt.GeometricExtents) Else RetExt = ChkEnt.GeometricExtents
+            HasExt = True
         Next
 
         ' Return
