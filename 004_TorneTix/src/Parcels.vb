@@ -361,7 +361,7 @@ Public Module Parcels
                     ExtObj.ParNam = ParObj.Name
                     ExtObj.PerVal = Length2D(ParObj)
                     Dim BasObj As Autodesk.AutoCAD.DatabaseServices.Entity = ParObj.BaseCurve
-                    If TypeOf (BasObj) Is Polyline3d Then ExtObj.PlnObj = ToPolyline(CType(BasObj, Polyline3d)) Else ExtObj.PlnObj = BasObj
+                    If TypeOf (BasObj) Is Polyline3d Then ExtObj.PlnObj = SupExtPolyline.ToPolyline(CType(BasObj, Polyline3d)) Else ExtObj.PlnObj = BasObj
                     ' Direction is taken from the base curve outline of the parcel.
                     ExtObj.ClkWis = Clockwise(ExtObj.PlnObj)
                     ExtObj.SitNam = SitObj.Name
