@@ -202,7 +202,7 @@ Public Class FigAcquireProps
                         If SurNams.Contains(ObjNam) = False Then
                             If SurDic.ContainsKey(ObjNam) = True Then
                                 Dim SurId As ObjectId = SurDic(ObjNam)
-                                Dim SurAbc As Autodesk.Civil.DatabaseServices.Surface = SurId.GetObject(OpenMode.ForRead)
+                                Dim SurAbc As Autodesk.Civil.DatabaseServices.Surface = SurId.GetObject(OpenMode.ForWrite)
                                 SurAbc.Rebuild()
                                 SurNams.Add(ObjNam)
                             End If
