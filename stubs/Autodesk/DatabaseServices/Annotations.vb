@@ -320,13 +320,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     ''' A spline kept by its fit points (or control points); the stand-in evaluates it as the polyline through
     ''' those points, and its control points are its fit points where it was made from fit points.
     ''' </summary>
-    Public Enum KnotParameterizationEnum
-        Chord
-        SqrtChord
-        Uniform
-        Custom
-    End Enum
-
     Public Class Spline
         Inherits Curve
         Friend FitPts As New StateList(Of Point3d)

@@ -397,4 +397,13 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
     End Class
 
+    ''' <summary>How a spline's knots follow its fit points (the host's values).</summary>
+    Public Enum KnotParameterizationEnum
+        Chord = 0
+        SqrtChord = 1
+        Uniform = 2
+        CustomParameterization = 15
+        NotDefinedParameterization = 16
+    End Enum
+
 End Namespace
