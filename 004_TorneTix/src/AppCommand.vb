@@ -264,9 +264,8 @@ Public Class AppCommand
                                 Dim OfsDis As Double = CType(StlArr.GetValue(CurIdx + 0), TypedValue).Value
                                 Dim OfsSpc As Double = CType(StlArr.GetValue(CurIdx + 1), TypedValue).Value
                                 Dim OfsHex As String = CType(StlArr.GetValue(CurIdx + 2), TypedValue).Value.ToString
-                                ' Integer.Parse with HexNumber treats eight-digit values from
-                                ' 80000000 upward as negative, so the check below skips them. More
-                                ' than eight significant digits raises an OverflowException.
+                                ' Long.Parse with HexNumber keeps handles from 80000000 upward
+                                ' positive, so the check below skips only a zero handle.
                                 Dim OfsNum As Long = Long.Parse(OfsHex, Globalization.NumberStyles.HexNumber)
                                 ' A zero handle means no offset object is linked to this slot.
                                 If OfsNum > 0 Then
@@ -305,8 +304,8 @@ Public Class AppCommand
                         Next
                     End If
                 Case Is = "FL1" ' Update Entity reference from Feature Line data link
-                    ' FL1 holds the hex handle of a feature line in item 2. The same Integer.Parse
-                    ' limits apply as for the FLO handles.
+                    ' FL1 holds the hex handle of a feature line in item 2, read as a Long like the
+                    ' FLO handles.
                     Dim FlnHex As String = CType(XdtArr(2), TypedValue).Value.ToString
                     Dim FlnNum As Long = Long.Parse(FlnHex, Globalization.NumberStyles.HexNumber)
                     Dim FlnOid As ObjectId = ActDbs.GetObjectId(False, New Handle(FlnNum), 0)
