@@ -102,11 +102,10 @@ Module ComPipes
             Dim Pip1 As NetPipe = K1.Value
 
             'Get Structure Objects
-            If GenStrings.IsValid(Pip1.BegStr) Then Pip1.BegOid = StrOids(Pip1.BegStr)
-            ' Each named end structure must have been created above under that same name,
-            ' otherwise the dictionary lookup throws. A blank name leaves the pipe end
+            If GenStrings.IsValid(Pip1.BegStr) AndAlso StrOids.ContainsKey(Pip1.BegStr) Then Pip1.BegOid = StrOids(Pip1.BegStr)
+            ' A blank name, or a structure that could not be created above, leaves the pipe end
             ' unconnected.
-            If GenStrings.IsValid(Pip1.EndStr) Then Pip1.EndOid = StrOids(Pip1.EndStr)
+            If GenStrings.IsValid(Pip1.EndStr) AndAlso StrOids.ContainsKey(Pip1.EndStr) Then Pip1.EndOid = StrOids(Pip1.EndStr)
 
             'Add Pipe
             PipOid = PipeAdd2D(NetOid, Pip1, PipSty)
