@@ -1228,10 +1228,12 @@ Public Module SupExtEntity
     Public Function Extents(ChkLst As List(Of Entity)) As Extents3d
 
         Extents = New Extents3d
+        Dim HasExt As Boolean = False
 
         For Each ChkEnt In ChkLst
 
-            Extents.AddExtents(ChkEnt.GeometricExtents)
+            If HasExt Then Extents.AddExtents(ChkEnt.GeometricExtents) Else Extents = ChkEnt.GeometricExtents
+            HasExt = True
 
         Next
 
