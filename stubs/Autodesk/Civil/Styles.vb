@@ -111,16 +111,17 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Public ReadOnly Property ContourStyle As New ContourStyle()
         Friend Plan As New StateList(Of DisplayStyle), Model As New StateList(Of DisplayStyle)
         Public Function GetDisplayStylePlan(ByVal Kind As SurfaceDisplayStyleType) As DisplayStyle
-            While Plan.Count <= CInt(Kind)
-                Plan.Add(New DisplayStyle())
-            End While
-            Return Plan(CInt(Kind))
+            Return DisplayStyleOf(Plan, Kind)
         End Function
         Public Function GetDisplayStyleModel(ByVal Kind As SurfaceDisplayStyleType) As DisplayStyle
-            While Model.Count <= CInt(Kind)
-                Model.Add(New DisplayStyle())
+            Return DisplayStyleOf(Model, Kind)
+        End Function
+        ''' <summary>Stand-in's own: a view's display style of that kind, made on first use.</summary>
+        Private Shared Function DisplayStyleOf(ByVal View As StateList(Of DisplayStyle), ByVal Kind As SurfaceDisplayStyleType) As DisplayStyle
+            While View.Count <= CInt(Kind)
+                View.Add(New DisplayStyle())
             End While
-            Return Model(CInt(Kind))
+            Return View(CInt(Kind))
         End Function
     End Class
     Public Class LabelStyleTextComponent
