@@ -129,21 +129,26 @@ Public Function GetData(ByVal PrcEnt As Autodesk.AutoCAD.DatabaseServices.Entity
                     ActTrn = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                     IsTop = True
                 End If
+                Try
                 For Each ObjIdn As Autodesk.AutoCAD.DatabaseServices.ObjectId In PlnEnt
                     If ObjIdn.IsErased Then Continue For
                     Dim BulDbl As Double = 0.0
                     Dim VtxEnt As Autodesk.AutoCAD.DatabaseServices.PolylineVertex3d = ActTrn.GetObject(ObjIdn, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
                     ' Control vertices are typed 0 and every other vertex type is typed 1.
                     Dim VtxTyp As Integer = IIf((VtxEnt.VertexType = Autodesk.AutoCAD.DatabaseServices.Vertex3dType.ControlVertex), 0, 1)
-                    If NoBulges = True Then
-                        Dim VxbArr As Array = VtxEnt.GetXDataForApplication(BulApp).AsArray
+                    Dim VxbBuf As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = Nothing
+                    If NoBulges = True Then VxbBuf = VtxEnt.GetXDataForApplication(BulApp)
+                    If VxbBuf IsNot Nothing Then
+                        Dim VxbArr As Array = VxbBuf.AsArray
                         ' Index 1 is the 1040 real that SetData writes after the 1001 application
                         ' name, so the reading and writing layouts must stay in step.
                         BulDbl = CType(VxbArr(1), Autodesk.AutoCAD.DatabaseServices.TypedValue).Value
                     End If
                     VtxLst.Add(New Vertex3d(VtxEnt.Position, BulDbl, VtxTyp))
                 Next
-                If IsTop = True Then ActTrn.Dispose()
+                Finally
+                    If IsTop = True Then ActTrn.Dispose()
+                End Try
             End If
 
         Case "Spline"

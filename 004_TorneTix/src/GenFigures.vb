@@ -203,6 +203,7 @@ Public Module GenFigures
                             ExtErs = True
                         End If
 
+                        Try
                         For Each PcbVex As ObjectId In Pl3Ent
 
                             If Not PcbVex.IsErased Then
@@ -213,9 +214,12 @@ Public Module GenFigures
                                 ' vertex type.
                                 Dim VtxFlg As Integer = CInt(IIf(Pl3Vex.VertexType = Vertex3dType.ControlVertex, 0, 1))
 
-                                If Pl3HasDat Then
+                                Dim VtxBuf As ResultBuffer = Nothing
+                                If Pl3HasDat Then VtxBuf = Pl3Vex.GetXDataForApplication(BulApp)
 
-                                    Dim VtxDat As Array = Pl3Vex.GetXDataForApplication(BulApp).AsArray()
+                                If VtxBuf IsNot Nothing Then
+
+                                    Dim VtxDat As Array = VtxBuf.AsArray()
 
                                     ' Element 0 of each vertex's buffer is the 1001 application
                                     ' name and element 1 is the bulge. This matches the layout
@@ -228,7 +232,9 @@ Public Module GenFigures
                             End If
                         Next
 
-                        If ExtErs Then ExtTrn.Dispose()
+                        Finally
+                            If ExtErs Then ExtTrn.Dispose()
+                        End Try
 
                     End If
                 End With
