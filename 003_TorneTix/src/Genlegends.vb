@@ -178,6 +178,7 @@ Public Module GenLegends
                             Dim AtrRes As PromptResult
                             AtrVal = New PromptStringOptions(vbCrLf & "DS> Prefix String:")
                             AtrVal.DefaultValue = PreStr
+                            AtrVal.UseDefaultValue = True
                             AtrRes = ActEdt.GetString(AtrVal)
                             If AtrRes.Status = PromptStatus.OK Then PreStr = AtrRes.StringResult
                         Case "Width"

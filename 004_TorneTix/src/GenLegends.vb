@@ -173,6 +173,7 @@ Public Module GenLegends
                         Case "Prefix"
                             Dim strOptPrfStr = New PromptStringOptions(vbCrLf & "DS> Prefix String:")
                             strOptPrfStr.DefaultValue = strPrfStr
+                            strOptPrfStr.UseDefaultValue = True
                             Dim strRstPrfStr = ActEdt.GetString(strOptPrfStr)
                             If (strRstPrfStr.Status = PromptStatus.OK) Then
                                 strPrfStr = strRstPrfStr.StringResult
