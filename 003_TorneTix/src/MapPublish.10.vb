@@ -65,7 +65,7 @@ Partial Public Class MapPublish
                 '-----Opacity and color
                 SrcSB.AppendLine(StrDup(6, vbTab) & "<color>" & DotNetSupp.GenColor.ToEarthABGR(UseCol) & "</color>")
                 '-----Width
-                SrcSB.AppendLine(StrDup(6, vbTab) & "<width>" & LinWid.Value.ToString & "</width>")
+                SrcSB.AppendLine(StrDup(6, vbTab) & "<width>" & LinWid.Value.ToString(Globalization.CultureInfo.InvariantCulture) & "</width>")
                 '-----Line style end
                 SrcSB.AppendLine(StrDup(5, vbTab) & "</LineStyle>")
                 '-----Style end
@@ -93,7 +93,7 @@ Partial Public Class MapPublish
                     '-----Color
                     SrcSB.AppendLine(StrDup(5, vbTab) & "color: '" & DotNetSupp.GenColor.ToJavaRGB(UseCol) & "',")
                     '-----Width
-                    SrcSB.AppendLine(StrDup(5, vbTab) & "weight: " & LinWid.Value.ToString & ",")
+                    SrcSB.AppendLine(StrDup(5, vbTab) & "weight: " & LinWid.Value.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     '-----Opacity
                     SrcSB.AppendLine(StrDup(5, vbTab) & "opacity: 1.0")
                     '-----Multi-Poly end
@@ -124,7 +124,7 @@ Partial Public Class MapPublish
                     '-----Opacity
                     SrcSB.AppendLine(StrDup(5, vbTab) & "strokeOpacity: 1.0,")
                     '-----Width
-                    SrcSB.AppendLine(StrDup(5, vbTab) & "strokeWeight: " & LinWid.Value.ToString)
+                    SrcSB.AppendLine(StrDup(5, vbTab) & "strokeWeight: " & LinWid.Value.ToString(Globalization.CultureInfo.InvariantCulture))
                     '-----Path end
                     SrcSB.AppendLine(StrDup(4, vbTab) & "});")
                     ' PthObj is declared again for the next polyline, so this line must follow

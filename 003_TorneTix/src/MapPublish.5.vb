@@ -108,6 +108,9 @@ Partial Public Class MapPublish
                 blk.Explode(colBlkExp)
               End If
             End If
+            For Each dbo As DBObject In colSurExp
+              dbo.Dispose()
+            Next
             ' A table is matched by its class name and cast to BlockReference, the type it derives
             ' from.
             If (oid.ObjectClass.Name = "AcDbTable") Then

@@ -111,7 +111,7 @@ Partial Public Class MapPublish
         StrBld.AppendLine(StrDup(4, vbTab) & "<Style>")
         StrBld.AppendLine(StrDup(5, vbTab) & "<LineStyle>")
         StrBld.AppendLine(StrDup(6, vbTab) & "<color>" & GenColor.ToEarthABGR(GenColor.Adjust(ColDat.Item1, CSng(ColAdj.Value))) & "</color>")
-        StrBld.AppendLine(StrDup(6, vbTab) & "<width>" & LinWid.Value.ToString & "</width>")
+        StrBld.AppendLine(StrDup(6, vbTab) & "<width>" & LinWid.Value.ToString(InvariantCulture) & "</width>")
         StrBld.AppendLine(StrDup(5, vbTab) & "</LineStyle>")
         StrBld.AppendLine(StrDup(5, vbTab) & "<PolyStyle>")
         StrBld.AppendLine(StrDup(6, vbTab) & "<color>" & GenColor.ToEarthABGR(GenColor.Adjust(ColDat.Item2, CSng(ColAdj.Value))) & "</color>")
@@ -149,7 +149,7 @@ Partial Public Class MapPublish
         StrBld.AppendLine(StrDup(5, vbTab) & "<LineStyle>")
         ' KML colors are aabbggrr hex, which is the reverse of .NET ARGB, hence ToEarthABGR.
         StrBld.AppendLine(StrDup(6, vbTab) & "<color>" & GenColor.ToEarthABGR(GenColor.Adjust(DrwCol, CSng(ColAdj.Value))) & "</color>")
-        StrBld.AppendLine(StrDup(6, vbTab) & "<width>" & LinWid.Value.ToString & "</width>")
+        StrBld.AppendLine(StrDup(6, vbTab) & "<width>" & LinWid.Value.ToString(InvariantCulture) & "</width>")
         StrBld.AppendLine(StrDup(5, vbTab) & "</LineStyle>")
         StrBld.AppendLine(StrDup(4, vbTab) & "</Style>")
         StrBld.AppendLine(StrDup(3, vbTab) & "</Placemark>")

@@ -293,7 +293,7 @@ Partial Public Class MapPublish
             Result.AppendLine(StrDup(6, vbTab) + "<color>" + GenColor.ToEarthABGR(UseCol) + "</color>")
             ' The same LinWid value feeds the KML width, the Leaflet weight and the Google Maps
             ' strokeWeight.
-            Result.AppendLine(StrDup(6, vbTab) + "<width>" + LinWid.Value.ToString() + "</width>")
+            Result.AppendLine(StrDup(6, vbTab) + "<width>" + LinWid.Value.ToString(Globalization.CultureInfo.InvariantCulture) + "</width>")
             Result.AppendLine(StrDup(5, vbTab) + "</LineStyle>")
             Result.AppendLine(StrDup(4, vbTab) + "</Style>")
             Result.AppendLine(StrDup(3, vbTab) + "</Placemark>")
@@ -310,7 +310,7 @@ Partial Public Class MapPublish
                 Next
                 Result.AppendLine(StrDup(4, vbTab) + "],{")
                 Result.AppendLine(StrDup(5, vbTab) + "color: '" + GenColor.ToJavaRGB(UseCol) + "',")
-                Result.AppendLine(StrDup(5, vbTab) + "weight: " + LinWid.Value.ToString() + ",")
+                Result.AppendLine(StrDup(5, vbTab) + "weight: " + LinWid.Value.ToString(Globalization.CultureInfo.InvariantCulture) + ",")
                 Result.AppendLine(StrDup(5, vbTab) + "opacity: 1.0")
                 Result.AppendLine(StrDup(3, vbTab) + "}).addTo(map);")
             Next
@@ -330,7 +330,7 @@ Partial Public Class MapPublish
                 Result.AppendLine(StrDup(5, vbTab) + "],")
                 Result.AppendLine(StrDup(5, vbTab) + "strokeColor: '" + GenColor.ToHtmlRGB(UseCol) + "',")
                 Result.AppendLine(StrDup(5, vbTab) + "strokeOpacity: 1.0,")
-                Result.AppendLine(StrDup(5, vbTab) + "strokeWeight: " + LinWid.Value.ToString())
+                Result.AppendLine(StrDup(5, vbTab) + "strokeWeight: " + LinWid.Value.ToString(Globalization.CultureInfo.InvariantCulture))
                 Result.AppendLine(StrDup(4, vbTab) + "});")
                 Result.AppendLine(StrDup(4, vbTab) + "PthObj.setMap(map);")
             Next

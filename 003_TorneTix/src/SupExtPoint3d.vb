@@ -600,7 +600,7 @@ Public Module SupExtPoint3d
         '###  ToStringXY
         '  Purpose:  Returns passed Point3d as a string with no elevation.
 
-        Return CnvPnt.X.ToString(FmtStr) & "," & CnvPnt.Y.ToString(FmtStr)
+        Return CnvPnt.X.ToString(FmtStr, System.Globalization.CultureInfo.InvariantCulture) & "," & CnvPnt.Y.ToString(FmtStr, System.Globalization.CultureInfo.InvariantCulture)
 
     End Function
 
@@ -620,7 +620,7 @@ Public Module SupExtPoint3d
         '###  ToStringYX
         '  Purpose: Returns passed Point3D as a string with no elevation.
 
-        Return CnvPnt.Y.ToString() & "," & CnvPnt.X.ToString()
+        Return CnvPnt.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CnvPnt.X.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
     End Function
 

@@ -34,6 +34,7 @@ Partial Public Class MapPublish
             TabCon.Enabled = False
             DoEvents()
 
+            Try
             additional = Convert.ToDouble(GeoFpv.Value) / 100
 
             ' ProjectX converts drawing coordinates from the DwgCod system to the LL84 system for
@@ -100,6 +101,7 @@ Partial Public Class MapPublish
                     Dim [rem] As New Dictionary(Of String, List(Of ObjectId))
                     For Each oid As ObjectId In OidLst
                         Dim ent As Entity = oid.GetObject(OpenMode.ForRead)
+                        If Not lited.ContainsKey(ent.Layer) Then Continue For
                         Dim lst As New Autodesk.AutoCAD.DatabaseServices.DBObjectCollection
                         Dim ext As New Autodesk.AutoCAD.DatabaseServices.DBObjectCollection
 
@@ -124,6 +126,10 @@ Partial Public Class MapPublish
                                 brf.Explode(ext)
                             End If
                         End If
+
+                        For Each lstObj As DBObject In lst
+                            lstObj.Dispose()
+                        Next
 
                         ' A table is exploded through its BlockReference base so its lines and
                         ' text are exported instead of the table object itself.
@@ -317,7 +323,7 @@ Partial Public Class MapPublish
                                                 sb.AppendLine(StrDup(7, vbTab) & "<coordinates>")
 
                                                 For inc As Integer = 0 To ptsTri.Count - 1
-                                                    sb.AppendLine(StrDup(8, vbTab) & ptsTri(inc).X.ToString & "," & ptsTri(inc).Y.ToString & "," & FormatSig(ptsTri(inc).Z, 16))
+                                                    sb.AppendLine(StrDup(8, vbTab) & ptsTri(inc).X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & ptsTri(inc).Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & FormatSig(ptsTri(inc).Z, 16))
                                                 Next
 
                                                 sb.AppendLine(StrDup(7, vbTab) & "</coordinates>")
@@ -361,7 +367,7 @@ Partial Public Class MapPublish
                                     sb.AppendLine(StrDup(7, vbTab) & "<coordinates>")
 
                                     For inc As Integer = 0 To ptsTrans.Count - 1
-                                        sb.AppendLine(StrDup(8, vbTab) & ptsTrans(inc).X.ToString & "," & ptsTrans(inc).Y.ToString & "," & ptsTrans(inc).Z.ToString)
+                                        sb.AppendLine(StrDup(8, vbTab) & ptsTrans(inc).X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & ptsTrans(inc).Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & ptsTrans(inc).Z.ToString(System.Globalization.CultureInfo.InvariantCulture))
                                     Next
 
                                     sb.AppendLine(StrDup(7, vbTab) & "</coordinates>")
@@ -499,10 +505,10 @@ Partial Public Class MapPublish
                                     sb.AppendLine(StrDup(5, vbTab) & "<href>" & file & "</href>")
                                     sb.AppendLine(StrDup(4, vbTab) & "</Icon>")
                                     sb.AppendLine(StrDup(4, vbTab) & "<LatLonBox>")
-                                    sb.AppendLine(StrDup(5, vbTab) & "<north>" & ext.MaxPoint.Y.ToString & "</north>")
-                                    sb.AppendLine(StrDup(5, vbTab) & "<south>" & ext.MinPoint.Y.ToString & "</south>")
-                                    sb.AppendLine(StrDup(5, vbTab) & "<east>" & ext.MaxPoint.X.ToString & "</east>")
-                                    sb.AppendLine(StrDup(5, vbTab) & "<west>" & ext.MinPoint.X.ToString & "</west>")
+                                    sb.AppendLine(StrDup(5, vbTab) & "<north>" & ext.MaxPoint.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</north>")
+                                    sb.AppendLine(StrDup(5, vbTab) & "<south>" & ext.MinPoint.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</south>")
+                                    sb.AppendLine(StrDup(5, vbTab) & "<east>" & ext.MaxPoint.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</east>")
+                                    sb.AppendLine(StrDup(5, vbTab) & "<west>" & ext.MinPoint.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</west>")
                                     sb.AppendLine(StrDup(4, vbTab) & "</LatLonBox>")
                                     sb.AppendLine(StrDup(3, vbTab) & "</GroundOverlay>")
 
@@ -771,7 +777,7 @@ Partial Public Class MapPublish
 
                         For Each zipName As String In lstZip
                             Dim zipFile As String = IO.Path.GetFileName(zipName)
-                            File.Copy(zipName, locGui + "\" + zipFile)
+                            File.Copy(zipName, locGui + "\" + zipFile, True)
                         Next
 
                         CompressZip(locGui, fileName)
@@ -792,9 +798,11 @@ Partial Public Class MapPublish
                 End Using
             End Using
 
+            Finally
             'Cleanup
             TabCon.Enabled = True
             DoEvents()
+            End Try
         Else
             ' Nothing is exported without an output file name.
             MsgBox("Output file is blank!", MsgBoxStyle.Exclamation, Text)
