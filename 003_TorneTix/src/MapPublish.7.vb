@@ -200,8 +200,8 @@ Partial Public Class MapPublish
                                                 ' example, a rotation of pi/2 (90 degrees) gives a
                                                 ' heading of 270.
                                                 MapRot = 360 - DotNetSupp.GenConvert.Rad2Deg(BlkRef.Rotation)
-                                                MapTxt.AppendLine(StrDup(7, vbTab) & "<scale>" & BlkSiz.ToString & "</scale>")
-                                                MapTxt.AppendLine(StrDup(7, vbTab) & "<heading>" & MapRot.ToString & "</heading>")
+                                                MapTxt.AppendLine(StrDup(7, vbTab) & "<scale>" & BlkSiz.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</scale>")
+                                                MapTxt.AppendLine(StrDup(7, vbTab) & "<heading>" & MapRot.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</heading>")
                                                 MapTxt.AppendLine(StrDup(7, vbTab) & "<Icon>")
                                                 MapTxt.AppendLine(StrDup(8, vbTab) & "<href>" & BlkPth & "</href>")
                                                 MapTxt.AppendLine(StrDup(7, vbTab) & "</Icon>")
@@ -301,7 +301,7 @@ Partial Public Class MapPublish
                                             MapTxt.AppendLine(StrDup(5, vbTab) & "color: '" & GenColor.ToJavaRGB(GenColor.Adjust(SupExtEntity.TrueColor(DwgEnt), CSng(Me.ColAdj.Value))) & "',")
                                             ' LinWid is passed straight through as the stroke
                                             ' weight.
-                                            MapTxt.AppendLine(StrDup(5, vbTab) & "weight: " & Me.LinWid.Value.ToString & ",")
+                                            MapTxt.AppendLine(StrDup(5, vbTab) & "weight: " & Me.LinWid.Value.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",")
                                             MapTxt.AppendLine(StrDup(5, vbTab) & "opacity: 1.0")
                                             MapTxt.AppendLine(StrDup(3, vbTab) & "}).addTo(map);")
 
@@ -317,7 +317,7 @@ Partial Public Class MapPublish
                                             ' Leaflet branch uses ToJavaRGB.
                                             MapTxt.AppendLine(StrDup(5, vbTab) & "strokeColor: '" & GenColor.ToHtmlRGB(GenColor.Adjust(SupExtEntity.TrueColor(DwgEnt), CSng(Me.ColAdj.Value))) & "',")
                                             MapTxt.AppendLine(StrDup(5, vbTab) & "strokeOpacity: 1.0,")
-                                            MapTxt.AppendLine(StrDup(5, vbTab) & "strokeWeight: " & Me.LinWid.Value.ToString)
+                                            MapTxt.AppendLine(StrDup(5, vbTab) & "strokeWeight: " & Me.LinWid.Value.ToString(System.Globalization.CultureInfo.InvariantCulture))
                                             MapTxt.AppendLine(StrDup(4, vbTab) & "});")
                                             MapTxt.AppendLine(StrDup(4, vbTab) & "PthObj.setMap(map);")
                                         End If

@@ -22,6 +22,7 @@ Partial Public Class MapPublish
             ' Keeps the options from being changed while the page is built. DoEvents lets the
             ' disabled state paint before the long loop.
             TabCon.Enabled = False : GenSystem.DoEvents()
+            Try
             Dim MapRat As Single = Convert.ToDouble(GeoFpv.Value) / 100
             ' Every ToLatLon call, and the file write, happen inside this block, before prj is
             ' disposed.
@@ -88,7 +89,7 @@ Partial Public Class MapPublish
                     Str.AppendLine(StrDup(3, vbTab) & "function initialize() {")
                     ' The map type is the first part of the GmpOpt text. The zoom is inserted
                     ' exactly as typed in ZomIni.
-                    Str.AppendLine(StrDup(4, vbTab) & "var mapOptions = {zoom: " & ZomIni.Text & ", center: new google.maps.LatLng(" & Cen.Y.ToString & ", " & Cen.X.ToString & "), mapTypeId: google.maps.MapTypeId." & GenStrings.SplitFirst(GmpOpt.Text, "") & "};")
+                    Str.AppendLine(StrDup(4, vbTab) & "var mapOptions = {zoom: " & ZomIni.Text & ", center: new google.maps.LatLng(" & Cen.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & Cen.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "), mapTypeId: google.maps.MapTypeId." & GenStrings.SplitFirst(GmpOpt.Text, "") & "};")
                     Str.AppendLine(StrDup(4, vbTab) & "var map = new google.maps.Map(document.getElementById('map-canvas'), mapOptions);")
                     For Each kvp As KeyValuePair(Of String, List(Of ObjectId)) In LayDic
                         For Each oid As ObjectId In kvp.Value
@@ -207,6 +208,11 @@ Partial Public Class MapPublish
                                     Dim hat As Hatch = ent
                                     If hat.PatternName.ToUpper = "SOLID" Then
                                         Dim hplss As List(Of KeyValuePair(Of String, Polyline)) = SupExtHatch.ToPolylines(hat)
+                                        Dim col As Color = GenColor.Adjust(SupExtEntity.TrueColor(ent), ColAdj.Value)
+                                        Str.Append(MultiPoly(prj, ent.Handle.ToString, col, hplss.ConvertAll(Function(hkv) hkv.Value)))
+                                        For Each hkv As KeyValuePair(Of String, Polyline) In hplss
+                                            hkv.Value.Dispose()
+                                        Next
                                     Else
                                         ' Patterned hatches are emitted as their individual
                                         ' pattern segments.
@@ -281,7 +287,9 @@ Partial Public Class MapPublish
                     End If
                 End Using
             End Using
-            TabCon.Enabled = True : GenSystem.DoEvents()
+            Finally
+                TabCon.Enabled = True : GenSystem.DoEvents()
+            End Try
         Else
             MsgBox("Output file is blank!", MsgBoxStyle.Exclamation, Text)
         End If
