@@ -277,8 +277,8 @@ Private Sub GenerateLeaf()
                                             ' which is the same as 0.
                                             Dim Heading As Double = 360 - GenConvert.Rad2Deg(blkR.Rotation)
 
-                                            strBld.AppendLine(StrDup(7, vbTab) + "<scale>" + imgScl.ToString + "</scale>")
-                                            strBld.AppendLine(StrDup(7, vbTab) + "<heading>" + Heading.ToString + "</heading>")
+                                            strBld.AppendLine(StrDup(7, vbTab) + "<scale>" + imgScl.ToString(System.Globalization.CultureInfo.InvariantCulture) + "</scale>")
+                                            strBld.AppendLine(StrDup(7, vbTab) + "<heading>" + Heading.ToString(System.Globalization.CultureInfo.InvariantCulture) + "</heading>")
                                             strBld.AppendLine(StrDup(7, vbTab) + "<Icon>")
                                             strBld.AppendLine(StrDup(8, vbTab) + "<href>" + imgFil + "</href>")
                                             strBld.AppendLine(StrDup(7, vbTab) + "</Icon>")
@@ -393,7 +393,7 @@ Private Sub GenerateLeaf()
                                         strBld.AppendLine(StrDup(4, vbTab) + "],{")
 
                                         strBld.AppendLine(StrDup(5, vbTab) + "color: '" + GenColor.ToJavaRGB(GenColor.Adjust(SupExtEntity.TrueColor(ent), CType(ColAdj.Value, Single))) + "',")
-                                        strBld.AppendLine(StrDup(5, vbTab) + "weight: " + LinWid.Value.ToString + ",")
+                                        strBld.AppendLine(StrDup(5, vbTab) + "weight: " + LinWid.Value.ToString(System.Globalization.CultureInfo.InvariantCulture) + ",")
                                         strBld.AppendLine(StrDup(5, vbTab) + "opacity: 1.0")
                                         strBld.AppendLine(StrDup(3, vbTab) + "}).addTo(map);")
 
@@ -408,7 +408,7 @@ Private Sub GenerateLeaf()
                                         strBld.AppendLine(StrDup(5, vbTab) + "],")
                                         strBld.AppendLine(StrDup(5, vbTab) + "strokeColor: '" + GenColor.ToHtmlRGB(GenColor.Adjust(SupExtEntity.TrueColor(ent), CType(ColAdj.Value, Single))) + "',")
                                         strBld.AppendLine(StrDup(5, vbTab) + "strokeOpacity: 1.0,")
-                                        strBld.AppendLine(StrDup(5, vbTab) + "strokeWeight: " + LinWid.Value.ToString)
+                                        strBld.AppendLine(StrDup(5, vbTab) + "strokeWeight: " + LinWid.Value.ToString(System.Globalization.CultureInfo.InvariantCulture))
                                         strBld.AppendLine(StrDup(4, vbTab) + "});")
                                         strBld.AppendLine(StrDup(4, vbTab) + "PthObj.setMap(map);")
                                     End If

@@ -28,6 +28,7 @@ Partial Public Class MapPublish
             ' The tabs stay disabled while the page is built and are enabled again after the file
             ' is written.
             TabCon.Enabled = False
+            Try
             ' DoEvents lets the form and the command line repaint between the long steps, since
             ' all of this runs on the UI thread.
             GenSystem.DoEvents()
@@ -349,6 +350,11 @@ Partial Public Class MapPublish
                                     ' hatch pattern is written as line segments.
                                     If TmpHtc.PatternName.ToUpper = "SOLID" Then
                                         PlyLst = SupExtHatch.ToPolylines(TmpHtc)
+                                        Dim HitClr As Color = GenColor.Adjust(SupExtEntity.TrueColor(GeoObj), CSng(ColAdj.Value))
+                                        GeoXml.Append(MultiPoly(Grp, GeoObj.Handle.ToString, HitClr, PlyLst.ConvertAll(Function(PlyKvp) PlyKvp.Value)))
+                                        For Each PlyKvp As KeyValuePair(Of String, Polyline) In PlyLst
+                                            PlyKvp.Value.Dispose()
+                                        Next
                                     Else
                                         Dim SegLst As List(Of Segment) = SupExtHatch.ToSegments(TmpHtc)
                                         Dim HitClr As Color = GenColor.Adjust(SupExtEntity.TrueColor(GeoObj), CSng(ColAdj.Value))
@@ -450,9 +456,10 @@ Partial Public Class MapPublish
                     End If
                 End Using
             End Using
-
+            Finally
             TabCon.Enabled = True
             GenSystem.DoEvents()
+            End Try
 
         Else
             MsgBox("Output file is blank!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Me.Text)
