@@ -718,10 +718,13 @@ Module ParCmdUtils
                                         ' end is taken.
                                         frtCrv.IntersectWith(sd1Crv, Intersect.ExtendBoth, intPnts, IntPtr.Zero, IntPtr.Zero)
                                         If intPnts.Count > 0 Then frtSd1 = SupExtPoint3d.ClosestTo(SupExtPntCollection.ToList3D(intPnts), frtCrv.EndPoint, 0)
+                                        intPnts.Clear()
                                         sd1Crv.IntersectWith(bakCrv, Intersect.ExtendBoth, intPnts, IntPtr.Zero, IntPtr.Zero)
                                         If intPnts.Count > 0 Then sd1Bak = SupExtPoint3d.ClosestTo(SupExtPntCollection.ToList3D(intPnts), sd1Crv.EndPoint, 0)
+                                        intPnts.Clear()
                                         bakCrv.IntersectWith(sd2Crv, Intersect.ExtendBoth, intPnts, IntPtr.Zero, IntPtr.Zero)
                                         If intPnts.Count > 0 Then bakSd2 = SupExtPoint3d.ClosestTo(SupExtPntCollection.ToList3D(intPnts), bakCrv.EndPoint, 0)
+                                        intPnts.Clear()
                                         sd2Crv.IntersectWith(frtCrv, Intersect.ExtendBoth, intPnts, IntPtr.Zero, IntPtr.Zero)
                                         If intPnts.Count > 0 Then sd2Frt = SupExtPoint3d.ClosestTo(SupExtPntCollection.ToList3D(intPnts), sd2Crv.EndPoint, 0)
                                         Dim crvIdx As Integer = 0
@@ -834,7 +837,7 @@ Module ParCmdUtils
                 Dim fso As New PromptStringOptions(vbCrLf & "DS> Find String: ")
                 fso.AllowSpaces = True
                 Dim fsr As PromptResult = SupExtEditor.ActEdt().GetString(fso)
-                If fsr.Status = PromptStatus.OK Then
+                If fsr.Status = PromptStatus.OK AndAlso fsr.StringResult <> "" Then
                     Dim rso As New PromptStringOptions(vbCrLf & "DS> Replacement: ")
                     rso.AllowSpaces = True
                     Dim rsr As PromptResult = SupExtEditor.ActEdt().GetString(rso)

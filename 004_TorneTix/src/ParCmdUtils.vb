@@ -408,7 +408,7 @@ Module ParCmdUtils
 
                                                     Case "DT"
                                                         CrvOne = GenConvert.Dms2DD(CrvOne.ToString)
-                                                        CirArc = CircularArcBy.DeltaLength(CrvEnd, CrvBeg, CrvOne, CrvTwo, ExtCircularArc.TurnFromString(TurVal))
+                                                        CirArc = CircularArcBy.DeltaRadius(CrvEnd, CrvBeg, CrvOne, CrvTwo / Math.Tan(CrvOne * Math.PI / 360.0), ExtCircularArc.TurnFromString(TurVal))
 
                                                     Case "LR"
                                                         CirArc = CircularArcBy.LengthRadius(CrvEnd, CrvBeg, CrvOne, CrvTwo, ExtCircularArc.TurnFromString(TurVal))
@@ -473,7 +473,7 @@ Module ParCmdUtils
                             Dim CloAzi As Double = SupExtMath.Azimuth(PntLst(PntLst.Count - 1), PntLst(0))
                             Dim CloDis As Double = SupExtMath.Distance(PntLst(PntLst.Count - 1), PntLst(0), False)
                             ' Example: LenTot 1000 and CloDis 0.05 give 1/20000.
-                            Dim CloRat As Integer = LenTot / CloDis
+                            Dim CloRat As Integer = If(CloDis >= 0.00005, LenTot / CloDis, 0)
 
                             Dim CloStr As String = "CloAzi: " & GenFormat.FmtDmsAng(CloAzi, 0) & " CloDis: " & CloDis.ToString("n4")
                             Dim MapStr As String = "TotDis: " & LenTot.ToString("n4") & " CloRat: 1/" & CloRat.ToString
@@ -531,6 +531,12 @@ Module ParCmdUtils
                                 SupExtEditor.DrawClear(SupExtEditor.ActEdt)
 
                                 'erases the entity and list values
+                                Using Transaction As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction()
+                                    Dim SegCrv As Curve = Transaction.GetObject(ObjOid(ObjOid.Count - 1), OpenMode.ForWrite)
+                                    LenTot -= SegCrv.GetDistanceAtParameter(SegCrv.EndParam)
+                                    SegCrv.Erase()
+                                    Transaction.Commit()
+                                End Using
                                 ObjOid.RemoveAt(ObjOid.Count - 1)
                                 ' VerLst holds how many script lines each segment added: 2 for
                                 ' a line (direction and distance) and 5 for a curve (C, turn,
@@ -1052,16 +1058,19 @@ Module ParCmdUtils
                                             CnrFrt = SupExtPoint3d.ClosestTo(SupExtPntCollection.ToList3D(IntPnt), CrvFrt.EndPoint, 0)
                                         End If
 
+                                        IntPnt.Clear()
                                         CrvSd1.IntersectWith(CrvRer, Intersect.ExtendBoth, IntPnt, IntPtr.Zero, IntPtr.Zero)
                                         If IntPnt.Count > 0 Then
                                             CnrSd1 = SupExtPoint3d.ClosestTo(SupExtPntCollection.ToList3D(IntPnt), CrvSd1.EndPoint, 0)
                                         End If
 
+                                        IntPnt.Clear()
                                         CrvRer.IntersectWith(CrvSd2, Intersect.ExtendBoth, IntPnt, IntPtr.Zero, IntPtr.Zero)
                                         If IntPnt.Count > 0 Then
                                             CnrRer = SupExtPoint3d.ClosestTo(SupExtPntCollection.ToList3D(IntPnt), CrvRer.EndPoint, 0)
                                         End If
 
+                                        IntPnt.Clear()
                                         CrvSd2.IntersectWith(CrvFrt, Intersect.ExtendBoth, IntPnt, IntPtr.Zero, IntPtr.Zero)
                                         If IntPnt.Count > 0 Then
                                             CnrSd2 = SupExtPoint3d.ClosestTo(SupExtPntCollection.ToList3D(IntPnt), CrvSd2.EndPoint, 0)
@@ -1238,7 +1247,7 @@ Module ParCmdUtils
 
                 Dim FndRes As PromptResult = SupExtEditor.ActEdt.GetString(FndPrm)
 
-                If FndRes.Status = PromptStatus.OK Then
+                If FndRes.Status = PromptStatus.OK AndAlso FndRes.StringResult <> "" Then
 
                     Dim RepPrm As New PromptStringOptions(vbCrLf & "DS> Replacement: ")
                     RepPrm.AllowSpaces = True
