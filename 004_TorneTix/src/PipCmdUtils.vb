@@ -171,8 +171,8 @@ Public Module PipCmdUtils
         Try
 
         Dim exitPrc As Boolean = False
-        ' The loop repeats until a selection prompt returns anything other than OK; only then is
-        ' the hover handler removed.
+        ' The loop repeats until a selection prompt returns anything other than OK; the hover
+        ' handler is removed once the loop ends, normally or through an error.
         While Not exitPrc
 
             Dim pipSelOpts As New PromptEntityOptions(vbLf & "DS> Select Pipe At Desired Position:")
