@@ -44,9 +44,9 @@ Public Class PipSetReference
 
             If OidLst.Count > 0 Then
 
-                Dim AliOid As ObjectId = IIf(AliLst.SelectedIndex > -1, AliDic.Item(AliLst.Text), ObjectId.Null)
+                Dim AliOid As ObjectId = If(AliLst.SelectedIndex > -1, AliDic.Item(AliLst.Text), ObjectId.Null)
 
-                Dim SurOid As ObjectId = IIf(SurLst.SelectedIndex > -1, SurDic.Item(SurLst.Text), ObjectId.Null)
+                Dim SurOid As ObjectId = If(SurLst.SelectedIndex > -1, SurDic.Item(SurLst.Text), ObjectId.Null)
 
                 Using CurTrn As Transaction = ActDbs.TransactionManager.StartTransaction()
 
@@ -168,6 +168,8 @@ Public Class PipSetReference
     End Sub
 
     Private Sub AliLst_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AliLst.SelectedIndexChanged
+
+        If AliLst.SelectedIndex < 0 Then Return
 
         ' Read-only lookup. The transaction is disposed without Commit, which only discards the
         ' read.
@@ -443,6 +445,8 @@ Public Class PipSetReference
     End Sub
 
     Private Sub SurLst_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SurLst.SelectedIndexChanged
+
+        If SurLst.SelectedIndex < 0 Then Return
 
         Using CurTrn As Transaction = ActDbs.TransactionManager.StartTransaction()
 
