@@ -205,7 +205,7 @@ Public Class PlcVolumes
     '
     Private Sub TbrGra_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles TbrGra.Click
         ' Graphing needs at least one row from ProcessSet.
-        If GraLst.Count > 0 Then
+        If GraLst.Count > 0 AndAlso DotNetSupp.GenStrings.ToDouble(ElvInc.Text) <> 0.0 AndAlso DotNetSupp.GenStrings.ToDouble(HorDiv.Text) <> 0.0 Then
             GraphGenerate()
         End If
     End Sub
@@ -392,23 +392,22 @@ Public Class PlcVolumes
                         End If
                     Next
                     Dim NetAre As Double = 0.0
-                    ' Several contours share this elevation. A curve for which
-                    ' SupExtCurve.Encloses returns False against every other curve is subtracted,
-                    ' and any other curve is added. An outer ring of 100 that encloses an island
-                    ' of 20 gives a net area of 100 - 20 = 80.
+                    ' Several contours share this elevation. A curve that no other curve encloses
+                    ' is added, and a curve inside another is subtracted as an island. An outer
+                    ' ring of 100 that encloses an island of 20 gives a net area of 100 - 20 = 80.
                     For DecIdx = 0 To CurLst.Count - 1
                         Dim EncLst As New List(Of Boolean)
                         Dim DecCur = CurLst(DecIdx)
                         For EncIdx = 0 To CurLst.Count - 1
                             If EncIdx.Equals(DecIdx) = False Then
                                 Dim EncCur = CurLst(EncIdx)
-                                EncLst.Add(SupExtCurve.Encloses(DecCur, EncCur))
+                                EncLst.Add(SupExtCurve.Encloses(EncCur, DecCur))
                             End If
                         Next
                         If DotNetSupp.GenBoolean.AllFalse(EncLst) = True Then
-                            NetAre -= DecCur.Area
-                        Else
                             NetAre += DecCur.Area
+                        Else
+                            NetAre -= DecCur.Area
                         End If
                     Next
                     ElvLst.Add(PlyElv, NetAre)
@@ -425,8 +424,7 @@ Public Class PlcVolumes
             '
             Dim ElvPos = New Dictionary(Of Double, Double)
             For Each KvpVal In ElvLst
-                ' Abs restores a positive area when every curve at an elevation was subtracted.
-                ' Two separate rings of 30 and 50 give -80, which is stored as 80.
+                ' Abs keeps every stored area positive. Two separate rings of 30 and 50 give 80.
                 ElvPos.Add(KvpVal.Key, System.Math.Abs(KvpVal.Value))
             Next
             '
@@ -574,10 +572,15 @@ Public Class PlcVolumes
                 '
                 ElvVol.Add(CtrElv, VolObj)
                 '
+                VolTin.Erase()
+                CtrTin.Erase()
+                '
                 PrvVol = VolObj.TotVol
                 PrvElv = CtrElv
                 '
             Next
+            '
+            BasTin.Erase()
             '
         End If
         '

@@ -457,19 +457,18 @@ Public Class PlcVolumes
                         For CnxIdx = 0 To CrtLst.Count - 1
                             If Not CnxIdx.Equals(CrtIdx) Then
                                 Dim CnxCrv As Curve = CrtLst(CnxIdx)
-                                EncBol.Add(SupExtCurve.Encloses(CrtCrv, CnxCrv))
+                                EncBol.Add(SupExtCurve.Encloses(CnxCrv, CrtCrv))
                             End If
                         Next
 
                         If GenBoolean.AllFalse(EncBol) Then
-                            ' A curve that Encloses reports false for against every other curve at
-                            ' this elevation is subtracted, and any other curve is added. Example:
-                            ' outer 500 around inner 100 gives +500 - 100 = 400; a lone pair of
-                            ' disjoint curves gives a negative sum that the Math.Abs below turns
-                            ' back into their total.
-                            AreTmp = AreTmp - CrtCrv.Area
-                        Else
+                            ' A curve that no other curve at this elevation encloses is added, and
+                            ' a curve inside another is subtracted as an island. Example: outer
+                            ' 500 around inner 100 gives +500 - 100 = 400; disjoint curves are
+                            ' each added, giving their total.
                             AreTmp = AreTmp + CrtCrv.Area
+                        Else
+                            AreTmp = AreTmp - CrtCrv.Area
                         End If
 
                     Next
@@ -489,8 +488,7 @@ Public Class PlcVolumes
             Dim EntVar As AverageArea
 
             For Each CrtPrs In CrtAry
-                ' Math.Abs undoes the negative sign a same-elevation set gets when every curve in
-                ' it was subtracted, so stored areas are never negative.
+                ' Math.Abs guards the sign of each summed set, so stored areas are never negative.
                 EntAly.Add(CrtPrs.Key, Math.Abs(CrtPrs.Value))
             Next
 
@@ -666,10 +664,15 @@ Public Class PlcVolumes
 
                 OutDic.Add(CrtCtv, CrtRec)
 
+                VolSrf.Erase()
+                HigSrf.Erase()
+
                 PrvVol = CrtRec.TotVol
                 CrdDep = CrtCtv
 
             Next
+
+            LowSrf.Erase()
 
         End If
 
@@ -891,7 +894,7 @@ Public Class PlcVolumes
     Private Sub TbrGra_Click_1(sender As System.Object, e As System.EventArgs) Handles TbrGra.Click
 
         ' A graph needs a processed set, because GraLst is only filled by ProcessSet.
-        If GraLst.Count>0 Then GraphGenerate()
+        If GraLst.Count>0 AndAlso GenStrings.ToDouble(ElvInc.Text) <> 0.0 AndAlso GenStrings.ToDouble(HorDiv.Text) <> 0.0 Then GraphGenerate()
 
     End Sub
 
