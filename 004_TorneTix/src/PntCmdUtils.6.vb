@@ -296,6 +296,7 @@ TheEnd:
             ' elevation.
             Options.AllowZero = False
             Options.DefaultValue = RegGetValue("C3DTools", "AppGenSet", "PerSlp", 10.0)
+            Options.UseDefaultValue = True
             Dim Result As PromptDoubleResult = ActEdt.GetDouble(Options)
             If Result.Status = PromptStatus.OK Then
                 RegPutValue("C3DTools", "AppGenSet", "PerSlp", Result.Value)
