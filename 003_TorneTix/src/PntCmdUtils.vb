@@ -36,12 +36,12 @@ Partial Public Module PntCmdUtils
                 ' The preview lines are cleared afterwards.
                 SupExtEditor.DrawDot(SupExtEditor.ActEdt(), NewLoc, 10)
                 Dim RetVal As TorneTix.Points.PickPoint = Points.SelectPoint("DS> Retain Point:", Nothing)
-                If RetVal.PntOid.IsValid = True Then
+                If RetVal.PntOid.IsValid = True AndAlso MyPnts.Exists(Function(P) P.ObjectId.Equals(RetVal.PntOid)) Then
                     Dim ToErase As New List(Of Autodesk.AutoCAD.DatabaseServices.ObjectId)
                     For Each SurPnt As TorneTix.SurveyPoint In MyPnts
                         ' Only the point whose ObjectId matches the pick is moved to the average.
-                        ' Every other selected point is added to the erase list, whether or not
-                        ' the pick matched any of them.
+                        ' Every other selected point is added to the erase list; a pick outside
+                        ' the selection changes nothing.
                         If SurPnt.ObjectId.Equals(RetVal.PntOid) = True Then
                             SurPnt.Location = NewLoc
                             Points.Relocate(SurPnt)

@@ -55,7 +55,7 @@ Partial Public Module PntCmdUtils
 
                 ' --- Have User Select Which Point to Retain ---
                 Dim RsltPnt As TorneTix.Points.PickPoint = TorneTix.Points.SelectPoint("DS> Retain Point:", Nothing)
-                If RsltPnt.PntOid.IsValid Then ' User has selected point to retain ...
+                If RsltPnt.PntOid.IsValid AndAlso Points.Exists(Function(P) P.ObjectId.Equals(RsltPnt.PntOid)) Then ' User has selected point to retain ...
 
                     Dim ObjIds2Erase As New List(Of ObjectId)
                     For Each Pnt As TorneTix.SurveyPoint In Points
