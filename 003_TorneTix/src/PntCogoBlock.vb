@@ -351,7 +351,7 @@ Public Class PntCogoBlock
   Private Sub FldGrd_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles FldGrd.DataError
     ' Handling DataError replaces the grid's default error dialog with an echo to the command
     ' line.
-    EchoString(ActEdt, e.ToString, True)
+    EchoString(ActEdt, e.Exception.Message, True)
   End Sub
 
 End Class

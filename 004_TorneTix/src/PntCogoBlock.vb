@@ -161,7 +161,7 @@ Public Class PntCogoBlock
 
     Private Sub FldGrd_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles FldGrd.DataError
         ' Grid data errors are echoed to the command line instead of the default grid dialog.
-        SupExtEditor.EchoString(ActEdt, e.ToString, True)
+        SupExtEditor.EchoString(ActEdt, e.Exception.Message, True)
     End Sub
 
     Private Sub GrpLst_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles GrpLst.SelectedIndexChanged
