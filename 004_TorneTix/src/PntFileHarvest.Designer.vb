@@ -355,7 +355,7 @@ Partial Class PntFileHarvest
         Me.TarLyo.Controls.Add(Me.Label2, 0, 3)
         Me.TarLyo.Controls.Add(Me.TarRep, 4, 0)
         Me.TarLyo.Controls.Add(Me.TarSys, 2, 2)
-        Me.TarLyo.Controls.Add(Me.TarKml, 5, 0)
+        Me.TarLyo.Controls.Add(Me.TarKml, 0, 1)
         Me.TarLyo.Controls.Add(Me.TarSta, 4, 1)
         Me.TarLyo.Controls.Add(Me.TarGet, 3, 2)
         Me.TarLyo.Dock = System.Windows.Forms.DockStyle.Fill
