@@ -87,7 +87,7 @@ Public Class PntFileHarvest
                             Dim sErrMsg As String = ""
                             If IO.File.Exists(sFilPat) = False Then
                                 sErrMsg = "Skipped, Drawing File Missing!"
-                            ElseIf IO.File.Exists(sFilPat.ToLower.Replace("dwg", "dwl")) Then
+                            ElseIf IO.File.Exists(IO.Path.ChangeExtension(sFilPat, ".dwl")) Then
                                 sErrMsg = "Skipped, Drawing Lock Found!"
                             ElseIf (IO.File.GetAttributes(sFilPat) And IO.FileAttributes.ReadOnly) = IO.FileAttributes.ReadOnly Then
                                 sErrMsg = "Skipped, Drawing is Read Only!"
@@ -175,8 +175,8 @@ Public Class PntFileHarvest
                                             Case "Elevation"
                                                 sVal = sPnt.Elevation.ToString
                                             Case "Description", "RawDescription"
-                                                ' Double quotes become single quotes because values
-                                                ' are written without quoting. This also applies to
+                                                ' Double quotes become single quotes so a value
+                                                ' holding a comma can be quoted. This also applies to
                                                 ' the quoted FILEPATH, FILENAME and FILECODE values.
                                                 sVal = sPnt.RawDescription.Replace("""", "'")
                                             Case Else
@@ -184,7 +184,7 @@ Public Class PntFileHarvest
                                                     sVal = sPnt.Extended(sFld).Replace("""", "'")
                                                 End If
                                         End Select
-                                        sLin &= IIf(sLin.Length > 0, ",", "") & sVal
+                                        sLin &= IIf(sLin.Length > 0, ",", "") & If(sVal.Contains(","), """" & sVal & """", sVal)
                                     Next
                                     oSw.WriteLine(sLin)
                                 Next
@@ -282,7 +282,7 @@ Public Class PntFileHarvest
                             Next
                             sXml.AppendLine(StrDup(1, vbTab) & "</Document>")
                             sXml.AppendLine("</kml>")
-                            Using oSw As StreamWriter = New StreamWriter(TarFil.Text, False, System.Text.Encoding.Default)
+                            Using oSw As StreamWriter = New StreamWriter(TarFil.Text, False, New System.Text.UTF8Encoding(False))
                                 oSw.Write(sXml.ToString)
                                 oSw.Close()
                             End Using
@@ -383,10 +383,12 @@ Public Class PntFileHarvest
                                     sFre = "(All Points)"
                                     If oUsd.Count > 0 Then
                                         DNA.GenStrings.SortNumericAlpha(oUsd)
-                                        ' The list is sorted numerically, so the last entry is the
-                                        ' highest point number. It is converted to Integer and
-                                        ' must therefore be numeric.
-                                        Dim iMax As Integer = oUsd(oUsd.Count - 1)
+                                        ' Each used name is converted to Integer and the largest
+                                        ' value is kept as the highest point number.
+                                        Dim iMax As Integer = 0
+                                        For Each sPntUsd As String In oUsd
+                                            iMax = Math.Max(iMax, DNA.GenStrings.ToInteger(sPntUsd))
+                                        Next
                                         ' The free list starts as every number from 1 to the
                                         ' highest used number; used numbers are then removed from
                                         ' it.
@@ -398,8 +400,8 @@ Public Class PntFileHarvest
                                             oFre.Remove(DNA.GenStrings.ToInteger(sPntUsd))
                                         Next
                                         sUsd = TorneTix.Points.RangeString(oUsd)
-                                        If oFre.Count > 0 Then
-                                            sFre = IIf(oFre.Count > 0, TorneTix.Points.RangeString(oFre) & ",", "")
+                                        If iMax > 0 Then
+                                            sFre = If(oFre.Count > 0, TorneTix.Points.RangeString(oFre) & ",", "")
                                             ' An open range above the highest used number is
                                             ' appended. Example: used 1, 2 and 5 leave 3 and 4
                                             ' free, followed by "6-2147483647".
@@ -571,7 +573,7 @@ Public Class PntFileHarvest
         If DNA.GenStrings.IsValid(TarFil.Text) Then
             ' The target keeps its name and folder and only its extension changes, e.g. "pts.csv"
             ' becomes "pts.kml".
-            Dim sExt As String = IIf(TarKml.Checked, ".kml", ".csv")
+            Dim sExt As String = If(TarKml.Checked, ".kml", If(TarCsv.Checked, ".csv", ".htm"))
             TarFil.Text = System.IO.Path.ChangeExtension(TarFil.Text, sExt)
         End If
     End Sub
