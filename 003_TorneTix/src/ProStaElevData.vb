@@ -381,10 +381,10 @@ Public Class ProStaElevData
                     Do While Not Strm.Peek < 0
                         ParPnt = Strm.ReadLine
                         StrArr = New List(Of String)(ParPnt.Split(","c))
-                        ' Lines whose station or elevation is not greater than 0 are skipped, so a
-                        ' row at station 0 is not loaded. Each kept line must have at least four
-                        ' comma-separated fields, otherwise Item raises an exception.
-                        If ToDouble(StrArr.Item(0).Trim) > 0 AndAlso ToDouble(StrArr.Item(1).Trim) > 0 Then
+                        ' Lines whose station or elevation is not numeric, or whose station is
+                        ' negative, are skipped, so a row at station 0 is loaded. Each kept line must
+                        ' have at least four comma-separated fields, otherwise Item raises an exception.
+                        If IsNumeric(StrArr.Item(0).Trim) AndAlso ToDouble(StrArr.Item(0).Trim) >= 0 AndAlso IsNumeric(StrArr.Item(1).Trim) Then
                             ' Loaded rows are appended after any rows already in the grid.
                             RowInx = ProGrd.Rows.Add()
                             ProGrd.Item(0, RowInx).Value = ToDouble(StrArr.Item(0).Trim)

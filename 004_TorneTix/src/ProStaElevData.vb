@@ -292,12 +292,12 @@ Public Class ProStaElevData
 
             Dim ColLst As List(Of String) = New List(Of String)(FilLin.Split(","c))
 
-            ' A line is kept only if it has at least four comma fields and both station and
-            ' elevation are greater than zero. The fields are station, elevation, length and
+            ' A line is kept only if it has at least four comma fields, station and elevation are
+            ' numeric, and station is not negative. The fields are station, elevation, length and
             ' description, and any extra fields are ignored. Rows are appended to the existing
             ' ones, not replaced. For example, "120.5,98.25,0,PI" adds station 120.5 and elevation
             ' 98.25.
-            If ColLst.Count > 3 AndAlso ToDouble(ColLst(0).Trim) > 0 AndAlso ToDouble(ColLst(1).Trim) > 0 Then
+            If ColLst.Count > 3 AndAlso IsNumeric(ColLst(0).Trim) AndAlso ToDouble(ColLst(0).Trim) >= 0 AndAlso IsNumeric(ColLst(1).Trim) Then
               Dim RowIdx As Integer = ProGrd.Rows.Add()
               ProGrd.Item(0, RowIdx).Value = ToDouble(ColLst(0).Trim)
               ProGrd.Item(1, RowIdx).Value = ToDouble(ColLst(1).Trim)
