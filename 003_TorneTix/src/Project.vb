@@ -46,7 +46,7 @@ Public Module Project
     End Function
     Public Function DisplayDescription(SysDet As PrjDatRec) As String
         DisplayDescription = ""
-        Dim EpsCod As String = SysDet.EpsCod.ToString
+        Dim EpsCod As String = If(SysDet.EpsCod > 0, SysDet.EpsCod.ToString, "")
         Dim AutCod As String = SysDet.AutCod
         If GenStrings.IsValid(AutCod) And GenStrings.IsValid(EpsCod) Then
             ' Example: [ABC/1234] Description Meter / DatumId.
@@ -84,8 +84,8 @@ Public Module Project
         End If
     End Function
     ''' <summary>
-    ''' Works on the active document. Errors in either step are swallowed, and True is returned in
-    ''' every case.
+    ''' Works on the active document. Errors in either step are swallowed, and True is returned only
+    ''' when the new geo data was posted and took the system.
     ''' </summary>
     Public Function DwgCodeSet(SysNam As String) As Boolean
         DwgCodeSet = False
@@ -111,12 +111,12 @@ Public Module Project
                     ' assigned.
                     GeoDta.CoordinateSystem = SysNam
                 End Using
+                DwgCodeSet = True
             Catch exi As Exception
             End Try
             'and ... we are done
             TrnBas.Commit()
         End Using
-        DwgCodeSet = True
     End Function
 
     '
@@ -541,40 +541,43 @@ Public Module Project
         '
         ' transform the coordinates in the binary file (2d+1z)
         '
-        Using BinRdr As New BinaryReader(File.Open(FilNam, FileMode.Open, FileAccess.Read))
-            Using BinWrt As New BinaryWriter(File.Open(TmpFil, FileMode.Create))
-                Do While BinRdr.BaseStream.Position < BinRdr.BaseStream.Length
+        Try
+            Using BinRdr As New BinaryReader(File.Open(FilNam, FileMode.Open, FileAccess.Read))
+                Using BinWrt As New BinaryWriter(File.Open(TmpFil, FileMode.Create))
+                    Do While BinRdr.BaseStream.Position < BinRdr.BaseStream.Length
+                        '
+                        ' repeat until end of points ... each line is a point
+                        '
+                        Dim Xval As Double = BinRdr.ReadDouble 'X
+                        Dim Yval As Double = BinRdr.ReadDouble 'Y
+                        Dim Zval As Double = BinRdr.ReadDouble 'Z
+                        Dim OldPnt As New Point3d(Xval, Yval, Zval)
+                        Dim NewPnt As Point3d = XfmObj.TransformPoint(OldPnt)
+                        BinWrt.Write(NewPnt.X)
+                        BinWrt.Write(NewPnt.Y)
+                        BinWrt.Write(NewPnt.Z)
+                    Loop
                     '
-                    ' repeat until end of points ... each line is a point
+                    ' close the writer here
                     '
-                    Dim Xval As Double = BinRdr.ReadDouble 'X
-                    Dim Yval As Double = BinRdr.ReadDouble 'Y
-                    Dim Zval As Double = BinRdr.ReadDouble 'Z
-                    Dim OldPnt As New Point3d(Xval, Yval, Zval)
-                    Dim NewPnt As Point3d = XfmObj.TransformPoint(OldPnt)
-                    BinWrt.Write(NewPnt.X)
-                    BinWrt.Write(NewPnt.Y)
-                    BinWrt.Write(NewPnt.Z)
-                Loop
+                    BinWrt.Close()
+                End Using
                 '
-                ' close the writer here
+                ' close the reader here
                 '
-                BinWrt.Close()
+                BinRdr.Close()
             End Using
             '
-            ' close the reader here
+            ' copy the temp file over the original
             '
-            BinRdr.Close()
-        End Using
-        '
-        ' copy the temp file over the original
-        '
-        File.Copy(TmpFil, FilNam, True)
-        File.Delete(TmpFil)
-        '
-        ' dispose of the transformer
-        '
-        XfmObj.Dispose()
+            File.Copy(TmpFil, FilNam, True)
+        Finally
+            File.Delete(TmpFil)
+            '
+            ' dispose of the transformer
+            '
+            XfmObj.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Identical names return the input unchanged; the comparison is ordinal and case-sensitive. A
@@ -681,6 +684,7 @@ Public Module Project
                     ' extract the string and split looking for ("EPSG", nnn)
                     '
                     Dim EndIdx As Integer = PrjStr.IndexOf("]", StrIdx) 'find the closing string or end of string
+                    If EndIdx < 0 Then Exit Do
                     ' The length stops one character short of ']', which drops the closing quote.
                     ' The first part must then equal EPSG exactly for the code to be accepted.
                     Dim RetLen As Integer = EndIdx - StrIdx - 1
@@ -879,8 +883,10 @@ Public Module Project
                     '
                     ' find the closing tag for the prefix and remove
                     '
-                    Dim xmlEnd As Integer = XmlStr.IndexOf("<", xmlIdx)
-                    ' Six is the length of EPSG::. Example: EPSG::1234</ gives 1234.
+                    Dim xmlEnd As Integer = xmlIdx + 6
+                    Do While xmlEnd < XmlStr.Length AndAlso Char.IsDigit(XmlStr(xmlEnd)) : xmlEnd += 1 : Loop
+                    ' Six is the length of EPSG::. The code is the run of digits after it, so
+                    ' EPSG::1234</ or EPSG::1234" gives 1234.
                     Dim xmlLen As Integer = xmlEnd - xmlIdx - 6 'minus the prefix
                     'Now, get the EPSG code: 
                     Dim CodTag As String = XmlStr.Substring(xmlIdx + 6, xmlLen)

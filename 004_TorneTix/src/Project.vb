@@ -77,7 +77,7 @@ Module Project
         Dim DspRec As String = ""
 
         Dim AutCod As String = SysDet.AutCod
-        Dim EpsCod As String = CStr(SysDet.EpsCod)
+        Dim EpsCod As String = If(SysDet.EpsCod > 0, CStr(SysDet.EpsCod), "")
         If IsValid(AutCod) AndAlso IsValid(EpsCod) Then
             DspRec &= "[" & AutCod & "/" & EpsCod & "] "
         ElseIf IsValid(AutCod) Then
@@ -130,12 +130,12 @@ Module Project
                     GeoDta.PostToDb()
                     GeoDta.CoordinateSystem = SysNam
                 End Using
+                RetFlg = True
             Catch ex As System.Exception
             End Try
             CurTrn.Commit()
         End Using
-        ' True is returned even if either step above failed, since their exceptions are swallowed.
-        RetFlg = True
+        ' True is returned only when the new geo data was posted and took the system.
         Return RetFlg
     End Function
 
@@ -574,25 +574,28 @@ Module Project
                 ' has converted. A failure part way leaves the source file as it was.
                 Dim TmpNam As String = Path.GetTempFileName
                 Dim TrnFrm As GeoCoordinateTransformer = GeoCoordinateTransformer.Create(SrcNam, TarNam)
-                Using InpStr As BinaryReader = New BinaryReader(File.Open(FilNam, FileMode.Open, FileAccess.Read))
-                    Using OutStr As BinaryWriter = New BinaryWriter(File.Open(TmpNam, FileMode.Create))
-                        While InpStr.BaseStream.Position < InpStr.BaseStream.Length
-                            Dim ColVal As Double = InpStr.ReadDouble
-                            Dim RowVal As Double = InpStr.ReadDouble
-                            Dim ElvVal As Double = InpStr.ReadDouble
-                            Dim FroPnt As Point3d = New Point3d(ColVal, RowVal, ElvVal)
-                            Dim ToxPnt As Point3d = TrnFrm.TransformPoint(FroPnt)
-                            OutStr.Write(ToxPnt.X)
-                            OutStr.Write(ToxPnt.Y)
-                            OutStr.Write(ToxPnt.Z)
-                        End While
-                        OutStr.Close()
+                Try
+                    Using InpStr As BinaryReader = New BinaryReader(File.Open(FilNam, FileMode.Open, FileAccess.Read))
+                        Using OutStr As BinaryWriter = New BinaryWriter(File.Open(TmpNam, FileMode.Create))
+                            While InpStr.BaseStream.Position < InpStr.BaseStream.Length
+                                Dim ColVal As Double = InpStr.ReadDouble
+                                Dim RowVal As Double = InpStr.ReadDouble
+                                Dim ElvVal As Double = InpStr.ReadDouble
+                                Dim FroPnt As Point3d = New Point3d(ColVal, RowVal, ElvVal)
+                                Dim ToxPnt As Point3d = TrnFrm.TransformPoint(FroPnt)
+                                OutStr.Write(ToxPnt.X)
+                                OutStr.Write(ToxPnt.Y)
+                                OutStr.Write(ToxPnt.Z)
+                            End While
+                            OutStr.Close()
+                        End Using
+                        InpStr.Close()
                     End Using
-                    InpStr.Close()
-                End Using
-                File.Copy(TmpNam, FilNam, True)
-                File.Delete(TmpNam)
-                TrnFrm.Dispose()
+                    File.Copy(TmpNam, FilNam, True)
+                Finally
+                    File.Delete(TmpNam)
+                    TrnFrm.Dispose()
+                End Try
             End If
         End If
 
@@ -696,6 +699,7 @@ Module Project
                 StrPos = PrjStr.IndexOf("EPSG", StrPos)
                 If StrPos > -1 Then
                     LasPos = PrjStr.IndexOf("]", StrPos)
+                    If LasPos < 0 Then Exit While
                     ' For AUTHORITY["EPSG","1234"] the slice runs from EPSG to one character
                     ' before "]", giving EPSG","1234. With the quotes removed and split on commas
                     ' this becomes {"EPSG","1234"}. Only such two-part entries add a code.
@@ -879,11 +883,13 @@ Module Project
                 If ChkTxt.Contains("EPSG::") Then
                     Dim EpsIdx As Integer = ChkTxt.IndexOf("EPSG::")
                     If EpsIdx > -1 Then
-                        Dim EpsPos As Integer = ChkTxt.IndexOf("<", EpsIdx)
-                        ' The code is the text after "EPSG::" up to the next "<", so EPSG::1234<
-                        ' gives "1234". A non-numeric value fails the implicit conversion to
-                        ' Integer.
-                        Dim EpsStg As String = ChkTxt.Substring(EpsIdx + 6, EpsPos - EpsIdx - 6)
+                        ' The code is the run of digits after "EPSG::", so EPSG::1234< or
+                        ' EPSG::1234" gives "1234".
+                        Dim EpsEnd As Integer = EpsIdx + 6
+                        While EpsEnd < ChkTxt.Length AndAlso Char.IsDigit(ChkTxt(EpsEnd))
+                            EpsEnd += 1
+                        End While
+                        Dim EpsStg As String = ChkTxt.Substring(EpsIdx + 6, EpsEnd - EpsIdx - 6)
                         If IsValid(EpsStg) Then
                             RetVal = FindAliasFromEpsg(EpsStg)
                         End If
