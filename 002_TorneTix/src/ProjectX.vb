@@ -20,11 +20,13 @@ Public Class ProjectX : Implements IDisposable
 
     Public Sub New(ByVal SrcNam As String, ByVal TarNam As String)
         TrnObj = GeoCoordinateTransformer.Create(SrcNam, TarNam)
-        Dim SrcCs As GeoCoordinateSystem = GeoCoordinateSystem.Create(TrnObj.SourceCSid)
-        Dim TrgCs As GeoCoordinateSystem = GeoCoordinateSystem.Create(TrnObj.TargetCSid)
-        ' Scale between the units of the source and target systems; TransformObjects passes it to
-        ' SetPoints when it rewrites entities.
-        AvgScl = SupExtUnits.UnitScale(SrcCs.Unit, TrgCs.Unit)
+        Using SrcCs As GeoCoordinateSystem = GeoCoordinateSystem.Create(TrnObj.SourceCSid)
+            Using TrgCs As GeoCoordinateSystem = GeoCoordinateSystem.Create(TrnObj.TargetCSid)
+                ' Scale between the units of the source and target systems; TransformObjects passes it to
+                ' SetPoints when it rewrites entities.
+                AvgScl = SupExtUnits.UnitScale(SrcCs.Unit, TrgCs.Unit)
+            End Using
+        End Using
     End Sub
 
     Public Function ToLatLon(ByVal WldPnt As Point3d) As Point3d

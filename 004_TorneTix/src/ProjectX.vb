@@ -15,11 +15,13 @@ Public Class ProjectX
     Dim AvgScl As Double = 1.0
     Public Sub New(SrcNam As String, TarNam As String)
         TrnObj = GeoCoordinateTransformer.Create(SrcNam, TarNam)
-        Dim SrcCrd As GeoCoordinateSystem = GeoCoordinateSystem.Create(TrnObj.SourceCSid)
-        Dim TarCrd As GeoCoordinateSystem = GeoCoordinateSystem.Create(TrnObj.TargetCSid)
-        ' The unit ratio is computed once from the source and target units and passed to every
-        ' SetPoints call in TransformObjects.
-        AvgScl = SupExtUnits.UnitScale(SrcCrd.Unit, TarCrd.Unit)
+        Using SrcCrd As GeoCoordinateSystem = GeoCoordinateSystem.Create(TrnObj.SourceCSid)
+            Using TarCrd As GeoCoordinateSystem = GeoCoordinateSystem.Create(TrnObj.TargetCSid)
+                ' The unit ratio is computed once from the source and target units and passed to every
+                ' SetPoints call in TransformObjects.
+                AvgScl = SupExtUnits.UnitScale(SrcCrd.Unit, TarCrd.Unit)
+            End Using
+        End Using
     End Sub
 
     Public Function ToLatLon(WldPnt As Point3d) As Point3d

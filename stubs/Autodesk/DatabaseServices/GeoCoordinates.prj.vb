@@ -22,6 +22,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     ''' <summary>One coordinate system of the catalogue (or one made from WKT).</summary>
     Public Class GeoCoordinateSystem
+        Implements IDisposable
         Public ReadOnly Property ID As String
         Public ReadOnly Property EPSGcode As Integer
         Public ReadOnly Property Description As String
@@ -38,6 +39,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Me.ID = Id : EPSGcode = Epsg : Me.Category = Category : Me.Description = Description : Me.Unit = Unit
             Datum = New GeoDatum(DatumId, DatumDesc) : WktRepresentation = Wkt : GeodeticExtents = GeoExt
             Type = If(Wkt.TrimStart().StartsWith("PROJCS", StringComparison.OrdinalIgnoreCase), GeoCSType.Projected, GeoCSType.Geographic)
+        End Sub
+
+        ''' <summary>Holds no native resource in the stand-in (the catalogue keeps the system): nothing to release.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
 
         ''' <summary>Stand-in's own: the ProjNET system behind this one.</summary>
