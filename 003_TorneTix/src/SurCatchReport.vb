@@ -36,7 +36,7 @@ Public Class SurCatchReport
     Private StrLst As New List(Of String)
 
     ''' <summary>
-    ''' This is keyed by catchment name, so names must be unique. Add at load throws on a duplicate.
+    ''' This is keyed by catchment name; a repeated name gets a numbered suffix at load.
     ''' </summary>
     Private CatDic As New Dictionary(Of String, ObjectId)
     Private FloDic As New Dictionary(Of String, List(Of Point3d))
@@ -142,15 +142,22 @@ Public Class SurCatchReport
 
         RepTbl = New System.Data.DataTable
         RepTbl.Columns.Add("Name", GetType(String))
+        Dim ColDic As New Dictionary(Of Integer, String)
         For J As Integer = 0 To FldGrd.RowCount - 1
             ' Grid columns are 0 for the key with a trailing colon, 1 for the include check box
             ' and 2 for the header text.
             If FldGrd(1, J).Value = True Then
                 Dim FldKey As String = FldGrd(0, J).Value
                 Dim FldHdr As String = FldGrd(2, J).Value
+                Dim HdrNum As Integer = 1
+                While RepTbl.Columns.Contains(FldHdr)
+                    HdrNum += 1
+                    FldHdr = FldGrd(2, J).Value & " (" & HdrNum & ")"
+                End While
+                ColDic.Add(J, FldHdr)
                 If StrLst.Contains(FldKey) Then
-                    ' Column names are the header texts. Two checked rows with the same header, or
-                    ' a header of "Name", make Columns.Add throw.
+                    ' Column names are the header texts; a header already in use gets a numbered
+                    ' suffix.
                     RepTbl.Columns.Add(FldHdr, GetType(String))
                 ElseIf IntLst.Contains(FldKey) Then
                     RepTbl.Columns.Add(FldHdr, GetType(Integer))
@@ -228,7 +235,7 @@ Public Class SurCatchReport
                         For J As Integer = 0 To FldGrd.RowCount - 1
                             If FldGrd(1, J).Value = True Then
                                 Dim FldKey As String = FldGrd(0, J).Value
-                                Dim FldHdr As String = FldGrd(2, J).Value
+                                Dim FldHdr As String = ColDic(J)
                                 Select Case FldKey
                                     Case "CatAreAcr:"
                                         ' Area is divided by 43560 square feet per acre, e.g.
@@ -478,8 +485,14 @@ Public Class SurCatchReport
             Using ObjTrn As Transaction = ActDbs.TransactionManager.StartTransaction
                 For Each ObjId As ObjectId In SeleSet
                     Dim ObjEnt As Catchment = ObjId.GetObject(OpenMode.ForRead)
-                    CatDic.Add(ObjEnt.Name, ObjId)
-                    CatLst.Items.Add(ObjEnt.Name)
+                    Dim ObjNam As String = ObjEnt.Name
+                    Dim DupNum As Integer = 1
+                    While CatDic.ContainsKey(ObjNam)
+                        DupNum += 1
+                        ObjNam = ObjEnt.Name & " (" & DupNum & ")"
+                    End While
+                    CatDic.Add(ObjNam, ObjId)
+                    CatLst.Items.Add(ObjNam)
                 Next
                 ' Objects are only read here, so the commit changes nothing.
                 ObjTrn.Commit()

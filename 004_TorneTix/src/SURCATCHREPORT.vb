@@ -44,8 +44,8 @@ Public Class SurCatchReport
     Private IntLst As New List(Of String)
     Private StrLst As New List(Of String)
     ''' <summary>
-    ''' Catchment name maps to ObjectId. Names act as keys, so two catchments with the same name
-    ''' make Add throw at load.
+    ''' Catchment name maps to ObjectId. Names act as keys, so a repeated name gets a numbered
+    ''' suffix at load.
     ''' </summary>
     Private CatDic As New Dictionary(Of String, ObjectId)
     Private FloDic As New Dictionary(Of String, List(Of Point3d))
@@ -213,8 +213,14 @@ Public Class SurCatchReport
 
                     'Catchments in List
                     Dim _Cat As Civil.DatabaseServices.Catchment = CatId.GetObject(OpenMode.ForRead)
-                    CatDic.Add(_Cat.Name, CatId)
-                    CatLst.Items.Add(_Cat.Name)
+                    Dim CatNam As String = _Cat.Name
+                    Dim CatDup As Integer = 1
+                    While CatDic.ContainsKey(CatNam)
+                        CatDup += 1
+                        CatNam = _Cat.Name & " (" & CatDup & ")"
+                    End While
+                    CatDic.Add(CatNam, CatId)
+                    CatLst.Items.Add(CatNam)
 
                 Next
 
@@ -518,16 +524,24 @@ Public Class SurCatchReport
         'Define Table
         RepTbl = New System.Data.DataTable
         RepTbl.Columns.Add("Name", GetType(String))
+        Dim ColDic As New Dictionary(Of Integer, String)
 
         'Add Fields Columns
         For Fld As Integer = 0 To FldGrd.RowCount - 1
             ' Only checked rows become columns, in grid order. The header text becomes the
-            ' DataTable column name, so headers must be unique and must not be "Name", or
-            ' Columns.Add throws.
+            ' DataTable column name, so a header already in use gets a numbered suffix.
             If FldGrd.Item(1, Fld).Value = True Then
 
                 Dim RepCol As String = FldGrd.Item(2, Fld).Value
                 Dim FldNam As String = FldGrd.Item(0, Fld).Value
+                Dim ColNum As Integer = 1
+                Dim ColNam As String = RepCol
+                While RepTbl.Columns.Contains(ColNam)
+                    ColNum += 1
+                    ColNam = RepCol & " (" & ColNum & ")"
+                End While
+                RepCol = ColNam
+                ColDic.Add(Fld, RepCol)
                 ' Keys in StrLst become text columns and keys in IntLst become Integer columns.
                 ' Every other key becomes a Double column, and only Double columns are
                 ' subtotalled.
@@ -650,7 +664,7 @@ Public Class SurCatchReport
                         If FldGrd.Item(1, Fld).Value = True Then
 
                             Dim MetKey As String = FldGrd.Item(0, Fld).Value
-                            Dim RepCol As String = FldGrd.Item(2, Fld).Value
+                            Dim RepCol As String = ColDic(Fld)
 
                             'Which meta
                             Select Case MetKey
