@@ -1515,6 +1515,7 @@ Module SecCmdUtils
                                                 If StationOffset(ainGen.HorOid, pt3.Y, pt3.X, _
                                                     pkoSta2, pkoOfs2) Then
 
+                                                    If Math.Abs(pkoOfs2) < 0.0001 Then pkoOfs2 = 0.0
                                                     oDic2.Add(pkoOfs2, pt3)
 
                                                 End If
@@ -1527,8 +1528,8 @@ Module SecCmdUtils
                                             If oDic2.ContainsKey(0.0) Then
 
                                                 ' Requested offsets are computed only when a sample
-                                                ' vertex lies exactly at offset 0.0. Otherwise the
-                                                ' section gets no points.
+                                                ' vertex lies at offset 0.0 (within 0.0001, snapped
+                                                ' above). Otherwise the section gets no points.
                                                 Dim lstL2 As New List(Of Point3d)
                                                 Dim lstR2 As New List(Of Point3d)
 
@@ -1757,6 +1758,8 @@ Module SecCmdUtils
 
                     Dim ptio As New PromptIntegerOptions("" & vbCrLf & "DS> Style Number:")
                     ptio.DefaultValue = 1
+                    ptio.LowerLimit = 1
+                    ptio.UpperLimit = oDci.Count
 
                     Dim ptir As PromptIntegerResult = ActEdt.GetInteger(ptio)
 
@@ -1807,6 +1810,8 @@ Module SecCmdUtils
                                             pttl2, IntPtr.Zero, IntPtr.Zero)
 
                                     End Using
+
+                                    If Not crv3 Is Nothing Then crv3.Dispose()
 
                                     If pttl2.Count > 0 Then
 
