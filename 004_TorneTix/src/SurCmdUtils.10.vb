@@ -106,6 +106,7 @@ Partial Public Module SurCmdUtils
 
                 oDenOpt = New PromptDistanceOptions(vbNewLine & "DS> Search Radius:")
                 oDenOpt.DefaultValue = DotNetSupp.GenRegistry.RegGetValue("C3DTools", sCmdName, "DenRad", 10.0)
+                oDenOpt.UseDefaultValue = True
                 oDenOpt.AllowNone = True
                 oDenRes = SupExtEditor.ActEdt.GetDistance(oDenOpt)
                 If oDenRes.Status = PromptStatus.OK Then
