@@ -510,6 +510,8 @@ Partial Public Module SurCmdUtils
                             'Slope Labels at a defined offset at a defined spacing
                             Dim PE2 As New Autodesk.AutoCAD.EditorInput.PromptEntityOptions(vbLf & "DS> Select Linear Object:")
                             PE2.SetRejectMessage(vbLf & "DS> Selection Error !")
+                            PE2.AddAllowedClass(GetType(Autodesk.Civil.DatabaseServices.Alignment), False)
+                            PE2.AddAllowedClass(GetType(Autodesk.AutoCAD.DatabaseServices.Curve), False)
                             Dim PE2R As Autodesk.AutoCAD.EditorInput.PromptEntityResult = SupExtEditor.ActEdt.GetEntity(PE2)
                             If PE2R.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Exit Select
                             Dim Sta1 As Double, Sta2 As Double
@@ -539,6 +541,7 @@ Partial Public Module SurCmdUtils
                             If Fop.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Exit Select
                             Dim DisInt As New Autodesk.AutoCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Distance Interval:")
                             DisInt.DefaultValue = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "SurSlpLab", "DisInt", 100.0)
+                            DisInt.AllowZero = False
                             Dim Int As Autodesk.AutoCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(DisInt)
                             If Int.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Exit Select
                             Dim LftOfs As New Autodesk.AutoCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Left Offset:")

@@ -208,7 +208,7 @@ Partial Public Module SurCmdUtils
                     Using OFD As New SaveFileDialog
                         OFD.Filter = "Data Table Zip (*.dtz)|*.dtz"
                         OFD.Title = "Specify Output File"
-                        OFD.FileName = Path.ChangeExtension(SupExtEditor.DwgFull(SupExtEditor.ActEdt), ".slz")
+                        OFD.FileName = Path.ChangeExtension(SupExtEditor.DwgFull(SupExtEditor.ActEdt), ".dtz")
                         If OFD.ShowDialog() = DialogResult.OK Then
                             Dim DT As DataTable = New DataTable
                             ' The table name is the format tag. Import only reads a file whose
@@ -222,7 +222,7 @@ Partial Public Module SurCmdUtils
                             DT.Columns.Add("SecEas", GetType(Double))
                             DT.Columns.Add("StyNam", GetType(String))
                             For Each LID As ObjectId In PSR.Value.GetObjectIds
-                                Dim DR As DataRow = DT.Rows.Add()
+                                Dim DR As DataRow = DT.NewRow()
                                 Dim SSL As Cogo.SurfaceSlopeLabel = LID.GetObject(OpenMode.ForWrite)
                                 If SSL.FeatureId = SfcID Then
                                     ' Northing is stored from Y and easting from X. Import swaps
@@ -241,6 +241,7 @@ Partial Public Module SurCmdUtils
                                         DR.Item("SecEas") = SSL.Location2.X
                                     End If
                                     DR.Item("StyNam") = SSL.StyleName
+                                    DT.Rows.Add(DR)
                                 Else
                                     ErrMsg = "DS> One or more labels did not belong to the selected surface."
                                 End If
@@ -283,7 +284,7 @@ Partial Public Module SurCmdUtils
                                     Dim PT3 As Point3d = GSC.TopRightVertex.Location
                                     Dim PT4 As Point3d = GSC.BottomRightVertex.Location
                                     Dim TSG1 As New Triangle(PT2, PT3, PT4, 0)
-                                    Dim TSG2 As New Triangle(PT3, PT4, PT1, 0)
+                                    Dim TSG2 As New Triangle(PT4, PT1, PT2, 0)
                                     Dim Slop1 As Double = TSG1.Slope
                                     Dim Slop2 As Double = TSG2.Slope
                                     ' A grid cell's slope is the mean of two triangle slopes. For
@@ -433,6 +434,8 @@ Partial Public Module SurCmdUtils
                 Case "OFFSET"
                     Dim PEO2 As New PromptEntityOptions(vbLf & "DS> Select Linear Object:")
                     PEO2.SetRejectMessage(vbLf & "DS> Selection Error !")
+                    PEO2.AddAllowedClass(GetType(Alignment), False)
+                    PEO2.AddAllowedClass(GetType(Autodesk.AutoCAD.DatabaseServices.Curve), False)
                     Dim PER2 As PromptEntityResult = ActEdt.GetEntity(PEO2)
                     If PER2.Status <> PromptStatus.OK Then Exit Sub
                     Dim STA, EDS As Double
@@ -457,6 +460,7 @@ Partial Public Module SurCmdUtils
                     If PDR2.Status <> PromptStatus.OK Then Exit Sub
                     Dim PDO3 As New PromptDistanceOptions(vbCrLf & "DS> Distance Interval:")
                     PDO3.DefaultValue = GenRegistry.RegGetValue("C3DTools", "SurSlpLab", "DisInt", 100.0)
+                    PDO3.AllowZero = False
                     Dim PDR3 As PromptDoubleResult = ActEdt.GetDistance(PDO3)
                     If PDR3.Status <> PromptStatus.OK Then Exit Sub
                     Dim PDO4 As New PromptDistanceOptions(vbCrLf & "DS> Left Offset:")
