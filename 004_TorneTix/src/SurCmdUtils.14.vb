@@ -113,6 +113,7 @@ Partial Public Module SurCmdUtils
                                         ' the base level itself may produce no contours.
                                         If NewElev > BasElev Then Exit For
                                     End If
+                                    If ConInt <= 0.0 Then Exit For
                                 Next
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Primary Evaluation Complete", True)
                                 'Do the second iteration, control the compute time, NOT a good situation to have real large DO loops like this
