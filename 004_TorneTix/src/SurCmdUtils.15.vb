@@ -80,7 +80,7 @@ Partial Public Module SurCmdUtils
                                     ' without a document. It is named by a date-time key and then
                                     ' merged into the active drawing. That database is disposed
                                     ' once the insert is done.
-                                    Dim SurObjDbs As Database = New Database(True, True)
+                                    Using SurObjDbs As Database = New Database(True, True)
                                     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Trimming " & SurObj.Name.ToUpper & " ... ", False)
                                     DoEvents()
                                     Dim SurTinObj As TinSurface = SurTrs.GetObject(SurObjId, ForWrite)
@@ -88,7 +88,7 @@ Partial Public Module SurCmdUtils
                                     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Trimming " & SurObj.Name.ToUpper & " ... Done.", True)
                                     DoEvents()
                                     SupExtDatabase.ActDbs.Insert(Matrix3d.Identity, SurObjDbs, True)
-                                    SurObjDbs.Dispose()
+                                    End Using
                                     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Trimmed Surface [" & SurObjNme & "] Inserted Into Drawing.", True)
                                     DoEvents()
                                 ElseIf TypeOf SurObj Is GridSurface Then
@@ -180,6 +180,7 @@ Partial Public Module SurCmdUtils
                 For Each SurObjIdKvp As KeyValuePair(Of ObjectId, ObjectId) In SurObjIdDic
                     Dim SurObjId As ObjectId = SurObjIdKvp.Key
                     Dim SurObjStyId As ObjectId = SurObjIdKvp.Value
+                    If SurObjId.IsErased Then Continue For
                     Dim SurObjDbo As Autodesk.Civil.DatabaseServices.Surface = SurTrs.GetObject(SurObjId, ForWrite)
                     Dim SurObjDboLck As Boolean = SurObjDbo.Lock
                     If Not SurObjDbo.IsReferenceObject Then
