@@ -132,6 +132,7 @@ Partial Public Module SurCmdUtils
                         ' The last interval used is the default, with 10.0 when nothing has been
                         ' stored.
                         dblPntPro.DefaultValue = GenRegistry.RegGetValue("C3DTools", "SurConTyp", "CelSiz", 10.0)
+                        dblPntPro.UseDefaultValue = True
                         Dim edtRes3 As PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(dblPntPro)
                         If edtRes3.Status = PromptStatus.OK Then
                             SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Converting TIN to Grid, Please Wait ...", False)

@@ -156,6 +156,7 @@ Partial Public Module SurCmdUtils
                         GridSz.AllowNone = True
                         ' The last interval used is the default, and 10 is used on the first run.
                         GridSz.DefaultValue = RegGetValue("C3DTools", "SurConTyp", "CelSiz", 10.0R)
+                        GridSz.UseDefaultValue = True
 
                         Dim PDRslt As PromptDoubleResult = ActEdt.GetDistance(GridSz)
 
