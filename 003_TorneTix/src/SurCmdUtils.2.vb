@@ -148,7 +148,7 @@ Partial Public Module SurCmdUtils
                                         ' steps, so it is bumped only when the whole percentage
                                         ' changes, about 100 times at most whatever the point
                                         ' count.
-                                        Step1 = CType((Step0 / Temp) * 100.0#, Integer)
+                                        Step1 = CType((Step0 / Math.Max(Temp, 1)) * 100.0#, Integer)
                                         If (Step1 <> PrvStp) Then
                                             SupExtEditor.ProgressBump(SupExtEditor.ActEdt)
                                             PrvStp = Step1
@@ -320,7 +320,7 @@ Partial Public Module SurCmdUtils
                                                 For Step2 As Integer = StrIdx To EndIdx
                                                     ' Skips comparing a point with itself.
                                                     If (Step0.Equals(Step2) = False) Then
-                                                        If (PtsDel.Contains(Step0) = False) Then
+                                                        If (PtsDel.Contains(Step0) = False) And (PtsDel.Contains(Step2) = False) Then
                                                             Dim DisZ As Double = Points(Step0).Z - Points(Step2).Z
                                                             ' The Z test comes first so the square root is only
                                                             ' taken for pairs within the vertical tolerance. It
@@ -338,15 +338,17 @@ Partial Public Module SurCmdUtils
                                                                     ' never marked in either mode.
                                                                     If ((Method = -1) And (DisZ > 0.0#)) Then
                                                                         PtsRaw.Add(Points(Step0))
+                                                                        PtsDel.Add(Step0)
                                                                     ElseIf ((Method = 1) And (DisZ < 0.0#)) Then
                                                                         PtsRaw.Add(Points(Step0))
+                                                                        PtsDel.Add(Step0)
                                                                     End If
                                                                 End If
                                                             End If
                                                         End If
                                                     End If
                                                 Next
-                                                Step1 = CType((Step0 / Temp) * 100.0#, Integer)
+                                                Step1 = CType((Step0 / Math.Max(Temp, 1)) * 100.0#, Integer)
                                                 If (Step1 <> PrvStp) Then
                                                     SupExtEditor.ProgressBump(SupExtEditor.ActEdt)
                                                     PrvStp = Step1

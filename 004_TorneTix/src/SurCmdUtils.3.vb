@@ -115,7 +115,7 @@ Partial Public Module SurCmdUtils
                                         If Math.Abs(cmpVal) > tolVal Then delPnt.Add(vrtLoc)
                                         ' Here / is floating division, so i / outCnt runs from 0
                                         ' to 1 and is scaled to a 0 to 100 percentage.
-                                        intCur = CInt(i / outCnt * 100)
+                                        intCur = CInt(i / Math.Max(outCnt, 1) * 100)
                                         If intCur <> intLst Then
                                             ProgressBump(ActEdt)
                                             intLst = intCur
@@ -237,7 +237,7 @@ Partial Public Module SurCmdUtils
                                                 End If
                                                 For j As Integer = cmpIdx To cmpMax
                                                     If i.Equals(j) = False Then
-                                                        If delIdx.Contains(i) = False Then
+                                                        If delIdx.Contains(i) = False And delIdx.Contains(j) = False Then
                                                             Dim zDis As Double = outPnts(i).Z - outPnts(j).Z
                                                             If Math.Abs(zDis) <= resVerDis.Value Then
                                                                 Dim xDis As Double = outPnts(i).X - outPnts(j).X
@@ -253,8 +253,10 @@ Partial Public Module SurCmdUtils
                                                                     ' removes anything.
                                                                     If intDir = -1 And zDis > 0 Then
                                                                         delPnt.Add(outPnts(i))
+                                                                        delIdx.Add(i)
                                                                     ElseIf intDir = 1 And zDis < 0 Then
-                                                                        delPnt.Add(outPnts(j))
+                                                                        delPnt.Add(outPnts(i))
+                                                                        delIdx.Add(i)
                                                                     End If
                                                                 End If
                                                             End If
@@ -262,7 +264,7 @@ Partial Public Module SurCmdUtils
                                                     End If
                                                 Next
                                             End If
-                                            intCur = CInt(i / outCnt * 100)
+                                            intCur = CInt(i / Math.Max(outCnt, 1) * 100)
                                             If intCur <> intLst Then
                                                 ProgressBump(ActEdt)
                                                 intLst = intCur
@@ -274,7 +276,7 @@ Partial Public Module SurCmdUtils
                                         If delPnt.Count > 0 Then
                                             EchoString(ActEdt, "DS> Deleting (" & delPnt.Count & ") Points ... ", False)
                                             DoEvents()
-                                            ' A point can be added to delPnt more than once.
+                                            ' A point is added to delPnt at most once.
                                             ' Duplicates do not change the lookup, which only asks
                                             ' whether a location is present.
                                             delPnt.Sort(AddressOf Point3dByXY)
