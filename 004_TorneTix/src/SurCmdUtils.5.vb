@@ -593,7 +593,7 @@ Partial Public Module SurCmdUtils
                                                     InpLin.AddRange(NxtLin.Split(" "c))
                                             End Select
                                             '
-                                            If InpLin.Count = 3 Then
+                                            If InpLin.Count = 3 AndAlso IsNumeric(InpLin(0)) AndAlso IsNumeric(InpLin(1)) AndAlso IsNumeric(InpLin(2)) Then
                                                 Select Case AcLbr.FilterIndex
                                                     Case 1, 2
                                                         ' CDbl follows the current culture, so decimal
