@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports System.Text
 Imports System.Windows.Forms
+Imports System.Globalization
 
 Partial Public Module SurCmdUtils
 
@@ -87,7 +88,7 @@ Partial Public Module SurCmdUtils
                     Using oWriter As New StreamWriter(sFileName, False, Encoding.ASCII)
 
                         For Each oPt As Point3d In oPts
-                            oWriter.WriteLine("{0},{1},{2}", oPt.X, oPt.Y, oPt.Z)
+                            oWriter.WriteLine(String.Format(CultureInfo.InvariantCulture, "{0},{1},{2}", oPt.X, oPt.Y, oPt.Z))
                         Next
                         oWriter.Close()
 
