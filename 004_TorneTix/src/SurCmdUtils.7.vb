@@ -203,7 +203,7 @@ Partial Public Module SurCmdUtils
                                         If psr1.Status = PromptStatus.OK Then
                                             Dim oIds As ObjectId() = psr1.Value.GetObjectIds
                                             For Each oId As ObjectId In oIds
-                                                Dim f As Face = tr.GetObject(oId, OpenMode.ForRead)
+                                                Dim f As Face = tr.GetObject(oId, OpenMode.ForWrite)
                                                 ' Every face is taken to have four edges, indexed
                                                 ' from 0 to 3.
                                                 For i As Int16 = 0 To 3
@@ -225,7 +225,7 @@ Partial Public Module SurCmdUtils
                                         If psr1.Status = PromptStatus.OK Then
                                             Dim oIds As ObjectId() = psr1.Value.GetObjectIds
                                             For Each oId As ObjectId In oIds
-                                                Dim f As Face = tr.GetObject(oId, OpenMode.ForRead)
+                                                Dim f As Face = tr.GetObject(oId, OpenMode.ForWrite)
                                                 For i As Int16 = 0 To 3
                                                     f.MakeEdgeInvisibleAt(i)
                                                 Next
@@ -607,8 +607,8 @@ Partial Public Module SurCmdUtils
                                                         Next
                                                         btr.AppendEntity(f)
                                                         tr.AddNewlyCreatedDBObject(f, True)
+                                                        nSeg += 1
                                                     End If
-                                                    nSeg += 1
 
                                                 End If
                                             End Using
