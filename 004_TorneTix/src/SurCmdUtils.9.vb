@@ -133,7 +133,7 @@ Partial Public Module SurCmdUtils
                                         ' regenerates, with no change to the surface.
                                         If SurInfo.SurTyp = "TIN" Then
 
-                                            Dim TinSur As TinSurface = SurInfo.ObjOid.GetObject(OpenMode.ForRead)
+                                            Dim TinSur As TinSurface = SurInfo.ObjOid.GetObject(OpenMode.ForWrite)
                                             Dim SurPnts As TinSurfaceVertex() = TinSur.GetVerticesInsideBorder(SupExtPntCollection.ToCollection(Points))
                                             Select Case ModeResult2.StringResult
                                                 Case "Absolute"
@@ -248,7 +248,7 @@ Partial Public Module SurCmdUtils
                                                 EntMtx.Contents = ValResult.Value.ToString("F" & PrevLUPREC.ToString)
                                                 SupExtPoint3d.SetElevAbsolute(EntMtx.Location, ValResult.Value)
                                                 If SurInfo.SurTyp = "TIN" Then
-                                                    Dim TinSur As TinSurface = SurInfo.ObjOid.GetObject(OpenMode.ForRead)
+                                                    Dim TinSur As TinSurface = SurInfo.ObjOid.GetObject(OpenMode.ForWrite)
                                                     ' The vertex is found by the label's X and Y, which
                                                     ' match the vertex because each label was placed at
                                                     ' its vertex.
