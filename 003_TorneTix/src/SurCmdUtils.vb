@@ -293,8 +293,9 @@ Partial Public Module SurCmdUtils
                                                 Dim ptBunc As New List(Of Point2d)(ptCunt)
                                                 For PDX = 1 To ptCunt
                                                     Dim lnVals As String = fleStr.ReadLine()
+                                                    If lnVals Is Nothing Then Exit For
                                                     Dim spStrs As New List(Of String)(lnVals.Split(","c))
-                                                    ptBunc.Add(New Point2d(GenStrings.ToDouble(spStrs.Item(0)), GenStrings.ToDouble(spStrs.Item(1))))
+                                                    If spStrs.Count >= 2 Then ptBunc.Add(New Point2d(GenStrings.ToDouble(spStrs.Item(0)), GenStrings.ToDouble(spStrs.Item(1))))
                                                 Next
                                                 ' Groups with fewer than two points are skipped but
                                                 ' still counted in the total, so the summary shows

@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.IO
 Imports System.Text
 
@@ -337,7 +338,7 @@ Partial Module SurCmdUtils
                                                 For Each Pnt As Point2d In Pnts
                                                     ' Import splits each line on the comma, so X and Y
                                                     ' must be written without a comma of their own.
-                                                    Sw.WriteLine("{0},{1}", Pnt.X, Pnt.Y)
+                                                    Sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "{0},{1}", Pnt.X, Pnt.Y))
                                                 Next Pnt
                                             Next SelOid
                                             Sw.Close()
@@ -372,8 +373,9 @@ Partial Module SurCmdUtils
                                                 Dim Pnts As New List(Of Point2d)(VrtCnt)
                                                 For ndx As Integer = 1 To VrtCnt
                                                     Dim PntLin As String = Sr.ReadLine
+                                                    If PntLin Is Nothing Then Exit For
                                                     Dim PntCrd As List(Of String) = New List(Of String)(PntLin.Split(","c))
-                                                    Pnts.Add(New Point2d(GsString.ToDouble(PntCrd(0)), GsString.ToDouble(PntCrd(1))))
+                                                    If PntCrd.Count >= 2 Then Pnts.Add(New Point2d(GsString.ToDouble(PntCrd(0)), GsString.ToDouble(PntCrd(1))))
                                                 Next ndx
 
                                                 ' A label line needs at least two points. Groups
