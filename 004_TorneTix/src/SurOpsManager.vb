@@ -34,6 +34,9 @@ Public Class SurOpsManager
                     If Me.TbrSys.Enabled Then tCod1 = Project.DwgCodeGet()
 
                     For ii As Integer = 0 To Me.PrcGrd.RowCount - 1
+                        ' Rows without a folder are surface operations, not map files. The grid's
+                        ' designer gives it only three columns, so there may be no folder column.
+                        If PrcGrd.ColumnCount < 4 OrElse PrcGrd.Item(3, ii).Value Is Nothing Then Continue For
                         ' DoEvents lets the status label repaint while the loop holds the UI
                         ' thread.
                         StaLbl.Text = "Processing: " & PrcGrd.Item(0, ii).Value
