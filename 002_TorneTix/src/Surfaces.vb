@@ -43,9 +43,6 @@ Public Module Surfaces
     ''' </summary>
     Public Function Activate(ByVal SurNam As String) As Boolean
         Activate = False
-        ' Returns False when the name equals CurNam, so False does not always mean the surface is
-        ' absent.
-        If SurNam.Equals(CurNam) Then Exit Function
         For Each ObjOid As ade.ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
             Dim SurObj As Surface = ObjOid.GetObject(ade.OpenMode.ForRead)
             If SurObj.Name.ToUpper = SurNam.ToUpper Then
@@ -131,12 +128,13 @@ Public Module Surfaces
     End Function
 
     ''' <summary>
-    ''' SurNam is only checked for being valid; contours come from the cached CurSur. Returns an
-    ''' empty list when ConElv lies outside the surface's elevation range.
+    ''' Contours come from CurSur, made current from SurNam. Returns an empty list when ConElv lies
+    ''' outside the surface's elevation range.
     ''' </summary>
     Public Function Contours(ByVal SurNam As String, ByVal ConElv As Double) As List(Of List(Of Geometry.Point3d))
         Contours = New List(Of List(Of Geometry.Point3d))
         If GenStrings.IsValid(SurNam) = False Then Exit Function
+        CheckSetCurrent(SurNam)
         Dim SurObj As GeneralSurfaceProperties = CurSur.GetGeneralProperties
         If GenDouble.Between(ConElv, SurObj.MinimumElevation, SurObj.MaximumElevation) = False Then Exit Function
         ' The extracted contour polylines exist only inside this transaction. Their points are

@@ -46,9 +46,7 @@ Public Module Surfaces
 #Region "Functions"
     Public Function Activate(ByVal SurNam As String) As Boolean
         Dim Stat As Boolean = False
-        ' A name equal to CurNam skips the search, and the function then returns False. The search
-        ' itself ignores case.
-        If Not SurNam.Equals(CurNam) Then
+        ' The search ignores case.
             For Each TrgOid As ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
                 Dim TrgSur As Civil.DatabaseServices.Surface = TrgOid.GetObject(OpenMode.ForRead)
                 If TrgSur.Name.ToUpper = SurNam.ToUpper Then
@@ -64,7 +62,6 @@ Public Module Surfaces
                     Exit For
                 End If
             Next
-        End If
         Return Stat
     End Function
     Public Function Attach(FilNam As String) As Boolean
@@ -133,12 +130,12 @@ Public Module Surfaces
         Return PrmDic
     End Function
     ''' <summary>
-    ''' The contours come from CurSur, which must already be set. SurNam is only checked for
-    ''' validity here.
+    ''' The contours come from CurSur, made current from SurNam.
     ''' </summary>
     Public Function Contours(ByVal SurNam As String, ByVal ConElv As Double) As List(Of List(Of Point3d))
         Dim ConLst As New List(Of List(Of Point3d))
         If GenStrings.IsValid(SurNam) Then
+            CheckSetCurrent(SurNam)
             Dim SurInf As GeneralSurfaceProperties = CurSur.GetGeneralProperties
             ' Elevations outside the surface's range return an empty list without extracting
             ' anything.
@@ -1092,8 +1089,8 @@ Public Module Surfaces
             ' A negative BinarySearch result means the vertex was not found, so an exact linear
             ' IndexOf is tried for that id.
             If NewTri.Id1 < 0 Then NewTri.Id1 = PntLst.IndexOf(SurTri.Vertex1.Location)
-            If NewTri.Id2 < 0 Then NewTri.Id2 = PntLst.IndexOf(SurTri.Vertex1.Location)
-            If NewTri.Id3 < 0 Then NewTri.Id3 = PntLst.IndexOf(SurTri.Vertex1.Location)
+            If NewTri.Id2 < 0 Then NewTri.Id2 = PntLst.IndexOf(SurTri.Vertex2.Location)
+            If NewTri.Id3 < 0 Then NewTri.Id3 = PntLst.IndexOf(SurTri.Vertex3.Location)
             TriLst.Add(NewTri)
         Next
         CmpObj = Nothing

@@ -40,10 +40,7 @@ Public Module Surfaces
 
         Activate = False
 
-        ' The match is case-insensitive against the drawing names, and the search is skipped
-        ' entirely when SurNam equals CurNam with exact case.
-        If Not SurNam.Equals(CurNam) Then
-
+        ' The match is case-insensitive against the drawing names.
             For Each SurOid As ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
                 Dim SurObj As Surface = SurOid.GetObject(OpenMode.ForRead)
                 If SurObj.Name.ToUpper = SurNam.ToUpper Then
@@ -59,8 +56,6 @@ Public Module Surfaces
                     Exit Function
                 End If
             Next
-
-        End If
 
     End Function
 
@@ -180,6 +175,7 @@ Public Module Surfaces
 
         If DS.GenStrings.IsValid(SurNam) Then
 
+            CheckSetCurrent(SurNam)
             Dim SurStp As GeneralSurfaceProperties = CurSur.GetGeneralProperties
             ' The range test runs before any transaction is opened, so an out-of-range elevation
             ' costs no extraction.
@@ -190,7 +186,7 @@ Public Module Surfaces
 
                 Dim ConOids As New ObjectIdCollection
 
-                ' CurSur is read here, not SurNam, so a surface must already be current.
+                ' CurSur is read here, made current from SurNam above.
                 If TypeOf (CurSur) Is TinSurface Then
                     Dim TinObj As TinSurface = CurSur
                     ConOids = TinObj.ExtractContoursAt(ConElv)
@@ -399,7 +395,6 @@ Public Module Surfaces
 
                 Export = ComSurFileIO.WriteTinFile(FilNam, OutOpt, TinHed, TinEdgs, TinTra, _
                                                 VrtLst.ToArray, Nothing)
-                Export = True
 
             ElseIf TypeOf (SurObj) Is GridSurface Then
 
@@ -464,7 +459,6 @@ Public Module Surfaces
                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Obtaining Grid Surface Data ... Done.", True)
 
                 Export = ComSurFileIO.WriteGridFile(FilNam, OutOpt, GrdHed, GrdDat)
-                Export = True
 
             End If
 
@@ -1139,6 +1133,7 @@ ByRef BdrPts() As Point3d)
                 Dim TriSur As Surface = TriOid.Item(0).GetObject(OpenMode.ForWrite)
                 TriSur.Name = SurNam
                 TriSur.Description = "Split Solid " & DS.GenDateTime.DateTimeKey(Nothing)
+                QuickMakeTin = True
             End If
         End If
 
@@ -1395,9 +1390,9 @@ ByRef BdrPts() As Point3d)
             If CurTin.Id1 < 0 Then CurTin.Id1 = _
                 VrtLst.IndexOf(CurTri.Vertex1.Location)
             If CurTin.Id2 < 0 Then CurTin.Id2 = _
-                VrtLst.IndexOf(CurTri.Vertex1.Location)
+                VrtLst.IndexOf(CurTri.Vertex2.Location)
             If CurTin.Id3 < 0 Then CurTin.Id3 = _
-                VrtLst.IndexOf(CurTri.Vertex1.Location)
+                VrtLst.IndexOf(CurTri.Vertex3.Location)
             TinTrs.Add(CurTin)
         Next
         CurCom = Nothing
