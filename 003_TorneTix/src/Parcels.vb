@@ -260,10 +260,9 @@ Public Module Parcels
          If SitObj.Name.ToUpper = ParNams(0).ToUpper Then
             For Each ParOid As ObjectId In SitObj.GetParcelIds()
                Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForRead), Parcel)
-               ' ParNam must hold "Site | Parcel". Without a "|" there is no second part, and
-               ' indexing it throws. Site and parcel names are matched ignoring case, and the
-               ' first matching parcel wins.
-               If ParObj.Name.ToUpper = ParNams(1).ToUpper Then
+               ' ParNam holds "Site | Parcel"; a one-part name is both, as in AddPolyline. Site
+               ' and parcel names are matched ignoring case, and the first matching parcel wins.
+               If ParObj.Name.ToUpper = ParNams(Math.Min(1, ParNams.Count - 1)).ToUpper Then
                   RtnVal.AddVal = CivCommon.Address(ParObj)
                   RtnVal.AreVal = ParObj.Area
                   RtnVal.PerVal = SupExtCurve.Length2D(ParObj)
@@ -351,7 +350,7 @@ Public Module Parcels
          If SitObj.Name.ToUpper = ParNams(0).ToUpper Then
             For Each ParOid As ObjectId In SitObj.GetParcelIds()
                Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForRead), Parcel)
-               If ParObj.Name.ToUpper = ParNams(1).ToUpper Then
+               If ParObj.Name.ToUpper = ParNams(Math.Min(1, ParNams.Count - 1)).ToUpper Then
                   RtnVar = ParObj.Description
                   Exit For
                End If
@@ -438,7 +437,7 @@ Public Module Parcels
          If SitObj.Name.ToUpper = ParNams(0).ToUpper Then
             For Each ParOid As ObjectId In SitObj.GetParcelIds()
                Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForRead), Parcel)
-               If ParObj.Name.ToUpper = ParNams(1).ToUpper Then
+               If ParObj.Name.ToUpper = ParNams(Math.Min(1, ParNams.Count - 1)).ToUpper Then
                   Dim SitCom As Object = SitObj.AcadObject
                   Dim ParCom As Object = ParObj.AcadObject
                   Dim PlcDic As Object = SitCom.Parcels.Properties.GetUserDefinedPropertyClassification(2)
@@ -719,7 +718,7 @@ Public Module Parcels
          If SitObj.Name.ToUpper = ParNams(0).ToUpper Then
             For Each ParOid As ObjectId In SitObj.GetParcelIds()
                Dim ParObj As Parcel = CType(ParOid.GetObject(OpenMode.ForRead), Parcel)
-               If ParObj.Name.ToUpper = ParNams(1).ToUpper Then
+               If ParObj.Name.ToUpper = ParNams(Math.Min(1, ParNams.Count - 1)).ToUpper Then
                   RtnVal = ParObj.ObjectId
                   Exit For
                End If

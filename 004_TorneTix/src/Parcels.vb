@@ -89,6 +89,7 @@ Public Module Parcels
         ' TransPush and TransPop bracket the lookup. Every path through this function must reach
         ' TransPop, so an early Return must not be added.
         TransPush(ActEdt)
+        Try
 
         'Variables
         Dim ParNms As String = ParNam.Replace(" | ", "|")
@@ -101,7 +102,7 @@ Public Module Parcels
                     Dim ParObj As Parcel = ParOid.GetObject(OpenMode.ForRead)
                     ' Names are compared case-insensitively. Exit For leaves only the parcel loop,
                     ' so a later site with the same name is still searched.
-                    If ParObj.Name.ToUpper = ParNam1(1).ToUpper Then
+                    If ParObj.Name.ToUpper = ParNam1(Math.Min(1, ParNam1.Count - 1)).ToUpper Then
                         DescGet = ParObj.Description
                         Exit For
                     End If
@@ -109,7 +110,9 @@ Public Module Parcels
             End If
         Next
 
+        Finally
         TransPop(ActEdt)
+        End Try
     End Function
     Public Function DescPut(ParNam As String, NewDes As String) As Boolean
         DescPut = False
@@ -450,7 +453,7 @@ Public Module Parcels
                 For Each ParOid As ObjectId In SitObj.GetParcelIds
                     Dim ParObj As Parcel = ParOid.GetObject(OpenMode.ForRead)
                     ' Returns ObjectId.Null when no site and parcel pair matches.
-                    If ParObj.Name.ToUpper = ParNam1(1).ToUpper Then
+                    If ParObj.Name.ToUpper = ParNam1(Math.Min(1, ParNam1.Count - 1)).ToUpper Then
                         GetObjectId = ParObj.ObjectId
                         Exit For
                     End If
@@ -502,7 +505,7 @@ Public Module Parcels
             If SitObj.Name.ToUpper = ParNam1(0).ToUpper Then
                 For Each ParOid As ObjectId In SitObj.GetParcelIds
                     Dim ParObj As Parcel = ParOid.GetObject(OpenMode.ForRead)
-                    If ParObj.Name.ToUpper = ParNam1(1).ToUpper Then
+                    If ParObj.Name.ToUpper = ParNam1(Math.Min(1, ParNam1.Count - 1)).ToUpper Then
 
                         'Save the data
                         GetData.AddVal = Address(ParObj)
@@ -595,7 +598,7 @@ Public Module Parcels
             If SitObj.Name.ToUpper = ParNam1(0).ToUpper Then
                 For Each ParOid As ObjectId In SitObj.GetParcelIds
                     Dim ParObj As Parcel = ParOid.GetObject(OpenMode.ForRead)
-                    If ParObj.Name.ToUpper = ParNam1(1).ToUpper Then
+                    If ParObj.Name.ToUpper = ParNam1(Math.Min(1, ParNam1.Count - 1)).ToUpper Then
 
                         Dim ParCom As Object = SitObj.AcadObject
                         Dim ParGob As Object = ParObj.AcadObject
