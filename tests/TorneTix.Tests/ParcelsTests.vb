@@ -106,6 +106,17 @@ Public Class ParcelsTests
         Assert.Contains("Failed To Produce Parcel !!!", TestHost.Output.ToString())
     End Sub
 
+    ' A one-part name "Lot9" is site and parcel at once (AddPolyline makes parcel Lot9 in site Lot9): the lookups by that name
+    ' find the 10 x 10 parcel, area 100, instead of failing on the missing second part.
+    <Fact>
+    Public Sub LookupByOnePartName()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim P1 As ObjectId = AddParcel(Doc, "Lot9", 0, 0, 10, 0, 10, 10, 0, 10)
+        Assert.Equal({"Lot9|Lot9"}, ParcelAreas(Doc).Keys.ToArray())
+        Assert.Equal(P1, Parcels.GetObjectId("Lot9"))
+        Assert.Equal(100.0, Math.Round(Parcels.GetData("Lot9").AreVal, 6))
+    End Sub
+
     ' ParRenMul: parcels "Lot 1" and "Lot 2", find "Lot", replace with "Unit".
     <Fact>
     Public Sub RenameParcels()
