@@ -361,7 +361,7 @@ Public Module Parcels
 
         Dim ResVal As New ParcelInfo
 
-        ' ParNam must carry both parts, since NamLst(1) is read once a site name matches.
+        ' ParNam carries both parts; a one-part name is both the site and the parcel name.
         Dim NamLst As New List(Of String)(ParNam.Replace(" | ", "|").Split("|"))        'Make List From Extended Name
 
         For Each SitOid As ObjectId In CivilApplication.ActiveDocument.GetSiteIds       'For Each Site
@@ -374,7 +374,7 @@ Public Module Parcels
 
                     Dim ParObj As Parcel = ParOid.GetObject(OpenMode.ForRead)           'Open For Read
 
-                    If ParObj.Name.ToUpper = NamLst(1).ToUpper Then                     'If Matchup
+                    If ParObj.Name.ToUpper = NamLst(Math.Min(1, NamLst.Count - 1)).ToUpper Then 'If Matchup
 
                         With ResVal
                             .AddVal = CivCommon.Address(ParObj)                         'Get Address
@@ -485,7 +485,7 @@ Public Module Parcels
 
                     Dim ParObj As Parcel = ParOid.GetObject(OpenMode.ForRead)           'Open For Read
 
-                    If ParObj.Name.ToUpper = NamLst(1).ToUpper Then                     'If Matchup
+                    If ParObj.Name.ToUpper = NamLst(Math.Min(1, NamLst.Count - 1)).ToUpper Then 'If Matchup
 
                         ResDes = ParObj.Description                                     'Get Description
                         Exit For
@@ -612,7 +612,7 @@ Public Module Parcels
 
                     Dim ParObj As Parcel = ParOid.GetObject(OpenMode.ForRead)           'Open For Read
 
-                    If ParObj.Name.ToUpper = NamLst(1).ToUpper Then                     'If Matchup
+                    If ParObj.Name.ToUpper = NamLst(Math.Min(1, NamLst.Count - 1)).ToUpper Then 'If Matchup
 
                         ' Site and parcel are reached through their late-bound COM objects, so
                         ' member names here are resolved only at run time.
@@ -943,7 +943,7 @@ Public Module Parcels
 
                     Dim ParObj As Parcel = ParOid.GetObject(OpenMode.ForRead)       'Open For Read
 
-                    If ParObj.Name.ToUpper = NamLst(1).ToUpper Then                 'If Matchup
+                    If ParObj.Name.ToUpper = NamLst(Math.Min(1, NamLst.Count - 1)).ToUpper Then 'If Matchup
 
                         ResOid = ParObj.ObjectId
                         Exit For
