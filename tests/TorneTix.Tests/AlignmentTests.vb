@@ -718,6 +718,24 @@ Public Class AlignmentTests
             Dim FeaAli As Alignment = AllOf(Of Alignment)().Single()
             Assert.Equal({30.0, 117.1239}, {Math.Round(CType(FeaAli.Entities(1), AlignmentArc).Radius, 4), Math.Round(FeaAli.Length, 4)})
         Next
+        ' the picked rows saved (TbrSav) and loaded back (TbrLod) into the emptied grid: all three, the station 0 row too
+        Doc = TestHost.NewDrawing()
+        HostIO.Feed({FiguresTests.GradedFeature(Doc, False, {0, 0, 60, 0, 100, 0}, 1, 0, {10, 11, 13}).Handle.ToString()})
+        Dim ProFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "i70-" & Guid.NewGuid().ToString("N") & ".pro")
+        FormDriver.OnNextDialog(Sub(F As WF.Form)
+                                    ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
+                                    FormDriver.AnswerNextFileDialog(ProFil)
+                                    ToolItem(Of WF.ToolStripButton)(F, "TbrSav").PerformClick()
+                                    Dim Grd As WF.DataGridView = Ctl(Of WF.DataGridView)(F, "ProGrd")
+                                    Grd.Rows.Clear()
+                                    FormDriver.AnswerNextFileDialog(ProFil)
+                                    ToolItem(Of WF.ToolStripButton)(F, "TbrLod").PerformClick()
+                                    StaTxt = String.Join(" ", Enumerable.Range(0, Grd.RowCount - 1).Select(Function(R) CDbl(Grd(0, R).Value) & "/" & CDbl(Grd(1, R).Value)))
+                                    Ctl(Of WF.Button)(F, "Cancel").PerformClick()
+                                End Sub)
+        Application.ShowModalDialog(New TorneTix.ProStaElevData())
+        IO.File.Delete(ProFil)
+        Assert.Equal("0/10 60/11 100/13", StaTxt)
     End Sub
 
     ' SecAutLbl: a section polyline tagged with the alignment is listed with its station with their surface, offset range
