@@ -693,6 +693,18 @@ Public Class ProjectionTests
         Assert.Contains(Project.Systems("USA, California"), Function(R) R.AutCod = "CA83-VIF" And R.EpsCod = 2230)
     End Sub
 
+    ' FindProjection: a PRJ sidecar whose EPSG has no closing bracket after it is read by its name; an XML sidecar with the
+    ' EPSG URN in an attribute is read by its code.
+    <Fact>
+    Public Sub FindProjectionReadsSidecars()
+        Dim Fol As String = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(Fol, "site.prj"), "NAD83_UTM_Zone_11N +init=epsg:26911")
+        Assert.Equal("UTM83-11", Project.FindProjection(IO.Path.Combine(Fol, "site.img")))
+        IO.File.WriteAllText(IO.Path.Combine(Fol, "grid.xml"), "<metadata><crs href=""urn:ogc:def:crs:EPSG::32611""/><name>grid</name></metadata>")
+        Assert.Equal("UTM84-11N", Project.FindProjection(IO.Path.Combine(Fol, "grid.img")))
+        IO.Directory.Delete(Fol, True)
+    End Sub
+
     ' ProjectX (as ComSupport and MapImport call it): points, lists and extents moved between two systems.
     <Fact>
     Public Sub ProjectXTransforms()
