@@ -1244,6 +1244,35 @@ Public Class SurfaceTests
         Dim Cells As List(Of String) = Htm.Split({"<td"}, StringSplitOptions.None).Skip(1).Select(Function(C) Text.RegularExpressions.Regex.Replace(C.Substring(C.IndexOf(">"c) + 1), "<[^>]*>|&nbsp;", "").Trim()).ToList()
         Dim Row As List(Of String) = Cells.SkipWhile(Function(C) C <> "Basin A").ToList()
         Assert.Equal({"Basin A", "87120.000", "2.000", "5", "100.000", "101.980", "North lot"}, Row.Take(7).ToArray())
+        ' a second catchment named "Basin A" too (a 30 x 30 half square, 450, flow path 10 long, flat) and both flow lengths
+        ' headed "Len": both are listed and reported (with area and description, checked by default), the second header as "Len (2)"
+        Lns.Insert(Lns.IndexOf("  Entities[] = 100") + 1, "  Entities[] = 101")
+        Lns.AddRange({"OBJECT 101 Autodesk.Civil.DatabaseServices.Catchment " & Spc, "  Name = ""Basin A""", "  Boundary[] = 0,0,100",
+                      "  Boundary[] = 30,0,100", "  Boundary[] = 30,30,100", "  FlowPath[] = 10,0,100", "  FlowPath[] = 0,0,100"})
+        IO.File.WriteAllLines(Fil, Lns)
+        Db = New Database(False, True)
+        Db.ReadDwgFile(Fil, IO.FileShare.Read, True, "")
+        Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.AddDocument(Db, "Catchments2.dwg")
+        FormDriver.Clear()
+        Dim Listed As String = ""
+        FormDriver.OnNextDialog(Sub(F As Form)
+                                    Listed = String.Join("|", Ctl(Of ListBox)(F, "CatLst").Items.Cast(Of String))
+                                    Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "FldGrd")
+                                    Dim Rows As List(Of DataGridViewRow) = Grd.Rows.Cast(Of DataGridViewRow).Where(Function(R) {"CatFloFlt:", "CatFloSlp:"}.Contains(CStr(R.Cells(0).Value))).ToList()
+                                    Dim Hdrs As List(Of Object) = Rows.Select(Function(R) R.Cells(2).Value).ToList()
+                                    Rows.ForEach(Sub(R) R.Cells(1).Value = True)
+                                    Rows.ForEach(Sub(R) R.Cells(2).Value = "Len")
+                                    CType(Ctl(Of ToolStrip)(F, "ParBar").Items("CatGen"), ToolStripButton).PerformClick()
+                                    Rows.ForEach(Sub(R) R.Cells(1).Value = False)
+                                    For Idx As Integer = 0 To Rows.Count - 1 : Rows(Idx).Cells(2).Value = Hdrs(Idx) : Next
+                                End Sub)
+        CommandRunner.Execute("SurCatRep")
+        Assert.Equal("Basin A|Basin A (2)", Listed)
+        Htm = IO.File.ReadAllText(HtmFil)
+        Assert.Contains("&nbsp;Len&nbsp;(2)&nbsp;", Htm)
+        Cells = Htm.Split({"<td"}, StringSplitOptions.None).Skip(1).Select(Function(C) Text.RegularExpressions.Regex.Replace(C.Substring(C.IndexOf(">"c) + 1), "<[^>]*>|&nbsp;", "").Trim()).ToList()
+        Row = Cells.SkipWhile(Function(C) C <> "Basin A").ToList()
+        Assert.Equal({"Basin A", "87120.000", "100.000", "101.980", "North lot", "Basin A", "450.000", "10.000", "10.000", ""}, Row.Take(10).ToArray())
     End Sub
 
 #End Region
