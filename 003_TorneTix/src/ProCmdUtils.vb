@@ -134,11 +134,18 @@ Module ProCmdUtils
                         oRbs2.Add(New TypedValue(DxfCode.Start, "AECC_PROFILE_VIEW"))
                         Dim oSsf2 As New SelectionFilter(oRbs2.ToArray())
                         ' A polyline is mapped through the first profile view found in the
-                        ' drawing, and only if its extents lie within that view.
+                        ' drawing whose extents enclose the polyline's.
                         Dim oSsr2 As PromptSelectionResult = ActEdt.SelectAll(oSsf2)
                         If oSsr2.Status = PromptStatus.OK Then
-                          Dim oPrfVew As ProfileView = oSsr2.Value.GetObjectIds()(0).GetObject(OpenMode.ForRead)
-                          If SupExtExtents3d.Encloses(oPrfVew.GeometricExtents, oPln.GeometricExtents, False) Then
+                          Dim oPrfVew As ProfileView = Nothing
+                          For Each oVewId As ObjectId In oSsr2.Value.GetObjectIds()
+                            Dim oVewTst As ProfileView = oVewId.GetObject(OpenMode.ForRead)
+                            If SupExtExtents3d.Encloses(oVewTst.GeometricExtents, oPln.GeometricExtents, False) Then
+                              oPrfVew = oVewTst
+                              Exit For
+                            End If
+                          Next
+                          If oPrfVew IsNot Nothing Then
                             For i As Integer = 0 To oPln.NumberOfVertices - 1
                               Dim oPt2d As Point2d = oPln.GetPoint2dAt(i)
                               Dim dStn As Double = Double.MinValue
@@ -160,9 +167,9 @@ Module ProCmdUtils
                       End If
                       ' The whole output file is rewritten each time an object passes this check,
                       ' from every point list gathered so far, so the last write holds all
-                      ' collected objects. Objects with fewer than three points are reported
+                      ' collected objects. Objects with fewer than two points are reported
                       ' instead of written.
-                      If oAlnPts.Count > 2 Then
+                      If oAlnPts.Count >= 2 Then
                         ' The saved type must keep the keyword spelling ("Csv", "dXf", "dWg"),
                         ' because these cases and the check below compare against it exactly.
                         Select Case sFilTyp

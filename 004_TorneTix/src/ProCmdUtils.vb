@@ -154,13 +154,20 @@ Module ProCmdUtils
                                                 ' once per selected polyline.
                                                 Dim pSelProf As PromptSelectionResult = ActEdt.SelectAll(pFltProf)
                                                 If pSelProf.Status = PromptStatus.OK Then
-                                                    ' Only the first profile view found in the drawing
-                                                    ' is used to map this polyline.
-                                                    Dim pProfVw As Autodesk.Civil.DatabaseServices.ProfileView = pSelProf.Value.GetObjectIds()(0).GetObject(OpenMode.ForRead)
+                                                    ' The first profile view found in the drawing that
+                                                    ' encloses this polyline is used to map it.
+                                                    Dim pProfVw As Autodesk.Civil.DatabaseServices.ProfileView = Nothing
+                                                    For Each iVwId As ObjectId In pSelProf.Value.GetObjectIds()
+                                                        Dim pVwTst As Autodesk.Civil.DatabaseServices.ProfileView = iVwId.GetObject(OpenMode.ForRead)
+                                                        If SupExtExtents3d.Encloses(pVwTst.GeometricExtents, pLWPline.GeometricExtents, False) Then
+                                                            pProfVw = pVwTst
+                                                            Exit For
+                                                        End If
+                                                    Next
                                                     ' The polyline's vertices are converted only when
-                                                    ' this check passes. Otherwise no points are
+                                                    ' a view encloses it. Otherwise no points are
                                                     ' recorded and the object is reported below.
-                                                    If SupExtExtents3d.Encloses(pProfVw.GeometricExtents, pLWPline.GeometricExtents, False) Then
+                                                    If pProfVw IsNot Nothing Then
                                                         For iVrt As Integer = 0 To pLWPline.NumberOfVertices - 1
                                                             Dim pPtVrt As Point2d = pLWPline.GetPoint2dAt(iVrt)
                                                             Dim dStaVrt As Double = Double.MinValue
@@ -184,10 +191,10 @@ Module ProCmdUtils
                                                     End If
                                                 End If
                                             End If
-                                            ' Objects that yield two or fewer points are reported
+                                            ' Objects that yield fewer than two points are reported
                                             ' as having no profile points and add nothing to the
                                             ' file.
-                                            If pPt2ds.Count > 2 Then
+                                            If pPt2ds.Count >= 2 Then
                                                 Select Case strType
                                                     Case "Csv"
                                                         ' The file is overwritten (append is False) on each
