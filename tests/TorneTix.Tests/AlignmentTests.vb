@@ -932,6 +932,31 @@ Public Class AlignmentTests
         FormDriver.AnswerNextFileDialog(CsvNam)
         TorneTix.ProCmdUtils.ExportFile()
         Assert.Equal({"Station,Elevation", "0,100", "60,103", "178.54,101"}, IO.File.ReadAllLines(CsvNam))
+        ' a polyline drawn in a second view PV2 at (0,-300) (stations 0 to 178.54, elevations 100 to 103), not in the first
+        ' one: read through PV2, station = X, elevation = 100 + (Y + 300); then a profile of two PVIs: both PVIs written
+        Dim PlyOid, TwoOid As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            ProfileView.Create(AliOid, New Point3d(0, -300, 0), "PV2", ObjectId.Null, ObjectId.Null)
+            Dim Ply As New Polyline()
+            For Each XY As Double() In {New Double() {10, -299.5}, New Double() {60, -297.5}, New Double() {100, -298}}
+                Ply.AddVertexAt(Ply.NumberOfVertices, New Point2d(XY(0), XY(1)), 0, 0, 0)
+            Next
+            PlyOid = CType(Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(AliOid.Database), OpenMode.ForWrite), BlockTableRecord).AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            TwoOid = Profile.CreateByLayout("FG2", CivilApplication.ActiveDocument, "Main", "0", "Standard", "Standard")
+            CType(Tr.GetObject(TwoOid, OpenMode.ForWrite), Profile).PVIs.AddPVI(0, 100)
+            CType(Tr.GetObject(TwoOid, OpenMode.ForWrite), Profile).PVIs.AddPVI(178.54, 101)
+            Tr.Commit()
+        End Using
+        For Each Cas As Object() In {New Object() {PlyOid, New String() {"Station,Elevation", "10,100.5", "60,102.5", "100,102"}},
+                                     New Object() {TwoOid, New String() {"Station,Elevation", "0,100", "178.54,101"}}}
+            CsvNam = TempName(".csv")
+            HostIO.Feed({"Type", "Csv", "Proceed", CType(Cas(0), ObjectId).Handle.ToString()})
+            FormDriver.AnswerNextFileDialog(CsvNam)
+            TorneTix.ProCmdUtils.ExportFile()
+            Assert.True(IO.File.Exists(CsvNam), CType(Cas(0), ObjectId).Handle.ToString() & " not exported")
+            Assert.Equal(CType(Cas(1), String()), IO.File.ReadAllLines(CsvNam))
+        Next
     End Sub
 
     ' ProExpFil, Csv, of a profile whose alignment has no profile view: its PVIs are written all the same.
