@@ -856,6 +856,25 @@ Public Class AlignmentTests
         Assert.Equal({"20,-10", "20,10", "60,-10", "60,10"}, PntLst.Select(Function(P) P.Easting.ToString("0") & "," & P.Northing.ToString("0")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
     End Sub
 
+    ' SecSmpExp on the curve: the sample line's middle vertex lies on the arc (centre 100,50, radius 50) 10 degrees from
+    ' its start, where its computed offset is a tiny nonzero value; the points still lie 10 along the line to each side of it.
+    <Fact>
+    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheCurve()
+        Dim AliOid As ObjectId = NewAlignment()
+        NewPlane(AliOid.Database)
+        Dim Sin As Double = Math.Sin(Math.PI / 18), Cos As Double = Math.Cos(Math.PI / 18)
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim GrpOid As ObjectId = SampleLineGroup.Create("SLG", AliOid)
+            SampleLine.Create("C", GrpOid, New Point2dCollection({New Point2d(100 + 30 * Sin, 50 - 30 * Cos), New Point2d(100 + 50 * Sin, 50 - 50 * Cos), New Point2d(100 + 70 * Sin, 50 - 70 * Cos)}))
+            Tr.Commit()
+        End Using
+        HostIO.Feed({AliOid.Handle.ToString(), "-10,10", "Yes", "List"})
+        TorneTix.SecCmdUtils.SampleExport()
+        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)()
+        Assert.Equal({(100 + 40 * Sin).ToString("0.000") & "," & (50 - 40 * Cos).ToString("0.000"), (100 + 60 * Sin).ToString("0.000") & "," & (50 - 60 * Cos).ToString("0.000")},
+                     PntLst.Select(Function(P) P.Easting.ToString("0.000") & "," & P.Northing.ToString("0.000")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
+    End Sub
+
     ' SecSmpRen, Retain: the names are kept between the prefix and suffix.
     <Fact>
     Public Sub SecSmpRenRetainsNamesWithPrefixAndSuffix()
