@@ -507,6 +507,7 @@ Public Module SupExtEntity
             For Each DelOid In TodDel
                 Dim DelEnt As Entity : DelEnt = DelOid.GetObject(OpenMode.ForWrite)
                 DelEnt.Erase()
+                RetOid.Remove(DelOid)
             Next DelOid
 #End Region
 
@@ -1003,13 +1004,12 @@ Public Module SupExtEntity
                 RetLst.Add(LinEnt.EndPoint)
 
             Case "ParcelSegment"
-                Using PclSeg As ParcelSegment = CType(ChkEnt, ParcelSegment)
+                Dim PclSeg As ParcelSegment = CType(ChkEnt, ParcelSegment)
                     Using BasCrv As Curve = PclSeg.BaseCurve
                         For CurPar As Double = 0 To BasCrv.EndParam
                             RetLst.Add(BasCrv.GetPointAtParameter(CurPar))
                         Next CurPar
                     End Using
-                End Using
 
             Case "Pipe"
                 Dim PipEnt As Pipe = CType(ChkEnt, Pipe)
@@ -1586,7 +1586,7 @@ Public Module SupExtEntity
             TxtStr = FcfEnt.Text
         ElseIf TypeOf AnnEnt Is MLeader Then
             Dim MldEnt As MLeader : MldEnt = AnnEnt
-            TxtStr = CType(IIf(IncCod, MldEnt.MText.Contents, MldEnt.MText.Text), String)
+            If MldEnt.MText IsNot Nothing Then TxtStr = CType(IIf(IncCod, MldEnt.MText.Contents, MldEnt.MText.Text), String)
         End If
 
         ' Return
@@ -1624,8 +1624,10 @@ Public Module SupExtEntity
         ElseIf TypeOf AnnEnt Is Leader Then
             Dim LdrEnt As Leader : LdrEnt = AnnEnt
             ' The leader's annotation is opened for write, so a transaction must be running.
-            Dim MtxEnt As MText : MtxEnt = LdrEnt.Annotation.GetObject(OpenMode.ForWrite)
-            MtxEnt.Contents = TxtStr
+            If LdrEnt.Annotation.IsValid Then
+                Dim MtxEnt As MText : MtxEnt = LdrEnt.Annotation.GetObject(OpenMode.ForWrite)
+                MtxEnt.Contents = TxtStr
+            End If
 
         ElseIf TypeOf AnnEnt Is MText Then
             Dim MtxEnt As MText : MtxEnt = AnnEnt

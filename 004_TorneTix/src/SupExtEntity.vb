@@ -96,7 +96,7 @@ Public Module SupExtEntity
                 End With
             ElseIf TypeOf AnnEnt Is MLeader Then
                 With DirectCast(AnnEnt, MLeader)
-                    GetText = IIf(IncCod, .MText.Contents, .MText.Text)
+                    If .MText IsNot Nothing Then GetText = IIf(IncCod, .MText.Contents, .MText.Text)
                 End With
             End If
         End If
@@ -131,8 +131,10 @@ Public Module SupExtEntity
             If TypeOf AnnEnt Is Leader Then
 
                 With DirectCast(AnnEnt, Leader)
-                    Dim OleTxt As MText = .Annotation.GetObject(OpenMode.ForWrite)
-                    OleTxt.Contents = TxtStr
+                    If .Annotation.IsValid Then
+                        Dim OleTxt As MText = .Annotation.GetObject(OpenMode.ForWrite)
+                        OleTxt.Contents = TxtStr
+                    End If
                 End With
 
             ElseIf TypeOf AnnEnt Is MText Then
@@ -860,6 +862,8 @@ Public Module SupExtEntity
                 Dim DupEnt As Entity = DupOid.GetObject(OpenMode.ForWrite)
 
                 DupEnt.Erase()
+
+                CrvLst.Remove(DupOid)
 
             Next
 
@@ -1813,7 +1817,7 @@ Public Module SupExtEntity
 
             Case "ParcelSegment"
 
-                Using ParSeg As CivilDb.ParcelSegment = DirectCast(ChkEnt, CivilDb.ParcelSegment)
+                Dim ParSeg As CivilDb.ParcelSegment = DirectCast(ChkEnt, CivilDb.ParcelSegment)
 
                     Using TmpCrv As Curve = ParSeg.BaseCurve
 
@@ -1824,8 +1828,6 @@ Public Module SupExtEntity
                         Next
 
                     End Using
-
-                End Using
 
             Case "Pipe"
 
