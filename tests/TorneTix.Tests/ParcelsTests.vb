@@ -209,6 +209,18 @@ Public Class ParcelsTests
         Assert.Equal(1, Ents(Of Line)(Doc).Count)
     End Sub
 
+    ' ParBrkAll: a line drawn twice over the same ends (once reversed) keeps one copy, and only that one is counted.
+    <Fact>
+    Public Sub BreakAllDropsErasedDuplicates()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 5, 0), New Point3d(10, 5, 0)))
+        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(10, 5, 0), New Point3d(0, 5, 0)))
+        HostIO.Feed(H(L1) & " " & H(L2))
+        ParCmdUtils.BreakAll()
+        Assert.Contains("Total of (1) Objects Remain", TestHost.Output.ToString())
+        Assert.Equal(1, Ents(Of Line)(Doc).Count)
+    End Sub
+
     ' ParDedInp: from 0,0 bearing N90E 100 then N0E 100, End: two lines drawn, closure reported, script written.
     <Fact>
     Public Sub DeedEntryDrawsCalls()
