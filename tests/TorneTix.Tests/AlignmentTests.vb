@@ -875,6 +875,26 @@ Public Class AlignmentTests
                      PntLst.Select(Function(P) P.Easting.ToString("0.000") & "," & P.Northing.ToString("0.000")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
     End Sub
 
+    ' SecLabVue: figure EP at y = -6 crosses both sample lines; style number 0 is not in the list, so it is asked again.
+    <Fact>
+    Public Sub SecLabVueAsksAgainForAStyleNumberOutOfTheList()
+        Dim AliOid As ObjectId = NewAlignment()
+        NewPlane(AliOid.Database)
+        NewSampleLines(AliOid)
+        Dim FigOid As ObjectId
+        Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
+            Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(AliOid.Database), OpenMode.ForWrite)
+            Dim Ply As New Polyline3d(Poly3dType.SimplePoly, New Point3dCollection({New Point3d(0, -6, 5), New Point3d(100, -6, 7)}), False)
+            Dim PlyOid As ObjectId = Ms.AppendEntity(Ply)
+            Tr.AddNewlyCreatedDBObject(Ply, True)
+            FigOid = FeatureLine.Create("EP", PlyOid)
+            Tr.Commit()
+        End Using
+        HostIO.Feed({AliOid.Handle.ToString(), FigOid.Handle.ToString(), "0", "1"})
+        TorneTix.SecCmdUtils.SampleLabelViews()
+        Assert.Contains("Requires an integer between 1 and", TestHost.Output.ToString())
+    End Sub
+
     ' SecSmpRen, Retain: the names are kept between the prefix and suffix.
     <Fact>
     Public Sub SecSmpRenRetainsNamesWithPrefixAndSuffix()
