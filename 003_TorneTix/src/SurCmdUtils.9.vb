@@ -155,6 +155,7 @@ Partial Public Module SurCmdUtils
                '## PROMPT STRING PARAM
                Dim pStr As New PromptStringOptions(vbCrLf & "DS> Break ID String:")
                pStr.DefaultValue = CStr(GenRegistry.RegGetValue("C3DTools", "SurCnvSec", "IdsOpt", "EP#"))
+               pStr.UseDefaultValue = True
 
                Dim rStr As PromptResult = SupExtEditor.ActEdt.GetString(pStr)
 

@@ -20,7 +20,7 @@ Partial Public Module SurCmdUtils
 
         '...Current Default Value Settings
         '
-        WX_Interval = 100.0#
+        WX_Interval = CDbl(GenRegistry.RegGetValue("C3DTools", "SurCnvSec", "IntOpt", 100.0))
         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Current Interval (" & WX_Interval.ToString("0.00") & ")", True)
         '
         '...Assign Options
@@ -47,6 +47,7 @@ Partial Public Module SurCmdUtils
                 '...Before Breaks Start Get Previous Value
                 Dim WS_IdString As New PromptStringOptions(vbCrLf & "DS> Break ID String:")
                 WS_IdString.DefaultValue = CStr(GenRegistry.RegGetValue("C3DTools", "SurCnvSec", "IdsOpt", "EP#"))
+                WS_IdString.UseDefaultValue = True
                 Dim WS_Result1 As PromptResult = SupExtEditor.ActEdt.GetString(WS_IdString)
                 If WS_Result1.Status = PromptStatus.OK Then
                     '
@@ -121,6 +122,7 @@ Partial Public Module SurCmdUtils
                 Dim WS_Result1 As PromptDoubleResult = SupExtEditor.ActEdt.GetDouble(WS_Interval)
                 If WS_Result1.Status = PromptStatus.OK Then
                     WX_Interval = WS_Result1.Value
+                    GenRegistry.RegPutValue("C3DTools", "SurCnvSec", "IntOpt", WX_Interval)
                 Else
                     '
                     Exit Select
@@ -353,8 +355,7 @@ Partial Public Module SurCmdUtils
                     '
                     '...Prepare Next Round
                     WS_Elev = WS_Result4.Value
-                    ' Steps by WX_Interval. In this branch it is always the 100 set at the top,
-                    ' since a call runs only one option.
+                    ' Steps by WX_Interval, the saved interval read at the top.
                     WS_Station = WS_Result2.Value + WX_Interval
                 Loop
                 '
