@@ -834,6 +834,22 @@ Public Class SurfaceTests
         Assert.Contains(New Point2d(70, 40), Labs.Select(Function(L) L.Location))
     End Sub
 
+    ' SurSlpLab: Offset: a text picked as the linear object is refused and the line y = 50 from x 10 to 90 picked next is
+    ' used; stations 0 to 80 at interval 40, offsets 10: a label pair at x 10, 50 and 90, at y 40 and 60 (the text was
+    ' taken as a curve and the command threw).
+    <Fact>
+    Public Sub SurSlpLab_OffsetRefusesTextAsLinearObject()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 25, 10, 0.1))
+        Dim Txt As New DBText With {.TextString = "A", .Position = New Point3d(50, 20, 0)}
+        Dim TxtId As ObjectId = AddEntity(Doc.Database, Txt)
+        Dim LinId As ObjectId = AddEntity(Doc.Database, New Line(New Point3d(10, 50, 0), New Point3d(90, 50, 0)))
+        HostIO.Feed({Hex(Id), "Offset", Hex(TxtId), Hex(LinId), "0", "80", "40", "10", "10"})
+        SurCmdUtils.SlopeLabels()
+        Dim Labs As List(Of CivDb.SurfaceSlopeLabel) = ModelEntities(Of CivDb.SurfaceSlopeLabel)(Doc.Database)
+        Assert.Equal({"10,40", "10,60", "50,40", "50,60", "90,40", "90,60"}, Labs.Select(Function(L) Math.Round(L.Location.X, 6) & "," & Math.Round(L.Location.Y, 6)).OrderBy(Function(T) T).ToArray())
+    End Sub
+
     ' SurFacCmd: Elevation / Elevate by 5 on all 3D faces: every corner 5 higher.
     <Fact>
     Public Sub SurFacCmd_ElevatesFaces()
