@@ -850,6 +850,18 @@ Public Class SurfaceTests
         Assert.Equal({"10,40", "10,60", "50,40", "50,60", "90,40", "90,60"}, Labs.Select(Function(L) Math.Round(L.Location.X, 6) & "," & Math.Round(L.Location.Y, 6)).OrderBy(Function(T) T).ToArray())
     End Sub
 
+    ' SurSlpLab: Offset along the same line with 0 typed at the distance interval: 0 is refused and 40 typed next gives
+    ' the three label pairs (a zero step never advanced and the command hung).
+    <Fact>
+    Public Sub SurSlpLab_OffsetRefusesZeroInterval()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", PlaneXyz(100, 25, 10, 0.1))
+        Dim LinId As ObjectId = AddEntity(Doc.Database, New Line(New Point3d(10, 50, 0), New Point3d(90, 50, 0)))
+        HostIO.Feed({Hex(Id), "Offset", Hex(LinId), "0", "80", "0", "40", "10", "10"})
+        SurCmdUtils.SlopeLabels()
+        Assert.Equal(6, ModelEntities(Of CivDb.SurfaceSlopeLabel)(Doc.Database).Count)
+    End Sub
+
     ' SurFacCmd: Elevation / Elevate by 5 on all 3D faces: every corner 5 higher.
     <Fact>
     Public Sub SurFacCmd_ElevatesFaces()
