@@ -589,6 +589,21 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    ' SurDelPts: Contour rule at interval 1 and tolerance 0.01 inside a limit square around the single vertex 5,5 at 10.37:
+    ' that vertex goes and the four outside stay (the progress share of one vertex divided 0 by 0 and the command threw).
+    <Fact>
+    Public Sub SurDelPts_ContourRuleWithOneVertexInLimit()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 10, 10, 0, 11, 10, 10, 12, 0, 10, 13, 5, 5, 10.37)
+        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 4, 4, 6, 4, 6, 6, 4, 6)
+        HostIO.Feed({Hex(Id), Hex(Bnd), "Contour", "1", "0.01"})
+        SurCmdUtils.DeletePoints()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal({10.0, 11, 12, 13}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
+        End Using
+    End Sub
+
     ' SurDrwMes: interval 50 over a 100 × 100 window of the plane z = 10 + x/10, Average labels: a 3 × 3 mesh of 4
     ' faces with the sampled elevations, and one label per cell holding the mean of its corners.
     <Fact>
