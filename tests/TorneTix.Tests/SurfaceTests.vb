@@ -604,6 +604,20 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    ' SurDelPts: Relative rule, tolerances 1 and 1, High, on the row A 20,20 at 10, B 20.8,20 at 10.5, C 21.6,20 at 11: B
+    ' goes for the higher C; A, close only to B, stays, as do C and the far corners (the deleted B still took A with it).
+    <Fact>
+    Public Sub SurDelPts_RelativeHighKeepsPointWhoseNeighbourIsGone()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 20, 20, 10, 20.8, 20, 10.5, 21.6, 20, 11, 0, 0, 30, 50, 0, 40, 50, 50, 50, 0, 50, 60)
+        HostIO.Feed({Hex(Id), "", "Relative", "1", "1", "High"})
+        SurCmdUtils.DeletePoints()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal({10.0, 11, 30, 40, 50, 60}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
+        End Using
+    End Sub
+
     ' SurDrwMes: interval 50 over a 100 × 100 window of the plane z = 10 + x/10, Average labels: a 3 × 3 mesh of 4
     ' faces with the sampled elevations, and one label per cell holding the mean of its corners.
     <Fact>
