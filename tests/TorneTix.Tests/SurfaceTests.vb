@@ -1373,6 +1373,21 @@ Public Class SurfaceTests
         Assert.Empty(ModelEntities(Of CivDb.SurfaceContourLabelGroup)(Doc.Database))
     End Sub
 
+    ' SurConLab: an import file cut off inside its second group (3 points announced, 1 given): the first group is
+    ' created and kept, the short one is counted but not created.
+    <Fact>
+    Public Sub SurConLab_ImportOfTruncatedFileKeepsGroupsRead()
+        Dim Doc As Document = TestHost.NewDrawing()
+        MakeTin(Doc.Database, "EG", PlaneXyz(100, 50, 10, 0.1))
+        Dim Clc As String = TempName(".clc")
+        IO.File.WriteAllLines(Clc, {"Contour Label Definition", "1.0", "2", "2", "10,10", "90,10", "3", "10,50"})
+        FormDriver.AnswerNextFileDialog(Clc)
+        HostIO.Feed({"Import"})
+        SurCmdUtils.ContourLabels()
+        Assert.Contains("(1) of (2) Records Created.", TestHost.Output.ToString())
+        Assert.Single(ModelEntities(Of CivDb.SurfaceContourLabelGroup)(Doc.Database))
+    End Sub
+
     ' dsmw_maketin: a path that does not exist is dropped; with no file left the function returns nil and makes nothing.
     <Fact>
     Public Sub DsmwMakeTin_MissingFileGivesNil()
