@@ -78,9 +78,10 @@ Partial Public Module SurCmdUtils
 							' Points off the surface throw here; the error is swallowed and the
 							' sample stays at zero, which still goes into the mesh.
 							ElevVal = Surface.FindElevationAtXY(startx, starty)
+							ElevationR(L1, L2) = ElevVal
 						Catch ex As System.Exception
+							ElevationR(L1, L2) = Double.NaN
 						End Try
-						ElevationR(L1, L2) = ElevVal
 						Vertices.Add(New Point3d(startx, starty, ElevVal))
 						startx += CellSize.Value
 					Next
@@ -120,13 +121,13 @@ Partial Public Module SurCmdUtils
 									Dim D2 As Double = ElevationR(L1 + 1, L2 + 0)
 									Dim D3 As Double = ElevationR(L1 + 1, L2 + 1)
 									Dim D4 As Double = ElevationR(L1 + 0, L2 + 1)
-									' Only nonzero elevations count, so samples left at zero
-									' drop out of the average, and a cell with no nonzero corner
+									' Only sampled elevations count, so points off the surface
+									' drop out of the average, and a cell with no sampled corner
 									' gets no label.
-									If D1 <> 0 Then P += D1 : S += 1
-									If D2 <> 0 Then P += D2 : S += 1
-									If D3 <> 0 Then P += D3 : S += 1
-									If D4 <> 0 Then P += D4 : S += 1
+									If Not Double.IsNaN(D1) Then P += D1 : S += 1
+									If Not Double.IsNaN(D2) Then P += D2 : S += 1
+									If Not Double.IsNaN(D3) Then P += D3 : S += 1
+									If Not Double.IsNaN(D4) Then P += D4 : S += 1
 									If S > 0 Then
 										Dim AV As Double = P / S.ToDouble
 										Dim px As Double = mn.X + L2 * CellSize.Value + CellSize.Value * 0.5

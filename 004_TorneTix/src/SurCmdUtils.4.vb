@@ -91,13 +91,14 @@ Partial Public Module SurCmdUtils
                             Dim rCrtX As Double = rMinPt.X
                             For i As Integer = 0 To (rNumCol - 1)
                                 ' Points where FindElevationAtXY throws, such as off the surface,
-                                ' keep an elevation of 0.
+                                ' keep an elevation of 0 in the mesh and are left out of the labels.
                                 Dim rSurElv As Double = 0.0
                                 Try
                                     rSurElv = rSur.FindElevationAtXY(rCrtX, rCrtY)
+                                    rDblAryTmp(j, i) = rSurElv
                                 Catch ex As Exception
+                                    rDblAryTmp(j, i) = Double.NaN
                                 End Try
-                                rDblAryTmp(j, i) = rSurElv
                                 ' Points are appended row by row with X varying fastest, so the
                                 ' point at (row j, column i) has index i + j * rNumCol.
                                 r3DPts.Add(New Point3d(rCrtX, rCrtY, rSurElv))
@@ -153,16 +154,16 @@ Partial Public Module SurCmdUtils
                                             rSte11 = rDblAryTmp(j + 1, i + 1)
                                             rSte01 = rDblAryTmp(j + 0, i + 1)
                                             '---
-                                            If rSte00 <> 0.0 Then
+                                            If Not Double.IsNaN(rSte00) Then
                                                 rCnrVal = rCnrVal + rSte00 : rCelCnt = rCelCnt + 1
                                             End If
-                                            If rSte10 <> 0.0 Then
+                                            If Not Double.IsNaN(rSte10) Then
                                                 rCnrVal = rCnrVal + rSte10 : rCelCnt = rCelCnt + 1
                                             End If
-                                            If rSte11 <> 0.0 Then
+                                            If Not Double.IsNaN(rSte11) Then
                                                 rCnrVal = rCnrVal + rSte11 : rCelCnt = rCelCnt + 1
                                             End If
-                                            If rSte01 <> 0.0 Then
+                                            If Not Double.IsNaN(rSte01) Then
                                                 rCnrVal = rCnrVal + rSte01 : rCelCnt = rCelCnt + 1
                                             End If
                                             '---
