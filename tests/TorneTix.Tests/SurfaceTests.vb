@@ -650,6 +650,14 @@ Public Class SurfaceTests
         Dim LabAt As Func(Of Double, Double, Double) = Function(X, Y) Double.Parse(Labs.Single(Function(M) Math.Abs(M.Location.X - X) < 0.001 AndAlso Math.Abs(M.Location.Y - Y) < 0.001).Contents, Globalization.CultureInfo.InvariantCulture)
         Assert.Equal(-17.5, LabAt(25, 25), 6)
         Assert.Equal(-12.5, LabAt(75, 25), 6)
+        ' On z = -5 + x/10 the corners along x = 50 are at elevation 0 and count like any other (-2.5 from -5, -5, 0, 0).
+        Doc = TestHost.NewDrawing()
+        Id = MakeTin(Doc.Database, "EG", PlaneXyz(100, 25, -5, 0.1))
+        HostIO.Feed({Hex(Id), "50", "0,0", "100,100", "Average"})
+        SurCmdUtils.DrawMesh()
+        Labs = ModelEntities(Of MText)(Doc.Database)
+        Assert.Equal(-2.5, LabAt(25, 25), 6)
+        Assert.Equal(2.5, LabAt(75, 25), 6)
     End Sub
 
     ' SurTrmBnd: a TIN over 0–100 trimmed by the square 15–65 at vertex interval: a second surface whose vertices all
