@@ -779,6 +779,31 @@ Public Class FiguresTests
         End Using
     End Sub
 
+    ' FigResArc then FigClsOpt Building on an open 3D polyline: 0,0 → 40,0, 9 points 10° apart on the arc centre 40,10 R 10 from
+    ' -80° to 0°, then 50,40. The arc becomes one bulge on 40,0 (tan 22.5°); the corner closing the building is where the
+    ' perpendiculars at 0,0 (x = 0) and at 50,40 (y = 40) meet, 0,40, a vertex without bulge data. Reading it back gives five
+    ' vertices, bulges 0, 0.4142, 0, 0, 0.
+    <Fact>
+    Public Sub CloseBuildingKeepsRestoredArcReadable()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim XYZ As New List(Of Double)({0, 0, 0, 40, 0, 0})
+        For A As Integer = -80 To 0 Step 10
+            XYZ.AddRange({40 + 10 * Math.Cos(A * Math.PI / 180), 10 + 10 * Math.Sin(A * Math.PI / 180), 0})
+        Next
+        XYZ.AddRange({50, 40, 0})
+        Dim Oid As ObjectId = AddPoly3d(Doc, False, XYZ.ToArray())
+        HostIOFeed(H(Oid))
+        FigCmdUtils.RestoreArcs()
+        HostIOFeed(H(Oid), "Building")
+        FigCmdUtils.Close()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Vs As List(Of Vertex3d) = GenFigures.GetData(CType(T.GetObject(Oid, OpenMode.ForRead), Polyline3d))
+            Assert.Equal({New Point3d(0, 0, 0), New Point3d(40, 0, 0), New Point3d(50, 10, 0), New Point3d(50, 40, 0), New Point3d(0, 40, 0)}, Vs.Select(Function(V) R(V.Point)))
+            Assert.Equal({0, 0.4142, 0, 0, 0}, Vs.Select(Function(V) Math.Round(V.Bulge, 4)))
+            T.Commit()
+        End Using
+    End Sub
+
     ' FigResArc then FigVtxDen 20 on an open 3D polyline: 0,0 → 40,0, 9 points 10° apart on the arc centre 40,10 R 10 from
     ' -80° to 0°, then 50,30. The arc becomes one bulge on 40,0; densifying rebuilds the figure from points, straight chords
     ' (40, √200 = 14.14, 20 long: 2, 1 and 1 steps of 20), so 0,0 → 20,0 → 40,0 → 50,10 → 50,30, every bulge 0.
