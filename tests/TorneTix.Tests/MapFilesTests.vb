@@ -342,6 +342,28 @@ Public Class MapFilesTests
         Assert.True(Crd(2)(0) > -117.0)
     End Sub
 
+    ' MapFilPub (KML) on a system whose culture writes decimal commas (de-DE): the Roads line of PublishLayersAsKml still gives
+    ' three lon,lat pairs with decimal points, the first -117, 34.
+    <Fact>
+    Public Sub PublishLayersAsKmlUnderCommaCulture()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Project.DwgCodeSet("UTM84-11N")
+        AddPolylineOn(Doc.Database, "Roads", False, 500000, 3762155.978, 500000, 3763155.978, 501000, 3763155.978)
+        Dim OutFil As String = IO.Path.Combine(NewFolder(), "web.kml")
+        Dim OldCul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            FormDriver.OnNextDialog(Sub(F) PublishWizard(F, "OutKml", OutFil, "Roads"))
+            AcApp.ShowModalDialog(New MapPublish())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = OldCul
+        End Try
+        Dim Crd As List(Of Double()) = KmlCoordinates(XElement.Load(OutFil))
+        Assert.Equal({2, 2, 2}, Crd.Select(Function(C) C.Length))
+        Assert.Equal(-117.0, Crd(0)(0), 6)
+        Assert.Equal(34.0, Crd(0)(1), 6)
+    End Sub
+
     ' MapFilPub (Leaflet): the same drawing published as a Leaflet page: an HTML file with the map, the Roads line as an L.polyline
     ' whose first point is [34, -117] (lat, lng), and nothing of the square on layer 0.
     <Fact>
