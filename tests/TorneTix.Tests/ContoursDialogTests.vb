@@ -68,6 +68,59 @@ Public Class ContoursDialogTests
         Assert.Equal(100.0, CDbl(Cum))
     End Sub
 
+    ' PlcVolCal, average-area method: at 100 a 10 x 10 square; at 102 a 20 x 20 outline holding a 3 x 3 island plus a
+    ' separate 10 x 10 outline: the 102 area is 400 - 9 + 100 = 491 (the disjoint outline is added, the island subtracted).
+    <Fact>
+    Public Sub StageAreaIslandAndDisjointOutline()
+        Dim Doc As Document = TestHost.NewDrawing("Add", "POOL", "ALL")
+        Square(Doc, 10, 100)
+        Square(Doc, 20, 102)
+        For Each Oid As ObjectId In {FiguresTests.AddPoly(Doc, True, 5, 5, 8, 5, 8, 8, 5, 8), FiguresTests.AddPoly(Doc, True, 30, 0, 40, 0, 40, 10, 30, 10)}
+            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                CType(T.GetObject(Oid, OpenMode.ForWrite), Polyline).Elevation = 102
+                T.Commit()
+            End Using
+        Next
+        PlcCmdUtils.ContourGroup()
+        Dim Are As Object = Nothing
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As PlcVolumes = CType(F, PlcVolumes)
+                                    Frm.TbrMth.Text = "ContourArea"
+                                    Frm.GrpLst.SelectedIndex = Frm.GrpLst.Items.IndexOf("POOL")
+                                    Are = Frm.WrkGrd(1, 1).Value
+                                    Frm.Close()
+                                End Sub)
+        Using Dlg As New PlcVolumes()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
+        Assert.Equal(491.0, CDbl(Are), 6)
+    End Sub
+
+    ' PlcVolCal, true-volume method run twice on squares at 100 and 102: the table is filled and no temporary surface
+    ' is left in the drawing.
+    <Fact>
+    Public Sub TrueVolumeLeavesNoSurfaces()
+        Dim Doc As Document = TestHost.NewDrawing("Add", "TANK", "ALL")
+        Square(Doc, 10, 100)
+        Square(Doc, 20, 102)
+        PlcCmdUtils.ContourGroup()
+        Dim Rows As Integer = 0
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As PlcVolumes = CType(F, PlcVolumes)
+                                    Frm.TbrMth.Text = "TrueVolume"
+                                    Frm.GrpLst.SelectedIndex = Frm.GrpLst.Items.IndexOf("TANK")
+                                    Frm.TbrMth.Text = "ContourArea"
+                                    Frm.TbrMth.Text = "TrueVolume"
+                                    Rows = Frm.WrkGrd.Rows.Cast(Of DataGridViewRow)().Count(Function(R) Not R.IsNewRow)
+                                    Frm.Close()
+                                End Sub)
+        Using Dlg As New PlcVolumes()
+            AcApp.ShowModalDialog(Dlg)
+        End Using
+        Assert.Equal(2, Rows)
+        Assert.Empty(FiguresTests.AllOf(Of Autodesk.Civil.DatabaseServices.Surface)(Doc))
+    End Sub
+
     Private Shared Function TempDir() As String
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw4-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Dir)
