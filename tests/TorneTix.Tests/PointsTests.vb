@@ -83,6 +83,15 @@ Public Class PointsTests
         Assert.Equal(1UI, Pts(0).PointNumber)
     End Sub
 
+    ' PntEdtAvg: points 1 and 2 selected by number, point 3 (not among them) picked to retain: nothing moves and no point is erased.
+    <Fact>
+    Public Sub AverageRetainOutsideSelection()
+        Dim Doc As Document = TestHost.NewDrawing("Numbers", "1", "2", "3")
+        AddCogos(Doc, {0, 0, 0, "A"}, {2, 0, 0, "B"}, {4, 3, 3, "C"})
+        PntCmdUtils.Average()
+        Assert.Equal({"0,0,0", "2,0,0", "4,3,3"}, XY(Cogos(Doc)))
+    End Sub
+
     ' PntAddCen: the Average centre of a closed square polyline becomes a point.
     <Fact>
     Public Sub AddCentroidPoints()
