@@ -76,7 +76,7 @@ Public Class PntDescKeys
                 Dim SelBoo As Boolean           ' Selection Flag Identifier
                 SelBoo = CmdLst.Text.StartsWith("Select") ' Select All Rows?
                 For CntInt As Integer = 0 To WrkGrd.RowCount - 1
-                    WrkGrd.Rows(CntInt).Selected = SelBoo
+                    WrkGrd.Rows(CntInt).Selected = SelBoo AndAlso Not WrkGrd.Rows(CntInt).IsNewRow
                 Next CntInt
             Case "Set LabelStyle"               ' Does the User want to set LabelStyle?
                 Dim CivDbs As CivilDocument     ' Our Current Civil3D Database
@@ -306,7 +306,7 @@ Public Class PntDescKeys
                                                         NewRow(GrpCol) = True       ' Select the Row
                                                         NewRow(GrpCol) = DscSet.Name ' Group of Key
                                                         NewRow(CodCol) = DscKey.Code ' Key Code
-                                                        If DscKey.ApplyStyleId = True Then
+                                                        If DscKey.ApplyStyleId = True AndAlso StyDic.ContainsKey(DscKey.StyleId) = True Then
                                                             NewRow(PstCol) = StyDic(DscKey.StyleId) ' PointStyle
                                                         End If
                                                         If DscKey.ApplyLabelStyleId = True Then
@@ -398,7 +398,7 @@ Public Class PntDescKeys
                 If GenStrings.IsValid(WrkGrd.Item("Code", e.RowIndex).Value.ToString) = True Then
                     Dim CivDbs As CivilDocument = CivilDocument.GetCivilDocument(SupExtDatabase.ActDbs()) ' Get the Current Civil3D Database
                     Dim OidTab As ObjectId = SupExtObjectId.ObjMix2Oid(WrkGrd.Item(HndCol, e.RowIndex).Value)
-                    Dim CelTxt As String = WrkGrd.Item(e.ColumnIndex, e.RowIndex).Value
+                    Dim CelTxt As String = System.Convert.ToString(WrkGrd.Item(e.ColumnIndex, e.RowIndex).Value)
                     Select Case e.ColumnIndex                   ' What Column is Being Processed?
                         ' Changing the Group moves the key. The target set is found or created by
                         ' name, and a key with the same code is found or added in it. Style, label
@@ -463,7 +463,7 @@ Public Class PntDescKeys
                             End Using                   ' Done with Key
                         Case 4                          ' Format Column
                             Using DscKey As PointDescriptionKey = OidTab.GetObject(OpenMode.ForWrite)
-                                DscKey.Format = WrkGrd.Item(FmtCol, e.RowIndex).Value
+                                DscKey.Format = CelTxt
                             End Using                   ' Done with Key
                         Case 5                          ' Layer Column
                             Using DscKey As PointDescriptionKey = OidTab.GetObject(OpenMode.ForWrite)

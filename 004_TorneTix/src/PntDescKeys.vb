@@ -80,7 +80,7 @@ Public Class PntDescKeys
 				BlnOpe = CmdLst.Text.StartsWith("Select")
 				'
 				For IntCnt = 0 To WrkGrd.RowCount - 1 Step 1
-					WrkGrd.Rows(IntCnt).Selected = BlnOpe
+					WrkGrd.Rows(IntCnt).Selected = BlnOpe AndAlso Not WrkGrd.Rows(IntCnt).IsNewRow
 				Next
 			Case "Set LabelStyle"
 				'
@@ -566,7 +566,7 @@ Public Class PntDescKeys
 															' Group and Code is kept.
 															NewRow(GrpCol) = PrcDks.Name
 															NewRow(CodCol) = DskPdk.Code
-															If DskPdk.ApplyStyleId = True Then
+															If DskPdk.ApplyStyleId = True AndAlso PtStDic.ContainsKey(DskPdk.StyleId) = True Then
 																NewRow(PstCol) = PtStDic.Item(DskPdk.StyleId)
 															End If
 															If DskPdk.ApplyLabelStyleId = True Then
@@ -657,6 +657,7 @@ Public Class PntDescKeys
 						NewTbl.Clear()
 						NewTbl = Nothing
 					End If
+					WrkGrd.ResumeLayout()
 				End If
 			End With
 		End Using
@@ -717,7 +718,7 @@ Public Class PntDescKeys
 			'	Get Description Key
 			'
 			PrcOid = ObjMix2Oid(WrkGrd.Item(HndCol, e.RowIndex).Value)
-			StrVal = WrkGrd.Item(e.ColumnIndex, e.RowIndex).Value
+			StrVal = System.Convert.ToString(WrkGrd.Item(e.ColumnIndex, e.RowIndex).Value)
 			'
 			'	Commit Changes
 			'
@@ -759,7 +760,7 @@ Public Class PntDescKeys
 							'
 							SrcPdk = DksSet.Add(NewPdk.Code)
 						Else
-							SetOid = DksSet.Item(NewPdk.Code)
+							SrcPdk = DksSet.Item(NewPdk.Code)
 						End If
 						'
 						Dim OldPdk As PointDescriptionKey = SrcPdk.GetObject(OpenMode.ForWrite)
@@ -772,7 +773,7 @@ Public Class PntDescKeys
 						OldPdk.LayerId = NewPdk.LayerId
 						OldPdk.ScaleParameter = NewPdk.ScaleParameter
 						'
-						NewPdk.Erase()
+						If SrcPdk <> PrcOid Then NewPdk.Erase()
 						WrkGrd.Item(HndCol, e.RowIndex).Value = SrcPdk.Handle.Value.ToString("X")
 						'
 						NewPdk.Dispose()
@@ -811,7 +812,7 @@ Public Class PntDescKeys
 					'	Format
 					'
 					Using PrcPdk As PointDescriptionKey = PrcOid.GetObject(OpenMode.ForWrite)
-						PrcPdk.Format = WrkGrd.Item(FmtCol, e.RowIndex).Value
+						PrcPdk.Format = StrVal
 					End Using
 				Case 5
 					Using PrcPdk As PointDescriptionKey = PrcOid.GetObject(OpenMode.ForWrite)
@@ -1090,7 +1091,9 @@ Public Class PntDescKeys
 							   PtLbDic.ContainsKey(DatRow.Item("LabelStyle")) = True Then
 								DstPdk.LabelStyleId = PtLbDic.Item(DatRow.Item("LabelStyle"))
 							End If
-							DstPdk.Format = DatRow.Item("Format")
+							If DatTbl.Columns.Contains("Format") AndAlso IsDBNull(DatRow.Item("Format")) = False Then
+								DstPdk.Format = DatRow.Item("Format")
+							End If
 							If DatTbl.Columns.Contains("Layer") AndAlso _
 							   IsValid(DatRow.Item("Layer").ToString) = True Then
 								Dim LayNam As String = CType(DatRow.Item("Layer"), String)
@@ -1100,7 +1103,7 @@ Public Class PntDescKeys
 							End If
 							If DatTbl.Columns.Contains("Scale") AndAlso _
 							   IsValid(DatRow.Item("Scale").ToString) = True AndAlso _
-							   LayRfr.ContainsKey(DatRow.Item("Scale")) = True Then
+							   IsNumeric(DatRow.Item("Scale")) = True Then
 								DstPdk.ScaleParameter = DatRow.Item("Scale")
 							End If
 						End Using
