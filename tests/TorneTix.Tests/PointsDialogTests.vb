@@ -999,6 +999,29 @@ Public Class PointsDialogTests
         Assert.Equal({"MH*", "TREE*"}, KeyCodes(Doc).ToArray())
     End Sub
 
+    ' PntDesKey Harvest: a drawing whose key TREE* applies a point style that drawing does not hold is harvested: TREE* is
+    ' added to the current drawing's set "Survey".
+    <Fact>
+    Public Sub DescriptionKeysHarvestUnknownStyle()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim SetId As ObjectId = PointDescriptionKeySetCollection.GetPointDescriptionKeySets(Doc.Database).Add("Survey")
+            Dim KeyId As ObjectId = CType(T.GetObject(SetId, OpenMode.ForWrite), PointDescriptionKeySet).Add("TREE*")
+            CType(T.GetObject(KeyId, OpenMode.ForWrite), PointDescriptionKey).ApplyStyleId = True
+            T.Commit()
+        End Using
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pdk_" & Guid.NewGuid().ToString("N") & ".dwg")
+        Doc.Database.SaveAs(Fil, DwgVersion.Current)
+        Dim Cur As Document = TestHost.NewDrawing()
+        FormDriver.AnswerNextFileDialog(Fil)
+        Drive(New PntDescKeys(), Sub(F)
+                                     F.TbrHar.PerformClick()
+                                     F.Accept.PerformClick()
+                                 End Sub)
+        IO.File.Delete(Fil)
+        Assert.Equal({"TREE*"}, KeyCodes(Cur).ToArray())
+    End Sub
+
     ' PntDrwAut: with Generic Connect, the control row EP (3DPoly, open) joins the points coded EP into one 3D polyline; the tree is left out.
     <Fact>
     Public Sub AutoDrawConnectsCodes()
