@@ -843,6 +843,30 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntFilHar to CSV: a point described "TREE, OAK" keeps its description in one quoted column.
+    <Fact>
+    Public Sub HarvestCsvQuotesComma()
+        Dim Src As Document = TestHost.NewDrawing()
+        AddCogos(Src, {10, 20, 30, "TREE, OAK"})
+        Dim Dwg As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-comma-" & Guid.NewGuid().ToString("N") & ".dwg")
+        Src.Database.SaveAs(Dwg, DwgVersion.Current)
+        Dim Csv As String = IO.Path.ChangeExtension(Dwg, ".csv")
+        TestHost.NewDrawing()
+        Try
+            Drive(New PntFileHarvest(), Sub(F)
+                                            F.SrcTab.SelectedIndex = 1 : F.TarRun.Checked = False
+                                            FormDriver.AnswerNextFileDialog(Dwg)
+                                            F.FilSel.PerformClick()
+                                            F.TarCsv.Checked = True
+                                            F.TarFil.Text = Csv
+                                            F.Accept.PerformClick()
+                                        End Sub)
+            Assert.StartsWith("1,20,10,30,""TREE, OAK"",", IO.File.ReadAllLines(Csv)(1))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntFilHar", "SrcTab", 0)
+        End Try
+    End Sub
+
     ' PntEdtSpr: in the spreadsheet, point 1's elevation edited to 9.5 is applied and point 2 marked for deletion is erased.
     <Fact>
     Public Sub SpreadsheetEditAndDelete()
