@@ -867,6 +867,33 @@ Public Class PointsDialogTests
         End Try
     End Sub
 
+    ' PntFilHar status report: a file of points 1, 2 and 3 has no gap, so its free numbers are 4-2147483647; a file whose
+    ' points are named A1 and 5 (one name not a number) lists 1-4 and 6-2147483647 free.
+    <Fact>
+    Public Sub HarvestStatusFreeRange()
+        Dim Auf As String = TmpFile("status.auf", "1,100,200,10,MH", "2,110,200,10,MH", "3,120,200,10,MH")
+        Dim Mix As String = TmpFile("mixed.auf", "A1,100,200,10,MH", "5,110,200,10,MH")
+        Dim Htm As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-status-" & Guid.NewGuid().ToString("N") & ".htm")
+        TestHost.NewDrawing()
+        Try
+            Drive(New PntFileHarvest(), Sub(F)
+                                            F.SrcTab.SelectedIndex = 1 : F.TarRun.Checked = False
+                                            FormDriver.AnswerNextFileDialog(Auf, Mix)
+                                            F.FilSel.PerformClick()
+                                            F.TarSta.Checked = True
+                                            F.TarFil.Text = Htm
+                                            F.Accept.PerformClick()
+                                        End Sub)
+            Dim Txt As String = IO.File.ReadAllText(IO.Path.GetTempPath() + "tempfile.htm")
+            Assert.Contains("&nbsp;4-2147483647&nbsp;", Txt)
+            Assert.Contains("&nbsp;1-4,6-2147483647&nbsp;", Txt)
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntFilHar", "SrcTab", 0)
+            GenRegistry.RegPutValue("C3DTools", "PntFilHar", "TarSta", False)
+            GenRegistry.RegPutValue("C3DTools", "PntFilHar", "TarCsv", True)
+        End Try
+    End Sub
+
     ' PntEdtSpr: in the spreadsheet, point 1's elevation edited to 9.5 is applied and point 2 marked for deletion is erased.
     <Fact>
     Public Sub SpreadsheetEditAndDelete()
