@@ -28,6 +28,7 @@ Public Class SurExtractObjs
                         ' on it; doing it afterwards would delete what was just extracted.
                         If BdrEmp.Checked AndAlso EmpSet.Add(LayNam) Then SupExtDatabase.LayerEmpty(ActDwg, LayNam)
                         Dim ActSur As Surface = CType(ActTrn.GetObject(SurCol.Item(CStr(SurNam)), OpenMode.ForRead), Surface)
+                        ExtObjCol = New ObjectIdCollection
                         If TypeOf ActSur Is TinSurface Then
                             ' A triangulated and a grid surface share no extract method, so each
                             ' kind is cast and called separately; other surface kinds fall through

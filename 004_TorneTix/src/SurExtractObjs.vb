@@ -38,6 +38,7 @@ Public Class SurExtractObjs
                         lSur = lTrans.GetObject(SurCol(lItm), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
                         ' Only TIN and grid surfaces are handled. Any other surface type adds
                         ' nothing in each stage.
+                        lIdCol = New Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
                         If TypeOf (lSur) Is Autodesk.Civil.DatabaseServices.TinSurface Then
                             Dim lTinSur As Autodesk.Civil.DatabaseServices.TinSurface = lSur
                             lIdCol = lTinSur.ExtractBorder(Autodesk.Civil.SurfaceExtractionSettingsType.Model)
