@@ -91,8 +91,8 @@ Public Class SurPondDesign
                     ' SET INITIAL VOLUME VALUES
                     '
                     Dim OldVol As Double
-                    ' OldTop stays at the line's highest Z for the whole search, so every later
-                    ' estimate interpolates from this first sample.
+                    ' OldTop holds the elevation at which OldVol was sampled, so every later
+                    ' estimate interpolates from that sample.
                     Dim OldTop As Double = FeaLin.GeometricExtents.MaxPoint.Z
                     Dim Elevat As Double = FeaLin.GeometricExtents.MaxPoint.Z
                     '
@@ -220,6 +220,7 @@ Public Class SurPondDesign
                                     ' to get a second sample; if that volume is 0, the next pass
                                     ' lands here again and climbs another unit.
                                     OldVol = NewVol
+                                    OldTop = Elevat
                                     Elevat += 1
                                     DelOid.Add(FeaOfs)
                                     IntRed = True
