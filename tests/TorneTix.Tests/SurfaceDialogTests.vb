@@ -342,6 +342,35 @@ Public Class SurfaceDialogTests
         Assert.Single(Bdrs, Function(C) C.GeometricExtents.MinPoint.X >= 100)
     End Sub
 
+    ' SurExtObj: TIN "G" and volume surface "V" (G against TIN "H"), border only, layer "<Surface>-Border": G's
+    ' outline stays on G-Border, and V (neither TIN nor grid) puts nothing on V-Border.
+    <Fact>
+    Public Sub ExtractBorderSkipsVolumeSurface()
+        Dim Doc = TestHost.NewDrawing()
+        Dim G As ObjectId = AddTin(Doc.Database, "G", Plane(0, 20, 0, 20, 10, 50, 0, 0))
+        Dim H As ObjectId = AddTin(Doc.Database, "H", Plane(0, 20, 0, 20, 10, 60, 0, 0))
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            CivDbs.TinVolumeSurface.Create("V", G, H, ObjectId.Null)
+            Tr.Commit()
+        End Using
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Lst As ListBox = Ctl(Of ListBox)(F, "SurLst")
+                                    Lst.ClearSelected()
+                                    Lst.SetSelected(Lst.FindStringExact("G"), True)
+                                    Lst.SetSelected(Lst.FindStringExact("V"), True)
+                                    For Each Tog As String In {"FacTog", "PntTog", "MajTog", "MinTog"}
+                                        Ctl(Of CheckBox)(F, Tog).Checked = False
+                                    Next
+                                    Ctl(Of CheckBox)(F, "BdrTog").Checked = True
+                                    Ctl(Of TextBox)(F, "BdrLay").Text = "<Surface>-Border"
+                                    Click(F, "Accept")
+                                End Sub)
+        AcApp.ShowModalDialog(New SurExtractObjs())
+        Dim Bdrs As List(Of Curve) = ModelEntities(Of Curve)(Doc.Database)
+        Assert.Single(Bdrs, Function(C) C.Layer = "G-Border")
+        Assert.DoesNotContain(Bdrs, Function(C) C.Layer = "V-Border")
+    End Sub
+
     ''' <summary>SurFilExp: the drawing's first TIN (Kind "Grd": grid) exported in the format Fmt into a new folder (returned).</summary>
     Private Shared Function ExportTin(ByVal Fmt As String, Optional ByVal Kind As String = "Tin") As String
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath, "tt-surd-" & Guid.NewGuid.ToString("N"))
