@@ -222,6 +222,29 @@ Public Class SurfaceTests
         Next
     End Sub
 
+    ' SurTinGrd right after the TIN's points were read by name (as SurPndSpl or SurIncVol read them): the grid file
+    ' still holds the TIN's elevations.
+    <Fact>
+    Public Sub SurTinGrd_AfterPointsReadWritesTheTin()
+        Dim Doc As Document = TestHost.NewDrawing()
+        MakeTin(Doc.Database, "EG", 0, 0, 0, 100, 0, 50, 100, 100, 50, 0, 100, 0)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.Equal(4, TorneTix.Surfaces.GetPoints("EG").Count)
+            Tr.Commit()
+        End Using
+        Dim FilNam As String = TempName(".asc")
+        FormDriver.AnswerNextFileDialog(FilNam)
+        HostIO.Feed({"10", "0,0", "100,100"})
+        SurCmdUtils.TinToGrid()
+        Dim Grd As New GridFile
+        Grd.Import(FilNam)
+        Dim Pts As List(Of Point3d) = Grd.Points(1)
+        Assert.NotEmpty(Pts)
+        For Each P As Point3d In Pts
+            Assert.Equal(P.X / 2, P.Z, 3)
+        Next
+    End Sub
+
     ' SurLidRot: two lidar files picked, base point 100,200 and 90 degrees clockwise: each " (Rotated)" copy holds its
     ' points turned about the base point, elevations and classes kept.
     <Fact>
