@@ -340,16 +340,8 @@ Public Class MapFilesTests
         Assert.Equal(-117.0, Crd(1)(0), 6)
         Assert.InRange(Crd(1)(1) - 34.0, 0.0089, 0.0091)
         Assert.True(Crd(2)(0) > -117.0)
-    End Sub
-
-    ' MapFilPub (KML) on a system whose culture writes decimal commas (de-DE): the Roads line of PublishLayersAsKml still gives
-    ' three lon,lat pairs with decimal points, the first -117, 34.
-    <Fact>
-    Public Sub PublishLayersAsKmlUnderCommaCulture()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Project.DwgCodeSet("UTM84-11N")
-        AddPolylineOn(Doc.Database, "Roads", False, 500000, 3762155.978, 500000, 3763155.978, 501000, 3763155.978)
-        Dim OutFil As String = IO.Path.Combine(NewFolder(), "web.kml")
+        ' The same export on a system whose culture writes decimal commas (de-DE): still three lon,lat pairs with decimal
+        ' points, the first -117, 34.
         Dim OldCul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Try
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
@@ -358,7 +350,7 @@ Public Class MapFilesTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = OldCul
         End Try
-        Dim Crd As List(Of Double()) = KmlCoordinates(XElement.Load(OutFil))
+        Crd = KmlCoordinates(XElement.Load(OutFil))
         Assert.Equal({2, 2, 2}, Crd.Select(Function(C) C.Length))
         Assert.Equal(-117.0, Crd(0)(0), 6)
         Assert.Equal(34.0, Crd(0)(1), 6)
