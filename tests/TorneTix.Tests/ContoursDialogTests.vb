@@ -47,32 +47,9 @@ Public Class ContoursDialogTests
         Assert.Equal(2, Rows.Count)
         Assert.Equal({100.0, 100.0, 0, 0, 0, 0, 0}, Rows(0))
         Assert.Equal({102.0, 400.0, 250.0, 2.0, 2.0, 500.0, 500.0}, Rows(1))
-    End Sub
-
-    ' PlcVolCal reached from the spill-point report (UseGrp): the group named there is read on load.
-    <Fact>
-    Public Sub StageStorageGroupGivenByCaller()
-        Dim Doc As Document = TestHost.NewDrawing("Add", "BASIN", "ALL")
-        Square(Doc, 10, 50)
-        Square(Doc, 10, 51)
-        PlcCmdUtils.ContourGroup()
-        Dim Cum As Object = Nothing
-        FormDriver.OnNextDialog(Sub(F)
-                                    Dim Frm As PlcVolumes = CType(F, PlcVolumes)
-                                    Cum = Frm.WrkGrd(Frm.WrkGrd.ColumnCount - 1, 1).Value
-                                    Frm.Close()
-                                End Sub)
-        Using Dlg As New PlcVolumes() With {.UseGrp = "BASIN"}
-            AcApp.ShowModalDialog(Dlg)
-        End Using
-        Assert.Equal(100.0, CDbl(Cum))
-    End Sub
-
-    ' PlcVolCal, average-area method: at 100 a 10 x 10 square; at 102 a 20 x 20 outline holding a 3 x 3 island plus a
-    ' separate 10 x 10 outline: the 102 area is 400 - 9 + 100 = 491 (the disjoint outline is added, the island subtracted).
-    <Fact>
-    Public Sub StageAreaIslandAndDisjointOutline()
-        Dim Doc As Document = TestHost.NewDrawing("Add", "POOL", "ALL")
+        ' Group POOL: at 102 the 20 x 20 square holds a 3 x 3 island, and a separate 10 x 10 outline lies beside it: the 102
+        ' area is 400 - 9 + 100 = 491 (the disjoint outline is added, the island subtracted).
+        Doc = TestHost.NewDrawing("Add", "POOL", "ALL")
         Square(Doc, 10, 100)
         Square(Doc, 20, 102)
         For Each Oid As ObjectId In {FiguresTests.AddPoly(Doc, True, 5, 5, 8, 5, 8, 8, 5, 8), FiguresTests.AddPoly(Doc, True, 30, 0, 40, 0, 40, 10, 30, 10)}
@@ -94,6 +71,25 @@ Public Class ContoursDialogTests
             AcApp.ShowModalDialog(Dlg)
         End Using
         Assert.Equal(491.0, CDbl(Are), 6)
+    End Sub
+
+    ' PlcVolCal reached from the spill-point report (UseGrp): the group named there is read on load.
+    <Fact>
+    Public Sub StageStorageGroupGivenByCaller()
+        Dim Doc As Document = TestHost.NewDrawing("Add", "BASIN", "ALL")
+        Square(Doc, 10, 50)
+        Square(Doc, 10, 51)
+        PlcCmdUtils.ContourGroup()
+        Dim Cum As Object = Nothing
+        FormDriver.OnNextDialog(Sub(F)
+                                    Dim Frm As PlcVolumes = CType(F, PlcVolumes)
+                                    Cum = Frm.WrkGrd(Frm.WrkGrd.ColumnCount - 1, 1).Value
+                                    Frm.Close()
+                                End Sub)
+        Using Dlg As New PlcVolumes() With {.UseGrp = "BASIN"}
+            AcApp.ShowModalDialog(Dlg)
+        End Using
+        Assert.Equal(100.0, CDbl(Cum))
     End Sub
 
     ' PlcVolCal, true-volume method run twice on squares at 100 and 102: the table is filled and no temporary surface
