@@ -126,13 +126,9 @@ Public Class ParcelsTests
         HostIO.Feed(H(P1) & " " & H(P2), "Lot", "Unit")
         ParCmdUtils.RenameMulti()
         Assert.Equal({"S1|Unit 1", "S1|Unit 2"}, ParcelAreas(Doc).Keys.ToArray())
-    End Sub
-
-    ' ParRenMul: Enter at the find prompt (empty find text) leaves parcel "Lot 1" as it is, without an error; "Unit" is never asked for.
-    <Fact>
-    Public Sub RenameParcelsEmptyFindKeepsNames()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim P1 As ObjectId = AddParcel(Doc, "S1|Lot 1", 0, 0, 10, 0, 10, 10, 0, 10)
+        ' Enter at the find prompt (empty find text) leaves parcel "Lot 1" as it is, without an error; "Unit" is never asked for.
+        Doc = TestHost.NewDrawing()
+        P1 = AddParcel(Doc, "S1|Lot 1", 0, 0, 10, 0, 10, 10, 0, 10)
         HostIO.Feed(H(P1), "", "Unit")
         ParCmdUtils.RenameMulti()
         Assert.Equal({"S1|Lot 1"}, ParcelAreas(Doc).Keys.ToArray())
