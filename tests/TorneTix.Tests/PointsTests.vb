@@ -81,12 +81,8 @@ Public Class PointsTests
         Dim Pts As List(Of CogoPoint) = Cogos(Doc)
         Assert.Equal({"2,1,1"}, XY(Pts))
         Assert.Equal(1UI, Pts(0).PointNumber)
-    End Sub
-
-    ' PntEdtAvg: points 1 and 2 selected by number, point 3 (not among them) picked to retain: nothing moves and no point is erased.
-    <Fact>
-    Public Sub AverageRetainOutsideSelection()
-        Dim Doc As Document = TestHost.NewDrawing("Numbers", "1", "2", "3")
+        ' Points 1 and 2 selected by number, point 3 (not among them) picked to retain: nothing moves and no point is erased.
+        Doc = TestHost.NewDrawing("Numbers", "1", "2", "3")
         AddCogos(Doc, {0, 0, 0, "A"}, {2, 0, 0, "B"}, {4, 3, 3, "C"})
         PntCmdUtils.Average()
         Assert.Equal({"0,0,0", "2,0,0", "4,3,3"}, XY(Cogos(Doc)))
