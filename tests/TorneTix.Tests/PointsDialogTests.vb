@@ -838,21 +838,13 @@ Public Class PointsDialogTests
             Assert.Contains(Lines, Function(L) L.StartsWith("1,20,10,30,TREE,") AndAlso L.Contains("pts3-harvest.dwg"))
             Assert.Contains(Lines, Function(L) L.StartsWith("7,100,200,10,MH,") AndAlso L.Contains("pts3-harvest.auf"))
             Assert.Contains("DS> Total of (2) points written to file.", TestHost.Output.ToString())
-        Finally
-            GenRegistry.RegPutValue("C3DTools", "PntFilHar", "SrcTab", 0)
-        End Try
-    End Sub
-
-    ' PntFilHar to CSV: a point described "TREE, OAK" keeps its description in one quoted column.
-    <Fact>
-    Public Sub HarvestCsvQuotesComma()
-        Dim Src As Document = TestHost.NewDrawing()
-        AddCogos(Src, {10, 20, 30, "TREE, OAK"})
-        Dim Dwg As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-comma-" & Guid.NewGuid().ToString("N") & ".dwg")
-        Src.Database.SaveAs(Dwg, DwgVersion.Current)
-        Dim Csv As String = IO.Path.ChangeExtension(Dwg, ".csv")
-        TestHost.NewDrawing()
-        Try
+            ' A point described "TREE, OAK" keeps its description in one quoted column.
+            Src = TestHost.NewDrawing()
+            AddCogos(Src, {10, 20, 30, "TREE, OAK"})
+            Dwg = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-comma-" & Guid.NewGuid().ToString("N") & ".dwg")
+            Src.Database.SaveAs(Dwg, DwgVersion.Current)
+            Csv = IO.Path.ChangeExtension(Dwg, ".csv")
+            TestHost.NewDrawing()
             Drive(New PntFileHarvest(), Sub(F)
                                             F.SrcTab.SelectedIndex = 1 : F.TarRun.Checked = False
                                             FormDriver.AnswerNextFileDialog(Dwg)
