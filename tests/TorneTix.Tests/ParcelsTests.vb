@@ -188,7 +188,8 @@ Public Class ParcelsTests
         Assert.Matches("B\s+400", Out)
     End Sub
 
-    ' ParBrkAll: two crossing lines break into four pieces; a single line, which meets nothing, stays whole.
+    ' ParBrkAll: two crossing lines break into four pieces; a single line, which meets nothing, stays whole; a line drawn
+    ' twice over the same ends (once reversed) keeps one copy, and only that one is counted.
     <Fact>
     Public Sub BreakAllAtCrossings()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -203,15 +204,8 @@ Public Class ParcelsTests
         ParCmdUtils.BreakAll()
         Assert.Contains("Total of (1) Objects Remain", TestHost.Output.ToString())
         Assert.Equal(1, Ents(Of Line)(Doc).Count)
-    End Sub
-
-    ' ParBrkAll: a line drawn twice over the same ends (once reversed) keeps one copy, and only that one is counted.
-    <Fact>
-    Public Sub BreakAllDropsErasedDuplicates()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim L1 As ObjectId = AddEnt(Doc, New Line(New Point3d(0, 5, 0), New Point3d(10, 5, 0)))
-        Dim L2 As ObjectId = AddEnt(Doc, New Line(New Point3d(10, 5, 0), New Point3d(0, 5, 0)))
-        HostIO.Feed(H(L1) & " " & H(L2))
+        Doc = TestHost.NewDrawing()
+        HostIO.Feed(H(AddEnt(Doc, New Line(New Point3d(0, 5, 0), New Point3d(10, 5, 0)))) & " " & H(AddEnt(Doc, New Line(New Point3d(10, 5, 0), New Point3d(0, 5, 0)))))
         ParCmdUtils.BreakAll()
         Assert.Contains("Total of (1) Objects Remain", TestHost.Output.ToString())
         Assert.Equal(1, Ents(Of Line)(Doc).Count)
