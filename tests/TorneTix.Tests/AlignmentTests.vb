@@ -854,13 +854,9 @@ Public Class AlignmentTests
         Assert.Equal(4, PntLst.Count)
         Assert.All(PntLst, Sub(P) Assert.Equal(100 + 0.1 * P.Easting + 0.2 * P.Northing, P.Elevation, 6))
         Assert.Equal({"20,-10", "20,10", "60,-10", "60,10"}, PntLst.Select(Function(P) P.Easting.ToString("0") & "," & P.Northing.ToString("0")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
-    End Sub
-
-    ' SecSmpExp on the curve: the sample line's middle vertex lies on the arc (centre 100,50, radius 50) 10 degrees from
-    ' its start, where its computed offset is a tiny nonzero value; the points still lie 10 along the line to each side of it.
-    <Fact>
-    Public Sub SecSmpExpMakesPointsAtOffsetsOnTheCurve()
-        Dim AliOid As ObjectId = NewAlignment()
+        ' on the curve: the sample line's middle vertex lies on the arc (centre 100,50, radius 50) 10 degrees from its start,
+        ' where its computed offset is a tiny nonzero value; the points still lie 10 along the line to each side of it
+        AliOid = NewAlignment()
         NewPlane(AliOid.Database)
         Dim Sin As Double = Math.Sin(Math.PI / 18), Cos As Double = Math.Cos(Math.PI / 18)
         Using Tr As Transaction = AliOid.Database.TransactionManager.StartTransaction
@@ -870,7 +866,7 @@ Public Class AlignmentTests
         End Using
         HostIO.Feed({AliOid.Handle.ToString(), "-10,10", "Yes", "List"})
         TorneTix.SecCmdUtils.SampleExport()
-        Dim PntLst As List(Of CogoPoint) = AllOf(Of CogoPoint)()
+        PntLst = AllOf(Of CogoPoint)()
         Assert.Equal({(100 + 40 * Sin).ToString("0.000") & "," & (50 - 40 * Cos).ToString("0.000"), (100 + 60 * Sin).ToString("0.000") & "," & (50 - 60 * Cos).ToString("0.000")},
                      PntLst.Select(Function(P) P.Easting.ToString("0.000") & "," & P.Northing.ToString("0.000")).OrderBy(Function(T) T, StringComparer.Ordinal).ToArray)
     End Sub
