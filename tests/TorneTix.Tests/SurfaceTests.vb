@@ -220,25 +220,21 @@ Public Class SurfaceTests
         For Each P As Point3d In Pts
             Assert.Equal(P.X / 2, P.Z, 3)
         Next
-    End Sub
-
-    ' SurTinGrd right after the TIN's points were read by name (as SurPndSpl or SurIncVol read them): the grid file
-    ' still holds the TIN's elevations.
-    <Fact>
-    Public Sub SurTinGrd_AfterPointsReadWritesTheTin()
-        Dim Doc As Document = TestHost.NewDrawing()
+        ' Right after the TIN's points were read by name (as SurPndSpl or SurIncVol read them): the grid file still holds
+        ' the TIN's elevations.
+        Doc = TestHost.NewDrawing()
         MakeTin(Doc.Database, "EG", 0, 0, 0, 100, 0, 50, 100, 100, 50, 0, 100, 0)
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Assert.Equal(4, TorneTix.Surfaces.GetPoints("EG").Count)
             Tr.Commit()
         End Using
-        Dim FilNam As String = TempName(".asc")
+        FilNam = TempName(".asc")
         FormDriver.AnswerNextFileDialog(FilNam)
         HostIO.Feed({"10", "0,0", "100,100"})
         SurCmdUtils.TinToGrid()
-        Dim Grd As New GridFile
+        Grd = New GridFile
         Grd.Import(FilNam)
-        Dim Pts As List(Of Point3d) = Grd.Points(1)
+        Pts = Grd.Points(1)
         Assert.NotEmpty(Pts)
         For Each P As Point3d In Pts
             Assert.Equal(P.X / 2, P.Z, 3)
@@ -582,6 +578,17 @@ Public Class SurfaceTests
                 Assert.Equal(Math.Round(Vtx.Location.Z), Vtx.Location.Z, 6)
             Next
         End Using
+        ' Inside a limit square around the single vertex 5,5 at 10.37: that vertex goes and the four outside stay (the
+        ' progress share of one vertex divided 0 by 0 and the command threw).
+        Doc = TestHost.NewDrawing()
+        Id = MakeTin(Doc.Database, "EG", 0, 0, 10, 10, 0, 11, 10, 10, 12, 0, 10, 13, 5, 5, 10.37)
+        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 4, 4, 6, 4, 6, 6, 4, 6)
+        HostIO.Feed({Hex(Id), Hex(Bnd), "Contour", "1", "0.01"})
+        SurCmdUtils.DeletePoints()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal({10.0, 11, 12, 13}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
+        End Using
     End Sub
 
     ' SurDelPts: Relative rule, tolerances 1 and 0.1, High: of the close pairs 12/12.05 and 13/13.02 the lower ones go; the
@@ -596,6 +603,16 @@ Public Class SurfaceTests
             Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
             Assert.Equal({12.05, 13.02, 20, 30}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
         End Using
+        ' Tolerances 1 and 1 on the row A 20,20 at 10, B 20.8,20 at 10.5, C 21.6,20 at 11: B goes for the higher C; A,
+        ' close only to B, stays, as do C and the far corners (the deleted B still took A with it).
+        Doc = TestHost.NewDrawing()
+        Id = MakeTin(Doc.Database, "EG", 20, 20, 10, 20.8, 20, 10.5, 21.6, 20, 11, 0, 0, 30, 50, 0, 40, 50, 50, 50, 0, 50, 60)
+        HostIO.Feed({Hex(Id), "", "Relative", "1", "1", "High"})
+        SurCmdUtils.DeletePoints()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
+            Assert.Equal({10.0, 11, 30, 40, 50, 60}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
+        End Using
     End Sub
 
     ' SurDelPts: Contour rule at interval 1 and tolerance 0.01: the vertex at 10.995 lies 0.005 below contour 11 and stays
@@ -609,35 +626,6 @@ Public Class SurfaceTests
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
             Assert.Equal(5, Sur.Vertices.Count)
-        End Using
-    End Sub
-
-    ' SurDelPts: Contour rule at interval 1 and tolerance 0.01 inside a limit square around the single vertex 5,5 at 10.37:
-    ' that vertex goes and the four outside stay (the progress share of one vertex divided 0 by 0 and the command threw).
-    <Fact>
-    Public Sub SurDelPts_ContourRuleWithOneVertexInLimit()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 10, 10, 0, 11, 10, 10, 12, 0, 10, 13, 5, 5, 10.37)
-        Dim Bnd As ObjectId = AddPolyline(Doc.Database, 4, 4, 6, 4, 6, 6, 4, 6)
-        HostIO.Feed({Hex(Id), Hex(Bnd), "Contour", "1", "0.01"})
-        SurCmdUtils.DeletePoints()
-        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
-            Assert.Equal({10.0, 11, 12, 13}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
-        End Using
-    End Sub
-
-    ' SurDelPts: Relative rule, tolerances 1 and 1, High, on the row A 20,20 at 10, B 20.8,20 at 10.5, C 21.6,20 at 11: B
-    ' goes for the higher C; A, close only to B, stays, as do C and the far corners (the deleted B still took A with it).
-    <Fact>
-    Public Sub SurDelPts_RelativeHighKeepsPointWhoseNeighbourIsGone()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 20, 20, 10, 20.8, 20, 10.5, 21.6, 20, 11, 0, 0, 30, 50, 0, 40, 50, 50, 50, 0, 50, 60)
-        HostIO.Feed({Hex(Id), "", "Relative", "1", "1", "High"})
-        SurCmdUtils.DeletePoints()
-        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Sur As CivDb.TinSurface = CType(Tr.GetObject(Id, OpenMode.ForRead), CivDb.TinSurface)
-            Assert.Equal({10.0, 11, 30, 40, 50, 60}, Sur.Vertices.Cast(Of CivDb.TinSurfaceVertex).Select(Function(V) V.Location.Z).OrderBy(Function(Z) Z).ToArray)
         End Using
     End Sub
 
@@ -851,6 +839,16 @@ Public Class SurfaceTests
         HostIO.Feed({"Export", "ALL"})
         SurCmdUtils.ContourLabels()
         Assert.Equal(IO.File.ReadAllLines(Clc), IO.File.ReadAllLines(Out))
+        ' The same file cut off inside its second group (3 points announced, 1 given): the first group is created and
+        ' kept, the short one is counted but not created.
+        Doc = TestHost.NewDrawing()
+        MakeTin(Doc.Database, "EG", PlaneXyz(100, 50, 10, 0.1))
+        IO.File.WriteAllLines(Clc, {"Contour Label Definition", "1.0", "2", "2", "10,10", "90,10", "3", "10,50"})
+        FormDriver.AnswerNextFileDialog(Clc)
+        HostIO.Feed({"Import"})
+        SurCmdUtils.ContourLabels()
+        Assert.Contains("(1) of (2) Records Created.", TestHost.Output.ToString())
+        Assert.Single(ModelEntities(Of CivDb.SurfaceContourLabelGroup)(Doc.Database))
     End Sub
 
     ' SurElvLab: High: a spot elevation label at the surface's highest vertex.
@@ -1402,21 +1400,6 @@ Public Class SurfaceTests
         SurCmdUtils.ContourLabels()
         Assert.Contains("(0) of (0) Records Created.", TestHost.Output.ToString())
         Assert.Empty(ModelEntities(Of CivDb.SurfaceContourLabelGroup)(Doc.Database))
-    End Sub
-
-    ' SurConLab: an import file cut off inside its second group (3 points announced, 1 given): the first group is
-    ' created and kept, the short one is counted but not created.
-    <Fact>
-    Public Sub SurConLab_ImportOfTruncatedFileKeepsGroupsRead()
-        Dim Doc As Document = TestHost.NewDrawing()
-        MakeTin(Doc.Database, "EG", PlaneXyz(100, 50, 10, 0.1))
-        Dim Clc As String = TempName(".clc")
-        IO.File.WriteAllLines(Clc, {"Contour Label Definition", "1.0", "2", "2", "10,10", "90,10", "3", "10,50"})
-        FormDriver.AnswerNextFileDialog(Clc)
-        HostIO.Feed({"Import"})
-        SurCmdUtils.ContourLabels()
-        Assert.Contains("(1) of (2) Records Created.", TestHost.Output.ToString())
-        Assert.Single(ModelEntities(Of CivDb.SurfaceContourLabelGroup)(Doc.Database))
     End Sub
 
     ' dsmw_maketin: a path that does not exist is dropped; with no file left the function returns nil and makes nothing.
