@@ -340,13 +340,9 @@ Public Class SurfaceDialogTests
         Dim Bdrs As List(Of Curve) = ModelEntities(Of Curve)(Doc.Database).Where(Function(C) C.Layer = "Border").ToList
         Assert.Equal(2, Bdrs.Count)
         Assert.Single(Bdrs, Function(C) C.GeometricExtents.MinPoint.X >= 100)
-    End Sub
-
-    ' SurExtObj: TIN "G" and volume surface "V" (G against TIN "H"), border only, layer "<Surface>-Border": G's
-    ' outline stays on G-Border, and V (neither TIN nor grid) puts nothing on V-Border.
-    <Fact>
-    Public Sub ExtractBorderSkipsVolumeSurface()
-        Dim Doc = TestHost.NewDrawing()
+        ' TIN "G" and volume surface "V" (G against TIN "H"), layer "<Surface>-Border": G's outline stays on G-Border, and
+        ' V (neither TIN nor grid) puts nothing on V-Border.
+        Doc = TestHost.NewDrawing()
         Dim G As ObjectId = AddTin(Doc.Database, "G", Plane(0, 20, 0, 20, 10, 50, 0, 0))
         Dim H As ObjectId = AddTin(Doc.Database, "H", Plane(0, 20, 0, 20, 10, 60, 0, 0))
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
@@ -366,7 +362,7 @@ Public Class SurfaceDialogTests
                                     Click(F, "Accept")
                                 End Sub)
         AcApp.ShowModalDialog(New SurExtractObjs())
-        Dim Bdrs As List(Of Curve) = ModelEntities(Of Curve)(Doc.Database)
+        Bdrs = ModelEntities(Of Curve)(Doc.Database)
         Assert.Single(Bdrs, Function(C) C.Layer = "G-Border")
         Assert.DoesNotContain(Bdrs, Function(C) C.Layer = "V-Border")
     End Sub
