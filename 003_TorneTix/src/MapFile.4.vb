@@ -220,13 +220,10 @@ Partial Public Class MapFile
                     End If
                 Next
             End If
-            ' Recurses into the first child and then the next sibling, so stack depth grows with
-            ' nesting and with the number of siblings.
+            ' Recurses into the first child and then, below, the next sibling, so stack depth grows
+            ' with nesting and with the number of siblings.
             If CurNod.HasChildNodes Then
                 BuildXmlList(CurNod.FirstChild)
-            End If
-            If CurNod.NextSibling IsNot Nothing Then
-                BuildXmlList(CurNod.NextSibling)
             End If
         ElseIf TypeOf CurNod Is XmlText Then
             ' Text is keyed as "grandparent_parent", so repeated elements under one parent keep
@@ -244,7 +241,7 @@ Partial Public Class MapFile
         ElseIf TypeOf CurNod Is XmlComment Then
             Dim XmlDum As Integer = 0
         End If
-        If Not TypeOf CurNod Is XmlElement AndAlso CurNod.NextSibling IsNot Nothing Then
+        If CurNod.NextSibling IsNot Nothing Then
             BuildXmlList(CurNod.NextSibling)
         End If
 
