@@ -191,8 +191,7 @@ Implements IDisposable 'DO NOT CHANGE
         _AddRec.R = _CurCol.R
         _AddRec.G = _CurCol.G
         _AddRec.B = _CurCol.B
-        UpdateExtents(_AddRec)
-        _DatLst.Add(_AddRec)
+        Add(_AddRec)
     End Sub
     ''' <summary>
     ''' Add point locations to point cloud as list of coordinate values.
@@ -210,8 +209,7 @@ Implements IDisposable 'DO NOT CHANGE
         _AddRec.R = _CurCol.R
         _AddRec.G = _CurCol.G
         _AddRec.B = _CurCol.B
-        UpdateExtents(_AddRec)
-        _DatLst.Add(_AddRec)
+        Add(_AddRec)
     End Sub
     ''' <summary>
     ''' Remove data above or below range of values provided
