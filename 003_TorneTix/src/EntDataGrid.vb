@@ -713,7 +713,7 @@ Public Class EntDataGrid
                     Row = WrkGrd.SelectedCells(i).RowIndex
                     Col = WrkGrd.SelectedCells(i).ColumnIndex
                     WrkGrd(Col, Row).Value = GenStrings.ToCase(WrkGrd(Col, Row).Value.ToString, CType(Cop, GenStrings.CaseMethod))
-                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
+                    MarkChanged(Col, Row)
                 Next
 
             ElseIf ActLst.Text.Equals("Find/Replace") Then
@@ -724,7 +724,7 @@ Public Class EntDataGrid
                     Dim IniStr As String = WrkGrd(Col, Row).Value
                     Dim RepStr As String = IniStr.Replace(ValOne.Text, ValTwo.Text)
                     WrkGrd(Col, Row).Value = RepStr
-                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
+                    MarkChanged(Col, Row)
                 Next
 
             ElseIf ActLst.Text.Equals("Find Fragment") Then
@@ -748,7 +748,7 @@ Public Class EntDataGrid
                     Dim IniStr As String = WrkGrd(Col, Row).Value
                     Dim RepStr As String = ValOne.Text & IniStr & ValTwo.Text
                     WrkGrd(Col, Row).Value = RepStr
-                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
+                    MarkChanged(Col, Row)
                 Next
 
             ElseIf ActLst.Text.Equals("Round Value") Then
@@ -759,7 +759,7 @@ Public Class EntDataGrid
                     Dim IniNum As String = WrkGrd(Col, Row).Value
                     Dim RepNum As String = GenDouble.RoundTo(GenStrings.ToDouble(IniNum), CInt(ValTwo.Text))
                     WrkGrd(Col, Row).Value = RepNum
-                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
+                    MarkChanged(Col, Row)
                 Next
 
             ElseIf ActLst.Text.Equals("Select Content") Then
@@ -835,7 +835,7 @@ Public Class EntDataGrid
                     Row = WrkGrd.SelectedCells(i).RowIndex
                     Col = WrkGrd.SelectedCells(i).ColumnIndex
                     WrkGrd(Col, Row).Value = ValOne.Text
-                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
+                    MarkChanged(Col, Row)
                 Next
 
             ElseIf ActLst.Text.EndsWith("Value") Then
@@ -862,7 +862,7 @@ Public Class EntDataGrid
                         Case "INVERT" : NewVal = GenDouble.Inverted(CelVal)
                     End Select
                     WrkGrd(Col, Row).Value = GenDouble.RoundTo(NewVal, CInt(RndVal))
-                    If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
+                    MarkChanged(Col, Row)
                 Next
 
             End If
@@ -872,6 +872,13 @@ Public Class EntDataGrid
                    MsgBoxStyle.Exclamation)
         End If
 
+    End Sub
+    ''' <summary>
+    ''' Marks a cell that CmdBeg changed for Accept, as CellEndEdit does for a typed edit, except in
+    ''' the read-only handle column 0.
+    ''' </summary>
+    Private Sub MarkChanged(Col As Integer, Row As Integer)
+        If Col > 0 Then WrkGrd(Col, Row).Style.ForeColor = Color.Red : WrkGrd(0, Row).Tag = "*"
     End Sub
 
 #End Region
