@@ -200,7 +200,7 @@ Public Class PntAddGrid
 
                 ' Extents sort the two picks, so corners picked in any order still fill the
                 ' lower-left and upper-right fields. Y is northing and X is easting.
-                Dim ExtSel As New Extents3d(PntRes.Value, PntRes.Value) : ExtSel.AddPoint(PntRes.Value)
+                Dim ExtSel As New Extents3d(PntRes.Value, PntRes.Value)
                 ExtSel.AddPoint(ChnRes.Value)
 
                 LowNor.Text = Format(ExtSel.MinPoint.Y, "0.00")
