@@ -1981,12 +1981,12 @@ Public Module Points
 
             For SrcCnt = 0 To SrcLim
 
+                Dim SubArr As String()
+                SubArr = Split(SrcArr(SrcCnt), "-")
                 ' A part whose text on both sides of the hyphen is numeric is read as a numeric
                 ' range. Any other part is kept as a single entry.
-                If InStr(SrcArr(SrcCnt), "-") AndAlso IsNumeric(Split(SrcArr(SrcCnt), "-")(0)) AndAlso IsNumeric(Split(SrcArr(SrcCnt), "-")(1)) Then
+                If SubArr.Length > 1 AndAlso IsNumeric(SubArr(0)) AndAlso IsNumeric(SubArr(1)) Then
 
-                    Dim SubArr As String()
-                    SubArr = Split(SrcArr(SrcCnt), "-")
                     Dim SubBeg As Integer = SubArr(0)
                     Dim SubEnd As Integer = SubArr(1)
 
