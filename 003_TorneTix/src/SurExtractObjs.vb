@@ -16,7 +16,6 @@ Public Class SurExtractObjs
             Using ActTrn As Transaction = ActDwg.TransactionManager.StartTransaction
                 Dim ActBlkTbl As BlockTable = CType(ActDwg.BlockTableId.GetObject(OpenMode.ForWrite), BlockTable)
                 Dim ActBlkTblRcd As BlockTableRecord = CType(ActTrn.GetObject(ActBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
-                Dim ExtObjCol As New ObjectIdCollection
                 Dim EmpSet As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
                 If BdrTog.Checked Then
                     For Each SurNam In SurLst.SelectedItems
@@ -28,7 +27,7 @@ Public Class SurExtractObjs
                         ' on it; doing it afterwards would delete what was just extracted.
                         If BdrEmp.Checked AndAlso EmpSet.Add(LayNam) Then SupExtDatabase.LayerEmpty(ActDwg, LayNam)
                         Dim ActSur As Surface = CType(ActTrn.GetObject(SurCol.Item(CStr(SurNam)), OpenMode.ForRead), Surface)
-                        ExtObjCol = New ObjectIdCollection
+                        Dim ExtObjCol As New ObjectIdCollection
                         If TypeOf ActSur Is TinSurface Then
                             ' A triangulated and a grid surface share no extract method, so each
                             ' kind is cast and called separately; other surface kinds fall through
