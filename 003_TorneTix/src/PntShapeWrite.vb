@@ -170,9 +170,9 @@ Public Class PntShapeWrite
                         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Writing Shape Database ... Done.", True)
                         ' The .prj is written only when the drawing's WKT string passes IsValid.
                         Dim PrjStr As String = Project.WktInfo(Project.DwgCodeGet)
-                        File.Delete(Path.ChangeExtension(OutSpn, ".prj"))
+                        Dim ProOutFil As String = Path.ChangeExtension(OutSpn, ".prj")
+                        File.Delete(ProOutFil)
                         If PrjStr.IsValid Then
-                            Dim ProOutFil As String = Path.ChangeExtension(OutSpn, ".prj")
                             File.WriteAllText(ProOutFil, PrjStr)
                         End If
                         ' The temporary group is removed once the export succeeds.
