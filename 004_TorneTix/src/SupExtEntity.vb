@@ -451,8 +451,6 @@ Public Module SupExtEntity
 
                             Next
 
-                            SegCrv.Dispose()
-
                             If DelOrg Then
 
                                 ' The entity is upgraded to write only at this point, so it can be
