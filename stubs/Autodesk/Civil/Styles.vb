@@ -9,6 +9,13 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Public Property Name As String = ""
         Public Property Description As String = ""
         Public Property CreatedBy As String = ""
+        ''' <summary>Stand-in's own: a view's display style of that kind, made on first use.</summary>
+        Friend Shared Function DisplayStyleOf(ByVal View As StateList(Of DisplayStyle), ByVal Kind As Integer) As DisplayStyle
+            While View.Count <= Kind
+                View.Add(New DisplayStyle())
+            End While
+            Return View(Kind)
+        End Function
     End Class
 
     ''' <summary>Styles of one kind, by name; a new collection starts with "Standard".</summary>
@@ -116,13 +123,6 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Public Function GetDisplayStyleModel(ByVal Kind As SurfaceDisplayStyleType) As DisplayStyle
             Return DisplayStyleOf(Model, Kind)
         End Function
-        ''' <summary>Stand-in's own: a view's display style of that kind, made on first use.</summary>
-        Private Shared Function DisplayStyleOf(ByVal View As StateList(Of DisplayStyle), ByVal Kind As SurfaceDisplayStyleType) As DisplayStyle
-            While View.Count <= CInt(Kind)
-                View.Add(New DisplayStyle())
-            End While
-            Return View(CInt(Kind))
-        End Function
     End Class
     Public Class LabelStyleTextComponent
         Inherits AcDb.DBObject
@@ -165,10 +165,7 @@ Namespace Autodesk.Civil.DatabaseServices.Styles
         Inherits StyleBase
         Friend Plan As New StateList(Of DisplayStyle)
         Public Function GetDisplayStylePlan(ByVal Kind As ParcelDisplayStyleType) As DisplayStyle
-            While Plan.Count <= CInt(Kind)
-                Plan.Add(New DisplayStyle())
-            End While
-            Return Plan(CInt(Kind))
+            Return DisplayStyleOf(Plan, Kind)
         End Function
     End Class
     Public Class FeatureLineStyle
