@@ -54,18 +54,12 @@ Public Class LegendsTests
 
     ''' <summary>Appends a lightweight polyline through X, Y, bulge triples to model space.</summary>
     Private Shared Function AddArcPoly(ByVal Doc As Document, ByVal Closed As Boolean, ParamArray XYB As Double()) As ObjectId
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
-            Dim Pln As New Polyline()
-            For I As Integer = 0 To XYB.Length - 1 Step 3
-                Pln.AddVertexAt(I \ 3, New Point2d(XYB(I), XYB(I + 1)), XYB(I + 2), 0, 0)
-            Next
-            Pln.Closed = Closed
-            Dim Oid As ObjectId = Spc.AppendEntity(Pln)
-            T.AddNewlyCreatedDBObject(Pln, True)
-            T.Commit()
-            Return Oid
-        End Using
+        Dim Pln As New Polyline()
+        For I As Integer = 0 To XYB.Length - 1 Step 3
+            Pln.AddVertexAt(I \ 3, New Point2d(XYB(I), XYB(I + 1)), XYB(I + 2), 0, 0)
+        Next
+        Pln.Closed = Closed
+        Return ParcelsTests.AddEnt(Doc, Pln)
     End Function
 
     ' ParWrtDes, curves after curves: a round parcel of two half circles, 1000,1000 to 1100,1000 and back (bulges 1), whose
