@@ -580,14 +580,10 @@ Public Class FiguresTests
     <Fact>
     Public Sub RemoveArcsHalfCircle()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
-            Dim Pln As New Polyline()
-            Pln.AddVertexAt(0, New Point2d(0, 1000), 1, 0, 0)
-            Pln.AddVertexAt(1, New Point2d(10, 1000), 0, 0, 0)
-            Oid = Spc.AppendEntity(Pln) : T.AddNewlyCreatedDBObject(Pln, True) : T.Commit()
-        End Using
+        Dim Pln As New Polyline()
+        Pln.AddVertexAt(0, New Point2d(0, 1000), 1, 0, 0)
+        Pln.AddVertexAt(1, New Point2d(10, 1000), 0, 0, 0)
+        Dim Oid As ObjectId = CurvesTests.AddEnt(Doc, Pln)
         HostIOFeed(H(Oid), "0.2")
         FigCmdUtils.RemoveArcs()
         Dim V As Point2d() = Verts(Doc, Oid)
