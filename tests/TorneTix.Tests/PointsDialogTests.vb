@@ -386,10 +386,7 @@ Public Class PointsDialogTests
                                       F.Cancel.PerformClick()
                                   End Sub)
         Assert.Contains("Block Not Found", TestHost.Output.ToString())
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
-            Assert.Empty(Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of BlockReference))
-        End Using
+        Assert.Empty(FiguresTests.AllOf(Of BlockReference)(Doc))
     End Sub
 
     ' PntEdtClu: points 1 and 2 lie 0.5 apart (radius 1): by default a new point 4 is made at their average 0.25,0,2.
@@ -1113,10 +1110,7 @@ Public Class PointsDialogTests
                                          End Sub)
             Next
             Assert.Contains("Data File Not Found", TestHost.Output.ToString())
-            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-                Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
-                Assert.Single(Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of Polyline))
-            End Using
+            Assert.Single(FiguresTests.AllOf(Of Polyline)(Doc))
         Finally
             GenRegistry.RegPutValue("C3DTools", "PntDrwAut", "PrcMth", "Generic Connect")
         End Try
@@ -1136,12 +1130,9 @@ Public Class PointsDialogTests
                                          F.WrkGrd.Rows.Add(True, "FN", "", "1", "2DPoly", "Close", False, "FENCE", "1", "Continuous", "fence")
                                          F.Accept.PerformClick()
                                      End Sub)
-            Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-                Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
-                Dim Pl As Polyline = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of Polyline).Single()
-                Assert.Equal(3, Pl.NumberOfVertices)
-                Assert.True(Pl.Closed)
-            End Using
+            Dim Pl As Polyline = FiguresTests.AllOf(Of Polyline)(Doc).Single()
+            Assert.Equal(3, Pl.NumberOfVertices)
+            Assert.True(Pl.Closed)
         Finally
             GenRegistry.RegPutValue("C3DTools", "PntDrwAut", "PrcMth", "Generic Connect")
         End Try
