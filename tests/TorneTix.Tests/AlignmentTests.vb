@@ -436,16 +436,17 @@ Public Class AlignmentTests
         End Using
     End Sub
 
-    ''' <summary>An empty block definition of that name.</summary>
-    Friend Shared Sub AddBlockDef(ByVal Db As Database, ByVal Name As String)
+    ''' <summary>An empty block definition of that name (its id returned).</summary>
+    Friend Shared Function AddBlockDef(ByVal Db As Database, ByVal Name As String) As ObjectId
         Using Tr As Transaction = Db.TransactionManager.StartTransaction
             Dim Bt As BlockTable = Tr.GetObject(Db.BlockTableId, OpenMode.ForWrite)
             Dim BlkDef As New BlockTableRecord() With {.Name = Name}
-            Bt.Add(BlkDef)
+            Dim BlkId As ObjectId = Bt.Add(BlkDef)
             Tr.AddNewlyCreatedDBObject(BlkDef, True)
             Tr.Commit()
+            Return BlkId
         End Using
-    End Sub
+    End Function
 
     ' AliBlkPlc: a block from the table goes in at its station and offset, with its scale, rotation and layer, tagged
     ' with the alignment; placing again with "delete earlier" on replaces it.

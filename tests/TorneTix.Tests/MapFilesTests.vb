@@ -386,14 +386,7 @@ Public Class MapFilesTests
     Public Sub PublishBlockIconsAsMarkers()
         Dim Doc As Document = TestHost.NewDrawing()
         Project.DwgCodeSet("UTM84-11N")
-        Dim BlkId As ObjectId
-        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
-            Dim Bt As BlockTable = Tr.GetObject(Doc.Database.BlockTableId, OpenMode.ForWrite)
-            Dim BlkDef As New BlockTableRecord() With {.Name = "TREE"}
-            BlkId = Bt.Add(BlkDef)
-            Tr.AddNewlyCreatedDBObject(BlkDef, True)
-            Tr.Commit()
-        End Using
+        Dim BlkId As ObjectId = AlignmentTests.AddBlockDef(Doc.Database, "TREE")
         CurvesTests.AddEnt(Doc, New BlockReference(New Point3d(500000, 3762155.978, 0), BlkId))
         Dim Dir As String = NewFolder()
         Dim Png As String = IO.Path.Combine(Dir, "tree.png")
