@@ -4,7 +4,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.Civil.DatabaseServices
 Imports Autodesk.Civil.DatabaseServices.Styles
 Imports DotNetSupp
-Imports TorneTix.ClipEngine
+Imports ClipperLib
 
 Imports System.IO
 Imports System.Text

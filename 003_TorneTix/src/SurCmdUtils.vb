@@ -111,23 +111,23 @@ Partial Public Module SurCmdUtils
                 ' Clipper works on integer coordinates, so each vertex is multiplied by dimScl and
                 ' rounded to keep four decimal places: X = 1234.56789 becomes 12345679 and comes
                 ' back as 1234.5679. Elevations are dropped, so the boundary is flat.
-                Dim cliper As New ClipEngine.Clipper(0)
+                Dim cliper As New ClipperLib.Clipper(0)
 
                 For Each trian As Triangle In tinTri
-                    Dim polPth As New List(Of ClipEngine.IntPoint)
-                    polPth.Add(New ClipEngine.IntPoint(CLng(trian.PointA.X * dimScl), CLng(trian.PointA.Y * dimScl)))
-                    polPth.Add(New ClipEngine.IntPoint(CLng(trian.PointB.X * dimScl), CLng(trian.PointB.Y * dimScl)))
-                    polPth.Add(New ClipEngine.IntPoint(CLng(trian.PointC.X * dimScl), CLng(trian.PointC.Y * dimScl)))
-                    cliper.AddPath(polPth, ClipEngine.PolyType.ptSubject, True)
+                    Dim polPth As New List(Of ClipperLib.IntPoint)
+                    polPth.Add(New ClipperLib.IntPoint(CLng(trian.PointA.X * dimScl), CLng(trian.PointA.Y * dimScl)))
+                    polPth.Add(New ClipperLib.IntPoint(CLng(trian.PointB.X * dimScl), CLng(trian.PointB.Y * dimScl)))
+                    polPth.Add(New ClipperLib.IntPoint(CLng(trian.PointC.X * dimScl), CLng(trian.PointC.Y * dimScl)))
+                    cliper.AddPath(polPth, ClipperLib.PolyType.ptSubject, True)
                 Next
 
-                Dim resSub As New List(Of List(Of ClipEngine.IntPoint))
+                Dim resSub As New List(Of List(Of ClipperLib.IntPoint))
 
                 ' The union merges all triangles into their outlines, one path per result polygon.
                 ' No polylines are drawn if it fails or returns nothing.
-                If cliper.Execute(ClipEngine.ClipType.ctUnion, resSub, ClipEngine.PolyFillType.pftEvenOdd) Then
+                If cliper.Execute(ClipperLib.ClipType.ctUnion, resSub, ClipperLib.PolyFillType.pftEvenOdd) Then
                     If resSub.Count > 0 Then
-                        For Each rsSub As List(Of ClipEngine.IntPoint) In resSub
+                        For Each rsSub As List(Of ClipperLib.IntPoint) In resSub
                             Dim pntRes As New List(Of Point3d)
 
 

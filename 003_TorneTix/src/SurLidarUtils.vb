@@ -12,7 +12,7 @@ Imports System.IO
 Imports System.Text
 Imports System.Windows.Forms
 Imports LASzip.Net
-Imports TorneTix.ClipEngine
+Imports ClipperLib
 
 
 ''' <summary>

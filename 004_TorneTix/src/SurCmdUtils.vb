@@ -137,7 +137,7 @@ Partial Module SurCmdUtils
     Public Sub DrawBoundary()
 
         Dim BlkTblRcd As BlockTableRecord
-        Dim Clp As ClipEngine.Clipper
+        Dim Clp As ClipperLib.Clipper
         Dim Scale As Double
 
         Using TR As Transaction =
@@ -160,29 +160,29 @@ Partial Module SurCmdUtils
 
                 Dim TriLst As List(Of Triangle) = CivCommon.GetTrianglesBasic(ObjObj)
 
-                Clp = New ClipEngine.Clipper(0)
+                Clp = New ClipperLib.Clipper(0)
                 For Each Tri As Triangle In TriLst
 
-                    Dim Pnts As New List(Of ClipEngine.IntPoint)
+                    Dim Pnts As New List(Of ClipperLib.IntPoint)
                     ' Z is dropped, so the boundary is a plan outline whatever the surface
                     ' elevations are.
-                    Pnts.Add(New ClipEngine.IntPoint(CType(Tri.PointA.X * Scale, Long), CType(Tri.PointA.Y * Scale, Long)))
-                    Pnts.Add(New ClipEngine.IntPoint(CType(Tri.PointB.X * Scale, Long), CType(Tri.PointB.Y * Scale, Long)))
-                    Pnts.Add(New ClipEngine.IntPoint(CType(Tri.PointC.X * Scale, Long), CType(Tri.PointC.Y * Scale, Long)))
+                    Pnts.Add(New ClipperLib.IntPoint(CType(Tri.PointA.X * Scale, Long), CType(Tri.PointA.Y * Scale, Long)))
+                    Pnts.Add(New ClipperLib.IntPoint(CType(Tri.PointB.X * Scale, Long), CType(Tri.PointB.Y * Scale, Long)))
+                    Pnts.Add(New ClipperLib.IntPoint(CType(Tri.PointC.X * Scale, Long), CType(Tri.PointC.Y * Scale, Long)))
 
                     Clp.AddPath(Pnts,
-                              ClipEngine.PolyType.ptSubject, True)
+                              ClipperLib.PolyType.ptSubject, True)
                 Next Tri
 
-                Dim ClpPnls As New List(Of List(Of ClipEngine.IntPoint))
+                Dim ClpPnls As New List(Of List(Of ClipperLib.IntPoint))
                 ' With even-odd fill, a spot covered by an even number of triangles counts as
                 ' outside. The union therefore relies on the triangles not overlapping in plan.
-                Dim Success As Boolean = Clp.Execute(ClipEngine.ClipType.ctUnion,
+                Dim Success As Boolean = Clp.Execute(ClipperLib.ClipType.ctUnion,
                                                      ClpPnls,
-                                                     ClipEngine.PolyFillType.pftEvenOdd)
+                                                     ClipperLib.PolyFillType.pftEvenOdd)
 
                 If Success = True AndAlso ClpPnls.Count > 0 Then
-                    For Each Pnl As List(Of ClipEngine.IntPoint) In ClpPnls
+                    For Each Pnl As List(Of ClipperLib.IntPoint) In ClpPnls
                         Dim Pnts As New List(Of Point3d)
                         Dim Poly As New Polyline
 

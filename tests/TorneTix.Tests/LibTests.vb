@@ -1,9 +1,7 @@
 Imports Autodesk.AutoCAD.Geometry
 Imports TorneTix
-Imports TorneTix.ClipEngine
 
-' The program's own classes over the outside libraries: ShapeFile (shapefiles), LidarWriter/LidarReader (LAS),
-' ClipEngine (polygon clipping).
+' The program's own classes over the outside libraries: ShapeFile (shapefiles), LidarWriter/LidarReader (LAS).
 Public Class LibTests
 
     Private Shared Function TempName(ByVal Ext As String) As String
@@ -131,26 +129,6 @@ Public Class LibTests
             Assert.False(LidRdr.Open(IO.Path.ChangeExtension(LasNam, ".missing")))
             Assert.Equal(0UI, LidRdr.PointCount)
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub ClipEngineUnionOfTwoOverlappingSquaresIsOneOutline()
-        Dim Clp As New Clipper(0)
-        Clp.AddPath(New List(Of IntPoint) From {New IntPoint(0, 0), New IntPoint(10, 0), New IntPoint(10, 10), New IntPoint(0, 10)}, PolyType.ptSubject, True)
-        Clp.AddPath(New List(Of IntPoint) From {New IntPoint(5, 5), New IntPoint(15, 5), New IntPoint(15, 15), New IntPoint(5, 15)}, PolyType.ptSubject, True)
-        Dim Res As New List(Of List(Of IntPoint))
-        Assert.True(Clp.Execute(ClipType.ctUnion, Res, PolyFillType.pftNonZero))
-        Assert.Single(Res)
-        Assert.Equal(8, Res(0).Count)
-        ' shoelace area: 100 + 100 - 25 overlap
-        Dim Are As Double = 0
-        For Idx As Integer = 0 To Res(0).Count - 1
-            Dim P1 As IntPoint = Res(0)(Idx), P2 As IntPoint = Res(0)((Idx + 1) Mod Res(0).Count)
-            Are += P1.X * P2.Y - P2.X * P1.Y
-        Next
-        Assert.Equal(175.0, Math.Abs(Are) / 2)
-        Assert.Contains(Res(0), Function(P) P.X = 10 AndAlso P.Y = 5)
-        Assert.Contains(Res(0), Function(P) P.X = 5 AndAlso P.Y = 10)
     End Sub
 
 End Class
