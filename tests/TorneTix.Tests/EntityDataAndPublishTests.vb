@@ -7,8 +7,8 @@ Imports System.Windows.Forms
 Imports TorneTix
 Imports TorneTix.Tests.FiguresTests
 
-''' <summary>Jobs whose member the first commit left empty (issue 19, items 1, 2, 5, 6): one test a job, through the job's own dialog or command target.</summary>
-Public Class MissingLogicTests
+''' <summary>Object data to and from properties (EntDatPrp), texts inside closed objects to object data (EntDatCon) and points published as web-map markers (MapFilPub): one test a job, through the job's own dialog or command target.</summary>
+Public Class EntityDataAndPublishTests
 
     Private Shared Sub Drive(Of T As Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
         FormDriver.Clear()

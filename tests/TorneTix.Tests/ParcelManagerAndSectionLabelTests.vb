@@ -5,8 +5,8 @@ Imports Autodesk.StandIn
 Imports TorneTix
 Imports WF = System.Windows.Forms
 
-''' <summary>Jobs that ended in an empty body (issue 19, items 3 and 4): the parcel manager and the section labels.</summary>
-Public Class MissingLogicSectionParcelTests
+''' <summary>The parcel manager (ParManDia) and the section labels (SecAutLbl).</summary>
+Public Class ParcelManagerAndSectionLabelTests
 
     Private Shared Sub ShowDialog(Of T As WF.Form)(ByVal Dlg As T, ByVal Handler As Action(Of T))
         FormDriver.Clear()

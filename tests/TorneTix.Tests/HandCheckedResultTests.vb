@@ -8,10 +8,10 @@ Imports Autodesk.StandIn
 Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Application
 Imports Inv = System.Globalization.CultureInfo
 
-' Slips that gave wrong results (issue 21): each job run as its command runs it, behind the licence check, on input
+' Jobs whose results are checked by hand: each job run as its command runs it, behind the licence check, on input
 ' made by hand, asserting the value worked out by hand. Two alignments for the list dialogs: "Avenue" runs 100 east
 ' from (0,0) in site S1, "North" runs 100 east from (0,100) in site S2; "North" is listed second ("S2 | North").
-Public Class SlipsTests
+Public Class HandCheckedResultTests
 
     ''' <summary>A control or tool strip item of the form, by its designer name.</summary>
     Private Shared Function Ctl(Of T)(ByVal Frm As Object, ByVal Name As String) As T
@@ -42,7 +42,7 @@ Public Class SlipsTests
         Return NorOid
     End Function
 
-    ' 1. AliBlkPlc: "North" picked; block MK at station 50, offset 10 (right) goes to (50, 90), not onto "Avenue" (50, -10).
+    ' AliBlkPlc: "North" picked; block MK at station 50, offset 10 (right) goes to (50, 90), not onto "Avenue" (50, -10).
     <Fact>
     Public Sub AliBlkPlcPlacesOnThePickedAlignment()
         Dim NorOid As ObjectId = TwoAlignments()
@@ -57,7 +57,7 @@ Public Class SlipsTests
         Assert.Equal(New Point3d(50, 90, 0), Assert.Single(ImagesTests.ModelEntities(Of BlockReference)(NorOid.Database)).Position)
     End Sub
 
-    ' 1. AliSmpFig: "North" picked; figure EP of its site S2 runs at y = 104 from z 5 to 7: at station 50 it lies 4 left, elevation 6.
+    ' AliSmpFig: "North" picked; figure EP of its site S2 runs at y = 104 from z 5 to 7: at station 50 it lies 4 left, elevation 6.
     <Fact>
     Public Sub AliSmpFigSamplesThePickedAlignment()
         Dim NorOid As ObjectId = TwoAlignments()
@@ -90,7 +90,7 @@ Public Class SlipsTests
         End Using
     End Sub
 
-    ' 1. PntAddDif: "North" picked; over EG (flat at 100) point 1 at (50, 104, 97) lies at station 50, offset 4 left (-4) of North.
+    ' PntAddDif: "North" picked; over EG (flat at 100) point 1 at (50, 104, 97) lies at station 50, offset 4 left (-4) of North.
     <Fact>
     Public Sub PntAddDifStationsOnThePickedAlignment()
         Dim NorOid As ObjectId = TwoAlignments()
@@ -114,7 +114,7 @@ Public Class SlipsTests
         Assert.Equal("True|50.000|-4.000", StaOfs)
     End Sub
 
-    ' 1. PntInqCmp: "North" picked; point 1 at (50, 104) and point 2 at (50.3, 104.4) within radius 1 are listed by station and offset
+    ' PntInqCmp: "North" picked; point 1 at (50, 104) and point 2 at (50.3, 104.4) within radius 1 are listed by station and offset
     ' on North: 50.000, -4.000 and 50.300, -4.400.
     <Fact>
     Public Sub PntInqCmpStationsOnThePickedAlignment()
@@ -134,7 +134,7 @@ Public Class SlipsTests
         Assert.Equal({"50.000|-4.000", "50.300|-4.400"}, Rows.ToArray())
     End Sub
 
-    ' 1. AliSetPrp: "Avenue" renamed to "north" while "North" exists: refused (Name Already Exists), the name stays Avenue.
+    ' AliSetPrp: "Avenue" renamed to "north" while "North" exists: refused (Name Already Exists), the name stays Avenue.
     <Fact>
     Public Sub AliSetPrpRefusesAnExistingName()
         Dim NorOid As ObjectId = TwoAlignments()
@@ -151,7 +151,7 @@ Public Class SlipsTests
         End Using
     End Sub
 
-    ' 5. MapFilExp in a UTM84-11N drawing writes a line from (500000, 3762155.978) to (500100, 3762155.978) with its .prj (WGS 84
+    ' MapFilExp in a UTM84-11N drawing writes a line from (500000, 3762155.978) to (500100, 3762155.978) with its .prj (WGS 84
     ' / UTM zone 11N); MapFilImp in an LL84 drawing reads the .prj as UTM84-11N (its EPSG code, 32611, in Projections.dat), not
     ' LL84, and the line starts at 117 W, 34 N.
     <Fact>
@@ -186,7 +186,7 @@ Public Class SlipsTests
         Assert.Equal(New Point2d(-117, 34).ToString(), New Point2d(Math.Round(Back.GetPoint2dAt(0).X, 6), Math.Round(Back.GetPoint2dAt(0).Y, 6)).ToString())
     End Sub
 
-    ' 6. MapShpMan: roads.shp (two lines, NAME) imported with groups gives collection "roads (03)" and table "PS¦roads"; Collections
+    ' MapShpMan: roads.shp (two lines, NAME) imported with groups gives collection "roads (03)" and table "PS¦roads"; Collections
     ' on the export page matches them: "roads (03)" lists its Object Data (NAME), no mismatch is reported and nothing goes under
     ' extra tables.
     <Fact>
@@ -226,7 +226,7 @@ Public Class SlipsTests
         Assert.Equal(0, XtrNod)
     End Sub
 
-    ' 7. SurGrdPth (polyline method): on a plane rising 10 % eastward a 5 % path from (55,55) can head about 30 or 150 degrees, so
+    ' SurGrdPth (polyline method): on a plane rising 10 % eastward a 5 % path from (55,55) can head about 30 or 150 degrees, so
     ' "Pick Direction (Enter to End)" is asked; Esc there ends the path: the prompt comes once (the Enter typed next is not taken
     ' by a second one).
     <Fact>
@@ -261,7 +261,7 @@ Public Class SlipsTests
         End Using
     End Function
 
-    ' 8. SurLidPrj: (500000, 4000000, 10) in UTM84-10N sent to LL84 lies on the zone's central meridian, longitude -123 (kept to 1e-7
+    ' SurLidPrj: (500000, 4000000, 10) in UTM84-10N sent to LL84 lies on the zone's central meridian, longitude -123 (kept to 1e-7
     ' degree), and sent back to UTM84-10N it is (500000, 4000000, 10) again to the centimetre.
     <Fact>
     Public Sub SurLidPrjKeepsDegreesPrecision()
@@ -284,7 +284,7 @@ Public Class SlipsTests
         Assert.True(Back.DistanceTo(New Point3d(500000, 4000000, 10)) < 0.01, Back.ToString())
     End Sub
 
-    ' 10. FigDrwMir: a 3D polyline (0,0,1)-(10,10,1) mirrored about the line (0,0)-(0,10), source kept: the copy ends at (-10,10,1),
+    ' FigDrwMir: a 3D polyline (0,0,1)-(10,10,1) mirrored about the line (0,0)-(0,10), source kept: the copy ends at (-10,10,1),
     ' elevations kept.
     <Fact>
     Public Sub FigDrwMirKeepsElevations()
@@ -297,7 +297,7 @@ Public Class SlipsTests
         Assert.Equal(New Point3d(-10, 10, 1), New Point3d(Math.Round(Cpy.EndPoint.X, 9), Math.Round(Cpy.EndPoint.Y, 9), Math.Round(Cpy.EndPoint.Z, 9)))
     End Sub
 
-    ' 11. ImgSymPlc: a photo taken looking at azimuth 60 (EXIF image direction 60) gives its symbol the rotation 90 - 60 = 30 degrees
+    ' ImgSymPlc: a photo taken looking at azimuth 60 (EXIF image direction 60) gives its symbol the rotation 90 - 60 = 30 degrees
     ' (azimuth clockwise from north to the drawing's angle counter-clockwise from east), pi/6.
     <Fact>
     Public Sub ImgSymPlcRotatesByTheImageDirection()
