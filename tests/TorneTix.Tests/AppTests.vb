@@ -391,7 +391,7 @@ Public Class AppTests
         Assert.Empty(Failed)
     End Sub
 
-    ''' <summary>Commands whose job waits on what the stand-in can't answer: none now (the reports no longer wait on a browser that has no page engine).</summary>
+    ''' <summary>Commands whose job waits on what the stand-in can't answer, left out of the run below: none.</summary>
     Private Shared ReadOnly Waits As String() = {}
 
     ' Every registered command once at the host prompt with its first prompts cancelled: none throws out of the host.

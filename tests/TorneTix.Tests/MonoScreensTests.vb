@@ -6,7 +6,7 @@ Imports Autodesk.Civil.ApplicationServices
 Imports Autodesk.Civil.DatabaseServices
 Imports Autodesk.StandIn
 
-''' <summary>Screens that failed under Mono's WinForms and System.Drawing, opened as their commands open them, at their designed
+''' <summary>Screens under Mono's WinForms and System.Drawing, opened as their commands open them, at their designed
 ''' size, and driven to their result.</summary>
 Public Class MonoScreensTests
 
