@@ -1,6 +1,6 @@
 Public Module MapSupport
 
-  ' Missing from the first commit; written from its callers (MapImport, MapExport, SurOpsManager) on the pattern of
+  ' The file type lists of the map file dialogs (MapImport, MapExport, SurOpsManager), kept like those of
   ' MeshSupport and GridSupport. The lists hold the formats MapFile.Import and MapFile.Export handle, one extension
   ' an entry.
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The program's resources. The first commit holds none of its images, so each toolbar image is a blank
-''' placeholder, the tray icon a blank icon, and the plotter configuration files written for raster plots are empty.
+''' The program's resources: each toolbar image is a blank placeholder, the tray icon a blank icon, and the
+''' plotter configuration files written for raster plots are empty.
 ''' </summary>
 Namespace My.Resources
 

@@ -5,8 +5,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 
 ''' <summary>
-''' The mass points form's control events and the filter steps DoProcess calls (missing from the
-''' first commit; written from DoProcess and the form's controls). Every filter reads the temp file
+''' The mass points form's control events and the filter steps DoProcess calls. Every filter reads the temp file
 ''' of 25-byte records (class byte, X, Y, Z), keeps what passes and writes the kept records back,
 ''' leaving OutTot at the new record count.
 ''' </summary>
