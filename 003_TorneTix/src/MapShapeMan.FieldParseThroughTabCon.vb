@@ -138,7 +138,7 @@ Partial Public Class MapShapeMan
                 Next
                 ImpDat.Tables.Add(FldTab)
                 Dim DrwTyp As String = ObjectType(ShpFil.FileCode)
-                Dim RowIdx As Integer = ImpGrd.Rows.Add(True, FilNam, CInt(ShpFil.Count), ShpFil.FileCode.ToString("00"), If(DrwTyp = "", Nothing, DrwTyp), "")
+                Dim RowIdx As Integer = ImpGrd.Rows.Add(True, FilNam, ShpFil.Count, ShpFil.FileCode.ToString("00"), If(DrwTyp = "", Nothing, DrwTyp), "")
                 ' ImpPrc opens the file from the row's tag.
                 ImpGrd.Rows(RowIdx).Tag = ShpNam
                 ' A file whose code draws nothing starts unchecked.
