@@ -218,7 +218,7 @@ Namespace Autodesk.Civil.DatabaseServices
         Public Shared Function Create(ByVal Doc As CivilDocument, ByVal Name As String, ByVal SiteName As String, ByVal LayerName As String, ByVal StyleName As String, ByVal LabelSetName As String) As ObjectId
             Dim A As New Alignment() With {.Name = Name}
             A.StyleId = Styles.StylesRoot.Find(Doc.Styles.AlignmentStyles, StyleName)
-            If Not String.IsNullOrEmpty(SiteName) Then A.SiteId = CType(Site.Named(Doc.Database, SiteName), Site).ObjectId
+            If Not String.IsNullOrEmpty(SiteName) Then A.SiteId = Site.Named(Doc.Database, SiteName).ObjectId
             If Not String.IsNullOrEmpty(LayerName) Then A.Layer = EnsureLayer(Doc.Database, LayerName)
             Return AddToModel(Doc.Database, A)
         End Function
@@ -381,7 +381,7 @@ Namespace Autodesk.Civil.DatabaseServices
         Friend Shared Function FormatStation(ByVal Db As Database, ByVal Station As Double) As String
             Dim St As Autodesk.Civil.Settings.SettingsAmbient.SettingsStation = If(Db Is Nothing, New Autodesk.Civil.Settings.SettingsAmbient.SettingsStation(), CivilDocument.GetCivilDocument(Db).Settings.DrawingSettings.AmbientSettings.Station)
             Dim Digits As Integer = CInt(St.StationDelimiterPosition.Value)
-            Dim Prec As Integer = CInt(St.Precision.Value)
+            Dim Prec As Integer = St.Precision.Value
             Dim Unit As Double = Math.Pow(10, Digits)
             Dim Neg As Boolean = Station < 0
             Dim A As Double = Math.Round(Math.Abs(Station), Prec)
