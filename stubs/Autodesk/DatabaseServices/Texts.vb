@@ -502,10 +502,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim Ux As Vector3d = Direction
             Dim Uy As Vector3d = Normal.GetNormal().CrossProduct(Ux)
             Dim Top As Point3d = BoxOrigin() + Uy * ActualHeight
-            Dim Step3 As Double = EffHeight * TextMeasure.LineSpacing * LineSpacingFactor
+            Dim LineStep As Double = EffHeight * TextMeasure.LineSpacing * LineSpacingFactor
             Dim Ls As String() = Lines
             For I As Integer = 0 To Ls.Length - 1
-                Dim Base As Point3d = Top - Uy * (EffHeight + I * Step3)
+                Dim Base As Point3d = Top - Uy * (EffHeight + I * LineStep)
                 Dim W As Double = Ls(I).Length * EffHeight * TextMeasure.CharWidth
                 Lst.Add(New MTextFragment With {.Text = Ls(I), .Location = Base, .CapsHeight = EffHeight, .Direction = Ux, .Extents = New Point2d(W, EffHeight)})
             Next
