@@ -36,8 +36,7 @@ Public Class LidarReader
     ''' <summary>Starts again at the first point.</summary>
     Public Sub Rewind()
         If _IsOpen Then
-            Dim FilNam As String = _FilNam
-            Open(FilNam)
+            Open(_FilNam)
         End If
     End Sub
 
