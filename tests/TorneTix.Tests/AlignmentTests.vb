@@ -846,8 +846,7 @@ Public Class AlignmentTests
     <Fact>
     Public Sub SecSmpExpMakesPointsAtOffsetsOnTheSurface()
         Dim AliOid As ObjectId = NewAlignment()
-        Dim Db As Database = AliOid.Database
-        NewPlane(Db)
+        NewPlane(AliOid.Database)
         NewSampleLines(AliOid)
         HostIO.Feed({AliOid.Handle.ToString(), "-10,10", "Yes", "List"})
         TorneTix.SecCmdUtils.SampleExport()

@@ -1217,9 +1217,8 @@ Public Class SurfaceTests
     ''' <summary>A SWMM input file: subcatchment S1 (outlet J1, area 5) with its polygon 0–100, junctions J1 at 100,200
     ''' and J2 at 500,200, J3 at 300,400, conduit C1 from J1 to J2.</summary>
     Private Shared Function WriteSwmm(ByVal FilNam As String) As String
-        Dim W4 As Integer() = {14, 16, 16, 8}
         Dim Inp As String = "[TITLE]" & vbLf & vbLf &
-            SwmmTable("[SUBCATCHMENTS]", W4, {"Name", "Rain Gage", "Outlet", "Area"}, {"S1", "RG1", "J1", "5"}) &
+            SwmmTable("[SUBCATCHMENTS]", {14, 16, 16, 8}, {"Name", "Rain Gage", "Outlet", "Area"}, {"S1", "RG1", "J1", "5"}) &
             SwmmTable("[JUNCTIONS]", {14, 10}, {"Name", "Elevation"}, {"J1", "100"}, {"J2", "95"}, {"J3", "97"}) &
             SwmmTable("[CONDUITS]", {14, 16, 16, 10}, {"Name", "From Node", "To Node", "Length"}, {"C1", "J1", "J2", "400"}) &
             SwmmTable("[COORDINATES]", {14, 18, 18}, {"Node", "X-Coord", "Y-Coord"}, {"J1", "100.000", "200.000"}, {"J2", "500.000", "200.000"}, {"J3", "300.000", "400.000"}) &
