@@ -91,10 +91,10 @@ Public Class FigLinkOffsets
                     End If
                 Next
                 Dim LnkBuf As New ResultBuffer
-                LnkBuf.Add(New TypedValue(1001, AppSupport.AidFigOfs))
-                LnkBuf.Add(New TypedValue(1000, "1.0"))
-                LnkBuf.Add(New TypedValue(1000, OfsDir.Text))
-                LnkBuf.Add(New TypedValue(1071, OfsLst.Count))
+                LnkBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppSupport.AidFigOfs))
+                LnkBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "1.0"))
+                LnkBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, OfsDir.Text))
+                LnkBuf.Add(New TypedValue(DxfCode.ExtendedDataInteger32, OfsLst.Count))
                 For RowInd As Integer = 0 To OfsLst.Count - 1
                     Dim NewLst As List(Of ObjectId) = SupExtCurve.Offsets(BasEnt, OfsDir.Text, OfsLst(RowInd)(0), OfsLst(RowInd)(1))
                     Dim NewHan As String = "0"
@@ -105,15 +105,15 @@ Public Class FigLinkOffsets
                             CurTrs.GetObject(NewOid, OpenMode.ForWrite).Erase()
                         Next
                     End If
-                    LnkBuf.Add(New TypedValue(1040, OfsLst(RowInd)(0)))
-                    LnkBuf.Add(New TypedValue(1040, OfsLst(RowInd)(1)))
-                    LnkBuf.Add(New TypedValue(1000, NewHan))
+                    LnkBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, OfsLst(RowInd)(0)))
+                    LnkBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, OfsLst(RowInd)(1)))
+                    LnkBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, NewHan))
                     OfsGrd.Rows(RowInd).Cells(2).Value = NewHan
                 Next
                 SupExtDatabase.RegAppAdd(SupExtDatabase.ActDbs, AppSupport.AidFigOfs)
                 SupExtDatabase.RegAppAdd(SupExtDatabase.ActDbs, AppSupport.AidUpdSig)
                 BasEnt.XData = LnkBuf
-                BasEnt.XData = New ResultBuffer(New TypedValue(1001, AppSupport.AidUpdSig), New TypedValue(1000, "FLO"))
+                BasEnt.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, AppSupport.AidUpdSig), New TypedValue(DxfCode.ExtendedDataAsciiString, "FLO"))
                 CurTrs.Commit()
             End Using
         Finally

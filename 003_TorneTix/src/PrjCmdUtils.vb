@@ -71,10 +71,10 @@ Public Module PrjCmdUtils
         'DSCT_UPDATE data read back by AppCommand.ObjectUpdate
         SupExtDatabase.RegAppAdd(SupExtDatabase.ActDbs, "DSCT_UPDATE")
         Using ResBuf As New ResultBuffer
-            ResBuf.Add(New TypedValue(1001, "DSCT_UPDATE"))
-            ResBuf.Add(New TypedValue(1000, UpdCod))
+            ResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSCT_UPDATE"))
+            ResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, UpdCod))
             For Each UpdStr In UpdVal
-                ResBuf.Add(New TypedValue(1000, UpdStr))
+                ResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, UpdStr))
             Next
             AcEnt.XData = ResBuf
         End Using
@@ -83,7 +83,7 @@ Public Module PrjCmdUtils
         SelectIds = New List(Of ObjectId)
         Dim SelOpt As New PromptSelectionOptions
         SelOpt.MessageForAdding = PrmStr
-        Dim SelFlt As New SelectionFilter({New TypedValue(0, DxfNam)})
+        Dim SelFlt As New SelectionFilter({New TypedValue(DxfCode.Start, DxfNam)})
         Dim SelRes As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(SelOpt, SelFlt)
         If SelRes.Status = PromptStatus.OK Then SelectIds.AddRange(SelRes.Value.GetObjectIds)
     End Function
