@@ -282,11 +282,11 @@ Module ComDrawing
       BlkDef.Origin = New AcadGe.Point3d(GrdMin.X, GrdMin.Y, 0)
 
       ' - Vertical lines and labels
-      Dim Y1 As Double = BasPt.Y + CDbl((GrdMin.Y - BasPt.Y) * VerScl) - (_TxtHgt / 2)
-      Dim Y2 As Double = BasPt.Y + CDbl((GrdMax.Y - BasPt.Y) * VerScl)
+      Dim Y1 As Double = BasPt.Y + (GrdMin.Y - BasPt.Y) * VerScl - (_TxtHgt / 2)
+      Dim Y2 As Double = BasPt.Y + (GrdMax.Y - BasPt.Y) * VerScl
       ' GrdInt must be positive: a zero step never ends the loop and a negative one draws nothing.
       ' VerScl must already have been set by DrawInit.
-      For X As Double = GrdMin.X To GrdMax.X Step CDbl(GrdInt.X)
+      For X As Double = GrdMin.X To GrdMax.X Step GrdInt.X
 
         ' - Create vertical line
         Dim Gm1 As New AcadGe.Point3d(X, Y1, 0)
@@ -303,7 +303,7 @@ Module ComDrawing
         ' - Create label for X and 1 text height below
         Dim GrdLbV As New AcadDb.MText
         GrdLbV.SetDatabaseDefaults()
-        GrdLbV.Attachment = CInt(AcadDb.AttachmentPoint.TopCenter)
+        GrdLbV.Attachment = AcadDb.AttachmentPoint.TopCenter
         GrdLbV.TextHeight = _TxtHgt
         GrdLbV.Location = New AcadGe.Point3d(X, GrdMin.Y - (_TxtHgt * 0.95), 0)
         GrdLbV.Contents = X.ToString("0")
@@ -316,14 +316,14 @@ Module ComDrawing
       ' - Create horizontal lines and labels
       Dim X1 As Double = GrdMin.X - (_TxtHgt * 0.5)
       Dim X2 As Double = GrdMax.X
-      For Y As Double = GrdMin.Y To GrdMax.Y Step CDbl(GrdInt.Y)
+      For Y As Double = GrdMin.Y To GrdMax.Y Step GrdInt.Y
 
         ' - Generate points for horizontal line and create
         Dim YV As Double = Y
         ' Lines are drawn at the scaled height but labelled with the true Y. Y 110 with base 100
         ' and VerScl 5 is drawn at 150 and labelled "110".
         If VerScl <> 1 Then
-          YV = BasPt.Y + CDbl((Y - BasPt.Y) * VerScl)
+          YV = BasPt.Y + (Y - BasPt.Y) * VerScl
         End If
         Dim Gm1 As New AcadGe.Point3d(X1, YV, 0)
         Dim Gm2 As New AcadGe.Point3d(X2, YV, 0)
@@ -337,7 +337,7 @@ Module ComDrawing
         ' - Add label to left side of grid
         Dim GrdLbH As New AcadDb.MText
         GrdLbH.SetDatabaseDefaults()
-        GrdLbH.Attachment = CInt(AcadDb.AttachmentPoint.MiddleRight)
+        GrdLbH.Attachment = AcadDb.AttachmentPoint.MiddleRight
         GrdLbH.TextHeight = _TxtHgt
         GrdLbH.Location = New AcadGe.Point3d(Gm1.X - (_TxtHgt * 0.5), Gm1.Y, 0)
         GrdLbH.Contents = Y.ToString("0")
@@ -380,7 +380,7 @@ Module ComDrawing
     Dim UseTrn As AcadDb.Transaction = SupExtDatabase.ActDbs.TransactionManager.TopTransaction
     Dim BlkDef As AcadDb.BlockTableRecord = SupExtDatabase.BlockRecByName(SupExtDatabase.ActDbs, BlkNam, AcadDb.OpenMode.ForWrite)
     Dim TxtItm As New AcadDb.MText
-    TxtItm.Attachment = CInt(LabAtt)
+    TxtItm.Attachment = LabAtt
     TxtItm.Layer = _TxtLay
     TxtItm.ColorIndex = CInt(IIf(_TxtLay = "0", 0, 256))
     TxtItm.TextHeight = LabHgt
@@ -477,7 +477,7 @@ Module ComDrawing
         For I As Integer = Ind1 To Ind2 - 1
           SwpHor = SwpHor + SupExtMath.Distance(SrcPts.Item(I + 0), SrcPts.Item(I + 1), False)
         Next
-        SwpVer = CDbl(SrcPts.Item(Ind2).Z - SrcPts.Item(Ind1).Z)
+        SwpVer = SrcPts.Item(Ind2).Z - SrcPts.Item(Ind1).Z
       End If
     Else
 
@@ -492,7 +492,7 @@ Module ComDrawing
     End If
 
     ' - Calculate slope distance
-    Dim SwpDis As Double = Math.Sqrt(CDbl(Math.Pow(SwpHor, 2) + Math.Pow(SwpVer, 2)))
+    Dim SwpDis As Double = Math.Sqrt(Math.Pow(SwpHor, 2) + Math.Pow(SwpVer, 2))
 
     ' - Determine Angle and Midpoint
     Dim AcpPnt As AcadGe.Point3d = SupExtPoint3d.HalfWayTo(BegPnt, EndPnt)
@@ -501,8 +501,8 @@ Module ComDrawing
     AcpPnt = SupExtMath.PntPolar(AcpPnt, SupExtMath.Azimuth(EndPnt, BegPnt) + 90, UseSiz / 3, Double.MinValue)
 
     ' - Calculate slope, gradient and ratio
-    Dim SwpDeg As Double = Math.Abs(IIf(SwpHor <> 0, GenConvert.Rad2Deg(Math.Atan(CDbl(SwpVer / SwpHor))), 0))
-    Dim SwpGrd As Double = Math.Abs(IIf(SwpHor <> 0, CDbl((SwpVer / SwpHor) * 100), 0))
+    Dim SwpDeg As Double = Math.Abs(IIf(SwpHor <> 0, GenConvert.Rad2Deg(Math.Atan(SwpVer / SwpHor)), 0))
+    Dim SwpGrd As Double = Math.Abs(IIf(SwpHor <> 0, (SwpVer / SwpHor) * 100, 0))
     Dim SwpRat As Double = Math.Abs(IIf(SwpVer <> 0, Math.Abs(SwpHor) / Math.Abs(SwpVer), 0))
 
     ' - Start transaction and get definition and reference
@@ -519,7 +519,7 @@ Module ComDrawing
       ' - Location, height, attachment and rotation
       TxtOut.Location = AcpPnt
       TxtOut.TextHeight = UseSiz
-      TxtOut.Attachment = CInt(AcadDb.AttachmentPoint.BottomCenter)
+      TxtOut.Attachment = AcadDb.AttachmentPoint.BottomCenter
       TxtOut.Rotation = SupExtMath.AngleMath(BegPnt, EndPnt)
 
       ' - Start with template
@@ -550,7 +550,7 @@ Module ComDrawing
     ' Undoes the vertical exaggeration about the block origin, which DrawGrid set to the grid's
     ' lower-left corner. With origin Y 100, vertex Y 150 and ExaFac 5, the label reads 100 + 50 /
     ' 5 = 110. Stations are not scaled, so X is used as it stands.
-    Dim VtxElv As Double = BasPnt.Y + CDbl((VtxPnt.Y - BasPnt.Y) / ExaFac)
+    Dim VtxElv As Double = BasPnt.Y + (VtxPnt.Y - BasPnt.Y) / ExaFac
 
     ' - Move vertex point - place label directly in/over section
     Dim VtxLab As AcadGe.Point3d = VtxPnt
@@ -571,7 +571,7 @@ Module ComDrawing
       ' - Location, height and attachment
       TxtOut.Location = VtxLab
       TxtOut.TextHeight = UseSiz
-      TxtOut.Attachment = CInt(AcadDb.AttachmentPoint.TopCenter)
+      TxtOut.Attachment = AcadDb.AttachmentPoint.TopCenter
 
       ' - Start with template
       TxtOut.Contents = VtxTpl
