@@ -54,7 +54,7 @@ Friend Module AliCmdUtils
             Using Trn As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                 Dim AliObj As ObjectId() = CrvVal.Value.GetObjectIds()
                 For I As Integer = 0 To (AliObj.Length - 1)
-                    Dim OidId As ObjectId = CType(AliObj(I), ObjectId)
+                    Dim OidId As ObjectId = AliObj(I)
                     Using CrvObj As Entity = OidId.GetObject(OpenMode.ForRead)
                         Dim SegVal As List(Of Vertex3d) = GenFigures.GetData(CrvObj)
                         ' A closed curve ends on its start again, so its closing side is kept.
@@ -370,7 +370,7 @@ Friend Module AliCmdUtils
                         SegDic.Add(TanObj.ObjectId, SegDat)
                     ElseIf TypeOf (LabEnt) Is AlignmentPILabel Then
                         Dim PiObj As AlignmentPILabel = CType(LabEnt, AlignmentPILabel)
-                        Dim PntObj As AlignmentEntity = CType(FindEntity(PriAliObj, PiObj.AnchorInfo.Location), AlignmentEntity)
+                        Dim PntObj As AlignmentEntity = FindEntity(PriAliObj, PiObj.AnchorInfo.Location)
                         Dim NewLab As ObjectId = Nothing
                         ' Only arcs and lines get a PI label. Any other entity type leaves
                         ' NewLab null, and the IsValid check skips it.
@@ -442,7 +442,7 @@ Friend Module AliCmdUtils
 
                 If DupVert.Count > 0 Then
                     For Each StaPnt As Point3d In DupVert
-                        Dim PntObj As AlignmentEntity = CType(FindEntity(PriAliObj, StaPnt), AlignmentEntity)
+                        Dim PntObj As AlignmentEntity = FindEntity(PriAliObj, StaPnt)
                         Dim NewLab As ObjectId = Nothing
                         Select Case PntObj.EntityType
                             Case AlignmentEntityType.Arc
