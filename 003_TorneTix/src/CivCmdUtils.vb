@@ -252,7 +252,7 @@ Module CivCmdUtils
                                         ' orders tags by number, not by text. Example: L7 becomes
                                         ' L00000007 and L12 becomes L00000012, so L7 sorts first.
                                         TagStr = StrDup(8 - IntVal.ToString.Length, "0") & IntVal.ToString
-                                        TagNams(CStr(StrVal.Substring(0, 1) & TagStr)) = Oid        'Tag Selection Order Sorted List
+                                        TagNams(StrVal.Substring(0, 1) & TagStr) = Oid        'Tag Selection Order Sorted List
                                     End If
                                     ' Exploded objects are not added to the database, so each one
                                     ' is disposed here.
