@@ -220,9 +220,9 @@ Public Class GenLtpMan
         Dim TmpLst As New List(Of String)(Tmp.Split("¦"))
         ' Only "B" gives bold; any other value gives regular.
         If TmpLst(3) = "B" Then
-            PreLbl.Font = New Font(CStr(TmpLst(1)), CInt(TmpLst(2)), FontStyle.Bold)
+            PreLbl.Font = New Font(TmpLst(1), CInt(TmpLst(2)), FontStyle.Bold)
         Else
-            PreLbl.Font = New Font(CStr(TmpLst(1)), CInt(TmpLst(2)), FontStyle.Regular)
+            PreLbl.Font = New Font(TmpLst(1), CInt(TmpLst(2)), FontStyle.Regular)
         End If
         ' The glyph code is decoded the same three ways as in Accept_Click.
         If TmpLst(0).StartsWith("&H") Then
@@ -230,7 +230,7 @@ Public Class GenLtpMan
         ElseIf TmpLst(0).StartsWith("U+") Then
             PreLbl.Text = ChrW(CInt("&H" & TmpLst(0).Substring(2, 4)))
         Else
-            PreLbl.Text = CStr(TmpLst(0))
+            PreLbl.Text = TmpLst(0)
         End If
     End Sub
     '********************************************************************************
@@ -561,7 +561,7 @@ Public Class GenLtpMan
         If GenStrings.IsValid(TxtStr.Text.Trim) Then
             ' The text preview is always 14 pt regular, using the selected style name as the font
             ' family.
-            PreLbl.Font = New Font(CStr(TxtSty.Text), CInt(14), FontStyle.Regular)
+            PreLbl.Font = New Font(TxtSty.Text, 14, FontStyle.Regular)
             PreLbl.Text = TxtStr.Text
         End If
     End Sub
