@@ -868,8 +868,8 @@ Public Class GridFile
 
                     If TagVal = "binterr" Then
 
-                        _NumCol = CInt(InpFil.ReadInt32)
-                        _NumRow = CInt(InpFil.ReadInt32)
+                        _NumCol = InpFil.ReadInt32
+                        _NumRow = InpFil.ReadInt32
 
                         Dim ByteCnt As Int16 = InpFil.ReadInt16
                         Dim SgnBit As Int16 = InpFil.ReadInt16
