@@ -1051,7 +1051,7 @@ Public Class GridSurface
         '           Function returns -32767 if off-surface
         '-----------------------
 
-        ElevationAt = CType(-32767.0#, Double)
+        ElevationAt = -32767.0#
         'assume invalid
 
         Dim MinInd As Integer   'minimum row index
@@ -1557,16 +1557,16 @@ Public Class GridSurface
 
         '-----------------------
 
-        Dim BotNor As Double = CType(SupExtExtents3d.Center(BoxExt).Y - _NumRow * TarSiz * 0.5, Double)
+        Dim BotNor As Double = SupExtExtents3d.Center(BoxExt).Y - _NumRow * TarSiz * 0.5
         'bottom northing
 
-        Dim TopNor As Double = CType(SupExtExtents3d.Center(BoxExt).Y + _NumRow * TarSiz * 0.5, Double)
+        Dim TopNor As Double = SupExtExtents3d.Center(BoxExt).Y + _NumRow * TarSiz * 0.5
         'top northing
 
-        Dim LftEas As Double = CType(SupExtExtents3d.Center(BoxExt).X - _NumCol * TarSiz * 0.5, Double)
+        Dim LftEas As Double = SupExtExtents3d.Center(BoxExt).X - _NumCol * TarSiz * 0.5
         'left easting
 
-        Dim RgtEas As Double = CType(SupExtExtents3d.Center(BoxExt).X + _NumCol * TarSiz * 0.5, Double)
+        Dim RgtEas As Double = SupExtExtents3d.Center(BoxExt).X + _NumCol * TarSiz * 0.5
         'right easting
 
         Dim MinPnt As New Point3d(LftEas, BotNor, BoxExt.MinPoint.Z)
