@@ -62,7 +62,7 @@ Public Class AppStartup : Implements IExtensionApplication
         Dim AppMenuExt As String = IIf(Autodesk.AutoCAD.ApplicationServices.Core.Application.Version.Major = 17, ".cui", ".cuix")
         ' MenuGroups is reached late-bound through Object. The menu is loaded only when no group
         ' of that name, in any case, is already present, so reloading never adds a second copy.
-        For Each AppCmgGrp As Object In CType(Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication, Object).MenuGroups
+        For Each AppCmgGrp As Object In Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication.MenuGroups
             If AppCmgGrp.Name.ToUpper = AppMenuNam.ToUpper Then AppMenuUse = True : Exit For
         Next : If AppMenuUse = False Then : Autodesk.AutoCAD.ApplicationServices.Application.LoadPartialMenu(AppLodDir & AppMenuNam & AppMenuExt)
         End If
