@@ -589,7 +589,7 @@ Public Module CivCommon
 
         ' Parent is read through late-bound COM on AcadObject, and the COM object is then mapped
         ' back to a managed Site. GetObject needs an open transaction.
-        Dim CurSit As Object = CType(ParObj.AcadObject, Object).GetType.InvokeMember("Parent", BindingFlags.GetProperty, Nothing, CType(ParObj.AcadObject, Object), Nothing)
+        Dim CurSit As Object = ParObj.AcadObject.GetType.InvokeMember("Parent", BindingFlags.GetProperty, Nothing, ParObj.AcadObject, Nothing)
         Dim CurSitObj As Site = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(CurSit).GetObject(OpenMode.ForRead)
         ParSit = CurSitObj.Name
 
