@@ -139,7 +139,7 @@ Partial Public Class EntDataDraw
 
                             Dim LspRul As String = PrcGrd.Item(1, Xct).Value : If LspRul Is Nothing Then LspRul = ""
 
-                            LspRul = LspRul.ToString.Trim.ToUpper
+                            LspRul = LspRul.Trim.ToUpper
 
                             If LspRul.Length > 0 Then
 
