@@ -14,8 +14,7 @@ Module ComPipes
     Public Function NetworkAdd(ByVal NetNam As String) As ObjectId
 
         Dim CivDoc As CivilDocument = CivilApplication.ActiveDocument
-        Dim NetOid As ObjectId = Autodesk.Civil.DatabaseServices.Network.Create(CivDoc, NetNam)
-        Return NetOid
+        Return Autodesk.Civil.DatabaseServices.Network.Create(CivDoc, NetNam)
 
     End Function
 

@@ -289,8 +289,7 @@ Public Module ExtCircularArc
 		Dim MidPnt As Geometry.Point3d = CirArc.EvaluatePoint(CirArc.EndAngle / 2)
 		' The tangent intersection lies one external distance beyond the arc midpoint, along the
 		' direction from the center.
-		Dim InsPnt As Geometry.Point3d = SupExtMath.PntPolar(MidPnt, SupExtMath.Azimuth(CirArc.Center, MidPnt), ExtMid, Double.MinValue)
-		Return InsPnt
+		Return SupExtMath.PntPolar(MidPnt, SupExtMath.Azimuth(CirArc.Center, MidPnt), ExtMid, Double.MinValue)
 	End Function
 
 	' Get Secant Area of Circular Arc3d.

@@ -255,7 +255,6 @@ Module ComSections
         Return RetStr
     End Function
     Public Function SampleLineId(VueObj As Civil.SectionView) As Acad.ObjectId
-        Dim RetOid As Acad.ObjectId = VueObj.ParentEntityId
-        Return RetOid
+        Return VueObj.ParentEntityId
     End Function
 End Module
