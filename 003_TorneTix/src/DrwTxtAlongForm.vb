@@ -18,8 +18,7 @@ Public Class DrwTxtAlongForm
   Private Sub MainForm_Load(sender As Object, e As System.EventArgs) _
           Handles Me.Load
     If SupExtEditor.DarkTheme(SupExtEditor.ActEdt()) = True Then
-      Dim GenFrm As Control = Me
-      SetDark(GenFrm, AppSupport.AppUseBlu)
+      SetDark(Me, AppSupport.AppUseBlu)
     End If
   End Sub
 

@@ -186,8 +186,7 @@ Public Class EpaSwmmSurface
 
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If (DarkTheme(ActEdt)) Then
-            Dim CtlFrm As Control = Me
-            SetDark(CtlFrm, AppSupport.AppUseBlu)
+            SetDark(Me, AppSupport.AppUseBlu)
         End If
         BegTxt.Text = CStr(RegGetValue("C3DTools", ObjKey, "BegTxt", "52"))
         LenTxt.Text = CStr(RegGetValue("C3DTools", ObjKey, "LenTxt", "7"))
