@@ -8,7 +8,7 @@ Public Class SurPlotAll
 
 #Region "Data Structures"
     ''' <summary>
-    ''' The kinds of mesh DsRectMesh.Type holds (missing from the first commit; named as the form calls them).
+    ''' The kinds of mesh DsRectMesh.Type holds, named as the form calls them.
     ''' </summary>
     Private Class Math
         Public Enum PolyMeshType As Byte
