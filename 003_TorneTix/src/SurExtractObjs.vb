@@ -273,7 +273,7 @@ Public Class SurExtractObjs
             Dim ActDwg As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
             Using ActTrn As Transaction = ActDwg.TransactionManager.StartTransaction
                 Dim SurNam As String = SurLst.Text
-                Dim CurSur As Surface = CType(ActTrn.GetObject(SurCol.Item(CStr(SurNam)), OpenMode.ForRead), Surface)
+                Dim CurSur As Surface = CType(ActTrn.GetObject(SurCol.Item(SurNam), OpenMode.ForRead), Surface)
                 If TypeOf CurSur Is TinSurface Then
                     Dim ActTin As TinSurface = CType(CurSur, TinSurface)
                     SurSta.Text = "Tin Surface (" & ActTin.Triangles.Count.ToString & ") Triangles"
