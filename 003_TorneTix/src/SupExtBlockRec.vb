@@ -687,7 +687,7 @@ Public Module SupExtBlockRec
 			Dim StrLst As New List(Of String)(SrcStr.Split(","c))
 			Select Case StrLst(0)
 				Case "DO"
-					Dim Tan As Double = Math.Tan(45 * CDbl(Math.PI) / 180.0)
+					Dim Tan As Double = Math.Tan(45 * Math.PI / 180.0)
 					Dim BasPnt As New Point3d(CDbl(StrLst(2)), CDbl(StrLst(3)), 0)
 					Dim HgtVal As Double = (CDbl(StrLst(5)) - CDbl(StrLst(4))) / 2.0
 					Using PolObj As New Polyline(2)
