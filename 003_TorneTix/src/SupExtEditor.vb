@@ -756,7 +756,7 @@ Public Module SupExtEditor
         RetInf += "Format: " + vbTab + DwgVersStr(DwgFil) + vbCrLf
         ' Size is shown in KB with thousands separators. For example, 1,536,000 bytes gives
         ' "1,500KB". A file under 512 bytes formats to an empty number.
-        RetInf += "File Size: " + vbTab + Format(CDbl(FileLen(DwgFil) / 1024), "###,###,###") + "KB" + vbCrLf
+        RetInf += "File Size: " + vbTab + Format(FileLen(DwgFil) / 1024, "###,###,###") + "KB" + vbCrLf
         RetInf += "File Date: " + vbTab + FilDte(0) + vbCrLf
         RetInf += "File Time: " + vbTab + FilDte(1) + vbCrLf
 
