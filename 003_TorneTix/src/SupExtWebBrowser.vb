@@ -24,10 +24,10 @@ Public Module SupExtWebBrowser
 	''' below update both the registry and these fields. When no value is stored, the defaults are 3
 	''' decimals, no commas, Arial, padding 2, no border and size 2.
 	''' </summary>
-	Private RepCom As Boolean = CBool(DS.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "RepCom", CBool(False)))
+	Private RepCom As Boolean = CBool(DS.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "RepCom", False))
 	Private RepFnt As String = CStr(DS.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "RepFnt", "Arial"))
 	Private RepPad As Integer = CInt(DS.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "RepPad", 2))
-	Private RepBdr As Boolean = CBool(DS.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "RepBdr", CBool(False)))
+	Private RepBdr As Boolean = CBool(DS.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "RepBdr", False))
 	Private RepSiz As Integer = CInt(DS.GenRegistry.RegGetValue("C3DTools", "AppGenSet", "RepSiz", 2))
 	''' <summary>
 	''' One fixed temp file serves every browser. ReportGenerate and SendToBrowser both overwrite
@@ -174,7 +174,7 @@ Public Module SupExtWebBrowser
 		If WrkDat IsNot Nothing Then
 
 			'get the correct format
-			Dim SepFmt As String = CStr(DS.GenFormat.FormatStr(RepDec, RepCom))
+			Dim SepFmt As String = DS.GenFormat.FormatStr(RepDec, RepCom)
 			' Every header, footer and data cell wraps its text in this font tag, so the font and
 			' size settings apply to the whole report.
 			Dim DegFnt As String = "<font face='" + RepFnt + "' size='" + RepSiz.ToString() + "'>"
