@@ -1165,8 +1165,7 @@ Public Module SupExtBlockRec
 	Private Function AngleFromX(ByVal BegPnt As Point3d, ByVal EndPnt As Point3d) As Double
 		Dim PlnXy As New Plane(New Point3d(0, 0, 0), New Vector3d(0, 0, 1))
 		Dim UseVec As Vector3d = EndPnt - BegPnt
-		Dim UseAng As Double = UseVec.AngleOnPlane(PlnXy)
-		Return UseAng
+		Return UseVec.AngleOnPlane(PlnXy)
 	End Function
 
 	''' <summary>
