@@ -346,9 +346,8 @@ Public Module SupExtCurve
 
         Dim ClsPnt As Point3d = CrvObj.GetClosestPointTo(ChkPnt, Extend:=False)
         Dim ClsPar As Double = CrvObj.GetParameterAtPoint(ClsPnt)
-        Dim ClsZol As Double = CrvObj.GetPointAtParameter(ClsPar).Z
 
-        Return ClsZol
+        Return CrvObj.GetPointAtParameter(ClsPar).Z
 
     End Function
     <System.Runtime.CompilerServices.Extension()>
