@@ -1220,8 +1220,7 @@ Public Module SupExtDatabase
             Return TipTyp
         Else
             Dim OidTipTyp As ObjectId = TabStyDic(StyNam)
-            Dim TipTyp As TableStyle = OidTipTyp.GetObject(OpenMode.ForWrite)
-            Return TipTyp
+            Return OidTipTyp.GetObject(OpenMode.ForWrite)
         End If
     End Function
 
