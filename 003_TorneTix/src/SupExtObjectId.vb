@@ -44,8 +44,7 @@ Public Module SupExtObjectId
     Public Function HandleString(ByVal PrcOid As ObjectId) As String
         ' Upper case hex with no leading zeros, so a handle value of 255 gives "FF". ObjHnd2Dec
         ' reads this form back.
-        Dim HanStr As String = PrcOid.Handle.Value.ToString("X")
-        HandleString = HanStr
+        HandleString = PrcOid.Handle.Value.ToString("X")
     End Function
 
     ''' <summary>
