@@ -585,8 +585,7 @@ Public Class Triangle
             Dim NX As Double = (Me.PointB.Y - Me.PointA.Y) * (Me.PointC.Z - Me.PointA.Z) - (Me.PointC.Y - Me.PointA.Y) * (Me.PointB.Z - Me.PointA.Z)
             Dim NY As Double = (Me.PointB.Z - Me.PointA.Z) * (Me.PointC.X - Me.PointA.X) - (Me.PointC.Z - Me.PointA.Z) * (Me.PointB.X - Me.PointA.X)
             Dim NZ As Double = (Me.PointB.X - Me.PointA.X) * (Me.PointC.Y - Me.PointA.Y) - (Me.PointC.X - Me.PointA.X) * (Me.PointB.Y - Me.PointA.Y)
-            Dim USR As Double = 100 * ((NX ^ 2 + NY ^ 2) ^ 0.5 / NZ)
-            Return USR
+            Return 100 * ((NX ^ 2 + NY ^ 2) ^ 0.5 / NZ)
         End Get
     End Property
 
