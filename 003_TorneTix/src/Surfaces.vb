@@ -997,8 +997,7 @@ Public Module Surfaces
     Private Sub CheckSetCurrent(ByVal SurNam As String)
         If Not SurNam.Equals(CurNam) Then
             Dim CurSid As ObjectId = GetObjectId(SurNam)
-            Dim CurSob As Civil.DatabaseServices.Surface = CurSid.GetObject(OpenMode.ForRead)
-            CurSur = CurSob
+            CurSur = CurSid.GetObject(OpenMode.ForRead)
             CurNam = SurNam
         End If
     End Sub
