@@ -263,7 +263,6 @@ Public Class SurFileExport
         Dim ExtPos As Integer = FltStr.IndexOf("(")
         ' Expects filter text shaped like "Name (*.ext)" and takes the characters after "(*." up to
         ' the ")": "LandXML (*.xml)" gives "xml" and "GoCAD Tsurf Format (*.ts)" gives "ts".
-        Dim FltExt As String = FltStr.Substring(ExtPos + 3, FltStr.IndexOf(")", ExtPos) - ExtPos - 3)
-        Return FltExt
+        Return FltStr.Substring(ExtPos + 3, FltStr.IndexOf(")", ExtPos) - ExtPos - 3)
     End Function
 End Class
