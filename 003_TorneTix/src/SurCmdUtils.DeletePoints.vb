@@ -125,11 +125,11 @@ Partial Public Module SurCmdUtils
                                     Dim Intr As Double = PRDInt.Value
                                     Dim Tolr As Double = PRDTol.Value
                                     Dim PtsRaw As New List(Of Point3d)
-                                    Dim Temp As Integer = Points.Count - 1
+                                    Dim LstIdx As Integer = Points.Count - 1
 
                                     'Evaluate Points
                                     SupExtEditor.ProgressInit(SupExtEditor.ActEdt, "Evaluating:", 100)
-                                    For Step0 As Integer = 0 To Temp
+                                    For Step0 As Integer = 0 To LstIdx
                                         ' Int floors, so Valu is first the height above the contour
                                         ' at or below Z, from 0 up to Intr, then the nearer of that
                                         ' and the depth below the next contour. Example: Z 12.37 at
@@ -148,7 +148,7 @@ Partial Public Module SurCmdUtils
                                         ' steps, so it is bumped only when the whole percentage
                                         ' changes, about 100 times at most whatever the point
                                         ' count.
-                                        Step1 = CType((Step0 / Math.Max(Temp, 1)) * 100.0#, Integer)
+                                        Step1 = CType((Step0 / Math.Max(LstIdx, 1)) * 100.0#, Integer)
                                         If (Step1 <> PrvStp) Then
                                             SupExtEditor.ProgressBump(SupExtEditor.ActEdt)
                                             PrvStp = Step1
@@ -275,7 +275,7 @@ Partial Public Module SurCmdUtils
                                         'Declarations
                                         Dim PtsDel As New List(Of Integer)
                                         Dim PtsRaw As New List(Of Point3d)
-                                        Dim Temp As Integer = Points.Count - 1
+                                        Dim LstIdx As Integer = Points.Count - 1
 
                                         'Evaluate Points
                                         Dim Step1 As Integer
@@ -287,10 +287,10 @@ Partial Public Module SurCmdUtils
                                         ' Both subset searches below depend on the list running
                                         ' from high Z to low after this reverse.
                                         Points.Reverse()
-                                        For Step0 As Integer = 0 To Temp
+                                        For Step0 As Integer = 0 To LstIdx
                                             If (PtsDel.Contains(Step0) = False) Then
                                                 StrIdx = 0
-                                                EndIdx = Temp
+                                                EndIdx = LstIdx
                                                 'Get Start of Subset
                                                 If (Step0 > 1) Then
                                                     For Step2 As Integer = Step0 - 1 To 0 Step -1
@@ -305,8 +305,8 @@ Partial Public Module SurCmdUtils
                                                     Next
                                                 End If
                                                 'Get End of Subset
-                                                If (Step0 < Temp) Then
-                                                    For Step2 As Integer = Step0 + 1 To Temp
+                                                If (Step0 < LstIdx) Then
+                                                    For Step2 As Integer = Step0 + 1 To LstIdx
                                                         ' Subtracting without Abs treats the list as running
                                                         ' from high Z to low, so the first point more than
                                                         ' the vertical tolerance lower ends the subset.
@@ -348,7 +348,7 @@ Partial Public Module SurCmdUtils
                                                         End If
                                                     End If
                                                 Next
-                                                Step1 = CType((Step0 / Math.Max(Temp, 1)) * 100.0#, Integer)
+                                                Step1 = CType((Step0 / Math.Max(LstIdx, 1)) * 100.0#, Integer)
                                                 If (Step1 <> PrvStp) Then
                                                     SupExtEditor.ProgressBump(SupExtEditor.ActEdt)
                                                     PrvStp = Step1
