@@ -768,7 +768,7 @@ Public Module SupExtEditor
 
         Dim IsOpn As Boolean = False
 
-        Dim ttt As Object = Application.AcadApplication.Documents.Open(DwgNam, False)
+        Dim OpnDoc As Object = Application.AcadApplication.Documents.Open(DwgNam, False)
         IsOpn = True
 
         If SetAct Then
