@@ -377,24 +377,24 @@ Public Class SurVolumes
     ''' </summary>
     Private Function SelectShared(Optional CurFil As String = "") As String
         '        
-        Dim Tmp As New List(Of String)
-        Tmp.AddRange(GridSupport.GrdImportFilters)
-        Tmp.AddRange(TinSupport.TinImportFilters)
-        Tmp.Sort()
+        Dim FltLst As New List(Of String)
+        FltLst.AddRange(GridSupport.GrdImportFilters)
+        FltLst.AddRange(TinSupport.TinImportFilters)
+        FltLst.Sort()
         '
-        Dim RetVal As String = "All Supported Formats" & "|" & GenSystem.ExtString(Tmp) & "|"
+        Dim RetVal As String = "All Supported Formats" & "|" & GenSystem.ExtString(FltLst) & "|"
         ' Each filter entry must contain "(" and ")", or Substring throws; "TIN Files (*.tin)"
         ' adds "TIN Files (*.tin)|*.tin".
-        For Cnt As Integer = 0 To Tmp.Count - 1
-            Dim s1 As Integer = Tmp(Cnt).IndexOf("(")
-            Dim s2 As Integer = Tmp(Cnt).IndexOf(")")
+        For Cnt As Integer = 0 To FltLst.Count - 1
+            Dim s1 As Integer = FltLst(Cnt).IndexOf("(")
+            Dim s2 As Integer = FltLst(Cnt).IndexOf(")")
             '
-            Dim TxtStr As String = Tmp(Cnt).Substring(s1 + 1, s2 - s1 - 1)
+            Dim TxtStr As String = FltLst(Cnt).Substring(s1 + 1, s2 - s1 - 1)
             '
-            RetVal = RetVal & Tmp(Cnt) & "|" & TxtStr
+            RetVal = RetVal & FltLst(Cnt) & "|" & TxtStr
             ' No bar follows the last pair, since a trailing bar would leave an empty filter
             ' entry.
-            RetVal = RetVal & IIf(Cnt < Tmp.Count - 1, "|", "")
+            RetVal = RetVal & IIf(Cnt < FltLst.Count - 1, "|", "")
         Next
         '
         Dim opf As New OpenFileDialog
