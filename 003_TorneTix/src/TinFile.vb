@@ -706,9 +706,9 @@ Public Class TinFile
                         _PntLst = New List(Of Point3d)(NumNod)
                         _TriLst = New List(Of TinSupport.TinTriangle)(NumTri)
                         For LopI As Integer = 0 To NumNod - 1
-                            Dim UDavit As Byte = InpTrm.ReadByte
-                            Dim DaOATrx As Integer = InpTrm.ReadInt32
-                            Dim DaOATrx2 As Integer = InpTrm.ReadInt32
+                            Dim DumByt As Byte = InpTrm.ReadByte
+                            Dim DumIn1 As Integer = InpTrm.ReadInt32
+                            Dim DumIn2 As Integer = InpTrm.ReadInt32
                             Dim NwN As Double = InpTrm.ReadDouble * UseFac
                             Dim NwE As Double = InpTrm.ReadDouble * UseFac
                             Dim NwZ As Double = InpTrm.ReadDouble * UseFac
