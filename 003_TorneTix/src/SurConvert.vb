@@ -287,8 +287,8 @@ Public Class SurConvert
             Dim FilPth2 As String
             For Xnt As Integer = 0 To MyDlg.FileNames.Length - 1
                 ' The trailing backslash is needed for the path concatenation in Accept_Click.
-                FilPth = System.IO.Path.GetDirectoryName(MyDlg.FileNames(Xnt).ToString) & "\" 'Path Value
-                FilPth2 = System.IO.Path.GetFileName(MyDlg.FileNames(Xnt).ToString)   'File Name Value
+                FilPth = System.IO.Path.GetDirectoryName(MyDlg.FileNames(Xnt)) & "\" 'Path Value
+                FilPth2 = System.IO.Path.GetFileName(MyDlg.FileNames(Xnt))   'File Name Value
                 MulGrd.Rows.Add(FilPth2, FilPth)
             Next
         End If
