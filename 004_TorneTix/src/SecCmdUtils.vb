@@ -428,7 +428,7 @@ Module SecCmdUtils
 
                                 End Try
 
-                                If dblBegBnkPos > -1.0 AndAlso CDbl(dblEndBnkPos.ToString) > -1.0 Then
+                                If dblBegBnkPos > -1.0 AndAlso dblEndBnkPos > -1.0 Then
 
                                     oLst.Add(String.Format("    BANK POSITIONS: {0:F4}, {1:F4}", dblBegBnkPos, dblEndBnkPos))
 
