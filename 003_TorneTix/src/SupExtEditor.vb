@@ -49,9 +49,9 @@ Public Module SupExtEditor
     Private Function acedCmdS(ByVal BufPtr As IntPtr) As Integer
         Try
             ActEdt.Command(ResultBuffer.Create(BufPtr, False).AsArray.Select(Function(TypVal) TypVal.Value).ToArray)
-            Return 5100
+            Return ManagedTrans.RtNorm
         Catch CmdExc As Autodesk.AutoCAD.Runtime.Exception
-            Return -5001
+            Return ManagedTrans.RtError
         End Try
     End Function
 
@@ -1989,17 +1989,17 @@ Public Module SupExtEditor
             ' This drives PEDIT Multiple on the primary and secondary entities. The first empty
             ' string ends selection, then Join is chosen, and the last empty strings answer the
             ' remaining prompts with Enter.
-            Arb.Add(New TypedValue(5005, "_PEDIT"))
-            Arb.Add(New TypedValue(5005, "_M"))
-            Arb.Add(New TypedValue(5006, PriEnt.ObjectId))
+            Arb.Add(New TypedValue(CInt(LispDataType.Text), "_PEDIT"))
+            Arb.Add(New TypedValue(CInt(LispDataType.Text), "_M"))
+            Arb.Add(New TypedValue(CInt(LispDataType.ObjectId), PriEnt.ObjectId))
 
             For Each SecEmp As Entity In SecEnt
-                Arb.Add(New TypedValue(5006, SecEmp.ObjectId))
+                Arb.Add(New TypedValue(CInt(LispDataType.ObjectId), SecEmp.ObjectId))
             Next SecEmp
-            Arb.Add(New TypedValue(5005, ""))
-            Arb.Add(New TypedValue(5005, "_J"))
-            Arb.Add(New TypedValue(5005, ""))
-            Arb.Add(New TypedValue(5005, ""))
+            Arb.Add(New TypedValue(CInt(LispDataType.Text), ""))
+            Arb.Add(New TypedValue(CInt(LispDataType.Text), "_J"))
+            Arb.Add(New TypedValue(CInt(LispDataType.Text), ""))
+            Arb.Add(New TypedValue(CInt(LispDataType.Text), ""))
 
             RunCommand(Arb)
 

@@ -34,13 +34,13 @@ Public Module SupExtResultBuffer
         Do While ResBufEnm.MoveNext
             Dim TypVal As TypedValue = ResBufEnm.Current
             Select Case TypVal.TypeCode
-                Case 1070 '2 bytes
+                Case DxfCode.ExtendedDataInteger16 '2 bytes
                     BitCnt = BitCnt + 2
-                Case 1071 '4 bytes
+                Case DxfCode.ExtendedDataInteger32 '4 bytes
                     BitCnt = BitCnt + 4
-                Case 1040 '8 Bytes
+                Case DxfCode.ExtendedDataReal '8 Bytes
                     BitCnt = BitCnt + 8
-                Case 1000 'Value + Null Character
+                Case DxfCode.ExtendedDataAsciiString 'Value + Null Character
                     ' Length counts characters, not encoded bytes.
                     BitCnt = BitCnt + (TypVal.Value.ToString.Length + 1)
             End Select
@@ -60,7 +60,7 @@ Public Module SupExtResultBuffer
     '</doc>
     <System.Runtime.CompilerServices.Extension()>
     Public Function HandleEquals(ByVal TypVal As TypedValue, ByVal CmpOid As ObjectId) As Boolean
-        If TypVal.TypeCode = 1005 Then
+        If TypVal.TypeCode = DxfCode.ExtendedDataHandle Then
             ' The handle is formatted as uppercase hex without leading zeros, so the stored
             ' value must use the same form to match.
             Return IIf(TypVal.Value = CmpOid.Handle.Value.ToString("X"), True, False)

@@ -407,7 +407,7 @@ Public Module SupExtText
                         Dim EndPnt As Point3d
                         ' The type filter on DXF group 0 limits the selection to block
                         ' references, single-line text and multi-line text.
-                        FltLst.Add(New TypedValue(0, "INSERT,TEXT,MTEXT"))
+                        FltLst.Add(New TypedValue(DxfCode.Start, "INSERT,TEXT,MTEXT"))
                         SelFlt = New SelectionFilter(FltLst.ToArray)
                         BegPnt = New Point3d(XMts(ColIdx + 0), YMts(RowIdx + 0), 0.0)
                         EndPnt = New Point3d(XMts(ColIdx + 1), YMts(RowIdx + 1), 0.0)

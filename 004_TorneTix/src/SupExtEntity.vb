@@ -928,7 +928,7 @@ Public Module SupExtEntity
 
         If Not PrcEnt.IsWriteEnabled Then PrcEnt.UpgradeOpen()
 
-        PrcEnt.XData = New ResultBuffer(New TypedValue() {New TypedValue(1001, AppNam)})
+        PrcEnt.XData = New ResultBuffer(New TypedValue() {New TypedValue(DxfCode.ExtendedDataRegAppName, AppNam)})
 
     End Sub
 
@@ -988,7 +988,7 @@ Public Module SupExtEntity
 
                 ResLin = Dat
 
-                If ResLin.TypeCode = 1001 Then XdataNames.Add(ResLin.Value.ToString)
+                If ResLin.TypeCode = DxfCode.ExtendedDataRegAppName Then XdataNames.Add(ResLin.Value.ToString)
 
             Next
 
@@ -1078,7 +1078,7 @@ Public Module SupExtEntity
 
                     Dim ResLin As TypedValue = Dat
 
-                    If ResLin.TypeCode = 1000 Then
+                    If ResLin.TypeCode = DxfCode.ExtendedDataAsciiString Then
 
                         Dim DatStr As String = CType(ResLin.Value, String)
 
@@ -1133,13 +1133,13 @@ Public Module SupExtEntity
 
             Using ResBuf As New ResultBuffer
 
-                ResBuf.Add(New TypedValue(1001, AppNam))
+                ResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppNam))
 
                 For Each EntKvp As KeyValuePair(Of String, String) In SetDic
 
                     Dim DatStr As String = EntKvp.Key & "¦" & EntKvp.Value
 
-                    ResBuf.Add(New TypedValue(1000, DatStr))
+                    ResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, DatStr))
 
                 Next
 
