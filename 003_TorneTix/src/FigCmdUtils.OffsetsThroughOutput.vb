@@ -20,7 +20,7 @@ Partial Friend Module FigCmdUtils
 				ActEdt.WriteMessage(vbLf & "DS> Select Figures ...")
 
 				Dim types As New List(Of TypedValue)
-				types.Add(New TypedValue(0, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+				types.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
 				Dim sf As New SelectionFilter(types.ToArray)
 				Dim pp As PromptSelectionResult = ActEdt.GetSelection(sf)
 				If (pp.Status <> PromptStatus.OK) Then Exit Sub
@@ -99,7 +99,7 @@ Partial Friend Module FigCmdUtils
 
 				Dim per As New PromptEntityOptions(vbLf & "DS> Select Figure: ")
 				Dim types As New List(Of TypedValue)
-				types.Add(New TypedValue(0, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+				types.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
 				Dim entr As PromptEntityResult = ActEdt.GetEntity(per)
 
 				If (entr.Status <> PromptStatus.OK) Then Exit Sub
@@ -140,7 +140,7 @@ Partial Friend Module FigCmdUtils
 				ActEdt.WriteMessage(vbLf & "DS> Select Figures ...")
 
 				Dim types As New List(Of TypedValue)
-				types.Add(New TypedValue(0, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+				types.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
 				Dim sf As New SelectionFilter(types.ToArray)
 				Dim pr As PromptSelectionResult = ActEdt.GetSelection(sf)
 				If (pr.Status <> PromptStatus.OK) Then Exit Sub

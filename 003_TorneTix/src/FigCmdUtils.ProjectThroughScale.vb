@@ -96,7 +96,7 @@ Partial Module FigCmdUtils
     SupExtEditor.ActEdt.WriteMessage(vbLf + "DS> Select Figures ...")
 
     Dim FilterList As New List(Of TypedValue)
-    FilterList.Add(New TypedValue(0, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+    FilterList.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
     Dim Filter As New SelectionFilter(FilterList.ToArray)
 
     Dim PromptSelectionResult As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(Filter)
@@ -137,7 +137,7 @@ Partial Module FigCmdUtils
     SupExtEditor.ActEdt.WriteMessage(vbLf + "DS> Select Figures ...")
 
     Dim FilterList As New List(Of TypedValue)
-    FilterList.Add(New TypedValue(0, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+    FilterList.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
     Dim Filter As New SelectionFilter(FilterList.ToArray)
 
     Dim PSR As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(Filter)
@@ -300,7 +300,7 @@ Partial Module FigCmdUtils
     SupExtEditor.ActEdt.WriteMessage(vbLf + "DS> Select Figures ...")
 
     Dim FilterList As New List(Of TypedValue)
-    FilterList.Add(New TypedValue(0, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+    FilterList.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
     Dim Filter As New SelectionFilter(FilterList.ToArray)
 
     Dim PromptSelectionResult As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(Filter)

@@ -125,9 +125,9 @@ Partial Module FigCmdUtils
                         ' Values(2) by position, so this order must not change.
                         Dim Types(2) As Short
                         Dim Values(2) As Object
-                        Types(0) = 1001 : Values(0) = RegName
-                        Types(1) = 1005 : Values(1) = ObjId.Handle
-                        Types(2) = 1071 : Values(2) = J
+                        Types(0) = DxfCode.ExtendedDataRegAppName : Values(0) = RegName
+                        Types(1) = DxfCode.ExtendedDataHandle : Values(1) = ObjId.Handle
+                        Types(2) = DxfCode.ExtendedDataInteger32 : Values(2) = J
                         XdataSet(MText, Types, Values)
                         ' Every tag id is kept so that Decimals and the final erase reach all
                         ' tags, even after they are moved or rotated.

@@ -118,7 +118,7 @@ Partial Module FigCmdUtils
         SupExtEditor.SetCommandHelp(SupExtEditor.ActEdt, "")
         SupExtEditor.ActEdt.WriteMessage(vbLf & "DS> Select Figures ...")
         Dim tvs As New List(Of TypedValue)
-        tvs.Add(New TypedValue(0, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+        tvs.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
         Dim sfs As New SelectionFilter(tvs.ToArray)
         Dim perr As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(sfs)
 
@@ -236,7 +236,7 @@ Partial Module FigCmdUtils
         SupExtEditor.SetCommandHelp(SupExtEditor.ActEdt, "")
         SupExtEditor.ActEdt.WriteMessage(vbLf & "DS> Select Figures ...")
         Dim tvs As New List(Of TypedValue)
-        tvs.Add(New TypedValue(0, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+        tvs.Add(New TypedValue(DxfCode.Start, "ARC,AECC_AUTO_CORRIDOR_FEATURE_LINE,AECC_CATCHMENT,AECC_FEATURE_LINE,AECC_SVFIGURE,LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
         Dim sfs As New SelectionFilter(tvs.ToArray)
         Dim perr As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(sfs)
         If perr.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then
@@ -365,7 +365,7 @@ Partial Module FigCmdUtils
         Dim tvs As New List(Of TypedValue)
         ' This filter is narrower than the Audit and Break filters. Arcs, lines, survey figures,
         ' catchments and corridor feature lines cannot be selected for closing.
-        tvs.Add(New TypedValue(0, "AECC_FEATURE_LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
+        tvs.Add(New TypedValue(DxfCode.Start, "AECC_FEATURE_LINE,MLINE,POLYLINE,LWPOLYLINE,SPLINE"))
         Dim sfs As New SelectionFilter(tvs.ToArray)
         Dim perr As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(sfs)
         If perr.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then

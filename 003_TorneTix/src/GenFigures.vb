@@ -422,12 +422,12 @@ Public Function SetData(ByVal PrcEnt As Autodesk.AutoCAD.DatabaseServices.Entity
                 ' registered before use.
                 SupExtDatabase.RegAppAdd(ActDbs, BulApp)
                 NewXrd = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-                NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, BulApp))
-                NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, "1.0"))
+                NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.ExtendedDataRegAppName, BulApp))
+                NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.ExtendedDataAsciiString, "1.0"))
                 PlnEnt.XData = NewXrd
             ElseIf SupExtEntity.XdataNames(PlnEnt).Contains(BulApp) Then
                 NewXrd = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-                NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, BulApp))
+                NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.ExtendedDataRegAppName, BulApp))
                 PlnEnt.XData = NewXrd
             End If
 
@@ -446,9 +446,9 @@ Public Function SetData(ByVal PrcEnt As Autodesk.AutoCAD.DatabaseServices.Entity
                     NewPls.Color = PlnEnt.Color
                     If Vertex3dList.HasBulges(VtxLst) = True Then
                         NewXrd = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-                        NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, BulApp))
+                        NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.ExtendedDataRegAppName, BulApp))
                         ' Group code 1040 stores the bulge as a real, at the index GetData reads.
-                        NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1040, NewVtx.Bulge))
+                        NewXrd.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.ExtendedDataReal, NewVtx.Bulge))
                         NewPls.XData = NewXrd
                     End If
                     PlnEnt.AppendVertex(NewPls)
