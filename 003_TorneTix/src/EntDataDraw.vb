@@ -51,11 +51,11 @@ Partial Public Class EntDataDraw
 
                 XTypLst = New List(Of TypedValue)
 
-                XTypLst.Add(New TypedValue(1001, AppNam))
+                XTypLst.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppNam))
                 ' The 1000 "*" entry matches any entity tagged with a string under AppNam. New
                 ' items get "2.0" below, so they are found and removed on the next run with DelOld
                 ' checked.
-                XTypLst.Add(New TypedValue(1000, "*"))
+                XTypLst.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "*"))
 
                 flt = New SelectionFilter(XTypLst.ToArray)
 
@@ -85,7 +85,7 @@ Partial Public Class EntDataDraw
 
                                 Using XRes As New ResultBuffer
 
-                                    XRes.Add(New TypedValue(1001, AppNam))
+                                    XRes.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppNam))
 
                                     OldEnt.XData = XRes
 
@@ -528,8 +528,8 @@ Partial Public Class EntDataDraw
 
             Using xRes As New ResultBuffer
 
-                xRes.Add(New TypedValue(1001, AppNam))
-                xRes.Add(New TypedValue(1000, "2.0"))
+                xRes.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppNam))
+                xRes.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "2.0"))
 
                 For Each newObj As ObjectId In NewGeo
 
@@ -669,7 +669,7 @@ Partial Public Class EntDataDraw
         XTypLst = New List(Of TypedValue)
 
         ' The filter accepts any lightweight polyline. Closedness is not checked here.
-        XTypLst.Add(New TypedValue(0, "LWPOLYLINE"))
+        XTypLst.Add(New TypedValue(DxfCode.Start, "LWPOLYLINE"))
 
         Dim flt As SelectionFilter = New SelectionFilter(XTypLst.ToArray)
 

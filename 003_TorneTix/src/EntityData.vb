@@ -1409,19 +1409,19 @@ Public Module EntityData
                     Dim OutEnt As Entity = EntOid.GetObject(OpenMode.ForWrite)
                     ' A buffer holding only the application name (DXF group 1001) removes that
                     ' application's xdata from the entity.
-                    OutEnt.XData = New ResultBuffer(New TypedValue() {New TypedValue(1001, XdaNam)})
+                    OutEnt.XData = New ResultBuffer(New TypedValue() {New TypedValue(DxfCode.ExtendedDataRegAppName, XdaNam)})
                     TableRemove = True
                 Else
                     Dim RegOid As ObjectId = ActDbs.RegAppTableId
                     Dim RegTbl As RegAppTable = RegOid.GetObject(OpenMode.ForRead)
                     If RegTbl.Has(XdaNam) Then
                         Dim FltArg As New List(Of TypedValue)
-                        FltArg.Add(New TypedValue(1001, XdaNam))
+                        FltArg.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, XdaNam))
                         Dim FltDat As New SelectionFilter(FltArg.ToArray)
                         Dim SelRes As PromptSelectionResult = ActEdt.SelectAll(FltDat)
                         If SelRes.Value IsNot Nothing Then                  ' Create An Empty XData For Current Application
                             Using OutRes As New ResultBuffer
-                                OutRes.Add(New TypedValue(1001, XdaNam))
+                                OutRes.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, XdaNam))
                                 For Each OutOid As ObjectId In SelRes.Value.GetObjectIds
                                     Dim OutEnt As Entity = OutOid.GetObject(OpenMode.ForWrite)
                                     OutEnt.XData = OutRes                       ' Remove XData From Processed Entity
