@@ -172,7 +172,7 @@ Friend Module AliCmdUtils
 
         Dim LinLfs As List(Of TypedValue) = New List(Of TypedValue)
         ' Unlike ConvertEnts, single lines and arcs are not accepted.
-        LinLfs.Add(New TypedValue(0, "AECC_FEATURE_LINE,LWPOLYLINE,POLYLINE"))
+        LinLfs.Add(New TypedValue(DxfCode.Start, "AECC_FEATURE_LINE,LWPOLYLINE,POLYLINE"))
         Dim LinFlt As SelectionFilter = New SelectionFilter(LinLfs.ToArray)
         Dim LinSel As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(LinFlt)
         If LinSel.Status <> PromptStatus.OK Then Exit Sub
@@ -503,9 +503,9 @@ Friend Module AliCmdUtils
 
                     If ObjVal.Count > 0 Then
                         Using ResBuf As ResultBuffer = New ResultBuffer()
-                            ResBuf.Add(New TypedValue(1001, "DSCT_UPDATE"))
-                            ResBuf.Add(New TypedValue(1000, "SO1"))
-                            ResBuf.Add(New TypedValue(1005, PriVal.ObjectId.Handle))
+                            ResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSCT_UPDATE"))
+                            ResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "SO1"))
+                            ResBuf.Add(New TypedValue(DxfCode.ExtendedDataHandle, PriVal.ObjectId.Handle))
                             For Each Oid As ObjectId In ObjVal
                                 Dim EntObj As Entity = CType(Oid.GetObject(OpenMode.ForWrite), Entity)
                                 ' Assigning XData replaces the DSCT_UPDATE group with an SO1
@@ -541,7 +541,7 @@ Friend Module AliCmdUtils
 
         Dim LabLfs As List(Of TypedValue) = New List(Of TypedValue)
         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Select Labels to Move ...", True)
-        LabLfs.Add(New TypedValue(0, "AECC_STATION_OFFSET_LABEL"))
+        LabLfs.Add(New TypedValue(DxfCode.Start, "AECC_STATION_OFFSET_LABEL"))
         Dim LabFlt As SelectionFilter = New SelectionFilter(LabLfs.ToArray)
         Dim LabSel As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(LabFlt)
         If LabSel.Status <> PromptStatus.OK Then Exit Sub
@@ -976,11 +976,11 @@ Friend Module AliCmdUtils
                     ' attached.
                     SupExtDatabase.RegAppAdd(SupExtDatabase.ActDbs, "DSCT_UPDATE")
                     Using XdaTyp As ResultBuffer = New ResultBuffer
-                        XdaTyp.Add(New TypedValue(1001, "DSCT_UPDATE"))
-                        XdaTyp.Add(New TypedValue(1000, "SO1"))
+                        XdaTyp.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSCT_UPDATE"))
+                        XdaTyp.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "SO1"))
                         ' Each point gets an SO1 record holding the alignment handle.
                         ' JoinMulti reads this record to relink points.
-                        XdaTyp.Add(New TypedValue(1005, AliId.Handle))
+                        XdaTyp.Add(New TypedValue(DxfCode.ExtendedDataHandle, AliId.Handle))
                         For Each Oid As ObjectId In Cogods
                             Dim PntVer As Entity = CType(Oid.GetObject(OpenMode.ForWrite), Entity)
                             PntVer.XData = XdaTyp

@@ -53,8 +53,8 @@ Module Alignments
 		' opening a dialog.
 		Application.SetSystemVariable("FILEDIA", 0)
 		Using RbFromUser As New ResultBuffer
-			RbFromUser.Add(New TypedValue(5005, "-LANDXMLIN"))
-			RbFromUser.Add(New TypedValue(5005, XmlFil))
+			RbFromUser.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, "-LANDXMLIN"))
+			RbFromUser.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, XmlFil))
 			RetVal = RunCommand(RbFromUser)
 		End Using
 		' Both variables are set back to 1, not to the values they had before the call.
@@ -229,7 +229,7 @@ Module Alignments
 	Public Function SelectAlignments() As List(Of ObjectId)
 		SelectAlignments = New List(Of ObjectId)
 		Dim FltVal As New List(Of TypedValue)
-		FltVal.Add(New TypedValue(0, "AECC_ALIGNMENT"))
+		FltVal.Add(New TypedValue(DxfCode.Start, "AECC_ALIGNMENT"))
 		Dim SelFil As New SelectionFilter(FltVal.ToArray)
 		Dim SelRst As PromptSelectionResult = ActEdt.GetSelection(New SelectionFilter(FltVal.ToArray))
 		' A cancelled or empty selection leaves Value as Nothing and returns an empty list.

@@ -505,12 +505,12 @@ Module CivCmdUtils
             Using ReqBuf As ResultBuffer = New ResultBuffer
                 ' 5005 is a string and 5006 is an entity name. The command name comes first, then
                 ' each label as a pick.
-                ReqBuf.Add(New TypedValue(5005, "_EDITTAGNUMBERS"))
+                ReqBuf.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, "_EDITTAGNUMBERS"))
                 For Each Oid As ObjectId In OidLst
-                    ReqBuf.Add(New TypedValue(5006, Oid))
+                    ReqBuf.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ObjectId, Oid))
                 Next
                 ' The empty string acts as Enter and ends the label selection of the command.
-                ReqBuf.Add(New TypedValue(5005, String.Empty))
+                ReqBuf.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, String.Empty))
                 SupExtEditor.RunCommand(ReqBuf)
             End Using
             Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("CMDECHO", OldEcho)

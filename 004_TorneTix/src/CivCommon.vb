@@ -129,7 +129,7 @@ Public Module CivCommon
             ResBuf.Add(New TypedValue(LispDataType.Text, ""))
             ' A -5001 result is only echoed. The new objects are still collected, so the list may
             ' come back empty.
-            If RunCommand(ResBuf) = -5001 Then
+            If RunCommand(ResBuf) = ManagedTrans.RtError Then
                 SupExtEditor.EchoString(ActEdt, "DS> Command Execution Failed !!!", True)
             End If
         End Using
