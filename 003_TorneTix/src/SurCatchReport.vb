@@ -474,7 +474,7 @@ Public Class SurCatchReport
         'Get Catchment Names from Drawing
         Dim ObjTyp As New List(Of TypedValue)
         ' DXF group code 0 filters on the entity type name.
-        ObjTyp.Add(New TypedValue(0, "AECC_CATCHMENT"))
+        ObjTyp.Add(New TypedValue(DxfCode.Start, "AECC_CATCHMENT"))
         Dim ObjFltr As New SelectionFilter(ObjTyp.ToArray)
         Dim PmptSelRez As PromptSelectionResult = ActEdt.SelectAll(ObjFltr)
         ' Value is Nothing when no catchment is found. Report generation is then disabled below.

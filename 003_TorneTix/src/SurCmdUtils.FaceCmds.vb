@@ -221,7 +221,7 @@ Partial Public Module SurCmdUtils
                                         EchoString(ActEdt, "DS> Displaying All Faces ... ")
 
                                         Dim TPS(0) As TypedValue
-                                        TPS.SetValue(New TypedValue(0, "3DFACE"), 0)
+                                        TPS.SetValue(New TypedValue(DxfCode.Start, "3DFACE"), 0)
                                         Dim ToF As SelectionFilter = New SelectionFilter(TPS)
 
                                         ' Display, On and Off gather every 3DFACE in the drawing
@@ -256,7 +256,7 @@ Partial Public Module SurCmdUtils
                                         EchoString(ActEdt, "DS> Turning On All Face Edges ... ")
 
                                         Dim TPS(0) As TypedValue
-                                        TPS.SetValue(New TypedValue(0, "3DFACE"), 0)
+                                        TPS.SetValue(New TypedValue(DxfCode.Start, "3DFACE"), 0)
                                         Dim ToF As SelectionFilter = New SelectionFilter(TPS)
 
                                         PrcSet = ActEdt.SelectAll(ToF)
@@ -285,7 +285,7 @@ Partial Public Module SurCmdUtils
                                         EchoString(ActEdt, "DS> Turning Off All Face Edges ... ")
 
                                         Dim TPS(0) As TypedValue
-                                        TPS.SetValue(New TypedValue(0, "3DFACE"), 0)
+                                        TPS.SetValue(New TypedValue(DxfCode.Start, "3DFACE"), 0)
                                         Dim ToF As SelectionFilter = New SelectionFilter(TPS)
 
                                         PrcSet = ActEdt.SelectAll(ToF)

@@ -88,7 +88,7 @@ Partial Public Module SurCmdUtils
                             SupExtEditor.ActEdt.WriteMessage(vbLf & "DS> Select Objects ...")
                             ' DXF code 0 filters by entity type. INSERT is a block reference and
                             ' AECC_COGO_POINT is a Civil 3D COGO point.
-                            FLT.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(0, "AECC_COGO_POINT,INSERT,LEADER,LINE,POINT,TEXT"), 0)
+                            FLT.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "AECC_COGO_POINT,INSERT,LEADER,LINE,POINT,TEXT"), 0)
                             Dim SF As New Autodesk.AutoCAD.EditorInput.SelectionFilter(FLT)
                             Dim PSR As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(SF)
                             If PSR.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Exit Select
@@ -99,7 +99,7 @@ Partial Public Module SurCmdUtils
                             '------------------------------------------------------------------------------
                             'Just Grab Layer Text ... allows user to add decoy text, erase when done...
                             Dim smFlt As New List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue)
-                            smFlt.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(0, "MTEXT"))
+                            smFlt.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "MTEXT"))
                             Dim MF As New Autodesk.AutoCAD.EditorInput.SelectionFilter(smFlt.ToArray)
                             ' Every MText in the drawing is gathered, not only the picked objects,
                             ' so a leader can be matched to text the user did not select.
@@ -240,7 +240,7 @@ Partial Public Module SurCmdUtils
                             SupExtEditor.ActEdt.WriteMessage(vbLf & "DS> Select Slope Labels ...")
                             ' AECC_SURFACE_SLOPE_LABEL limits the pick to Civil 3D surface slope
                             ' labels.
-                            smFlt.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(0, "AECC_SURFACE_SLOPE_LABEL"), 0)
+                            smFlt.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "AECC_SURFACE_SLOPE_LABEL"), 0)
                             Dim MF As New Autodesk.AutoCAD.EditorInput.SelectionFilter(smFlt)
                             Dim ALL As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(MF)
                             If ALL.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Exit Select
@@ -451,7 +451,7 @@ Partial Public Module SurCmdUtils
                             '------------------------------
                             Dim smFlt(0) As Autodesk.AutoCAD.DatabaseServices.TypedValue
                             SupExtEditor.ActEdt.WriteMessage(vbLf & "DS> Select Slope Labels ...")
-                            smFlt.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(0, "AECC_SURFACE_SLOPE_LABEL"), 0)
+                            smFlt.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "AECC_SURFACE_SLOPE_LABEL"), 0)
                             Dim MF As New Autodesk.AutoCAD.EditorInput.SelectionFilter(smFlt)
                             Dim ALL As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(MF)
                             If ALL.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Exit Select
@@ -592,7 +592,7 @@ Partial Public Module SurCmdUtils
                         Case "REPORT"
                             Dim smFlt(0) As Autodesk.AutoCAD.DatabaseServices.TypedValue
                             SupExtEditor.ActEdt.WriteMessage(vbLf & "DS> Select Slope Labels ...")
-                            smFlt.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(0, "AECC_SURFACE_SLOPE_LABEL"), 0)
+                            smFlt.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "AECC_SURFACE_SLOPE_LABEL"), 0)
                             Dim MF As New Autodesk.AutoCAD.EditorInput.SelectionFilter(smFlt)
                             Dim ALL As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(MF)
                             If ALL.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Exit Select
@@ -635,7 +635,7 @@ Partial Public Module SurCmdUtils
                             End Using
                         Case "STYLES"
                             Dim smFlt(0) As Autodesk.AutoCAD.DatabaseServices.TypedValue
-                            smFlt.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(0, "AECC_SURFACE_SLOPE_LABEL"), 0)
+                            smFlt.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.DatabaseServices.DxfCode.Start, "AECC_SURFACE_SLOPE_LABEL"), 0)
                             Dim MF As New Autodesk.AutoCAD.EditorInput.SelectionFilter(smFlt)
                             Dim ALL As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(MF)
                             If ALL.Status <> Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then Exit Select

@@ -197,7 +197,7 @@ Partial Public Module SurCmdUtils
     Dim SelFlt As SelectionFilter
 
     ' DXF code 0 filters on entity type. The comma list accepts both TIN and grid surfaces.
-    SelTyp.Add(New TypedValue(0, "AECC_TIN_SURFACE,AECC_GRID_SURFACE"))
+    SelTyp.Add(New TypedValue(DxfCode.Start, "AECC_TIN_SURFACE,AECC_GRID_SURFACE"))
     SelFlt = New SelectionFilter(SelTyp.ToArray())
     PrmSel = Edt.GetSelection(SelFlt)
     If PrmSel.Status = PromptStatus.OK Then

@@ -1023,7 +1023,7 @@ Public Module Surfaces
             Else
                 Dim FilLst As New List(Of TypedValue)
                 ' Group code 1001 is the registered application name in extended data.
-                FilLst.Add(New TypedValue(1001, AppNam))
+                FilLst.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppNam))
                 Dim SetFlt As New SelectionFilter(FilLst.ToArray)
                 Dim SelSet As PromptSelectionResult = SupExtEditor.ActEdt.SelectAll(SetFlt)
                 If SelSet.Value IsNot Nothing Then

@@ -1565,8 +1565,8 @@ Public Class TinSurface
     Public Function SaveLink(FilNam As String) As Boolean
         '   write the tin data to drawing and save for next time
         Dim resBuf As New ResultBuffer
-        resBuf.Add(New TypedValue(1000, "TINLNK1"))
-        resBuf.Add(New TypedValue(1000, FilNam))
+        resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "TINLNK1"))
+        resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, FilNam))
 
         ' The surface name in the key is the file name without its extension. LoadTin reads the
         ' path back from item 1.
@@ -1594,42 +1594,42 @@ Public Class TinSurface
             ' Group codes: 1000 holds strings, 1040 reals and 1071 32-bit integers. The order here
             ' must match LoadTin's read order. The 10000 is only the starting capacity.
             Dim resBuf As List(Of TypedValue) = New List(Of TypedValue)(10000)
-            resBuf.Add(New TypedValue(1000, "TINHDR1"))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "TINHDR1"))
 
             ' The save time is written first; the build date follows as a separate item.
-            resBuf.Add(New TypedValue(1000, Now.ToString("yyyyMMddHHmmss")))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, Now.ToString("yyyyMMddHHmmss")))
 
-            resBuf.Add(New TypedValue(1000, _DesStr.Trim))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, _DesStr.Trim))
 
-            resBuf.Add(New TypedValue(1000, _PrjCod))
-            resBuf.Add(New TypedValue(1000, _DatTim.ToString("yyyyMMddHHmmss")))
-            resBuf.Add(New TypedValue(1040, _ExtBox.MinPoint.X))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, _PrjCod))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, _DatTim.ToString("yyyyMMddHHmmss")))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, _ExtBox.MinPoint.X))
 
-            resBuf.Add(New TypedValue(1040, _ExtBox.MinPoint.Y))
-            resBuf.Add(New TypedValue(1040, _ExtBox.MinPoint.Z))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, _ExtBox.MinPoint.Y))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, _ExtBox.MinPoint.Z))
 
-            resBuf.Add(New TypedValue(1040, _ExtBox.MaxPoint.X))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, _ExtBox.MaxPoint.X))
 
-            resBuf.Add(New TypedValue(1040, _ExtBox.MaxPoint.Y))
-            resBuf.Add(New TypedValue(1040, _ExtBox.MaxPoint.Z))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, _ExtBox.MaxPoint.Y))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, _ExtBox.MaxPoint.Z))
 
-            resBuf.Add(New TypedValue(1000, "TINTRI1"))
-            resBuf.Add(New TypedValue(1071, _TriLst.Count))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "TINTRI1"))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataInteger32, _TriLst.Count))
 
             For Each TriObj As TinTriangle In _TriLst
-                resBuf.Add(New TypedValue(1071, TriObj.Id1))
-                resBuf.Add(New TypedValue(1071, TriObj.Id2))
-                resBuf.Add(New TypedValue(1071, TriObj.Id3))
+                resBuf.Add(New TypedValue(DxfCode.ExtendedDataInteger32, TriObj.Id1))
+                resBuf.Add(New TypedValue(DxfCode.ExtendedDataInteger32, TriObj.Id2))
+                resBuf.Add(New TypedValue(DxfCode.ExtendedDataInteger32, TriObj.Id3))
 
             Next TriObj
 
-            resBuf.Add(New TypedValue(1000, "TINPTS1"))
-            resBuf.Add(New TypedValue(1071, _PntLst.Count))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "TINPTS1"))
+            resBuf.Add(New TypedValue(DxfCode.ExtendedDataInteger32, _PntLst.Count))
             For Each PntObj As Point3d In _PntLst
 
-                resBuf.Add(New TypedValue(1040, PntObj.X))
-                resBuf.Add(New TypedValue(1040, PntObj.Y))
-                resBuf.Add(New TypedValue(1040, PntObj.Z))
+                resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, PntObj.X))
+                resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, PntObj.Y))
+                resBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, PntObj.Z))
 
             Next PntObj
 
