@@ -229,9 +229,9 @@ Public Class GeoBoreEditor
                 Dim ModVal As New List(Of Object)
                 ' Group code 1001 carries the application name and must come before the 1000
                 ' string entries that belong to it.
-                ModTyp.Add(1001)
+                ModTyp.Add(CInt(DxfCode.ExtendedDataRegAppName))
                 ModVal.Add(GeoBoreSupport.GeoDatNam)
-                ModTyp.Add(1000)
+                ModTyp.Add(CInt(DxfCode.ExtendedDataAsciiString))
                 ModVal.Add("NAME" & "¦" & BorNam.Text) 'Add Borehole Name First
                 'Set Header Attributes
                 Dim AtrLst As New Dictionary(Of String, String) 'For Attributes
@@ -244,7 +244,7 @@ Public Class GeoBoreEditor
                 For RowNdx As Integer = 0 To HdrGrd.RowCount - 2
                     HdrKey = CStr(HdrGrd(0, RowNdx).Value)
                     HdrVal = CStr(HdrGrd(1, RowNdx).Value)
-                    ModTyp.Add(1000)
+                    ModTyp.Add(CInt(DxfCode.ExtendedDataAsciiString))
                     ModVal.Add(HdrKey & "¦" & HdrVal)
                     ' Attribute keys are upper-cased, and a header field whose key is already
                     ' present, such as NAME or COLLAR, stays in the xdata only. North and

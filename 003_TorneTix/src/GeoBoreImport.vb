@@ -79,14 +79,14 @@ Public Class GeoBoreImport
                         Dim NoHdr As New List(Of String)({"NAME", "NORTH", "EAST", "COLLAR"})
                         Dim ModTyp As New List(Of Integer)
                         Dim ModVal As New List(Of Object)
-                        ModTyp.Add(1001) : ModVal.Add(GeoBoreSupport.GeoDatNam)
-                        ModTyp.Add(1000) : ModVal.Add("NAME" & "¦" & BorNam)
+                        ModTyp.Add(DxfCode.ExtendedDataRegAppName) : ModVal.Add(GeoBoreSupport.GeoDatNam)
+                        ModTyp.Add(DxfCode.ExtendedDataAsciiString) : ModVal.Add("NAME" & "¦" & BorNam)
                         Dim AtrLst As New Dictionary(Of String, String)
                         AtrLst.Add("NAME", BorNam)
                         AtrLst.Add("COLLAR", InsPnt.Z.ToString("0.00"))
                         For Each HdrKvp As KeyValuePair(Of String, String) In HdrDic
                             If Not NoHdr.Contains(HdrKvp.Key.ToUpper) Then
-                                ModTyp.Add(1000) : ModVal.Add(HdrKvp.Key & "¦" & HdrKvp.Value)
+                                ModTyp.Add(DxfCode.ExtendedDataAsciiString) : ModVal.Add(HdrKvp.Key & "¦" & HdrKvp.Value)
                                 AtrLst(HdrKvp.Key.ToUpper) = HdrKvp.Value
                             End If
                         Next

@@ -289,8 +289,8 @@ Public Class GeoBorePoints
         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Select Boreholes Process ...", True)
         ' DXF code 0 keeps only block references. Code 1001 keeps only those carrying borehole
         ' XData.
-        FilTyp.Add(New TypedValue(0, "INSERT"))
-        FilTyp.Add(New TypedValue(1001, GeoBoreSupport.GeoDatNam))
+        FilTyp.Add(New TypedValue(DxfCode.Start, "INSERT"))
+        FilTyp.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, GeoBoreSupport.GeoDatNam))
         Dim FilDat = New SelectionFilter(FilTyp.ToArray)
         Dim PmpRes As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(FilDat)
         If PmpRes.Status = PromptStatus.OK Then

@@ -94,7 +94,7 @@ Module GeoBoreSupport
             For Each eTypVal As TypedValue In eDatTbl
                 ' Matching only code 1000 skips the 1001 application name entry.
                 Select Case eTypVal.TypeCode
-                    Case 1000
+                    Case DxfCode.ExtendedDataAsciiString
                         eDatNam = eTypVal.Value.ToString
                         Dim HdrLis As New List(Of String)(eDatNam.Split("¦"))
                         ' Each string holds "key¦value". Text after a second ¦ is dropped, and of a
@@ -144,15 +144,15 @@ Module GeoBoreSupport
         Using BorLis As New ResultBuffer
             ' This layout is read back by GetBoreData. Values are joined with ¦, so a value
             ' containing ¦ splits into extra columns when read.
-            BorLis.Add(New TypedValue(1, "DataVers¦1"))
-            BorLis.Add(New TypedValue(1, "DataRows¦" & HolDat.Rows.Count.ToString))
-            BorLis.Add(New TypedValue(1, "DataCols¦" & HolDat.Columns.Count.ToString))
+            BorLis.Add(New TypedValue(DxfCode.Text, "DataVers¦1"))
+            BorLis.Add(New TypedValue(DxfCode.Text, "DataRows¦" & HolDat.Rows.Count.ToString))
+            BorLis.Add(New TypedValue(DxfCode.Text, "DataCols¦" & HolDat.Columns.Count.ToString))
             'make column names string
             Dim ColStr As String = ""
             For Each hChnClm As System.Data.DataColumn In HolDat.Columns
                 ColStr &= IIf(ColStr.Length > 0, "¦", "") & hChnClm.ColumnName
             Next
-            BorLis.Add(New TypedValue(1, ColStr))
+            BorLis.Add(New TypedValue(DxfCode.Text, ColStr))
             For Each hChnRow As DataRow In HolDat.Rows
                 Dim RowStr As String = ""
                 For Each RowDatObj As Object In hChnRow.ItemArray
@@ -163,7 +163,7 @@ Module GeoBoreSupport
                     End If
                     RowStr = RowStr & IIf(RowStr.Length > 0, "¦", "") & RowDatObj
                 Next
-                BorLis.Add(New TypedValue(1, RowStr))
+                BorLis.Add(New TypedValue(DxfCode.Text, RowStr))
             Next
             'open entity for write
             Dim EdtEnt As Entity = CType(PrcOid.GetObject(OpenMode.ForWrite), Entity)
@@ -236,8 +236,8 @@ Module GeoBoreSupport
         ' Only INSERT entities carrying XData for GeoDatNam are selected. SelectAll reports a
         ' status other than OK when none match, which gives an empty result.
         Dim SHPLis As New List(Of TypedValue)
-        SHPLis.Add(New TypedValue(0, "INSERT"))
-        SHPLis.Add(New TypedValue(1001, GeoDatNam))
+        SHPLis.Add(New TypedValue(DxfCode.Start, "INSERT"))
+        SHPLis.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, GeoDatNam))
         Dim SelFil As New SelectionFilter(SHPLis.ToArray)
         Dim SHPSet As PromptSelectionResult = ActEdt.SelectAll(SelFil)
         If SHPSet.Status = PromptStatus.OK Then
