@@ -178,16 +178,16 @@ Public Class PntConvBlock
         ' The dialog is hidden while picking in the drawing and shown again afterward.
         FormHide(ActEdt, Me, False)
         Dim DslTyp As New List(Of TypedValue)
-        DslTyp.Add(New TypedValue(0, "INSERT"))
+        DslTyp.Add(New TypedValue(DxfCode.Start, "INSERT"))
         ' A single "*" adds no name filter; several names are combined in an OR group.
         If BlkLst.SelectedItems.Count = 1 Then
-            If BlkLst.Text <> "*" Then DslTyp.Add(New TypedValue(2, SupExtBlockRec.BlockNames(BlkLst.Text)))
+            If BlkLst.Text <> "*" Then DslTyp.Add(New TypedValue(DxfCode.BlockName, SupExtBlockRec.BlockNames(BlkLst.Text)))
         Else
-            DslTyp.Add(New TypedValue(-4, "<OR"))
+            DslTyp.Add(New TypedValue(DxfCode.Operator, "<OR"))
             For Each DslSnm As String In BlkLst.SelectedItems
-                DslTyp.Add(New TypedValue(2, SupExtBlockRec.BlockNames(DslSnm)))
+                DslTyp.Add(New TypedValue(DxfCode.BlockName, SupExtBlockRec.BlockNames(DslSnm)))
             Next
-            DslTyp.Add(New TypedValue(-4, "OR>"))
+            DslTyp.Add(New TypedValue(DxfCode.Operator, "OR>"))
         End If
         EchoString(ActEdt, "DS> Select Blocks to process...", True)
         Dim DslFlt As New SelectionFilter(DslTyp.ToArray)

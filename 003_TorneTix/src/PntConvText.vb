@@ -384,7 +384,7 @@ Public Class PntConvText
       TpeStr &= ",LWPOLYLINE,POLYLINE,MLINE"
     End If
     Dim DxfCol As New List(Of TypedValue)
-    DxfCol.Add(New TypedValue(0, TpeStr))
+    DxfCol.Add(New TypedValue(DxfCode.Start, TpeStr))
     EchoString(ActEdt, "DS> Select " & TpeStr & " to process...", True)
     Dim SelFlt As New SelectionFilter(DxfCol.ToArray)
     Dim SelRes As PromptSelectionResult = ActEdt.GetSelection(SelFlt)

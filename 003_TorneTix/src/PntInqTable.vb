@@ -76,14 +76,14 @@ Public Class PntInqTable
 
                     Dim ResBuf As New ResultBuffer()
 
-                    ResBuf.Add(New TypedValue(1001, "DSCT_UPDATE"))
+                    ResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSCT_UPDATE"))
 
                     ' Four strings after the application name, in this order: table kind,
                     ' alignment, point group, title.
-                    ResBuf.Add(New TypedValue(1000, "PT1"))
-                    ResBuf.Add(New TypedValue(1000, AliLst.Text))
-                    ResBuf.Add(New TypedValue(1000, GrpLst.Text))
-                    ResBuf.Add(New TypedValue(1000, TitTxt.Text))
+                    ResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "PT1"))
+                    ResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, AliLst.Text))
+                    ResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, GrpLst.Text))
+                    ResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, TitTxt.Text))
 
                     ATblObj.XData = ResBuf
 

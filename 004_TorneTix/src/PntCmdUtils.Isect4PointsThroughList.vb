@@ -45,12 +45,12 @@ Partial Public Module PntCmdUtils
                 If MapDefault.PntPmtElv Then
                   Dim lPdo As PromptDoubleOptions = New PromptDoubleOptions(vbCrLf & "DS> Point Elevation:")
                   Dim lPdr As PromptDoubleResult = SupExtEditor.ActEdt.GetDouble(lPdo)
-                  If lPdr.Status = 5100 Then lSvyPnt.Elevation = lPdr.Value
+                  If lPdr.Status = PromptStatus.OK Then lSvyPnt.Elevation = lPdr.Value
                 End If
                 If MapDefault.PntPmtDes Then
                   Dim lPso As PromptStringOptions = New PromptStringOptions(vbCrLf & "DS> Point Description:")
                   Dim lPsr As PromptResult = SupExtEditor.ActEdt.GetString(lPso)
-                  If lPsr.Status = 5100 Then lSvyPnt.RawDescription = lPsr.StringResult
+                  If lPsr.Status = PromptStatus.OK Then lSvyPnt.RawDescription = lPsr.StringResult
                 End If
                 '
                 Dim lSvpLst As List(Of SurveyPoint) = New List(Of SurveyPoint)
@@ -90,7 +90,7 @@ Partial Public Module PntCmdUtils
         ' before it is drawn and projected.
         lRo1.UseAngleBase = False
         Dim lRr1 As PromptDoubleResult = SupExtEditor.ActEdt.GetAngle(lRo1)
-        If lRr1.Status = 5100 Then
+        If lRr1.Status = PromptStatus.OK Then
           Dim lAzm1 As Double = GenMath.Math2Azimuth(lRr1.Value)
           Call SupExtEditor.DrawArrow(SupExtEditor.ActEdt, lPbx1.PntLoc, lAzm1, 10)
           '
@@ -101,7 +101,7 @@ Partial Public Module PntCmdUtils
             lRo2.UseBasePoint = True
             lRo2.UseAngleBase = False
             Dim lRr2 As PromptDoubleResult = SupExtEditor.ActEdt.GetAngle(lRo2)
-            If lRr2.Status = 5100 Then
+            If lRr2.Status = PromptStatus.OK Then
               ' Starting from the origin gives the ByRef result a defined value before the call.
               Dim lIsect As Point3d : lIsect = Point3d.Origin
               Dim lAzm2 As Double = GenMath.Math2Azimuth(lRr2.Value)
@@ -118,12 +118,12 @@ Partial Public Module PntCmdUtils
                 If MapDefault.PntPmtElv Then
                   Dim lPdo As PromptDoubleOptions = New PromptDoubleOptions(vbCrLf & "DS> Point Elevation:")
                   Dim lPdr As PromptDoubleResult = SupExtEditor.ActEdt.GetDouble(lPdo)
-                  If lPdr.Status = 5100 Then lSvyPnt.Elevation = lPdr.Value
+                  If lPdr.Status = PromptStatus.OK Then lSvyPnt.Elevation = lPdr.Value
                 End If
                 If MapDefault.PntPmtDes Then
                   Dim lPso As PromptStringOptions = New PromptStringOptions(vbCrLf & "DS> Point Description:")
                   Dim lPsr As PromptResult = SupExtEditor.ActEdt.GetString(lPso)
-                  If lPsr.Status = 5100 Then lSvyPnt.RawDescription = lPsr.StringResult
+                  If lPsr.Status = PromptStatus.OK Then lSvyPnt.RawDescription = lPsr.StringResult
                 End If
                 '
                 Dim lSvpLst As List(Of SurveyPoint) = New List(Of SurveyPoint)
@@ -157,7 +157,7 @@ Partial Public Module PntCmdUtils
         lRo1.UseBasePoint = True
         lRo1.UseAngleBase = False
         Dim lRr1 As PromptDoubleResult = SupExtEditor.ActEdt.GetAngle(lRo1)
-        If lRr1.Status = 5100 Then
+        If lRr1.Status = PromptStatus.OK Then
           Dim lAzm1 As Double = GenMath.Math2Azimuth(lRr1.Value)
           Call SupExtEditor.DrawArrow(SupExtEditor.ActEdt, lPbx1.PntLoc, lAzm1, 10)
           '
@@ -167,7 +167,7 @@ Partial Public Module PntCmdUtils
             lRo2.UseBasePoint = True
             lRo2.BasePoint = lPbx2.PntLoc
             Dim lRr2 As PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(lRo2)
-            If lRr2.Status = 5100 Then
+            If lRr2.Status = PromptStatus.OK Then
               Dim lSvyPnt As SurveyPoint = New SurveyPoint
               Dim lValSvy As Boolean = False
               ' The radial point is marked before solving, so it stays visible even when no
@@ -194,7 +194,7 @@ Partial Public Module PntCmdUtils
                 '
                 Dim lPko As PromptPointOptions = New PromptPointOptions(vbCrLf & "DS> Pick Near Desired Point:")
                 Dim lPkr As PromptPointResult = SupExtEditor.ActEdt.GetPoint(lPko)
-                If lPkr.Status = 5100 Then
+                If lPkr.Status = PromptStatus.OK Then
                   ' Ties go to the first intersection. IIf evaluates both branches and returns
                   ' Object, which is converted to Point3d on assignment.
                   lPntLoc = IIf(SupExtMath.Distance(lPkr.Value, lIsect1, False) <= SupExtMath.Distance(lPkr.Value, lIsect2, False), lIsect1, lIsect2)
@@ -210,12 +210,12 @@ Partial Public Module PntCmdUtils
                 If MapDefault.PntPmtElv Then
                   Dim lPdo As PromptDoubleOptions = New PromptDoubleOptions(vbCrLf & "DS> Point Elevation:")
                   Dim lPdr As PromptDoubleResult = SupExtEditor.ActEdt.GetDouble(lPdo)
-                  If lPdr.Status = 5100 Then lSvyPnt.Elevation = lPdr.Value
+                  If lPdr.Status = PromptStatus.OK Then lSvyPnt.Elevation = lPdr.Value
                 End If
                 If MapDefault.PntPmtDes Then
                   Dim lPso As PromptStringOptions = New PromptStringOptions(vbCrLf & "DS> Point Description:")
                   Dim lPsr As PromptResult = SupExtEditor.ActEdt.GetString(lPso)
-                  If lPsr.Status = 5100 Then lSvyPnt.RawDescription = lPsr.StringResult
+                  If lPsr.Status = PromptStatus.OK Then lSvyPnt.RawDescription = lPsr.StringResult
                 End If
                 '
                 Dim lSvpLst As List(Of SurveyPoint) = New List(Of SurveyPoint)
@@ -248,14 +248,14 @@ Partial Public Module PntCmdUtils
         lRo1.UseBasePoint = True
         lRo1.BasePoint = lPbx1.PntLoc
         Dim lRr1 As PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(lRo1)
-        If lRr1.Status = 5100 Then
+        If lRr1.Status = PromptStatus.OK Then
           Dim lPbx2 As Points.PickPoint = Points.SelectPoint("DS> Base Point Two:", Nothing)
           If lPbx2.ValPik Then
             Dim lRo2 As PromptDistanceOptions = New PromptDistanceOptions(vbCrLf & "DS> Distance Two:")
             lRo2.UseBasePoint = True
             lRo2.BasePoint = lPbx2.PntLoc
             Dim lRr2 As PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(lRo2)
-            If lRr2.Status = 5100 Then
+            If lRr2.Status = PromptStatus.OK Then
               Dim lIsect1 As Point3d, lIsect2 As Point3d
               ' A True result always leads to a choice between the two returned points. A False
               ' result prints a message and creates nothing.
@@ -270,7 +270,7 @@ Partial Public Module PntCmdUtils
                 '
                 Dim lPko As PromptPointOptions = New PromptPointOptions(vbCrLf & "DS> Pick Near Desired Point:")
                 Dim lPkr As PromptPointResult = SupExtEditor.ActEdt.GetPoint(lPko)
-                If lPkr.Status = 5100 Then
+                If lPkr.Status = PromptStatus.OK Then
                   Dim lSvyPnt As SurveyPoint : lSvyPnt = New SurveyPoint
                   ' Ties go to the first intersection. IIf returns Object, which is converted to
                   ' Point3d here.
@@ -278,12 +278,12 @@ Partial Public Module PntCmdUtils
                   If MapDefault.PntPmtElv Then
                     Dim lPdo As PromptDoubleOptions = New PromptDoubleOptions(vbCrLf & "DS> Point Elevation:")
                     Dim lPdr As PromptDoubleResult = SupExtEditor.ActEdt.GetDouble(lPdo)
-                    If lPdr.Status = 5100 Then lSvyPnt.Elevation = lPdr.Value
+                    If lPdr.Status = PromptStatus.OK Then lSvyPnt.Elevation = lPdr.Value
                   End If
                   If MapDefault.PntPmtDes Then
                     Dim lPso As PromptStringOptions = New PromptStringOptions(vbCrLf & "DS> Point Description:")
                     Dim lPsr As PromptResult = SupExtEditor.ActEdt.GetString(lPso)
-                    If lPsr.Status = 5100 Then lSvyPnt.RawDescription = lPsr.StringResult
+                    If lPsr.Status = PromptStatus.OK Then lSvyPnt.RawDescription = lPsr.StringResult
                   End If
                   '
                   Dim lSvpLst As List(Of SurveyPoint) = New List(Of SurveyPoint)
@@ -332,7 +332,7 @@ Partial Public Module PntCmdUtils
           lPko.Keywords.Add("Radial")
           lPko.Keywords.Default = CStr(GenRegistry.RegGetValue("C3DTools", "PntLeaCmd", "UseMth", "Radial"))
           Dim lPkr As PromptResult = SupExtEditor.ActEdt.GetKeywords(lPko)
-          If lPkr.Status = 5100 Then
+          If lPkr.Status = PromptStatus.OK Then
             ' The keyword is saved as the next default even when it is Alignment. After a toggle,
             ' the next run therefore offers Alignment as the default rather than a placement
             ' method.
@@ -345,12 +345,12 @@ Partial Public Module PntCmdUtils
               Case "DISPLACEMENT"
                 Dim lCro As PromptPointOptions = New PromptPointOptions(vbCrLf & "DS> Base Point:")
                 Dim lCrr As PromptPointResult = SupExtEditor.ActEdt.GetPoint(lCro)
-                If lCrr.Status = 5100 Then
+                If lCrr.Status = PromptStatus.OK Then
                   Dim lPpo As PromptPointOptions = New PromptPointOptions(vbCrLf & "DS> Displacement Point:")
                   lPpo.UseBasePoint = True
                   lPpo.BasePoint = lCrr.Value
                   Dim lPpr As PromptPointResult = SupExtEditor.ActEdt.GetPoint(lPpo)
-                  If lPpr.Status = 5100 Then
+                  If lPpr.Status = PromptStatus.OK Then
                     Dim lAzm As Double = SupExtMath.Azimuth(lCrr.Value, lPpr.Value)
                     Dim lDis As Double = SupExtMath.Distance(lCrr.Value, lPpr.Value, False)
                     For Each lSvyPnt As SurveyPoint In lSvyLst
@@ -368,7 +368,7 @@ Partial Public Module PntCmdUtils
               Case "RADIAL"
                 Dim lPno As PromptPointOptions = New PromptPointOptions(vbCrLf & "DS> Center Point:")
                 Dim lPnr As PromptPointResult = SupExtEditor.ActEdt.GetPoint(lPno)
-                If lPnr.Status = 5100 Then
+                If lPnr.Status = PromptStatus.OK Then
                   Dim lPdo As PromptDistanceOptions = New PromptDistanceOptions(vbCrLf & "DS> Radius Distance:")
                   ' Zero and negative radii are refused at the prompt.
                   lPdo.AllowZero = False
@@ -376,7 +376,7 @@ Partial Public Module PntCmdUtils
                   lPdo.UseBasePoint = True
                   lPdo.BasePoint = lPnr.Value
                   Dim lPdr As PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(lPdo)
-                  If lPdr.Status = 5100 Then
+                  If lPdr.Status = PromptStatus.OK Then
                     For Each lSvyPnt As SurveyPoint In lSvyLst
                       ' Each label goes on the ray from the centre through its own point, at the
                       ' given radius, keeping the point's elevation. For example, centre (0,0),
@@ -406,7 +406,7 @@ Partial Public Module PntCmdUtils
     If lSvyLst.Count > 0 Then
       Dim lPko As PromptPointOptions = New PromptPointOptions(vbCrLf & "DS> Pick Near Starting Point: ")
       Dim lPkr As PromptPointResult = SupExtEditor.ActEdt.GetPoint(lPko)
-      If lPkr.Status = 5100 Then
+      If lPkr.Status = PromptStatus.OK Then
         Dim lPktLst As List(Of Autodesk.AutoCAD.Geometry.Point3d) = New List(Of Autodesk.AutoCAD.Geometry.Point3d)
         Dim lCurLoc As Autodesk.AutoCAD.Geometry.Point3d = lPkr.Value
         Dim lEndPic As Boolean = False

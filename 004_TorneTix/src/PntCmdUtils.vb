@@ -133,7 +133,7 @@ Partial Public Module PntCmdUtils
     ''' </summary>
     Public Sub ConvertExplode()
         Call SetCommandHelp(ActEdt(), "")
-        Dim Filter As New SelectionFilter({New TypedValue(0, "*")})
+        Dim Filter As New SelectionFilter({New TypedValue(DxfCode.Start, "*")})
         Dim ProxyNames As New List(Of String)(New String() {"ACAD_PROXY_ENTITY"})
         Call EchoString(ActEdt(), "DS> Select Objects to Explode & Analyze ...", True)
         Dim Input As PromptSelectionResult = ActEdt.GetSelection(Filter)
@@ -257,7 +257,7 @@ Partial Public Module PntCmdUtils
         ' --- Setup Lea Filter ---
         Dim Filter As New List(Of TypedValue)
         With Filter
-            .Add(New TypedValue(0, "LEADER,MULTILEADER,MTEXT,TEXT"))
+            .Add(New TypedValue(DxfCode.Start, "LEADER,MULTILEADER,MTEXT,TEXT"))
         End With
         Dim FltPRS As PromptSelectionResult
         Call EchoString(ActEdt(), "DS> Select Leaders & Additional Text/Mtext ...", True)
