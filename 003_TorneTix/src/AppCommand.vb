@@ -620,7 +620,7 @@ Public Class AppCommand
                     Dim CurExt As New Extents3d(CurMin, CurMax)
 
                     Dim SerTvc As New List(Of TypedValue)
-                    SerTvc.Add(New TypedValue(0, CurveSelect))
+                    SerTvc.Add(New TypedValue(DxfCode.Start, CurveSelect))
                     Dim Sfilt = New SelectionFilter(SerTvc.ToArray)
                     ' SelectCrossingWindow only sees what is displayed in the current view. A
                     ' curve off screen is not found, and the MText fallback below is used.

@@ -225,7 +225,7 @@ Public Class AppStartup : Implements IExtensionApplication
                         Dim BufDat As ResultBufferEnumerator = RetBuf.GetEnumerator : Do While BufDat.MoveNext
                             ' Group code 1005 holds a database handle. Each one is turned into an
                             ' ObjectId for the linked object, which is queued as well.
-                            Dim CurVal As TypedValue = BufDat.Current : If CurVal.TypeCode = 1005 Then : Dim VisGeoOid As ObjectId = SupExtObjectId.ObjMix2Oid(CurVal.Value) : AppSupport.AppUpdLst.Add(VisGeoOid)
+                            Dim CurVal As TypedValue = BufDat.Current : If CurVal.TypeCode = DxfCode.ExtendedDataHandle Then : Dim VisGeoOid As ObjectId = SupExtObjectId.ObjMix2Oid(CurVal.Value) : AppSupport.AppUpdLst.Add(VisGeoOid)
                             End If
                         Loop
                     End If
