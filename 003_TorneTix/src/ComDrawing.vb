@@ -450,8 +450,8 @@ Module ComDrawing
 
         ' - Add Handle in a Register App
         Dim XRegTyp() As Integer = New Integer(1) {}, XRegDat() As Object = New Object(1) {}
-        XRegTyp(0) = 1001 : XRegDat(0) = "DSMW_HANDREF"
-        XRegTyp(1) = 1005 : XRegDat(1) = SrcOid.Handle
+        XRegTyp(0) = AcadDb.DxfCode.ExtendedDataRegAppName : XRegDat(0) = "DSMW_HANDREF"
+        XRegTyp(1) = AcadDb.DxfCode.ExtendedDataHandle : XRegDat(1) = SrcOid.Handle
         SupExtEntity.XdataSet(NewPLn, XRegTyp, XRegDat)
       End If
     End If

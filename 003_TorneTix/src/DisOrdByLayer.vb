@@ -137,7 +137,7 @@ Public Class DisOrdByLayer
             For Each TmpVal As String In TmpDat.Split(",")
                 ' Each order is stored as one value per layer name. The names come from the
                 ' comma-joined string kept in memory.
-                TmpBuf.Add(New TypedValue(1003, TmpVal))
+                TmpBuf.Add(New TypedValue(DxfCode.ExtendedDataLayerName, TmpVal))
             Next
             SupExtDatabase.XRecordSet(ActDbs, DicNam, TmpKey, TmpBuf)
         End Using

@@ -302,12 +302,12 @@ Module DrwCmdUtils
                                                     ' before XData using it can be attached.
                                                     SupExtDatabase.RegAppAdd(SupExtDatabase.ActDbs, "DSCT_UPDATE")
                                                     Using aResBuf As New ResultBuffer
-                                                        aResBuf.Add(New TypedValue(1001, "DSCT_UPDATE"))
-                                                        aResBuf.Add(New TypedValue(1000, "PLG"))
-                                                        aResBuf.Add(New TypedValue(1000, "SAC"))
-                                                        aResBuf.Add(New TypedValue(1005, aOidStr.Handle))
-                                                        aResBuf.Add(New TypedValue(1005, aOidMid.Handle))
-                                                        aResBuf.Add(New TypedValue(1005, aOidEnd.Handle))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSCT_UPDATE"))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "PLG"))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "SAC"))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataHandle, aOidStr.Handle))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataHandle, aOidMid.Handle))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataHandle, aOidEnd.Handle))
                                                         ' Assigning XData replaces only this application's
                                                         ' group. A handle is written for every position even
                                                         ' when no point matched, so each handle keeps its
@@ -328,10 +328,10 @@ Module DrwCmdUtils
                                                     Next
                                                     SupExtDatabase.RegAppAdd(SupExtDatabase.ActDbs, "DSCT_UPDATE")
                                                     Using aResBuf As New ResultBuffer
-                                                        aResBuf.Add(New TypedValue(1001, "DSCT_UPDATE"))
-                                                        aResBuf.Add(New TypedValue(1000, "PLG"))
-                                                        aResBuf.Add(New TypedValue(1005, aOidStr.Handle))
-                                                        aResBuf.Add(New TypedValue(1005, aOidEnd.Handle))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSCT_UPDATE"))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "PLG"))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataHandle, aOidStr.Handle))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataHandle, aOidEnd.Handle))
                                                         aLin.XData = aResBuf
                                                     End Using
                                                 End Using
@@ -351,7 +351,7 @@ Module DrwCmdUtils
                                                     If aEntNxt.GetXDataForApplication("DSCS_LNKGEOUPD") IsNot Nothing Then
                                                         Using aResBuf As ResultBuffer = aEntNxt.GetXDataForApplication("DSCS_LNKGEOUPD")
                                                             For Each aTypVal2 As TypedValue In aResBuf
-                                                                If aTypVal2.TypeCode = 1005 Then
+                                                                If aTypVal2.TypeCode = DxfCode.ExtendedDataHandle Then
                                                                     SupExtObjectId.CheckAdd(aOidFlt, SupExtObjectId.ObjMix2Oid(aTypVal2.Value))
                                                                 End If
                                                             Next
@@ -360,9 +360,9 @@ Module DrwCmdUtils
                                                     SupExtObjectId.CheckAdd(aOidFlt, aNxtOid)
                                                     SupExtDatabase.RegAppAdd(SupExtDatabase.ActDbs, "DSCS_LNKGEOUPD")
                                                     Using aResBuf As New ResultBuffer
-                                                        aResBuf.Add(New TypedValue(1001, "DSCS_LNKGEOUPD"))
+                                                        aResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSCS_LNKGEOUPD"))
                                                         For Each aOidNxt As ObjectId In aOidFlt
-                                                            aResBuf.Add(New TypedValue(1005, aOidNxt.Handle))
+                                                            aResBuf.Add(New TypedValue(DxfCode.ExtendedDataHandle, aOidNxt.Handle))
                                                         Next
                                                         aEntNxt.XData = aResBuf
                                                     End Using

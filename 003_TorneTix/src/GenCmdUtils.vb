@@ -578,7 +578,7 @@ Public Module GenCmdUtils
           Case "Lines"
             SupExtEditor.ActEdt.WriteMessage(vbLf & "DS> Select (3) Lines in Desired Order ...")
             Dim lst = New List(Of Adb.TypedValue)
-            lst.Add(New Adb.TypedValue(0, "LINE"))
+            lst.Add(New Adb.TypedValue(Adb.DxfCode.Start, "LINE"))
             Dim flt = New Ade.SelectionFilter(lst.ToArray)
             Dim pso = SupExtEditor.ActEdt.GetSelection(flt)
             If pso.Status = Ade.PromptStatus.OK Then
@@ -1039,7 +1039,7 @@ Public Module GenCmdUtils
           Case "Set"
             Dim Frms As New List(Of Adb.TypedValue)
             SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Select ViewFrame Objects", True)
-            Frms.Add(New Adb.TypedValue(0, "AECC_VIEWFRAME"))
+            Frms.Add(New Adb.TypedValue(Adb.DxfCode.Start, "AECC_VIEWFRAME"))
             Dim Filt = New Ade.SelectionFilter(Frms.ToArray)
             Dim Pssr As Ade.PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(Filt)
             If Pssr.Status = Ade.PromptStatus.OK Then
