@@ -24,7 +24,7 @@ Module EpaSwmmCmdUtils
         Dim TpVls As New List(Of TypedValue)
         ' DXF group code 0 filters on entity type. The comma-separated list matches any of the
         ' three types.
-        TpVls.Add(New TypedValue(0, "AECC_CATCHMENT,AECC_FEATURE_LINE,LWPOLYLINE"))
+        TpVls.Add(New TypedValue(DxfCode.Start, "AECC_CATCHMENT,AECC_FEATURE_LINE,LWPOLYLINE"))
         Dim Sfil As New SelectionFilter(TpVls.ToArray)
         '
         Dim SpcIds As PromptSelectionResult = ActEdt.GetSelection(Sfil)

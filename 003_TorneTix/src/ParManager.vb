@@ -361,7 +361,7 @@ Public Class ParManager
                         ' At least three vertices are needed to form a selection polygon.
                         If NewVtx.Count > 2 Then
                             Dim Fls As New List(Of acd.TypedValue)
-                            Fls.Add(New acd.TypedValue(0, "TEXT,MTEXT"))
+                            Fls.Add(New acd.TypedValue(CInt(acd.DxfCode.Start), "TEXT,MTEXT"))
                             Dim Fil As New ace.SelectionFilter(Fls.ToArray)
                             ' Window polygon selection only finds objects visible in the current
                             ' view.

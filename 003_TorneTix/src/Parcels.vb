@@ -691,10 +691,10 @@ Public Module Parcels
    End Function
 
    Private Sub ObjectIds(ByVal ParObj As Parcel, ByVal ObjOids As List(Of ObjectId))
-      Dim XType As New List(Of Integer) From {1001}
+      Dim XType As New List(Of Integer) From {DxfCode.ExtendedDataRegAppName}
       Dim XData As New List(Of Object) From {DatAid}
       For Each ObjOid As ObjectId In ObjOids
-         XType.Add(1005) : XData.Add(ObjOid.Handle)
+         XType.Add(DxfCode.ExtendedDataHandle) : XData.Add(ObjOid.Handle)
       Next
       SupExtEntity.XdataSet(ParObj, XType.ToArray, XData.ToArray)
    End Sub

@@ -33,7 +33,7 @@ Public Module PlcCmdUtils
         Dim GNamRes As PromptResult = SupExtEditor.ActEdt.GetString(GNamOpt)
         If GNamRes.Status <> PromptStatus.OK Then Exit Select 'Jump to End Select
         'Get the Selection Set
-        Dim Flt As SelectionFilter = New SelectionFilter(New TypedValue() {New TypedValue(0, "LWPOLYLINE")})
+        Dim Flt As SelectionFilter = New SelectionFilter(New TypedValue() {New TypedValue(DxfCode.Start, "LWPOLYLINE")})
         Dim PrSSet As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(Flt)
         If PrSSet.Status <> PromptStatus.OK Then Exit Select 'Jump to End Select
         ' The "DSCG_" prefix marks groups owned by this command. List filters on it, and

@@ -151,7 +151,7 @@ Public Class PlcVolumes
         Dim FltLst As New List(Of TypedValue)
         ' DXF code 0 filters by entity type, so only lightweight polylines pass, and both volume
         ' methods read them as Polyline.
-        FltLst.Add(New TypedValue(0, "LWPOLYLINE"))
+        FltLst.Add(New TypedValue(DxfCode.Start, "LWPOLYLINE"))
         Dim SelTyp = New SelectionFilter(FltLst.ToArray)
         '
         Dim SelSet = SupExtEditor.ActEdt.GetSelection(SelTyp)

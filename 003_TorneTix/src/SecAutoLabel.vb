@@ -106,7 +106,7 @@ Public Class SecAutoLabel
 
                 If HasAppId(ActDbs, SecTag) Then
                     Dim tvCol As New List(Of TypedValue)
-                    tvCol.Add(New TypedValue(1001, SecTag))
+                    tvCol.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, SecTag))
 
                     Dim Fil As New SelectionFilter(tvCol.ToArray)
 
@@ -123,12 +123,12 @@ Public Class SecAutoLabel
                                 ' the station text.
                                 Dim Dat As Array = Ent.GetXDataForApplication(SecTag).AsArray
 
-                                If CType(Dat(2), TypedValue).TypeCode = 1000 Then      '// Alignment Name
+                                If CType(Dat(2), TypedValue).TypeCode = DxfCode.ExtendedDataAsciiString Then      '// Alignment Name
                                     ' Alignment names are compared without regard to case.
                                     If CType(Dat(2), TypedValue).Value.ToString.ToUpper = AliInf.AliNam.ToUpper Then
                                         Rtn = True
                                     End If
-                                ElseIf CType(Dat(2), TypedValue).TypeCode = 1005 Then  '// Alignment Oid
+                                ElseIf CType(Dat(2), TypedValue).TypeCode = DxfCode.ExtendedDataHandle Then  '// Alignment Oid
                                     Dim AliOid As String = CType(Dat(2), TypedValue).Value.ToString
                                     Dim AliHnd As Long = Long.Parse(AliOid, Globalization.NumberStyles.HexNumber)
                                     If AliHnd = AliInf.HorOid.Handle.Value Then
