@@ -361,9 +361,8 @@ Bypass: If GenStrings.IsInvalid(RtnStr) Then
 
             ' Report the error
         Else
-            ' Style 48 is the exclamation icon. Only the first failed check is shown, because each
-            ' check jumps straight here.
-            MsgBox(RtnStr, 48, Text)
+            ' Only the first failed check is shown, because each check jumps straight here.
+            MsgBox(RtnStr, MsgBoxStyle.Exclamation, Text)
         End If
 
     End Sub
