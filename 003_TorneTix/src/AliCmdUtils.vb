@@ -47,7 +47,7 @@ Friend Module AliCmdUtils
         DotNetSupp.GenRegistry.RegPutValue("C3DTools", RegKey, "StaVal", StaValPmt.Value)
         Dim FltTyp As List(Of TypedValue) = New List(Of TypedValue)
         ' Group code 0 restricts the selection to these DXF entity types.
-        FltTyp.Add(New TypedValue(CType(0, Integer), "AECC_FEATURE_LINE,ARC,LINE,LWPOLYLINE,POLYLINE"))
+        FltTyp.Add(New TypedValue(DxfCode.Start, "AECC_FEATURE_LINE,ARC,LINE,LWPOLYLINE,POLYLINE"))
         Dim CrvFlt As SelectionFilter = New SelectionFilter(FltTyp.ToArray)
         Dim CrvVal As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(CrvFlt)
         If CrvVal.Status = PromptStatus.OK Then
@@ -259,7 +259,7 @@ Friend Module AliCmdUtils
         If PriVal.Status <> PromptStatus.OK Then Exit Sub
 
         Dim DatTyp As List(Of TypedValue) = New List(Of TypedValue)
-        DatTyp.Add(New TypedValue(CType(0, Integer), "AECC_ALIGNMENT"))
+        DatTyp.Add(New TypedValue(DxfCode.Start, "AECC_ALIGNMENT"))
         SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Select Alignments to Join ...", True)
         Dim CogPntFlt As SelectionFilter = New SelectionFilter(DatTyp.ToArray)
         Dim AliVal As PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(CogPntFlt)
@@ -475,10 +475,10 @@ Friend Module AliCmdUtils
             If SupExtDatabase.HasAppId(SupExtDatabase.ActDbs, "DSCT_UPDATE") Then
                 Dim FltArg(1) As TypedValue
                 Dim ObjVal As List(Of ObjectId) = New List(Of ObjectId)
-                FltArg.SetValue(New TypedValue(CType(0, Integer), "AECC_COGO_POINT"), 0)
+                FltArg.SetValue(New TypedValue(DxfCode.Start, "AECC_COGO_POINT"), 0)
                 ' Group code 1001 in the filter selects only COGO points that carry xdata for
                 ' this application.
-                FltArg.SetValue(New TypedValue(CType(1001, Integer), "DSCT_UPDATE"), 1)
+                FltArg.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSCT_UPDATE"), 1)
                 Dim FltXda As SelectionFilter = New SelectionFilter(FltArg)
                 Dim ResSet As PromptSelectionResult = SupExtEditor.ActEdt.SelectAll(FltXda)
                 If ResSet.Status = PromptStatus.OK Then

@@ -12,7 +12,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         AttributeTag = 2
         ShapeName = 2
         SymbolTableRecordName = 2
-        XTextString = 3
         AttributeInitialValue = 3
         SymbolTableName = 2
         LinetypeName = 6
@@ -47,8 +46,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ExtendedDataInteger16 = 1070
         ExtendedDataInteger32 = 1071
         LayoutName = 410
-        ''' <summary>A string argument of a command list handed to the command line (the host's RTSTR).</summary>
-        LispFunction = 5005
     End Enum
 
     Public Structure TypedValue
