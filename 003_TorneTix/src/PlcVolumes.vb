@@ -619,7 +619,7 @@ Public Class PlcVolumes
                     MaxVol = CDbl(GraItm.Item2)
                 Next
                 '
-                Dim ElvCol As Integer = CInt(8)
+                Dim ElvCol As Integer = 8
                 ' This is the gap, in block units, between the grid ends and the labels.
                 Dim ElvOff As Double = 0.1
                 Dim ElvIro As Double = DotNetSupp.GenDouble.RoundBy(MinElv, -DotNetSupp.GenStrings.ToDouble(ElvInc.Text))
@@ -655,7 +655,7 @@ Public Class PlcVolumes
                 '
                 For VolPos As Double = 0.0 To StaVol Step DotNetSupp.GenStrings.ToDouble(HorDiv.Text)
                     '
-                    Dim VolCol As Integer = CInt(8)
+                    Dim VolCol As Integer = 8
                     ' There is one grid line per HorDiv of volume, so the lines sit one block unit
                     ' apart.
                     Dim VolOff As Double = DotNetSupp.GenDouble.DivideBy(VolPos, DotNetSupp.GenStrings.ToDouble(HorDiv.Text))
@@ -668,7 +668,7 @@ Public Class PlcVolumes
                 '
                 For VolPos As Double = 0.0 To StaVol Step DotNetSupp.GenDouble.MultiplyBy(DotNetSupp.GenStrings.ToDouble(HorDiv.Text), 5)
                     '
-                    Dim VolCol As Integer = CInt(8)
+                    Dim VolCol As Integer = 8
                     ' Labels go on every fifth grid line and show the undivided volume.
                     Dim VolOff As Double = DotNetSupp.GenDouble.DivideBy(VolPos, DotNetSupp.GenStrings.ToDouble(HorDiv.Text))
                     Dim VolTxt As MText = SupExtBlockRec.AddMtext(BlkTbl, New Point3d(VolOff, ElvIro - DotNetSupp.GenDouble.MultiplyBy(ElvOff, 2), 0), 0, AttachmentPoint.TopCenter, VolPos.ToString("0.0")).GetObject(OpenMode.ForWrite)
