@@ -84,7 +84,7 @@ Public Class PlcShapeRead
                                 If ElvLst.SelectedIndex > -1 Then
                                     Select Case True
                                         Case TypeOf FldDic(ElvNam) Is String
-                                            EnlNam = CStr(FldDic(ElvNam))
+                                            EnlNam = FldDic(ElvNam)
                                             EnlNam = GenStrings.StripAlpha(GenStrings.StripSpaces(EnlNam))
                                             PlcLrg.Elevation = GenStrings.ToDouble(EnlNam)
                                         Case Else
