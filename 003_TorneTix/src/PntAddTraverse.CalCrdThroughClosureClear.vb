@@ -290,16 +290,16 @@ Partial Public Class PntAddTraverse
                         'Fill List of Points
                         Dim Pts As New List(Of SurveyPoint)
                         For Rec As Integer = 0 To WrkGrd.Rows.Count - 2
-                            Dim Temp As New SurveyPoint
+                            Dim SurPnt As New SurveyPoint
                             ' Coordinates come from the Raw columns. The description fills both
                             ' the raw and the full description.
-                            Temp.Point = WrkGrd.Item("StoPnt", Rec).Value
-                            Temp.Northing = WrkGrd.Item("RawNor", Rec).Value
-                            Temp.Easting = WrkGrd.Item("RawEas", Rec).Value
-                            Temp.Elevation = WrkGrd.Item("RawElv", Rec).Value
-                            Temp.RawDescription = WrkGrd.Item("PntDes", Rec).Value
-                            Temp.FullDescription = WrkGrd.Item("PntDes", Rec).Value
-                            Pts.Add(Temp)
+                            SurPnt.Point = WrkGrd.Item("StoPnt", Rec).Value
+                            SurPnt.Northing = WrkGrd.Item("RawNor", Rec).Value
+                            SurPnt.Easting = WrkGrd.Item("RawEas", Rec).Value
+                            SurPnt.Elevation = WrkGrd.Item("RawElv", Rec).Value
+                            SurPnt.RawDescription = WrkGrd.Item("PntDes", Rec).Value
+                            SurPnt.FullDescription = WrkGrd.Item("PntDes", Rec).Value
+                            Pts.Add(SurPnt)
                         Next
 
                         'Write File
