@@ -330,7 +330,7 @@ Module ParCmdUtils
                             ' misclosure gives 1/20000; one that shows as 0.0000 closes, 1/Infinity.
                             Dim cloRat As String = If(cloDis < 0.00005, "Infinity", CInt(totDis / cloDis).ToString())
                             Dim cloTxt As String = "CloAzi: " & GenFormat.FmtDmsAng(cloAzi, 0) & " CloDis: " & cloDis.ToString("n4")
-                            Dim totTxt As String = "TotDis: " & totDis.ToString("n4") & " CloRat: 1/" & cloRat.ToString()
+                            Dim totTxt As String = "TotDis: " & totDis.ToString("n4") & " CloRat: 1/" & cloRat
                             SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> " & cloTxt, True)
                             SupExtEditor.EchoString(SupExtEditor.ActEdt(), "DS> " & totTxt, True)
                             ' Closure lines start with ";" so a script run treats them as
