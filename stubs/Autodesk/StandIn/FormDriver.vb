@@ -8,7 +8,7 @@ Namespace Autodesk.StandIn
     ''' Modal dialogs (Application.ShowModalDialog) take the next handler queued with OnNextDialog: it runs once the dialog is
     ''' shown, inside its modal loop, and may set controls and PerformClick; a dialog still open afterwards is closed (Cancel).
     ''' A dialog with no handler queued is closed at once with Cancel. A window the program shows modally itself (its own
-    ''' Form.ShowDialog, Visual Basic's InputBox) takes the next handler queued the same way, else Cancel (FormDriver.own.vb).
+    ''' Form.ShowDialog, Visual Basic's InputBox) takes the next handler queued the same way, else Cancel (FormDriver.ModalWindows.vb).
     ''' Message boxes (MsgBox, MessageBox.Show) are answered by a WinForms timer with the next answer queued by
     ''' AnswerNextMessageBox, else with their first button; each is echoed.
     ''' </summary>

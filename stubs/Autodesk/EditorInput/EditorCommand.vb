@@ -1,4 +1,4 @@
-' Stand-in for the host's .NET API (Autodesk.AutoCAD.EditorInput): Editor.Command, the host's own commands run from code; of them the stand-in has FILLET here, -LANDXMLIN (EditorCommand.ali2.vb), ARC/LINE/ERASE (EditorCommand.cmd13.vb), the two parcel label commands (EditorCommand.cmd9.vb) and the feature line commands JOINFEATURES/OFFSETFEATURE (EditorCommand.fea.vb).
+' Stand-in for the host's .NET API (Autodesk.AutoCAD.EditorInput): Editor.Command, the host's own commands run from code; of them the stand-in has FILLET here, -LANDXMLIN (EditorCommand.LandXmlIn.vb), ARC/LINE/ERASE (EditorCommand.ArcLineErase.vb), the two parcel label commands (EditorCommand.ParcelLabels.vb) and the feature line commands JOINFEATURES/OFFSETFEATURE (EditorCommand.FeatureLines.vb).
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
