@@ -118,7 +118,7 @@ Public Class ContoursDialogTests
     End Sub
 
     Private Shared Function TempDir() As String
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw4-" & Guid.NewGuid().ToString("N"))
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Dir)
         Return Dir
     End Function

@@ -317,7 +317,7 @@ Public Class EntityDataDialogTests
     Public Sub TagControlDetails()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Ids As ObjectId() = {AddPoly(Doc, False, 0, 0, 100, 0), AddPoly(Doc, False, 0, 15, 10, 15)}
-        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig3_" & Guid.NewGuid().ToString("N") & ".dwg")
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig_" & Guid.NewGuid().ToString("N") & ".dwg")
         Doc.Database.SaveAs(Fil, DwgVersion.Current)
         Dim Txt As String = IO.File.ReadAllText(Fil)
         Dim Spc As String = SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database).Handle.ToString()

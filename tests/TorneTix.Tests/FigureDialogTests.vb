@@ -143,7 +143,7 @@ Public Class FigureDialogTests
     <Fact>
     Public Sub FieldUpdateRefreshesTextFields()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig3_" & Guid.NewGuid().ToString("N"))
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Dir)
         Doc.Database.SaveAs(IO.Path.Combine(Dir, "First.dwg"), DwgVersion.Current)
         Dim Oid As ObjectId
@@ -231,7 +231,7 @@ Public Class FigureDialogTests
             Next
             T.Commit()
         End Using
-        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".fef")
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig_" & Guid.NewGuid().ToString("N") & ".fef")
         FormDriver.ClearFileDialogs()
         FormDriver.AnswerNextFileDialog(Fil)
         HostIOFeed("eXport", "ALL")
@@ -255,7 +255,7 @@ Public Class FigureDialogTests
     <Fact>
     Public Sub FeatureLinesExportImportCommaCulture()
         Dim Cul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".fef")
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig_" & Guid.NewGuid().ToString("N") & ".fef")
         Try
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
             Dim Doc As Document = TestHost.NewDrawing()

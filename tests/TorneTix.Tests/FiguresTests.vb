@@ -980,7 +980,7 @@ Public Class FiguresTests
         Dim Doc As Document = TestHost.NewDrawing()
         Dim A As ObjectId = AddPoly(Doc, False, 0, 0, 10, 0)
         Dim B As ObjectId = AddPoly(Doc, False, 0, 5, 10, 5)
-        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig2_" & Guid.NewGuid().ToString("N") & ".dwg")
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "fig_" & Guid.NewGuid().ToString("N") & ".dwg")
         Doc.Database.SaveAs(Fil, DwgVersion.Current)
         ' Two labels written into model space of the file: handle 100 on A, 101 on B.
         Dim Txt As String = IO.File.ReadAllText(Fil)

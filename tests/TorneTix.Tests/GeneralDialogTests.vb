@@ -93,7 +93,7 @@ Public Class GeneralDialogTests
     <Fact>
     Public Sub SymbolLibraryDownload()
         TestHost.NewDrawing()
-        Dim Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw4-sym-" & Guid.NewGuid().ToString("N"))
+        Dim Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw-sym-" & Guid.NewGuid().ToString("N"))
         Dim LibDir As String = IO.Path.Combine(Root, "lib")
         Dim Sym As String = IO.Path.Combine(Root, "sym")
         IO.Directory.CreateDirectory(IO.Path.Combine(LibDir, "Trees"))
@@ -126,7 +126,7 @@ Public Class GeneralDialogTests
     <Fact>
     Public Sub DrawingSearchFindsAlignment()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw4-dwg-" & Guid.NewGuid().ToString("N"))
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw-dwg-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Dir)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Autodesk.Civil.DatabaseServices.Alignment.Create(Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument, "Main Street", "", "0", "Standard", "Standard")

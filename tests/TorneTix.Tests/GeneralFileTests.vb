@@ -14,7 +14,7 @@ Public Class GeneralFileTests
     End Function
 
     Private Shared Function TempFile(ByVal Name As String) As String
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw3-tests")
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "drw-tests")
         IO.Directory.CreateDirectory(Dir)
         Return IO.Path.Combine(Dir, Name)
     End Function

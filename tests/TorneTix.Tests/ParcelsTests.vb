@@ -214,7 +214,7 @@ Public Class ParcelsTests
     ' ParDedInp: from 0,0 bearing N90E 100 then N0E 100, End: two lines drawn, closure reported, script written.
     <Fact>
     Public Sub DeedEntryDrawsCalls()
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par2deed")
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pardeed")
         IO.Directory.CreateDirectory(Dir)
         Dim Doc As Document = TestHost.NewDrawing("LOT9", "0,0", "190", "100", "100", "100", "End")
         Application.SetSystemVariable("DWGPREFIX", Dir & IO.Path.DirectorySeparatorChar)
@@ -326,7 +326,7 @@ Public Class ParcelsTests
         Dim Doc As Document = TestHost.NewDrawing()
         AddParcel(Doc, "S1|A", 0, 0, 10, 0, 10, 10, 0, 10)
         AddParcel(Doc, "S1|B", 20, 0, 40, 0, 40, 20, 20, 20)
-        Dim Csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N") & ".csv")
+        Dim Csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "par_" & Guid.NewGuid().ToString("N") & ".csv")
         ShowDialog(New ParSumReport(), Sub(F As ParSumReport)
                                            FormDriver.ClearFileDialogs()
                                            FormDriver.AnswerNextFileDialog(Csv)
@@ -420,7 +420,7 @@ Public Class ParcelsTests
     ' the "Parcel" field and the sites from the "Site" field, they come back as S1|A and S2|B, same areas.
     <Fact>
     Public Sub ShapefileWriteThenRead()
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Dir)
         Dim Shp As String = IO.Path.Combine(Dir, "LOTS.shp")
         Dim Doc As Document = TestHost.NewDrawing()
@@ -458,7 +458,7 @@ Public Class ParcelsTests
     ' ParDetRep: parcel S1 | A reports its extended field Unclassified|OWNER as SMITH (each field defined once).
     <Fact>
     Public Sub ShapefileFieldInDetailReport()
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3_" & Guid.NewGuid().ToString("N"))
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par_" & Guid.NewGuid().ToString("N"))
         Dim Shp As String = IO.Path.Combine(IO.Directory.CreateDirectory(Dir).FullName, "LOTS.shp")
         Using ShpFil As New ShapeFile
             ShpFil.Create(Shp, ShapeSupport.ShapeType.Polygon)
@@ -576,7 +576,7 @@ Public Class ParcelsTests
                                             OkAfter = F.Accept.Enabled
                                         End Sub)
         ' A shapefile header of point type (file code 9994 big-endian, shape type 1 at byte 32).
-        Dim Pnt As String = IO.Path.Combine(IO.Path.GetTempPath(), "par3pnt.shp")
+        Dim Pnt As String = IO.Path.Combine(IO.Path.GetTempPath(), "parpnt.shp")
         Dim Hdr(99) As Byte
         Hdr(2) = &H27 : Hdr(3) = &HA : Hdr(32) = 1
         IO.File.WriteAllBytes(Pnt, Hdr)

@@ -176,7 +176,7 @@ Public Class PointsDialogTests
 
     ''' <summary>A point file in the temporary folder with the given lines.</summary>
     Private Shared Function TmpFile(ByVal Name As String, ParamArray Lines As String()) As String
-        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-" & Name)
+        Dim Fil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-" & Name)
         IO.File.WriteAllLines(Fil, Lines)
         Return Fil
     End Function
@@ -187,7 +187,7 @@ Public Class PointsDialogTests
         TestHost.NewDrawing()
         Dim FilA As String = TmpFile("cmb-a.auf", "1,10,20,5,A", "2,11,21,6,B")
         Dim FilB As String = TmpFile("cmb-b.auf", "2,12,22,7,BB", "3,13,23,8,C")
-        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-cmb-out.auf")
+        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-cmb-out.auf")
         If IO.File.Exists(OutFil) Then IO.File.Delete(OutFil)
         Drive(New PntFileCombine(), Sub(F)
                                         FormDriver.AnswerNextFileDialog(FilA, FilB)
@@ -236,7 +236,7 @@ Public Class PointsDialogTests
     Public Sub ConvertPointFile()
         TestHost.NewDrawing()
         Dim Inp As String = TmpFile("cnv-in.auf", "7,100,200,10,MH", "8,110,210,11,CB")
-        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-cnv-out.csv")
+        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-cnv-out.csv")
         If IO.File.Exists(OutFil) Then IO.File.Delete(OutFil)
         Dim Shown As Integer
         Drive(New PntFileConvert(), Sub(F)
@@ -678,7 +678,7 @@ Public Class PointsDialogTests
     Public Sub ShapeWriteAndRead()
         Dim Doc As Document = TestHost.NewDrawing()
         AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31, "POLE"})
-        Dim Shp As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-shape.shp")
+        Dim Shp As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-shape.shp")
         Dim Cols As New List(Of String)
         Drive(New PntShapeWrite(), Sub(F)
                                        F.GrpLst.Text = "_All Points"
@@ -814,11 +814,11 @@ Public Class PointsDialogTests
     Public Sub HarvestPointsToCsv()
         Dim Src As Document = TestHost.NewDrawing()
         AddCogos(Src, {10, 20, 30, "TREE"})
-        Dim Dwg As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-harvest.dwg")
+        Dim Dwg As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-harvest.dwg")
         If IO.File.Exists(Dwg) Then IO.File.Delete(Dwg)
         Src.Database.SaveAs(Dwg, DwgVersion.Current)
         Dim Auf As String = TmpFile("harvest.auf", "7,100,200,10,MH")
-        Dim Csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-harvest.csv")
+        Dim Csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-harvest.csv")
         If IO.File.Exists(Csv) Then IO.File.Delete(Csv)
         TestHost.NewDrawing()
         Try
@@ -832,13 +832,13 @@ Public Class PointsDialogTests
                                         End Sub)
             Dim Lines As String() = IO.File.ReadAllLines(Csv)
             Assert.StartsWith("Point,Northing,Easting,Elevation,RawDescription,", Lines(0))
-            Assert.Contains(Lines, Function(L) L.StartsWith("1,20,10,30,TREE,") AndAlso L.Contains("pts3-harvest.dwg"))
-            Assert.Contains(Lines, Function(L) L.StartsWith("7,100,200,10,MH,") AndAlso L.Contains("pts3-harvest.auf"))
+            Assert.Contains(Lines, Function(L) L.StartsWith("1,20,10,30,TREE,") AndAlso L.Contains("pts-harvest.dwg"))
+            Assert.Contains(Lines, Function(L) L.StartsWith("7,100,200,10,MH,") AndAlso L.Contains("pts-harvest.auf"))
             Assert.Contains("DS> Total of (2) points written to file.", TestHost.Output.ToString())
             ' A point described "TREE, OAK" keeps its description in one quoted column.
             Src = TestHost.NewDrawing()
             AddCogos(Src, {10, 20, 30, "TREE, OAK"})
-            Dwg = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-comma-" & Guid.NewGuid().ToString("N") & ".dwg")
+            Dwg = IO.Path.Combine(IO.Path.GetTempPath(), "pts-comma-" & Guid.NewGuid().ToString("N") & ".dwg")
             Src.Database.SaveAs(Dwg, DwgVersion.Current)
             Csv = IO.Path.ChangeExtension(Dwg, ".csv")
             TestHost.NewDrawing()
@@ -862,7 +862,7 @@ Public Class PointsDialogTests
     Public Sub HarvestStatusFreeRange()
         Dim Auf As String = TmpFile("status.auf", "1,100,200,10,MH", "2,110,200,10,MH", "3,120,200,10,MH")
         Dim Mix As String = TmpFile("mixed.auf", "A1,100,200,10,MH", "5,110,200,10,MH")
-        Dim Htm As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-status-" & Guid.NewGuid().ToString("N") & ".htm")
+        Dim Htm As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-status-" & Guid.NewGuid().ToString("N") & ".htm")
         TestHost.NewDrawing()
         Try
             Drive(New PntFileHarvest(), Sub(F)

@@ -328,7 +328,7 @@ Public Class PointsTests
     Public Sub ExportPointFile()
         Dim Doc As Document = TestHost.NewDrawing()
         AddCogos(Doc, {10, 20, 30, "TREE"}, {11, 21, 31, "POLE"})
-        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts2-export.auf")
+        Dim OutFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-export.auf")
         If IO.File.Exists(OutFil) Then IO.File.Delete(OutFil)
         FormDriver.Drive(New PntFileExport(), Sub(F)
                                                   Ctl(Of System.Windows.Forms.ComboBox)(F, "GrpLst").Text = "_All Points"
@@ -342,7 +342,7 @@ Public Class PointsTests
     <Fact>
     Public Sub ImportPointFile()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim InpFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts2-import.auf")
+        Dim InpFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-import.auf")
         IO.File.WriteAllLines(InpFil, {"7,100,200,10,MH", "8,110,210,11,CB"})
         FormDriver.Drive(New PntFileImport(), Sub(F)
                                                   Ctl(Of System.Windows.Forms.TextBox)(F, "InpFil").Text = InpFil
@@ -358,7 +358,7 @@ Public Class PointsTests
     <Fact>
     Public Sub PointFileReadsBackItsOwnExport()
         For Each Ext As String In {".pro", ".cal"}
-            Dim FilNam As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts2-round" & Ext)
+            Dim FilNam As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-round" & Ext)
             Dim Spt As New SurveyPoint() With {.Point = "7", .Northing = 100, .Easting = 200, .Elevation = 10, .RawDescription = "MH"}
             Dim OutFil As New PointFile() With {.SurveyPoints = New List(Of SurveyPoint)({Spt})}
             Assert.True(OutFil.Export(FilNam))
@@ -519,7 +519,7 @@ Public Class PointsTests
     <Fact>
     Public Sub HyperLinkImages()
         Dim Doc As Document = TestHost.NewDrawing("Relative", "No", "", "All")
-        Dim Fol As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-images")
+        Dim Fol As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-images")
         IO.Directory.CreateDirectory(Fol)
         IO.File.WriteAllBytes(IO.Path.Combine(Fol, "123.jpg"), {0})
         GenRegistry.RegPutValue("C3DTools", "PntHypDes", "ImgFol", Fol)
@@ -784,7 +784,7 @@ Public Class PointsTests
     <Fact>
     Public Sub HyperLinkMissingImage()
         Dim Doc As Document = TestHost.NewDrawing("Relative", "No", "", "All")
-        Dim Fol As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts3-images")
+        Dim Fol As String = IO.Path.Combine(IO.Path.GetTempPath(), "pts-images")
         IO.Directory.CreateDirectory(Fol)
         GenRegistry.RegPutValue("C3DTools", "PntHypDes", "ImgFol", Fol)
         Dim Ids As List(Of ObjectId) = AddCogos(Doc, {1, 1, 0, "PHOTO-999"})
