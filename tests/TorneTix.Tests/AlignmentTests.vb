@@ -722,7 +722,7 @@ Public Class AlignmentTests
         ' the picked rows saved (TbrSav) and loaded back (TbrLod) into the emptied grid: all three, the station 0 row too
         Doc = TestHost.NewDrawing()
         HostIO.Feed({FiguresTests.GradedFeature(Doc, False, {0, 0, 60, 0, 100, 0}, 1, 0, {10, 11, 13}).Handle.ToString()})
-        Dim ProFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "i70-" & Guid.NewGuid().ToString("N") & ".pro")
+        Dim ProFil As String = IO.Path.Combine(IO.Path.GetTempPath(), "pro-" & Guid.NewGuid().ToString("N") & ".pro")
         FormDriver.OnNextDialog(Sub(F As WF.Form)
                                     ToolItem(Of WF.ToolStripButton)(F, "DesPik").PerformClick()
                                     FormDriver.AnswerNextFileDialog(ProFil)

@@ -99,7 +99,7 @@ Public Class HostRuntimeTests
     <Fact>
     Public Sub SymbolDoubleClickInserts()
         Dim Doc As Document = TestHost.NewDrawing("5,6", "", "", "")
-        Dim Sym As String = IO.Path.Combine(IO.Path.GetTempPath(), "i18-sym-" & Guid.NewGuid().ToString("N"))
+        Dim Sym As String = IO.Path.Combine(IO.Path.GetTempPath(), "sym-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(IO.Path.Combine(Sym, "Trees"))
         Using Db As New Database(True, True)
             Using Tr As Transaction = Db.TransactionManager.StartTransaction()
