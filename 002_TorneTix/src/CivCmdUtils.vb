@@ -278,7 +278,7 @@ Module CivCmdUtils
                                 PromptOutput(TagDataGrid)
                             End Using
                             '================================================================================
-                        Case "Figure"
+                        Case "Follow"
                             Dim PicOpt As New PromptEntityOptions(vbLf & "DS> Select Linear Object:")
                             Dim PicRes As PromptEntityResult = ActEdt.GetEntity(PicOpt)
                             If Not PicRes.Status = PromptStatus.OK Then
@@ -289,6 +289,13 @@ Module CivCmdUtils
                                     Dim Ent As Autodesk.AutoCAD.DatabaseServices.Entity = PicRes.ObjectId.GetObject(OpenMode.ForRead)
                                     Dim Cur As Autodesk.AutoCAD.DatabaseServices.Curve = Ent
                                     Dim Vrtx3d As Point3dCollection = Ent.Points(-1)
+                                    ' The collected tags whose anchors lie on the line, in their order along it.
+                                    For Each ObjId As ObjectId In Coll
+                                        If Cur.GetClosestPointTo(PosNamDic(ObjId), False).DistanceTo(PosNamDic(ObjId)) < 0.001 Then
+                                            Renum.Add(ObjId)
+                                        End If
+                                    Next ObjId
+                                    Renum = Renum.OrderBy(Function(ObjId) Cur.GetDistAtPoint(Cur.GetClosestPointTo(PosNamDic(ObjId), False))).ToList
                                     Trans.Commit()
                                 End Using
                                 If RevSel = "Yes" Then

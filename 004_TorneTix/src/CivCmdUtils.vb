@@ -234,7 +234,7 @@ Module CivCmdUtils
                                 Next
                                 PromptOutput(Dgv01)
                             End Using
-                        Case "Figure"
+                        Case "Follow"
                             Dim FigOpt As New PromptEntityOptions(vbLf & "DS> Select Linear Object:")
                             Dim FigEnt As PromptEntityResult = ActEdt.GetEntity(FigOpt)
                             If FigEnt.Status = PromptStatus.OK Then
@@ -246,6 +246,13 @@ Module CivCmdUtils
                                     EntCrv = FigEnt.ObjectId.GetObject(OpenMode.ForRead)
                                     Crv01 = CType(EntCrv, Curve)
                                     Pts01 = SupExtEntity.Points(EntCrv, -1)
+                                    ' The collected tags whose anchors lie on the line, in their order along it.
+                                    For Each LblOid As ObjectId In LblLocLst
+                                        If Crv01.GetClosestPointTo(LblLocDic(LblOid), False).DistanceTo(LblLocDic(LblOid)) < 0.001 Then
+                                            TagFigLst.Add(LblOid)
+                                        End If
+                                    Next
+                                    TagFigLst = TagFigLst.OrderBy(Function(LblOid) Crv01.GetDistAtPoint(Crv01.GetClosestPointTo(LblLocDic(LblOid), False))).ToList
                                     Trans.Commit()
                                 End Using
                                 If TagRevSel = "Yes" Then
