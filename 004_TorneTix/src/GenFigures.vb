@@ -715,8 +715,18 @@ Public Module GenFigures
 
                 With CType(PrcEnt, Face)
 
-                    SetElevList(PrcEnt, ElvLst)
+                    Dim FacPts As List(Of Point3d) = SupExtFace.UniquePoints(CType(PrcEnt, Face))
 
+                    For Ix0 As Short = 0 To 3
+
+                        Dim FacVex As Point3d = .GetVertexAt(Ix0)
+
+                        ' Each corner takes the elevation of its unique point, as GetData lists them.
+                        SupExtPoint3d.SetElevAbsolute(FacVex, ElvLst(FacPts.IndexOf(FacVex)))
+                        '-----------------------------------
+                        .SetVertexAt(Ix0, FacVex)
+
+                    Next
                 End With
 
             Case "FeatureLine"
