@@ -1798,8 +1798,10 @@ Module SecCmdUtils
 
                                     Dim pttl2 As New Point3dCollection
 
-                                    Dim flet As FeatureLine = oid2.GetObject(OpenMode.ForRead)
-                                    Dim crv3 As Autodesk.AutoCAD.DatabaseServices.Curve = SupExtCurve.Flattened(flet.BaseCurve)
+                                    ' A multiline or catchment passes the filter but is no curve, so it is passed over.
+                                    Dim flet As Autodesk.AutoCAD.DatabaseServices.Curve = TryCast(oid2.GetObject(OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Curve)
+                                    If flet Is Nothing Then Continue For
+                                    Dim crv3 As Autodesk.AutoCAD.DatabaseServices.Curve = SupExtCurve.Flattened(flet)
 
                                     Using poly2 As Polyline = SupExtPoint3d.ToPolyline _
                                         (lstZ2)
@@ -1836,7 +1838,7 @@ Module SecCmdUtils
                                                 oDto.SmpOfs = dblOfs2
                                                 oDto.SmpElv = dblElv2
                                                 oDto.LabPnt = pt2
-                                                oDto.LabStr = flet.Name
+                                                oDto.LabStr = GenFigures.GetNameDesc(flet).Item1
 
                                                 lstDta.Add(oDto)
 

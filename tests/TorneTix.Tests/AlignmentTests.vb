@@ -891,6 +891,27 @@ Public Class AlignmentTests
         Assert.Contains("Requires an integer between 1 and", TestHost.Output.ToString())
     End Sub
 
+    ' SecLabVue on a plain line at y = -6 (the selection takes lines too): where it crosses the sample line at station 60
+    ' (offset 6, surface elevation 104.8) a note label in that line's section view, named by the line's handle.
+    <Fact>
+    Public Sub SecLabVueLabelsAPlainLine()
+        OpenWithSectionView()
+        Dim Db As Database = Application.DocumentManager.MdiActiveDocument.Database
+        NewPlane(Db)
+        Dim LinOid As ObjectId
+        Using Tr As Transaction = Db.TransactionManager.StartTransaction
+            Dim Ms As BlockTableRecord = Tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Db), OpenMode.ForWrite)
+            Dim Lin As New Line(New Point3d(0, -6, 0), New Point3d(100, -6, 0))
+            LinOid = Ms.AppendEntity(Lin)
+            Tr.AddNewlyCreatedDBObject(Lin, True)
+            Tr.Commit()
+        End Using
+        HostIO.Feed({CivilApplication.ActiveDocument.GetAlignmentIds()(0).Handle.ToString(), LinOid.Handle.ToString(), "1"})
+        TorneTix.SecCmdUtils.SampleLabelViews()
+        Dim Lbl As NoteLabel = AllOf(Of NoteLabel)().Single()
+        Assert.Equal(LinOid.Handle.Value.ToString("X"), Lbl.GetTextComponentOverride(Lbl.GetTextComponentIds()(0)))
+    End Sub
+
     ' SecSmpRen, Retain: the names are kept between the prefix and suffix.
     <Fact>
     Public Sub SecSmpRenRetainsNamesWithPrefixAndSuffix()
