@@ -359,11 +359,12 @@ Partial Public Class MapFile
                 For Cnt As Integer = 0 To DlgAry.Count - 1
 
                     Dim Lin As String = DlgAry(Cnt).Trim
+                    Dim NewPln As Boolean = Not IsNumeric(Lin.Substring(0, 1)) And Not Lin.StartsWith("-")
 
-                    ' A line whose first character is not a digit starts a new polyline. The
-                    ' points gathered so far are written first, and the marker character is
-                    ' dropped at 346.
-                    If Lin = "END" Or Not IsNumeric(Lin.Substring(0, 1)) Then
+                    ' A line whose first character is neither a digit nor a minus sign starts a
+                    ' new polyline. The points gathered so far are written first, and the marker
+                    ' character is dropped at 346.
+                    If Lin = "END" Or NewPln Then
 
                         If PntLst.Count > 0 Then
 
@@ -396,7 +397,7 @@ Partial Public Class MapFile
 
                     If Lin <> "END" Then
 
-                        If Not IsNumeric(Lin.Substring(0, 1)) Then Lin = Lin.Substring(1)
+                        If NewPln Then Lin = Lin.Substring(1)
 
                         Dim StrLst As List(Of String) = New List(Of String)(Lin.Split(" "c))
 
@@ -406,7 +407,7 @@ Partial Public Class MapFile
 
                         PntLst.Add(New Point3d(X, Y, Z))
 
-                        If Not IsNumeric(Lin.Substring(0, 1)) Then
+                        If NewPln Then
 
                             If StrLst.Count > 3 Then
 

@@ -142,6 +142,23 @@ Public Class MapFilesTests
         Assert.Equal(2, CType(Map.Entities(0), Polyline).NumberOfVertices)
     End Sub
 
+    ' FLT breaklines: "S1 2 3 KERB" starts a line described KERB and the next vertex has a negative X ("-4 5 6"): one 3D polyline
+    ' from 1,2,3 to -4,5,6 whose data holds DESCRIPTION KERB.
+    <Fact>
+    Public Sub ImportFltVertexWithNegativeX()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim FilNam As String = IO.Path.Combine(NewFolder(), "brk.flt")
+        IO.File.WriteAllText(FilNam, "# Autodesk User Defined Breakline File" & vbCrLf & "S1 2 3 KERB" & vbCrLf & "-4 5 6" & vbCrLf)
+        Dim Map As New MapFile()
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Map.Import(FilNam)
+            Tr.Commit()
+        End Using
+        Dim Pl As Polyline3d = Assert.Single(Map.Entities.OfType(Of Polyline3d))
+        Assert.Equal({New Point3d(1, 2, 3), New Point3d(-4, 5, 6)}, {Pl.StartPoint, Pl.EndPoint})
+        Assert.Equal("KERB", SupExtEntity.GetExtended(Pl, "DSMW_XDATA")("DESCRIPTION"))
+    End Sub
+
     ' MapFilExp to GML: a polyline 0,0-10,5 gives a well-formed file, the id on its LineString and the envelope in X Y Z order.
     <Fact>
     Public Sub ExportGmlIsWellFormed()
