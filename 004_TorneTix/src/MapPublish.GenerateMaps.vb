@@ -121,6 +121,7 @@ Partial Public Class MapPublish
                                                 Dim bImgFil As String = KmlGrd.Rows(bRow).Cells("ImgFil").Value
                                                 Dim bImgScl As Single = KmlGrd.Rows(bRow).Cells("ImgScl").Value
                                                 Dim bImgCol As Boolean = KmlGrd.Rows(bRow).Cells("ImgCol").Value
+                                                If OutKml.Checked Then
                                                 Str.AppendLine(StrDup(3, vbTab) & "<Placemark>")
                                                 Str.AppendLine(StrDup(4, vbTab) & "<name></name>")
                                                 ' XData under DSMW_XDATA is entered first. A
@@ -172,6 +173,12 @@ Partial Public Class MapPublish
                                                 Str.AppendLine(StrDup(5, vbTab) & "</coordinates>")
                                                 Str.AppendLine(StrDup(4, vbTab) & "</Point>")
                                                 Str.AppendLine(StrDup(3, vbTab) & "</Placemark>")
+                                                Else
+                                                    ' A local path is written as a file URL: its backslashes would be escapes in the script string.
+                                                    Dim ImgUri As Uri = Nothing
+                                                    If Uri.TryCreate(bImgFil, UriKind.Absolute, ImgUri) Then bImgFil = ImgUri.AbsoluteUri
+                                                    Str.AppendLine(StrDup(4, vbTab) & "new google.maps.Marker({position: new google.maps.LatLng(" & SupExtPoint3d.ToStringYX(Lle) & "), icon: '" & bImgFil & "', map: map});")
+                                                End If
                                                 bFnd = True
                                                 Exit For
                                             End If
