@@ -246,6 +246,7 @@ Partial Public Class MapPublish
                                                 Dim PtdImg As String = KmlGrd("ImgFil", KmlIdx).Value
                                                 Dim PtdScl As Single = KmlGrd("ImgScl", KmlIdx).Value
                                                 Dim PtdCol As Boolean = KmlGrd("ImgCol", KmlIdx).Value
+                                                If OutKml.Checked Then
                                                 GeoXml.AppendLine(StrDup(3, vbTab) & "<Placemark>")
                                                 GeoXml.AppendLine(StrDup(4, vbTab) & "<name></name>")
                                                 ' Extended data and hyperlinks together form the
@@ -303,6 +304,12 @@ Partial Public Class MapPublish
                                                 GeoXml.AppendLine(StrDup(5, vbTab) & "</coordinates>")
                                                 GeoXml.AppendLine(StrDup(4, vbTab) & "</Point>")
                                                 GeoXml.AppendLine(StrDup(3, vbTab) & "</Placemark>")
+                                                Else
+                                                    ' A local path is written as a file URL: its backslashes would be escapes in the script string.
+                                                    Dim ImgUri As Uri = Nothing
+                                                    If Uri.TryCreate(PtdImg, UriKind.Absolute, ImgUri) Then PtdImg = ImgUri.AbsoluteUri
+                                                    GeoXml.AppendLine(StrDup(3, vbTab) & "markers.push(L.marker([" & SupExtPoint3d.ToStringYX(PtdLL) & "], {icon: L.icon({iconUrl: '" & PtdImg & "'})}).addTo(map));")
+                                                End If
                                                 FndKml = True
                                                 Exit For
                                             End If
