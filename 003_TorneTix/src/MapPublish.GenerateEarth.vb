@@ -249,7 +249,6 @@ Partial Public Class MapPublish
                   Else
                     ext(k.Key) = k.Value.Replace("&", "&amp;")
                   End If
-                  sb.Append("<tr><td align='right'>" & k.Key.Replace("&", "&amp;") & ":</td><td><b>" & k.Value.Replace("&", "&amp;") & "</b></td></tr>")
                 Next
               End If
 

@@ -283,8 +283,6 @@ Partial Public Class MapPublish
                                     Else
                                         props.Item(pair.Key) = pair.Value.Replace("&", "&amp;")
                                     End If
-
-                                    sb.Append("<tr><td align='right'>" & pair.Key.Replace("&", "&amp;") & ":</td><td><b>" & pair.Value.Replace("&", "&amp;") & "</b></td></tr>")
                                 Next
                             End If
 

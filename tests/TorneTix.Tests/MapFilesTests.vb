@@ -335,12 +335,18 @@ Public Class MapFilesTests
     End Sub
 
     ' MapFilPub (KML): a UTM 11N drawing with an open polyline on Roads from the central meridian at 34 N and a square on layer 0;
-    ' KML output with only Roads chosen gives a file with one folder "Roads" whose line starts at -117, 34 (lon, lat).
+    ' KML output with only Roads chosen gives a file with one folder "Roads" whose line starts at -117, 34 (lon, lat). The line's data
+    ' OWNER City is in its placemark's description, and no table row stands in the folder itself.
     <Fact>
     Public Sub PublishLayersAsKml()
         Dim Doc As Document = TestHost.NewDrawing()
         Project.DwgCodeSet("UTM84-11N")
-        AddPolylineOn(Doc.Database, "Roads", False, 500000, 3762155.978, 500000, 3763155.978, 501000, 3763155.978)
+        Dim RoaId As ObjectId = AddPolylineOn(Doc.Database, "Roads", False, 500000, 3762155.978, 500000, 3763155.978, 501000, 3763155.978)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Roa As Entity = Tr.GetObject(RoaId, OpenMode.ForWrite)
+            SupExtEntity.SetExtended(Roa, New Dictionary(Of String, String) From {{"OWNER", "City"}})
+            Tr.Commit()
+        End Using
         AddPolyline(Doc.Database, True, 499000, 3762000, 499100, 3762000, 499100, 3762100, 499000, 3762100)
         Dim OutFil As String = IO.Path.Combine(NewFolder(), "web.kml")
         FormDriver.OnNextDialog(Sub(F) PublishWizard(F, "OutKml", OutFil, "Roads"))
@@ -349,6 +355,8 @@ Public Class MapFilesTests
         Dim Kml As XElement = XElement.Load(OutFil)
         Dim Folders As String() = Kml.Descendants().Where(Function(E) E.Name.LocalName = "Folder").Select(Function(E) E.Elements().First(Function(N) N.Name.LocalName = "name").Value).ToArray()
         Assert.Equal({"Roads"}, Folders)
+        Assert.Empty(Kml.Descendants().Where(Function(E) E.Name.LocalName = "tr"))
+        Assert.Contains("OWNER:</td><td><b>City", Assert.Single(Kml.Descendants().Where(Function(E) E.Name.LocalName = "description")).Value)
         Dim Crd As List(Of Double()) = KmlCoordinates(Kml)
         Assert.Equal(3, Crd.Count)
         Assert.Equal(-117.0, Crd(0)(0), 6)
