@@ -152,9 +152,8 @@ Partial Public Class MapShapeMan
                                                     Call VerLst.Add(New Vertex3d(CurPnt))
                                                 Next
                                                 Dim AliInf As Alignments.AlignInfo = Alignments.CreateFromPoly(VerLst, AliNam, 0.0, Nothing)
+                                                ' -LANDXMLIN has already put the alignment in the drawing.
                                                 Dim AliEnt As Entity = AliInf.HorOid.GetObject(OpenMode.ForWrite)
-                                                Call BloTab.AppendEntity(AliEnt)
-                                                Call ActLck.AddNewlyCreatedDBObject(AliEnt, True)
                                                 Call CurEntLst.Add(AliEnt.ObjectId)
                                             Case "FeatureLine"
                                                 Dim PolOid As New ObjectId

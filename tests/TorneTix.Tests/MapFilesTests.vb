@@ -306,6 +306,28 @@ Public Class MapFilesTests
         End Using
     End Sub
 
+    ' MapShpMan: roads.shp (one line 0,0-100,0) imported with the Alignment type gives one alignment, standing once in model space.
+    <Fact>
+    Public Sub ShapefileManagerImportsLineAsAlignment()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim OldFol As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "MapShpMan", "ImpFol", "")
+        Dim Dir As String = NewFolder()
+        WriteShapes(IO.Path.Combine(Dir, "roads.shp"), ShapeSupport.ShapeType.Polyline, New List(Of Tuple(Of Point3d(), String, String)) From {Rec("First", "Main", 0, 0, 100, 0)})
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Ctl(Of TextBox)(F, "ImpFol").Text = Dir
+                                        Click(F, "ImpFil")
+                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(4, 0).Value = "Alignment"
+                                        Click(F, "ImpPrc")
+                                    End Sub)
+            AcApp.ShowModalDialog(New MapShapeMan())
+        Finally
+            RestoreShapeFolder(OldFol)
+        End Try
+        Dim Ali As Autodesk.Civil.DatabaseServices.Alignment = Assert.Single(ModelEntities(Of Autodesk.Civil.DatabaseServices.Alignment)(Doc.Database))
+        Assert.Equal(100.0, Ali.Length, 6)
+    End Sub
+
     Private Shared Function KmlCoordinates(ByVal Kml As XElement) As List(Of Double())
         Return Kml.Descendants().Where(Function(E) E.Name.LocalName = "coordinates").
             SelectMany(Function(E) E.Value.Split({vbLf, vbCr, vbTab, " "}, StringSplitOptions.RemoveEmptyEntries)).
