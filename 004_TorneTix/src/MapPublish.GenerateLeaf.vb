@@ -241,7 +241,7 @@ Partial Public Class MapPublish
                                             ' Block names are compared case-insensitively. The
                                             ' first matching row wins, because of the Exit For
                                             ' below.
-                                            If KmlGrd("BlkNam", KmlIdx).Value.ToString.ToUpper = BlkNam Then
+                                            If System.Convert.ToString(KmlGrd("BlkNam", KmlIdx).Value).ToUpper = BlkNam Then
                                                 Dim PtdLL As Point3d = Grp.ToLatLon(GeoBrf.Position)
                                                 Dim PtdImg As String = KmlGrd("ImgFil", KmlIdx).Value
                                                 Dim PtdScl As Single = KmlGrd("ImgScl", KmlIdx).Value

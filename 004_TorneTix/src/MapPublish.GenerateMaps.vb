@@ -113,7 +113,7 @@ Partial Public Class MapPublish
                                         ' The loop stops at RowCount - 2 so the grid's trailing
                                         ' new-entry row is not read as a block.
                                         For bRow As Integer = 0 To KmlGrd.RowCount - 2
-                                            Dim bActNam As String = KmlGrd.Rows(bRow).Cells("BlkNam").Value.ToString.ToUpper
+                                            Dim bActNam As String = System.Convert.ToString(KmlGrd.Rows(bRow).Cells("BlkNam").Value).ToUpper
                                             ' Block names match without regard to case. The first
                                             ' matching row wins, because of the Exit For below.
                                             If bActNam = bNam Then
