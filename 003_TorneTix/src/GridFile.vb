@@ -929,6 +929,7 @@ Public Class GridFile
 
             Case ".DT0", ".DT1"
 
+                FileOpen(1, FilNam, Microsoft.VisualBasic.OpenMode.Binary)
                 Dim TagVal As String = InputString(1, 3)
                 If TagVal = "UHL" Then
                     Call Seek(1, 1)
@@ -941,6 +942,7 @@ Public Class GridFile
                     _MinEas = GenConvert.Dms2DD(Mid(NorVal, 1, 3) & "°" & Mid(NorVal, 4, 2) & "'" & Mid(NorVal, 6, 2) & Chr(34))
 
                     If Right(UCase(NorVal), 1) = "W" Then _MinEas = -_MinEas
+                    If Right(UCase(EasVal), 1) = "S" Then _MinNor = -_MinNor
 
                     _NumRow = CType(Mid(TagVal, 282, 4), Int32)
                     _NumCol = CType(Mid(TagVal, 286, 4), Int32)
@@ -948,17 +950,17 @@ Public Class GridFile
                     TagVal = InputString(1, 2700)
                     Select Case Path.GetExtension(FilNam).ToUpper
 
-                        Case "DT0"
-                            _CelWid = 1000
-                            _CelHgt = 1000
+                        Case ".DT0"
+                            _CelWid = 30 / 3600
+                            _CelHgt = 30 / 3600
 
-                        Case "DT1"
-                            _CelWid = 100
-                            _CelHgt = 100
+                        Case ".DT1"
+                            _CelWid = 3 / 3600
+                            _CelHgt = 3 / 3600
 
-                        Case "DT2"
-                            _CelWid = 30
-                            _CelHgt = 30
+                        Case ".DT2"
+                            _CelWid = 1 / 3600
+                            _CelHgt = 1 / 3600
                     End Select
 
                     _MaxEas = _MinEas + (_CelWid * (_NumCol - 1))
@@ -973,8 +975,8 @@ Public Class GridFile
 
                         ReDim _ElvDat(_NumRow - 1, _NumCol - 1)
 
-                        Dim BlkCnt As Int64
-                        Dim ElvUni As Int64
+                        Dim BlkCnt As Int16
+                        Dim ElvUni As Int16
 
                         For ColInd As Int64 = 0 To _NumCol - 1
 
@@ -992,13 +994,14 @@ Public Class GridFile
                             For RowInd As Int64 = 1 To _NumRow
                                 FileGet(1, TipVal, -1)
                                 TipVal = GenConvert.EndianInt32(TipVal)
-                                _ElvDat(RowInd, ColInd) = TipVal
+                                _ElvDat(RowInd - 1, ColInd) = TipVal
                             Next
                             Dim ChkSum As String = InputString(1, 4)
                         Next
 
                     End If
                 End If
+                FileClose(1)
 
                 _ValSur = True
 

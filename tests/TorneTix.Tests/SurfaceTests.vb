@@ -501,6 +501,29 @@ Public Class SurfaceTests
         Assert.False(New GridFile().Export(TempName(".asc")))
     End Sub
 
+    ' Grid files: a DTED level 1 tile of 3 x 3 posts from 35°S 118°W, its columns south to north 100 101 102,
+    ' 110 111 112, 120 121 122 (big-endian): 3 rows and columns 3" apart, the first node half a cell in.
+    <Fact>
+    Public Sub GridFileReadsDtedTile()
+        TestHost.NewDrawing()
+        Dim FilNam As String = TempName(".dt1")
+        Dim Dsi As String = ("DSI".PadRight(185) & "350000.0S1180000.0W").PadRight(281) & "00030003"
+        Dim Byt As New List(Of Byte)(Text.Encoding.ASCII.GetBytes("UHL1".PadRight(80) & Dsi.PadRight(648) & "ACC".PadRight(2700)))
+        For Col As Integer = 0 To 2
+            Byt.AddRange(New Byte() {&HAA, 0, 0, CByte(Col), 0, CByte(Col), 0, 0})
+            For Row As Integer = 0 To 2 : Byt.AddRange(New Byte() {0, CByte(100 + 10 * Col + Row)}) : Next
+            Byt.AddRange(New Byte() {0, 0, 0, 0})
+        Next
+        IO.File.WriteAllBytes(FilNam, Byt.ToArray)
+        Dim Got As New GridFile
+        Got.Import(FilNam)
+        Assert.True(Got.IsValid)
+        Assert.Equal(3, Got.RowCount) : Assert.Equal(3, Got.ColumnCount)
+        Assert.Equal(3 / 3600, Got.CellWidth, 9)
+        Assert.Equal(-118 + 1.5 / 3600, Got.MinPoint.X, 9) : Assert.Equal(-35 + 1.5 / 3600, Got.MinPoint.Y, 9)
+        Assert.Equal(100.0, Got.Elevations(0, 0)) : Assert.Equal(102.0, Got.Elevations(2, 0)) : Assert.Equal(121.0, Got.Elevations(1, 2))
+    End Sub
+
 #Region "Surface commands (2)"
 
     Friend Shared Function Surfaces(ByVal Db As Database) As List(Of CivDb.Surface)
