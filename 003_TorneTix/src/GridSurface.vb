@@ -993,6 +993,9 @@ Public Class GridSurface
                     DbsTrn.AddNewlyCreatedDBObject(CnrPly, True)
                     'add to transaction object
 
+                    DoDrawables += 1
+                    'add counter
+
                 End Using   'next contour
 
             Next  'next contour level

@@ -1064,6 +1064,7 @@ Public Class TinSurface
                     Next PntObj
                     LclBtr.AppendEntity(NewPly)
                     LclTrn.AddNewlyCreatedDBObject(NewPly, True)
+                    cnt += 1
                 End Using
 
             Next ConLnk

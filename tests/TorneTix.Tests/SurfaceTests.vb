@@ -524,6 +524,30 @@ Public Class SurfaceTests
         Assert.Equal(100.0, Got.Elevations(0, 0)) : Assert.Equal(102.0, Got.Elevations(2, 0)) : Assert.Equal(121.0, Got.Elevations(1, 2))
     End Sub
 
+    ' Surfaces drawn with only contours on (no bounds, no faces), interval 1: the ASCII grid 10..15 and a TIN 10..13
+    ' each give their contours in a block inserted in model space.
+    <Fact>
+    Public Sub SurfacesDrawContoursOnly()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Grd As New SurfaceModel.GridSurface
+        Assert.True(Grd.LoadFile(WriteAsc(TempName(".asc"))))
+        Grd.Name = "G"
+        Dim Tin As New SurfaceModel.TinSurface With {.Name = "T"}
+        Tin.SetPoints(New List(Of Point3d) From {New Point3d(0, 0, 10), New Point3d(20, 0, 11), New Point3d(20, 10, 12), New Point3d(0, 10, 13)})
+        Tin.SetTriangleIds(New List(Of TinSupport.TinTriangle) From {New TinSupport.TinTriangle With {.Id1 = 0, .Id2 = 1, .Id3 = 2}, New TinSupport.TinTriangle With {.Id1 = 0, .Id2 = 2, .Id3 = 3}})
+        MapDefault.SurDrwBnd = False : MapDefault.SurDrwTin = False : MapDefault.SurDrwCon = True : MapDefault.SurDrwInt = 1
+        Try
+            Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+                Assert.True(Grd.DoDrawables() > 0)
+                Assert.True(Tin.DoDrawables() > 0)
+                Tr.Commit()
+            End Using
+            Assert.Equal(2, ModelEntities(Of BlockReference)(Doc.Database).Count)
+        Finally
+            MapDefault.SurDrwBnd = True : MapDefault.SurDrwCon = False : MapDefault.SurDrwInt = 2
+        End Try
+    End Sub
+
 #Region "Surface commands (2)"
 
     Friend Shared Function Surfaces(ByVal Db As Database) As List(Of CivDb.Surface)
