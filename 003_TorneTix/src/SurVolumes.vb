@@ -191,16 +191,19 @@ Public Class SurVolumes
                     Me.ResGrd.Rows.Add(New Object() {"Compare Surface:", Me.CmpGrd.SelectedCells(0).Value})
             End Select
             '
-            Me.ResGrd.Rows.Add(New Object() {"Unadjusted Cut:", VolPro.UnadjustedCutVolume, "CuFt", GenDouble.DivideBy(VolPro.UnadjustedCutVolume, 27), "CuYd"})
-            Me.ResGrd.Rows.Add(New Object() {"Unadjusted Fill:", VolPro.UnadjustedFillVolume, "CuFt", GenDouble.DivideBy(VolPro.UnadjustedFillVolume, 27), "CuYd"})
+            ' The linear units chosen set the volume units: cubic meters for Meters, else cubic feet.
+            Dim VolUni As String = IIf(Me.LinUni.Text = "Meters", "CuM", "CuFt")
+            Dim CuYdDiv As Double = IIf(Me.LinUni.Text = "Meters", 0.764554857984, 27)
+            Me.ResGrd.Rows.Add(New Object() {"Unadjusted Cut:", VolPro.UnadjustedCutVolume, VolUni, GenDouble.DivideBy(VolPro.UnadjustedCutVolume, CuYdDiv), "CuYd"})
+            Me.ResGrd.Rows.Add(New Object() {"Unadjusted Fill:", VolPro.UnadjustedFillVolume, VolUni, GenDouble.DivideBy(VolPro.UnadjustedFillVolume, CuYdDiv), "CuYd"})
             ' Net is fill minus cut, so a positive value means more fill; fill 500 and cut 300
             ' give 200.
             Dim UadNet As Double = GenDouble.Subtract(VolPro.UnadjustedFillVolume, VolPro.UnadjustedCutVolume)
-            Me.ResGrd.Rows.Add(New Object() {"Unadjusted Net:", UadNet, "CuFt", GenDouble.DivideBy(UadNet, 27), "CuYd"})
-            Me.ResGrd.Rows.Add(New Object() {"Adjusted Cut:", VolPro.AdjustedCutVolume, "CuFt", GenDouble.DivideBy(VolPro.AdjustedCutVolume, 27), "CuYd"})
-            Me.ResGrd.Rows.Add(New Object() {"Adjusted Fill:", VolPro.AdjustedFillVolume, "CuFt", GenDouble.DivideBy(VolPro.AdjustedFillVolume, 27), "CuYd"})
+            Me.ResGrd.Rows.Add(New Object() {"Unadjusted Net:", UadNet, VolUni, GenDouble.DivideBy(UadNet, CuYdDiv), "CuYd"})
+            Me.ResGrd.Rows.Add(New Object() {"Adjusted Cut:", VolPro.AdjustedCutVolume, VolUni, GenDouble.DivideBy(VolPro.AdjustedCutVolume, CuYdDiv), "CuYd"})
+            Me.ResGrd.Rows.Add(New Object() {"Adjusted Fill:", VolPro.AdjustedFillVolume, VolUni, GenDouble.DivideBy(VolPro.AdjustedFillVolume, CuYdDiv), "CuYd"})
             Dim AdjNet As Double = GenDouble.Subtract(VolPro.AdjustedFillVolume, VolPro.AdjustedCutVolume)
-            Me.ResGrd.Rows.Add(New Object() {"Adjusted Net:", AdjNet, "CuFt", GenDouble.DivideBy(AdjNet, 27), "CuYd"})
+            Me.ResGrd.Rows.Add(New Object() {"Adjusted Net:", AdjNet, VolUni, GenDouble.DivideBy(AdjNet, CuYdDiv), "CuYd"})
             ' Weight uses only the adjusted fill volume; 1000 CuFt at a unit weight of 120 gives
             ' 120000.
             Dim TotWgt As Double = GenDouble.MultiplyBy(VolPro.AdjustedFillVolume, GenStrings.ToDouble(Me.WgtFac.Text))

@@ -642,9 +642,12 @@ Public Class SurfaceDialogTests
         AcApp.ShowModalDialog(New SurVolumeIncr())
     End Sub
 
-    ' SurVolCal: base plane at 0 and comparison plane at 2 over 10 x 10, fill factor 1.5: unadjusted fill 200, adjusted 300.
-    <Fact>
-    Public Sub VolumesBetweenPlanes()
+    ' SurVolCal: base plane at 0 and comparison plane at 2 over 10 x 10, fill factor 1.5: unadjusted fill 200, adjusted 300,
+    ' in cubic feet (200 / 27 cubic yards) or, in a drawing in meters, cubic meters (200 / 0.764554857984 cubic yards).
+    <Theory>
+    <InlineData("Feet", "CuFt", 27.0)>
+    <InlineData("Meters", "CuM", 0.764554857984)>
+    Public Sub VolumesBetweenPlanes(ByVal Units As String, ByVal VolUni As String, ByVal CuYd As Double)
         TestHost.NewDrawing()
         FormDriver.OnNextDialog(Sub(F)
                                     Dim Bas As TabControl = Ctl(Of TabControl)(F, "BasCon"), Cmp As TabControl = Ctl(Of TabControl)(F, "CmpCon")
@@ -658,12 +661,16 @@ Public Class SurfaceDialogTests
                                     Ctl(Of NumericUpDown)(F, "CmpElv").Value = 2
                                     Ctl(Of TextBox)(F, "CutFac").Text = "1"
                                     Ctl(Of TextBox)(F, "FilFac").Text = "1.5"
+                                    Ctl(Of ComboBox)(F, "LinUni").Text = Units
                                     Ctl(Of ToolStripButton)(F, "CalVol").PerformClick()
                                     Dim Res As DataGridView = Ctl(Of DataGridView)(F, "ResGrd")
                                     Dim Val = Function(Fld As String) CDbl(Res.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells(0).Value) = Fld).Cells(1).Value)
                                     Assert.Equal(200.0, Val("Unadjusted Fill:"), 6)
                                     Assert.Equal(0.0, Val("Unadjusted Cut:"), 6)
                                     Assert.Equal(300.0, Val("Adjusted Fill:"), 6)
+                                    Dim Fil As DataGridViewRow = Res.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells(0).Value) = "Unadjusted Fill:")
+                                    Assert.Equal(VolUni, CStr(Fil.Cells(2).Value))
+                                    Assert.Equal(200.0 / CuYd, CDbl(Fil.Cells(3).Value), 6)
                                 End Sub)
         AcApp.ShowModalDialog(New SurVolumes())
     End Sub
