@@ -882,7 +882,7 @@ Public Class TinFile
                                     Id2 = InpBin.ReadInt16
                             End Select
                             Dim NewEdg As New TinSupport.TinEdge
-                            NewEdg.Id1 = Id1 : NewEdg.Id2 = Id2
+                            NewEdg.Id1 = Id1 - 1 : NewEdg.Id2 = Id2 - 1
                             _EdgLst.Add(NewEdg)
                         Next
                         InpBin.BaseStream.Seek(CedOfs, SeekOrigin.Begin)
@@ -1176,7 +1176,7 @@ Public Class TinFile
                     ' double coordinates and Int16 ids.
                     OutTtm.WriteByte(1) : OutTtm.WriteByte(1) : OutTtm.WriteByte(1) : OutTtm.WriteDouble(UseCen.Y) : OutTtm.WriteDouble(UseCen.X) : OutTtm.WriteDouble(_MinNor) : OutTtm.WriteDouble(_MinEas) : OutTtm.WriteDouble(_MaxNor) : OutTtm.WriteDouble(_MaxEas) : OutTtm.WriteByte(8) : OutTtm.WriteByte(8) : OutTtm.WriteByte(2) : OutTtm.WriteByte(2) : OutTtm.WriteInt32(HdrSiz)
                     OutTtm.WriteInt32(_PntLst.Count) : OutTtm.WriteInt16(24) : OutTtm.WriteInt32(PntPtr)
-                    OutTtm.WriteInt32(_TriLst.Count) : OutTtm.WriteInt16(12) : TriPtr = 240 : OutTtm.WriteInt32(TriPtr)
+                    OutTtm.WriteInt32(_TriLst.Count) : OutTtm.WriteInt16(12) : OutTtm.WriteInt32(TriPtr)
                     OutTtm.WriteInt32(_EdgLst.Count) : OutTtm.WriteInt16(4) : OutTtm.WriteInt32(DlnPtr)
                     OutTtm.WriteInt32(1) : OutTtm.WriteInt16(18)
                     ' The fields written so far add up to 149 bytes, so 3 nulls fill the header

@@ -772,6 +772,22 @@ Public Class SurfaceTests
         Assert.Equal(42.5, Sur.FindElevationAtXY(230, 95), 6)
     End Sub
 
+    ' TinFile, TTM: the same valley with its five edges AB BC CA CD DA written and read back: the same five edges.
+    <Fact>
+    Public Sub TinFileTtmKeepsEdges()
+        TestHost.NewDrawing()
+        Dim FilNam As String = TempName(".ttm")
+        Dim Tin As New TinFile With {.Extents = New Extents3d(New Point3d(200, 92, 30), New Point3d(260, 108, 50))}
+        Tin.Points = New List(Of Point3d) From {New Point3d(200, 100, 30), New Point3d(230, 92, 50), New Point3d(260, 100, 30), New Point3d(230, 108, 50)}
+        Tin.Triangles = New List(Of TinSupport.TinTriangle) From {New TinSupport.TinTriangle With {.Id1 = 0, .Id2 = 1, .Id3 = 2}, New TinSupport.TinTriangle With {.Id1 = 0, .Id2 = 2, .Id3 = 3}}
+        Dim Ids As UInteger() = {0, 1, 1, 2, 2, 0, 2, 3, 3, 0}
+        Tin.Edges = Enumerable.Range(0, 5).Select(Function(I) New TinSupport.TinEdge With {.Id1 = Ids(2 * I), .Id2 = Ids(2 * I + 1)}).ToList
+        Assert.True(Tin.Export(FilNam))
+        Dim Got As New TinFile
+        Got.Import(FilNam)
+        Assert.Equal({"0-1", "1-2", "2-0", "2-3", "3-0"}, Got.Edges.Select(Function(E) E.Id1 & "-" & E.Id2).ToArray)
+    End Sub
+
     ' SurMulDem: two DEM files, Separate: one grid surface per file; Combined: one TIN holding the file's nodes.
     <Fact>
     Public Sub SurMulDem_ImportsDemsSeparateAndCombined()
