@@ -70,9 +70,9 @@ Public Class PntEditTransform
         ' the drawing.
         Using Tx As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
             Me.Cursor = Cursors.WaitCursor : GenSystem.DoEvents()
-            ' Changing the group does not rebuild the preview grid. A process button must be
-            ' pressed again.
-            GrpPts = Points.GetGroup(GrpLst.Text)
+            ' Changing the group clears the preview grid, so a process button must be pressed
+            ' again before Accept.
+            GrpPts = Points.GetGroup(GrpLst.Text) : ResGrd.Rows.Clear()
             Me.Cursor = Cursors.Default : GenSystem.DoEvents()
         End Using
     End Sub

@@ -375,6 +375,32 @@ Public Class PointsDialogTests
         Assert.Contains("No Points Found", TestHost.Output.ToString())
     End Sub
 
+    ' PntEdtTrn: translated with _All Points, then the empty group G is chosen: Accept says Nothing to Process and moves no point.
+    <Fact>
+    Public Sub TransformGroupChangedBeforeAccept()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AddCogos(Doc, {0, 0, 0, "A"}, {10, 5, 2, "B"})
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Points.GroupAdd("G") : T.Commit()
+        End Using
+        Try
+            Drive(New PntEditTransform(), Sub(F)
+                                              F.GrpLst.SelectedItem = "_All Points"
+                                              F.TrnOpt.Checked = True
+                                              F.TrnRef.Text = "1" : F.TrnTar.Text = "2"
+                                              F.TrnPrc.PerformClick()
+                                              F.GrpLst.SelectedItem = "G"
+                                              F.Accept.PerformClick()
+                                              F.Cancel.PerformClick()
+                                          End Sub)
+            Assert.Contains("Nothing to Process", TestHost.Output.ToString())
+            Assert.Equal({"0,0,0", "10,5,2"}, XY(Cogos(Doc)))
+        Finally
+            GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "MatOpt", True)
+            GenRegistry.RegPutValue("C3DTools", "PntTrnFrm", "TrnOpt", False)
+        End Try
+    End Sub
+
     ' PntCogBlk: with group _All Points chosen but no block, OK says Block Not Found and inserts nothing; the dialog stays open.
     <Fact>
     Public Sub CogoBlockWithoutBlock()
