@@ -473,7 +473,7 @@ Public Module SupExtMath
         X = PrjPnt.X - b * (EndPnt.Y - BegPnt.Y)
         Y = PrjPnt.Y + b * (EndPnt.X - BegPnt.X)
 
-        Dim DltDis As Double = TorneTix.Distance(BegPnt, PrjPnt)
+        Dim DltDis As Double = TorneTix.Distance(BegPnt, New Point3d(X, Y, 0))
         Dim SegDis As Double = TorneTix.Distance(BegPnt, EndPnt)
         Dim Z As Double = BegPnt.Z + ((DltDis / SegDis) * (EndPnt.Z - BegPnt.Z))
 

@@ -22,7 +22,8 @@ Public Class SupportRuleTests
 
     ' SupExtMath / SupExtCurve / ExtCircularArc: azimuths clockwise from north, plan and 3D distances, arc length
     ' from a bulge, grade, point equality with and without Z, direction along a curve, plan length of a 3D
-    ' polyline, point at a distance, closest points of two curves, degree of curve.
+    ' polyline, point at a distance, closest points of two curves, degree of curve, and the foot of 3,4 on a
+    ' segment 0,0,10 - 10,0,20 at 3,0 with Z 13 (3 of 10 along it).
     <Fact>
     Public Sub CurveAndPointMaths()
         TestHost.NewDrawing()
@@ -34,6 +35,7 @@ Public Class SupportRuleTests
         Assert.Equal(4.0, SupExtMath.GradePerc(New Point3d(0, 0, 10), New Point3d(30, 40, 12)), 9)
         Assert.True(SupExtMath.PntEqual(New Point3d(1, 1, 0), New Point3d(1, 1, 5), False))
         Assert.False(SupExtMath.PntEqual(New Point3d(1, 1, 0), New Point3d(1, 1, 5), True))
+        Assert.True(Near(New Point3d(3, 0, 13), SupExtMath.PntPerpendicular(New Point3d(0, 0, 10), New Point3d(10, 0, 20), New Point3d(3, 4, 0))))
 
         Using Pln As Polyline = Pline(False, 0, 0, 10, 0, 10, 10)
             Assert.Equal(90.0, Pln.DirectionAtPoint(New Point3d(5, 0, 0)), 6)
