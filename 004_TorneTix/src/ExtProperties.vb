@@ -247,6 +247,7 @@ Public Module ExtProperties
                 Next DatRow
             End If
         Next DatTab
+        Okay = True
 
         EchoString(ActEdt, "DS: Total of (" & Count & ") Valid Handles (" & _
                    Changed & ") Changes Processed.", True)
