@@ -2415,6 +2415,7 @@ Public Module SurLidarUtils
                                     For intNumx As Integer = 0 To pntsPlot.Count - 1
 
                                         Dim dbPnt As New DBPoint(pntsPlot(intNumx))
+                                        dbPnt.SetDatabaseDefaults()
 
                                         ' Class colors are used only when no plotted point got an
                                         ' RGB color. In a mix, uncolored points keep the default
@@ -2429,7 +2430,6 @@ Public Module SurLidarUtils
                                             End If
                                         End If
 
-                                        dbPnt.SetDatabaseDefaults()
                                         mySpace.AppendEntity(dbPnt)
                                         tsTran.AddNewlyCreatedDBObject(dbPnt, True)
 
