@@ -191,9 +191,10 @@ Public Class SurVolumes
                     Me.ResGrd.Rows.Add(New Object() {"Compare Surface:", Me.CmpGrd.SelectedCells(0).Value})
             End Select
             '
-            ' The linear units chosen set the volume units: cubic meters for Meters, else cubic feet.
-            Dim VolUni As String = IIf(Me.LinUni.Text = "Meters", "CuM", "CuFt")
-            Dim CuYdDiv As Double = IIf(Me.LinUni.Text = "Meters", 0.764554857984, 27)
+            ' The linear units chosen set the volume units: cubic meters for Meters (0.764554857984 to
+            ' a cubic yard), else cubic feet (27 to a cubic yard).
+            Dim VolUni As String = "CuFt" : Dim CuYdDiv As Double = 27
+            If Me.LinUni.Text = "Meters" Then VolUni = "CuM" : CuYdDiv = 0.764554857984
             Me.ResGrd.Rows.Add(New Object() {"Unadjusted Cut:", VolPro.UnadjustedCutVolume, VolUni, GenDouble.DivideBy(VolPro.UnadjustedCutVolume, CuYdDiv), "CuYd"})
             Me.ResGrd.Rows.Add(New Object() {"Unadjusted Fill:", VolPro.UnadjustedFillVolume, VolUni, GenDouble.DivideBy(VolPro.UnadjustedFillVolume, CuYdDiv), "CuYd"})
             ' Net is fill minus cut, so a positive value means more fill; fill 500 and cut 300
