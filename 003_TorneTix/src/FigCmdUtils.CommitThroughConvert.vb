@@ -47,7 +47,8 @@ Partial Module FigCmdUtils
                             For Each oObjectId In oPolyline2d
                                 If Not oObjectId.IsErased Then
                                     Dim oVertex2d As Autodesk.AutoCAD.DatabaseServices.Vertex2d = oObjectId.GetObject(OpenMode.ForRead)
-                                    aPts.Add(oVertex2d.Position)
+                                    ' Spline frame control vertices are skipped, as for 3D polylines below.
+                                    If Not oVertex2d.VertexType = Autodesk.AutoCAD.DatabaseServices.Vertex2dType.SplineControlVertex Then aPts.Add(oVertex2d.Position)
                                 End If
                             Next
                             Dim oNewPolyline As Autodesk.AutoCAD.DatabaseServices.Polyline = SupExtBlockRec.AddLwPolyline(SupExtEditor.ActSpc, aPts, Nothing)

@@ -188,6 +188,28 @@ Public Class FiguresTests
         Assert.Equal({New Point3d(0, 0, 1), New Point3d(10, 5, 2), New Point3d(20, 0, 3)}, Verts3d(Doc, Oid))
     End Sub
 
+    ' FigVtxCom: a cubic-spline 2D polyline with fit vertices 0,0 / 5,3 / 10,0 and frame vertices 0,0 / 5,6 / 10,0 becomes a plain polyline through the fit vertices only.
+    <Fact>
+    Public Sub CommitSplined2dPolylineSkipsFrame()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Oid As ObjectId
+        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
+            Dim Pln As New Polyline2d() With {.PolyType = Poly2dType.CubicSplinePoly}
+            For Each V As Double() In {New Double() {0, 0, 8}, New Double() {5, 3, 8}, New Double() {10, 0, 8}, New Double() {0, 0, 9}, New Double() {5, 6, 9}, New Double() {10, 0, 9}}
+                Pln.AppendVertex(New Vertex2d(New Point3d(V(0), V(1), 0), 0, 0, 0, 0) With {.VertexType = CType(V(2), Vertex2dType)})
+            Next
+            Oid = Spc.AppendEntity(Pln)
+            T.AddNewlyCreatedDBObject(Pln, True)
+            T.Commit()
+        End Using
+        HostIOFeed(H(Oid))
+        FigCmdUtils.Commit()
+        Dim Lst As List(Of Polyline) = AllOf(Of Polyline)(Doc)
+        Assert.Single(Lst)
+        Assert.Equal({New Point2d(0, 0), New Point2d(5, 3), New Point2d(10, 0)}, Enumerable.Range(0, Lst(0).NumberOfVertices).Select(Function(K) Lst(0).GetPoint2dAt(K)))
+    End Sub
+
     ' FigVtxCom on a feature line 0,0,10 → 100,0,20 with elevation points 30,0,14 and 60,0,16: both become PI points.
     <Fact>
     Public Sub CommitFeatureLineElevationPoints()

@@ -367,10 +367,18 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         CubicSplinePoly = 3
     End Enum
 
+    Public Enum Vertex2dType
+        SimpleVertex = 0
+        CurveFitVertex = 1
+        SplineFitVertex = 8
+        SplineControlVertex = 9
+    End Enum
+
     <DxfName("VERTEX")>
     Public Class Vertex2d
         Inherits Entity
         Public Property Position As Point3d
+        Public Property VertexType As Vertex2dType
         Public Property Bulge As Double
         Public Property StartWidth As Double
         Public Property EndWidth As Double
