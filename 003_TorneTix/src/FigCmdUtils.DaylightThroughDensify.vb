@@ -174,8 +174,8 @@ Partial Module FigCmdUtils
                                     'End Points
                                     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> [" & SidTag & "] Building, Projecting, Edging, Drawing ... ", False)
 
-                                    'Sort Car Points
-                                    SupExtPoint3d.SortByDist(EdgPnts, EdgPnts(0))
+                                    ' The edge points are already in order along the figure, one per
+                                    ' vertex, so they are not sorted.
 
                                     Using DayPl3D As Polyline3d = New Polyline3d(Poly3dType.SimplePoly, SupExtPntCollection.ToCollection(EdgPnts), False)
                                         DayPl3D.SetDatabaseDefaults()

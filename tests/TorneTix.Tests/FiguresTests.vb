@@ -935,6 +935,15 @@ Public Class FiguresTests
         DayPts = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P)).ToArray()
         Assert.Equal({New Point3d(0, 60, 90), New Point3d(212, 34, 90)}, {DayPts.First(), DayPts.Last()})
         Assert.Equal(DayPts.OrderBy(Function(P) P.X), DayPts)
+
+        ' A horseshoe 0,0 → 100,0 → 100,50 → 0,50 at 110, fill 25 %, side 0,-40: the daylight runs round it in figure order, not by distance from its start.
+        Doc = TestHost.NewDrawing()
+        AddPlaneTin(Doc, 100, 0, 0)
+        Oid = AddPoly3d(Doc, False, 0, 0, 110, 100, 0, 110, 100, 50, 110, 0, 50, 110)
+        HostIOFeed("Fill", "25", "Densify", "0", H(Oid), "0,-40")
+        FigCmdUtils.Daylight()
+        DayPts = AllOf(Of Autodesk.Civil.DatabaseServices.FeatureLine)(Doc).Single().GetPoints(Autodesk.Civil.FeatureLinePointType.AllPoints).Cast(Of Point3d)().Select(Function(P) R(P)).ToArray()
+        Assert.Equal({New Point3d(0, -40, 100), New Point3d(128.2843, -28.2843, 100), New Point3d(128.2843, 78.2843, 100), New Point3d(0, 90, 100)}, DayPts)
     End Sub
 
 
