@@ -1854,7 +1854,7 @@ Public Class GridSurface
         ' The marker goes at entry 0 and the path at entry 1, the positions LoadGrid reads.
         HdrBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "GRDLNK1"))
         'add version
-        HdrBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, FilNam))
+        HdrBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, RelPth))
         'add filepath
         Dim LnkNam As String = "GRD[" & GrdNam & "]LNK"
         'linked key name

@@ -524,6 +524,26 @@ Public Class SurfaceTests
         Assert.Equal(100.0, Got.Elevations(0, 0)) : Assert.Equal(102.0, Got.Elevations(2, 0)) : Assert.Equal(121.0, Got.Elevations(1, 2))
     End Sub
 
+    ' A grid link saved beside site.dwg, then drawing and grid file moved together to another folder: the link still loads.
+    <Fact>
+    Public Sub GridLinkFollowsMovedDrawing()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim AscNam As String = WriteAsc(TempName(".asc"))
+        Dim Com As Autodesk.AutoCAD.Interop.AcadDocument = CType(Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication, Autodesk.AutoCAD.Interop.AcadApplication).ActiveDocument
+        Com.SaveAs(IO.Path.Combine(IO.Path.GetDirectoryName(AscNam), "site.dwg"))
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.True(New SurfaceModel.GridSurface().SaveLink(AscNam))
+            Tr.Commit()
+        End Using
+        Dim NewNam As String = TempName(".asc")
+        IO.File.Move(AscNam, NewNam)
+        Com.SaveAs(IO.Path.Combine(IO.Path.GetDirectoryName(NewNam), "site.dwg"))
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            Assert.True(New SurfaceModel.GridSurface().LoadGrid("GRD[data]LNK"))
+            Tr.Commit()
+        End Using
+    End Sub
+
     ' Surfaces drawn with only contours on (no bounds, no faces), interval 1: the ASCII grid 10..15 and a TIN 10..13
     ' each give their contours in a block inserted in model space.
     <Fact>
