@@ -2275,9 +2275,9 @@ Public Class GridSurface
         'date and time
 
 
-        _ExtBox.AddPoint(New Point3d(UseHed.EasMin, UseHed.NorMin, UseHed.ElvMin))
-        ' AddPoint grows the existing box to take in each corner rather than replacing it. The
-        ' result equals the header box only if _ExtBox starts empty or lies inside it.
+        _ExtBox = New Extents3d(New Point3d(UseHed.EasMin, UseHed.NorMin, UseHed.ElvMin), New Point3d(UseHed.EasMin, UseHed.NorMin, UseHed.ElvMin))
+        ' The box is replaced by the header's minimum corner, then grown to take in its maximum
+        ' corner, so nothing of an earlier grid's box remains.
         _ExtBox.AddPoint(New Point3d(UseHed.EasMax, UseHed.NorMax, UseHed.ElvMax))
 
         _NumRow = UseHed.NumRow

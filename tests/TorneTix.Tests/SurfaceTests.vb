@@ -544,6 +544,19 @@ Public Class SurfaceTests
         End Using
     End Sub
 
+    ' A grid surface that held the grid 1002.5..1012.5 × 2002.5..2007.5 (10..15) loads one at 2.5..12.5 × 2.5..7.5 (20..25): its box is the new grid's alone.
+    <Fact>
+    Public Sub GridLoadReplacesExtents()
+        TestHost.NewDrawing()
+        Dim Grd As New SurfaceModel.GridSurface
+        Assert.True(Grd.LoadFile(WriteAsc(TempName(".asc"))))
+        Dim Src As New GridFile With {.CellWidth = 5, .CellHeight = 5, .ColumnCount = 3, .RowCount = 2, .MinPoint = New Point3d(2.5, 2.5, 0), .MaxPoint = New Point3d(12.5, 7.5, 0), .Elevations = New Double(,) {{20, 21, 22}, {23, 24, 25}}, .EchoOutput = False}
+        Dim FilNam As String = TempName(".asc")
+        Assert.True(Src.Export(FilNam, 2))
+        Assert.True(Grd.LoadFile(FilNam))
+        Assert.Equal({New Point3d(2.5, 2.5, 20), New Point3d(12.5, 7.5, 25)}, {Grd.Extents.MinPoint, Grd.Extents.MaxPoint})
+    End Sub
+
     ' Surfaces drawn with only contours on (no bounds, no faces), interval 1: the ASCII grid 10..15 and a TIN 10..13
     ' each give their contours in a block inserted in model space.
     <Fact>
