@@ -117,10 +117,9 @@ Partial Public Class MapShapeMan
                                                 End If
                                             End If
                                             If PrpLst.ContainsKey("Description") Then
-                                                ' The mapping is used as the key as it stands,
-                                                ' without stripping brackets. If it isn't a field of
-                                                ' the record, the lookup throws.
-                                                SurPnt.RawDescription = ShpDic(PrpLst.Item("Description"))
+                                                ' "[Field]" tokens in the mapping are replaced by the
+                                                ' record's values, as for feature lines and parcels.
+                                                SurPnt.RawDescription = FieldParse(PrpLst.Item("Description"), ShpDic)
                                             End If
                                             Dim PntCol As New List(Of SurveyPoint)({SurPnt})
                                             Call CurEntLst.AddRange(Points.Add(PntCol, False, FilNam))

@@ -306,18 +306,22 @@ Public Class MapFilesTests
         End Using
     End Sub
 
-    ' MapShpMan: roads.shp (one line 0,0-100,0) imported with the Alignment type gives one alignment, standing once in model space.
+    ' MapShpMan: roads.shp (one line 0,0-100,0) imported with the Alignment type gives one alignment, standing once in model space;
+    ' wells.shp (one point, NAME W1) imported as CogoPoint with the mapping Description=[NAME] gives one COGO point described W1.
     <Fact>
     Public Sub ShapefileManagerImportsLineAsAlignment()
         Dim Doc As Document = TestHost.NewDrawing()
         Dim OldFol As Object = DotNetSupp.GenRegistry.RegGetValue("C3DTools", "MapShpMan", "ImpFol", "")
         Dim Dir As String = NewFolder()
         WriteShapes(IO.Path.Combine(Dir, "roads.shp"), ShapeSupport.ShapeType.Polyline, New List(Of Tuple(Of Point3d(), String, String)) From {Rec("First", "Main", 0, 0, 100, 0)})
+        WriteShapes(IO.Path.Combine(Dir, "wells.shp"), ShapeSupport.ShapeType.Point, New List(Of Tuple(Of Point3d(), String, String)) From {Rec("W1", "Deep", 7, 8)})
         Try
             FormDriver.OnNextDialog(Sub(F)
                                         Ctl(Of TextBox)(F, "ImpFol").Text = Dir
                                         Click(F, "ImpFil")
                                         Ctl(Of DataGridView)(F, "ImpGrd").Item(4, 0).Value = "Alignment"
+                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(4, 1).Value = "CogoPoint"
+                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(5, 1).Value = "Description=[NAME]"
                                         Click(F, "ImpPrc")
                                     End Sub)
             AcApp.ShowModalDialog(New MapShapeMan())
@@ -326,6 +330,7 @@ Public Class MapFilesTests
         End Try
         Dim Ali As Autodesk.Civil.DatabaseServices.Alignment = Assert.Single(ModelEntities(Of Autodesk.Civil.DatabaseServices.Alignment)(Doc.Database))
         Assert.Equal(100.0, Ali.Length, 6)
+        Assert.Equal("W1", Assert.Single(ModelEntities(Of Autodesk.Civil.DatabaseServices.CogoPoint)(Doc.Database)).RawDescription)
     End Sub
 
     Private Shared Function KmlCoordinates(ByVal Kml As XElement) As List(Of Double())
