@@ -258,6 +258,9 @@ Partial Public Class MapShapeMan
                             End Select
 
                             If CurEntLst.Count > 0 Then
+                                ' The record as read: every part of it takes its layer and data
+                                ' from these field names, however often ShpDic is renamed below.
+                                Dim RecDic As New Dictionary(Of String, String)(ShpDic)
                                 For Each CurOid As ObjectId In CurEntLst
                                     Dim CurEnt As Entity = CurOid.GetObject(OpenMode.ForWrite)
                                     ' Colour index 256 is ByLayer, so the entity shows the colour
@@ -271,18 +274,17 @@ Partial Public Class MapShapeMan
                                         ' "Main" gives "Roads_Main". A token with no matching key
                                         ' stays in the name as written.
                                         If LayNam.Contains("[") AndAlso LayNam.Contains("]") Then
-                                            For Each CurKvp As KeyValuePair(Of String, String) In ShpDic
+                                            For Each CurKvp As KeyValuePair(Of String, String) In RecDic
                                                 LayNam = LayNam.Replace("[" & CurKvp.Key & "]", CurKvp.Value)
                                             Next
                                         End If
                                     End If
                                     CurEnt.LayerId = SupExtDatabase.LayerAdd(ActDbs, LayNam, -1)
-                                    ' This runs for each entity of the record. From the second
-                                    ' entity on, the keys are already translated, and the layer
-                                    ' tokens above are matched against the translated names.
+                                    ' This runs for each entity of the record, each time from the
+                                    ' record as read, so every part gets the same translated keys.
                                     If PrpDic.Count > 0 Then
                                         Dim DicAdd As New Dictionary(Of String, String)
-                                        For Each CurKvp As KeyValuePair(Of String, String) In ShpDic
+                                        For Each CurKvp As KeyValuePair(Of String, String) In RecDic
                                             Dim FldNam As String = CurKvp.Key
                                             Dim FldVal As String = CurKvp.Value
                                             If PrpDic.ContainsKey(FldNam) Then FldNam = PrpDic(FldNam)
@@ -290,8 +292,7 @@ Partial Public Class MapShapeMan
                                             ' to the same name, Add throws ArgumentException.
                                             Call DicAdd.Add(FldNam, FldVal)
                                         Next
-                                        ' ShpDic is refilled in place because its keys cannot be
-                                        ' renamed while it is enumerated.
+                                        ' ShpDic is refilled in place with the translated keys.
                                         Call ShpDic.Clear()
                                         For Each CurKvp As KeyValuePair(Of String, String) In DicAdd
                                             Call ShpDic.Add(CurKvp.Key, CurKvp.Value)

@@ -308,6 +308,8 @@ Public Class MapFilesTests
 
     ' MapShpMan: roads.shp (one line 0,0-100,0) imported with the Alignment type gives one alignment, standing once in model space;
     ' wells.shp (one point, NAME W1) imported as CogoPoint with the mapping Description=[NAME] gives one COGO point described W1.
+    ' lanes.shp (one record of two parts, TYPE Main) with the translation TYPE -> KIND and the mapping Layer=Roads_[TYPE] gives two
+    ' polylines, both on Roads_Main and both carrying KIND Main.
     <Fact>
     Public Sub ShapefileManagerImportsLineAsAlignment()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -315,13 +317,21 @@ Public Class MapFilesTests
         Dim Dir As String = NewFolder()
         WriteShapes(IO.Path.Combine(Dir, "roads.shp"), ShapeSupport.ShapeType.Polyline, New List(Of Tuple(Of Point3d(), String, String)) From {Rec("First", "Main", 0, 0, 100, 0)})
         WriteShapes(IO.Path.Combine(Dir, "wells.shp"), ShapeSupport.ShapeType.Point, New List(Of Tuple(Of Point3d(), String, String)) From {Rec("W1", "Deep", 7, 8)})
+        Using Shp As New ShapeFile
+            Shp.Create(IO.Path.Combine(Dir, "lanes.shp"), ShapeSupport.ShapeType.Polyline)
+            Shp.AddField("TYPE", "C", 10, 0)
+            Shp.WritePoints(New List(Of List(Of Point3d)) From {New List(Of Point3d) From {New Point3d(0, 0, 0), New Point3d(10, 0, 0)}, New List(Of Point3d) From {New Point3d(20, 0, 0), New Point3d(30, 5, 0)}})
+            Shp.WriteData(New Dictionary(Of String, String) From {{"TYPE", "Main"}})
+        End Using
         Try
             FormDriver.OnNextDialog(Sub(F)
                                         Ctl(Of TextBox)(F, "ImpFol").Text = Dir
                                         Click(F, "ImpFil")
-                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(4, 0).Value = "Alignment"
-                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(4, 1).Value = "CogoPoint"
-                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(5, 1).Value = "Description=[NAME]"
+                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(5, 0).Value = "Layer=Roads_[TYPE]"
+                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(4, 1).Value = "Alignment"
+                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(4, 2).Value = "CogoPoint"
+                                        Ctl(Of DataGridView)(F, "ImpGrd").Item(5, 2).Value = "Description=[NAME]"
+                                        Ctl(Of DataGridView)(F, "TrnGrd").Rows.Add("TYPE", "KIND")
                                         Click(F, "ImpPrc")
                                     End Sub)
             AcApp.ShowModalDialog(New MapShapeMan())
@@ -331,6 +341,9 @@ Public Class MapFilesTests
         Dim Ali As Autodesk.Civil.DatabaseServices.Alignment = Assert.Single(ModelEntities(Of Autodesk.Civil.DatabaseServices.Alignment)(Doc.Database))
         Assert.Equal(100.0, Ali.Length, 6)
         Assert.Equal("W1", Assert.Single(ModelEntities(Of Autodesk.Civil.DatabaseServices.CogoPoint)(Doc.Database)).RawDescription)
+        Dim Pls As List(Of Polyline) = ModelEntities(Of Polyline)(Doc.Database)
+        Assert.Equal({"Roads_Main", "Roads_Main"}, Pls.Select(Function(P) P.Layer).ToArray())
+        Assert.Equal({"Main", "Main"}, Pls.Select(Function(P) EntityData.GetDataDict(P.ObjectId, "PS¦lanes")("KIND")).ToArray())
     End Sub
 
     Private Shared Function KmlCoordinates(ByVal Kml As XElement) As List(Of Double())
