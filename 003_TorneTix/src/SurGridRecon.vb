@@ -67,9 +67,10 @@ Public Class SurGridRecon
                         'Default Value
                         GrdDat(Rdx, Cdx) = GrdHed.NulVal
                         'Set Grid from Point List
-                        Dim Ndx As Integer = Locs.IndexOf(New Point2d(Est, Nth))
-                        ' Each cell is filled only when a point's X and Y exactly equal the cell
-                        ' position. Any cell without such a point keeps the null value.
+                        Dim Ndx As Integer = Locs.FindIndex(Function(P) Math.Abs(P.X - Est) < GrdHed.CelWid / 2 AndAlso Math.Abs(P.Y - Nth) < GrdHed.CelHgt / 2)
+                        ' Each cell is filled from a point within half a cell of the cell position in X
+                        ' and Y, so drift and a rounded cell size do not lose it. Any cell without such a
+                        ' point keeps the null value.
                         If Ndx > -1 Then
                             GrdDat(Rdx, Cdx) = WrkPts(Ndx).Z
                         End If

@@ -262,6 +262,36 @@ Public Class SurfaceDialogTests
         End Try
     End Sub
 
+    ' SurGrdRec: 2 x 4 points on a 1/3 lattice (z = 100 + 10 row + col), cell typed to eight decimals (0.33333333): the
+    ' node at column 3, row 1 (x 0.99999999 vs 1, y 0.33333333 vs 1/3) still takes its point, z 113, not the null value.
+    <Fact>
+    Public Sub GridReconFromPointsRoundedCell()
+        Dim Doc = TestHost.NewDrawing("ALL")
+        For R As Integer = 0 To 1
+            For C As Integer = 0 To 3
+                AddEntity(Doc.Database, New DBPoint(New Point3d(C / 3, R / 3, 100 + 10 * R + C)))
+            Next
+        Next
+        Dim Fil As String = TempFile(".asc")
+        Try
+            FormDriver.OnNextDialog(Sub(F)
+                                        Click(F, "ObjSel")
+                                        Ctl(Of TextBox)(F, "CelWid").Text = "0.33333333"
+                                        Ctl(Of TextBox)(F, "CelHgt").Text = "0.33333333"
+                                        Ctl(Of Label)(F, "NumRow").Text = "2"
+                                        Ctl(Of Label)(F, "NumCol").Text = "4"
+                                        Ctl(Of TextBox)(F, "TarFil").Text = Fil
+                                        Click(F, "Accept")
+                                    End Sub)
+            AcApp.ShowModalDialog(New SurGridRecon())
+            Dim Grd As New GridFile
+            Grd.Import(Fil, False)
+            Assert.Equal(113.0, Grd.GridNodePnt(1, 3).Z, 6)
+        Finally
+            IO.File.Delete(Fil)
+        End Try
+    End Sub
+
     ' SurMasPts: an XYZ file of 5 points (z 5, 12, 15, 20, 31), elevation filter 10–20, drawn as points: 3 points on MP.
     <Fact>
     Public Sub MassPointsElevationFilterToPoints()
