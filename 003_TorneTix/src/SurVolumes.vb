@@ -77,10 +77,10 @@ Public Class SurVolumes
                     BasPts.Add(New Point3d(CDbl(Me.BasUrx.Text), CDbl(Me.BasLly.Text), CDbl(Me.BasElv.Text)))
                     '
                 Case "BasPg4"
-                    ' Name and type come from the first two selected cells of the full-row
-                    ' selection; with no row selected, this index throws.
-                    Dim SurNam As String = CStr(Me.BasGrd.SelectedCells(0).Value)
-                    Dim SurTyp As String = CStr(Me.BasGrd.SelectedCells(1).Value)
+                    ' Name and type come from the first two columns of the selected row; with no row
+                    ' selected, this index throws.
+                    Dim SurNam As String = CStr(Me.BasGrd.SelectedRows(0).Cells(0).Value)
+                    Dim SurTyp As String = CStr(Me.BasGrd.SelectedRows(0).Cells(1).Value)
                     Select Case SurTyp
                         Case "TIN"
                             BasId = Surfaces.GetObjectId(SurNam)
@@ -139,10 +139,10 @@ Public Class SurVolumes
                     CmpPts.Add(New Point3d(CDbl(Me.CmpUrx.Text), CDbl(Me.CmpLly.Text), CDbl(Me.CmpElv.Text)))
                     '
                 Case "CmpPg4"
-                    ' Name and type come from the first two selected cells of the full-row
-                    ' selection; with no row selected, this index throws.
-                    Dim SurNam As String = CStr(Me.CmpGrd.SelectedCells(0).Value)
-                    Dim SurTyp As String = CStr(Me.CmpGrd.SelectedCells(1).Value)
+                    ' Name and type come from the first two columns of the selected row; with no row
+                    ' selected, this index throws.
+                    Dim SurNam As String = CStr(Me.CmpGrd.SelectedRows(0).Cells(0).Value)
+                    Dim SurTyp As String = CStr(Me.CmpGrd.SelectedRows(0).Cells(1).Value)
                     Select Case SurTyp
                         Case "TIN"
                             CmpId = Surfaces.GetObjectId(SurNam)
@@ -177,7 +177,7 @@ Public Class SurVolumes
                 Case "BasPg3"
                     Me.ResGrd.Rows.Add(New Object() {"Base Plane:", Me.BasElv.Text})
                 Case "BasPg4"
-                    Me.ResGrd.Rows.Add(New Object() {"Base Surface:", Me.BasGrd.SelectedCells(0).Value})
+                    Me.ResGrd.Rows.Add(New Object() {"Base Surface:", Me.BasGrd.SelectedRows(0).Cells(0).Value})
             End Select
             '
             Select Case Me.CmpCon.SelectedTab.Name
@@ -188,7 +188,7 @@ Public Class SurVolumes
                 Case "CmpPg3"
                     Me.ResGrd.Rows.Add(New Object() {"Compare Plane:", Me.CmpElv.Text})
                 Case "CmpPg4"
-                    Me.ResGrd.Rows.Add(New Object() {"Compare Surface:", Me.CmpGrd.SelectedCells(0).Value})
+                    Me.ResGrd.Rows.Add(New Object() {"Compare Surface:", Me.CmpGrd.SelectedRows(0).Cells(0).Value})
             End Select
             '
             ' The linear units chosen set the volume units: cubic meters for Meters (0.764554857984 to
