@@ -254,6 +254,9 @@ Public Class TinFile
                             If Not BadIDs.Contains(TriGet.Id1) Then
                                 If Not BadIDs.Contains(TriGet.Id2) Then
                                     If Not BadIDs.Contains(TriGet.Id3) Then
+                                        ' Each skipped point before an id moves the later points down
+                                        ' by one in the point list, so the id moves down with them.
+                                        TriGet.Id1 -= BadIDs.FindAll(Function(B) B < TriGet.Id1).Count : TriGet.Id2 -= BadIDs.FindAll(Function(B) B < TriGet.Id2).Count : TriGet.Id3 -= BadIDs.FindAll(Function(B) B < TriGet.Id3).Count
                                         TriGet.Id1 -= MinTri : TriGet.Id2 -= MinTri : TriGet.Id3 -= MinTri
                                         ' Swapping the first and third ids reverses the vertex
                                         ' order of every stored triangle.

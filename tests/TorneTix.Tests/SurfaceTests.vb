@@ -821,6 +821,25 @@ Public Class SurfaceTests
         Assert.Equal({"0-1", "1-2", "2-0", "2-3", "3-0"}, Got.Edges.Select(Function(E) E.Id1 & "-" & E.Id2).ToArray)
     End Sub
 
+    ' Carlson ADF set (big-endian): 4 points, elevation range 0-100, the second at 999 is skipped; triangles (1,3,4) and
+    ' (1,2,3): the second uses the skipped point and is dropped, the first maps to points 0,1,2 and is stored reversed (2,1,0).
+    <Fact>
+    Public Sub TinFileAdfSkippedPointRemapsTriangles()
+        TestHost.NewDrawing()
+        Dim Dir As String = IO.Path.GetDirectoryName(TempName(".adf"))
+        Dim BE = Function(B As Byte()) B.Reverse().ToArray
+        Dim Put = Sub(Nam As String, Parts As IEnumerable(Of Byte())) IO.File.WriteAllBytes(IO.Path.Combine(Dir, Nam), Parts.SelectMany(Function(B) BE(B)).ToArray)
+        Put("tdenv.adf", {BitConverter.GetBytes(4), BitConverter.GetBytes(2), BitConverter.GetBytes(0), BitConverter.GetBytes(0), BitConverter.GetBytes(0), BitConverter.GetBytes(0), BitConverter.GetBytes(0),
+                          BitConverter.GetBytes(0.0F), BitConverter.GetBytes(100.0F), BitConverter.GetBytes(0), BitConverter.GetBytes(0.0), BitConverter.GetBytes(0.0), BitConverter.GetBytes(10.0), BitConverter.GetBytes(10.0)})
+        Put("tnxy.adf", {0.0, 0.0, 10.0, 0.0, 10.0, 10.0, 0.0, 10.0}.Select(Function(V) BitConverter.GetBytes(V)))
+        Put("tnz.adf", {10.0F, 999.0F, 20.0F, 30.0F}.Select(Function(V) BitConverter.GetBytes(V)))
+        Put("tnod.adf", {1, 3, 4, 1, 2, 3}.Select(Function(V) BitConverter.GetBytes(V)))
+        Dim Got As New TinFile
+        Got.Import(IO.Path.Combine(Dir, "tnxy.adf"))
+        Assert.Equal(3, Got.Points.Count)
+        Assert.Equal({"2-1-0"}, Got.Triangles.Select(Function(T) T.Id1 & "-" & T.Id2 & "-" & T.Id3).ToArray)
+    End Sub
+
     ' SurMulDem: two DEM files, Separate: one grid surface per file; Combined: one TIN holding the file's nodes.
     <Fact>
     Public Sub SurMulDem_ImportsDemsSeparateAndCombined()
