@@ -387,7 +387,7 @@ Public Module TriangleList
             Dim TriBas As Triangle = BasLst(Ind)
             Dim TriCmp As Triangle = CmpLst(Ind)
 
-            Dim DifVal As Double
+            Dim DifVal As Double = 0
             ' The two triangles are treated as the same footprint only when each vertex pair
             ' matches in XY after rounding to five decimals.
             If SupExtPoint3d.To2D(TriBas.PointA.Rounded(5)).IsEqualTo(SupExtPoint3d.To2D(TriCmp.PointA.Rounded(5))) Then

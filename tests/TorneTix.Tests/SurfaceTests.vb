@@ -840,6 +840,16 @@ Public Class SurfaceTests
         Assert.Equal({"2-1-0"}, Got.Triangles.Select(Function(T) T.Id1 & "-" & T.Id2 & "-" & T.Id3).ToArray)
     End Sub
 
+    ' TriangleList.Volumes: pair 1 (same 50-unit footprint, raised 3) is 150 of fill; pair 2's footprints differ, so it
+    ' counts as neither: fill stays 150 and its 50 units go to the no-change area.
+    <Fact>
+    Public Sub TriangleVolumesMismatchedPairAddsNothing()
+        Dim T = Function(X As Double, Z As Double) New TorneTix.Triangle(New Point3d(X, 0, Z), New Point3d(X + 10, 0, Z), New Point3d(X, 10, Z))
+        Dim Res = TriangleList.Volumes(New List(Of TorneTix.Triangle) From {T(0, 0), T(20, 0)}, New List(Of TorneTix.Triangle) From {T(0, 3), T(50, 5)})
+        Assert.Equal(150.0, Res.FilVol, 6)
+        Assert.Equal(50.0, Res.NonAre, 6)
+    End Sub
+
     ' SurMulDem: two DEM files, Separate: one grid surface per file; Combined: one TIN holding the file's nodes.
     <Fact>
     Public Sub SurMulDem_ImportsDemsSeparateAndCombined()
