@@ -229,23 +229,27 @@ Public Class SurfaceDialogTests
         End Try
     End Sub
 
-    ' SurGrdRec: 9 points on a 10-unit lattice (z = row + col), cell 10 x 10: a 3 x 3 grid file with each node's z.
-    <Fact>
-    Public Sub GridReconFromPoints()
+    ' SurGrdRec: points on a lattice (z = 100 + 10 row + col), cell typed as given: a grid file of that size with each
+    ' node's z. 9 points 10 apart, cell 10: 3 x 3. 2 x 4 points 1/3 apart, cell typed to eight decimals (0.33333333):
+    ' the node at column 3, row 1 (x 0.99999999 vs 1, y 0.33333333 vs 1/3) still takes its point, z 113, not the null value.
+    <Theory>
+    <InlineData(10.0, "10", 3, 3)>
+    <InlineData(1.0 / 3, "0.33333333", 2, 4)>
+    Public Sub GridReconFromPoints(ByVal Stp As Double, ByVal Cel As String, ByVal Rows As Integer, ByVal Cols As Integer)
         Dim Doc = TestHost.NewDrawing("ALL")
-        For R As Integer = 0 To 2
-            For C As Integer = 0 To 2
-                AddEntity(Doc.Database, New DBPoint(New Point3d(C * 10, R * 10, 100 + R + C)))
+        For R As Integer = 0 To Rows - 1
+            For C As Integer = 0 To Cols - 1
+                AddEntity(Doc.Database, New DBPoint(New Point3d(C * Stp, R * Stp, 100 + 10 * R + C)))
             Next
         Next
         Dim Fil As String = TempFile(".asc")
         Try
             FormDriver.OnNextDialog(Sub(F)
                                         Click(F, "ObjSel")
-                                        Ctl(Of TextBox)(F, "CelWid").Text = "10"
-                                        Ctl(Of TextBox)(F, "CelHgt").Text = "10"
-                                        Ctl(Of Label)(F, "NumRow").Text = "3"
-                                        Ctl(Of Label)(F, "NumCol").Text = "3"
+                                        Ctl(Of TextBox)(F, "CelWid").Text = Cel
+                                        Ctl(Of TextBox)(F, "CelHgt").Text = Cel
+                                        Ctl(Of Label)(F, "NumRow").Text = CStr(Rows)
+                                        Ctl(Of Label)(F, "NumCol").Text = CStr(Cols)
                                         Ctl(Of TextBox)(F, "TarFil").Text = Fil
                                         Click(F, "Accept")
                                     End Sub)
@@ -253,40 +257,10 @@ Public Class SurfaceDialogTests
             Dim Grd As New GridFile
             Grd.Import(Fil, False)
             Assert.True(Grd.IsValid)
-            Assert.Equal(3, Grd.RowCount)
-            Assert.Equal(3, Grd.ColumnCount)
-            Assert.Equal(104.0, Grd.GridNodePnt(2, 2).Z, 6)
+            Assert.Equal(Rows, Grd.RowCount)
+            Assert.Equal(Cols, Grd.ColumnCount)
+            Assert.Equal(100.0 + 10 * (Rows - 1) + Cols - 1, Grd.GridNodePnt(Rows - 1, Cols - 1).Z, 6)
             Assert.Equal(101.0, Grd.GridNodePnt(0, 1).Z, 6)
-        Finally
-            IO.File.Delete(Fil)
-        End Try
-    End Sub
-
-    ' SurGrdRec: 2 x 4 points on a 1/3 lattice (z = 100 + 10 row + col), cell typed to eight decimals (0.33333333): the
-    ' node at column 3, row 1 (x 0.99999999 vs 1, y 0.33333333 vs 1/3) still takes its point, z 113, not the null value.
-    <Fact>
-    Public Sub GridReconFromPointsRoundedCell()
-        Dim Doc = TestHost.NewDrawing("ALL")
-        For R As Integer = 0 To 1
-            For C As Integer = 0 To 3
-                AddEntity(Doc.Database, New DBPoint(New Point3d(C / 3, R / 3, 100 + 10 * R + C)))
-            Next
-        Next
-        Dim Fil As String = TempFile(".asc")
-        Try
-            FormDriver.OnNextDialog(Sub(F)
-                                        Click(F, "ObjSel")
-                                        Ctl(Of TextBox)(F, "CelWid").Text = "0.33333333"
-                                        Ctl(Of TextBox)(F, "CelHgt").Text = "0.33333333"
-                                        Ctl(Of Label)(F, "NumRow").Text = "2"
-                                        Ctl(Of Label)(F, "NumCol").Text = "4"
-                                        Ctl(Of TextBox)(F, "TarFil").Text = Fil
-                                        Click(F, "Accept")
-                                    End Sub)
-            AcApp.ShowModalDialog(New SurGridRecon())
-            Dim Grd As New GridFile
-            Grd.Import(Fil, False)
-            Assert.Equal(113.0, Grd.GridNodePnt(1, 3).Z, 6)
         Finally
             IO.File.Delete(Fil)
         End Try
