@@ -220,6 +220,7 @@ Partial Class GenDmsConv
         Me.DmsLam.Location = New System.Drawing.Point(127, 15)
         Me.DmsLam.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.DmsLam.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
+        Me.DmsLam.Minimum = New Decimal(New Integer() {59, 0, 0, -2147483648})
         Me.DmsLam.Name = "DmsLam"
         Me.DmsLam.Size = New System.Drawing.Size(55, 20)
         Me.DmsLam.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -230,6 +231,7 @@ Partial Class GenDmsConv
         Me.DmsLom.Location = New System.Drawing.Point(127, 43)
         Me.DmsLom.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.DmsLom.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
+        Me.DmsLom.Minimum = New Decimal(New Integer() {59, 0, 0, -2147483648})
         Me.DmsLom.Name = "DmsLom"
         Me.DmsLom.Size = New System.Drawing.Size(55, 20)
         Me.DmsLom.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -241,6 +243,7 @@ Partial Class GenDmsConv
         Me.DmsLas.Location = New System.Drawing.Point(188, 15)
         Me.DmsLas.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.DmsLas.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.DmsLas.Minimum = New Decimal(New Integer() {60, 0, 0, -2147483648})
         Me.DmsLas.Name = "DmsLas"
         Me.DmsLas.Size = New System.Drawing.Size(94, 20)
         Me.DmsLas.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -252,6 +255,7 @@ Partial Class GenDmsConv
         Me.DmsLos.Location = New System.Drawing.Point(188, 43)
         Me.DmsLos.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.DmsLos.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.DmsLos.Minimum = New Decimal(New Integer() {60, 0, 0, -2147483648})
         Me.DmsLos.Name = "DmsLos"
         Me.DmsLos.Size = New System.Drawing.Size(94, 20)
         Me.DmsLos.TextAlign = System.Windows.Forms.HorizontalAlignment.Right

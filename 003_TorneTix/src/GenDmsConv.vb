@@ -49,14 +49,14 @@ Public Class GenDmsConv
 
 #Region " DMS CONVERSION ACTIONS "
     Private Sub DmsCnv_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DmsCnv.Click
-        ' Magnitudes are summed and the sign of the degrees is applied afterwards, so minutes and
-        ' seconds always push away from zero. For example, -33° 30' 36" gives 33 + 0.5 + 0.01 =
-        ' 33.51, then -33.51. A zero degree value carries no sign, so a point south or west within
-        ' one degree comes out positive.
-        Dim TDeg As Double = Math.Abs(CDbl(DmsLad.Value)) + CDbl(DmsLam.Text) / 60 + CDbl(DmsLas.Text) / 3600
-        Dim TLon As Double = Math.Abs(CDbl(DmsLod.Value)) + CDbl(DmsLom.Text) / 60 + CDbl(DmsLos.Text) / 3600
-        If (CDbl(DmsLad.Value) < 0) Then TDeg = -TDeg
-        If (CDbl(DmsLod.Value) < 0) Then TLon = -TLon
+        ' Magnitudes are summed and the sign is applied afterwards, so minutes and seconds always
+        ' push away from zero. For example, -33° 30' 36" gives 33 + 0.5 + 0.01 = 33.51, then
+        ' -33.51. A zero degree value carries no sign, so a point south or west within one degree
+        ' takes it on the minutes or seconds: 0° -30' 36" gives -0.51.
+        Dim TDeg As Double = Math.Abs(CDbl(DmsLad.Value)) + Math.Abs(CDbl(DmsLam.Text)) / 60 + Math.Abs(CDbl(DmsLas.Text)) / 3600
+        Dim TLon As Double = Math.Abs(CDbl(DmsLod.Value)) + Math.Abs(CDbl(DmsLom.Text)) / 60 + Math.Abs(CDbl(DmsLos.Text)) / 3600
+        If (CDbl(DmsLad.Value) < 0) OrElse (CDbl(DmsLam.Value) < 0) OrElse (CDbl(DmsLas.Value) < 0) Then TDeg = -TDeg
+        If (CDbl(DmsLod.Value) < 0) OrElse (CDbl(DmsLom.Value) < 0) OrElse (CDbl(DmsLos.Value) < 0) Then TLon = -TLon
         ' "n8" uses the invariant culture, so the decimal separator is always a point and never
         ' the comma the "Lat,Lon" format uses between values.
         DmsLat.Text = TDeg.ToString("n8", System.Globalization.CultureInfo.InvariantCulture)

@@ -325,6 +325,15 @@ Public Class GeneralFileTests
             Ctl(Of Button)(Dms, "DmsCnv").PerformClick()
             Assert.Equal((-33.51).ToString("n8"), Ctl(Of TextBox)(Dms, "DmsLat").Text)
             Assert.Equal((151.2).ToString("n8"), Ctl(Of TextBox)(Dms, "DmsLon").Text)
+            'within one degree south and west the sign goes on the minutes or seconds: 0 -30' 36", 0 0' -36": -0.51, -0.01
+            Ctl(Of NumericUpDown)(Dms, "DmsLad").Value = 0D
+            Ctl(Of NumericUpDown)(Dms, "DmsLam").Value = -30D
+            Ctl(Of NumericUpDown)(Dms, "DmsLod").Value = 0D
+            Ctl(Of NumericUpDown)(Dms, "DmsLom").Value = 0D
+            Ctl(Of NumericUpDown)(Dms, "DmsLos").Value = -36D
+            Ctl(Of Button)(Dms, "DmsCnv").PerformClick()
+            Assert.Equal((-0.51).ToString("n8"), Ctl(Of TextBox)(Dms, "DmsLat").Text)
+            Assert.Equal((-0.01).ToString("n8"), Ctl(Of TextBox)(Dms, "DmsLon").Text)
             Ctl(Of TabControl)(Dms, "TabCon").SelectedTab = Ctl(Of TabPage)(Dms, "DecPag")
             'and back: the decimal page gives the degrees, minutes and seconds
             Ctl(Of NumericUpDown)(Dms, "DecLad").Value = -33.51D
