@@ -136,7 +136,7 @@ Public Module SupExtDatabase
     ''' <remarks></remarks>
     Public Function BlockList(ByRef DatBas As Database, IncXrf As Boolean, Optional AttReq As Boolean = False) As List(Of String)
         BlockList = New List(Of String)
-        Dim Blocks As List(Of ObjectId) = ValidBlocks(IncXrf, AttReq)
+        Dim Blocks As List(Of ObjectId) = ValidBlocks(DatBas, IncXrf, AttReq)
         For Each Btrid In Blocks
             Using Btr As BlockTableRecord = Btrid.GetObject(OpenMode.ForRead)
                 BlockList.Add(Btr.Name)
@@ -157,7 +157,7 @@ Public Module SupExtDatabase
     Public Function BlockCommentDict(ByRef DatBas As Database, IncXrf As Boolean, Optional AttReq As Boolean = False) As Dictionary(Of String, String)
 
         Dim Lst As New SortedDictionary(Of String, String)
-        Dim Blks As List(Of ObjectId) = ValidBlocks(IncXrf, AttReq)
+        Dim Blks As List(Of ObjectId) = ValidBlocks(DatBas, IncXrf, AttReq)
         For Each Oid In Blks
             Dim Btr As BlockTableRecord = Oid.GetObject(OpenMode.ForRead)
             Lst.Add(Btr.Name, Btr.Comments)
@@ -182,7 +182,7 @@ Public Module SupExtDatabase
     Public Function BlockDictionary(ByRef DatBas As Database, IncXrf As Boolean, Optional AttReq As Boolean = False) As Dictionary(Of String, ObjectId)
 
         Dim Lst As New SortedDictionary(Of String, ObjectId)
-        Dim Blks As List(Of ObjectId) = ValidBlocks(IncXrf, AttReq)
+        Dim Blks As List(Of ObjectId) = ValidBlocks(DatBas, IncXrf, AttReq)
         For Each Oid In Blks
             Dim Btr As BlockTableRecord = Oid.GetObject(OpenMode.ForRead)
             Lst.Add(Btr.Name, Oid)
@@ -1372,15 +1372,14 @@ Public Module SupExtDatabase
     ''' <summary>
     ''' Get list of blck names.
     ''' </summary>
+    ''' <param name="DatBas">The database containing the block table.</param>
     ''' <param name="IncXrf">Includes blocks imported from xrfs if true.</param>
     ''' <param name="AttReq">Attribute definitions must be present if true.</param>
     ''' <returns>List of object Ids.</returns>
 
-    Private Function ValidBlocks(IncXrf As Boolean, Optional AttReq As Boolean = False) As List(Of ObjectId)
+    Private Function ValidBlocks(DatBas As Database, IncXrf As Boolean, Optional AttReq As Boolean = False) As List(Of ObjectId)
         ValidBlocks = New List(Of ObjectId)
-        ' The block table always comes from the active document database, not from a database
-        ' passed to the public callers.
-        Dim BlkTbl As BlockTable = ActDbs.BlockTableId.GetObject(OpenMode.ForRead)
+        Dim BlkTbl As BlockTable = DatBas.BlockTableId.GetObject(OpenMode.ForRead)
         For Each Blkid As ObjectId In BlkTbl
             Dim Btr As BlockTableRecord = Blkid.GetObject(OpenMode.ForRead)
             ' Layout blocks such as model and paper space are never returned, whatever the flags

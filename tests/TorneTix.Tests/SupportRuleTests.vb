@@ -157,6 +157,21 @@ Public Class SupportRuleTests
         Assert.False(Ids(2).IsErased)
     End Sub
 
+    ' SupExtDatabase.BlockList, BlockDictionary and BlockCommentDict list the blocks of the database passed, not the
+    ' active drawing's.
+    <Fact>
+    Public Sub BlockListsReadPassedDatabase()
+        Dim Doc As Document = TestHost.NewDrawing()
+        AlignmentTests.AddBlockDef(Doc.Database, "ACTBLK")
+        Dim Side As New Database(True, True)
+        AlignmentTests.AddBlockDef(Side, "SIDEBLK")
+        Using Tr As Transaction = Side.TransactionManager.StartTransaction()
+            Assert.Equal({"SIDEBLK"}, SupExtDatabase.BlockList(Side, False).ToArray)
+            Assert.Equal({"SIDEBLK"}, SupExtDatabase.BlockDictionary(Side, False).Keys.ToArray)
+            Assert.Equal({"SIDEBLK"}, SupExtDatabase.BlockCommentDict(Side, False).Keys.ToArray)
+        End Using
+    End Sub
+
     ' ComWebElev: the Google, Bing and USGS answers are parsed into one elevation a point, in order; Bing's whole
     ' metres stay whole; an unanswered provider gives an empty list, not a short one. The elevation responder (started
     ' as the README says) answers from a terrain file of nodes every 0.25 degrees over -106..-104, 39..41 at
