@@ -22,4 +22,11 @@ Public Class SupportPointTests
         Assert.Equal(New Point2d(4, 5), SupExtPntCollection.To2D(Col)(1))
     End Sub
 
+    ' SupExtFace.Centroid of a face with four distinct corners: the mean of the four, (2,1,1) for this one.
+    <Fact>
+    Public Sub FaceCentroidOfFourCorners()
+        Dim Quad As New Autodesk.AutoCAD.DatabaseServices.Face(New Point3d(0, 0, 0), New Point3d(4, 0, 0), New Point3d(4, 2, 4), New Point3d(0, 2, 0), True, True, True, True)
+        Assert.Equal(New Point3d(2, 1, 1), SupExtFace.Centroid(Quad))
+    End Sub
+
 End Class
