@@ -363,9 +363,9 @@ Partial Public Module SurCmdUtils
                                             ' AUF rows are handle, northing, easting, elevation,
                                             ' description. The CSV rows below are easting,
                                             ' northing, elevation.
-                                            StrWrt.WriteLine("{0},{1},{2},{3},{4}", evtHand, p.Y, p.X, elev, desPnt)
+                                            StrWrt.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2},{3},{4}", evtHand, p.Y, p.X, elev, desPnt))
                                         ElseIf ExtFil = "CSV" Then
-                                            StrWrt.WriteLine("{0},{1},{2}", p.X, p.Y, elev)
+                                            StrWrt.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", p.X, p.Y, elev))
                                         End If
                                     Else
                                         ErrStr = "DS> One or more labels did not belong to the selected surface."

@@ -957,13 +957,13 @@ Implements IDisposable 'DO NOT CHANGE
                         _StrWrt.WriteLine("X,Y,Z")
                         For _PntInd As Integer = 0 To _DatLst.Count - 1
                             Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
-                            _StrWrt.WriteLine("{0},{1},{2}", _OutRec.X, _OutRec.Y, _OutRec.Z)
+                            _StrWrt.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", _OutRec.X, _OutRec.Y, _OutRec.Z))
                         Next
                     Else
                         _StrWrt.WriteLine("X,Y,Z,Class")
                         For _PntInd As Integer = 0 To _DatLst.Count - 1
                             Dim _OutRec As CloudSupport.CloudPoint = _DatLst(_PntInd)
-                            _StrWrt.WriteLine("{0},{1},{2},{3}", _OutRec.X, _OutRec.Y, _OutRec.Z, _OutRec.C)
+                            _StrWrt.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2},{3}", _OutRec.X, _OutRec.Y, _OutRec.Z, _OutRec.C))
                         Next
                     End If
                     _StrWrt.Close()

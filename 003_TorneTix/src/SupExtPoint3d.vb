@@ -2144,7 +2144,7 @@ Public Module SupExtPoint3d
 
             For Each WrkPnt As AGp.Point3d In PntLst
 
-                Wrt.WriteLine("{0},{1},{2}", WrkPnt.X, WrkPnt.Y, WrkPnt.Z)
+                Wrt.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", WrkPnt.X, WrkPnt.Y, WrkPnt.Z))
 
             Next
 

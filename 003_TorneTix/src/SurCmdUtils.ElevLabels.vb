@@ -431,11 +431,11 @@ Partial Public Module SurCmdUtils
                                                         ' Commas are stripped from the name and description
                                                         ' so each line keeps exactly five fields.
                                                         Dim sDescript As String = srfSuraces.Name.Replace(",", "") & " - " & srfSuraces.Description.Replace(",", "")
-                                                        stwNetwork.WriteLine("{0},{1},{2},{3},{4}", lngPoint, pt3dLable.Y, pt3dLable.X, dblElev, sDescript)
+                                                        stwNetwork.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2},{3},{4}", lngPoint, pt3dLable.Y, pt3dLable.X, dblElev, sDescript))
                                                     ElseIf strNtnType = "CSV" Then
                                                         ' CSV order is easting, northing, elevation. The
                                                         ' same label writes "1000.5,2000.25,101.3".
-                                                        stwNetwork.WriteLine("{0},{1},{2}", pt3dLable.X, pt3dLable.Y, dblElev)
+                                                        stwNetwork.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", pt3dLable.X, pt3dLable.Y, dblElev))
                                                     End If
 
                                                 Else

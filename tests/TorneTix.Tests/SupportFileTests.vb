@@ -123,4 +123,22 @@ Public Class SupportFileTests
         End Try
     End Sub
 
+
+    ' CloudFile.Export to .csv writes X,Y,Z with a decimal point, also where the culture writes a decimal comma.
+    <Fact>
+    Public Sub CloudCsvUsesDecimalPoint()
+        Dim FilNam As String = IO.Path.Combine(IO.Path.GetTempPath(), "cld-" & Guid.NewGuid().ToString("N") & ".csv")
+        Dim OldCul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using Cld As New CloudFile
+                Cld.AddPoint(1.5, 2.25, -3)
+                Assert.True(Cld.Export(FilNam))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = OldCul
+        End Try
+        Assert.Equal({"X,Y,Z", "1.5,2.25,-3"}, IO.File.ReadAllLines(FilNam))
+    End Sub
+
 End Class

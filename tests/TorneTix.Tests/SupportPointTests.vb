@@ -29,4 +29,18 @@ Public Class SupportPointTests
         Assert.Equal(New Point3d(2, 1, 1), SupExtFace.Centroid(Quad))
     End Sub
 
+    ' SupExtPoint3d.Save writes X,Y,Z with a decimal point, also where the culture writes a decimal comma.
+    <Fact>
+    Public Sub SavePointsUsesDecimalPoint()
+        Dim FilNam As String = IO.Path.GetTempFileName()
+        Dim OldCul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            SupExtPoint3d.Save(New List(Of Point3d) From {New Point3d(1.5, 2.25, -3)}, FilNam)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = OldCul
+        End Try
+        Assert.Equal({"1.5,2.25,-3"}, IO.File.ReadAllLines(FilNam))
+    End Sub
+
 End Class

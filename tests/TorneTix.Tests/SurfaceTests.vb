@@ -1003,6 +1003,29 @@ Public Class SurfaceTests
         Assert.Equal(New Point2d(20, 30), Lab.Location)
     End Sub
 
+    ' SurElvLab: Export to .csv where the culture writes a decimal comma: the label at 2.5,5 on a flat surface at 10 gives
+    ' the line 2.5,5,10.
+    <Fact>
+    Public Sub SurElvLab_ExportUsesDecimalPoint()
+        Dim Doc As Document = TestHost.NewDrawing()
+        Dim Id As ObjectId = MakeTin(Doc.Database, "EG", 0, 0, 10, 100, 0, 10, 100, 100, 10, 0, 100, 10)
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
+            CivDb.SurfaceElevationLabel.Create(Id, New Point2d(2.5, 5))
+            Tr.Commit()
+        End Using
+        Dim Fil As String = TempName(".csv")
+        FormDriver.AnswerNextFileDialog(Fil)
+        HostIO.Feed({Hex(Id), "Export", "ALL"})
+        Dim OldCul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            SurCmdUtils.ElevLabels()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = OldCul
+        End Try
+        Assert.Equal({"2.5,5,10"}, IO.File.ReadAllLines(Fil))
+    End Sub
+
     ' SurSlpLab: Add at two selected points (vertex interval): one slope label at each point.
     <Fact>
     Public Sub SurSlpLab_AddsSlopeLabelsAtObjects()
