@@ -165,12 +165,12 @@ Module EpaSwmmCmdUtils
                             .WriteLine("")
                             ' All six start, report and end lines use the one timestamp Dts, taken
                             ' before writing began, so they always carry the same instant.
-                            .WriteLine(LeftSet("START_DATE", 20, " ") + vbTab + Dts.ToString("MM/dd/yyyy"))
-                            .WriteLine(LeftSet("START_TIME", 20, " ") + vbTab + Dts.ToString("hh:mm:ss"))
-                            .WriteLine(LeftSet("REPORT_START_DATE", 20, " ") + vbTab + Dts.ToString("MM/dd/yyyy"))
-                            .WriteLine(LeftSet("REPORT_START_TIME", 20, " ") + vbTab + Dts.ToString("hh:mm:ss"))
-                            .WriteLine(LeftSet("END_DATE", 20, " ") + vbTab + Dts.ToString("MM/dd/yyyy"))
-                            .WriteLine(LeftSet("END_TIME", 20, " ") + vbTab + Dts.ToString("hh:mm:ss"))
+                            .WriteLine(LeftSet("START_DATE", 20, " ") + vbTab + Dts.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
+                            .WriteLine(LeftSet("START_TIME", 20, " ") + vbTab + Dts.ToString("hh:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+                            .WriteLine(LeftSet("REPORT_START_DATE", 20, " ") + vbTab + Dts.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
+                            .WriteLine(LeftSet("REPORT_START_TIME", 20, " ") + vbTab + Dts.ToString("hh:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+                            .WriteLine(LeftSet("END_DATE", 20, " ") + vbTab + Dts.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
+                            .WriteLine(LeftSet("END_TIME", 20, " ") + vbTab + Dts.ToString("hh:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                             .WriteLine(LeftSet("SWEEP_START", 20, " ") + vbTab + "1/1")
                             .WriteLine(LeftSet("SWEEP_END", 20, " ") + vbTab + "12/31")
                             .WriteLine(LeftSet("DRY_DAYS", 20, " ") + vbTab + "0")
@@ -237,7 +237,7 @@ Module EpaSwmmCmdUtils
                             If Project.SystemDetails("").UniVal = 6 Then AcsPerAcr = 4046.8594 Else AcsPerAcr = 43560
                             '
                             For Each ItmNam As String In ItmLst
-                                Dim AreVal As String = DivideBy(ItmAreDic(ItmNam), AcsPerAcr).ToString("0.000")
+                                Dim AreVal As String = DivideBy(ItmAreDic(ItmNam), AcsPerAcr).ToString("0.000", System.Globalization.CultureInfo.InvariantCulture)
                                 ' These defaults are written when the attached data lacks a field:
                                 ' "*" for the outlet and "0" for the rest. Values that are found
                                 ' are written as stored strings, with no number check.
@@ -460,8 +460,8 @@ Module EpaSwmmCmdUtils
                                 For Each Pnt3 As Point3d In PntLst
                                     ' Only X and Y are written. Z is dropped, so the outline is
                                     ' the plan view.
-                                    Dim XVal As String = Pnt3.X.ToString("0.000")
-                                    Dim YVal As String = Pnt3.Y.ToString("0.000")
+                                    Dim XVal As String = Pnt3.X.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture)
+                                    Dim YVal As String = Pnt3.Y.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture)
                                     '
                                     .Write(LeftSet(ItmNam, 16, " ") + vbTab)
                                     .Write(LeftSet(XVal, 18, " ") + vbTab)

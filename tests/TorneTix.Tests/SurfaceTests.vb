@@ -445,21 +445,33 @@ Public Class SurfaceTests
     End Function
 
     ' EpaSwmMak: one closed polyline selected and an .inp named: the input file has a subcatchment named by the
-    ' polyline's handle, with its area in acres, and its outline.
-    <Fact>
-    Public Sub EpaSwmMak_WritesSwmmInputFromPolygons()
+    ' polyline's handle, with its area in acres, and its outline. Where the culture writes a decimal comma (de-DE), the
+    ' area, the outline and the dates are still written as SWMM reads them (10.000, 660.000, MM/dd/yyyy).
+    <Theory>
+    <InlineData("")>
+    <InlineData("de-DE")>
+    Public Sub EpaSwmMak_WritesSwmmInputFromPolygons(ByVal Cul As String)
         Dim Doc As Document = TestHost.NewDrawing()
         Dim Id As ObjectId = AddPolyline(Doc.Database, 0, 0, 660, 0, 660, 660, 0, 660)
         Dim FilNam As String = TempName(".inp")
         HostIO.Feed({Hex(Id)})
         FormDriver.AnswerNextFileDialog(FilNam)
-        EpaSwmmCmdUtils.MakeInput()
+        Dim OldCul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        If Cul <> "" Then Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Cul)
+        Try
+            EpaSwmmCmdUtils.MakeInput()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = OldCul
+        End Try
         Dim Inp As String = IO.File.ReadAllText(FilNam)
         Assert.Contains("[SUBCATCHMENTS]", Inp)
         Assert.Contains("[SUBAREAS]", Inp)
         Dim Key As String = Id.Handle.Value.ToString("X").ToUpper
-        Dim SubLine As String = Inp.Split({vbCrLf, vbLf}, StringSplitOptions.None).SkipWhile(Function(L) L <> "[SUBCATCHMENTS]").Skip(1).First(Function(L) L.StartsWith(Key))
-        Assert.Contains("10.000", SubLine)
+        Dim Lines As String() = Inp.Split({vbCrLf, vbLf}, StringSplitOptions.None)
+        Dim SubLine As String = Lines.SkipWhile(Function(L) L <> "[SUBCATCHMENTS]").Skip(1).First(Function(L) L.StartsWith(Key))
+        Assert.Contains(vbTab & "10.000 ", SubLine)
+        Assert.Contains(Lines, Function(L) L.StartsWith(Key) AndAlso L.Contains(vbTab & "660.000 "))
+        Assert.Contains(Lines, Function(L) Text.RegularExpressions.Regex.IsMatch(L, "^START_DATE\s+\d\d/\d\d/\d{4}$"))
     End Sub
 
     ' Grid files: each format GridFile.Export writes (ESRI ASCII, Surfer ASCII, GXF, float grid with header, the
