@@ -189,6 +189,8 @@ Public Class PntInqCompare
 
         MatLst.Clear()
 
+        WrkGrd.Rows.Clear()
+
         If PrcDic.Count > 0 Then
             Dim TmpDat As Date = Now
             EchoString(ActEdt(), "DS> Generating Report, Please Wait ... ", False) : GenSystem.DoEvents()
@@ -207,7 +209,6 @@ Public Class PntInqCompare
             End If
 
             WrkGrd.SuspendLayout()
-            WrkGrd.Rows.Clear()
 
             ' The shading toggles once per base point, so a base row and its matches share one
             ' band.

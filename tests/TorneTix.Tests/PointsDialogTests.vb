@@ -753,15 +753,20 @@ Public Class PointsDialogTests
     Public Sub ComparePointsWithinRadius()
         Dim Doc As Document = TestHost.NewDrawing()
         AddCogos(Doc, {0, 0, 1, "A"}, {0.3, 0.4, 1.5, "B"}, {10, 10, 0, "C"})
-        Dim Rows As New List(Of String)
+        Dim Rows As New List(Of String), Stale As New List(Of String)
         Drive(New PntInqCompare(), Sub(F)
                                        F.FndRad.Text = "1"
                                        F.GrpLst.Text = "_All Points"
                                        F.GenRep.PerformClick()
                                        Rows = GridRows(F.WrkGrd, 5, 6, 7, 9)
                                        F.TbrLab.PerformClick()
+                                       ' radius 0.1: no pair is that close, so the regenerated report is empty
+                                       F.FndRad.Text = "0.1"
+                                       F.GenRep.PerformClick()
+                                       Stale = GridRows(F.WrkGrd, 0)
                                    End Sub)
         Assert.Contains("0.300|0.400|0.500|0.500", Rows)
+        Assert.Empty(Stale)
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Ms As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForRead), BlockTableRecord)
             Dim Ref As BlockReference = Ms.Cast(Of ObjectId).Select(Function(I) T.GetObject(I, OpenMode.ForRead)).OfType(Of BlockReference).Single()
