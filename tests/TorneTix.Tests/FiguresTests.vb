@@ -166,17 +166,24 @@ Public Class FiguresTests
         Return New Point3d(Math.Round(P.X, D), Math.Round(P.Y, D), Math.Round(P.Z, D))
     End Function
 
-    ' FigVtxCom: a cubic-spline 3D polyline is rebuilt as a simple one in its place (same id).
+    ' FigVtxCom: a cubic-spline 3D polyline is rebuilt as a simple one in its place (same id); a cubic-spline 2D polyline
+    ' with fit vertices 0,0 / 5,3 / 10,0 and frame vertices 0,0 / 5,6 / 10,0 becomes a plain polyline through the fit vertices only.
     <Fact>
     Public Sub CommitFittedPolyline()
         Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId
+        Dim Oid, Oid2 As ObjectId
         Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
             Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
             Dim Col As New Point3dCollection({New Point3d(0, 0, 1), New Point3d(10, 5, 2), New Point3d(20, 0, 3)})
             Dim Pln As New Polyline3d(Poly3dType.CubicSplinePoly, Col, False)
             Oid = Spc.AppendEntity(Pln)
             T.AddNewlyCreatedDBObject(Pln, True)
+            Dim Pl2 As New Polyline2d() With {.PolyType = Poly2dType.CubicSplinePoly}
+            For Each V As Double() In {New Double() {0, 0, 8}, New Double() {5, 3, 8}, New Double() {10, 0, 8}, New Double() {0, 0, 9}, New Double() {5, 6, 9}, New Double() {10, 0, 9}}
+                Pl2.AppendVertex(New Vertex2d(New Point3d(V(0), V(1), 0), 0, 0, 0, 0) With {.VertexType = CType(V(2), Vertex2dType)})
+            Next
+            Oid2 = Spc.AppendEntity(Pl2)
+            T.AddNewlyCreatedDBObject(Pl2, True)
             T.Commit()
         End Using
         HostIOFeed(H(Oid))
@@ -186,28 +193,11 @@ Public Class FiguresTests
         Assert.Equal(Oid, Lst(0).ObjectId)
         Assert.Equal(Poly3dType.SimplePoly, Lst(0).PolyType)
         Assert.Equal({New Point3d(0, 0, 1), New Point3d(10, 5, 2), New Point3d(20, 0, 3)}, Verts3d(Doc, Oid))
-    End Sub
-
-    ' FigVtxCom: a cubic-spline 2D polyline with fit vertices 0,0 / 5,3 / 10,0 and frame vertices 0,0 / 5,6 / 10,0 becomes a plain polyline through the fit vertices only.
-    <Fact>
-    Public Sub CommitSplined2dPolylineSkipsFrame()
-        Dim Doc As Document = TestHost.NewDrawing()
-        Dim Oid As ObjectId
-        Using T As Transaction = Doc.Database.TransactionManager.StartTransaction()
-            Dim Spc As BlockTableRecord = CType(T.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(Doc.Database), OpenMode.ForWrite), BlockTableRecord)
-            Dim Pln As New Polyline2d() With {.PolyType = Poly2dType.CubicSplinePoly}
-            For Each V As Double() In {New Double() {0, 0, 8}, New Double() {5, 3, 8}, New Double() {10, 0, 8}, New Double() {0, 0, 9}, New Double() {5, 6, 9}, New Double() {10, 0, 9}}
-                Pln.AppendVertex(New Vertex2d(New Point3d(V(0), V(1), 0), 0, 0, 0, 0) With {.VertexType = CType(V(2), Vertex2dType)})
-            Next
-            Oid = Spc.AppendEntity(Pln)
-            T.AddNewlyCreatedDBObject(Pln, True)
-            T.Commit()
-        End Using
-        HostIOFeed(H(Oid))
+        HostIOFeed(H(Oid2))
         FigCmdUtils.Commit()
-        Dim Lst As List(Of Polyline) = AllOf(Of Polyline)(Doc)
-        Assert.Single(Lst)
-        Assert.Equal({New Point2d(0, 0), New Point2d(5, 3), New Point2d(10, 0)}, Enumerable.Range(0, Lst(0).NumberOfVertices).Select(Function(K) Lst(0).GetPoint2dAt(K)))
+        Dim Lwp As List(Of Polyline) = AllOf(Of Polyline)(Doc)
+        Assert.Single(Lwp)
+        Assert.Equal({New Point2d(0, 0), New Point2d(5, 3), New Point2d(10, 0)}, Enumerable.Range(0, Lwp(0).NumberOfVertices).Select(Function(K) Lwp(0).GetPoint2dAt(K)))
     End Sub
 
     ' FigVtxCom on a feature line 0,0,10 → 100,0,20 with elevation points 30,0,14 and 60,0,16: both become PI points.
