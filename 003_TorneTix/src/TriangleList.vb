@@ -293,11 +293,11 @@ Public Module TriangleList
         Dim TmpLst As New List(Of Triangle)
         For I As Integer = 0 To TriLst.Count - 1
             Dim OldTri As Triangle = TriLst(I)
-            Dim NwTri As Triangle = OldTri
+            Dim NwTri As Triangle = OldTri.Clone
             NwTri.PointA.SetElevAbsolute(Math.Min(OldTri.PointA.Z, MaxElv))
             NwTri.PointB.SetElevAbsolute(Math.Min(OldTri.PointB.Z, MaxElv))
             NwTri.PointC.SetElevAbsolute(Math.Min(OldTri.PointC.Z, MaxElv))
-            TmpLst.Add(OldTri)
+            TmpLst.Add(NwTri)
         Next
         Return TmpLst
     End Function

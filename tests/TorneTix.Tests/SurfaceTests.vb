@@ -862,6 +862,15 @@ Public Class SurfaceTests
         Assert.Equal(50.0, Res.NonAre, 6)
     End Sub
 
+    ' TriangleList.Maximized at 4 of the triangle (0,0,10) (10,0,10) (0,10,2): a copy at 4, 4, 2; the triangle given keeps 10.
+    <Fact>
+    Public Sub TriangleMaximizedCapsACopy()
+        Dim Tri As New TorneTix.Triangle(New Point3d(0, 0, 10), New Point3d(10, 0, 10), New Point3d(0, 10, 2))
+        Dim Cap As TorneTix.Triangle = Assert.Single(TriangleList.Maximized(New List(Of TorneTix.Triangle) From {Tri}, 4))
+        Assert.Equal({4.0, 4.0, 2.0}, {Cap.PointA.Z, Cap.PointB.Z, Cap.PointC.Z})
+        Assert.Equal(10.0, Tri.PointA.Z)
+    End Sub
+
     ' SurMulDem: two DEM files, Separate: one grid surface per file; Combined: one TIN holding the file's nodes.
     <Fact>
     Public Sub SurMulDem_ImportsDemsSeparateAndCombined()
