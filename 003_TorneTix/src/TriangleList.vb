@@ -424,7 +424,7 @@ Public Module TriangleList
             End If
 
             Volumes.FltAre += AreFlt
-            Volumes.PriAre += AreSrf
+            Volumes.PriAre += TriBas.Area3D
             Volumes.SecAre += AreSrf
 
 

@@ -853,13 +853,16 @@ Public Class SurfaceTests
     End Sub
 
     ' TriangleList.Volumes: pair 1 (same 50-unit footprint, raised 3) is 150 of fill; pair 2's footprints differ, so it
-    ' counts as neither: fill stays 150 and its 50 units go to the no-change area.
+    ' counts as neither: fill stays 150 and its 50 units go to the no-change area. The flat base T(0, 0) against the same
+    ' footprint with its third corner raised 10: primary surface area 50, secondary 50 x Sqrt(2) = 70.7107.
     <Fact>
     Public Sub TriangleVolumesMismatchedPairAddsNothing()
         Dim T = Function(X As Double, Z As Double) New TorneTix.Triangle(New Point3d(X, 0, Z), New Point3d(X + 10, 0, Z), New Point3d(X, 10, Z))
         Dim Res = TriangleList.Volumes(New List(Of TorneTix.Triangle) From {T(0, 0), T(20, 0)}, New List(Of TorneTix.Triangle) From {T(0, 3), T(50, 5)})
         Assert.Equal(150.0, Res.FilVol, 6)
         Assert.Equal(50.0, Res.NonAre, 6)
+        Res = TriangleList.Volumes(New List(Of TorneTix.Triangle) From {T(0, 0)}, New List(Of TorneTix.Triangle) From {New TorneTix.Triangle(New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(0, 10, 10))})
+        Assert.Equal({50.0, 70.7107}, {Math.Round(Res.PriAre, 4), Math.Round(Res.SecAre, 4)})
     End Sub
 
     ' TriangleList.Maximized at 4 of the triangle (0,0,10) (10,0,10) (0,10,2): a copy at 4, 4, 2; the triangle given keeps 10.
