@@ -1167,19 +1167,19 @@ Public Class TinFile
                 'TTM File
                 Const HdrSiz As Integer = 152 : Dim HdrStr As String = String.Concat("TNL TIN DTM FILE", StrDup(20, " ")).Substring(0, 20) : If GenStrings.IsInvalid(_DesStr) Then _DesStr = Path.GetFileNameWithoutExtension(FilNam)
                 Dim DscStr As String = String.Concat(_DesStr, StrDup(32, " ")).Substring(0, 32)
-                ' Section offsets follow a 152-byte header, 24 bytes per point, 12 per triangle
+                ' Section offsets follow a 152-byte header, 24 bytes per point, 24 per triangle
                 ' and 4 per edge. For example, 100 points and 50 triangles put the triangle
-                ' records at 152 + 2400 = 2552 and the edges at 2552 + 600 = 3152.
-                Dim PntPtr As Integer = HdrSiz + (_PntLst.Count * 24) : Dim TriPtr As Integer = PntPtr + (_TriLst.Count * 12) : Dim DlnPtr As Integer = TriPtr + (_EdgLst.Count * 4)
-                'DlnLen should be HdrSiz + (NumPts * 24) + (NumTri * 12) + (NumEdg * 4)
+                ' records at 152 + 2400 = 2552 and the edges at 2552 + 1200 = 3752.
+                Dim PntPtr As Integer = HdrSiz + (_PntLst.Count * 24) : Dim TriPtr As Integer = PntPtr + (_TriLst.Count * 24) : Dim DlnPtr As Integer = TriPtr + (_EdgLst.Count * 4)
+                'DlnLen should be HdrSiz + (NumPts * 24) + (NumTri * 24) + (NumEdg * 4)
                 Using OutTtm As New BinaryWriter(File.Open(FilNam, FileMode.Create), Encoding.ASCII)
                     OutTtm.WriteByte(1) : OutTtm.WriteByte(0) : OutTtm.WriteString(HdrStr, 0, False) : OutTtm.WriteString(DscStr, 0, False)
                     ' Each section's offset is written before its count and record length, which
-                    ' is the field order the TTM reader expects. The size bytes 8, 8, 2, 2 declare
-                    ' double coordinates and Int16 ids.
-                    OutTtm.WriteByte(1) : OutTtm.WriteByte(1) : OutTtm.WriteByte(1) : OutTtm.WriteDouble(UseCen.Y) : OutTtm.WriteDouble(UseCen.X) : OutTtm.WriteDouble(_MinNor) : OutTtm.WriteDouble(_MinEas) : OutTtm.WriteDouble(_MaxNor) : OutTtm.WriteDouble(_MaxEas) : OutTtm.WriteByte(8) : OutTtm.WriteByte(8) : OutTtm.WriteByte(2) : OutTtm.WriteByte(2) : OutTtm.WriteInt32(HdrSiz)
+                    ' is the field order the TTM reader expects. The size bytes 8, 8, 4, 4 declare
+                    ' double coordinates and Int32 triangle ids.
+                    OutTtm.WriteByte(1) : OutTtm.WriteByte(1) : OutTtm.WriteByte(1) : OutTtm.WriteDouble(UseCen.Y) : OutTtm.WriteDouble(UseCen.X) : OutTtm.WriteDouble(_MinNor) : OutTtm.WriteDouble(_MinEas) : OutTtm.WriteDouble(_MaxNor) : OutTtm.WriteDouble(_MaxEas) : OutTtm.WriteByte(8) : OutTtm.WriteByte(8) : OutTtm.WriteByte(4) : OutTtm.WriteByte(4) : OutTtm.WriteInt32(HdrSiz)
                     OutTtm.WriteInt32(_PntLst.Count) : OutTtm.WriteInt16(24) : OutTtm.WriteInt32(PntPtr)
-                    OutTtm.WriteInt32(_TriLst.Count) : OutTtm.WriteInt16(12) : OutTtm.WriteInt32(TriPtr)
+                    OutTtm.WriteInt32(_TriLst.Count) : OutTtm.WriteInt16(24) : OutTtm.WriteInt32(TriPtr)
                     OutTtm.WriteInt32(_EdgLst.Count) : OutTtm.WriteInt16(4) : OutTtm.WriteInt32(DlnPtr)
                     OutTtm.WriteInt32(1) : OutTtm.WriteInt16(18)
                     ' The fields written so far add up to 149 bytes, so 3 nulls fill the header
@@ -1193,16 +1193,16 @@ Public Class TinFile
                     Next
                     Dim TriVal As Integer = 0
                     For Each UseTri As TinSupport.TinTriangle In _TriLst
-                        ' The header declares 2-byte ids, so point numbers above 32767 cannot be
-                        ' represented.
-                        OutTtm.WriteInt16(UseTri.Id1 + 1) 'In TTM, index starts at 1 not 0.
-                        OutTtm.WriteInt16(UseTri.Id2 + 1)
-                        OutTtm.WriteInt16(UseTri.Id3 + 1)
+                        ' The header declares 4-byte ids, so point numbers above 32767 still
+                        ' fit.
+                        OutTtm.WriteInt32(UseTri.Id1 + 1) 'In TTM, index starts at 1 not 0.
+                        OutTtm.WriteInt32(UseTri.Id2 + 1)
+                        OutTtm.WriteInt32(UseTri.Id3 + 1)
                         ' Neighbour entries are taken by position, so NbrLst must line up
                         ' one-to-one with _TriLst.
-                        OutTtm.WriteInt16(NbrLst(TriVal).Id1)
-                        OutTtm.WriteInt16(NbrLst(TriVal).Id2)
-                        OutTtm.WriteInt16(NbrLst(TriVal).Id3)
+                        OutTtm.WriteInt32(NbrLst(TriVal).Id1)
+                        OutTtm.WriteInt32(NbrLst(TriVal).Id2)
+                        OutTtm.WriteInt32(NbrLst(TriVal).Id3)
                         TriVal += 1
                     Next
                     For Each UseEdg As TinSupport.TinEdge In _EdgLst

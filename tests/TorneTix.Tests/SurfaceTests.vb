@@ -817,7 +817,8 @@ Public Class SurfaceTests
         Assert.Equal(42.5, Sur.FindElevationAtXY(230, 95), 6)
     End Sub
 
-    ' TinFile, TTM: the same valley with its five edges AB BC CA CD DA written and read back: the same five edges.
+    ' TinFile, TTM: the same valley with its five edges AB BC CA CD DA written and read back: the same five edges. Then
+    ' 32770 points (I, I Mod 7, 0) and the one triangle 0, 32768, 32769, past the 16-bit ids: read back as 0-32768-32769.
     <Fact>
     Public Sub TinFileTtmKeepsEdges()
         TestHost.NewDrawing()
@@ -831,6 +832,13 @@ Public Class SurfaceTests
         Dim Got As New TinFile
         Got.Import(FilNam)
         Assert.Equal({"0-1", "1-2", "2-0", "2-3", "3-0"}, Got.Edges.Select(Function(E) E.Id1 & "-" & E.Id2).ToArray)
+        Tin = New TinFile With {.Extents = New Extents3d(New Point3d(0, 0, 0), New Point3d(32769, 6, 0))}
+        Tin.Points = Enumerable.Range(0, 32770).Select(Function(I) New Point3d(I, I Mod 7, 0)).ToList
+        Tin.Triangles = New List(Of TinSupport.TinTriangle) From {New TinSupport.TinTriangle With {.Id1 = 0, .Id2 = 32768, .Id3 = 32769}}
+        Assert.True(Tin.Export(FilNam))
+        Got = New TinFile
+        Got.Import(FilNam)
+        Assert.Equal({"0-32768-32769"}, Got.Triangles.Select(Function(T) T.Id1 & "-" & T.Id2 & "-" & T.Id3).ToArray)
     End Sub
 
     ' Carlson ADF set (big-endian): 4 points, elevation range 0-100, the second at 999 is skipped; triangles (1,3,4) and
