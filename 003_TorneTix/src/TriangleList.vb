@@ -583,7 +583,7 @@ Public Module TriangleList
             Call SR.WriteLine("        <Pnts>")
             For N As Long = 0 To PtsAll.Count - 1
                 ' LandXML points are written as northing, easting, elevation, which is Y X Z.
-                Dim StrVal As String = String.Format("          <P id='{0}'>{1} {2} {3}</P>".Replace("'", Chr(34)), N, PtsAll(N).Y, PtsAll(N).X, PtsAll(N).Z)
+                Dim StrVal As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "          <P id='{0}'>{1} {2} {3}</P>".Replace("'", Chr(34)), N, PtsAll(N).Y, PtsAll(N).X, PtsAll(N).Z)
                 Call SR.WriteLine(StrVal)
             Next
             Call SR.WriteLine("        </Pnts>")

@@ -882,6 +882,22 @@ Public Class SurfaceTests
         Assert.Equal(10.0, Tri.PointA.Z)
     End Sub
 
+    ' TriangleList.WriteXML where the culture writes a decimal comma (de-DE): the corner X 1.5, Y 2.25, Z 3.75 is the point
+    ' "2.25 1.5 3.75" (northing, easting, elevation).
+    <Fact>
+    Public Sub TriangleWriteXmlUsesDecimalPoint()
+        TestHost.NewDrawing()
+        Dim FilNam As String = TempName(".xml")
+        Dim OldCul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            TriangleList.WriteXML(New List(Of TorneTix.Triangle) From {New TorneTix.Triangle(New Point3d(1.5, 2.25, 3.75), New Point3d(10, 0, 0), New Point3d(0, 10, 0))}, FilNam)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = OldCul
+        End Try
+        Assert.Contains("<P id=""1"">2.25 1.5 3.75</P>", IO.File.ReadAllText(FilNam))
+    End Sub
+
     ' SurMulDem: two DEM files, Separate: one grid surface per file; Combined: one TIN holding the file's nodes.
     <Fact>
     Public Sub SurMulDem_ImportsDemsSeparateAndCombined()
