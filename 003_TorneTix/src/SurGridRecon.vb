@@ -24,7 +24,9 @@ Public Class SurGridRecon
 #Region " Form Events"
 
     Private Sub Accept_Click(sender As Object, e As EventArgs) Handles Accept.Click
-        If GenStrings.IsValid(CelWid.Text) AndAlso GenStrings.IsValid(CelHgt.Text) Then
+        If IsInvalid(TarFil.Text) Then
+            MsgBox("Specify Target File!", MsgBoxStyle.Exclamation, Me.Text)
+        ElseIf GenStrings.IsValid(CelWid.Text) AndAlso GenStrings.IsValid(CelHgt.Text) Then
             If WrkPts.Count > 0 Then
                 'Populate Grid Header
                 GrdHed.HdrStr = "" 'GridMapHeader

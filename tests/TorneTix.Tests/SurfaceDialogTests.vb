@@ -232,6 +232,7 @@ Public Class SurfaceDialogTests
     ' SurGrdRec: points on a lattice (z = 100 + 10 row + col), cell typed as given: a grid file of that size with each
     ' node's z. 9 points 10 apart, cell 10: 3 x 3. 2 x 4 points 1/3 apart, cell typed to eight decimals (0.33333333):
     ' the node at column 3, row 1 (x 0.99999999 vs 1, y 0.33333333 vs 1/3) still takes its point, z 113, not the null value.
+    ' OK before a target file is chosen warns and leaves the dialog open for the file.
     <Theory>
     <InlineData(10.0, "10", 3, 3)>
     <InlineData(1.0 / 3, "0.33333333", 2, 4)>
@@ -250,6 +251,7 @@ Public Class SurfaceDialogTests
                                         Ctl(Of TextBox)(F, "CelHgt").Text = Cel
                                         Ctl(Of Label)(F, "NumRow").Text = CStr(Rows)
                                         Ctl(Of Label)(F, "NumCol").Text = CStr(Cols)
+                                        Click(F, "Accept")
                                         Ctl(Of TextBox)(F, "TarFil").Text = Fil
                                         Click(F, "Accept")
                                     End Sub)
