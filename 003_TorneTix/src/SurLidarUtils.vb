@@ -2258,7 +2258,7 @@ Public Module SurLidarUtils
 
                     If prsOther.Status = PromptStatus.OK Then
 
-                        extSubs.AddPoint(prsCorne.Value)
+                        extSubs = New Extents3d(prsCorne.Value, prsCorne.Value)
                         extSubs.AddPoint(prsOther.Value)
 
                         Dim timStart As DateTime = Now()
