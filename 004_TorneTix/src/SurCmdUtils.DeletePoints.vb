@@ -109,9 +109,10 @@ Partial Public Module SurCmdUtils
                                         ' height above the interval multiple at or below Z and is
                                         ' never negative. Example: Z = 12.34 with interval 0.1
                                         ' gives 12.34 - 12.3 = 0.04, which exceeds a tolerance of
-                                        ' 0.01, so the point is deleted. Only points at or just
-                                        ' above a multiple are kept.
+                                        ' 0.01, so the point is deleted. cmpVal then takes the nearer
+                                        ' of that and the depth below the next multiple, so 12.299 stays.
                                         cmpVal = vrtLoc.Z - Int(vrtLoc.Z / intVal) * intVal
+                                        cmpVal = Math.Min(cmpVal, intVal - cmpVal)
                                         If Math.Abs(cmpVal) > tolVal Then delPnt.Add(vrtLoc)
                                         ' Here / is floating division, so i / outCnt runs from 0
                                         ' to 1 and is scaled to a 0 to 100 percentage.
