@@ -1241,7 +1241,7 @@ Public Class PointFile
                 Next
                 SBx.AppendLine(StrDup(1, vbTab) & "</Document>")
                 SBx.AppendLine("</kml>")
-                Using ftx As StreamWriter = New StreamWriter(FilNam, False, Encoding.Default)
+                Using ftx As StreamWriter = New StreamWriter(FilNam, False, New UTF8Encoding(False))
                     ftx.Write(SBx.ToString)
                     ftx.Close()
                 End Using
