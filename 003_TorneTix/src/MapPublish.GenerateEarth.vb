@@ -439,9 +439,12 @@ Partial Public Class MapPublish
                   Dim maf As RasterImageDef = CType(rsr.ImageDefId.GetObject(OpenMode.ForRead), RasterImageDef)
                   Dim vtx As List(Of Point3d) = SupExtRasterRef.Corners(rsr)
                   Dim vt0 As List(Of Point3d) = prjX.ToLatLon(vtx)
-                  ' The overlay spans the lat/lon extents of the four projected image corners.
-                  Dim box As Extents3d = SupExtPoint3d.Extents(vt0)
-                  Dim rad As Double = -SupExtMath.AngleMath(vt0(0), vt0(3))
+                  ' KML turns the north/south/east/west box counter-clockwise about its centre by the
+                  ' rotation, so the box is the image unturned: its bottom and side lengths laid level
+                  ' about the middle of the four projected corners.
+                  Dim hlf As New Vector3d(SupExtPoint3d.DistanceTo(vt0(0), vt0(3), False) / 2, SupExtPoint3d.DistanceTo(vt0(0), vt0(1), False) / 2, 0)
+                  Dim box As Extents3d = New Extents3d(vt0(0) + (vt0(2) - vt0(0)) / 2 - hlf, vt0(0) + (vt0(2) - vt0(0)) / 2 + hlf)
+                  Dim rad As Double = SupExtMath.AngleMath(vt0(0), vt0(3))
 
                   Dim iPath As String = maf.ActiveFileName
                   ' Inside a KMZ the image sits at the archive root beside doc.kml, so href is the
@@ -461,6 +464,7 @@ Partial Public Class MapPublish
                   sb.AppendLine(StrDup(5, vbTab) & "<south>" & box.MinPoint.Y.ToString(CultureInfo.InvariantCulture) & "</south>")
                   sb.AppendLine(StrDup(5, vbTab) & "<east>" & box.MaxPoint.X.ToString(CultureInfo.InvariantCulture) & "</east>")
                   sb.AppendLine(StrDup(5, vbTab) & "<west>" & box.MinPoint.X.ToString(CultureInfo.InvariantCulture) & "</west>")
+                  sb.AppendLine(StrDup(5, vbTab) & "<rotation>" & GenConvert.Rad2Deg(If(rad > Math.PI, rad - 2 * Math.PI, rad)).ToString(CultureInfo.InvariantCulture) & "</rotation>")
                   sb.AppendLine(StrDup(4, vbTab) & "</LatLonBox>")
                   sb.AppendLine(StrDup(3, vbTab) & "</GroundOverlay>")
 

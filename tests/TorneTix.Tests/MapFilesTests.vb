@@ -479,8 +479,10 @@ Public Class MapFilesTests
         Next
     End Sub
 
-    ' MapFilPub (KMZ): the image R&D.png inserted twice on layer 0, published zipped: the archive holds doc.kml and the image once
-    ' (0_R&D.png); doc.kml reads as XML, with two overlays named "R&D" whose href is that image.
+    ' MapFilPub (KMZ): the image R&D.png inserted twice on layer 0 (10 m square, the second turned a quarter turn counter-clockwise),
+    ' published zipped: the archive holds doc.kml and the image once (0_R&D.png); doc.kml reads as XML, with two overlays named "R&D"
+    ' whose href is that image. Their rotations are 0 and 90; the turned one's box is the image unturned about its centre: its
+    ' north-going side (10 m, 0.000090 degrees of latitude) spans east-west, its west-going side (0.000108 degrees of longitude) north-south.
     <Fact>
     Public Sub PublishImageTwiceAsKmz()
         Dim Doc As Document = TestHost.NewDrawing()
@@ -494,7 +496,7 @@ Public Class MapFilesTests
             Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction()
                 Dim Def As RasterImageDef = SupExtDatabase.ImageLoad(Doc.Database, Png)
                 Dim Img As New RasterImage With {.ImageDefId = Def.ObjectId}
-                Img.Orientation = New CoordinateSystem3d(New Point3d(X, 3762155.978, 0), New Vector3d(10, 0, 0), New Vector3d(0, 10, 0))
+                Img.Orientation = New CoordinateSystem3d(New Point3d(X, 3762155.978, 0), If(X = 500000, New Vector3d(10, 0, 0), New Vector3d(0, 10, 0)), If(X = 500000, New Vector3d(0, 10, 0), New Vector3d(-10, 0, 0)))
                 SupExtDatabase.ModelSpace(Doc.Database, OpenMode.ForWrite).AppendEntity(Img)
                 Tr.AddNewlyCreatedDBObject(Img, True)
                 Img.AssociateRasterDef(Def)
@@ -519,6 +521,10 @@ Public Class MapFilesTests
         Dim Kml As XElement = XElement.Load(IO.Path.Combine(UnzDir, "doc.kml"))
         Dim Ovl As XElement() = Kml.Descendants().Where(Function(E) E.Name.LocalName = "GroundOverlay").ToArray()
         Assert.Equal({"R&D|0_R&D.png", "R&D|0_R&D.png"}, Ovl.Select(Function(O) O.Elements().First(Function(E) E.Name.LocalName = "name").Value & "|" & O.Descendants().First(Function(E) E.Name.LocalName = "href").Value).ToArray())
+        Dim Box As Func(Of XElement, String, Double) = Function(O, N) Double.Parse(O.Descendants().First(Function(E) E.Name.LocalName = N).Value, Globalization.CultureInfo.InvariantCulture)
+        Assert.Equal({0.0, 90.0}, Ovl.Select(Function(O) Math.Round(Box(O, "rotation"), 2)).ToArray())
+        Assert.Equal(0.00009, Box(Ovl(1), "east") - Box(Ovl(1), "west"), 6)
+        Assert.Equal(0.000108, Box(Ovl(1), "north") - Box(Ovl(1), "south"), 6)
     End Sub
 
     ' MapFilGdb: its bundled Windows programs (FileGDBEXP/IMP.exe and the FileGDB API, unpacked from SupportExec.bin) write and read
