@@ -481,10 +481,12 @@ Partial Public Class MapPublish
                                     Dim rid As RasterImageDef = rim.ImageDefId.GetObject(OpenMode.ForRead)
                                     Dim cor As List(Of Point3d) = SupExtRasterRef.Corners(rim)
                                     Dim ltl As List(Of Point3d) = trans.ToLatLon(cor)
-                                    ' The LatLonBox edges are the minimum and maximum of the four
-                                    ' converted corners.
-                                    Dim ext As Extents3d = SupExtPoint3d.Extents(ltl)
-                                    Dim angle As Double = 0 - AngleMath(ltl.Item(0), ltl.Item(3))
+                                    ' KML turns the LatLonBox counter-clockwise about its centre by
+                                    ' the rotation, so its edges are the image unturned: its bottom
+                                    ' and side lengths laid level about the middle of the corners.
+                                    Dim hlf As New Vector3d(SupExtPoint3d.DistanceTo(ltl.Item(0), ltl.Item(3), False) / 2, SupExtPoint3d.DistanceTo(ltl.Item(0), ltl.Item(1), False) / 2, 0)
+                                    Dim ext As Extents3d = New Extents3d(ltl.Item(0) + (ltl.Item(2) - ltl.Item(0)) / 2 - hlf, ltl.Item(0) + (ltl.Item(2) - ltl.Item(0)) / 2 + hlf)
+                                    Dim angle As Double = AngleMath(ltl.Item(0), ltl.Item(3))
                                     Dim file As String
 
                                     file = rid.ActiveFileName
@@ -507,6 +509,7 @@ Partial Public Class MapPublish
                                     sb.AppendLine(StrDup(5, vbTab) & "<south>" & ext.MinPoint.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</south>")
                                     sb.AppendLine(StrDup(5, vbTab) & "<east>" & ext.MaxPoint.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</east>")
                                     sb.AppendLine(StrDup(5, vbTab) & "<west>" & ext.MinPoint.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</west>")
+                                    sb.AppendLine(StrDup(5, vbTab) & "<rotation>" & GenConvert.Rad2Deg(If(angle > Math.PI, angle - 2 * Math.PI, angle)).ToString(System.Globalization.CultureInfo.InvariantCulture) & "</rotation>")
                                     sb.AppendLine(StrDup(4, vbTab) & "</LatLonBox>")
                                     sb.AppendLine(StrDup(3, vbTab) & "</GroundOverlay>")
 
