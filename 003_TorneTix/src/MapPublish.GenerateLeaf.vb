@@ -309,6 +309,7 @@ Private Sub GenerateLeaf()
                                     ' No matching block ... write block as polyline
                                     If Not bol Then
                                         Dim pls As List(Of Polyline) = SupExtBlockRef.ToPolylines(blkR, True)
+                                        strBld.Append(MultiPoly(proj, ent.Handle.ToString, DotNetSupp.GenColor.Adjust(SupExtEntity.TrueColor(ent), CType(ColAdj.Value, Single)), pls))
                                         For Each pl As Polyline In pls
                                             pl.Dispose()
                                         Next pl

@@ -225,7 +225,10 @@ Partial Public Class MapPublish
                                         Next
 
                                         If Not BlkFnd Then
-                                            For Each PlgSeg As Polyline In SupExtBlockRef.ToPolylines(BlkRef, True)
+                                            LinClr = GenColor.Adjust(SupExtEntity.TrueColor(DwgEnt), CSng(Me.ColAdj.Value))
+                                            MulPlg = SupExtBlockRef.ToPolylines(BlkRef, True)
+                                            MapTxt.Append(MultiPoly(MapCod, DwgEnt.Handle.ToString, LinClr, MulPlg))
+                                            For Each PlgSeg As Polyline In MulPlg
                                                 PlgSeg.Dispose()
                                             Next
                                         End If

@@ -315,9 +315,10 @@ Partial Public Class MapPublish
                                             End If
                                         Next
                                         If FndKml = False Then
-                                            ' Polylines from an unmatched block are disposed
-                                            ' straight away.
+                                            ' Polylines from an unmatched block are written as its
+                                            ' lines, then disposed.
                                             Dim PlyLst As List(Of Polyline) = SupExtBlockRef.ToPolylines(GeoBrf, True)
+                                            GeoXml.Append(MultiPoly(Grp, GeoObj.Handle.ToString, GenColor.Adjust(SupExtEntity.TrueColor(GeoObj), CSng(ColAdj.Value)), PlyLst))
                                             For Each ObjPly As Polyline In PlyLst
                                                 ObjPly.Dispose()
                                             Next

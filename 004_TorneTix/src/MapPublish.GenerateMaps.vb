@@ -184,7 +184,10 @@ Partial Public Class MapPublish
                                             End If
                                         Next
                                         If Not bFnd Then
-                                            For Each pa As Polyline In SupExtBlockRef.ToPolylines(bRef, True)
+                                            Dim col As Color = GenColor.Adjust(SupExtEntity.TrueColor(ent), ColAdj.Value)
+                                            Dim pls As List(Of Polyline) = SupExtBlockRef.ToPolylines(bRef, True)
+                                            Str.Append(MultiPoly(prj, ent.Handle.ToString, col, pls))
+                                            For Each pa As Polyline In pls
                                                 pa.Dispose()
                                             Next
                                         End If

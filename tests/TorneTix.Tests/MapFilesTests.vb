@@ -446,13 +446,20 @@ Public Class MapFilesTests
 
     ' MapFilPub web pages: a block TREE on the central meridian at 34 N; on the KML page of the wizard the image tree.png is picked
     ' into the empty icon grid (a new row) and the row named TREE. Leaflet and Google pages each show the block as one marker at
-    ' [34, -117] (lat, lng) with the image's file URL as icon, and write no KML Placemark into the script.
+    ' [34, -117] (lat, lng) with the image's file URL as icon, and write no KML Placemark into the script. A block ROCK (a 1 km
+    ' line north) at the same place, not in the grid, is drawn as its one line, from [34, -117].
     <Fact>
     Public Sub PublishBlockIconsAsMarkers()
         Dim Doc As Document = TestHost.NewDrawing()
         Project.DwgCodeSet("UTM84-11N")
         Dim BlkId As ObjectId = AlignmentTests.AddBlockDef(Doc.Database, "TREE")
         CurvesTests.AddEnt(Doc, New BlockReference(New Point3d(500000, 3762155.978, 0), BlkId))
+        Dim RocId As ObjectId = AlignmentTests.AddBlockDef(Doc.Database, "ROCK")
+        Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
+            Dim Lin As New Line(New Point3d(0, 0, 0), New Point3d(0, 1000, 0))
+            CType(Tr.GetObject(RocId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(Lin) : Tr.AddNewlyCreatedDBObject(Lin, True) : Tr.Commit()
+        End Using
+        CurvesTests.AddEnt(Doc, New BlockReference(New Point3d(500000, 3762155.978, 0), RocId))
         Dim Dir As String = NewFolder()
         Dim Png As String = IO.Path.Combine(Dir, "tree.png")
         IO.File.WriteAllBytes(Png, {0})
@@ -476,6 +483,9 @@ Public Class MapFilesTests
             Dim Mrk As Text.RegularExpressions.Match = Assert.Single(Text.RegularExpressions.Regex.Matches(Htm, Pat).Cast(Of Text.RegularExpressions.Match))
             Assert.Equal({34.0, -117.0}, {1, 2}.Select(Function(G) Math.Round(Double.Parse(Mrk.Groups(G).Value, Globalization.CultureInfo.InvariantCulture), 6)).ToArray())
             Assert.Equal("file://" & Png, Mrk.Groups(3).Value)
+            Pat = If(Out = "OutLea", "L\.polyline\(\[\s*\[([-\d.]+),([-\d.]+)\]", "new google\.maps\.Polyline\(\{\s*path: \[\s*new google\.maps\.LatLng\(([-\d.]+),([-\d.]+)\)")
+            Mrk = Assert.Single(Text.RegularExpressions.Regex.Matches(Htm, Pat).Cast(Of Text.RegularExpressions.Match))
+            Assert.Equal({34.0, -117.0}, {1, 2}.Select(Function(G) Math.Round(Double.Parse(Mrk.Groups(G).Value, Globalization.CultureInfo.InvariantCulture), 6)).ToArray())
         Next
     End Sub
 
