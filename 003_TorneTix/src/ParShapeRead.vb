@@ -267,6 +267,13 @@ Public Class ParShapeRead
                     Dim DbfFil As String = IO.Path.ChangeExtension(ShpFil.Text, ".dbf")
                     If IO.File.Exists(DbfFil) Then
                         Dim FldLst As List(Of GenDataTable.DataField) = GenDataTable.DbfFields(DbfFil)
+                        ' The fields of a file picked before are taken out, so only this file's fields are offered.
+                        For Each OldRow As DataGridViewRow In FldGrd.Rows
+                            SitLst.Items.Remove(OldRow.Cells(1).Value)
+                            NamLst.Items.Remove(OldRow.Cells(1).Value)
+                            DesLst.Items.Remove(OldRow.Cells(1).Value)
+                        Next
+                        FldGrd.Rows.Clear()
                         For Each NewFld As GenDataTable.DataField In FldLst
                             SitLst.Items.Add(NewFld.FldNam)
                             NamLst.Items.Add(NewFld.FldNam)

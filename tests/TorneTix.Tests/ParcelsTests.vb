@@ -417,7 +417,7 @@ Public Class ParcelsTests
 
     ' ParShpWrt then ParShpRed: parcels S1|A (100) and S2|B (400) written with the name, description, area, site and perimeter fields
     ' to a polygon shapefile (the .dbf's Area values read 100 and 400, Perim 40 and 80); read into a new drawing with the names from
-    ' the "Parcel" field and the sites from the "Site" field, they come back as S1|A and S2|B, same areas.
+    ' the "Parcel" field and the sites from the "Site" field (the file picked twice), they come back as S1|A and S2|B, same areas.
     <Fact>
     Public Sub ShapefileWriteThenRead()
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "par_" & Guid.NewGuid().ToString("N"))
@@ -445,6 +445,8 @@ Public Class ParcelsTests
         ShowDialog(New ParShapeRead(), Sub(F As ParShapeRead)
                                            FormDriver.ClearFileDialogs()
                                            FormDriver.AnswerNextFileDialog(Shp)
+                                           FormDriver.AnswerNextFileDialog(Shp)
+                                           F.ShpSel.PerformClick()
                                            F.ShpSel.PerformClick()
                                            F.NamLst.Text = "Parcel"
                                            F.SitLst.Text = "Site"
