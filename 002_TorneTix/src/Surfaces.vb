@@ -358,11 +358,12 @@ Public Module Surfaces
     End Function
 
     ''' <summary>
-    ''' Uses the case-sensitive GetObjectId. An unknown name gives a Null id, and GetObject throws.
+    ''' Uses GetObjectId, which ignores case. An unknown name gives the empty Extents3d.
     ''' </summary>
     Public Function Extents(ByVal SurNam As String) As Autodesk.AutoCAD.DatabaseServices.Extents3d
         Extents = New Autodesk.AutoCAD.DatabaseServices.Extents3d
         Dim SurOid As ade.ObjectId = GetObjectId(SurNam)
+        If SurOid.IsValid = False Then Exit Function
         Dim SurFac As Surface = SurOid.GetObject(ade.OpenMode.ForRead)
         Extents = CType(SurFac, ade.Entity).GeometricExtents
     End Function
@@ -387,14 +388,14 @@ Public Module Surfaces
     End Function
 
     ''' <summary>
-    ''' Matches names exactly and case-sensitively, unlike Activate, ElevAtPoint and Samples, which
-    ''' ignore case. Returns ObjectId.Null when no surface matches.
+    ''' Matches names ignoring case, as Activate, ElevAtPoint and Samples do. Returns ObjectId.Null
+    ''' when no surface matches.
     ''' </summary>
     Public Function GetObjectId(ByVal SurNam As String) As ade.ObjectId
         GetObjectId = ade.ObjectId.Null
         For Each ObjOid As ade.ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
             Dim SurObj As Surface = ObjOid.GetObject(ade.OpenMode.ForRead)
-            If SurObj.Name.Equals(SurNam) Then
+            If SurObj.Name.Equals(SurNam, StringComparison.OrdinalIgnoreCase) Then
                 GetObjectId = SurObj.ObjectId
                 Exit For
             End If
@@ -928,23 +929,24 @@ Public Module Surfaces
 
     ''' <summary>
     ''' The new-name check ignores case, so renaming a surface to a case variant of its own name
-    ''' returns False. The old name is matched case-sensitively, and an unknown old name throws at
-    ''' GetObject.
+    ''' returns False. The old name is matched ignoring case, and an unknown old name gives False.
     ''' </summary>
     Public Function Rename(ByVal OldNam As String, ByVal NewNam As String) As Boolean
         Rename = False
         If GetNameDict.ContainsKey(NewNam) = False Then
             Dim SurOid As ade.ObjectId = GetObjectId(OldNam)
+            If SurOid.IsValid = False Then Exit Function
             Dim SurObj As Surface = SurOid.GetObject(ade.OpenMode.ForWrite)
             SurObj.Name = NewNam
             Rename = True
         End If
     End Function
     ''' <summary>
-    ''' Returns True or throws; an unknown name throws at GetObject. The module cache is left as is.
+    ''' Returns True, or False for an unknown name. The module cache is left as is.
     ''' </summary>
     Public Function Remove(ByVal SurNam As String) As Boolean
         Dim SurOid As ade.ObjectId = GetObjectId(SurNam)
+        If SurOid.IsValid = False Then Exit Function
         Dim SurObj As Surface = SurOid.GetObject(ade.OpenMode.ForWrite)
         SurObj.Erase()
         Remove = True
@@ -1001,9 +1003,9 @@ Public Module Surfaces
     End Function
 
     ''' <summary>
-    ''' The name comparison is case-sensitive. An unknown name gives a Null id, and GetObject then
-    ''' throws before CurNam changes. Only CurSur is refreshed; CurTin and CurGrd keep their earlier
-    ''' values.
+    ''' The cache compares names case-sensitively, the lookup ignores case. An unknown name gives a
+    ''' Null id, and GetObject then throws before CurNam changes. Only CurSur is refreshed; CurTin
+    ''' and CurGrd keep their earlier values.
     ''' </summary>
     Private Sub CheckSetCurrent(ByVal SurNam As String)
         If SurNam.Equals(CurNam) = False Then

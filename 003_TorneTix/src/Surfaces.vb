@@ -352,13 +352,15 @@ Public Module Surfaces
         Return Stat
     End Function
     ''' <summary>
-    ''' SurNam must match an existing surface name exactly, including case.
+    ''' SurNam is matched ignoring case. An unknown name gives the empty Extents3d.
     ''' </summary>
     Public Function Extents(ByVal SurNam As String) As Extents3d
         Dim ExtBox As New Extents3d
         Dim SurOid As ObjectId = GetObjectId(SurNam)
-        Dim SurObj As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForRead)
-        ExtBox = SurObj.GeometricExtents
+        If SurOid.IsValid Then
+            Dim SurObj As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForRead)
+            ExtBox = SurObj.GeometricExtents
+        End If
         Return ExtBox
     End Function
     ''' <summary>
@@ -379,14 +381,14 @@ Public Module Surfaces
         Return SurTyp
     End Function
     ''' <summary>
-    ''' The match is exact and case-sensitive, unlike Activate and ElevAtPoint. ObjectId.Null is
-    ''' returned when no surface matches.
+    ''' The match ignores case, as in Activate and ElevAtPoint. ObjectId.Null is returned when no
+    ''' surface matches.
     ''' </summary>
     Public Function GetObjectId(ByVal SurNam As String) As ObjectId
         Dim RtnOid As ObjectId = ObjectId.Null
         For Each SurOid As ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
             Dim SurObj As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForRead)
-            If SurObj.Name.Equals(SurNam) Then
+            If SurObj.Name.Equals(SurNam, StringComparison.OrdinalIgnoreCase) Then
                 RtnOid = SurObj.ObjectId
                 Exit For
             End If
@@ -416,7 +418,7 @@ Public Module Surfaces
         Return NxtDic
     End Function
     ''' <summary>
-    ''' SurNam must name an existing surface, and the match is case-sensitive.
+    ''' SurNam must name an existing surface, and the match ignores case.
     ''' </summary>
     Public Function GetPoints(ByVal SurNam As String) As List(Of Point3d)
         CheckSetCurrent(SurNam)
@@ -910,28 +912,33 @@ Public Module Surfaces
         Return Stat
     End Function
     ''' <summary>
-    ''' A change of case only is refused, because the existing-name check ignores case. OldNam must
-    ''' match exactly.
+    ''' A change of case only is refused, because the existing-name check ignores case. OldNam is
+    ''' matched ignoring case, and an unknown OldNam gives False.
     ''' </summary>
     Public Function Rename(ByVal OldNam As String, ByVal NewNam As String) As Boolean
         Dim Stat As Boolean = False
         If Not GetNameDict.ContainsKey(NewNam) Then
             Dim SurOid As ObjectId = GetObjectId(OldNam)
-            Dim TmpSur As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForWrite)
-            TmpSur.Name = NewNam
-            Stat = True
+            If SurOid.IsValid Then
+                Dim TmpSur As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForWrite)
+                TmpSur.Name = NewNam
+                Stat = True
+            End If
         End If
         Return Stat
     End Function
     ''' <summary>
-    ''' SurNam must exactly match an existing surface. The surface is erased from the drawing.
+    ''' SurNam is matched ignoring case. The surface is erased from the drawing; an unknown name
+    ''' gives False.
     ''' </summary>
     Public Function Remove(ByVal SurNam As String) As Boolean
         Dim Stat As Boolean = False
         Dim SurOid As ObjectId = GetObjectId(SurNam)
-        Dim TmpSur As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForWrite)
-        TmpSur.Erase()
-        Stat = True
+        If SurOid.IsValid Then
+            Dim TmpSur As Civil.DatabaseServices.Surface = SurOid.GetObject(OpenMode.ForWrite)
+            TmpSur.Erase()
+            Stat = True
+        End If
         Return Stat
     End Function
     ''' <summary>
@@ -991,8 +998,8 @@ Public Module Surfaces
 #End Region
 #Region "Privates"
     ''' <summary>
-    ''' The match is exact and case-sensitive. Only CurSur and CurNam change, and CurTin and CurGrd
-    ''' are left as they were.
+    ''' The cache is keyed on the exact name, and the lookup ignores case. Only CurSur and CurNam
+    ''' change, and CurTin and CurGrd are left as they were.
     ''' </summary>
     Private Sub CheckSetCurrent(ByVal SurNam As String)
         If Not SurNam.Equals(CurNam) Then

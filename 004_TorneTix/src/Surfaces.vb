@@ -324,7 +324,7 @@ Public Module Surfaces
 
     ''' <summary>
     ''' Writes the named surface to FilNam, with format choice OutOpt passed through to
-    ''' ComSurFileIO. Lookup is by exact-case name, and an unknown name returns False before any
+    ''' ComSurFileIO. Lookup ignores case, and an unknown name returns False before any
     ''' transaction starts.
     ''' </summary>
     Public Function Export(ByVal SurNam As String, ByVal FilNam As String, _
@@ -469,13 +469,14 @@ Public Module Surfaces
     End Function
 
     ''' <summary>
-    ''' Name lookup is exact-case through GetObjectId.
+    ''' Name lookup ignores case through GetObjectId. An unknown name gives the empty Extents3d.
     ''' </summary>
     Public Function Extents(ByVal SurNam As String) As Extents3d
 
         Extents = New Extents3d
 
         Dim SurOid As ObjectId = GetObjectId(SurNam)
+        If Not SurOid.IsValid Then Exit Function
         Dim SurObj As Surface = SurOid.GetObject(OpenMode.ForRead)
 
         Extents = SurObj.GeometricExtents
@@ -504,8 +505,8 @@ Public Module Surfaces
     End Function
 
     ''' <summary>
-    ''' Exact, case-sensitive name match, unlike Activate and ElevAtPoint. Returns ObjectId.Null
-    ''' when nothing matches.
+    ''' Name match ignoring case, as in Activate and ElevAtPoint. Returns ObjectId.Null when nothing
+    ''' matches.
     ''' </summary>
     Public Function GetObjectId(ByVal SurNam As String) As ObjectId
 
@@ -513,7 +514,7 @@ Public Module Surfaces
 
         For Each SurOid As ObjectId In CivilApplication.ActiveDocument.GetSurfaceIds
             Dim SurObj As Surface = SurOid.GetObject(OpenMode.ForRead)
-            If SurObj.Name.Equals(SurNam) Then
+            If SurObj.Name.Equals(SurNam, StringComparison.OrdinalIgnoreCase) Then
                 GetObjectId = SurObj.ObjectId
                 Exit For
             End If
@@ -550,8 +551,8 @@ Public Module Surfaces
     End Function
 
     ''' <summary>
-    ''' Switches the current surface by exact-case name, then returns every vertex location of that
-    ''' surface.
+    ''' Switches the current surface by name, ignoring case, then returns every vertex location of
+    ''' that surface.
     ''' </summary>
     Public Function GetPoints(ByVal SurNam As String) As List(Of Point3d)
 
@@ -1144,15 +1145,17 @@ ByRef BdrPts() As Point3d)
     End Function
 
     ''' <summary>
-    ''' Rejects a new name already used, ignoring case. The old name must match exactly, including
-    ''' case.
+    ''' Rejects a new name already used, ignoring case. The old name is matched ignoring case, and
+    ''' an unknown old name gives False.
     ''' </summary>
     Public Function Rename(ByVal OldNam As String, ByVal NewNam As String) As Boolean
 
         Rename = False
         If GetNameDict.ContainsKey(NewNam) Then Exit Function
 
-        Dim SurObj As Surface = GetObjectId(OldNam).GetObject(OpenMode.ForWrite)
+        Dim SurOid As ObjectId = GetObjectId(OldNam)
+        If Not SurOid.IsValid Then Exit Function
+        Dim SurObj As Surface = SurOid.GetObject(OpenMode.ForWrite)
         SurObj.Name = NewNam
 
         Rename = True
@@ -1160,13 +1163,15 @@ ByRef BdrPts() As Point3d)
     End Function
 
     ''' <summary>
-    ''' Erases the surface found by exact-case name.
+    ''' Erases the surface found by name, ignoring case. An unknown name gives False.
     ''' </summary>
     Public Function Remove(ByVal SurNam As String) As Boolean
 
         Remove = False
 
-        Dim SurObj As Surface = GetObjectId(SurNam).GetObject(OpenMode.ForWrite)
+        Dim SurOid As ObjectId = GetObjectId(SurNam)
+        If Not SurOid.IsValid Then Exit Function
+        Dim SurObj As Surface = SurOid.GetObject(OpenMode.ForWrite)
         SurObj.Erase()
 
         Return True
@@ -1240,7 +1245,8 @@ ByRef BdrPts() As Point3d)
     End Function
 
     ''' <summary>
-    ''' Compares names with exact case, and on a change reloads only CurSur and CurNam.
+    ''' Compares names with exact case, and on a change reloads only CurSur and CurNam (looked up
+    ''' ignoring case).
     ''' </summary>
     Private Sub CheckSetCurrent(ByVal SurNam As String)
 

@@ -681,7 +681,8 @@ Public Class SurfaceDialogTests
         AcApp.ShowModalDialog(New SurVolumes())
     End Sub
 
-    ' SurManDia: two surfaces listed; choosing "Old" shows its details, Delete removes it from the drawing and the list.
+    ' SurManDia: two surfaces listed; choosing "Old" shows its details, Delete removes it from the drawing and the list. Then
+    ' Remove of the gone "Old" gives False and its Extents the empty box, and Rename of "keep" (case differs) to "Kept" renames Keep.
     <Fact>
     Public Sub ManagerDeletesSurface()
         Dim Doc = TestHost.NewDrawing()
@@ -700,6 +701,10 @@ Public Class SurfaceDialogTests
         AcApp.ShowModalDialog(New SurManager())
         Using Tr As Transaction = Doc.Database.TransactionManager.StartTransaction
             Assert.Equal({"Keep"}, Surfaces.GetNameDict().Keys.ToArray)
+            Assert.False(Surfaces.Remove("Old"))
+            Assert.Equal(New Extents3d(), Surfaces.Extents("Old"))
+            Assert.True(Surfaces.Rename("keep", "Kept"))
+            Assert.Equal({"Kept"}, Surfaces.GetNameDict().Keys.ToArray)
             Tr.Commit()
         End Using
     End Sub
