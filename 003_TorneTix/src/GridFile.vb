@@ -1398,7 +1398,7 @@ Public Class GridFile
 
                                         End If
 
-                                    Case "49544c46"
+                                    Case "49544C46"
                                         ParLst = True
 
                                 End Select

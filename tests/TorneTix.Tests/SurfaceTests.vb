@@ -536,6 +536,29 @@ Public Class SurfaceTests
         Assert.Equal(100.0, Got.Elevations(0, 0)) : Assert.Equal(102.0, Got.Elevations(2, 0)) : Assert.Equal(121.0, Got.Elevations(1, 2))
     End Sub
 
+    ' Grid files of other makers, each read through Import by hand-made input.
+    <Fact>
+    Public Sub GridFileReadsForeignGrids()
+        TestHost.NewDrawing()
+        ' Surfer 7 binary grid of 2 rows x 3 columns (10..15) followed by a fault-info section and its trace: the grid reads.
+        Dim FilNam As String = TempName(".grd")
+        Using Wrt As New IO.BinaryWriter(IO.File.Create(FilNam))
+            Wrt.Write(&H42525344) : Wrt.Write(4) : Wrt.Write(1)
+            Wrt.Write(&H44495247) : Wrt.Write(72) : Wrt.Write(2) : Wrt.Write(3)
+            For Each Val As Double In {1000.0, 2000.0, 5.0, 5.0, 10.0, 15.0, 0.0, 1.70141E+38} : Wrt.Write(Val) : Next
+            Wrt.Write(&H41544144) : Wrt.Write(48)
+            For Val As Double = 10 To 15 : Wrt.Write(Val) : Next
+            Wrt.Write(&H49544C46) : Wrt.Write(8) : Wrt.Write(1) : Wrt.Write(2)
+            Wrt.Write(&H41544144) : Wrt.Write(36) : Wrt.Write(2)
+            For Each Val As Double In {1000.0, 2000.0, 1010.0, 2005.0} : Wrt.Write(Val) : Next
+        End Using
+        Dim Got As New GridFile
+        Got.Import(FilNam)
+        Assert.True(Got.IsValid)
+        Assert.Equal(2, Got.RowCount) : Assert.Equal(3, Got.ColumnCount)
+        Assert.Equal(15.0, Got.Elevations(1, 2))
+    End Sub
+
     ' A grid link saved beside site.dwg, then drawing and grid file moved together to another folder: the link still loads.
     <Fact>
     Public Sub GridLinkFollowsMovedDrawing()
