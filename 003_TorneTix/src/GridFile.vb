@@ -1058,7 +1058,7 @@ Public Class GridFile
 
                                         Dim ElvLst As String = InpFil.ReadLine
                                         If Not ElvLst.StartsWith("EOG") Then
-                                            StrGrd.Append(ElvLst)
+                                            StrGrd.Append(ElvLst).Append(" "c)
                                         Else
 
                                             Exit Do
@@ -1067,7 +1067,8 @@ Public Class GridFile
                                     Loop
 
                                     Dim ElvStr As String = StrGrd.ToString.Trim
-                                    Dim DatVal As New List(Of String)(ElvStr.Split(New Char() {" "c}))
+                                    ' Fixed-width fields: a negative value touches the one before it, an integer field holds a run of spaces.
+                                    Dim DatVal As New List(Of String)(From ValMat As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(ElvStr, "-?[0-9.]+([Ee][+-]?[0-9]+)?") Select ValMat.Value)
 
                                     StrGrd = Nothing
                                     ElvStr = Nothing
