@@ -1074,7 +1074,7 @@ Public Class GridFile
                                     ElvStr = Nothing
 
                                     Dim ElvCnt As Int32 = 0
-                                    For SetRow As Int32 = 0 To _NumRow - 1
+                                    For SetRow As Int32 = _NumRow - 1 To 0 Step -1
                                         For SetCol As Int32 = 0 To _NumCol - 1
                                             _ElvDat(SetRow, SetCol) = GenStrings.ToDouble(DatVal(ElvCnt))
                                             ElvCnt += 1

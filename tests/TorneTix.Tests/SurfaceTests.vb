@@ -566,6 +566,8 @@ Public Class SurfaceTests
         Got = New GridFile
         Got.Import(FilNam)
         Assert.Equal({-12.0, -1, 2, 3, 4, 5, 11, 13, 14, 15}, Got.Points.Select(Function(P) P.Z).OrderBy(Function(Z) Z))
+        ' Its rows run from the top down: the first row is the northern one (y 2015), the last the southern one (y 2005).
+        Assert.Contains(New Point3d(1015, 2015, -12), Got.Points) : Assert.Contains(New Point3d(1005, 2005, -1), Got.Points)
     End Sub
 
     ' A grid link saved beside site.dwg, then drawing and grid file moved together to another folder: the link still loads.
