@@ -1779,6 +1779,9 @@ Public Class GridFile
                                             _ElvDat(_NumRow - (row + 1), col) = pixVal
                                             _NulVal = Math.Min(_NulVal, pixVal)
 
+                                        Else
+                                            _ElvDat(_NumRow - (row + 1), col) = Double.NaN
+
                                         End If
                                         ofs += 4
                                         col += 1
@@ -1829,6 +1832,13 @@ Public Class GridFile
                                 End If
 
                             End If
+
+                            ' A no-data cell, read as NaN, takes the null value.
+                            For RowInd As Int32 = 0 To _NumRow - 1
+                                For ColInd As Int32 = 0 To _NumCol - 1
+                                    If Double.IsNaN(_ElvDat(RowInd, ColInd)) Then _ElvDat(RowInd, ColInd) = _NulVal
+                                Next
+                            Next
 
                         End If
 

@@ -3,6 +3,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.StandIn
+Imports Lt = BitMiracle.LibTiff.Classic
 Imports TorneTix
 Imports CivDb = Autodesk.Civil.DatabaseServices
 
@@ -568,6 +569,38 @@ Public Class SurfaceTests
         Assert.Equal({-12.0, -1, 2, 3, 4, 5, 11, 13, 14, 15}, Got.Points.Select(Function(P) P.Z).OrderBy(Function(Z) Z))
         ' Its rows run from the top down: the first row is the northern one (y 2015), the last the southern one (y 2005).
         Assert.Contains(New Point3d(1015, 2015, -12), Got.Points) : Assert.Contains(New Point3d(1005, 2005, -1), Got.Points)
+        ' GeoTIFF of 2 x 2 float cells 10 wide from 1000,2020 (rows 10 NaN / 12 13), in strips and in one tile: the NaN cell is null.
+        For Each Til As Boolean In {False, True}
+            FilNam = TempName(".tif")
+            Using Tif As Lt.Tiff = Lt.Tiff.Open(FilNam, "w")
+                Tif.MergeFieldInfo({New Lt.TiffFieldInfo(Lt.TiffTag.GEOTIFF_MODELPIXELSCALETAG, -1, -1, Lt.TiffType.DOUBLE, Lt.FieldBit.Custom, True, True, "ModelPixelScale"),
+                                    New Lt.TiffFieldInfo(Lt.TiffTag.GEOTIFF_MODELTIEPOINTTAG, -1, -1, Lt.TiffType.DOUBLE, Lt.FieldBit.Custom, True, True, "ModelTiepoint")}, 2)
+                Tif.SetField(Lt.TiffTag.IMAGEWIDTH, 2) : Tif.SetField(Lt.TiffTag.IMAGELENGTH, 2)
+                Tif.SetField(Lt.TiffTag.BITSPERSAMPLE, 32) : Tif.SetField(Lt.TiffTag.SAMPLESPERPIXEL, 1)
+                Tif.SetField(Lt.TiffTag.SAMPLEFORMAT, Lt.SampleFormat.IEEEFP)
+                Tif.SetField(Lt.TiffTag.PHOTOMETRIC, Lt.Photometric.MINISBLACK)
+                Tif.SetField(Lt.TiffTag.PLANARCONFIG, Lt.PlanarConfig.CONTIG)
+                Tif.SetField(Lt.TiffTag.GEOTIFF_MODELPIXELSCALETAG, 3, New Double() {10, 10, 0})
+                Tif.SetField(Lt.TiffTag.GEOTIFF_MODELTIEPOINTTAG, 6, New Double() {0, 0, 0, 1000, 2020, 0})
+                Dim Pix As Single() = {10, Single.NaN, 12, 13}
+                If Til Then
+                    Tif.SetField(Lt.TiffTag.TILEWIDTH, 16) : Tif.SetField(Lt.TiffTag.TILELENGTH, 16)
+                    Dim Buf(16 * 16 * 4 - 1) As Byte
+                    For Ind As Integer = 0 To 3 : BitConverter.GetBytes(Pix(Ind)).CopyTo(Buf, ((Ind Mod 2) + 16 * (Ind \ 2)) * 4) : Next
+                    Tif.WriteTile(Buf, 0, 0, 0, 0)
+                Else
+                    For Row As Integer = 0 To 1
+                        Dim Buf(7) As Byte
+                        BitConverter.GetBytes(Pix(2 * Row)).CopyTo(Buf, 0) : BitConverter.GetBytes(Pix(2 * Row + 1)).CopyTo(Buf, 4)
+                        Tif.WriteScanline(Buf, Row)
+                    Next
+                End If
+            End Using
+            Got = New GridFile
+            Got.Import(FilNam)
+            Assert.Equal(Got.NullValue, Got.Elevations(1, 1))
+            Assert.Equal({New Point3d(1005, 2005, 12), New Point3d(1015, 2005, 13), New Point3d(1005, 2015, 10)}, Got.Points)
+        Next
     End Sub
 
     ' A grid link saved beside site.dwg, then drawing and grid file moved together to another folder: the link still loads.
