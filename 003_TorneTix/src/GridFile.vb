@@ -1422,8 +1422,8 @@ Public Class GridFile
                             _NumRow = GenStrings.ToInteger(InpFil.ReadLine)
                             _NumCol = GenStrings.ToInteger(InpFil.ReadLine)
 
-                            _CelHgt = (_MaxNor - _MinNor) / GenInteger.ToDouble(_NumCol)
-                            _CelWid = (_MaxEas - _MinEas) / GenInteger.ToDouble(_NumRow)
+                            _CelHgt = (_MaxNor - _MinNor) / GenInteger.ToDouble(_NumRow)
+                            _CelWid = (_MaxEas - _MinEas) / GenInteger.ToDouble(_NumCol)
 
                             _NumRow += 1
                             _NumCol += 1

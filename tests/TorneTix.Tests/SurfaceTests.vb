@@ -601,6 +601,13 @@ Public Class SurfaceTests
             Assert.Equal(Got.NullValue, Got.Elevations(1, 1))
             Assert.Equal({New Point3d(1005, 2005, 12), New Point3d(1015, 2005, 13), New Point3d(1005, 2015, 10)}, Got.Points)
         Next
+        ' ASCII mesh grid (no DS tag) from 200,100 to 260,120 in 2 row and 3 column steps, 12 nodes 1..12: cells 20 wide, 10 high.
+        FilNam = TempName(".grd")
+        IO.File.WriteAllLines(FilNam, {"100", "200", "120", "260", "2", "3"}.Concat(Enumerable.Range(1, 12).Select(Function(Z) Z.ToString)))
+        Got = New GridFile
+        Got.Import(FilNam)
+        Assert.Equal(20.0, Got.CellWidth) : Assert.Equal(10.0, Got.CellHeight)
+        Assert.Contains(New Point3d(260, 120, 12), Got.Points)
     End Sub
 
     ' A grid link saved beside site.dwg, then drawing and grid file moved together to another folder: the link still loads.
