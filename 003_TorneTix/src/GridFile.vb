@@ -1025,12 +1025,12 @@ Public Class GridFile
                                 NullValue = GenStrings.ToDouble(GrdVal.Substring(22))
                                 Dim LinSpc As String = InpFil.ReadLine
 
-                                _CelWid = GenStrings.ToDouble(LinSpc.Substring(1, 21))
-                                _CelHgt = GenStrings.ToDouble(LinSpc.Substring(22))
+                                _CelWid = GenStrings.ToDouble(LinSpc.Substring(0, 21))
+                                _CelHgt = GenStrings.ToDouble(LinSpc.Substring(21))
 
                                 Dim LimLin As String = InpFil.ReadLine
-                                _MinEas = GenStrings.ToDouble(LimLin.Substring(1, 21))
-                                _MinNor = GenStrings.ToDouble(LimLin.Substring(22))
+                                _MinEas = GenStrings.ToDouble(LimLin.Substring(0, 21))
+                                _MinNor = GenStrings.ToDouble(LimLin.Substring(21))
 
                                 Dim ElvLin As String = InpFil.ReadLine
                                 _MaxEas = _MinEas + (_CelWid * (_NumCol - 1))

@@ -558,17 +558,17 @@ Public Class SurfaceTests
         Assert.True(Got.IsValid)
         Assert.Equal(2, Got.RowCount) : Assert.Equal(3, Got.ColumnCount)
         Assert.Equal(15.0, Got.Elevations(1, 2))
-        ' E00 grid of 2 rows x 5 columns in 14-character fields, where a negative value touches the one before it.
+        ' E00 grid of 2 rows x 5 columns in 14-character fields, where a negative value touches the one before it, lower left -1000,-2000.
         FilNam = TempName(".e00")
         IO.File.WriteAllLines(FilNam, {"EXP  0 data.e00", "GRD  2", "         5         2 2-0.21474836470000E+10",
-            " 0.10000000000000E+02 0.10000000000000E+02", " 0.10000000000000E+04 0.20000000000000E+04", " 0.10500000000000E+04 0.20200000000000E+04",
+            " 0.10000000000000E+02 0.10000000000000E+02", "-0.10000000000000E+04-0.20000000000000E+04", "-0.95000000000000E+03-0.19800000000000E+04",
             " 1.1000000E+01-1.2000000E+01 1.3000000E+01 1.4000000E+01 1.5000000E+01",
             "-1.0000000E+00 2.0000000E+00 3.0000000E+00 4.0000000E+00 5.0000000E+00", "EOG", "EOS"})
         Got = New GridFile
         Got.Import(FilNam)
         Assert.Equal({-12.0, -1, 2, 3, 4, 5, 11, 13, 14, 15}, Got.Points.Select(Function(P) P.Z).OrderBy(Function(Z) Z))
-        ' Its rows run from the top down: the first row is the northern one (y 2015), the last the southern one (y 2005).
-        Assert.Contains(New Point3d(1015, 2015, -12), Got.Points) : Assert.Contains(New Point3d(1005, 2005, -1), Got.Points)
+        ' Its rows run from the top down: the first row is the northern one (y -1985), the last the southern one (y -1995).
+        Assert.Contains(New Point3d(-985, -1985, -12), Got.Points) : Assert.Contains(New Point3d(-995, -1995, -1), Got.Points)
         ' GeoTIFF of 2 x 2 float cells 10 wide from 1000,2020 (rows 10 NaN / 12 13), in strips and in one tile: the NaN cell is null.
         For Each Til As Boolean In {False, True}
             FilNam = TempName(".tif")
