@@ -291,8 +291,8 @@ Partial Public Class MapPublish
                                                 ' a heading of 270, and a rotation of 0 gives 360.
                                                 Dim RotAng As Double = 360 - GenConvert.Rad2Deg(GeoBrf.Rotation)
 
-                                                GeoXml.AppendLine(StrDup(7, vbTab) & "<scale>" & PtdScl.ToString & "</scale>")
-                                                GeoXml.AppendLine(StrDup(7, vbTab) & "<heading>" & RotAng.ToString & "</heading>")
+                                                GeoXml.AppendLine(StrDup(7, vbTab) & "<scale>" & PtdScl.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</scale>")
+                                                GeoXml.AppendLine(StrDup(7, vbTab) & "<heading>" & RotAng.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</heading>")
                                                 GeoXml.AppendLine(StrDup(7, vbTab) & "<Icon>")
                                                 GeoXml.AppendLine(StrDup(8, vbTab) & "<href>" & PtdImg & "</href>")
                                                 GeoXml.AppendLine(StrDup(7, vbTab) & "</Icon>")

@@ -158,8 +158,8 @@ Partial Public Class MapPublish
                                                 ' 270, and a rotation of 0 gives 360, which is the
                                                 ' same as 0.
                                                 Dim bImgHea As Double = 360 - GenConvert.Rad2Deg(bRef.Rotation)
-                                                Str.AppendLine(StrDup(7, vbTab) & "<scale>" & bImgScl.ToString & "</scale>")
-                                                Str.AppendLine(StrDup(7, vbTab) & "<heading>" & bImgHea.ToString & "</heading>")
+                                                Str.AppendLine(StrDup(7, vbTab) & "<scale>" & bImgScl.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</scale>")
+                                                Str.AppendLine(StrDup(7, vbTab) & "<heading>" & bImgHea.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</heading>")
                                                 Str.AppendLine(StrDup(7, vbTab) & "<Icon>")
                                                 Str.AppendLine(StrDup(8, vbTab) & "<href>" & bImgFil & "</href>")
                                                 Str.AppendLine(StrDup(7, vbTab) & "</Icon>")
