@@ -1316,7 +1316,7 @@ Public Class PointFile
                 End Using
                 stsOk = True
             Case ".XML"
-                Using sw As StreamWriter = New StreamWriter(FilNam, False, Encoding.Default)
+                Using sw As StreamWriter = New StreamWriter(FilNam, False, New UTF8Encoding(False))
                     sw.WriteLine("<?xml version='1.0'?>")
                     sw.WriteLine("<TableData>")
                     For Each Spt As SurveyPoint In _PntLst
