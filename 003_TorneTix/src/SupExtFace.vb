@@ -45,8 +45,7 @@ Public Module SupExtFace
             Dim Z As Double = (Pnts(0).Z + Pnts(1).Z + Pnts(2).Z) / 3
             Return New Point3d(X, Y, Z)
         Else
-            Dim Pnts As List(Of Point3d) = Points(FacObj)
-            Return New Point3d((Pnts(0).X + Pnts(1).X + Pnts(2).X + Pnts(3).X) / 4, (Pnts(0).Y + Pnts(1).Y + Pnts(2).Y + Pnts(3).Y) / 4, (Pnts(0).Z + Pnts(1).Z + Pnts(2).Z + Pnts(3).Z) / 4)
+            Return SupExtPoint3d.Average(Points(FacObj))
         End If
     End Function
     Public Function Direction(ByVal FacObj As Face) As Double
